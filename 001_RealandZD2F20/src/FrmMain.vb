@@ -1,10 +1,10 @@
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
 Imports Telerik.WinControls.UI
 Imports System.IO
 Imports Telerik.WinControls.Data
 Imports MC_Shared
 Imports System.ComponentModel
-Imports ZallevexEngine
+Imports SoftexEngine
 
 Partial Public Class FrmMain
     Private FileName_Argument As String = ""

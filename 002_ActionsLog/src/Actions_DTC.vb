@@ -10,7 +10,7 @@ Public Class Actions_DTC : Inherits ActionsLog.MainClass
     ''' <summary>
     ''' All three arguments go to MainClass unchanged. This class keeps no state of its own.
     ''' </summary>
-    Sub New(ByVal DB_ As ZallevexEngine.ZallevexSQLDB, ByVal Scode_ As Integer, ByVal UserName_ As String)
+    Sub New(ByVal DB_ As SoftexEngine.SoftexSQLDB, ByVal Scode_ As Integer, ByVal UserName_ As String)
         MyBase.New(DB_, Scode_, UserName_)
     End Sub
 

@@ -1,8 +1,8 @@
 Imports System.Collections.Generic
 Imports System.Data.SqlClient
-Imports ZallevexEngine
+Imports SoftexEngine
 Public Class Actions_MarketControl : Inherits MainClass
-    Sub New(ByVal DB_ As ZallevexEngine.ZallevexSQLDB, ByVal Scode_ As Integer, ByVal UserName_ As String)
+    Sub New(ByVal DB_ As SoftexEngine.SoftexSQLDB, ByVal Scode_ As Integer, ByVal UserName_ As String)
         MyBase.New(DB_, Scode_, UserName_)
     End Sub
     ''' <summary>

@@ -1,6 +1,6 @@
-Imports ZallevexEngine
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
-Imports ZallevexEngine.mod_lang
+Imports SoftexEngine
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
+Imports SoftexEngine.mod_lang
 ''' <summary>
 ''' Base add/edit dialog. The save button, saveimage and F2 all go through btnsave, which calls
 ''' SaveData.
@@ -24,7 +24,7 @@ Public Class FrmAddBase
         btnsave.Image = SharedResources.ICNright
         ' Set DisableClear before the form loads to keep values filled in by the caller.
         If DisableClear = False Then
-            Zallevex_Library_Variables_and_Routines.ClearAll(Me)
+            Softex_Library_Variables_and_Routines.ClearAll(Me)
         End If
         Me.WindowState = System.Windows.Forms.FormWindowState.Normal
     End Sub
@@ -56,7 +56,7 @@ Public Class FrmAddBase
 
         Catch ex As Exception
             Dim str As String = ex.ToString
-            Zallevex_Library_Variables_and_Routines.LogError(str)
+            Softex_Library_Variables_and_Routines.LogError(str)
         End Try
     End Sub
     Private Sub lbltitle_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lbltitle.DoubleClick

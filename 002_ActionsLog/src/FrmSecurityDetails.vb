@@ -5,8 +5,8 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports Telerik.WinControls.UI
 Imports System.Data
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
-Imports ZallevexEngine
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
+Imports SoftexEngine
 Public Class FrmSecurityDetails
     Private details As Byte() = Nothing
     Private Tablex As System.Data.DataTable = New System.Data.DataTable
@@ -38,16 +38,16 @@ Public Class FrmSecurityDetails
     Public Sub ViewDetails()
         ' With no stored record the grid shows only its headings.
         If Not IsNothing(details) Then
-            Dim Pairs As ZallevexEngine.Zallevex_Library_Variables_and_Routines.Pairs
+            Dim Pairs As SoftexEngine.Softex_Library_Variables_and_Routines.Pairs
             Dim mDataRow As System.Data.DataRow
             Dim tablesIndex As Integer
             Dim tmpDetails As New PairsList
             ' If deserialization or the cast fails, the error is only logged and the form still
             ' opens.
             Try
-                Using ss As New ZallevexEngine.Zallevex_Library_Variables_and_Routines.SerializeClass
+                Using ss As New SoftexEngine.Softex_Library_Variables_and_Routines.SerializeClass
                     Using mystream As New System.IO.MemoryStream(CType(details, Byte()))
-                        tmpDetails = CType(ss.deserializeFunction(mystream), Zallevex_Library_Variables_and_Routines.PairsList)
+                        tmpDetails = CType(ss.deserializeFunction(mystream), Softex_Library_Variables_and_Routines.PairsList)
                         mystream.Close()
                     End Using
                 End Using
@@ -100,9 +100,9 @@ Public Class FrmSecurityDetails
             End With
         End With
     End Sub
-    Private re As ZallevexLangEngine.ResourcesEngine
+    Private re As SoftexLangEngine.ResourcesEngine
     Private Sub buildCode()
-        re = New ZallevexLangEngine.ResourcesEngine(Me.Name, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString)
+        re = New SoftexLangEngine.ResourcesEngine(Me.Name, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString)
         If re.StartBuild() Then
             ' Lang 1 is English and 0 is Arabic. Only the Arabic case replaces the designer's
             ' title text.
@@ -119,7 +119,7 @@ Public Class FrmSecurityDetails
             re.EndBuild()
         End If
 
-        Using mirror As ZallevexLangEngine.Mirror = New ZallevexLangEngine.Mirror(Me.Name, Initilization.DefaultLang, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString)
+        Using mirror As SoftexLangEngine.Mirror = New SoftexLangEngine.Mirror(Me.Name, Initilization.DefaultLang, System.Reflection.Assembly.GetExecutingAssembly.GetName.Name, System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString)
             mirror.MirrorText(Me, Nothing, Nothing, Nothing, Nothing)
         End Using
 

@@ -1,9 +1,9 @@
 #Region "Imports"
 Imports System
 Imports System.Data
-Imports ZallevexEngine
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
-Imports ZallevexLangEngine
+Imports SoftexEngine
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
+Imports SoftexLangEngine
 Imports Telerik.WinControls.UI
 #End Region
 

@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.IO
 Imports System.IO.File
 Imports Telerik.WinControls.UI
-Imports ZallevexEngine
+Imports SoftexEngine
 Imports System.Data.SqlClient
 
 ''' <summary>
@@ -128,7 +128,7 @@ Public Module GlobalFunctions
             Try
                 Directory.CreateDirectory(DirPath)
             Catch ex As Exception
-                ZallevexEngine.LogError(ex.ToString)
+                SoftexEngine.LogError(ex.ToString)
             End Try
         End If
     End Sub
@@ -143,7 +143,7 @@ Public Module GlobalFunctions
         Try
             FS.Read(B, 0, FS.Length)
         Catch ex As Exception
-            ZallevexEngine.LogError(ex.ToString)
+            SoftexEngine.LogError(ex.ToString)
         Finally
             FS.Close()
         End Try

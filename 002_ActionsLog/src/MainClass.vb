@@ -1,5 +1,5 @@
 Imports System
-Imports ZallevexEngine
+Imports SoftexEngine
 
 ''' <summary>
 ''' Constructing any subclass overwrites the module-wide db, Scode and UserName. It then replaces
@@ -8,7 +8,7 @@ Imports ZallevexEngine
 Public MustInherit Class MainClass
     Implements IDisposable
 
-    Public Sub New(DB_ As ZallevexSQLDB, Scode_ As Integer, UserName_ As String)
+    Public Sub New(DB_ As SoftexSQLDB, Scode_ As Integer, UserName_ As String)
         db = DB_
         Scode = Scode_
         UserName = UserName_

@@ -1,7 +1,7 @@
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
-Imports ZallevexEngine.mod_lang
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
+Imports SoftexEngine.mod_lang
 Imports System.Text
-Imports ZallevexEngine
+Imports SoftexEngine
 
 Public Class ZallevexDAO
 
@@ -87,7 +87,7 @@ Public Class ZallevexDAO
             ExceptionLogs.ThrowException(WholeInfoStr & Environment.NewLine & Environment.NewLine & "-------------------- Remarks By Zallevex Operator: " & LocationStr, "ActionsLog DLL")
         Else
             ' The location is appended straight after the exception text, with no separator.
-            Zallevex_Library_Variables_and_Routines.LogError(ExceptionStr.ToString & LocationStr)
+            Softex_Library_Variables_and_Routines.LogError(ExceptionStr.ToString & LocationStr)
         End If
     End Sub
     'Class used for save result

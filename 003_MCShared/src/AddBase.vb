@@ -1,6 +1,6 @@
 Imports MC_SharedTranslation
 Imports ActionsLog
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
 Public Class AddBase
     Public DisableClear As Boolean = False, DisableLastSettings As Boolean = False
     Dim Firsttime As Boolean = False
@@ -89,7 +89,7 @@ Public Class AddBase
     Private Sub addbase_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If DisableLastSettings = False Then
             If Firsttime = False Then
-                With New ZallevexEngine.FormSettings
+                With New SoftexEngine.FormSettings
                     ' Position and size are excluded here and on closing, so only the remaining
                     ' stored settings are applied.
                     .FormPosition = False
@@ -153,15 +153,15 @@ Public Class AddBase
     Private Sub addbase_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         If Me.DisableLastSettings = False Then
 
-            With New ZallevexEngine.FormSettings
+            With New SoftexEngine.FormSettings
                 .FormPosition = False
                 .FormSize = False
                 .SaveForm(Me)
             End With
 
-            If Not IsNothing(ZallevexEngine.Zallevex_Library_Variables_and_Routines.FrmMain) Then
-                If Me.MdiParent Is ZallevexEngine.Zallevex_Library_Variables_and_Routines.FrmMain Then
-                    ZallevexEngine.Zallevex_Library_Variables_and_Routines.FrmMain.Invalidate()
+            If Not IsNothing(SoftexEngine.Softex_Library_Variables_and_Routines.FrmMain) Then
+                If Me.MdiParent Is SoftexEngine.Softex_Library_Variables_and_Routines.FrmMain Then
+                    SoftexEngine.Softex_Library_Variables_and_Routines.FrmMain.Invalidate()
                 End If
             End If
 
@@ -173,12 +173,12 @@ Public Class AddBase
     End Sub
 
     Private Sub BtnSave_Rad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSave.Click
-        ZallevexEngine.Zallevex_Library_Variables_and_Routines.IfCancel = False
+        SoftexEngine.Softex_Library_Variables_and_Routines.IfCancel = False
         SaveData()
     End Sub
 
     Private Sub BtnExit_Rad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnExit.Click
-        ZallevexEngine.Zallevex_Library_Variables_and_Routines.IfCancel = True
+        SoftexEngine.Softex_Library_Variables_and_Routines.IfCancel = True
         Me.Close()
     End Sub
 

@@ -15,7 +15,7 @@ Partial Class AddClient
     Private components As System.ComponentModel.IContainer
 
     Friend WithEvents GroupStartingBalance As System.Windows.Forms.GroupBox
-    Friend WithEvents txtbalance As ZallevexEngine.ZallevexCTLS2.DecimalX
+    Friend WithEvents txtbalance As SoftexEngine.SoftexCTLS2.DecimalX
     Friend WithEvents txtstartdate As System.Windows.Forms.DateTimePicker
     Friend WithEvents lblstartbalance As System.Windows.Forms.Label
     Friend WithEvents lblstartbalancedate As System.Windows.Forms.Label
@@ -35,25 +35,25 @@ Partial Class AddClient
     Friend WithEvents lblctype As System.Windows.Forms.Label
     Friend WithEvents lblarea As System.Windows.Forms.Label
     Friend WithEvents lblcity As System.Windows.Forms.Label
-    Friend WithEvents txtctype As ZallevexEngine.ZallevexCTLS2.ComboX2
-    Friend WithEvents txtarea As ZallevexEngine.ZallevexCTLS2.ComboX2
-    Friend WithEvents txtcity As ZallevexEngine.ZallevexCTLS2.ComboX2
-    Friend WithEvents txtbranch As ZallevexEngine.ZallevexCTLS2.ComboX2
+    Friend WithEvents txtctype As SoftexEngine.SoftexCTLS2.ComboX2
+    Friend WithEvents txtarea As SoftexEngine.SoftexCTLS2.ComboX2
+    Friend WithEvents txtcity As SoftexEngine.SoftexCTLS2.ComboX2
+    Friend WithEvents txtbranch As SoftexEngine.SoftexCTLS2.ComboX2
     Friend WithEvents GroupCreditFacilities As System.Windows.Forms.GroupBox
     Friend WithEvents PanelCredit As System.Windows.Forms.Panel
-    Friend WithEvents txtfreedays As ZallevexEngine.ZallevexCTLS2.LongX
+    Friend WithEvents txtfreedays As SoftexEngine.SoftexCTLS2.LongX
     Friend WithEvents lbldays As System.Windows.Forms.Label
-    Friend WithEvents txtclimit As ZallevexEngine.ZallevexCTLS2.DecimalX
+    Friend WithEvents txtclimit As SoftexEngine.SoftexCTLS2.DecimalX
     Friend WithEvents LblPayWithinDays As System.Windows.Forms.Label
     Friend WithEvents lblcreditlimit As System.Windows.Forms.Label
     Friend WithEvents chkpaymenttype_Credit As System.Windows.Forms.RadioButton
     Friend WithEvents chkpaymenttype_Cash As System.Windows.Forms.RadioButton
-    Friend WithEvents txtsalesman As ZallevexEngine.ZallevexCTLS2.ComboX2
+    Friend WithEvents txtsalesman As SoftexEngine.SoftexCTLS2.ComboX2
     Friend WithEvents lblsalesman As System.Windows.Forms.Label
     Friend WithEvents ChkAddToRoute As System.Windows.Forms.CheckBox
-    Friend WithEvents txtroute As ZallevexEngine.ZallevexCTLS2.ComboX2
+    Friend WithEvents txtroute As SoftexEngine.SoftexCTLS2.ComboX2
     Friend WithEvents lblaccountingcode As System.Windows.Forms.Label
-    Friend WithEvents TxtAccCode As ZallevexEngine.ZallevexCTLS2.LongX
+    Friend WithEvents TxtAccCode As SoftexEngine.SoftexCTLS2.LongX
     Friend WithEvents lblmanualcode As System.Windows.Forms.Label
     Friend WithEvents txtmanualcode As System.Windows.Forms.TextBox
     Friend WithEvents txtcommercialNo As System.Windows.Forms.TextBox
@@ -64,7 +64,7 @@ Partial Class AddClient
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.GroupStartingBalance = New System.Windows.Forms.GroupBox()
-        Me.txtbalance = New ZallevexEngine.ZallevexCTLS2.DecimalX()
+        Me.txtbalance = New SoftexEngine.SoftexCTLS2.DecimalX()
         Me.txtstartdate = New System.Windows.Forms.DateTimePicker()
         Me.lblstartbalance = New System.Windows.Forms.Label()
         Me.lblstartbalancedate = New System.Windows.Forms.Label()
@@ -81,29 +81,29 @@ Partial Class AddClient
         Me.txtname = New System.Windows.Forms.TextBox()
         Me.lblname = New System.Windows.Forms.Label()
         Me.GroupClassification = New System.Windows.Forms.GroupBox()
-        Me.txtsalesman = New ZallevexEngine.ZallevexCTLS2.ComboX2()
-        Me.txtbranch = New ZallevexEngine.ZallevexCTLS2.ComboX2()
+        Me.txtsalesman = New SoftexEngine.SoftexCTLS2.ComboX2()
+        Me.txtbranch = New SoftexEngine.SoftexCTLS2.ComboX2()
         Me.lblbranch = New System.Windows.Forms.Label()
-        Me.txtctype = New ZallevexEngine.ZallevexCTLS2.ComboX2()
-        Me.txtarea = New ZallevexEngine.ZallevexCTLS2.ComboX2()
-        Me.txtcity = New ZallevexEngine.ZallevexCTLS2.ComboX2()
+        Me.txtctype = New SoftexEngine.SoftexCTLS2.ComboX2()
+        Me.txtarea = New SoftexEngine.SoftexCTLS2.ComboX2()
+        Me.txtcity = New SoftexEngine.SoftexCTLS2.ComboX2()
         Me.lblctype = New System.Windows.Forms.Label()
         Me.lblarea = New System.Windows.Forms.Label()
         Me.lblcity = New System.Windows.Forms.Label()
         Me.lblsalesman = New System.Windows.Forms.Label()
         Me.GroupCreditFacilities = New System.Windows.Forms.GroupBox()
         Me.PanelCredit = New System.Windows.Forms.Panel()
-        Me.txtfreedays = New ZallevexEngine.ZallevexCTLS2.LongX()
+        Me.txtfreedays = New SoftexEngine.SoftexCTLS2.LongX()
         Me.lbldays = New System.Windows.Forms.Label()
-        Me.txtclimit = New ZallevexEngine.ZallevexCTLS2.DecimalX()
+        Me.txtclimit = New SoftexEngine.SoftexCTLS2.DecimalX()
         Me.LblPayWithinDays = New System.Windows.Forms.Label()
         Me.lblcreditlimit = New System.Windows.Forms.Label()
         Me.chkpaymenttype_Credit = New System.Windows.Forms.RadioButton()
         Me.chkpaymenttype_Cash = New System.Windows.Forms.RadioButton()
         Me.ChkAddToRoute = New System.Windows.Forms.CheckBox()
-        Me.txtroute = New ZallevexEngine.ZallevexCTLS2.ComboX2()
+        Me.txtroute = New SoftexEngine.SoftexCTLS2.ComboX2()
         Me.lblaccountingcode = New System.Windows.Forms.Label()
-        Me.TxtAccCode = New ZallevexEngine.ZallevexCTLS2.LongX()
+        Me.TxtAccCode = New SoftexEngine.SoftexCTLS2.LongX()
         Me.lblmanualcode = New System.Windows.Forms.Label()
         Me.txtmanualcode = New System.Windows.Forms.TextBox()
         Me.txtcommercialNo = New System.Windows.Forms.TextBox()

@@ -1,9 +1,9 @@
 Option Infer On
-Imports ZallevexEngine
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
-Imports ZallevexEngine.ZallevexCTLS2
+Imports SoftexEngine
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
+Imports SoftexEngine.SoftexCTLS2
 Imports System.Windows.Forms
-Imports ZallevexLangEngine
+Imports SoftexLangEngine
 
 Partial Public Class AddClient
     Inherits AddBase
@@ -259,7 +259,7 @@ Partial Public Class AddClient
     End Sub
     Public Class CustomTranslation
         Public Shared Function AddClientAccountToSpecificRoute() As String
-            Select Case ZallevexEngine.Zallevex_Library_Variables_and_Routines.Lang
+            Select Case SoftexEngine.Softex_Library_Variables_and_Routines.Lang
                 Case Languages.English : Return "Add New Client to Specific Sales Route"
                 Case Languages.Arabic : Return "إضافة العميل على خط سير عند التسجيل"
                 ' Languages other than English and Arabic get the shared placeholder text.
@@ -267,7 +267,7 @@ Partial Public Class AddClient
             End Select
         End Function
         Public Shared Function ClientClassification_and_Geography() As String
-            Select Case ZallevexEngine.Zallevex_Library_Variables_and_Routines.Lang
+            Select Case SoftexEngine.Softex_Library_Variables_and_Routines.Lang
                 ' The doubled ampersand shows as a single "&" in control text instead of marking a
                 ' mnemonic.
                 Case Languages.English : Return "Client Location && Classification"

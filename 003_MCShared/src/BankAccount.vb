@@ -3,7 +3,7 @@ Imports System.Data
 Imports System.Text.RegularExpressions
 Imports System.Text
 Imports Telerik.WinControls.UI
-Imports ZallevexEngine
+Imports SoftexEngine
 
 ''' <summary>
 ''' Works on one bank's moves, chosen by the serial given to the constructor. Dispose holds no

@@ -1,8 +1,8 @@
 Imports System.Data.SqlClient
 Imports System.Text
 Imports MC_SharedTranslation
-Imports ZallevexEngine
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
+Imports SoftexEngine
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
 ''' <summary>
 ''' Wraps one client's account, chosen by the serial given to the constructor. The Shared members
 ''' take the client or transaction explicitly instead.
@@ -106,7 +106,7 @@ Public Class ClientAccount
                     If City <> 0 Then
                         .Append(MC_Translation.Clients_Fields.City) _
                             .Append(": ") _
-                            .Append(ZallevexEngine.Data_Handling_Modules.GetDataBySerial(City,
+                            .Append(SoftexEngine.Data_Handling_Modules.GetDataBySerial(City,
                                                                                OfflineStorageModule.GetcitiesTbl, "name")) _
                             .Append(Environment.NewLine)
                     End If
@@ -114,7 +114,7 @@ Public Class ClientAccount
                     If Area <> 0 Then
                         .Append(MC_Translation.Clients_Fields.Area) _
                             .Append(": ") _
-                            .Append(ZallevexEngine.Data_Handling_Modules.GetDataBySerial(Area,
+                            .Append(SoftexEngine.Data_Handling_Modules.GetDataBySerial(Area,
                                                                                OfflineStorageModule.GetAreasTbl, "name")) _
                             .Append(Environment.NewLine)
                     End If
@@ -122,7 +122,7 @@ Public Class ClientAccount
                     If ClientCtype <> 0 Then
                         .Append(MC_Translation.Clients_Fields.ClientMainCtype) _
                             .Append(": ") _
-                            .Append(ZallevexEngine.Data_Handling_Modules.GetDataBySerial(ClientCtype,
+                            .Append(SoftexEngine.Data_Handling_Modules.GetDataBySerial(ClientCtype,
                                                                                OfflineStorageModule.GetCtypesTbl, "name")) _
                             .Append(Environment.NewLine)
                     End If
@@ -497,7 +497,7 @@ Public Class ClientAccount
                     Rdr.Close() : Rdr = Nothing
                     CN.Close()
                     CM.CommandText = "Select movedate,movetext,invoices,returned,payments,discount" & IIf(ShowDocument, ",document", "") & ",coinrate from cmoves where client=@client and movedate between @Startx and @Endx and coin=@coin order by movedate,serial"
-                    CM.Parameters.AddWithValue("@endx", ZallevexEngine.Zallevex_Library_Variables_and_Routines.Endx)
+                    CM.Parameters.AddWithValue("@endx", SoftexEngine.Softex_Library_Variables_and_Routines.Endx)
                     Using DA As New SqlDataAdapter(CM)
                         DA.Fill(dt)
                     End Using

@@ -1,5 +1,5 @@
 Imports System.Text
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
 Public Class ClientsProjects_DAO
    Inherits ZallevexDAO
    Implements IDisposable

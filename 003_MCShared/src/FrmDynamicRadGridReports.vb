@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
-Imports ZallevexEngine.TelerikSharedCode_WinFormsControls
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
+Imports SoftexEngine.TelerikSharedCode_WinFormsControls
 Imports System.IO
 Imports System.Runtime.InteropServices
 ''' <summary>

@@ -1,9 +1,9 @@
 Imports System.ComponentModel
 Imports Telerik.WinControls.UI
-Imports ZallevexEngine.TelerikSharedCode_WinFormsControls
-Imports ZallevexEngine.ZallevexCTLS2
+Imports SoftexEngine.TelerikSharedCode_WinFormsControls
+Imports SoftexEngine.SoftexCTLS2
 Imports MC_SharedTranslation.MC_Translation.Validation_CommonErrors
-Imports ZallevexEngine
+Imports SoftexEngine
 
 ''' <summary>
 ''' Lists the items of a ComboX2 so the user can filter them by text. On save, the combo is set to

@@ -1,4 +1,4 @@
-Imports ZallevexEngine
+Imports SoftexEngine
 
 Public Class FrmFindItem
     Private Curi As Integer = -1
@@ -24,13 +24,13 @@ Public Class FrmFindItem
     ''' The list follows the order of SelectedRows, which need not match the order shown in the
     ''' grid. Each row gives its name and serial.
     ''' </summary>
-    Public Function GetSelectedItems() As List(Of ZallevexCTLS2.ListItem)
-        Dim List As New List(Of ZallevexCTLS2.ListItem)
+    Public Function GetSelectedItems() As List(Of SoftexCTLS2.ListItem)
+        Dim List As New List(Of SoftexCTLS2.ListItem)
         Dim tmprow As DataRow
         For Each R As DataGridViewRow In data1.SelectedRows
             tmprow = Data_Handling_Modules.GetDataRowByGridRowIndex(data1, R.Index)
             With tmprow
-                List.Add(New ZallevexCTLS2.ListItem(.Item("name"), .Item("serial")))
+                List.Add(New SoftexCTLS2.ListItem(.Item("name"), .Item("serial")))
             End With
         Next
         Return List

@@ -19,10 +19,10 @@ Partial Class FrmIndustryLocalization
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.Lst = New ZallevexEngine.ZallevexCTLS2.ListX2
+        Me.Lst = New SoftexEngine.SoftexCTLS2.ListX2
         Me.BtModify = New System.Windows.Forms.Button
         Me.btnreset = New System.Windows.Forms.Button
-        Me.txttype = New ZallevexEngine.ZallevexCTLS2.ComboX2
+        Me.txttype = New SoftexEngine.SoftexCTLS2.ComboX2
         Me.BaseTopPanel.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -103,8 +103,8 @@ Partial Class FrmIndustryLocalization
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents Lst As ZallevexEngine.ZallevexCTLS2.ListX2
+    Friend WithEvents Lst As SoftexEngine.SoftexCTLS2.ListX2
     Friend WithEvents BtModify As System.Windows.Forms.Button
     Friend WithEvents btnreset As System.Windows.Forms.Button
-    Friend WithEvents txttype As ZallevexEngine.ZallevexCTLS2.ComboX2
+    Friend WithEvents txttype As SoftexEngine.SoftexCTLS2.ComboX2
 End Class

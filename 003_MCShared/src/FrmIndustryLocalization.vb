@@ -1,4 +1,4 @@
-Imports ZallevexEngine
+Imports SoftexEngine
 
 ''' <summary>
 ''' Lets an administrator rename field captions, document column captions, account titles and
@@ -218,7 +218,7 @@ Public Class FrmIndustryLocalization
             Dim sptype As EnumOptionType = CType(txttype.GetCodex(), EnumOptionType)
             If sptype = EnumOptionType.DocumentNames_Localization Then
                 Dim DocType As SystemEnums.EnumDocTypes = CType(Lst.GetCodex, SystemEnums.EnumDocTypes)
-                If Zallevex_Library_Variables_and_Routines.Conf("تأكيد حذف اى تسمية للمستند: " & SharedFunctions.GetDocname(DocType, False)) Then
+                If Softex_Library_Variables_and_Routines.Conf("تأكيد حذف اى تسمية للمستند: " & SharedFunctions.GetDocname(DocType, False)) Then
                     Cursor = Cursors.WaitCursor
                     Try
                         ' The key is deleted from the system setup first and the local cache is
@@ -229,12 +229,12 @@ Public Class FrmIndustryLocalization
                         ' custom name is not read back for the rest of the session.
                         ZallevexSetupCode.UpdateZallevexSetupKeyinLocalCache(ZallevexSetupKeys.GetVoucherOption_KeyName(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName), "")
 
-                        Zallevex_Library_Variables_and_Routines.Msg("تم استرجاع القيمة الأساسية بنجاح . . . ")
+                        Softex_Library_Variables_and_Routines.Msg("تم استرجاع القيمة الأساسية بنجاح . . . ")
                     Catch ex As Exception
                         ' The suffix names the handler so logged failures can be traced to this
                         ' screen. The user then gets the generic connection error.
-                        Zallevex_Library_Variables_and_Routines.LogError(ex.ToString & " :: @ FrmIndustryLocalization.btnreset_Click")
-                        Zallevex_Library_Variables_and_Routines.Connerror()
+                        Softex_Library_Variables_and_Routines.LogError(ex.ToString & " :: @ FrmIndustryLocalization.btnreset_Click")
+                        Softex_Library_Variables_and_Routines.Connerror()
                     Finally
                         ' Runs on success and failure alike, so the wait cursor never stays after
                         ' an exception.
@@ -244,16 +244,16 @@ Public Class FrmIndustryLocalization
             Else
                 ' The confirmation shows the list text of the selected entry, since field captions
                 ' have no document name to display.
-                If Zallevex_Library_Variables_and_Routines.Conf("تأكيد حذف اى تسمية لتعريف: " & Lst.Text) Then
+                If Softex_Library_Variables_and_Routines.Conf("تأكيد حذف اى تسمية لتعريف: " & Lst.Text) Then
                     Cursor = Cursors.WaitCursor
                     Try
                         ZallevexSetupCode.DeleteZallevexSetup(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)))
                         ZallevexSetupCode.UpdateZallevexSetupKeyinLocalCache(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), "")
 
-                        Zallevex_Library_Variables_and_Routines.Msg("تم استرجاع القيمة الأساسية بنجاح . . . ")
+                        Softex_Library_Variables_and_Routines.Msg("تم استرجاع القيمة الأساسية بنجاح . . . ")
                     Catch ex As Exception
-                        Zallevex_Library_Variables_and_Routines.LogError(ex.ToString & " :: @ FrmIndustryLocalization.btnreset_Click")
-                        Zallevex_Library_Variables_and_Routines.Connerror()
+                        Softex_Library_Variables_and_Routines.LogError(ex.ToString & " :: @ FrmIndustryLocalization.btnreset_Click")
+                        Softex_Library_Variables_and_Routines.Connerror()
                     Finally
                         Cursor = Cursors.Arrow
                     End Try
@@ -274,22 +274,22 @@ Public Class FrmIndustryLocalization
                 ' Document names are capped at 50 characters and the prompt is prefilled with the
                 ' current custom name. The entered text is read from UserStr only after getmsg
                 ' returns True.
-                If Zallevex_Library_Variables_and_Routines.getmsg("تعديل مسمى مستند: " & SharedFunctions.GetDocname(Lst.GetCodex, False), 50, "", ZallevexSetupKeys.GetKeyValue(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName)) Then
+                If Softex_Library_Variables_and_Routines.getmsg("تعديل مسمى مستند: " & SharedFunctions.GetDocname(Lst.GetCodex, False), 50, "", ZallevexSetupKeys.GetKeyValue(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName)) Then
                     Cursor = Cursors.WaitCursor
                     Try
                         ' A blank or whitespace-only entry saves nothing and shows no message.
                         ' Clearing a custom name is done only through the reset button, never by
                         ' saving an empty string here.
-                        If Zallevex_Library_Variables_and_Routines.UserStr.Trim.Length > 0 Then
+                        If Softex_Library_Variables_and_Routines.UserStr.Trim.Length > 0 Then
                             ' The trimmed text is written both to the setup and to the local
                             ' cache, so screens using the cache see the change without a reload.
-                            ZallevexSetupCode.UpdateZallevexKey(ZallevexSetupKeys.GetVoucherOption_KeyName(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName), Zallevex_Library_Variables_and_Routines.UserStr.Trim)
-                            ZallevexSetupCode.UpdateZallevexSetupKeyinLocalCache(ZallevexSetupKeys.GetVoucherOption_KeyName(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName), Zallevex_Library_Variables_and_Routines.UserStr.Trim)
-                            Zallevex_Library_Variables_and_Routines.Msg(MC_SharedTranslation.MC_Translation.InfoMessages.Record_Updated_Successfully_InfoMsg)
+                            ZallevexSetupCode.UpdateZallevexKey(ZallevexSetupKeys.GetVoucherOption_KeyName(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName), Softex_Library_Variables_and_Routines.UserStr.Trim)
+                            ZallevexSetupCode.UpdateZallevexSetupKeyinLocalCache(ZallevexSetupKeys.GetVoucherOption_KeyName(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName), Softex_Library_Variables_and_Routines.UserStr.Trim)
+                            Softex_Library_Variables_and_Routines.Msg(MC_SharedTranslation.MC_Translation.InfoMessages.Record_Updated_Successfully_InfoMsg)
                         End If
                     Catch ex As Exception
-                        Zallevex_Library_Variables_and_Routines.LogError(ex.ToString & " ::  @ FrmIndustryLocalization.BtModify_Click")
-                        Zallevex_Library_Variables_and_Routines.Connerror()
+                        Softex_Library_Variables_and_Routines.LogError(ex.ToString & " ::  @ FrmIndustryLocalization.BtModify_Click")
+                        Softex_Library_Variables_and_Routines.Connerror()
                     Finally
                         Cursor = Cursors.Arrow
                     End Try
@@ -297,18 +297,18 @@ Public Class FrmIndustryLocalization
             Else
                 ' Field captions allow 60 characters, ten more than document names. The current
                 ' value is shown as the default.
-                If Zallevex_Library_Variables_and_Routines.getmsg("تعديل مسمى : " & Lst.Text, 60, "", Zallevex_IndustryLocalization_Setup_Class.GetKeyValue(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields))) Then
+                If Softex_Library_Variables_and_Routines.getmsg("تعديل مسمى : " & Lst.Text, 60, "", Zallevex_IndustryLocalization_Setup_Class.GetKeyValue(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields))) Then
                     Cursor = Cursors.WaitCursor
                     Try
-                        If Zallevex_Library_Variables_and_Routines.UserStr.Trim.Length > 0 Then
-                            ZallevexSetupCode.UpdateZallevexKey(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Zallevex_Library_Variables_and_Routines.UserStr.Trim)
-                            ZallevexSetupCode.UpdateZallevexSetupKeyinLocalCache(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Zallevex_Library_Variables_and_Routines.UserStr.Trim)
+                        If Softex_Library_Variables_and_Routines.UserStr.Trim.Length > 0 Then
+                            ZallevexSetupCode.UpdateZallevexKey(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Softex_Library_Variables_and_Routines.UserStr.Trim)
+                            ZallevexSetupCode.UpdateZallevexSetupKeyinLocalCache(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Softex_Library_Variables_and_Routines.UserStr.Trim)
 
-                            Zallevex_Library_Variables_and_Routines.Msg(MC_SharedTranslation.MC_Translation.InfoMessages.Record_Updated_Successfully_InfoMsg)
+                            Softex_Library_Variables_and_Routines.Msg(MC_SharedTranslation.MC_Translation.InfoMessages.Record_Updated_Successfully_InfoMsg)
                         End If
                     Catch ex As Exception
-                        Zallevex_Library_Variables_and_Routines.LogError(ex.ToString & " ::  @ FrmIndustryLocalization.BtModify_Click")
-                        Zallevex_Library_Variables_and_Routines.Connerror()
+                        Softex_Library_Variables_and_Routines.LogError(ex.ToString & " ::  @ FrmIndustryLocalization.BtModify_Click")
+                        Softex_Library_Variables_and_Routines.Connerror()
                     Finally
                         Cursor = Cursors.Arrow
                     End Try

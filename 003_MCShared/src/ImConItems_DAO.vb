@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Text
-Imports ZallevexEngine2013
+Imports SoftexEngine2013
 
 ''' <summary>
 ''' Data access for table [ImConItems]. Every call without a transaction opens and closes its own

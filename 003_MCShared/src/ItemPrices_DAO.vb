@@ -1,6 +1,6 @@
 Imports System.Text
 Imports System.Data.SqlClient
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
 ''' <summary>
 ''' Data access for the ItemPrices table. Each call opens and closes its own connection unless it is
 ''' given a SqlTransaction. With a transaction it runs on that transaction's connection and leaves

@@ -1,7 +1,7 @@
 Imports Telerik.Reporting
 Imports Telerik.Reporting.Drawing
-Imports ZallevexEngine
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
+Imports SoftexEngine
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
 
 Partial Public Class JalvoTorRPT
     Inherits Telerik.Reporting.Report

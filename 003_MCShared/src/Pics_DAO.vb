@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Text
-Imports ZallevexEngine2013
+Imports SoftexEngine2013
 Imports Telerik.Reporting
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging

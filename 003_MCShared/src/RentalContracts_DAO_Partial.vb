@@ -1,5 +1,5 @@
 Imports System.Data.SqlClient
-Imports ZallevexEngine
+Imports SoftexEngine
 
 Partial Public Class RentalContracts_DAO
 

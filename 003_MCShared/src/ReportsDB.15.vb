@@ -2,7 +2,7 @@ Imports System
 Imports System.Data
 Imports System.Data.SqlClient
 Imports MC_SharedTranslation
-Imports ZallevexEngine
+Imports SoftexEngine
 
 Partial Public Class ReportsDB
 
@@ -91,7 +91,7 @@ Partial Public Class ReportsDB
                 ' Failures are logged with the method name appended and reported to the caller as
                 ' Nothing. Callers must check for it.
                 Dim exstr As String = ex.ToString & " :: @ Reportsdb.GetChecksRecievable_Daily_stats"
-                Zallevex_Library_Variables_and_Routines.LogError(exstr)
+                Softex_Library_Variables_and_Routines.LogError(exstr)
                 Return Nothing
             End Try
         End Using
@@ -141,7 +141,7 @@ Partial Public Class ReportsDB
                 _ImrovedQuery = Nothing
             Catch ex As Exception
                 Dim exstr As String = ex.ToString & " :: @ Reportsdb.GetChecksPayable_Daily_stats"
-                Zallevex_Library_Variables_and_Routines.LogError(exstr)
+                Softex_Library_Variables_and_Routines.LogError(exstr)
                 Return Nothing
             End Try
         End Using
@@ -168,7 +168,7 @@ Partial Public Class ReportsDB
 
                     ' Unlike the daily figures, the year range is always applied. It spans from
                     ' the first day of month 1 to the last day of month 12 of the given year.
-                    .Append(" and paydate between ").Append(Zallevex_Library_Variables_and_Routines.GetFirstDay(1, Year)).Append(" and ").Append(Zallevex_Library_Variables_and_Routines.GetLastDay(12, Year))
+                    .Append(" and paydate between ").Append(Softex_Library_Variables_and_Routines.GetFirstDay(1, Year)).Append(" and ").Append(Softex_Library_Variables_and_Routines.GetLastDay(12, Year))
                     
                     If Safe > 0 Then
                         .Append(" and safe=").Append(Safe)
@@ -194,7 +194,7 @@ Partial Public Class ReportsDB
                 _ImrovedQuery = Nothing
             Catch ex As Exception
                 Dim exstr As String = ex.ToString & " :: @ Reportsdb.GetChecksRecievable_Monthly_stats"
-                Zallevex_Library_Variables_and_Routines.LogError(exstr)
+                Softex_Library_Variables_and_Routines.LogError(exstr)
                 Return Nothing
             End Try
         End Using
@@ -217,7 +217,7 @@ Partial Public Class ReportsDB
                 With _ImrovedQuery
                     .Append(SystemEnums.EnumCheckType.Payable)
 
-                    .Append(" and paydate between ").Append(Zallevex_Library_Variables_and_Routines.GetFirstDay(1, Year)).Append(" and ").Append(Zallevex_Library_Variables_and_Routines.GetLastDay(12, Year))
+                    .Append(" and paydate between ").Append(Softex_Library_Variables_and_Routines.GetFirstDay(1, Year)).Append(" and ").Append(Softex_Library_Variables_and_Routines.GetLastDay(12, Year))
                   
                     If Bank > 0 Then
                         .Append(" and bank=").Append(Bank)
@@ -243,7 +243,7 @@ Partial Public Class ReportsDB
                 _ImrovedQuery = Nothing
             Catch ex As Exception
                 Dim exstr As String = ex.ToString & " :: @ Reportsdb.GetCheckspayable_Monthly_stats"
-                Zallevex_Library_Variables_and_Routines.LogError(exstr)
+                Softex_Library_Variables_and_Routines.LogError(exstr)
                 Return Nothing
             End Try
         End Using
@@ -278,7 +278,7 @@ Partial Public Class ReportsDB
                 End Using
             Catch ex As Exception
                 Dim exstr As String = ex.ToString & " :: @ GuardAccount.GetGuardsReportDataTable"
-                Zallevex_Library_Variables_and_Routines.LogError(exstr)
+                Softex_Library_Variables_and_Routines.LogError(exstr)
                 Return Nothing
             End Try
         End Using
@@ -308,7 +308,7 @@ Partial Public Class ReportsDB
                 End Using
             Catch ex As Exception
                 Dim exstr As String = ex.ToString & " :: @ReportsDB.GetChecksBalanceReportsOnDate"
-                Zallevex_Library_Variables_and_Routines.LogError(exstr)
+                Softex_Library_Variables_and_Routines.LogError(exstr)
                 Return Nothing
             End Try
         End Using
@@ -370,7 +370,7 @@ Partial Public Class ReportsDB
             Return _dt
         Catch ex As Exception
             Dim eStr As String = ex.ToString + ":: @ReportsDB.GetReceivablesRelatedToSpecificClients_WithExceptionHandling"
-            Zallevex_Library_Variables_and_Routines.LogError(eStr)
+            Softex_Library_Variables_and_Routines.LogError(eStr)
             Return Nothing
         End Try
     End Function
@@ -455,7 +455,7 @@ Partial Public Class ReportsDB
 
             Catch ex As Exception
                 Dim exstr As String = ex.ToString & " :: @Reportsdb.GetDrawerDetailedAccountStatment_DataTable"
-                Zallevex_Library_Variables_and_Routines.LogError(exstr)
+                Softex_Library_Variables_and_Routines.LogError(exstr)
                 Return Nothing
             End Try
         End Using
@@ -489,7 +489,7 @@ Partial Public Class ReportsDB
                 Return _resultContainer
             Catch ex As Exception
                 Dim exstr As String = ex.ToString & ":: @ Reportsdb.GetDrawersActivitySummary_DataTable"
-                Zallevex_Library_Variables_and_Routines.LogError(exstr)
+                Softex_Library_Variables_and_Routines.LogError(exstr)
                 Return Nothing
             End Try
         End Using

@@ -1,6 +1,6 @@
 Imports System.Data
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
-Imports ZallevexEngine
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
+Imports SoftexEngine
 
 Partial Public Class ReportsDB
 #Region "POS"
@@ -242,7 +242,7 @@ Partial Public Class ReportsDB
 #End Region
 
 #Region "LCs"
-    Public Shared Function GetLCsBalancesReport_TillDate(ByVal _TillDate As Integer, ByVal _Supplier As Integer, ByVal _Coin As ZallevexEngine.OptionalParameters.OptionalInteger, ByVal _IMContract As Integer, ByVal _LC As Integer, ByVal _LCStatusFilter As SystemEnums.EnumStatus) As DataTable
+    Public Shared Function GetLCsBalancesReport_TillDate(ByVal _TillDate As Integer, ByVal _Supplier As Integer, ByVal _Coin As SoftexEngine.OptionalParameters.OptionalInteger, ByVal _IMContract As Integer, ByVal _LC As Integer, ByVal _LCStatusFilter As SystemEnums.EnumStatus) As DataTable
         Try
 
             ' The query is wrapped in a derived table so the final result can be ordered by name.

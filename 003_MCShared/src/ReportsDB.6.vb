@@ -1,5 +1,5 @@
-Imports ZallevexEngine
-Imports ZallevexEngine.OptionalParameters
+Imports SoftexEngine
+Imports SoftexEngine.OptionalParameters
 
 Partial Public Class ReportsDB
 

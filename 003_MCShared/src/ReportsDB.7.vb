@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Text
-Imports ZallevexEngine
+Imports SoftexEngine
 
 Partial Public Class ReportsDB
 
@@ -316,7 +316,7 @@ Partial Public Class ReportsDB
                 End Using
 
             Catch ex As Exception
-                ZallevexEngine.Zallevex_Library_Variables_and_Routines.LogError(ex.ToString & " :: @ ReportsDB.GetInventoryBatchesEvalReportOnDate")
+                SoftexEngine.Softex_Library_Variables_and_Routines.LogError(ex.ToString & " :: @ ReportsDB.GetInventoryBatchesEvalReportOnDate")
                 ' On any failure the caller receives Nothing instead of a table.
                 mytable = Nothing
             End Try
@@ -459,7 +459,7 @@ Partial Public Class ReportsDB
             Catch ex As Exception
                 ' The Catch only logs. The function then ends without a Return, so a failed query
                 ' gives the caller Nothing rather than an empty table.
-                ZallevexEngine.Zallevex_Library_Variables_and_Routines.LogError(ex.ToString & ":: MCShared.ReportsDB.GetInventoryReport_C1C2")
+                SoftexEngine.Softex_Library_Variables_and_Routines.LogError(ex.ToString & ":: MCShared.ReportsDB.GetInventoryReport_C1C2")
             End Try
         End Using
     End Function
@@ -602,7 +602,7 @@ Partial Public Class ReportsDB
                 End Using
 
             Catch ex As Exception
-                ZallevexEngine.Zallevex_Library_Variables_and_Routines.LogError(ex.ToString)
+                SoftexEngine.Softex_Library_Variables_and_Routines.LogError(ex.ToString)
                 ' On any failure the caller receives Nothing instead of a table.
                 mytable = Nothing
             End Try

@@ -1,9 +1,9 @@
 Imports System.Text
 Imports MC_Shared.SystemEnums
 Imports MC_Shared.SharedFunctions
-Imports ZallevexEngine.OptionalParameters
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
-Imports ZallevexLangEngine
+Imports SoftexEngine.OptionalParameters
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
+Imports SoftexLangEngine
 Imports MC_Shared.Translations
 
 Partial Public Class ReportsDB

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports MC_Shared.DataStructures
-Imports ZallevexEngine
+Imports SoftexEngine
 
 Partial Public Class ReportsDB
 

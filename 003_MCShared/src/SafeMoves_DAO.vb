@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports System.Text
 Imports System.Text.RegularExpressions
-Imports ZallevexEngine
+Imports SoftexEngine
 
 Public Class SafeMoves_DAO
     Inherits ZallevexDAO

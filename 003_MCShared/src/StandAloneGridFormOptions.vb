@@ -81,7 +81,7 @@ Public Class ColumnsSettings
     ''' Stays Nothing unless summary settings are passed to the constructor.
     ''' </summary>
     Public SummaryRowSettings_ As SummaryRowFormatStrings = Nothing
-    Public ColFormat_ As ZallevexEngine.Zallevex_Library_Variables_and_Routines.enumFormatStrings = ZallevexEngine.Zallevex_Library_Variables_and_Routines.enumFormatStrings.None
+    Public ColFormat_ As SoftexEngine.Softex_Library_Variables_and_Routines.enumFormatStrings = SoftexEngine.Softex_Library_Variables_and_Routines.enumFormatStrings.None
     Public ColUserFormat_ As String = ""
 
     Sub New(ByVal ColName As String, ByVal ColHeader As String, _
@@ -90,7 +90,7 @@ Public Class ColumnsSettings
             Optional GroupingOrder As Int32 = 0, _
             Optional NewIndex As Int32 = -1, _
             Optional ColWidth As Int32 = 80, _
-            Optional ColFormat As ZallevexEngine.Zallevex_Library_Variables_and_Routines.enumFormatStrings = ZallevexEngine.Zallevex_Library_Variables_and_Routines.enumFormatStrings.None, _
+            Optional ColFormat As SoftexEngine.Softex_Library_Variables_and_Routines.enumFormatStrings = SoftexEngine.Softex_Library_Variables_and_Routines.enumFormatStrings.None, _
             Optional ColUserFormat As String = "", _
             Optional ByVal SummaryRowSettings As SummaryRowFormatStrings = Nothing)
 
@@ -112,11 +112,11 @@ End Class
 ''' must come from the constructor.
 ''' </summary>
 Public Class SummaryRowFormatStrings
-    Public FormatString As ZallevexEngine.Zallevex_Library_Variables_and_Routines.enumFormatStrings = ZallevexEngine.Zallevex_Library_Variables_and_Routines.enumFormatStrings.None
+    Public FormatString As SoftexEngine.Softex_Library_Variables_and_Routines.enumFormatStrings = SoftexEngine.Softex_Library_Variables_and_Routines.enumFormatStrings.None
     Public AggregateFunction As Telerik.WinControls.UI.GridAggregateFunction
     Public UserSummaryFormat As String = ""
 
-    Sub New(ByVal FormatString_ As ZallevexEngine.Zallevex_Library_Variables_and_Routines.enumFormatStrings, _
+    Sub New(ByVal FormatString_ As SoftexEngine.Softex_Library_Variables_and_Routines.enumFormatStrings, _
            ByVal AggregateFunction_ As Telerik.WinControls.UI.GridAggregateFunction, _
            Optional ByVal UserSummaryFormat_ As String = "")
 

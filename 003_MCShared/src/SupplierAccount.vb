@@ -1,6 +1,6 @@
 Imports MC_SharedTranslation.MC_Translation
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
-Imports ZallevexEngine.OptionalParameters
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
+Imports SoftexEngine.OptionalParameters
 Public Class SupplierAccount
     Implements IDisposable
     Private Serial As Integer = 0

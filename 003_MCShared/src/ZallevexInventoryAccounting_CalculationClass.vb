@@ -1,5 +1,5 @@
 Imports System.IO
-Imports ZallevexEngine
+Imports SoftexEngine
 Imports TelerikData
 
 ''' <summary>
@@ -8,7 +8,7 @@ Imports TelerikData
 Public Class ZallevexInventoryAccounting_CalculationClass
     Private ConStr As String
     Private DBName As String
-    Private ActiveLanguage As ZallevexEngine.Languages
+    Private ActiveLanguage As SoftexEngine.Languages
     ''' <summary>
     ''' The constructor always replaces this default.
     ''' </summary>
@@ -32,7 +32,7 @@ Public Class ZallevexInventoryAccounting_CalculationClass
         End Property
     End Class
 
-    Public Sub New(ByVal ConStr_ As String, ByVal DBName_ As String, ByVal ActiveLanguage_ As ZallevexEngine.Languages, ByVal TimeOut_ As Integer)
+    Public Sub New(ByVal ConStr_ As String, ByVal DBName_ As String, ByVal ActiveLanguage_ As SoftexEngine.Languages, ByVal TimeOut_ As Integer)
         ConStr = ConStr_
         DBName = DBName_
         ActiveLanguage = ActiveLanguage_
@@ -172,7 +172,7 @@ Public Class ZallevexInventoryAccounting_CalculationClass
                     ' avgbprice. Integer.MinValue means no lower bound, and skipping it here also
                     ' avoids computing MinValue - 1.
                     If IsItemNeedsUpdateOnspecificStore_NoExHandling(ItemCode_, StoreID_, FromDatex_ - 1) Then
-                        Throw New ZallevexException("Item: " & ItemCode_ & " Needs to be Reclaulcated")
+                        Throw New SoftexException("Item: " & ItemCode_ & " Needs to be Reclaulcated")
                     End If
                 End If
                 Dim Strdates As String = ""
@@ -240,7 +240,7 @@ Public Class ZallevexInventoryAccounting_CalculationClass
                         Return DT
                     End Using
                 End Using
-            Catch ex As ZallevexException
+            Catch ex As SoftexException
                 LogError(ex.ErrorMessage & " :: @ZallevexInventoryAccounting_CalculationClass.GetInventoryReport_SpecificItem_OverSpecificStore_DataTable")
                 ' The needs-recalculation error reaches the caller. Any other failure returns
                 ' Nothing instead.
@@ -331,7 +331,7 @@ Public Class ZallevexInventoryAccounting_CalculationClass
                             DRV("avgPrice_new") = AvgBprice
                         Else
                             If StrRemarks.Trim.Length > 0 Then StrRemarks &= System.Environment.NewLine
-                            StrRemarks &= "Negative Value On Start Balance on: " & ZallevexEngine.Zallevex_Library_Variables_and_Routines.getdate(DRV("movedate"))
+                            StrRemarks &= "Negative Value On Start Balance on: " & SoftexEngine.Softex_Library_Variables_and_Routines.getdate(DRV("movedate"))
                             DRV("avgPrice_new") = AvgBprice
                         End If
                     Else
@@ -362,7 +362,7 @@ Public Class ZallevexInventoryAccounting_CalculationClass
                                 TotalValue = 0
                                 AvgBprice = 0
                                 If StrRemarks.Trim.Length > 0 Then StrRemarks &= System.Environment.NewLine
-                                StrRemarks &= "-ve Balance of Item: " & Itemcode_ & " On: " & ZallevexEngine.Zallevex_Library_Variables_and_Routines.getdate(DRV("movedate"))
+                                StrRemarks &= "-ve Balance of Item: " & Itemcode_ & " On: " & SoftexEngine.Softex_Library_Variables_and_Routines.getdate(DRV("movedate"))
                             Else
                                 AvgBprice = (TotalValue / Totalqty)
                             End If
@@ -454,9 +454,9 @@ Public Class ZallevexInventoryAccounting_CalculationClass
         Private ItemCode As Integer
         Private DocumentID As Integer
         Private DBName As String
-        Private ActiveLanguage As ZallevexEngine.Languages
+        Private ActiveLanguage As SoftexEngine.Languages
         Private TBLStoresCache As DataTable = Nothing
-        Public Sub New(ByVal Constr_ As String, ByVal DBName_ As String, ByRef StoreCode_ As Integer, ByVal ItemCode_ As Integer, ByVal Document_ As Integer, ByVal ActiveLanguage_ As ZallevexEngine.Languages, ByVal StoresCache_ As DataTable)
+        Public Sub New(ByVal Constr_ As String, ByVal DBName_ As String, ByRef StoreCode_ As Integer, ByVal ItemCode_ As Integer, ByVal Document_ As Integer, ByVal ActiveLanguage_ As SoftexEngine.Languages, ByVal StoresCache_ As DataTable)
             ConnStr = Constr_
             DBName = DBName_
             ActiveLanguage = ActiveLanguage_

@@ -79,19 +79,19 @@ Partial Public Class items_DAO
                 ' A zero Supplier, Maingroup or Subgroup means none is set: the label is written
                 ' and no lookup is made.
                 If _obj.Supplier <> 0 Then
-                    .AppendLine(ZallevexEngine.Data_Handling_Modules.GetDataBySerial(_obj.Supplier, OfflineStorageModule.GetsuppliersTbl, "name"))
+                    .AppendLine(SoftexEngine.Data_Handling_Modules.GetDataBySerial(_obj.Supplier, OfflineStorageModule.GetsuppliersTbl, "name"))
                 End If
 
                 .AppendLine("إسم المجموعة الرئيسية: ")
                 If _obj.Maingroup <> 0 Then
-                    .AppendLine(ZallevexEngine.Data_Handling_Modules.GetDataBySerial(_obj.Maingroup, OfflineStorageModule.GetMainGroupsTbl, "name"))
+                    .AppendLine(SoftexEngine.Data_Handling_Modules.GetDataBySerial(_obj.Maingroup, OfflineStorageModule.GetMainGroupsTbl, "name"))
                 End If
 
 
                 .AppendLine("إسم المجموعة الفرعية: ")
 
                 If _obj.Subgroup <> 0 Then
-                    .AppendLine(ZallevexEngine.Data_Handling_Modules.GetDataBySerial(_obj.Subgroup, OfflineStorageModule.GetSubGroupsTbl, "name")).Append(Environment.NewLine)
+                    .AppendLine(SoftexEngine.Data_Handling_Modules.GetDataBySerial(_obj.Subgroup, OfflineStorageModule.GetSubGroupsTbl, "name")).Append(Environment.NewLine)
                 End If
 
 

@@ -1,4 +1,4 @@
-Imports ZallevexEngine
+Imports SoftexEngine
 Partial Public Class MC_Translation
 
 

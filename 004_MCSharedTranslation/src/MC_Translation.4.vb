@@ -1,5 +1,5 @@
-Imports ZallevexEngine
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
+Imports SoftexEngine
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
 Partial Public Class MC_Translation
 
     Partial Public Class Validation_CommonErrors

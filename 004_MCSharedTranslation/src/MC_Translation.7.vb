@@ -1,4 +1,4 @@
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
 Partial Public Class MC_Translation
 
     Partial Public Class AccountingTerms

@@ -1,5 +1,5 @@
-Imports ZallevexLangEngine
-Imports ZallevexEngine
+Imports SoftexLangEngine
+Imports SoftexEngine
 
 Public Class Addbase
 #Region "Variables"
@@ -11,7 +11,7 @@ Public Class Addbase
         If re.StartBuild = True Then
             Select Case Lang
                 ' Only English tooltips are built here; other languages keep the designer text.
-                Case ZallevexLanguagesEnum.En
+                Case SoftexLanguagesEnum.En
                     re.BuildText(Me.btnsave.Name, ResourcesEngine.TextType.ToolTip, "Save = F2", "")
                     re.BuildText(btnexit.Name, ResourcesEngine.TextType.ToolTip, "Cancel = ESC", "")
             End Select

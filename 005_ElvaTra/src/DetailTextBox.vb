@@ -4,7 +4,7 @@ Friend Class DetailTextBox
                    ByVal backColor As Color, ByVal foreColor As Color, _
                    ByVal detailFormat As String _
                    , ByVal DetailAlignment As Telerik.Reporting.Drawing.HorizontalAlign _
-                   , ByVal EnablePadding As Boolean, ByVal LeftToRight As Boolean, lg As ZallevexEngine.Languages, Optional ByVal SumTextBox As Boolean = False, Optional ByVal ShowBorders As Boolean = True, Optional ByVal FontSize As Integer = 0 _
+                   , ByVal EnablePadding As Boolean, ByVal LeftToRight As Boolean, lg As SoftexEngine.Languages, Optional ByVal SumTextBox As Boolean = False, Optional ByVal ShowBorders As Boolean = True, Optional ByVal FontSize As Integer = 0 _
                    , Optional ByVal IsGroupBy As Boolean = False, Optional Datatype As RepColumns.EnumDatatype = RepColumns.EnumDatatype.String_)
         ' A total cell always sums the field, even for decimal columns.
         If SumTextBox Then

@@ -1,5 +1,5 @@
 Imports System.Reflection
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
 
 Public Class FrmChooseRepSize
     ''' <summary>
@@ -18,19 +18,19 @@ Public Class FrmChooseRepSize
     ''' when the text is localised and mirrored.
     ''' </summary>
     Private Sub buildCode()        'Build Data
-        Dim lr As New ZallevexLangEngine.ResourcesEngine(Me.Name, [Assembly].GetExecutingAssembly.GetName.Name, [Assembly].GetExecutingAssembly.GetName.Version.ToString)
+        Dim lr As New SoftexLangEngine.ResourcesEngine(Me.Name, [Assembly].GetExecutingAssembly.GetName.Name, [Assembly].GetExecutingAssembly.GetName.Version.ToString)
         If lr.StartBuild Then
             Select Case Lang
-                Case ZallevexEngine.Languages.Arabic
-                    lr.BuildText(lbltitle.Name, ZallevexLangEngine.ResourcesEngine.TextType.Form_Dataset, "Choose Report Size", "")
+                Case SoftexEngine.Languages.Arabic
+                    lr.BuildText(lbltitle.Name, SoftexLangEngine.ResourcesEngine.TextType.Form_Dataset, "Choose Report Size", "")
                 Case Else
-                    lr.BuildText(lbltitle.Name, ZallevexLangEngine.ResourcesEngine.TextType.Form_Dataset, "", "")
+                    lr.BuildText(lbltitle.Name, SoftexLangEngine.ResourcesEngine.TextType.Form_Dataset, "", "")
             End Select
 
             lr.EndBuild()
         End If
         'Build Mirror
-        Using m As New ZallevexLangEngine.Mirror(Me.Name, GlobalFunctions.DefaultLang, [Assembly].GetExecutingAssembly.GetName.Name, [Assembly].GetExecutingAssembly.GetName.Version.ToString)
+        Using m As New SoftexLangEngine.Mirror(Me.Name, GlobalFunctions.DefaultLang, [Assembly].GetExecutingAssembly.GetName.Name, [Assembly].GetExecutingAssembly.GetName.Version.ToString)
             m.MirrorText(Me, ToolTip1, Nothing, Nothing, Nothing)
         End Using
     End Sub

@@ -1,16 +1,16 @@
 Imports Telerik.Reporting
 Imports Telerik.Reporting.Drawing
-Imports ZallevexEngine.Zallevex_Library_Variables_and_Routines
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
 Module Functions
     ''' <summary>
     ''' Font and alignment are set for English and Arabic only. Other languages get just the bold
     ''' flag and padding. FontSize 0 means the language default.
     ''' </summary>
-    Friend Sub setFont(ByVal tb As TextBox, ByVal lg As ZallevexEngine.Languages, Optional ByVal EnablePadding As Boolean = False, Optional ByVal DetailAlignment As HorizontalAlign = HorizontalAlign.Center, Optional ByVal FontSize As Integer = 0, Optional ByVal IsGroupBy As Boolean = False)
+    Friend Sub setFont(ByVal tb As TextBox, ByVal lg As SoftexEngine.Languages, Optional ByVal EnablePadding As Boolean = False, Optional ByVal DetailAlignment As HorizontalAlign = HorizontalAlign.Center, Optional ByVal FontSize As Integer = 0, Optional ByVal IsGroupBy As Boolean = False)
         With tb.Style
             .Font.Bold = IsGroupBy
             Select Case lg
-                Case ZallevexEngine.Languages.English
+                Case SoftexEngine.Languages.English
                     .Font.Name = "Verdana"
                     If FontSize = 0 Then
                         .Font.Size = New Unit(8, UnitType.Point)
@@ -19,7 +19,7 @@ Module Functions
                     End If
                     .TextAlign = DetailAlignment
 
-                Case ZallevexEngine.Languages.Arabic
+                Case SoftexEngine.Languages.Arabic
                     .Font.Name = "Arial"
                     If FontSize = 0 Then
                         .Font.Size = New Unit(9, UnitType.Point)

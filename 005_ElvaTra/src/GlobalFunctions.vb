@@ -31,7 +31,7 @@ Public Module GlobalFunctions
         A3
     End Enum
 
-    Friend DefaultLang As ZallevexEngine.Languages = ZallevexEngine.Languages.Arabic
+    Friend DefaultLang As SoftexEngine.Languages = SoftexEngine.Languages.Arabic
 
 #Region "Export DataView or Datatable"
 
@@ -40,7 +40,7 @@ Public Module GlobalFunctions
     ''' is asked for the paper size first.
     ''' </summary>
     Public Sub ExportToTelerik(ByVal Cols As List(Of RepColumns),
-                               ByVal L As ZallevexEngine.Languages,
+                               ByVal L As SoftexEngine.Languages,
                                ByVal RepTitle As String, _
                                ByVal DataSource As DataView, _
                                Optional ByVal FillColumnName As String = "",
@@ -52,18 +52,18 @@ Public Module GlobalFunctions
         Select Case ReportSize
             Case EnumReportSize.A3
                 MyRep = New Report3(Cols, L, RepTitle, DataSource, A3Width, FillColumnName, GroupBy, FontSize)
-                ZallevexEngine.ShowTelerikReport(MyRep, RepTitle)
+                SoftexEngine.ShowTelerikReport(MyRep, RepTitle)
 
             Case EnumReportSize.A4
                 MyRep = New Report3(Cols, L, RepTitle, DataSource, A4Width, FillColumnName, GroupBy, FontSize)
-                ZallevexEngine.ShowTelerikReport(MyRep, RepTitle)
+                SoftexEngine.ShowTelerikReport(MyRep, RepTitle)
 
             Case EnumReportSize.All
 
                 Using Choose As New FrmChooseRepSize
                     Choose.ShowDialog()
                     ' On cancel nothing is shown or built, and the size check below is skipped.
-                    If ZallevexEngine.IfCancel = True Then Exit Sub
+                    If SoftexEngine.IfCancel = True Then Exit Sub
 
                     ' MyRep is built only when the dialog returns A3 or A4. Any other value leaves
                     ' it Nothing.
@@ -78,15 +78,15 @@ Public Module GlobalFunctions
 
                 ' The header text and column name pairs are passed only on this path, where the
                 ' size was picked by the user.
-                Dim li As New List(Of ZallevexEngine.ZallevexCTLS2.ListItem)
+                Dim li As New List(Of SoftexEngine.SoftexCTLS2.ListItem)
 
                 With li
                     For Each ct As RepColumns In Cols
-                        .Add(New ZallevexEngine.ZallevexCTLS2.ListItem(ct.HeaderText, ct.ColumnName))
+                        .Add(New SoftexEngine.SoftexCTLS2.ListItem(ct.HeaderText, ct.ColumnName))
                     Next
                 End With
 
-                ZallevexEngine.ShowTelerikReport(MyRep, RepTitle, True, True, True, "", "", "", Nothing, False, "", False, li)
+                SoftexEngine.ShowTelerikReport(MyRep, RepTitle, True, True, True, "", "", "", Nothing, False, "", False, li)
 
         End Select
 
@@ -97,7 +97,7 @@ Public Module GlobalFunctions
     ''' when the user cancels or no size is chosen.
     ''' </summary>
     Public Function GetTelerikReport(ByVal Cols As List(Of RepColumns),
-                               ByVal L As ZallevexEngine.Languages,
+                               ByVal L As SoftexEngine.Languages,
                                ByVal RepTitle As String, _
                                ByVal DataSource As DataView, _
                                Optional ByVal FillColumnName As String = "",
@@ -121,7 +121,7 @@ Public Module GlobalFunctions
                     Choose.ShowDialog()
                     ' Cancelling returns Nothing to the caller, so callers must handle a Nothing
                     ' report.
-                    If ZallevexEngine.IfCancel = True Then Exit Function
+                    If SoftexEngine.IfCancel = True Then Exit Function
 
                     If Choose.ReportSize = EnumReportSize.A3 Then
                         MyRep = New Report3(Cols, L, RepTitle, DataSource, A3Width, FillColumnName, GroupBy, FontSize, IsSubReport, DefaultString)
@@ -144,7 +144,7 @@ Public Module GlobalFunctions
     'Export Telerik or GridView without groups
     Public Sub ExportToTelerik(
                                 ByVal Grd As DataGridView, _
-                                ByVal L As ZallevexEngine.Languages, _
+                                ByVal L As SoftexEngine.Languages, _
                                 ByVal RepTitle As String, _
                                 Optional ByVal FillColumnName As String = "",
                                 Optional ByVal ReportSize As EnumReportSize = EnumReportSize.All,
@@ -173,17 +173,17 @@ Public Module GlobalFunctions
                         Select Case L
                             ' Left in the grid becomes Right in an Arabic report, and Right
                             ' becomes Left, so the layout mirrors for right-to-left text.
-                            Case ZallevexEngine.Languages.Arabic
+                            Case SoftexEngine.Languages.Arabic
                                 addColumn(Col_List, GridCol, HorizontalAlign.Right)
-                            Case ZallevexEngine.Languages.English
+                            Case SoftexEngine.Languages.English
                                 addColumn(Col_List, GridCol, HorizontalAlign.Left)
                         End Select
 
                     Case DataGridViewContentAlignment.MiddleRight, DataGridViewContentAlignment.BottomRight, DataGridViewContentAlignment.TopRight
                         Select Case L
-                            Case ZallevexEngine.Languages.Arabic
+                            Case SoftexEngine.Languages.Arabic
                                 addColumn(Col_List, GridCol, HorizontalAlign.Left)
-                            Case ZallevexEngine.Languages.English
+                            Case SoftexEngine.Languages.English
                                 addColumn(Col_List, GridCol, HorizontalAlign.Right)
                         End Select
 
@@ -210,7 +210,7 @@ Public Module GlobalFunctions
 
             End If
         Catch ex As Exception
-            ZallevexEngine.LogError(ex.ToString)
+            SoftexEngine.LogError(ex.ToString)
         End Try
     End Sub
 
@@ -220,7 +220,7 @@ Public Module GlobalFunctions
     ''' </summary>
     Public Sub ExportToTelerik(
                                ByVal Grd As RadGridView, _
-                               ByVal L As ZallevexEngine.Languages, _
+                               ByVal L As SoftexEngine.Languages, _
                                ByVal RepTitle As String, _
                                Optional ByVal FillColumnName As String = "",
                                Optional ByVal ReportSize As EnumReportSize = EnumReportSize.All,
@@ -263,17 +263,17 @@ Public Module GlobalFunctions
                             addColumn(Col_List, GridCol, HorizontalAlign.Center)
                         Case ContentAlignment.MiddleLeft, ContentAlignment.BottomLeft, ContentAlignment.TopLeft
                             Select Case L
-                                Case ZallevexEngine.Languages.Arabic
+                                Case SoftexEngine.Languages.Arabic
                                     addColumn(Col_List, GridCol, HorizontalAlign.Right)
-                                Case ZallevexEngine.Languages.English
+                                Case SoftexEngine.Languages.English
                                     addColumn(Col_List, GridCol, HorizontalAlign.Left)
                             End Select
 
                         Case ContentAlignment.MiddleRight, ContentAlignment.BottomRight, ContentAlignment.TopRight
                             Select Case L
-                                Case ZallevexEngine.Languages.Arabic
+                                Case SoftexEngine.Languages.Arabic
                                     addColumn(Col_List, GridCol, HorizontalAlign.Left)
-                                Case ZallevexEngine.Languages.English
+                                Case SoftexEngine.Languages.English
                                     addColumn(Col_List, GridCol, HorizontalAlign.Right)
                             End Select
 
@@ -297,14 +297,14 @@ Public Module GlobalFunctions
 
             End If
         Catch ex As Exception
-            ZallevexEngine.LogError(ex.ToString)
+            SoftexEngine.LogError(ex.ToString)
         End Try
     End Sub
 
     'Export Telerik or GridView without groups
     Public Function GetTelerikReport(
                                 ByVal Grd As DataGridView, _
-                                ByVal L As ZallevexEngine.Languages, _
+                                ByVal L As SoftexEngine.Languages, _
                                 ByVal RepTitle As String, _
                                 Optional ByVal FillColumnName As String = "",
                                 Optional ByVal ReportSize As EnumReportSize = EnumReportSize.All,
@@ -326,17 +326,17 @@ Public Module GlobalFunctions
                         addColumn(Col_List, GridCol, HorizontalAlign.Center)
                     Case DataGridViewContentAlignment.MiddleLeft, DataGridViewContentAlignment.NotSet, DataGridViewContentAlignment.BottomLeft, DataGridViewContentAlignment.TopLeft
                         Select Case L
-                            Case ZallevexEngine.Languages.Arabic
+                            Case SoftexEngine.Languages.Arabic
                                 addColumn(Col_List, GridCol, HorizontalAlign.Right)
-                            Case ZallevexEngine.Languages.English
+                            Case SoftexEngine.Languages.English
                                 addColumn(Col_List, GridCol, HorizontalAlign.Left)
                         End Select
 
                     Case DataGridViewContentAlignment.MiddleRight, DataGridViewContentAlignment.BottomRight, DataGridViewContentAlignment.TopRight
                         Select Case L
-                            Case ZallevexEngine.Languages.Arabic
+                            Case SoftexEngine.Languages.Arabic
                                 addColumn(Col_List, GridCol, HorizontalAlign.Left)
-                            Case ZallevexEngine.Languages.English
+                            Case SoftexEngine.Languages.English
                                 addColumn(Col_List, GridCol, HorizontalAlign.Right)
                         End Select
 
@@ -359,7 +359,7 @@ Public Module GlobalFunctions
 
             End If
         Catch ex As Exception
-            ZallevexEngine.LogError(ex.ToString)
+            SoftexEngine.LogError(ex.ToString)
         End Try
 
         Return MyRep
@@ -372,7 +372,7 @@ Public Module GlobalFunctions
     ''' </summary>
     Public Function GetTelerikReport(
                            ByVal Grd As RadGridView, _
-                           ByVal L As ZallevexEngine.Languages, _
+                           ByVal L As SoftexEngine.Languages, _
                            ByVal RepTitle As String, _
                            Optional ByVal FillColumnName As String = "",
                            Optional ByVal ReportSize As EnumReportSize = EnumReportSize.All,
@@ -395,16 +395,16 @@ Public Module GlobalFunctions
                         addColumn(Col_List, GridCol, HorizontalAlign.Center)
                     Case ContentAlignment.MiddleLeft, ContentAlignment.BottomLeft, ContentAlignment.TopLeft
                         Select Case L
-                            Case ZallevexEngine.Languages.Arabic
+                            Case SoftexEngine.Languages.Arabic
                                 addColumn(Col_List, GridCol, HorizontalAlign.Right)
-                            Case ZallevexEngine.Languages.English
+                            Case SoftexEngine.Languages.English
                                 addColumn(Col_List, GridCol, HorizontalAlign.Left)
                         End Select
                     Case ContentAlignment.MiddleRight, ContentAlignment.BottomRight, ContentAlignment.TopRight
                         Select Case L
-                            Case ZallevexEngine.Languages.Arabic
+                            Case SoftexEngine.Languages.Arabic
                                 addColumn(Col_List, GridCol, HorizontalAlign.Left)
-                            Case ZallevexEngine.Languages.English
+                            Case SoftexEngine.Languages.English
                                 addColumn(Col_List, GridCol, HorizontalAlign.Right)
                         End Select
 
@@ -426,7 +426,7 @@ Public Module GlobalFunctions
 
             End If
         Catch ex As Exception
-            ZallevexEngine.LogError(ex.ToString)
+            SoftexEngine.LogError(ex.ToString)
         End Try
 
         Return MyRep
@@ -487,8 +487,8 @@ Public Module GlobalFunctions
                        ByVal al As HorizontalAlign)
         ' RadGridView columns carry the sum marker in the TagProperty value rather than in Tag.
         ' Colors are fixed to black on white, and col.Index is used as the order.
-        If Not IsNothing(col.GetValue(ZallevexEngine.ColumnProperties.TagProperty)) Then
-            If col.GetValue(ZallevexEngine.ColumnProperties.TagProperty).ToString().Contains(" sum ") Then
+        If Not IsNothing(col.GetValue(SoftexEngine.ColumnProperties.TagProperty)) Then
+            If col.GetValue(SoftexEngine.ColumnProperties.TagProperty).ToString().Contains(" sum ") Then
                 col_list.Add(New RepColumns(col.Name,
                                             col.HeaderText,
                                             col.Name,

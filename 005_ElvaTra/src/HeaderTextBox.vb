@@ -5,7 +5,7 @@
 Friend Class HeaderTextBox
     Inherits Telerik.Reporting.TextBox
     Public Sub New(ByVal HeaderText As String, ByVal ColWidth As Double, ByVal LeftToRight As Boolean _
-                                            , ByVal lg As ZallevexEngine.Languages, Optional ByVal FontSize As Integer = 0)
+                                            , ByVal lg As SoftexEngine.Languages, Optional ByVal FontSize As Integer = 0)
 
         ' Fixed 0.7 cm height matches spacer and non-grouped detail cells so the row lines up.
         Me.Size = New Telerik.Reporting.Drawing.SizeU(New Telerik.Reporting.Drawing.Unit(ColWidth), New Telerik.Reporting.Drawing.Unit(0.7F, Telerik.Reporting.Drawing.UnitType.Cm))

@@ -4,7 +4,7 @@ Partial Friend Class Report3
     ''' Builds the header, detail and total rows from col at run time. GetLoop must run first
     ''' because it fills SumArray, arrayNum and RepLeftSpace, which every loop below reads.
     ''' </summary>
-    Public Sub New(ByVal col As List(Of RepColumns), ByVal lg As ZallevexEngine.Languages,
+    Public Sub New(ByVal col As List(Of RepColumns), ByVal lg As SoftexEngine.Languages,
                    ByVal repTitle As String, ByVal tbl As DataView, ByVal _PaperWidth As Integer,
                     Optional ByVal FillColumnName As String = "",
                     Optional ByVal GroupBy As List(Of RepColumns) = Nothing,
@@ -46,7 +46,7 @@ Partial Friend Class Report3
             ' that column starts on the next page.
             If arrayNum = col.IndexOf(c) Then
 
-                txt = New SpaceTextBox(RepLeftSpace, ZallevexEngine.Languages.Arabic, FF)
+                txt = New SpaceTextBox(RepLeftSpace, SoftexEngine.Languages.Arabic, FF)
                 GroupHeaderSection1.Items.Add(txt)
                 detail.Items.Add(txt)
             End If
@@ -67,7 +67,7 @@ Partial Friend Class Report3
         If (Not ind = -1) And ind < col.Count Then
             For i As Integer = col.Count - 1 To ind Step -1
                 If arrayNum = col.IndexOf(col.Item(i)) Then
-                    txt = New SpaceTextBox(RepLeftSpace, ZallevexEngine.Languages.Arabic, FF)
+                    txt = New SpaceTextBox(RepLeftSpace, SoftexEngine.Languages.Arabic, FF)
                     GroupHeaderSection1.Items.Add(txt)
                     detail.Items.Add(txt)
 
@@ -186,12 +186,12 @@ Partial Friend Class Report3
     ''' Any language other than English returns the function default, False, which gives the Arabic
     ''' style.
     ''' </summary>
-    Private Function LanguageTextBoxStyle(ByVal lg As ZallevexEngine.Languages) As Boolean
+    Private Function LanguageTextBoxStyle(ByVal lg As SoftexEngine.Languages) As Boolean
 
         Select Case lg
-            Case ZallevexEngine.Languages.Arabic
+            Case SoftexEngine.Languages.Arabic
                 Return False
-            Case ZallevexEngine.Languages.English
+            Case SoftexEngine.Languages.English
                 Return True
         End Select
     End Function
@@ -209,11 +209,11 @@ Partial Friend Class Report3
         End If
     End Sub
 
-    Private Sub SetCultureFooter(ByVal lg As ZallevexEngine.Languages)
+    Private Sub SetCultureFooter(ByVal lg As SoftexEngine.Languages)
 
 
         Select Case lg
-            Case ZallevexEngine.Languages.Arabic
+            Case SoftexEngine.Languages.Arabic
                 Me.Culture = New System.Globalization.CultureInfo("ar-EG")
                 With RepTitle.Style
                     .Font.Name = "Arial"
@@ -231,7 +231,7 @@ Partial Friend Class Report3
                     .Value = "= PageNumber +' من '+ PageCount"
                     .Style.TextAlign = Telerik.Reporting.Drawing.HorizontalAlign.Left
                 End With
-            Case ZallevexEngine.Languages.English
+            Case SoftexEngine.Languages.English
                 Me.Culture = New System.Globalization.CultureInfo("en-US")
                 With RepTitle.Style
                     .Font.Name = "Verdana"
@@ -253,11 +253,11 @@ Partial Friend Class Report3
     End Sub
     Private SumArray As New List(Of Boolean)
     Private PaperWidth As Integer, EnableGroupFooter As Boolean = False
-    Private Sub GetLoop(ByVal col As List(Of RepColumns), ByVal lg As ZallevexEngine.Languages)
+    Private Sub GetLoop(ByVal col As List(Of RepColumns), ByVal lg As SoftexEngine.Languages)
         Dim counter As Integer = 0
 
         Select Case lg
-            Case ZallevexEngine.Languages.Arabic
+            Case SoftexEngine.Languages.Arabic
                 For i As Integer = col.Count - 1 To 0 Step -1
                     AddSumCol(col.Item(i).EnableSum)
                     ' Finds the first column that crosses the page edge. With PaperWidth 1066 and
@@ -274,7 +274,7 @@ Partial Friend Class Report3
                 ' The Arabic walk added entries from last to first, so reversing makes SumArray(i)
                 ' match col(i).
                 SumArray.Reverse()
-            Case ZallevexEngine.Languages.English
+            Case SoftexEngine.Languages.English
                 For i As Integer = 0 To col.Count - 1
                     AddSumCol(col.Item(i).EnableSum)
                     If (PaperWidth - counter > 0) Then
