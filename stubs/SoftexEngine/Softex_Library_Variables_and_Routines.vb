@@ -15,7 +15,7 @@ Namespace SoftexEngine
     End Enum
 
     ''' <summary>The session globals and routines of the engine.</summary>
-    Public Module Softex_Library_Variables_and_Routines
+    Partial Public Module Softex_Library_Variables_and_Routines
 
 #Region "Language"
         ''' <summary>The current user-interface language.</summary>
