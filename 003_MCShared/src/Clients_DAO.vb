@@ -3198,7 +3198,7 @@ Public Class Clients_DAO
                         With ChecksCommand.Parameters
                             .AddWithValue("@client", _ClientCode)
                             .AddWithValue("@gtype", SystemEnums.EnumGuardTypes.Rec_guardin)
-                            .AddWithValue("@checktype", SystemEnums.EnumCheckType.Acc_Recievable)
+                            .AddWithValue("@checktype", SystemEnums.EnumCheckType.Recievable)
                         End With
                         Dim ChecksReader As SqlDataReader = ChecksCommand.ExecuteReader()
                         If ChecksReader.Read() AndAlso ChecksReader("checkscount") > 0 Then

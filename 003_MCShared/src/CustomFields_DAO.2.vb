@@ -1224,7 +1224,7 @@ Partial Public Class CustomFields_DAO
     Public Shared Sub AddCustomFieldsToRadPropertyGrid(ByRef _RadGrd As Telerik.WinControls.UI.RadPropertyGrid, ByVal _EntityType As SystemEnums.EnumEntityType, ByVal _CustomTemplatesCacheTable As DataTable)
 
         Using _CustomFieldsTemplatesView As New DataView(_CustomTemplatesCacheTable)
-            _CustomFieldsTemplatesView.RowFilter = "status=" & EnumDataIsActive.Active & " and entitytype=" & _EntityType
+            _CustomFieldsTemplatesView.RowFilter = "status=" & EnumStatus.Active & " and entitytype=" & _EntityType
 
             Try
                 Dim RadPropertyStore_Object As Telerik.WinControls.UI.RadPropertyStore = SoftexEngine.TelerikSharedCode_WinFormsControls.TelerikRadPropertyGrid_WinForms_Softex.GetAllPropertyValues_StoreItems(_RadGrd)

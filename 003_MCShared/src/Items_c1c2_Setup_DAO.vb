@@ -1433,7 +1433,7 @@ End Sub
                 If Setups.Rows.Count > 0 Then
                     If C1_ <> 0 Then
                         'Apply C1 Modifier..
-                        Setups.DefaultView.RowFilter = "sidetype=" & Enums.EnumEntityType.c1 & " and sidecode=" & C1_
+                        Setups.DefaultView.RowFilter = "sidetype=" & SystemEnums.EnumEntityType.ItemMoves_C1 & " and sidecode=" & C1_
                         If Setups.DefaultView.Count > 0 Then
                             Select Case PriceType_
                                 Case items_DAO.EnumColumns.Buyprice
@@ -1455,7 +1455,7 @@ End Sub
                     End If
                     If C2_ <> 0 Then
                         'Apply C2 Modifier..
-                        Setups.DefaultView.RowFilter = "sidetype=" & Enums.EnumEntityType.c2 & " and sidecode=" & C2_
+                        Setups.DefaultView.RowFilter = "sidetype=" & SystemEnums.EnumEntityType.ItemMoves_C2 & " and sidecode=" & C2_
                         If Setups.DefaultView.Count > 0 Then
                             Select Case PriceType_
                                 Case items_DAO.EnumColumns.Buyprice
@@ -1516,10 +1516,10 @@ End Sub
         Using SetupRecords As System.Data.DataTable = GetQuickC1C2Setup_For_SpecificItem_NoExceptionHandling(ItemCode_)
             Dim DV As DataView = SetupRecords.DefaultView
 
-            DV.RowFilter = "sidetype=" & EnumEntityType.c1 & " and sidecode=" & C1_
+            DV.RowFilter = "sidetype=" & EnumEntityType.ItemMoves_C1 & " and sidecode=" & C1_
             If DV.Count = 0 Then Return False
 
-            DV.RowFilter = "sidetype=" & EnumEntityType.c2 & " and sidecode=" & C2_
+            DV.RowFilter = "sidetype=" & EnumEntityType.ItemMoves_C2 & " and sidecode=" & C2_
             If DV.Count = 0 Then Return False
         End Using
         Return True

@@ -1,5 +1,5 @@
 Imports SharedClasses.Soft_Shared_SystemForms
-Imports SharedClasses.SystemEnums
+Imports MC_Shared.SystemEnums
 Imports SharedClasses.Localization_Efficient
 Imports SoftexEngine
 ''' <summary>
@@ -27,7 +27,7 @@ Public Class MC_Translation
                     Case Language_Type.English 'English
                         txt = "Adjustments Vouchers"
                 End Select
-            Case SharedClasses.SystemEnums.EnumEntityType.POS_Sales_Vouchers
+            Case MC_Shared.SystemEnums.EnumEntityType.POS_Sales_Vouchers
                 Select Case Lang
                     Case Language_Type.Arabic 'Arabic
                         txt = "مستندات بيع / شاشات البيع"
@@ -281,7 +281,7 @@ Public Class MC_Translation
                     Case Language_Type.English 'English
                         txt = "Adjustment Voucher"
                 End Select
-            Case SharedClasses.SystemEnums.EnumEntityType.POS_Sales_Vouchers
+            Case MC_Shared.SystemEnums.EnumEntityType.POS_Sales_Vouchers
                 Select Case Lang
                     Case Language_Type.Arabic 'Arabic
                         txt = "مستند بيع / شاشات البيع"

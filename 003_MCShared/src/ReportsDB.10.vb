@@ -212,7 +212,7 @@ Partial Public Class ReportsDB
             Try
                 Dim cmdtxt As New Text.StringBuilder("select items.serial from items")
                 With cmdtxt
-                    .Append(" where status=").Append(EnumStatus.Active_OR_Runing).Append(" and items.itemtype=").Append(EnumItem_Type.Item)
+                    .Append(" where status=").Append(EnumStatus.Active).Append(" and items.itemtype=").Append(ItemType.StandardItem)
                     ' An item is kept only when this function returns -1 for the store and
                     ' interval.
                     .Append("and dbo.ValidateItemTransOverStore_NegativeBalance(items.serial,").Append(_Store).Append(",").Append(_FromDate).Append(",").Append(_ToDate).Append(")=-1")

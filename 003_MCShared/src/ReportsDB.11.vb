@@ -55,10 +55,10 @@ Partial Public Class ReportsDB
                             Select Case CInt(hRow("costtype"))
                                 Case SystemEnums.EnumCostCenterRecordSource.Journal_Entry
                                 Case SystemEnums.EnumCostCenterRecordSource.Purchase_Bill
-                                    hRow("movetext") = GetDocname(SystemEnums.EnumDocTypes.Purchase_Bill, True) & ": " & _
+                                    hRow("movetext") = GetDocname(SystemEnums.EnumDocTypes.Purchase_Invoice, True) & ": " & _
                                       hRow("movetext")
                                 Case SystemEnums.EnumCostCenterRecordSource.Sales_Bill
-                                    hRow("movetext") = GetDocname(SystemEnums.EnumDocTypes.Sales_Bill, True) & ": " & _
+                                    hRow("movetext") = GetDocname(SystemEnums.EnumDocTypes.Sales_Invoice, True) & ": " & _
                                       hRow("movetext")
                                 Case SystemEnums.EnumCostCenterRecordSource.Branch_Request
                                     hRow("movetext") = GetDocname(SystemEnums.EnumDocTypes.Branch_Request, True) & ": " & _
@@ -218,10 +218,10 @@ Partial Public Class ReportsDB
                             Select Case CInt(hRow("costtype"))
                                 Case SystemEnums.EnumCostCenterRecordSource.Journal_Entry
                                 Case SystemEnums.EnumCostCenterRecordSource.Purchase_Bill
-                                    hRow("movetext") = GetDocname(SystemEnums.EnumDocTypes.Purchase_Bill, True) & ": " & _
+                                    hRow("movetext") = GetDocname(SystemEnums.EnumDocTypes.Purchase_Invoice, True) & ": " & _
                                       hRow("movetext")
                                 Case SystemEnums.EnumCostCenterRecordSource.Sales_Bill
-                                    hRow("movetext") = GetDocname(SystemEnums.EnumDocTypes.Sales_Bill, True) & ": " & _
+                                    hRow("movetext") = GetDocname(SystemEnums.EnumDocTypes.Sales_Invoice, True) & ": " & _
                                       hRow("movetext")
                                 Case SystemEnums.EnumCostCenterRecordSource.Branch_Request
                                     hRow("movetext") = GetDocname(SystemEnums.EnumDocTypes.Branch_Request, True) & ": " & _

@@ -242,7 +242,7 @@ Partial Public Class ReportsDB
             Try
                 ' When a user branch is set, only safes of that branch or of branch -1 are
                 ' included. Pay dates are inclusive at both ends.
-                Using thesqladapt As New SqlDataAdapter("select serial,bankname,person,manualno,paydate,amount,coin,coinrate" & IIf(ShowCurrentLinkedSafeColumn_, ",safe", "") & " from [checks] where checktype=" & EnumCheckType.Acc_Recievable & " and status=" & EnumCheckStatus.In_safe & IIf(Safe > 0, " and safe=" & Safe, "") & IIf(Not UserBranchCode = 0, " and safe in (select serial from safes where branch in (-1," & UserBranchCode & "))", "") & _
+                Using thesqladapt As New SqlDataAdapter("select serial,bankname,person,manualno,paydate,amount,coin,coinrate" & IIf(ShowCurrentLinkedSafeColumn_, ",safe", "") & " from [checks] where checktype=" & EnumCheckType.Recievable & " and status=" & EnumCheckStatus.In_safe & IIf(Safe > 0, " and safe=" & Safe, "") & IIf(Not UserBranchCode = 0, " and safe in (select serial from safes where branch in (-1," & UserBranchCode & "))", "") & _
                                                         IIf(PayDateFilter.Enabled, " and paydate between " & PayDateFilter.FromDate & " and " & PayDateFilter.ToDate, "") & IIf(ShowCoin, " and coin=" & CoinCode, "") & _
                                                         " order by paydate", thesqlconn)
                     thesqladapt.Fill(TheDataTable)

@@ -19,10 +19,10 @@ Partial Public Class ReportsDB
                     ' NotCollected keeps only those two. Any other value adds no condition.
                     Select Case CollectionStatus
                         Case SystemEnums.EnumCollectionStatus.Collected
-                            .Append(" and status not in (").Append(SystemEnums.EnumCheckStatus.NotCollected).Append(",").Append(SystemEnums.EnumCheckStatus.Unrealized).Append(")")
+                            .Append(" and status not in (").Append(SystemEnums.EnumCheckStatus.In_safe).Append(",").Append(SystemEnums.EnumCheckStatus.Under_Collection_in_Bank).Append(")")
 
                         Case SystemEnums.EnumCollectionStatus.NotCollected
-                            .Append(" and status in (").Append(SystemEnums.EnumCheckStatus.NotCollected).Append(",").Append(SystemEnums.EnumCheckStatus.Unrealized).Append(")")
+                            .Append(" and status in (").Append(SystemEnums.EnumCheckStatus.In_safe).Append(",").Append(SystemEnums.EnumCheckStatus.Under_Collection_in_Bank).Append(")")
 
                     End Select
                 End With
@@ -70,10 +70,10 @@ Partial Public Class ReportsDB
                     End If
                     Select Case StatusFilter
                         Case SystemEnums.EnumCollectionStatus.Collected
-                            .Append(" and status not in (").Append(SystemEnums.EnumCheckStatus.NotCollected).Append(",").Append(SystemEnums.EnumCheckStatus.Unrealized).Append(")")
+                            .Append(" and status not in (").Append(SystemEnums.EnumCheckStatus.In_safe).Append(",").Append(SystemEnums.EnumCheckStatus.Under_Collection_in_Bank).Append(")")
 
                         Case SystemEnums.EnumCollectionStatus.NotCollected
-                            .Append(" and status in (").Append(SystemEnums.EnumCheckStatus.NotCollected).Append(",").Append(SystemEnums.EnumCheckStatus.Unrealized).Append(")")
+                            .Append(" and status in (").Append(SystemEnums.EnumCheckStatus.In_safe).Append(",").Append(SystemEnums.EnumCheckStatus.Under_Collection_in_Bank).Append(")")
 
                     End Select
                     .Append(" group by paydate,safe")
@@ -122,10 +122,10 @@ Partial Public Class ReportsDB
                     End If
                     Select Case StatusFilter
                         Case SystemEnums.EnumCollectionStatus.Collected
-                            .Append(" and status not in (").Append(SystemEnums.EnumCheckStatus.NotCollected).Append(",").Append(SystemEnums.EnumCheckStatus.Unrealized).Append(")")
+                            .Append(" and status not in (").Append(SystemEnums.EnumCheckStatus.In_safe).Append(",").Append(SystemEnums.EnumCheckStatus.Under_Collection_in_Bank).Append(")")
 
                         Case SystemEnums.EnumCollectionStatus.NotCollected
-                            .Append(" and status in (").Append(SystemEnums.EnumCheckStatus.NotCollected).Append(",").Append(SystemEnums.EnumCheckStatus.Unrealized).Append(")")
+                            .Append(" and status in (").Append(SystemEnums.EnumCheckStatus.In_safe).Append(",").Append(SystemEnums.EnumCheckStatus.Under_Collection_in_Bank).Append(")")
 
                     End Select
                     .Append(" group by paydate,bank")
@@ -175,10 +175,10 @@ Partial Public Class ReportsDB
                     End If
                     Select Case StatusFilter
                         Case SystemEnums.EnumCollectionStatus.Collected
-                            .Append(" and status not in (").Append(SystemEnums.EnumCheckStatus.NotCollected).Append(",").Append(SystemEnums.EnumCheckStatus.Unrealized).Append(")")
+                            .Append(" and status not in (").Append(SystemEnums.EnumCheckStatus.In_safe).Append(",").Append(SystemEnums.EnumCheckStatus.Under_Collection_in_Bank).Append(")")
 
                         Case SystemEnums.EnumCollectionStatus.NotCollected
-                            .Append(" and status in (").Append(SystemEnums.EnumCheckStatus.NotCollected).Append(",").Append(SystemEnums.EnumCheckStatus.Unrealized).Append(")")
+                            .Append(" and status in (").Append(SystemEnums.EnumCheckStatus.In_safe).Append(",").Append(SystemEnums.EnumCheckStatus.Under_Collection_in_Bank).Append(")")
 
                     End Select
                     .Append(" group by month(dbo.gdate(paydate)),safe")
@@ -224,10 +224,10 @@ Partial Public Class ReportsDB
                     End If
                     Select Case StatusFilter
                         Case SystemEnums.EnumCollectionStatus.Collected
-                            .Append(" and status not in (").Append(SystemEnums.EnumCheckStatus.NotCollected).Append(",").Append(SystemEnums.EnumCheckStatus.Unrealized).Append(")")
+                            .Append(" and status not in (").Append(SystemEnums.EnumCheckStatus.In_safe).Append(",").Append(SystemEnums.EnumCheckStatus.Under_Collection_in_Bank).Append(")")
 
                         Case SystemEnums.EnumCollectionStatus.NotCollected
-                            .Append(" and status in (").Append(SystemEnums.EnumCheckStatus.NotCollected).Append(",").Append(SystemEnums.EnumCheckStatus.Unrealized).Append(")")
+                            .Append(" and status in (").Append(SystemEnums.EnumCheckStatus.In_safe).Append(",").Append(SystemEnums.EnumCheckStatus.Under_Collection_in_Bank).Append(")")
 
                     End Select
                     .Append(" group by month(dbo.gdate(paydate)),bank")

@@ -161,7 +161,7 @@ Public Module SharedFunctions
                         Return "Internal Inventory Transfer"
                 End Select
 
-            Case CInt(EnumDocTypes.Raw_Materials_Out_to_Factory_Request)
+            Case CInt(EnumDocTypes.Raw_Materials_Request_Out_To_Factory)
                 Select Case Lang
                     Case LangType.CurrentCulture
                         Return "طلب صرف خامات تشغيل منتج تام"
@@ -276,7 +276,7 @@ Public Module SharedFunctions
                         Return "Damaged Production Voucher"
                 End Select
 
-            Case CInt(EnumDocTypes.[Services])
+            Case CInt(EnumDocTypes.Service_Purchase_Document)
                 Select Case Lang
                     Case LangType.CurrentCulture
                         Return "فاتورة تكلفه خدمات"
@@ -290,7 +290,7 @@ Public Module SharedFunctions
                     Case LangType.EnglishLang
                         Return "Conversion and Processing Voucher"
                 End Select
-            Case CInt(EnumDocTypes.LC_Finalization)
+            Case CInt(EnumDocTypes.LC_Finalization_Voucher)
                 Select Case Lang
                     Case LangType.CurrentCulture
                         Return "مستند إقفال إعتماد مستندى"
