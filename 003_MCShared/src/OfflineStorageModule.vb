@@ -71,7 +71,7 @@ Public Module OfflineStorageModule
         Dim _SoftexDiffClass As MCServices.DiffClass = Nothing
         Using DifferentialClassService As New MCServices.Service
             Try
-                _SoftexDiffClass = DifferentialClassService.GetSoftexDiffClass_WithServerSelection("MClogin", StartupRoutines.DB.GetDBName(), TableName, KeyName, _KeyValue, StartupRoutines.ServerIP)
+                _SoftexDiffClass = DifferentialClassService.GetZallevexDiffClass_WithServerSelection("MClogin", StartupRoutines.DB.GetDBName(), TableName, KeyName, _KeyValue, StartupRoutines.ServerIP)
                 If Not IsNothing(_SoftexDiffClass) Then
                     MyDs = GZip.UnzipDataset(_SoftexDiffClass.Bytes)
                     If Not IsNothing(MyDs) AndAlso MyDs.Tables.Count > 0 Then
