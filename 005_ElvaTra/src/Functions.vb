@@ -27,21 +27,12 @@ Module Functions
                         ' Arabic runs one point larger than requested: FontSize 10 gives 11 pt.
                         .Font.Size = New Unit(FontSize + 1, UnitType.Point)
                     End If
-                    ' Left and right swap for right-to-left text. Other alignment values leave
-                    ' TextAlign unchanged.
-                    Select Case DetailAlignment
-                        Case HorizontalAlign.Right
-                            .TextAlign = HorizontalAlign.Left
-                        Case HorizontalAlign.Left
-                            .TextAlign = HorizontalAlign.Right
-                        Case HorizontalAlign.Center
-                            .TextAlign = HorizontalAlign.Center
-                    End Select
+                    ' The callers pass the alignment already mirrored for right-to-left text.
+                    .TextAlign = DetailAlignment
             End Select
 
             If EnablePadding Then
-                ' Padding follows the requested alignment, not the swapped one, and centred text
-                ' gets none.
+                ' Padding goes on the side the text is aligned to; centred text gets none.
                 Select Case DetailAlignment
                     Case Telerik.Reporting.Drawing.HorizontalAlign.Left
                         .Padding.Left = New Unit(0.05, UnitType.Cm)
