@@ -1,9 +1,9 @@
 Imports System.Data.SqlClient
 Imports System.Text
-Imports ZallevexDAO
+Imports SoftexDAO
 
 Public Class Banks_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
     Public Enum EnumDeleteBank
         Error_

@@ -403,7 +403,7 @@ Public Class Checks_DAO
                 Dim SortColusmnFound As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else : SortColusmnFound = False
                     End If
                 Else : SortColusmnFound = False

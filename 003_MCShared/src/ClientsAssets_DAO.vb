@@ -7,7 +7,7 @@ Imports System.Data.SqlClient
 ''' committing and closing to the caller.
 ''' </summary>
 Public Class ClientsAssets_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
     ''' <summary>
     ''' One ClientsAssets row. Fields that were not loaded, or are NULL in the database, keep these

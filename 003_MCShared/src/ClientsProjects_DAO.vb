@@ -1,7 +1,7 @@
 Imports System.Text
 Imports SoftexEngine.Softex_Library_Variables_and_Routines
 Public Class ClientsProjects_DAO
-   Inherits ZallevexDAO
+   Inherits SoftexDAO
    Implements IDisposable
 
 #Region " --- Variables --- "

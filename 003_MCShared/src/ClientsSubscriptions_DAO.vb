@@ -411,7 +411,7 @@ Public Class ClientsSubscriptions_DAO
                 Dim _Found As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         _Found = False
                     End If

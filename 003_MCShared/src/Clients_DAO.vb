@@ -445,7 +445,7 @@ Public Class Clients_DAO
                     Dim Sort_Flag As Boolean = True
                     If Not IsNothing(SortColumns) Then
                         If SortColumns.Count > 0 Then
-                            .Append(GetSortQuery(SortColumns, RandomResults))
+                            .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                         Else
                             Sort_Flag = False
                         End If

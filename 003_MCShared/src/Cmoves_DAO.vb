@@ -363,7 +363,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 ' chosen here decides which rows fall on each page.
                 .Append("Row_number() over ( order by ")
                 Dim OrderSerial As Boolean = True
-                If Not IsNothing(SortColumns) Then If SortColumns.Count > 0 Then .Append(GetSortQuery(SortColumns, RandomResults)) Else OrderSerial = False Else OrderSerial = False
+                If Not IsNothing(SortColumns) Then If SortColumns.Count > 0 Then .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length)) Else OrderSerial = False Else OrderSerial = False
                 If Not OrderSerial Then
                     ' With no sort columns, the row number falls back to ordering by the serial
                     ' column when EnumColumns has a member named Serial, in any letter case. It

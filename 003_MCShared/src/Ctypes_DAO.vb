@@ -2,7 +2,7 @@ Imports System.Text
 
 
 Public Class Ctypes_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
     ''' <summary>
     ''' Holds the cached record that the indexed property getters read. Once it is set, the getters
@@ -277,7 +277,7 @@ Public Class Ctypes_DAO
                 Dim HasOrder As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         HasOrder = False
                     End If

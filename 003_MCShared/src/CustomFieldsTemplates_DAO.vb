@@ -7,7 +7,7 @@ Imports System.Text.RegularExpressions
 ''' caller. Without one, they open and close their own connection.
 ''' </summary>
 Public Class CustomFieldsTemplates_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
 #Region " Member Variables "
@@ -56,16 +56,16 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Class Criteria
         Public ColName As EnumColumns
-        Public DataType As ZallevexDAO.EnumDataType
+        Public DataType As SoftexDAO.EnumDataType
         Public KeyValue As Object = New Object()
-        Public Operation As ZallevexDAO.EnumOperation
-        Public ConditionType As ZallevexDAO.EnumCondition_And_Or
-        Public Position As ZallevexDAO.EnumConditionPosition
-        Public ContainsType As ZallevexDAO.EnumCondition_And_Or
+        Public Operation As SoftexDAO.EnumOperation
+        Public ConditionType As SoftexDAO.EnumCondition_And_Or
+        Public Position As SoftexDAO.EnumConditionPosition
+        Public ContainsType As SoftexDAO.EnumCondition_And_Or
 
         Public Sub New()
         End Sub
-        Public Sub New(ByVal Column As EnumColumns, ByVal DataType_ As ZallevexDAO.EnumDataType, ByVal Value As Object, ByVal Operation_ As ZallevexDAO.EnumOperation, Optional ByVal CondType As ZallevexDAO.EnumCondition_And_Or = ZallevexDAO.EnumCondition_And_Or.And_, Optional ByVal ConditionPosition As ZallevexDAO.EnumConditionPosition = ZallevexDAO.EnumConditionPosition.NoBrackets, Optional ByVal ContainsSearchType As ZallevexDAO.EnumCondition_And_Or = ZallevexDAO.EnumCondition_And_Or.And_)
+        Public Sub New(ByVal Column As EnumColumns, ByVal DataType_ As SoftexDAO.EnumDataType, ByVal Value As Object, ByVal Operation_ As SoftexDAO.EnumOperation, Optional ByVal CondType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_, Optional ByVal ConditionPosition As SoftexDAO.EnumConditionPosition = SoftexDAO.EnumConditionPosition.NoBrackets, Optional ByVal ContainsSearchType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_)
             Me.ColName = Column
             Me.DataType = DataType_
             Me.KeyValue = Value
@@ -184,19 +184,19 @@ Public Class CustomFieldsTemplates_DAO
                 ' @newcode; otherwise the given Serial is returned unchanged.
                 If Serial = 0 Then Serial = CType(SqlCmd.Parameters.Item("@newcode").Value, Integer)
                 If Not UseTrans Then SqlCon.Close()
-                Res.Finish(Serial, ZallevexDAO.Result.Success, "")
+                Res.Finish(Serial, SoftexDAO.Result.Success, "")
             Catch ex As SqlException
                 LogError(ex, " ::CustomFieldsTemplates.SaveData")
                 ' SQL Server error 2601 is a duplicate key in a unique index. It is reported as
                 ' SavedBefore rather than as a general error.
                 If (ex.Number = 2601) Then
-                    Res.Finish(0, ZallevexDAO.Result.SavedBefore, "")
+                    Res.Finish(0, SoftexDAO.Result.SavedBefore, "")
                 Else
-                    Res.Finish(0, ZallevexDAO.Result.Error_, "")
+                    Res.Finish(0, SoftexDAO.Result.Error_, "")
                 End If
             Catch ex As Exception
                 LogError(ex, " ::CustomFieldsTemplates.SaveData")
-                Res.Finish(0, ZallevexDAO.Result.Error_, "")
+                Res.Finish(0, SoftexDAO.Result.Error_, "")
             Finally
                 If Not UseTrans Then SqlCon.Dispose()
             End Try
@@ -592,7 +592,7 @@ Public Class CustomFieldsTemplates_DAO
     ''' Fills only the fields listed in Cols, and the rest keep their defaults. Returns Nothing when
     ''' the query fails. No transaction is used.
     ''' </summary>
-    Public Function GetListDataObj(ByVal Cols As List(Of EnumColumns), ByVal Filters As List(Of [Criteria]), Optional ByVal RowNumber As ZallevexDAO.RangeInfo = Nothing, Optional ByVal ResultsCount As Int32 = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal GroupBy As List(Of EnumColumns) = Nothing) As List(Of CustomFieldsTemplateInfo)
+    Public Function GetListDataObj(ByVal Cols As List(Of EnumColumns), ByVal Filters As List(Of [Criteria]), Optional ByVal RowNumber As SoftexDAO.RangeInfo = Nothing, Optional ByVal ResultsCount As Int32 = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal GroupBy As List(Of EnumColumns) = Nothing) As List(Of CustomFieldsTemplateInfo)
 
         Dim CustomFieldsTemplateList As New List(Of CustomFieldsTemplateInfo)
         Try

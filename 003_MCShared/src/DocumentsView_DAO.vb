@@ -5,7 +5,7 @@ Imports System.Text.RegularExpressions
 
 'DataTable [DocumentsView]
 Public Class DocumentsView_DAO
-	Inherits ZallevexDAO
+	Inherits SoftexDAO
 	Implements IDisposable
 
 	Private DataObj As DocumentsViewInfo = Nothing

@@ -315,7 +315,7 @@ Public Class GeneralEvents_DAO
                 Dim SortByExistsInCols As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         SortByExistsInCols = False
                     End If

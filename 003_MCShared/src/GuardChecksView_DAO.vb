@@ -3,7 +3,7 @@ Imports MC_Shared.Data
 Imports System.Data
 Imports System.Data.SqlClient
 Public Class GuardChecksView_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
     Sub New(ByVal _ConStr As String, ByVal _DBName As String)
@@ -134,7 +134,7 @@ Public Class GuardChecksView_DAO
     ''' <summary>
     ''' Maps the rows of the first result table to objects, one per row.
     ''' </summary>
-    Public Function GetListDataObj(ByVal Cols As List(Of EnumColumns), ByVal Filters As List(Of Criteria), Optional ByVal RowNumber As ZallevexDAO.RangeInfo = Nothing, Optional ByVal ResultsCount As Integer = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal GroupBy As List(Of EnumColumns) = Nothing) As List(Of GuardChecksViewInfo)
+    Public Function GetListDataObj(ByVal Cols As List(Of EnumColumns), ByVal Filters As List(Of Criteria), Optional ByVal RowNumber As SoftexDAO.RangeInfo = Nothing, Optional ByVal ResultsCount As Integer = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal GroupBy As List(Of EnumColumns) = Nothing) As List(Of GuardChecksViewInfo)
         Dim OutList As New List(Of GuardChecksViewInfo)
         Dim Obj As GuardChecksViewInfo
         Try

@@ -1,11 +1,11 @@
 Imports System.Text
 Imports System.Text.RegularExpressions
-Imports ZallevexDAO
+Imports SoftexDAO
 Imports System.Data.SqlClient
 
 
 Public Class GuardsView_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
     Private DataObj As GuardsViewInfo = Nothing
@@ -144,7 +144,7 @@ Partial Public Class GuardsView_DAO
                     If SortColumns.Count > 0 Then
                         ' Here RandomResults takes effect only when sort columns exist. newid()
                         ' then orders rows that tie on them.
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         RowNumOK = False
                     End If

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports System.Text
 
 Public Class IMLCs_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
     ''' <summary>
@@ -313,7 +313,7 @@ Public Class IMLCs_DAO
                 cmd.ExecuteNonQuery()
                 If Serial = 0 Then Serial = cmd.Parameters("@newcode").Value
                 If Not UsingTrans Then con.Close()
-                r.Finish(Serial, ZallevexDAO.Result.Success, "")
+                r.Finish(Serial, SoftexDAO.Result.Success, "")
             Catch ex As SqlException
                 LogError(ex, " ::IMLCs.SaveData")
                 ' 2601 is SQL Server's duplicate-key error on a unique index, and it is reported
@@ -321,13 +321,13 @@ Public Class IMLCs_DAO
                 ' Nothing is thrown, even inside a transaction, so the caller must check the
                 ' result before committing.
                 If ex.Number = 2601 Then
-                    r.Finish(0, ZallevexDAO.Result.SavedBefore, "")
+                    r.Finish(0, SoftexDAO.Result.SavedBefore, "")
                 Else
-                    r.Finish(0, ZallevexDAO.Result.Error_, "")
+                    r.Finish(0, SoftexDAO.Result.Error_, "")
                 End If
             Catch ex As Exception
                 LogError(ex, " ::IMLCs.SaveData")
-                r.Finish(0, ZallevexDAO.Result.Error_, "")
+                r.Finish(0, SoftexDAO.Result.Error_, "")
             Finally
                 ' Only a connection this method created is disposed. The connection of a caller's
                 ' transaction stays open for the caller.
@@ -508,7 +508,7 @@ Public Class IMLCs_DAO
                 Dim Colfound As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         Colfound = False
                     End If

@@ -8,7 +8,7 @@ Imports SoftexEngine2013
 ''' properties read and write.
 ''' </summary>
 Public Class ImConItems_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
 
@@ -428,7 +428,7 @@ Public Class ImConItems_DAO
                 Dim OrdByAdded As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         OrdByAdded = False
                     End If

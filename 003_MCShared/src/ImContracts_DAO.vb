@@ -9,7 +9,7 @@ Imports System.Text.RegularExpressions
 ''' </summary>
 Public Class ImContracts_DAO
 
-	Inherits ZallevexDAO
+	Inherits SoftexDAO
 	Implements IDisposable
 	Private DataObj As ImContractInfo = Nothing
 	Private disposedValue As Boolean = False
@@ -303,7 +303,7 @@ Public Class ImContracts_DAO
 													.Append(" top ").Append(ResultsCount).Append(" ")
 			End If
 
-			For Each Str In Cols
+			For Each Str As EnumColumns In Cols
 				.Append(GetColumnName(Str)).Append(",")
 			Next
 
@@ -312,7 +312,7 @@ Public Class ImContracts_DAO
 				Dim IsOrderByFound As Boolean = True
 				If Not IsNothing(SortColumns) Then
 					If SortColumns.Count > 0 Then
-						.Append(GetSortQuery(SortColumns, RandomResults))
+						.Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
 					Else
 						IsOrderByFound = False
 					End If
@@ -355,7 +355,7 @@ Public Class ImContracts_DAO
 			' grouped or aggregated, as SQL Server requires.
 			If Not IsNothing(GroupBy) AndAlso GroupBy.Count > 0 Then
 				.Append(" Group by ")
-				For Each Str In GroupBy
+				For Each Str As EnumColumns In GroupBy
 					.Append(GetColumnName(Str)).Append(",")
 				Next
 				.Remove(.Length - 1, 1)
@@ -451,7 +451,7 @@ Public Class ImContracts_DAO
 		Dim IsProccess As Boolean
 		Dim UpdateQuery As New StringBuilder("Update ImContracts set ")
 		Dim ParQuery As New StringBuilder
-		For Each Str In Columns
+		For Each Str As EnumColumns In Columns
 			InsertQuery.Append("[").Append(GetColumnName(Str)).Append("]").Append(",")
 			If ParQuery.Length <> 0 Then ParQuery.Append(",")
 			ParQuery.Append("@").Append(GetColumnName(Str))
@@ -499,7 +499,7 @@ Public Class ImContracts_DAO
 								' Parameters are cleared for each row because inserts and updates
 								' need different sets on the one command.
 								.Clear()
-								For Each Str In Columns
+								For Each Str As EnumColumns In Columns
 									.AddWithValue("@" & GetColumnName(Str), Row(GetColumnName(Str)))
 								Next
 								If Row.RowState = DataRowState.Added Then
@@ -1377,7 +1377,7 @@ Public Class ImContracts_DAO
 		If Not IsNothing(Filters) Then
 			With FilterQuery
 				IsEnabled = True
-				For Each Filter In Filters
+				For Each Filter As Criteria In Filters
 					IsEnabled = True
 					If Filter.DataType = EnumDataType.RangeValues AndAlso Not IsNothing(Filter.KeyValue) Then _
 						IsEnabled = CType(Filter.KeyValue, RangeInfo).Enable

@@ -1,5 +1,5 @@
 Partial Public Class ImItems_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
     ''' <summary>
@@ -562,7 +562,7 @@ Partial Public Class ImItems_DAO
     ''' rest keep defaults. With paging the page is used and the count table is ignored. Returns
     ''' Nothing on any failure.
     ''' </summary>
-    Public Function GetListDataObj(ByVal Cols As List(Of EnumColumns), ByVal Filters As List(Of Criteria), Optional ByVal RowNumber As ZallevexDAO.RangeInfo = Nothing, Optional ByVal ResultsCount As Integer = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal GroupBy As List(Of EnumColumns) = Nothing) As List(Of ImItemInfo)
+    Public Function GetListDataObj(ByVal Cols As List(Of EnumColumns), ByVal Filters As List(Of Criteria), Optional ByVal RowNumber As SoftexDAO.RangeInfo = Nothing, Optional ByVal ResultsCount As Integer = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal GroupBy As List(Of EnumColumns) = Nothing) As List(Of ImItemInfo)
         Dim lstObj As New List(Of ImItemInfo)
         Try
             For Each Rw As DataRow In GetDataTable(Cols, Filters, RowNumber, ResultsCount, SortColumns, False, GroupBy).Tables(0).Rows 'create dataset object and filling it by the result of Query

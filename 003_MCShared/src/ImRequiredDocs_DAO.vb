@@ -2,7 +2,7 @@ Imports System.Text
 Imports System.Data.SqlClient
 
 Public Class ImRequiredDocs_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
     ''' <summary>
     ''' Cached copy of the last row loaded or written through the column properties. All those
@@ -368,7 +368,7 @@ Public Class ImRequiredDocs_DAO
                     t_ = False
                 Else
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
 
                     Else
                         t_ = False

@@ -491,7 +491,7 @@ Public Class ItemMoves_DAO
                 Dim priCol As Boolean = True
                 If IsNothing(SortColumns) = False Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         priCol = False
                     End If

@@ -74,7 +74,7 @@ Public Class ItemMoves_View_DAO
                 Dim SortAdded As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         SortAdded = False
                     End If

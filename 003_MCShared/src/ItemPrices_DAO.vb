@@ -8,7 +8,7 @@ Imports SoftexEngine.Softex_Library_Variables_and_Routines
 ''' per-field properties.
 ''' </summary>
 Public Class ItemPrices_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
     ''' <summary>
     ''' _ConStr is the connection string for every connection this class opens itself.
@@ -391,7 +391,7 @@ Public Class ItemPrices_DAO
                 Dim Sorted As Boolean = True
                 If IsNothing(SortColumns) = False Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         Sorted = False
                     End If

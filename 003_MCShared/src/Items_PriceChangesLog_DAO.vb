@@ -8,7 +8,7 @@ Imports System.Data.SqlClient
 ''' is shared by all Serial values.
 ''' </summary>
 Public Class Items_PriceChangesLog_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
 
@@ -353,7 +353,7 @@ Public Class Items_PriceChangesLog_DAO
                     Dim IsSort As Boolean = True
                     If Not IsNothing(SortColumns) Then
                         If SortColumns.Count > 0 Then
-                            .Append(GetSortQuery(SortColumns, RandomResults))
+                            .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                         Else
                             IsSort = False
                         End If

@@ -375,7 +375,7 @@ Public Function GetDataTable(ByVal Cols As List(Of EnumColumns), ByVal Filters A
 			Dim SortFound As Boolean = True
 			If IsNothing(SortColumns) = False Then
 				If SortColumns.Count > 0 Then
-					.Append(GetSortQuery(SortColumns, RandomResults))
+					.Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
 				Else
 					SortFound = False
 				End If

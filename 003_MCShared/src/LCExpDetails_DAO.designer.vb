@@ -118,29 +118,29 @@ Public Class LCExpDetails_DAO
     End Function
 
     Public Function SaveData(Serial As Int32,
-_
+ _
                             Lc As Int32,
-_
+ _
                             Imetype As Int32,
-_
+ _
                             Imexpcategory As Int32,
-_
+ _
                             Amount As Decimal,
-_
+ _
                             Estamount As Decimal,
-_
+ _
                             Scode As Int32,
-_
+ _
                             Precentage As Decimal,
-_
+ _
                             Qty As Decimal,
-_
+ _
                             Itemcode As Int32,
-_
+ _
                             Packsize As Decimal,
-_
+ _
                             Packcode As Int32,
-_
+ _
                             Optional ByRef DBTrans As SqlTransaction = Nothing) As SaveResult
 
         Dim RetRes As New SaveResult
@@ -341,11 +341,11 @@ _
     End Function
 
     Public Function GetDataTable(Cols As List(Of EnumColumns),
-_
+ _
                               Filters As List(Of Criteria),
                               Optional ByVal RowNumber As RangeInfo = Nothing,
                               Optional ByVal ResultsCount As Int32 = 0,
-_
+ _
                               Optional ByVal SortColumns As List(Of SortColumn) = Nothing,
                               Optional ByVal RandomResults As Boolean = False,
                              Optional ByVal GroupBy As List(Of EnumColumns) = Nothing, Optional ByRef DBTrans As SqlTransaction = Nothing) As DataSet
@@ -381,7 +381,7 @@ _
                 Dim NoSortColumn As Boolean = True
                 If IsNothing(SortColumns) = False Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         NoSortColumn = False
                     End If
@@ -494,9 +494,9 @@ _
 
     Public Function UpdateDataTable(ByRef Tablex As DataTable,
                                     Columns As List(Of EnumColumns),
-_
+ _
                                     PrimaryColumn As EnumColumns,
-_
+ _
                                     Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
 
         Dim SQLIns As New StringBuilder("Insert Into LCExpDetails (")
@@ -599,11 +599,11 @@ _
     End Function
 
     Public Function GetListDataObj(ByVal Cols As List(Of EnumColumns),
-_
+ _
                                    ByVal Filters As List(Of Criteria),
                                    Optional ByVal RowNumber As RangeInfo = Nothing,
                                    Optional ByVal ResultsCount As Int32 = 0,
-_
+ _
                                    Optional ByVal SortColumns As List(Of SortColumn) = Nothing,
                                   Optional ByVal GroupBy As List(Of EnumColumns) = Nothing) As List(Of LCExpDetailInfo)
         Dim RetList As New List(Of LCExpDetailInfo)

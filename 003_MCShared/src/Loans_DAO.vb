@@ -4,7 +4,7 @@ Imports System.Data.SqlClient
 Imports System.Text.RegularExpressions
 
 Public Class Loans_DAO
-Inherits ZallevexDAO
+Inherits SoftexDAO
 Implements IDisposable
 
     Public Sub New(_ConStr As String, _DBName As String)
@@ -174,19 +174,19 @@ Implements IDisposable
                     Serial = cmd.Parameters("@newcode").Value
                 End If
                 If Not Blnkeeptransopen Then conn.Close()
-                Result.Finish(Serial, ZallevexDAO.Result.Success, "")
+                Result.Finish(Serial, SoftexDAO.Result.Success, "")
             Catch ex As SqlException
                 LogError(ex, " ::Loans.SaveData")
                 ' 2601 is SQL Server's error for a duplicate key in a unique index, and it is
                 ' reported as SavedBefore. Every failure returns serial 0.
                 If ex.Number = 2601 Then
-                    Result.Finish(0, ZallevexDAO.Result.SavedBefore, "")
+                    Result.Finish(0, SoftexDAO.Result.SavedBefore, "")
                 Else
-                    Result.Finish(0, ZallevexDAO.Result.Error_, "")
+                    Result.Finish(0, SoftexDAO.Result.Error_, "")
                 End If
             Catch ex As Exception
                 LogError(ex, " ::Loans.SaveData")
-                Result.Finish(0, ZallevexDAO.Result.Error_, "")
+                Result.Finish(0, SoftexDAO.Result.Error_, "")
             Finally
                 If Not Blnkeeptransopen Then conn.Dispose()
             End Try
@@ -195,7 +195,7 @@ Implements IDisposable
     End Function
 
     ''' <summary>
-    ''' Shadows hides the same-named member of ZallevexDAO. Outside a transaction, failure returns
+    ''' Shadows hides the same-named member of SoftexDAO. Outside a transaction, failure returns
     ''' Error_. Inside one it throws so the enclosing transaction can be rolled back. A Serial with
     ''' no row still counts as Success.
     ''' </summary>
@@ -330,7 +330,7 @@ Implements IDisposable
                 Dim Blnhaveorder As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         Blnhaveorder = False
                     End If
@@ -986,7 +986,7 @@ Implements IDisposable
         If Not IsNothing(Filters) Then
             With Res
                 Dim Blnapply As Boolean = True
-                For Each Filter In Filters
+                For Each Filter As Criteria In Filters
                     Blnapply = True
                     ' A RangeValues filter whose RangeInfo is disabled is left out entirely,
                     ' including its connector and any bracket it carries.

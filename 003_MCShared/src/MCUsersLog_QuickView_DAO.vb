@@ -7,7 +7,7 @@ Imports System.Text.RegularExpressions
 ''' own connection.
 ''' </summary>
 Public Class MCUsersLog_QuickView_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
 #Region "Local variables"

@@ -515,7 +515,7 @@ Public Class MCUsersLogs_DAO
                 Dim IsOrdered As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         IsOrdered = False
                     End If

@@ -2,7 +2,7 @@ Imports System.data
 Imports System.data.sqlclient
 Imports System.text
 Partial Public Class POS_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
     ''' <summary>

@@ -8,7 +8,7 @@ Imports System.Text.RegularExpressions
 ''' transaction's connection and leaves opening, committing and closing to the caller.
 ''' </summary>
 Public Class POS_Outlets_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
     ''' <summary>
@@ -311,7 +311,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
 
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         CheckC = False
                     End If

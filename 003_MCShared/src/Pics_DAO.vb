@@ -12,7 +12,7 @@ Imports System.Drawing
 ''' the caller's transaction, leaving open, commit and close to the caller.
 ''' </summary>
 Public Class Pics_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
     Public Enum EnumColumns
         Serial
@@ -309,7 +309,7 @@ Public Class Pics_DAO
                 .Append("Row_number() over ( order by ")
                 Dim SortColMatch As Boolean = True
                 If Not IsNothing(SortColumns) AndAlso SortColumns.Count > 0 Then
-                    .Append(GetSortQuery(SortColumns, RandomResults))
+                    .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                 Else
                     SortColMatch = False
                 End If

@@ -2,7 +2,7 @@ Imports System.Text
 Imports System.Data.SqlClient
 
 Partial Public Class RentalContracts_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
     ''' <summary>
     ''' Cache shared by all per-field properties. While it is not Nothing, every property getter
@@ -476,7 +476,7 @@ Partial Public Class RentalContracts_DAO
                 Dim SortType As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         SortType = False
                     End If

@@ -6,7 +6,7 @@ Imports MC_Shared.BusinessObjects
 ''' Data access for one table. Every call opens its own connection, or uses the connection of the
 ''' SqlTransaction passed in. DataObj caches a single row for the field properties.
 ''' </summary>
-Public Class Res_TableMoves_DAO : Inherits ZallevexDAO
+Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     Implements IDisposable
 
     ''' <summary>
@@ -142,19 +142,19 @@ Public Class Res_TableMoves_DAO : Inherits ZallevexDAO
                 ' becomes the returned Serial. A nonzero Serial is returned unchanged.
                 If Serial = 0 Then Serial = Cmd.Parameters("@newcode").Value
                 If Not UsingExistingTransaction Then Cn.Close()
-                Result.Finish(Serial, ZallevexDAO.Result.Success, "")
+                Result.Finish(Serial, SoftexDAO.Result.Success, "")
             Catch ex As SqlException
                 LogError(ex, " ::Res_TableMoves.SaveData")
                 ' SQL Server error 2601 is a duplicate key on a unique index. It is reported as
                 ' SavedBefore rather than as a general error. Both failure results carry Serial 0.
                 If ex.Number = 2601 Then
-                    Result.Finish(0, ZallevexDAO.Result.SavedBefore, "")
+                    Result.Finish(0, SoftexDAO.Result.SavedBefore, "")
                 Else
-                    Result.Finish(0, ZallevexDAO.Result.Error_, "")
+                    Result.Finish(0, SoftexDAO.Result.Error_, "")
                 End If
             Catch Ex As Exception
                 LogError(Ex, " ::Res_TableMoves.SaveData")
-                Result.Finish(0, ZallevexDAO.Result.Error_, "")
+                Result.Finish(0, SoftexDAO.Result.Error_, "")
             Finally
                 ' Cmd is disposed by Using. The connection is disposed only when this method
                 ' created it.
@@ -287,7 +287,7 @@ Public Class Res_TableMoves_DAO : Inherits ZallevexDAO
     ''' parameters.
     ''' </summary>
     Public Function GetDataTable(ByVal Cols As List(Of EnumColumns), ByVal Filters As List(Of Criteria),
-        Optional ByVal RowNumber As ZallevexDAO.RangeInfo = Nothing,
+        Optional ByVal RowNumber As SoftexDAO.RangeInfo = Nothing,
         Optional ByVal ResultsCount As Integer = 0,
         Optional ByVal SortColumns As List(Of SortColumn) = Nothing,
         Optional ByVal RandomResults As Boolean = False,
@@ -320,7 +320,7 @@ Public Class Res_TableMoves_DAO : Inherits ZallevexDAO
                 Dim IsOrderSet As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         IsOrderSet = False
                     End If
@@ -549,7 +549,7 @@ Public Class Res_TableMoves_DAO : Inherits ZallevexDAO
 #Region "B##################################B Helpers"
 
     Public Function GetListDataObj(ByVal Cols As List(Of EnumColumns), ByVal Filters As List(Of Criteria),
-                                   Optional ByVal RowNumber As ZallevexDAO.RangeInfo = Nothing,
+                                   Optional ByVal RowNumber As SoftexDAO.RangeInfo = Nothing,
                                    Optional ByVal ResultsCount As Integer = 0,
                                    Optional ByVal SortColumns As List(Of SortColumn) = Nothing,
                                    Optional ByVal GroupBy As List(Of EnumColumns) = Nothing) As List(Of Res_TableMoveInfo)
@@ -1392,7 +1392,7 @@ Public Class Res_TableMoves_DAO : Inherits ZallevexDAO
         If Not IsNothing(Filters) Then
             With Str
                 Dim FiltersAreValid As Boolean = True
-                For Each Filter In Filters
+                For Each Filter As Criteria In Filters
                     FiltersAreValid = True
                     ' A range filter whose RangeInfo has Enable False is skipped entirely,
                     ' including its " and "/" or " and any bracket it carries. The remaining

@@ -215,7 +215,7 @@ Partial Public Class Res_Tables_DAO
                 Dim HasSortOrDistinct As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         HasSortOrDistinct = False
                     End If

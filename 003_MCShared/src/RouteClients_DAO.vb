@@ -6,7 +6,7 @@ Imports System.Data.SqlClient
 ''' transaction's connection, which must already be open, and never commits it or rolls it back.
 ''' </summary>
 Public Class RouteClients_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
     ''' <summary>
@@ -71,7 +71,7 @@ Public Class RouteClients_DAO
     ''' never thrown, even inside a transaction, so callers must check the result before
     ''' committing.
     ''' </summary>
-    Public Overloads Function SaveData(ByVal Serial As Integer, ByVal Client As Integer, ByVal Scode As Integer, ByVal Remarks As String, ByVal Route As Integer, Optional ByRef DBTrans As SqlTransaction = Nothing) As ZallevexDAO.SaveResult
+    Public Overloads Function SaveData(ByVal Serial As Integer, ByVal Client As Integer, ByVal Scode As Integer, ByVal Remarks As String, ByVal Route As Integer, Optional ByRef DBTrans As SqlTransaction = Nothing) As SoftexDAO.SaveResult
 
         Dim ReturnObj As New SaveResult()
         Dim _Connection As SqlConnection = Nothing
@@ -236,7 +236,7 @@ Public Class RouteClients_DAO
     ''' Builds and runs one select on RouteClients. Without paging the set holds one table, d0.
     ''' With RowNumber enabled it holds the page in d0 and the total count in d1.
     ''' </summary>
-    Public Overloads Function GetDataTable(Cols As List(Of EnumColumns), Filters As List(Of Criteria), Optional ByVal RowNumber As ZallevexDAO.RangeInfo = Nothing, Optional ByVal ResultsCount As Integer = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal RandomResults As Boolean = False, Optional ByVal GroupBy As List(Of EnumColumns) = Nothing, Optional ByRef DBTrans As SqlTransaction = Nothing) As DataSet
+    Public Overloads Function GetDataTable(Cols As List(Of EnumColumns), Filters As List(Of Criteria), Optional ByVal RowNumber As SoftexDAO.RangeInfo = Nothing, Optional ByVal ResultsCount As Integer = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal RandomResults As Boolean = False, Optional ByVal GroupBy As List(Of EnumColumns) = Nothing, Optional ByRef DBTrans As SqlTransaction = Nothing) As DataSet
         Dim CommandString As New StringBuilder()
         Dim PList As New List(Of SqlParameter)
         Dim DoRowsNumbering As Boolean = False
@@ -257,7 +257,7 @@ Public Class RouteClients_DAO
                 Dim SortColDone As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         SortColDone = False
                     End If
@@ -450,7 +450,7 @@ Public Class RouteClients_DAO
         Return ReturnResult
     End Function
 
-    Public Overloads Function GetListDataObj(Cols As List(Of EnumColumns), Filters As List(Of Criteria), Optional ByVal RowNumber As ZallevexDAO.RangeInfo = Nothing, Optional ByVal ResultsCount As Integer = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal GroupBy As List(Of EnumColumns) = Nothing) As List(Of RouteClientInfo)
+    Public Overloads Function GetListDataObj(Cols As List(Of EnumColumns), Filters As List(Of Criteria), Optional ByVal RowNumber As SoftexDAO.RangeInfo = Nothing, Optional ByVal ResultsCount As Integer = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal GroupBy As List(Of EnumColumns) = Nothing) As List(Of RouteClientInfo)
         Dim ReturnResult As New List(Of RouteClientInfo)
         Try
             Dim TmpObj As RouteClientInfo
@@ -932,7 +932,7 @@ Public Class RouteClients_DAO
     ''' Turns a search string into a CONTAINS condition. Example with And_: red "big truck"
     ''' splits into red, "big and truck", and becomes red And "big near truck".
     ''' </summary>
-    Private Function GetSearchQuery(Str As String, Optional ContainsType As ZallevexDAO.EnumCondition_And_Or = ZallevexDAO.EnumCondition_And_Or.And_) As String
+    Private Function GetSearchQuery(Str As String, Optional ContainsType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_) As String
         Dim I As Integer
         Dim ReturnValue As New StringBuilder()
         ' Split is on single spaces, so two spaces in a row yield an empty word that still
@@ -951,9 +951,9 @@ Public Class RouteClients_DAO
                         End If
                     Else
                         Select Case ContainsType
-                            Case ZallevexDAO.EnumCondition_And_Or.And_
+                            Case SoftexDAO.EnumCondition_And_Or.And_
                                 .Append(" And ")
-                            Case ZallevexDAO.EnumCondition_And_Or.OR_
+                            Case SoftexDAO.EnumCondition_And_Or.OR_
                                 .Append(" Or ")
                             ' Any other ContainsType joins the words with nothing between
                             ' them.
@@ -1029,12 +1029,12 @@ Public Class RouteClients_DAO
 
     Public Class Criteria
         Public ColName As EnumColumns = Nothing
-        Public DataType As ZallevexDAO.EnumDataType = Nothing
+        Public DataType As SoftexDAO.EnumDataType = Nothing
         Public KeyValue As Object = New Object
-        Public Operation As ZallevexDAO.EnumOperation = Nothing
-        Public ConditionType As ZallevexDAO.EnumCondition_And_Or = Nothing
-        Public Position As ZallevexDAO.EnumConditionPosition = Nothing
-        Public ContainsType As ZallevexDAO.EnumCondition_And_Or
+        Public Operation As SoftexDAO.EnumOperation = Nothing
+        Public ConditionType As SoftexDAO.EnumCondition_And_Or = Nothing
+        Public Position As SoftexDAO.EnumConditionPosition = Nothing
+        Public ContainsType As SoftexDAO.EnumCondition_And_Or
 
         Sub New()
         End Sub
@@ -1043,7 +1043,7 @@ Public Class RouteClients_DAO
         ''' Defaults are an And_ joiner, no brackets, and And_ between words for Contains
         ''' searches.
         ''' </summary>
-        Sub New(Column As EnumColumns, DataType_ As ZallevexDAO.EnumDataType, Value As Object, Operation_ As ZallevexDAO.EnumOperation, Optional CondType As ZallevexDAO.EnumCondition_And_Or = ZallevexDAO.EnumCondition_And_Or.And_, Optional ConditionPosition As ZallevexDAO.EnumConditionPosition = ZallevexDAO.EnumConditionPosition.NoBrackets, Optional ContainsSearchType As ZallevexDAO.EnumCondition_And_Or = ZallevexDAO.EnumCondition_And_Or.And_)
+        Sub New(Column As EnumColumns, DataType_ As SoftexDAO.EnumDataType, Value As Object, Operation_ As SoftexDAO.EnumOperation, Optional CondType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_, Optional ConditionPosition As SoftexDAO.EnumConditionPosition = SoftexDAO.EnumConditionPosition.NoBrackets, Optional ContainsSearchType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_)
             ColName = Column
             DataType = DataType_
             KeyValue = Value

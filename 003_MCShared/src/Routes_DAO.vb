@@ -7,7 +7,7 @@ Imports System.Data.SqlClient
 Imports System.Text
 
 Public Class Routes_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
 

@@ -4,7 +4,7 @@ Imports System.Text.RegularExpressions
 Imports SoftexEngine
 
 Public Class SafeMoves_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
  
 #Region "Structs"
@@ -100,7 +100,7 @@ Public Class SafeMoves_DAO
         ''' <summary>
         ''' constructor
         ''' </summary>
-        Public Sub New(ByVal Column As EnumColumns, ByVal DataType_ As ZallevexDAO.EnumDataType, ByVal Value As Object, ByVal Operation_ As ZallevexDAO.EnumOperation, Optional ByVal CondType As EnumCondition_And_Or = EnumCondition_And_Or.And_, Optional ConditionPosition As EnumConditionPosition = EnumConditionPosition.NoBrackets, Optional ContainsSearchType As EnumCondition_And_Or = EnumCondition_And_Or.And_)
+        Public Sub New(ByVal Column As EnumColumns, ByVal DataType_ As SoftexDAO.EnumDataType, ByVal Value As Object, ByVal Operation_ As SoftexDAO.EnumOperation, Optional ByVal CondType As EnumCondition_And_Or = EnumCondition_And_Or.And_, Optional ConditionPosition As EnumConditionPosition = EnumConditionPosition.NoBrackets, Optional ContainsSearchType As EnumCondition_And_Or = EnumCondition_And_Or.And_)
             ' By default a criterion joins with AND, adds no brackets, and joins Contains words
             ' with AND.
             ColName = Column
@@ -400,7 +400,7 @@ Public Class SafeMoves_DAO
                 Dim IsFound As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         IsFound = False
                     End If

@@ -94,7 +94,7 @@ Public Class SalesInvoicesTotalView_DAO
                 Sorted = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         Sorted = False
                     End If

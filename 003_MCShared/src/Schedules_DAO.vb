@@ -557,7 +557,7 @@ Public Class Schedules_DAO
                 Dim Sec_ As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         Sec_ = False
                     End If

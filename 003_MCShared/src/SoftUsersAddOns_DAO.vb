@@ -7,7 +7,7 @@ Imports System.Data.SqlClient
 ''' caches are kept: one row in DataObj and one user's entries in InternalUserCache.
 ''' </summary>
 Public Class SoftUsersAddOns_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
 
@@ -385,7 +385,7 @@ Public Class SoftUsersAddOns_DAO
                 Dim SortOk As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         SortOk = False
                     End If

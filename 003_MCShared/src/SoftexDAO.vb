@@ -85,7 +85,7 @@ Public Class SoftexDAO
             ErrTxt = ""
         End Sub
 
-        Public Sub Finish(NewCode_ As Integer, Result_ As Result, ErrorTxt As String)
+        Public Sub Finish(NewCode_ As Integer, Optional Result_ As Result = Result.Success, Optional ErrorTxt As String = "")
             Me.NewCode = NewCode_
             Me.Result_ = Result_
             Me.ErrTxt = ErrorTxt

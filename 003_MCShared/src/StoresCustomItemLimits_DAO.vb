@@ -7,7 +7,7 @@ Imports System.Data.SqlClient
 ''' connection and, for multi-row writes, their own transaction.
 ''' </summary>
 Public Class StoresCustomItemLimits_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
     Sub New(ByVal ConStr As String, ByVal DBName As String)
         MyBase.New(ConStr, DBName)
@@ -336,7 +336,7 @@ Public Class StoresCustomItemLimits_DAO
                 Dim OrderFound As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         OrderFound = False
                     End If

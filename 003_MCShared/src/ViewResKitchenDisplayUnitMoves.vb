@@ -120,7 +120,7 @@ Public Class ViewResKitchenDisplayUnitMoves
                 Dim SortColAdded As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         SortColAdded = False
                     End If

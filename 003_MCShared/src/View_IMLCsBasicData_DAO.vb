@@ -51,7 +51,7 @@ Public Class View_IMLCsBasicData_DAO
                 Dim SortCor As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else : SortCor = False
                     End If
                 Else : SortCor = False

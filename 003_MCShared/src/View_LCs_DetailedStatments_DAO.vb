@@ -3,7 +3,7 @@ Imports System.Text.RegularExpressions
 Imports System.Data.SqlClient
 
 Public Class View_LCs_DetailedStatments_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 #Region "Class - View_LCs_DetailedStatment Info"
     Class View_LCs_DetailedStatmentInfo
@@ -202,7 +202,7 @@ Public Class View_LCs_DetailedStatments_DAO
                         Ds.Tables(Counter).TableName = "d" & Counter
                     Next
                 Catch ex As Exception
-                    ZallevexDAO.LogError(ex, " ::View_LCs_DetailedStatments.GetDataTable")
+                    SoftexDAO.LogError(ex, " ::View_LCs_DetailedStatments.GetDataTable")
                     If IsNothing(DBTrans) = False Then
                         Throw New Exception(ex.ToString)
                     End If
@@ -261,7 +261,7 @@ Public Class View_LCs_DetailedStatments_DAO
                 RetLst.Add(o)
             Next
         Catch ex As Exception
-            ZallevexDAO.LogError(ex, " :: View_LCs_DetailedStatments.GetListDataObj")
+            SoftexDAO.LogError(ex, " :: View_LCs_DetailedStatments.GetListDataObj")
             RetLst = Nothing
         End Try
 

@@ -49,7 +49,7 @@ Public Class View_WebAccess_Clients_DAO
                 .Append("Row_number() over ( order by ")
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         IsOrder = False
                     End If

@@ -160,7 +160,7 @@ Public Class View_WebAccess_Suppliers_DAO
                 Dim SortExist As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         SortExist = False
                     End If

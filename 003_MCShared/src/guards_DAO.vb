@@ -1,5 +1,5 @@
 Public Class Guards_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
     Sub New(ByVal _ConStr As String, ByVal _DBName As String)
@@ -391,7 +391,7 @@ Public Class Guards_DAO
                 Dim HasSortCols As Boolean = True
                 If Not IsNothing(SortColumns) Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         HasSortCols = False
                     End If

@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 
 Partial Public Class items_DAO
-    Inherits ZallevexDAO
+    Inherits SoftexDAO
     Implements IDisposable
 
     ''' <summary>
@@ -95,7 +95,7 @@ Partial Public Class items_DAO
         ''' <param name="CondType">Condition between this condition And the Previous one (And , OR)</param>
         ''' <param name="ConditionPosition">Condition Bracket position</param>
         ''' <param name="ContainsSearchType">Only under construction</param>
-        ''' <remarks>ZallevexDAO.EnumCondition_And_Or is under construction</remarks>
+        ''' <remarks>SoftexDAO.EnumCondition_And_Or is under construction</remarks>
         Public Sub New(ByVal Column As EnumColumns, ByVal DataType_ As EnumDataType, ByVal Value As Object, ByVal Operation_ As EnumOperation, Optional ByVal CondType As EnumCondition_And_Or = EnumCondition_And_Or.And_, Optional ByVal ConditionPosition As EnumConditionPosition = EnumConditionPosition.NoBrackets, Optional ByVal ContainsSearchType As EnumCondition_And_Or = EnumCondition_And_Or.And_)
             ColName = Column
             DataType = DataType_
@@ -386,7 +386,7 @@ Partial Public Class items_DAO
                 Dim sortColFound As Boolean = True
                 If IsNothing(SortColumns) = False Then
                     If SortColumns.Count > 0 Then
-                        .Append(GetSortQuery(SortColumns, RandomResults))
+                        .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                     Else
                         sortColFound = False
                     End If

@@ -8,6 +8,7 @@ Namespace SoftexEngine
     ''' </summary>
     Public Enum Languages
         Arabic = 0
+        Arabic_ = 0
         English = 1
         English_USA = 1
         French = 3
