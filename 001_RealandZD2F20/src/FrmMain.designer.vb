@@ -343,6 +343,7 @@ Partial Class FrmMain
         '
         Me.Grd.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Grd.Location = New System.Drawing.Point(3, 3)
+        Me.Grd.MasterTemplate.AutoGenerateColumns = False
         Me.Grd.Name = "Grd"
         Me.Grd.Size = New System.Drawing.Size(770, 424)
         Me.Grd.TabIndex = 0

@@ -27,7 +27,8 @@ Public Class RealandDatabaseUtilities
     ''' <summary>
     ''' The attendance records from the start of FromDate to the end of ToDate (the times of day
     ''' are ignored, so a single day is a valid range). With AutoIdentification only the records
-    ''' that the clock identified by itself. Columns: Count_ (1, 2, ... in worker then date order),
+    ''' that the clock identified by itself, in the log's order (the sheet sorts them). Columns:
+    ''' Count_ (1, 2, ... in worker then date order),
     ''' WorkerCode_, VerifyMode_, InOutMode_, Date_ (the record's date and time, the sort key),
     ''' and DateX_Str, TimeX_Str (its date and its time as text).
     ''' </summary>
@@ -36,8 +37,7 @@ Public Class RealandDatabaseUtilities
         Try
             Using Con As New SqlConnection(ConnectionString)
                 Using Cmd As New SqlCommand("select row_number() over (order by WorkerCode, LogDate) as Count_, WorkerCode as WorkerCode_, VerifyMode as VerifyMode_, InOutMode as InOutMode_, LogDate as Date_ " & _
-                                            "from AttendanceLog where LogDate >= @FromDate and LogDate < @ToDate and (@AutoIdentification = 0 or AutoIdentified = 1) " & _
-                                            "order by WorkerCode, LogDate", Con)
+                                            "from AttendanceLog where LogDate >= @FromDate and LogDate < @ToDate and (@AutoIdentification = 0 or AutoIdentified = 1)", Con)
                     With Cmd.Parameters
                         .Add("@FromDate", SqlDbType.DateTime).Value = FromDate.Date
                         .Add("@ToDate", SqlDbType.DateTime).Value = ToDate.Date.AddDays(1)

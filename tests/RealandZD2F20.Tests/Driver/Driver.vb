@@ -6,7 +6,8 @@
 '''   set NAME=VALUE        a control's Text, a date picker's Value (yyyy-MM-dd), a check box's Checked
 '''   click NAME            PerformClick on a button, the Click event on anything else
 '''   show NAME.PROP...     prints NAME.PROP...=value (a chain of properties)
-'''   grid NAME COL,COL...  prints a line "ROW v1,v2..." for each row of a grid, "ROWS n" first
+'''   grid NAME COL,COL...  prints a line "ROW v1,v2..." for each row a grid shows (ChildRows,
+'''                         in the order shown), "ROWS n" first
 '''   answer TEXT           the button (Yes, No, OK) that closes the message boxes from now on
 '''   close                 closes FrmMain, so the program shuts down as when a person closes it
 ''' Every message box is printed as "MSG caption: text" and closed with the answer (OK or the first
@@ -96,11 +97,11 @@ Module Driver
             Case "grid"
                 Dim Grd As Object = FindControl(Rest.Split(" "c)(0))
                 Dim Cols() As String = Rest.Split(" "c)(1).Split(","c)
-                Console.WriteLine("ROWS " & Grd.Rows.Count)
-                For i As Integer = 0 To Grd.Rows.Count - 1
+                Console.WriteLine("ROWS " & Grd.ChildRows.Count)
+                For i As Integer = 0 To Grd.ChildRows.Count - 1
                     Dim Values As New List(Of String)
                     For Each Col As String In Cols
-                        Values.Add(CStr(Grd.Rows(i).Cells(Col).Value))
+                        Values.Add(CStr(Grd.ChildRows(i).Cells(Col).Value))
                     Next
                     Console.WriteLine("ROW " & String.Join(",", Values))
                 Next
