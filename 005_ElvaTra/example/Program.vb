@@ -68,8 +68,6 @@ Public Class FrmExample
             ' Totalled columns carry " sum " in their Tag.
             .Item("Qty").Tag = " sum "
             .Item("Amount").Tag = " sum "
-            ' Amount is shown before Price.
-            .Item("Amount").DisplayIndex = 3
         End With
     End Sub
 
