@@ -1,21 +1,22 @@
-' Stand-in for the maker's engine library (SoftexEngine): its whole-day date numbers.
-' Only the members that the project's files call, written from those callers.
+' Stand-in for the maker's engine library (SoftexEngine): its day numbers.
+' Written from the callers: getdatex(Date) gives a whole day number that they compare, subtract
+' (a span in days) and store as Integer; getdate(n) turns such a number back into its Date.
 Namespace SoftexEngine
 
     Partial Public Module Softex_Library_Variables_and_Routines
 
-#Region "Dates"
-        ''' <summary>Day 0 of the day numbers: 1 Jan 1900, as SQL Server counts days.</summary>
-        Private ReadOnly DayZero As Date = #1/1/1900#
+#Region "Day Numbers"
+        ''' <summary>Day zero of the numbering: 1 Jan 1900, as SQL Server counts its days.</summary>
+        Private ReadOnly DayZero As New Date(1900, 1, 1)
 
-        ''' <summary>The day number of a date (whole days since 1 Jan 1900), as the tables keep dates.</summary>
-        Public Function getdatex(ByVal D As Date) As Integer
-            Return CInt(DateDiff(DateInterval.Day, DayZero, D.Date))
+        ''' <summary>The day number of a date (its time of day is ignored).</summary>
+        Public Function getdatex(ByVal DateX As Date) As Integer
+            Return CInt((DateX.Date - DayZero).TotalDays)
         End Function
 
         ''' <summary>The date of a day number that getdatex gave.</summary>
-        Public Function getdate(ByVal Datex As Integer) As Date
-            Return DayZero.AddDays(Datex)
+        Public Function getdate(ByVal DayNumber As Integer) As Date
+            Return DayZero.AddDays(DayNumber)
         End Function
 #End Region
 
