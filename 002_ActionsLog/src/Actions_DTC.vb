@@ -820,11 +820,6 @@ Public Class Actions_DTC : Inherits ActionsLog.MainClass
             .Add("Edit Branch", EnumActions.Branches_Edit, EnumActions.Branches_All)
             .Add("Delete Branch", EnumActions.Branches_Delete, EnumActions.Branches_All)
 
-            .Add("All Branches Actions", EnumActions.Branches_All, EnumActions.AllActions)
-            .Add("Add Branch", EnumActions.Branches_Add, EnumActions.Branches_All)
-            .Add("Edit Branch", EnumActions.Branches_Edit, EnumActions.Branches_All)
-            .Add("Delete Branch", EnumActions.Branches_Delete, EnumActions.Branches_All)
-
             ''''''''''''''''''''''''''''''' Vouhcers And Serials Actions ''''''''''''''''''''''''''''''''''''''''
             .Add("All Vouchers Serials Actions", EnumActions.VouchersSerials_All, EnumActions.AllActions)
             .Add("Add Vouchers Serial", EnumActions.VouchersSerials_Add, EnumActions.VouchersSerials_All)

@@ -64,13 +64,13 @@ Public Class Actions_MarketControl : Inherits MainClass
         OrgChart_All
     End Enum
     ''' <summary>
-    ''' Lang 0 gives English and 1 gives Arabic; any other Lang, or an action not listed here such
+    ''' Lang 1 gives English and 0 gives Arabic; any other Lang, or an action not listed here such
     ''' as AllActions, falls through to an empty caption.
     ''' </summary>
     Public Function GetDefText(ByVal A As EnumActions) As String
 
         Select Case Lang
-            Case Is = 0 'English
+            Case Is = 1 'English
                 Select Case A
                     Case Is = EnumActions.OrgChart_All
                         Return "All Organization Chart Actions"
@@ -95,7 +95,7 @@ Public Class Actions_MarketControl : Inherits MainClass
                     Case Is = EnumActions.OrgChart_MoveLevelEmp
                         Return "Move Employee From Level To Another"
                 End Select
-            Case Is = 1 'Arabic
+            Case Is = 0 'Arabic
                 Select Case A
                     Case Is = EnumActions.OrgChart_All
                         Return "جميع حركات الهيكل الوظيفى"

@@ -207,6 +207,7 @@ Public Class FrmSecurityLogs
 
 
     Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSearch.Click
+        If Not ValidateSearch() Then Exit Sub
         Me.Cursor = Cursors.WaitCursor
         FillTable()
         Me.Cursor = Cursors.Arrow

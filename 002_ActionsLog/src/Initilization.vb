@@ -12,6 +12,12 @@ Public Module Initilization
     Friend ReadOnly DefaultLang As Languages = Languages.Arabic
     Friend actionTypeTbl As DataTable
 
+    ''' <summary>The languages as FrmSecurityRawData compares them with Lang (the numbers of Languages).</summary>
+    Public Enum appLanguage
+        Arabic = Languages.Arabic
+        English = Languages.English
+    End Enum
+
     Public Sub Initialize_EventsLog(ByVal _DB As SoftexSQLDB, ByVal _SCode As Integer, ByVal _Username As String, _actionTypeTbl As DataTable)
         db = _DB
         Scode = _SCode

@@ -21,7 +21,7 @@ Public Class CatalogueTests
                     Assert.Equal(0, CInt(Group("parent")))
                 End If
             Next
-            Assert.Equal("Add Branch", CStr(Tbl.Select("serial=" & CInt(Actions_DTC.EnumActions.Branches_Add)).Single("name")))
+            Assert.Equal("Add Branch", CStr(Tbl.Select("serial=" & CInt(Actions_DTC.EnumActions.Branches_Add)).Single()("name")))
         End Using
     End Sub
 
