@@ -13,12 +13,20 @@ Friend Module TestDb
     Friend Function NewDB() As SoftexSQLDB
         Dim DB As New SoftexSQLDB()
         With DB
-            .ServerName = ConfigurationManager.AppSettings("SqlServer")
-            .DatabaseName = ConfigurationManager.AppSettings("Database")
-            .Login = ConfigurationManager.AppSettings("Login")
-            .Password = ConfigurationManager.AppSettings("Password")
+            .ServerName = Setting("SqlServer")
+            .DatabaseName = Setting("Database")
+            .Login = Setting("Login")
+            .Password = Setting("Password")
         End With
         Return DB
+    End Function
+
+    ''' <summary>
+    ''' A test setting from this assembly's own config file (App.config), which the test host may not
+    ''' load as the process's configuration.
+    ''' </summary>
+    Private Function Setting(ByVal Key As String) As String
+        Return ConfigurationManager.OpenExeConfiguration(GetType(TestDb).Assembly.Location).AppSettings.Settings(Key).Value
     End Function
 
     Friend Function ConStr() As String
