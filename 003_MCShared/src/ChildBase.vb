@@ -255,7 +255,7 @@ Public Class ChildBase
             If LastLoadValues.Length > 0 And (list1.SelectedIndex <> LastSelectedIndex) And btnsave.Visible And btnsave.Enabled Then
                 Dim sel As Integer
                 If LastLoadValues <> GetControlsValue(tab1) Then
-                    If SoftexLangEngine.GlobalFunctions.ShowTextConfirm(MC_SharedTranslation.MC_Translation.Confirmation_Common_Messages.Do_You_Want_to_Save_Changes_Before_Moving_ToAnotherRecord, Nothing) = True Then
+                    If SoftexLangEngine.GlobalFunctions.ShowTextConfirm(MC_SharedTranslation.MC_Translation.Confirmation_Common_Messages.Conf_ChangedOfCurrentRecordNotSaved_WouldYouLikeToSaveChangesBeforeLoadingOtherItems, Nothing) = True Then
                         Try
                             ' ShowITem False stops this handler from reloading while the selection
                             ' is moved back, so SaveData runs against the record that was edited.

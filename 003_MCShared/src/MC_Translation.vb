@@ -22,44 +22,44 @@ Public Class MC_Translation
         Select Case _EnType
             Case EnumEntityType.Adjustment_vouchers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "قيود تسويات"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Adjustments Vouchers"
                 End Select
             Case MC_Shared.SystemEnums.EnumEntityType.POS_Sales_Vouchers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مستندات بيع / شاشات البيع"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "POS Sales Vouchers"
                 End Select
             Case EnumEntityType.Drawers_Accounts
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "ح. جارى الشركاء"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Partners and Owners Accounts"
                 End Select
             Case EnumEntityType.HR_CostCenters
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مشاريع/مراكز تكلفة"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "HR Projects/Cost Centers"
                 End Select
             Case EnumEntityType.Areas
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مناطق"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Areas"
                 End Select
             Case EnumEntityType.Factories
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "محطات إنتاج و تشغيل"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Production Units"
                 End Select
             ' Goes through AccountingTerms, so a plural label set up for the industry replaces the
@@ -68,44 +68,44 @@ Public Class MC_Translation
                 txt = AccountingTerms.Activity_Analysis(True)
             Case EnumEntityType.Banks
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "بنوك"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Bank Accounts"
                 End Select
             Case EnumEntityType.Branches
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "فروع/منافذ بيع"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Branches"
                 End Select
             Case EnumEntityType.Cities
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "محافظات"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Cities"
                 End Select
             Case EnumEntityType.Suppliers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "موردين"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "suppliers"
                 End Select
             Case EnumEntityType.Clients
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "عملاء"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Clients"
                 End Select
             Case EnumEntityType.ClientsSubscriptions
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "إشتراكات عملاء"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Clients Subscriptions"
                 End Select
             ' Same as above: the industry plural for cost centers wins over the built-in text.
@@ -113,66 +113,66 @@ Public Class MC_Translation
                 txt = AccountingTerms.CostCenter(True)
             Case EnumEntityType.Ctypes_Clients
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "تصنيفات عملاء"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Clients Categories"
                 End Select
 
             Case EnumEntityType.Documents
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مستندات مخزنية"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Inventory Vouchers"
                 End Select
             Case EnumEntityType.Etypes
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مصروفات عامة"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Miscellaneous Expenses"
                 End Select
             Case EnumEntityType.Items
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "أصناف"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Items"
                 End Select
             Case EnumEntityType.ITypes
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "إيرادات عامة"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Miscellaneous Revenues"
                 End Select
             Case EnumEntityType.Safes
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "ح. نقدية"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Cash Accounts"
                 End Select
             Case EnumEntityType.Stores
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مخازن"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Warehouses"
                 End Select
             Case EnumEntityType.SalesMen
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "موظفين بيع"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Salesmen"
                 End Select
             Case EnumEntityType.Workers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "موظفين"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Employees"
                 End Select
             ' This returns at once, so AddInformationPrefix has no effect on the two item group
@@ -185,66 +185,66 @@ Public Class MC_Translation
 
             Case EnumEntityType.Vehicles
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "سيارات/مركبات"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Vehicles"
                 End Select
             Case EnumEntityType.Fixed_Assets
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "أصول ثابتة"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Fixed Assets"
                 End Select
             Case EnumEntityType.SafeMoves_Vouchers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "إذون حركة نقدية"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Cash Vouchers"
                 End Select
             Case EnumEntityType.BankMoves_Vouchers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "إذون حركة بنكية"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Bank Vouchers"
                 End Select
             Case EnumEntityType.Debitors
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مدينون"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Debitors"
                 End Select
             Case EnumEntityType.Creditors
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "دائنون"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Creditors"
                 End Select
             Case EnumEntityType.RentalContracts
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "عقود إيجار"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Rental Contracts"
                 End Select
 
             Case EnumEntityType.AccountingBook
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "ملفات حسابات ختامية"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Accounting Books"
                 End Select
             Case EnumEntityType.Storage_WareHouseReciepts
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "إذون إستلام بضائع / حاويات"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "WareHouse Reciepts"
                 End Select
 
@@ -256,9 +256,9 @@ Public Class MC_Translation
             Select Case Lang
                 ' Arabic puts the word first and English puts it last. For example, Stores in
                 ' English becomes "Warehouses Information".
-                Case Language_Type.Arabic 'Arabic
+                Case Languages.Arabic 'Arabic
                     txt = "بيانات " & txt
-                Case Language_Type.English 'English
+                Case Languages.English 'English
                     txt = txt & " Information"
             End Select
         End If
@@ -276,37 +276,37 @@ Public Class MC_Translation
         Select Case _EnType
             Case EnumEntityType.Adjustment_vouchers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "قيد تسوية"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Adjustment Voucher"
                 End Select
             Case MC_Shared.SystemEnums.EnumEntityType.POS_Sales_Vouchers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مستند بيع / شاشات البيع"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "POS Sales Voucher"
                 End Select
             Case EnumEntityType.HR_CostCenters
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مشروع/مركز تكلفة"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "HR Project/Cost Center"
                 End Select
             Case EnumEntityType.Areas
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "منطقة"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Area"
                 End Select
             Case EnumEntityType.Factories
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "محطة إنتاج و تشغيل"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Production Unit"
                 End Select
 
@@ -316,44 +316,44 @@ Public Class MC_Translation
                 txt = AccountingTerms.Activity_Analysis
             Case EnumEntityType.Banks
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "بنك"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Bank"
                 End Select
             Case EnumEntityType.Branches
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "فرع/منفذ بيع"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Branch"
                 End Select
             Case EnumEntityType.Cities
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "محافظة"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "City"
                 End Select
             Case EnumEntityType.Suppliers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مورد"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "supplier"
                 End Select
             Case EnumEntityType.Clients
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "عميل"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Client"
                 End Select
             Case EnumEntityType.ClientsSubscriptions
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "إشتراك عميل"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Client Subscription"
                 End Select
             ' Singular cost center label, including any industry override.
@@ -361,65 +361,65 @@ Public Class MC_Translation
                 txt = AccountingTerms.CostCenter
             Case EnumEntityType.Ctypes_Clients
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "تصنيف عميل"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Clients Category"
                 End Select
             Case EnumEntityType.Documents
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مستند مخزنى"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Inventory Voucher"
                 End Select
             Case EnumEntityType.Etypes
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مصروف عام"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Miscellaneous Expense"
                 End Select
             Case EnumEntityType.Items
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "صنف"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Item"
                 End Select
             Case EnumEntityType.ITypes
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "إيراد عام"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Miscellaneous Revenue"
                 End Select
             Case EnumEntityType.Safes
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "ح. نقدى"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Cash Account"
                 End Select
             Case EnumEntityType.Stores
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "مخزن"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Warehouse"
                 End Select
             Case EnumEntityType.SalesMen
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "موظف بيع"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Salesman"
                 End Select
             Case EnumEntityType.Workers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "موظف"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Employee"
                 End Select
             ' This returns at once, so AddInformationPrefix has no effect here.
@@ -430,74 +430,74 @@ Public Class MC_Translation
                 Return Softex_IndustryLocalization_Setup_Class.GetItems_SubGroup_Plural
             Case EnumEntityType.Vehicles
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "سيارة/مركبة"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Vehicle"
                 End Select
             Case EnumEntityType.Fixed_Assets
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "أصل ثابت"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Fixed Asset"
                 End Select
             Case EnumEntityType.SafeMoves_Vouchers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "إذن حركة نقدية"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Cash Voucher"
                 End Select
             Case EnumEntityType.BankMoves_Vouchers
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "إذن حركة بنكية"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Bank Voucher"
                 End Select
             Case EnumEntityType.Debitors
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "ح. مدين"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Debitor"
                 End Select
             Case EnumEntityType.Creditors
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "ح. دائن"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Creditor"
                 End Select
             Case EnumEntityType.RentalContracts
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "عقد إيجار"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Rental Contract"
                 End Select
             Case EnumEntityType.AccountingBook
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "ملف حسابات ختامية"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "Accounting Book"
                 End Select
             Case EnumEntityType.Storage_WareHouseReciepts
                 Select Case Lang
-                    Case Language_Type.Arabic 'Arabic
+                    Case Languages.Arabic 'Arabic
                         txt = "إذن إستلام بضائع / حاويات"
-                    Case Language_Type.English 'English
+                    Case Languages.English 'English
                         txt = "WareHouse Voucher"
                 End Select
         End Select
         ' Same rule as in the plural method: there is no prefix unless a label was found.
         If AddInformationPrefix = True AndAlso txt <> _EnType.ToString Then
             Select Case Lang
-                Case Language_Type.Arabic 'Arabic
+                Case Languages.Arabic 'Arabic
                     txt = "بيانات " & txt
-                Case Language_Type.English 'English
+                Case Languages.English 'English
                     txt = txt & " Information"
             End Select
         End If
@@ -512,7 +512,7 @@ Public Class MC_Translation
     Public Shared Function GetStatusName(ByVal _status As EnumStatus) As String
 
         Select Case Lang
-            Case Language_Type.English 'English
+            Case Languages.English 'English
                 Select Case _status
                     Case EnumStatus.Active
                         Return "Active"
@@ -525,7 +525,7 @@ Public Class MC_Translation
                     Case Else
                         Return ""
                 End Select
-            Case Language_Type.Arabic 'Arabic
+            Case Languages.Arabic 'Arabic
                 Select Case _status
                     Case EnumStatus.Active
                         Return "متاح"
@@ -553,9 +553,9 @@ Public Class MC_Translation
         ''' </summary>
         Public Shared Function AllSoftUsers() As String
             Select Case Lang
-                Case Language_Type.English
+                Case Languages.English
                     Return "All Users"
-                Case Language_Type.Arabic
+                Case Languages.Arabic
                     Return "كل المستخدمين"
             End Select
             ' Reached only when Lang is neither English nor Arabic.
@@ -574,9 +574,9 @@ Public Class MC_Translation
         ''' </summary>
         Public Shared Function Detailed_Entries() As String
             Select Case Lang
-                Case Language_Type.English
+                Case Languages.English
                     Return "Detailed Entries"
-                Case Language_Type.Arabic
+                Case Languages.Arabic
                     Return "القيود التفصيلية"
 
             End Select
@@ -595,9 +595,9 @@ Public Class MC_Translation
                 Return str_
             End If
             Select Case Lang
-                Case Language_Type.English
+                Case Languages.English
                     Return "Warehouse"
-                Case Language_Type.Arabic
+                Case Languages.Arabic
                     Return "إسم المخزن"
 
             End Select
@@ -634,24 +634,24 @@ Public Class MC_Translation
             Select Case _ItemType
                 Case SystemEnums.ItemType.Service 'صنف خدمى
                     Select Case Lang
-                        Case Language_Type.English
+                        Case Languages.English
                             Return "Service"
-                        Case Language_Type.Arabic
+                        Case Languages.Arabic
                             Return "صنف خدمى"
                     End Select
                 Case SystemEnums.ItemType.StandardItem 'سلعة
                     Select Case Lang
-                        Case Language_Type.English
+                        Case Languages.English
                             Return "Product"
-                        Case Language_Type.Arabic
+                        Case Languages.Arabic
                             Return "سلعة"
                     End Select
             End Select
             ' Reached for unlisted item types, and also when Lang matched neither inner case.
             Select Case Lang
-                Case Language_Type.English
+                Case Languages.English
                     Return "Others"
-                Case Language_Type.Arabic
+                Case Languages.Arabic
                     Return "أخرى"
             End Select
             ' Reached only when Lang is neither English nor Arabic.
@@ -669,9 +669,9 @@ Public Class MC_Translation
             End If
 
             Select Case Lang
-                Case Language_Type.English
+                Case Languages.English
                     Return "Sell Price"
-                Case Language_Type.Arabic
+                Case Languages.Arabic
                     Return "سعر بيع"
             End Select
             Return Keyword_Not_Specified()
@@ -686,9 +686,9 @@ Public Class MC_Translation
             End If
 
             Select Case Lang
-                Case Language_Type.English
+                Case Languages.English
                     Return "Sell Price 2"
-                Case Language_Type.Arabic
+                Case Languages.Arabic
                     Return "سعر بيع 2"
             End Select
             Return Keyword_Not_Specified()
@@ -703,9 +703,9 @@ Public Class MC_Translation
             End If
 
             Select Case Lang
-                Case Language_Type.English
+                Case Languages.English
                     Return "Sell Price 3"
-                Case Language_Type.Arabic
+                Case Languages.Arabic
                     Return "سعر بيع 3"
             End Select
             Return Keyword_Not_Specified()
@@ -720,9 +720,9 @@ Public Class MC_Translation
             End If
 
             Select Case Lang
-                Case Language_Type.English
+                Case Languages.English
                     Return "Sell Price 4"
-                Case Language_Type.Arabic
+                Case Languages.Arabic
                     Return "سعر بيع 4"
             End Select
             Return Keyword_Not_Specified()
@@ -746,9 +746,9 @@ Public Class MC_Translation
             End If
 
             Select Case Lang
-                Case Language_Type.English
+                Case Languages.English
                     Return "Part No."
-                Case Language_Type.Arabic
+                Case Languages.Arabic
                     Return "رقم القطعة"
             End Select
             Return Keyword_Not_Specified()
@@ -779,9 +779,9 @@ Public Class MC_Translation
                 End If
 
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Remarks"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "ملاحظات"
                 End Select
                 Return Keyword_Not_Specified()
@@ -803,9 +803,9 @@ Public Class MC_Translation
                 End If
 
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Units"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "عدد"
                 End Select
                 Return Keyword_Not_Specified()
@@ -821,9 +821,9 @@ Public Class MC_Translation
                 End If
 
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Batch #"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "رقم التشغيلة"
                 End Select
                 Return Keyword_Not_Specified()
@@ -840,9 +840,9 @@ Public Class MC_Translation
                 End If
 
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Qty"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "كمية"
                 End Select
                 Return Keyword_Not_Specified()
@@ -859,9 +859,9 @@ Public Class MC_Translation
                 End If
 
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Optional Column 1"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "حقل إضافى 1"
                 End Select
                 Return Keyword_Not_Specified()
@@ -876,9 +876,9 @@ Public Class MC_Translation
                 End If
 
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Optional Column 2"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "حقل إضافى 2"
                 End Select
                 Return Keyword_Not_Specified()
@@ -893,9 +893,9 @@ Public Class MC_Translation
                 End If
 
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Optional Column 3"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "حقل إضافى 3"
                 End Select
                 Return Keyword_Not_Specified()
@@ -919,9 +919,9 @@ Public Class MC_Translation
                 End If
 
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Destination Warehouse"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "مخزن الإضافة"
                 End Select
                 Return Keyword_Not_Specified()
@@ -937,9 +937,9 @@ Public Class MC_Translation
                 End If
 
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Source Warehouse"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "مخزن الصرف"
                 End Select
                 Return Keyword_Not_Specified()
@@ -985,9 +985,9 @@ Public Class MC_Translation
                     Return str_p
                 End If
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Cost Centers"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "مراكز تكلفة"
                 End Select
             Else
@@ -998,9 +998,9 @@ Public Class MC_Translation
                     Return str_s
                 End If
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Cost Center"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "مركز تكلفة"
                 End Select
             End If
@@ -1020,9 +1020,9 @@ Public Class MC_Translation
                     Return str_p
                 End If
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Analysis Activities"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "أنشطة تحليلية"
                 End Select
             Else
@@ -1031,9 +1031,9 @@ Public Class MC_Translation
                     Return str_s
                 End If
                 Select Case Lang
-                    Case Language_Type.English
+                    Case Languages.English
                         Return "Analysis Activity"
-                    Case Language_Type.Arabic
+                    Case Languages.Arabic
                         Return "نشاط تحليلى"
                 End Select
             End If

@@ -61,11 +61,11 @@ Public Module SharedFunctions
                 EnumDocTypes.Custom_Doc_1)
 
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
 
                         Return "مستند يدوى - نموذج 1"
 
-                    Case LangType.EnglishLang
+                    Case Languages.English
 
                         Return "Custom Voucher # 1"
 
@@ -75,11 +75,11 @@ Public Module SharedFunctions
                 EnumDocTypes.Items_In_Doc)
 
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
 
                         Return "إذن إضافة أصناف"
 
-                    Case LangType.EnglishLang
+                    Case Languages.English
 
                         Return "Items In Voucher"
 
@@ -89,11 +89,11 @@ Public Module SharedFunctions
                EnumDocTypes.Items_Out_Doc)
 
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
 
                         Return "إذن صرف أصناف"
 
-                    Case LangType.EnglishLang
+                    Case Languages.English
 
                         Return "Items Out Voucher"
 
@@ -102,11 +102,11 @@ Public Module SharedFunctions
                EnumDocTypes.Purchase_Invoice)
 
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
 
                         Return "فاتورة مشتريات"
 
-                    Case LangType.EnglishLang
+                    Case Languages.English
 
                         Return "Purchase Invoice"
 
@@ -115,11 +115,11 @@ Public Module SharedFunctions
              EnumDocTypes.Purchase_Return)
 
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
 
                         Return "إذن مرتجع مشتريات"
 
-                    Case LangType.EnglishLang
+                    Case Languages.English
 
                         Return "Purchases Return Voucher"
 
@@ -128,11 +128,11 @@ Public Module SharedFunctions
            EnumDocTypes.Sales_Invoice)
 
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
 
                         Return "فاتورة مبيعات"
 
-                    Case LangType.EnglishLang
+                    Case Languages.English
 
                         Return "Sales Invoice"
 
@@ -141,11 +141,11 @@ Public Module SharedFunctions
           EnumDocTypes.Sales_Return)
 
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
 
                         Return "إذن مرتجع مبيعات"
 
-                    Case LangType.EnglishLang
+                    Case Languages.English
 
                         Return "Sales Return Voucher"
 
@@ -155,154 +155,154 @@ Public Module SharedFunctions
           EnumDocTypes.Inner_Transfer)
 
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن تحويل مخزنى"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Internal Inventory Transfer"
                 End Select
 
             Case CInt(EnumDocTypes.Raw_Materials_Request_Out_To_Factory)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "طلب صرف خامات تشغيل منتج تام"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Raw Materials Out-Request Voucher"
                 End Select
 
             Case CInt(EnumDocTypes.Raw_Materials_Out_to_Factory)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن صرف خامات تشغيل منتج تام"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Raw Materials Out Voucher"
                 End Select
 
 
             Case CInt(EnumDocTypes.Production_from_Factory_to_Store)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن إضافة إنتاج منتج تام"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Production Voucher"
                 End Select
 
             Case CInt(EnumDocTypes.Accessories_Consumptions_to_factory)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن صرف مستلزمات إنتاج عامة"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Production Supplies Out Voucher"
                 End Select
 
 
             Case CInt(EnumDocTypes.Items_Out_For_Foreign_Processing)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن صرف تشغيل خارجى"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Items Out for foreign Processing Voucher"
                 End Select
 
             Case CInt(EnumDocTypes.Foreign_Proudction)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن إضافة إنتاج خارجى"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Foreign Proudction Voucher"
                 End Select
 
             Case CInt(EnumDocTypes.Raw_Materials_Starting_Balances)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن تسجيل رصيد خام أول المدة"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Raw Materials Starting Balance Voucher"
                 End Select
 
             Case CInt(EnumDocTypes.Inner_Purchases)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن شراء داخلى"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Internal Purchase Voucher"
                 End Select
 
             Case CInt(EnumDocTypes.Inner_Sales)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن بيـع داخلى"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Internal Sales Voucher"
                 End Select
 
             Case CInt(EnumDocTypes.Importing_SupplierPurchaseInvoice)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "فاتورة  مورد نهائية / إستيراد"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Importing Supplier Invoice"
                 End Select
             Case CInt(EnumDocTypes.Purchasing_Order)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "أمر شراء بضاعة"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Purchase Order Voucher"
                 End Select
 
             Case CInt(EnumDocTypes.Sales_Order)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "أمر بيع بضاعة"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Sales Order Voucher"
                 End Select
 
 
             Case CInt(EnumDocTypes.Raw_Materials_Return_From_Factory_To_Store)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن مرتجع خامات من الإنتاج"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Raw Materials Production Return Voucher"
                 End Select
 
 
             Case CInt(EnumDocTypes.Damaged_Manufactured_Goods_From_Factory_To_Store)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن اضافة توالف إنتــاج"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Damaged Production Voucher"
                 End Select
 
             Case CInt(EnumDocTypes.Service_Purchase_Document)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "فاتورة تكلفه خدمات"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Services Cost Invoice"
                 End Select
             Case CInt(EnumDocTypes.Items_Conversion_And_Processing_Document)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "إذن معالجة و تحويل مخزون"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Conversion and Processing Voucher"
                 End Select
             Case CInt(EnumDocTypes.LC_Finalization_Voucher)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "مستند إقفال إعتماد مستندى"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "LC Finalization Voucher"
                 End Select
 
             Case CInt(EnumDocTypes.SalesOfferRequest)
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "طلب عرض سعر"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Sales offer Request"
                 End Select
 
@@ -310,9 +310,9 @@ Public Module SharedFunctions
 
 
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "عرض سعر"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Sales Proposal"
                 End Select
 
@@ -432,23 +432,23 @@ Public Module SharedFunctions
         Select Case status_
             Case EnumStatus.Active
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "متاح"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Active"
                 End Select
             Case EnumStatus.Not_Active
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "غير متاح"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "Not Active"
                 End Select
             Case EnumStatus.ShowAll
                 Select Case Lang
-                    Case LangType.CurrentCulture
+                    Case Languages.Arabic
                         Return "كل البيانات"
-                    Case LangType.EnglishLang
+                    Case Languages.English
                         Return "All Data"
                 End Select
         End Select
@@ -615,9 +615,9 @@ Public Module SharedFunctions
 
             If Not IsNothing(Temp_LocalCoinName) AndAlso Temp_LocalCoinName.Trim.Length > 0 Then Return Temp_LocalCoinName
             Select Case Lang
-                Case LangType.CurrentCulture
+                Case Languages.Arabic
                     Return "جنيه مصرى"
-                Case LangType.EnglishLang
+                Case Languages.English
                     Return "EGP"
             End Select
             ' Reached only when Lang is neither of the two handled values.

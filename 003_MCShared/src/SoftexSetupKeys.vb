@@ -783,7 +783,7 @@ Public Class SoftexSetupKeys
     Public Shared ReadOnly Property GetTimeZone_Offset_Hours() As Integer
         Get
             ' Under the web environment the offset is always 0, whatever the key holds.
-            If Working_Under_WebEnvironment() Then
+            If WebAccess.Working_Under_WebEnvironment Then
                 Return 0
             Else
                 If IfExists(SoftexSetupKeys.EnumSoftexKeyValue.TimeZone_OffSetHours) Then

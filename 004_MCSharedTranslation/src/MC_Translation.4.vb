@@ -572,6 +572,19 @@ Partial Public Class MC_Translation
             End Select
         End Function
 
+        Public Shared Function NoRecordsAvailableForSearch() As String
+            Select Case Lang
+                Case Language.En
+                    Return "There is no data to search in . . ."
+                Case Language.Ar
+                    Return "لا يوجد بيانات متاحة للبحث"
+                Case Language.Fr
+                    Return "Aucune donnée disponible pour la recherche. . ."
+                Case Else
+                    Return Keyword_Not_Specified()
+            End Select
+        End Function
+
         Public Shared Function NoRecordsAvailableForExport() As String
             Select Case Lang
                 Case Language.En

@@ -952,7 +952,18 @@ Partial Public Class MC_Translation
     End Class
 
     Partial Public Class Time_Generic_Keywords
-
+        Public Shared Function Days() As String
+            Select Case Lang
+                Case 0
+                    Return "يوم"
+                Case 1
+                    Return "Days"
+                Case 3
+                    Return "Jours"
+                Case Else
+                    Return Keyword_Not_Specified()
+            End Select
+        End Function
     End Class
 
 End Class
