@@ -102,6 +102,15 @@ Public Class MCUsersLogs_DAO
     End Enum
 
     ''' <summary>
+    ''' Reason Of The Logged Action, kept in the Actiontype column: a plain delete, or one that
+    ''' leaves money unaccounted for (a bank voucher with money in).
+    ''' </summary>
+    Public Enum EnumActionReason
+        Delete = 0
+        unClear = 1
+    End Enum
+
+    ''' <summary>
     ''' Columns Enum: To Be Used As Cols And Filters Items Based On Needs
     ''' </summary>
     Public Enum EnumColumns
