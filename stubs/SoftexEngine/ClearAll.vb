@@ -12,8 +12,9 @@ Namespace SoftexEngine
         Public IfCancel As Boolean = False
 
         ''' <summary>
-        ''' Empties the input controls in a control and all it holds: text boxes, combo boxes,
-        ''' check boxes and radio buttons. Labels, buttons and grids keep what they show.
+        ''' Empties the text that a control and all it holds take in: text boxes and combo boxes.
+        ''' Labels, buttons, check boxes, radio buttons and grids keep what they show, so a dialog's
+        ''' default choice stands.
         ''' </summary>
         Public Sub ClearAll(ByVal Parent As Control)
             For Each C As Control In Parent.Controls
@@ -24,10 +25,6 @@ Namespace SoftexEngine
                         .SelectedIndex = -1
                         If .DropDownStyle <> ComboBoxStyle.DropDownList Then .Text = ""
                     End With
-                ElseIf TypeOf C Is CheckBox Then
-                    CType(C, CheckBox).Checked = False
-                ElseIf TypeOf C Is RadioButton Then
-                    CType(C, RadioButton).Checked = False
                 End If
                 If C.HasChildren Then ClearAll(C)
             Next
