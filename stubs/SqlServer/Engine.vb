@@ -1,0 +1,914 @@
+' Stand-in for SQL Server (which can't be had): runs T-SQL batches statement by statement over SQLite,
+' one file per database: variables, control flow, transactions, DDL, stored procedures and functions.
+Imports System.IO
+Imports System.Text.RegularExpressions
+Imports Microsoft.SqlServer.TransactSql.ScriptDom
+Imports Mono.Data.Sqlite
+
+''' <summary>A T-SQL variable: its declared type and value (a .NET value or DBNull).</summary>
+Public Class Variable
+    Public Type As SqlType
+    Public Value As Object
+    Public Sub New(type As SqlType, value As Object)
+        Me.Type = type : Me.Value = value
+    End Sub
+End Class
+
+''' <summary>The scope of a batch, procedure or function: its variables and how its statements ended.</summary>
+Public Class Frame
+    Public Vars As New Dictionary(Of String, Variable)(StringComparer.OrdinalIgnoreCase)
+    Public Returned As Boolean
+    Public ReturnValue As Object = 0
+    Public Breaking As Boolean
+    Public Continuing As Boolean
+    Public Text As String = ""
+End Class
+
+''' <summary>An argument of EXEC or of an RPC call.</summary>
+Public Class ProcArg
+    Public Name As String
+    Public Value As Object
+    Public IsOutput As Boolean
+    Public Target As String
+End Class
+
+''' <summary>What SQLite gave back for a query: column names, declared types and rows.</summary>
+Public Class QueryResult
+    Public Names As New List(Of String)
+    Public Decls As New List(Of String)
+    Public Rows As New List(Of Object())
+End Class
+
+''' <summary>One client's session: its SQLite connection to the current database, and its state.</summary>
+Public Class Session
+    Public Shared DataDir As String = "data"
+    <ThreadStatic> Public Shared Current As Session
+    Private Shared ReadOnly ParseCache As New Dictionary(Of String, IList(Of TSqlStatement))
+    Private Shared SchemaVersion As Integer
+    Private Shared TranCounter As Long
+
+    Public Database As String
+    Private Db As SqliteConnection
+    Private W As TdsWriter
+    Private LastIdentity As Object = DBNull.Value
+    Private RowCount As Long
+    Private TranCount As Integer
+    Private TranId As Long
+    Private NoCount As Boolean
+    Private LastError As SqlError
+    Private Depth As Integer
+    Private CacheVersion As Integer = -1
+    Private ReadOnly ColumnsCache As New Dictionary(Of String, List(Of ResultColumn))(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly IdentityCache As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly ModuleCache As New Dictionary(Of String, String())(StringComparer.OrdinalIgnoreCase)
+
+    Public Sub New(database As String)
+        Open(database)
+    End Sub
+
+    Private Sub Open(database As String)
+        If Regex.IsMatch(database, "[\\/:*?""<>|]") Then Throw New SqlError(4060, "Cannot open database """ & database & """ requested by the login. The login failed.", 11)
+        Me.Database = database
+        Directory.CreateDirectory(DataDir)
+        Db = New SqliteConnection("Data Source=" & Path.Combine(DataDir, database & ".sqlite") & ";Version=3")
+        Db.Open()
+        Run("PRAGMA journal_mode=WAL")
+        Run("CREATE TABLE IF NOT EXISTS __ss_modules (name TEXT PRIMARY KEY COLLATE NOCASE, kind TEXT, sql TEXT)")
+        CacheVersion = -1
+    End Sub
+
+    Private Sub Run(sql As String, ParamArray values As Object())
+        Using cmd = Db.CreateCommand
+            cmd.CommandText = sql
+            For k = 0 To values.Length - 1
+                cmd.Parameters.Add(New SqliteParameter("@p" & k, values(k)))
+            Next
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    Private Function Scalar(sql As String, ParamArray values As Object()) As Object
+        Using cmd = Db.CreateCommand
+            cmd.CommandText = sql
+            For k = 0 To values.Length - 1
+                cmd.Parameters.Add(New SqliteParameter("@p" & k, values(k)))
+            Next
+            Return cmd.ExecuteScalar
+        End Using
+    End Function
+
+    Public Sub Close()
+        Try
+            If TranCount > 0 Then Run("ROLLBACK")
+            Db.Close()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+#Region "Entry points"
+    Public Shared Function Parse(sql As String) As IList(Of TSqlStatement)
+        SyncLock ParseCache
+            Dim hit As IList(Of TSqlStatement) = Nothing
+            If ParseCache.TryGetValue(sql, hit) Then Return hit
+        End SyncLock
+        Dim errs As IList(Of ParseError) = Nothing
+        Dim script = CType(New TSql160Parser(True).Parse(New StringReader(sql), errs), TSqlScript)
+        If errs.Count > 0 Then
+            Throw New SqlError(102, errs(0).Message, 15) With {.LineNumber = errs(0).Line}
+        End If
+        Dim list As IList(Of TSqlStatement) = script.Batches.SelectMany(Function(b) b.Statements).ToList
+        SyncLock ParseCache
+            If ParseCache.Count > 5000 Then ParseCache.Clear()
+            ParseCache(sql) = list
+        End SyncLock
+        Return list
+    End Function
+
+    ''' <summary>Runs a SQL batch; its results and errors go to the writer. Returns the error that stopped it, if any.</summary>
+    Public Function RunBatch(sql As String, w As TdsWriter) As SqlError
+        Current = Me : Me.W = w
+        Try
+            RunText(sql, New Frame)
+            Return Nothing
+        Catch ex As Exception
+            Dim e = Wrap(ex)
+            w.ErrorToken(e)
+            Return e
+        End Try
+    End Function
+
+    Private Sub RunText(sql As String, f As Frame)
+        f.Text = sql
+        RunList(Parse(sql), f)
+    End Sub
+
+    ''' <summary>An RPC: sp_executesql with its typed parameters, or a stored procedure by name.</summary>
+    Public Sub RunRpc(name As String, ps As List(Of RpcParam), w As TdsWriter)
+        Current = Me : Me.W = w
+        Try
+            Dim proc = ProcName(name)
+            If proc.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase) Then
+                Dim f As New Frame
+                For Each p In ps.Skip(2)
+                    Dim t = p.Info.SqlType
+                    f.Vars(p.Name) = New Variable(t, ToType(p.Value, t))
+                Next
+                RunText(CStr(ps(0).Value), f)
+                w.ReturnStatus(0)
+                For k = 2 To ps.Count - 1
+                    If ps(k).IsOutput Then w.ReturnValue(k, ps(k).Name, ps(k).Info, f.Vars(ps(k).Name).Value)
+                Next
+            Else
+                Dim args = ps.Select(Function(p) New ProcArg With {.Name = If(p.Name = "", Nothing, p.Name), .Value = p.Value, .IsOutput = p.IsOutput}).ToList
+                Dim f = CallProc(proc, args)
+                w.ReturnStatus(CInt(ToType(f.ReturnValue, SqlType.Int)))
+                For k = 0 To ps.Count - 1
+                    If ps(k).IsOutput Then
+                        Dim v As Variable = Nothing
+                        w.ReturnValue(k, ps(k).Name, ps(k).Info, If(f.Vars.TryGetValue(ps(k).Name, v), v.Value, ps(k).Value))
+                    End If
+                Next
+            End If
+        Catch ex As Exception
+            w.ErrorToken(Wrap(ex))
+        End Try
+    End Sub
+
+    ''' <summary>Back to a fresh session when a pooled connection is reused: temp tables dropped, transaction rolled back.</summary>
+    Public Sub Reset(w As TdsWriter)
+        Current = Me : Me.W = w
+        Try
+            If TranCount > 0 Then Run("ROLLBACK") : TranCount = 0
+            Dim temps As New List(Of String)
+            Using cmd = Db.CreateCommand
+                cmd.CommandText = "SELECT name FROM sqlite_temp_master WHERE type = 'table'"
+                Using r = cmd.ExecuteReader
+                    While r.Read : temps.Add(r.GetString(0)) : End While
+                End Using
+            End Using
+            For Each t In temps : Run("DROP TABLE temp." & Translator.Id(t)) : Next
+            NoCount = False : LastIdentity = DBNull.Value
+        Catch ex As Exception
+            Console.Error.WriteLine(ex.Message)
+        End Try
+    End Sub
+#End Region
+
+#Region "Transactions"
+    Public Sub BeginTran(w As TdsWriter)
+        Me.W = w
+        If TranCount = 0 Then
+            Run("BEGIN IMMEDIATE")
+            TranId = Threading.Interlocked.Increment(TranCounter)
+            w.TranChange(8, TranId)
+        End If
+        TranCount += 1
+    End Sub
+
+    Public Sub CommitTran(w As TdsWriter)
+        Me.W = w
+        If TranCount = 0 Then Throw New SqlError(3902, "The COMMIT TRANSACTION request has no corresponding BEGIN TRANSACTION.")
+        TranCount -= 1
+        If TranCount = 0 Then
+            Run("COMMIT")
+            w.TranChange(9, TranId)
+        End If
+    End Sub
+
+    Public Sub RollbackTran(w As TdsWriter)
+        Me.W = w
+        If TranCount = 0 Then Throw New SqlError(3903, "The ROLLBACK TRANSACTION request has no corresponding BEGIN TRANSACTION.")
+        TranCount = 0
+        Run("ROLLBACK")
+        w.TranChange(10, TranId)
+    End Sub
+#End Region
+
+#Region "Statements"
+    Private Sub RunList(list As IList(Of TSqlStatement), f As Frame)
+        For Each st In list
+            Try
+                Exec(st, f)
+            Catch ex As SqlError
+                If ex.LineNumber <= 1 Then ex.LineNumber = st.StartLine
+                Throw
+            End Try
+            If f.Returned OrElse f.Breaking OrElse f.Continuing Then Exit For
+        Next
+    End Sub
+
+    Private Sub Exec(st As TSqlStatement, f As Frame)
+        Dim tr As New Translator(Me, f)
+        Select Case True
+            Case TypeOf st Is SelectStatement : ExecSelect(CType(st, SelectStatement), f)
+            Case TypeOf st Is InsertStatement
+                Dim target = TargetOf(CType(st, InsertStatement).InsertSpecification.Target)
+                Dim n = NonQuery(tr.InsertSql(CType(st, InsertStatement)), tr, f)
+                If n > 0 AndAlso IdentityColumn(target) IsNot Nothing Then LastIdentity = Scalar("SELECT last_insert_rowid()")
+                Done(&HC3, n)
+            Case TypeOf st Is UpdateStatement : Done(&HC5, NonQuery(tr.UpdateSql(CType(st, UpdateStatement)), tr, f))
+            Case TypeOf st Is DeleteStatement : Done(&HC4, NonQuery(tr.DeleteSql(CType(st, DeleteStatement)), tr, f))
+            Case TypeOf st Is DeclareVariableStatement
+                For Each d In CType(st, DeclareVariableStatement).Declarations
+                    Dim t = Translator.TypeOfRef(d.DataType)
+                    f.Vars(d.VariableName.Value) = New Variable(t, If(d.Value Is Nothing, DBNull.Value, ToType(Evaluate(d.Value, f), t)))
+                Next
+            Case TypeOf st Is DeclareTableVariableStatement
+                Dim b = CType(st, DeclareTableVariableStatement).Body
+                Dim name = b.VariableName.Value.ToLowerInvariant
+                Run("DROP TABLE IF EXISTS temp." & Translator.Id(name))
+                Run(tr.CreateTableSql(name, b.Definition, Nothing))
+                SchemaChanged()
+            Case TypeOf st Is SetVariableStatement
+                Dim s = CType(st, SetVariableStatement)
+                If s.Expression Is Nothing Then Throw Translator.Unsupported("this SET")
+                Assign(s.Variable.Name, s.AssignmentKind, s.Expression, f)
+            Case TypeOf st Is IfStatement
+                Dim s = CType(st, IfStatement)
+                If Truth(s.Predicate, f) Then
+                    Exec(s.ThenStatement, f)
+                ElseIf s.ElseStatement IsNot Nothing Then
+                    Exec(s.ElseStatement, f)
+                End If
+            Case TypeOf st Is WhileStatement
+                Dim s = CType(st, WhileStatement)
+                While Truth(s.Predicate, f)
+                    Exec(s.Statement, f)
+                    f.Continuing = False
+                    If f.Breaking Then f.Breaking = False : Exit While
+                    If f.Returned Then Exit While
+                End While
+            Case TypeOf st Is BreakStatement : f.Breaking = True
+            Case TypeOf st Is ContinueStatement : f.Continuing = True
+            Case TypeOf st Is BeginEndBlockStatement : RunList(CType(st, BeginEndBlockStatement).StatementList.Statements, f)
+            Case TypeOf st Is ReturnStatement
+                Dim e = CType(st, ReturnStatement).Expression
+                If e IsNot Nothing Then f.ReturnValue = Evaluate(e, f)
+                f.Returned = True
+            Case TypeOf st Is ExecuteStatement : ExecExecute(CType(st, ExecuteStatement), f)
+            Case TypeOf st Is BeginTransactionStatement : BeginTran(W)
+            Case TypeOf st Is CommitTransactionStatement : CommitTran(W)
+            Case TypeOf st Is RollbackTransactionStatement : RollbackTran(W)
+            Case TypeOf st Is SaveTransactionStatement
+            Case TypeOf st Is TryCatchStatement
+                Dim s = CType(st, TryCatchStatement)
+                Try
+                    RunList(s.TryStatements.Statements, f)
+                Catch ex As Exception
+                    LastError = Wrap(ex)
+                    RunList(s.CatchStatements.Statements, f)
+                End Try
+            Case TypeOf st Is PrintStatement : W.Info(ToText(Evaluate(CType(st, PrintStatement).Expression, f)))
+            Case TypeOf st Is RaiseErrorStatement
+                Dim s = CType(st, RaiseErrorStatement)
+                Dim msg = Evaluate(s.FirstParameter, f)
+                Dim text = ToText(msg)
+                Dim args = s.OptionalParameters.Select(Function(p) Evaluate(p, f)).ToList
+                Dim k = 0
+                text = Regex.Replace(text, "%[-+ 0#]*\d*(\.\d+)?[dislux]", Function(m)
+                                                                          k += 1
+                                                                          Return If(k <= args.Count, ToText(args(k - 1)), m.Value)
+                                                                      End Function)
+                Dim sev = CInt(ToType(Evaluate(s.SecondParameter, f), SqlType.Int))
+                If sev <= 10 Then
+                    W.Info(text)
+                Else
+                    Throw New SqlError(If(TypeOf msg Is String, 50000, CInt(ToType(msg, SqlType.Int))), text, CByte(Math.Min(sev, 25)))
+                End If
+            Case TypeOf st Is ThrowStatement
+                Dim s = CType(st, ThrowStatement)
+                If s.ErrorNumber Is Nothing Then
+                    If LastError IsNot Nothing Then Throw LastError
+                    Throw New SqlError(10704, "To rethrow an error, a THROW statement must be used inside a CATCH block.")
+                End If
+                Throw New SqlError(CInt(ToType(Evaluate(s.ErrorNumber, f), SqlType.Int)), ToText(Evaluate(s.Message, f)))
+            Case TypeOf st Is PredicateSetStatement
+                Dim s = CType(st, PredicateSetStatement)
+                If s.Options.HasFlag(SetOptions.NoCount) Then NoCount = s.IsOn
+            Case TypeOf st Is SetIdentityInsertStatement, TypeOf st Is SetTransactionIsolationLevelStatement, TypeOf st Is SetOnOffStatement,
+                 TypeOf st Is SetCommandStatement, TypeOf st Is SetTextSizeStatement, TypeOf st Is SetRowCountStatement,
+                 TypeOf st Is CreateDatabaseStatement, TypeOf st Is SecurityStatement, TypeOf st Is CreateSchemaStatement,
+                 TypeOf st Is AlterDatabaseStatement, TypeOf st Is CreateLoginStatement, TypeOf st Is CreateUserStatement
+                ' Settings and security have nothing to do here.
+            Case TypeOf st Is UseStatement
+                Dim old = Database
+                Dim name = CType(st, UseStatement).DatabaseName.Value
+                If TranCount > 0 Then Run("ROLLBACK") : TranCount = 0
+                Db.Close()
+                Open(name)
+                W.EnvChange(1, name, old)
+            Case Else : ExecDdl(st, f, tr)
+        End Select
+    End Sub
+
+    Private Sub Done(curCmd As Integer, n As Long)
+        RowCount = n
+        W.StatementDone(curCmd, If(NoCount, -1, n))
+    End Sub
+
+    Private Function TargetOf(t As TableReference) As String
+        If TypeOf t Is NamedTableReference Then Return Translator.TableName(CType(t, NamedTableReference).SchemaObject)
+        If TypeOf t Is VariableTableReference Then Return CType(t, VariableTableReference).Variable.Name.ToLowerInvariant
+        Return ""
+    End Function
+
+    Private Sub Assign(name As String, kind As AssignmentKind, e As ScalarExpression, f As Frame)
+        Dim v As Variable = Nothing
+        If Not f.Vars.TryGetValue(name, v) Then Throw New SqlError(137, "Must declare the scalar variable """ & name & """.", 15)
+        If kind <> AssignmentKind.Equals Then
+            Dim op = CType(CInt(kind) - 1, BinaryExpressionType)
+            Dim ops = {BinaryExpressionType.Add, BinaryExpressionType.Subtract, BinaryExpressionType.Multiply, BinaryExpressionType.Divide,
+                       BinaryExpressionType.Modulo, BinaryExpressionType.BitwiseAnd, BinaryExpressionType.BitwiseOr, BinaryExpressionType.BitwiseXor}
+            e = New BinaryExpression With {.BinaryExpressionType = ops(CInt(kind) - 1), .FirstExpression = New VariableReference With {.Name = name}, .SecondExpression = e}
+        End If
+        v.Value = ToType(Evaluate(e, f), v.Type)
+    End Sub
+
+    Private Sub ExecSelect(st As SelectStatement, f As Frame)
+        Dim tr As New Translator(Me, f)
+        Dim spec = TryCast(st.QueryExpression, QuerySpecification)
+        Dim sql = tr.SelectSql(st)
+        If spec IsNot Nothing AndAlso spec.SelectElements.Count > 0 AndAlso spec.SelectElements.All(Function(x) TypeOf x Is SelectSetVariable) Then
+            Dim res = Query(sql, tr, f)
+            RowCount = res.Rows.Count
+            If res.Rows.Count = 0 Then Return
+            Dim last = res.Rows.Last
+            For k = 0 To spec.SelectElements.Count - 1
+                Dim sv = CType(spec.SelectElements(k), SelectSetVariable)
+                Dim v As Variable = Nothing
+                If Not f.Vars.TryGetValue(sv.Variable.Name, v) Then Throw New SqlError(137, "Must declare the scalar variable """ & sv.Variable.Name & """.", 15)
+                If sv.AssignmentKind = AssignmentKind.Equals Then
+                    v.Value = ToType(last(k), v.Type)
+                Else
+                    Dim tmp As New Frame
+                    tmp.Vars("@a") = New Variable(v.Type, v.Value)
+                    tmp.Vars("@b") = New Variable(Nothing, last(k))
+                    Assign("@a", sv.AssignmentKind, New VariableReference With {.Name = "@b"}, tmp)
+                    v.Value = tmp.Vars("@a").Value
+                End If
+            Next
+            Return
+        End If
+        Dim result = Query(sql, tr, f)
+        Dim cols = Typed(result, tr.Columns(st.QueryExpression))
+        If st.Into IsNot Nothing Then
+            Dim name = Translator.TableName(st.Into)
+            Dim temp = name.StartsWith("#")
+            Run("CREATE " & If(temp, "TEMP ", "") & "TABLE " & Translator.Id(name) & " (" &
+                String.Join(", ", cols.Select(Function(c) Translator.Id(c.Name) & " " & c.Type.ToString & If(c.Type.IsString, " COLLATE NOCASE", ""))) & ")")
+            SchemaChanged()
+            Dim ins = "INSERT INTO " & Translator.Id(name) & " VALUES (" & String.Join(", ", cols.Select(Function(c, k) "@p" & k)) & ")"
+            For Each r In result.Rows
+                Run(ins, r.Select(Function(v) ToSqlite(v)).ToArray)
+            Next
+            Done(&HC1, result.Rows.Count)
+            Return
+        End If
+        W.ResultSet(cols, result.Rows)
+        Done(&HC1, result.Rows.Count)
+    End Sub
+
+    ''' <summary>
+    ''' Gives each result column its SQL Server type: the type worked out from the query, else SQLite's
+    ''' declared type of the source column, else the values'. The values are converted to it.
+    ''' </summary>
+    Private Function Typed(res As QueryResult, inferred As List(Of ResultColumn)) As List(Of ResultColumn)
+        If inferred IsNot Nothing AndAlso inferred.Count <> res.Names.Count Then inferred = Nothing
+        Dim cols As New List(Of ResultColumn)
+        For c = 0 To res.Names.Count - 1
+            Dim t = If(inferred IsNot Nothing, inferred(c).Type, Nothing)
+            If t Is Nothing Then t = SqlType.Parse(res.Decls(c))
+            If t Is Nothing Then
+                For Each r In res.Rows
+                    Dim vt = TypeOfValue(r(c))
+                    If vt Is Nothing Then Continue For
+                    If t Is Nothing OrElse t.IsInteger AndAlso (vt.Name = "bigint" OrElse vt.Name = "float") Then t = vt
+                    If t.IsString Then Exit For
+                Next
+            End If
+            If t Is Nothing Then t = SqlType.Int
+            Try
+                For Each r In res.Rows
+                    r(c) = ToType(r(c), t)
+                Next
+            Catch ex As SqlError
+                t = SqlType.NVarCharMax
+                For Each r In res.Rows
+                    If Not IsNull(r(c)) Then r(c) = ToText(r(c))
+                Next
+            End Try
+            cols.Add(New ResultColumn(res.Names(c), t))
+        Next
+        Return cols
+    End Function
+
+    Private Sub ExecExecute(st As ExecuteStatement, f As Frame)
+        Dim spec = st.ExecuteSpecification
+        Dim strs = TryCast(spec.ExecutableEntity, ExecutableStringList)
+        If strs IsNot Nothing Then
+            Dim text = String.Concat(strs.Strings.Select(Function(s) ToText(Evaluate(s, f))))
+            RunText(text, New Frame)
+            Return
+        End If
+        Dim pr = CType(spec.ExecutableEntity, ExecutableProcedureReference)
+        Dim name As String
+        If pr.ProcedureReference.ProcedureVariable IsNot Nothing Then
+            name = ProcName(ToText(Evaluate(pr.ProcedureReference.ProcedureVariable, f)))
+        Else
+            name = pr.ProcedureReference.ProcedureReference.Name.BaseIdentifier.Value
+        End If
+        Dim args = pr.Parameters.Select(Function(p) New ProcArg With {
+            .Name = p.Variable?.Name, .Value = Evaluate(p.ParameterValue, f), .IsOutput = p.IsOutput,
+            .Target = If(TypeOf p.ParameterValue Is VariableReference, CType(p.ParameterValue, VariableReference).Name, Nothing)}).ToList
+        Dim inner As Frame
+        If name.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase) Then
+            inner = New Frame
+            Dim declared = DeclaredParams(If(args.Count > 1, ToText(args(1).Value), ""))
+            Dim rest = args.Skip(2).ToList
+            For k = 0 To declared.Count - 1
+                Dim d = declared(k)
+                Dim a = rest.FirstOrDefault(Function(x) String.Equals(x.Name, d.Item1, StringComparison.OrdinalIgnoreCase))
+                If a Is Nothing AndAlso k < rest.Count AndAlso rest(k).Name Is Nothing Then a = rest(k) : a.Name = d.Item1
+                inner.Vars(d.Item1) = New Variable(d.Item2, If(a Is Nothing, DBNull.Value, ToType(a.Value, d.Item2)))
+            Next
+            RunText(ToText(args(0).Value), inner)
+            args = rest
+        Else
+            inner = CallProc(name, args)
+        End If
+        For Each a In args.Where(Function(x) x.IsOutput AndAlso x.Target IsNot Nothing)
+            Dim target As Variable = Nothing, src As Variable = Nothing
+            If f.Vars.TryGetValue(a.Target, target) AndAlso a.Name IsNot Nothing AndAlso inner.Vars.TryGetValue(a.Name, src) Then
+                target.Value = ToType(src.Value, target.Type)
+            End If
+        Next
+        If spec.Variable IsNot Nothing Then
+            Dim v As Variable = Nothing
+            If f.Vars.TryGetValue(spec.Variable.Name, v) Then v.Value = ToType(inner.ReturnValue, v.Type)
+        End If
+    End Sub
+
+    ''' <summary>The parameters declared in sp_executesql's second argument: "@a int, @b nvarchar(10) output".</summary>
+    Private Shared Function DeclaredParams(decl As String) As List(Of Tuple(Of String, SqlType))
+        Dim list As New List(Of Tuple(Of String, SqlType))
+        For Each m As Match In Regex.Matches(decl, "(@\w+)\s+(\w+(\s*\([^)]*\))?)", RegexOptions.IgnoreCase)
+            list.Add(Tuple.Create(m.Groups(1).Value, If(SqlType.Parse(m.Groups(2).Value), SqlType.NVarCharMax)))
+        Next
+        Return list
+    End Function
+
+    Private Shared Function ProcName(name As String) As String
+        Return name.Split("."c).Last.Trim("["c, "]"c)
+    End Function
+#End Region
+
+#Region "Procedures and functions"
+    ''' <summary>Runs a stored procedure with its arguments, by name or by position; its frame holds the OUTPUT values and return status.</summary>
+    Public Function CallProc(name As String, args As List(Of ProcArg)) As Frame
+        Dim body = TryCast(GetModule(name, "P"), ProcedureStatementBody)
+        If body Is Nothing Then Throw New SqlError(2812, "Could not find stored procedure '" & name & "'.")
+        Dim f As New Frame
+        Dim ps = body.Parameters
+        For Each a In args
+            If a.Name IsNot Nothing AndAlso Not ps.Any(Function(p) String.Equals(p.VariableName.Value, a.Name, StringComparison.OrdinalIgnoreCase)) Then
+                Throw New SqlError(8145, a.Name & " is not a parameter for procedure " & name & ".", 16)
+            End If
+        Next
+        For k = 0 To ps.Count - 1
+            Dim p = ps(k)
+            Dim pn = p.VariableName.Value
+            Dim t = Translator.TypeOfRef(p.DataType)
+            Dim a = args.FirstOrDefault(Function(x) String.Equals(x.Name, pn, StringComparison.OrdinalIgnoreCase))
+            If a Is Nothing AndAlso k < args.Count AndAlso args(k).Name Is Nothing Then a = args(k) : a.Name = pn
+            Dim v As Object
+            If a IsNot Nothing AndAlso Not (TypeOf a.Value Is DBNull AndAlso a.IsOutput AndAlso p.Value IsNot Nothing) Then
+                v = a.Value
+            ElseIf p.Value IsNot Nothing Then
+                v = Evaluate(p.Value, f)
+            ElseIf a IsNot Nothing Then
+                v = a.Value
+            Else
+                Throw New SqlError(201, "Procedure or function '" & name & "' expects parameter '" & pn & "', which was not supplied.")
+            End If
+            f.Vars(pn) = New Variable(t, ToType(v, t))
+        Next
+        Dim wasInProc = W.InProc
+        W.InProc = True
+        Depth += 1
+        If Depth > 32 Then Depth = 0 : Throw New SqlError(217, "Maximum stored procedure, function, trigger, or view nesting level exceeded (limit 32).")
+        Try
+            RunList(body.StatementList.Statements, f)
+        Catch ex As SqlError
+            If ex.Proc = "" Then ex.Proc = name
+            Throw
+        Finally
+            Depth -= 1
+            W.InProc = wasInProc
+        End Try
+        If Not IsNull(f.ReturnValue) Then f.ReturnValue = ToType(f.ReturnValue, SqlType.Int) Else f.ReturnValue = 0
+        Return f
+    End Function
+
+    ''' <summary>Calls a scalar user function (from SQLite, through ss('udf', ...)); its value comes back as SQLite stores it.</summary>
+    Public Function CallFunction(name As String, args As Object()) As Object
+        Dim body = TryCast(GetModule(name, "FN"), FunctionStatementBody)
+        If body Is Nothing OrElse Not TypeOf body.ReturnType Is ScalarFunctionReturnType Then Throw New SqlError(4121, "Cannot find the user-defined function """ & name & """.")
+        If args.Length <> body.Parameters.Count Then Throw New SqlError(313, "An insufficient number of arguments were supplied for the procedure or function dbo." & name & ".")
+        Dim f As New Frame
+        For k = 0 To args.Length - 1
+            Dim t = Translator.TypeOfRef(body.Parameters(k).DataType)
+            f.Vars(body.Parameters(k).VariableName.Value) = New Variable(t, ToType(args(k), t))
+        Next
+        Dim savedW = W
+        W = New TdsWriter(Stream.Null)
+        Depth += 1
+        Try
+            If Depth > 32 Then Throw New SqlError(217, "Maximum stored procedure, function, trigger, or view nesting level exceeded (limit 32).")
+            RunList(body.StatementList.Statements, f)
+        Finally
+            Depth -= 1
+            W = savedW
+        End Try
+        Return ToSqlite(ToType(f.ReturnValue, Translator.TypeOfRef(CType(body.ReturnType, ScalarFunctionReturnType).DataType)))
+    End Function
+
+    Private Sub RefreshCaches()
+        If CacheVersion = SchemaVersion Then Return
+        ColumnsCache.Clear() : IdentityCache.Clear() : ModuleCache.Clear()
+        Using cmd = Db.CreateCommand
+            cmd.CommandText = "SELECT name, kind, sql FROM __ss_modules"
+            Using r = cmd.ExecuteReader
+                While r.Read
+                    ModuleCache(r.GetString(0)) = {r.GetString(1), r.GetString(2)}
+                End While
+            End Using
+        End Using
+        CacheVersion = SchemaVersion
+    End Sub
+
+    Private Sub SchemaChanged()
+        Threading.Interlocked.Increment(SchemaVersion)
+    End Sub
+
+    Private Function GetModule(name As String, kind As String) As TSqlStatement
+        RefreshCaches()
+        Dim m As String() = Nothing
+        If Not ModuleCache.TryGetValue(ProcName(name), m) OrElse m(0) <> kind Then Return Nothing
+        Return Parse(m(1))(0)
+    End Function
+
+    Public Function IsFunction(name As String) As Boolean
+        RefreshCaches()
+        Dim m As String() = Nothing
+        Return ModuleCache.TryGetValue(name, m) AndAlso m(0) = "FN"
+    End Function
+
+    Public Function FunctionReturnType(name As String) As SqlType
+        Dim body = TryCast(GetModule(name, "FN"), FunctionStatementBody)
+        If body Is Nothing OrElse Not TypeOf body.ReturnType Is ScalarFunctionReturnType Then Return Nothing
+        Return Translator.TypeOfRef(CType(body.ReturnType, ScalarFunctionReturnType).DataType)
+    End Function
+
+    ''' <summary>The columns of a table or view with their SQL Server types (from the declarations), or Nothing.</summary>
+    Public Function ColumnsOf(table As String) As List(Of ResultColumn)
+        RefreshCaches()
+        Dim cols As List(Of ResultColumn) = Nothing
+        If ColumnsCache.TryGetValue(table, cols) Then Return cols
+        cols = New List(Of ResultColumn)
+        Using cmd = Db.CreateCommand
+            cmd.CommandText = "SELECT name, type, pk FROM pragma_table_info(@p0)"
+            cmd.Parameters.Add(New SqliteParameter("@p0", table))
+            Using r = cmd.ExecuteReader
+                While r.Read
+                    cols.Add(New ResultColumn(r.GetString(0), SqlType.Parse(If(r.IsDBNull(1), "", r.GetString(1)))))
+                    If r.GetString(1).ToUpperInvariant = "INTEGER" AndAlso Convert.ToInt64(r.GetValue(2)) = 1 Then IdentityCache(table) = r.GetString(0)
+                End While
+            End Using
+        End Using
+        If cols.Count = 0 Then cols = Nothing
+        ColumnsCache(table) = cols
+        Return cols
+    End Function
+
+    Public Function ColumnType(table As String, col As String) As SqlType
+        Dim cols = ColumnsOf(table)
+        If cols Is Nothing Then Return Nothing
+        Return cols.FirstOrDefault(Function(c) String.Equals(c.Name, col, StringComparison.OrdinalIgnoreCase))?.Type
+    End Function
+
+    ''' <summary>OBJECT_ID: a number for a table, view, procedure or function of that name ('tempdb..#t' too), else null.</summary>
+    Public Function ObjectId(name As String) As Object
+        Dim n = ProcName(name)
+        Dim v = Scalar("SELECT rowid FROM sqlite_master WHERE name = @p0 AND type IN ('table','view') UNION ALL " &
+                       "SELECT -rowid FROM sqlite_temp_master WHERE name = @p0 AND type = 'table' UNION ALL " &
+                       "SELECT 100000 + rowid FROM __ss_modules WHERE name = @p0", n)
+        Return If(v Is Nothing, DBNull.Value, v)
+    End Function
+
+    ''' <summary>IDENT_CURRENT: the last identity value given in a table.</summary>
+    Public Function IdentCurrent(table As String) As Object
+        Dim v = Scalar("SELECT seq FROM sqlite_sequence WHERE name = @p0", ProcName(table))
+        Return If(v Is Nothing, DBNull.Value, v)
+    End Function
+
+    ''' <summary>The identity column of a table (its INTEGER PRIMARY KEY), or Nothing.</summary>
+    Public Function IdentityColumn(table As String) As String
+        ColumnsOf(table)
+        Dim c As String = Nothing
+        IdentityCache.TryGetValue(table, c)
+        Return c
+    End Function
+#End Region
+
+#Region "DDL"
+    Private Sub ExecDdl(st As TSqlStatement, f As Frame, tr As Translator)
+        Select Case True
+            Case TypeOf st Is CreateTableStatement
+                Dim s = CType(st, CreateTableStatement)
+                Dim name = Translator.TableName(s.SchemaObjectName)
+                Dim seed As Long
+                Run(tr.CreateTableSql(name, s.Definition, seed))
+                If seed <> 1 Then Run("INSERT INTO " & If(name.StartsWith("#"), "temp.", "") & "sqlite_sequence (name, seq) VALUES (@p0, @p1)", name, seed - 1)
+                For Each ix In s.Definition.Indexes
+                    CreateIndex(ix.Name.Value, name, ix.Unique, ix.Columns, Nothing, tr)
+                Next
+            Case TypeOf st Is CreateIndexStatement
+                Dim s = CType(st, CreateIndexStatement)
+                CreateIndex(s.Name.Value, Translator.TableName(s.OnName), s.Unique, s.Columns, s.FilterPredicate, tr)
+            Case TypeOf st Is ViewStatementBody
+                Dim s = CType(st, ViewStatementBody)
+                Dim name = Translator.TableName(s.SchemaObjectName)
+                If Not TypeOf st Is CreateViewStatement Then Run("DROP VIEW IF EXISTS " & Translator.Id(name))
+                Run("CREATE VIEW " & Translator.Id(name) & If(s.Columns.Count > 0, " (" & String.Join(", ", s.Columns.Select(Function(c) Translator.Id(c.Value))) & ")", "") &
+                    " AS " & tr.SelectSql(s.SelectStatement))
+            Case TypeOf st Is ProcedureStatementBody
+                Dim s = CType(st, ProcedureStatementBody)
+                SaveModule(s.ProcedureReference.Name.BaseIdentifier.Value, "P", st, f)
+            Case TypeOf st Is FunctionStatementBody
+                Dim s = CType(st, FunctionStatementBody)
+                SaveModule(s.Name.BaseIdentifier.Value, "FN", st, f)
+            Case TypeOf st Is DropObjectsStatement
+                Dim s = CType(st, DropObjectsStatement)
+                For Each o In s.Objects
+                    Dim name = Translator.TableName(o)
+                    Select Case True
+                        Case TypeOf st Is DropTableStatement
+                            If Not s.IsIfExists AndAlso ColumnsOf(name) Is Nothing Then Throw New SqlError(3701, "Cannot drop the table '" & name & "', because it does not exist or you do not have permission.", 11)
+                            Run("DROP TABLE IF EXISTS " & Translator.Id(name))
+                        Case TypeOf st Is DropViewStatement
+                            If Not s.IsIfExists AndAlso ColumnsOf(name) Is Nothing Then Throw New SqlError(3701, "Cannot drop the view '" & name & "', because it does not exist or you do not have permission.", 11)
+                            Run("DROP VIEW IF EXISTS " & Translator.Id(name))
+                        Case TypeOf st Is DropProcedureStatement, TypeOf st Is DropFunctionStatement
+                            RefreshCaches()
+                            If Not s.IsIfExists AndAlso Not ModuleCache.ContainsKey(name) Then Throw New SqlError(3701, "Cannot drop the procedure '" & name & "', because it does not exist or you do not have permission.", 11)
+                            Run("DELETE FROM __ss_modules WHERE name = @p0", name)
+                        Case Else : Throw Translator.Unsupported(st.GetType.Name)
+                    End Select
+                Next
+            Case TypeOf st Is DropIndexStatement
+                For Each c In CType(st, DropIndexStatement).DropIndexClauses.OfType(Of DropIndexClause)
+                    Run("DROP INDEX IF EXISTS " & Translator.Id(Translator.TableName(c.Object) & "$" & c.Index.Value))
+                Next
+            Case TypeOf st Is TruncateTableStatement
+                Dim name = Translator.TableName(CType(st, TruncateTableStatement).TableName)
+                Run("DELETE FROM " & Translator.Id(name))
+                Run("DELETE FROM sqlite_sequence WHERE name = @p0", name)
+            Case TypeOf st Is AlterTableAddTableElementStatement
+                Dim s = CType(st, AlterTableAddTableElementStatement)
+                Dim name = Translator.TableName(s.SchemaObjectName)
+                For Each c In s.Definition.ColumnDefinitions
+                    Run("ALTER TABLE " & Translator.Id(name) & " ADD COLUMN " & tr.ColumnSql(c, Nothing))
+                Next
+                For Each k In s.Definition.TableConstraints.OfType(Of UniqueConstraintDefinition)
+                    Dim ixName = If(k.ConstraintIdentifier?.Value, "UQ_" & name & "_" & SchemaVersion)
+                    Run("CREATE UNIQUE INDEX " & Translator.Id(name & "$" & ixName) & " ON " & Translator.Id(name) & " (" &
+                        String.Join(", ", k.Columns.Select(Function(c) Translator.Id(c.Column.MultiPartIdentifier.Identifiers.Last.Value))) & ")")
+                Next
+            Case TypeOf st Is AlterTableDropTableElementStatement
+                Dim s = CType(st, AlterTableDropTableElementStatement)
+                For Each el In s.AlterTableDropTableElements
+                    If el.TableElementType = TableElementType.Column Then
+                        Run("ALTER TABLE " & Translator.Id(Translator.TableName(s.SchemaObjectName)) & " DROP COLUMN " & Translator.Id(el.Name.Value))
+                    End If
+                Next
+            Case TypeOf st Is AlterTableConstraintModificationStatement, TypeOf st Is AlterTableStatement
+                ' Foreign keys and checks switched on or off: SQLite keeps none of them.
+            Case Else : Throw Translator.Unsupported(st.GetType.Name)
+        End Select
+        SchemaChanged()
+    End Sub
+
+    Private Sub CreateIndex(name As String, table As String, unique As Boolean, cols As IList(Of ColumnWithSortOrder), filter As BooleanExpression, tr As Translator)
+        Run("CREATE " & If(unique, "UNIQUE ", "") & "INDEX " & Translator.Id(table & "$" & name) & " ON " & Translator.Id(table) & " (" &
+            String.Join(", ", cols.Select(Function(c) Translator.Id(c.Column.MultiPartIdentifier.Identifiers.Last.Value) & If(c.SortOrder = SortOrder.Descending, " DESC", ""))) & ")" &
+            If(filter IsNot Nothing, " WHERE " & tr.Pred(filter), ""))
+    End Sub
+
+    ''' <summary>Procedures and functions are kept as their T-SQL text, and parsed again when called.</summary>
+    Private Sub SaveModule(name As String, kind As String, st As TSqlStatement, f As Frame)
+        Dim text = f.Text.Substring(st.StartOffset, st.FragmentLength)
+        RefreshCaches()
+        Dim exists = ModuleCache.ContainsKey(name)
+        Dim isCreate = TypeOf st Is CreateProcedureStatement OrElse TypeOf st Is CreateFunctionStatement
+        Dim isAlter = TypeOf st Is AlterProcedureStatement OrElse TypeOf st Is AlterFunctionStatement
+        If isCreate AndAlso exists Then Throw New SqlError(2714, "There is already an object named '" & name & "' in the database.")
+        If isAlter AndAlso Not exists Then Throw New SqlError(208, "Invalid object name '" & name & "'.")
+        Parse(text)
+        Run("INSERT OR REPLACE INTO __ss_modules (name, kind, sql) VALUES (@p0, @p1, @p2)", name, kind, text)
+    End Sub
+#End Region
+
+#Region "Running SQL on SQLite"
+    Private Sub Bind(cmd As SqliteCommand, tr As Translator, f As Frame)
+        For Each p In tr.Params
+            Dim v As Object
+            If p.StartsWith("@__") Then
+                v = Special(p.Substring(3))
+            Else
+                Dim var As Variable = Nothing
+                If Not f.Vars.TryGetValue(p, var) Then Throw New SqlError(137, "Must declare the scalar variable """ & p & """.", 15)
+                v = var.Value
+            End If
+            cmd.Parameters.Add(New SqliteParameter(p, ToSqlite(v)))
+        Next
+    End Sub
+
+    Private Function Special(name As String) As Object
+        Select Case name
+            Case "identity" : Return LastIdentity
+            Case "rowcount" : Return RowCount
+            Case "error" : Return 0
+            Case "trancount" : Return TranCount
+            Case "spid" : Return 51
+            Case "version" : Return "Microsoft SQL Server 2012 - 11.0 (SQL Server stand-in over SQLite)"
+            Case "servername" : Return "STANDIN"
+            Case "error_message" : Return If(LastError Is Nothing, DBNull.Value, CObj(LastError.Message))
+            Case "error_number" : Return If(LastError Is Nothing, DBNull.Value, CObj(LastError.Number))
+            Case "error_severity" : Return If(LastError Is Nothing, DBNull.Value, CObj(CInt(LastError.Severity)))
+            Case "error_state" : Return If(LastError Is Nothing, DBNull.Value, CObj(CInt(LastError.State)))
+            Case "error_line" : Return If(LastError Is Nothing, DBNull.Value, CObj(LastError.LineNumber))
+            Case "error_procedure" : Return If(LastError Is Nothing, DBNull.Value, CObj(LastError.Proc))
+        End Select
+        Return DBNull.Value
+    End Function
+
+    Public Function Query(sql As String, tr As Translator, f As Frame) As QueryResult
+        Dim res As New QueryResult
+        Using cmd = Db.CreateCommand
+            cmd.CommandText = sql
+            Bind(cmd, tr, f)
+            Using r = cmd.ExecuteReader
+                For c = 0 To r.FieldCount - 1
+                    res.Names.Add(r.GetName(c))
+                    res.Decls.Add(r.GetDataTypeName(c))
+                Next
+                While r.Read
+                    Dim row(r.FieldCount - 1) As Object
+                    For c = 0 To r.FieldCount - 1
+                        Try
+                            row(c) = r.GetValue(c)
+                        Catch ex As Exception
+                            Try
+                                row(c) = r.GetString(c)
+                            Catch ex2 As Exception
+                                row(c) = DBNull.Value
+                            End Try
+                        End Try
+                    Next
+                    res.Rows.Add(row)
+                End While
+            End Using
+        End Using
+        Return res
+    End Function
+
+    Private Function NonQuery(sql As String, tr As Translator, f As Frame) As Integer
+        Using cmd = Db.CreateCommand
+            cmd.CommandText = sql
+            Bind(cmd, tr, f)
+            Return Math.Max(0, cmd.ExecuteNonQuery)
+        End Using
+    End Function
+
+    ''' <summary>The value of an expression: variables and literals directly, anything else through SQLite.</summary>
+    Public Function Evaluate(e As ScalarExpression, f As Frame) As Object
+        Select Case True
+            Case TypeOf e Is VariableReference
+                Dim var As Variable = Nothing
+                If Not f.Vars.TryGetValue(CType(e, VariableReference).Name, var) Then Throw New SqlError(137, "Must declare the scalar variable """ & CType(e, VariableReference).Name & """.", 15)
+                Return var.Value
+            Case TypeOf e Is StringLiteral : Return CType(e, StringLiteral).Value
+            Case TypeOf e Is IntegerLiteral
+                Dim l = CLng(CType(e, IntegerLiteral).Value)
+                Return If(l >= Integer.MinValue AndAlso l <= Integer.MaxValue, CObj(CInt(l)), CObj(l))
+            Case TypeOf e Is NullLiteral : Return DBNull.Value
+            Case TypeOf e Is ColumnReferenceExpression
+                ' EXEC p @x = name: an unquoted word is a string.
+                Dim c = CType(e, ColumnReferenceExpression)
+                If c.MultiPartIdentifier IsNot Nothing AndAlso c.MultiPartIdentifier.Count = 1 Then Return c.MultiPartIdentifier.Identifiers(0).Value
+        End Select
+        Dim tr As New Translator(Me, f)
+        Dim sql = "SELECT " & tr.Expr(e)
+        Dim t = tr.TypeOfExpr(e)
+        Dim res = Query(sql, tr, f)
+        Dim v = res.Rows(0)(0)
+        Return If(t IsNot Nothing, ToType(v, t), v)
+    End Function
+
+    Private Function Truth(b As BooleanExpression, f As Frame) As Boolean
+        Dim tr As New Translator(Me, f)
+        Dim res = Query("SELECT CASE WHEN " & tr.Pred(b) & " THEN 1 ELSE 0 END", tr, f)
+        Return Convert.ToInt64(res.Rows(0)(0)) = 1
+    End Function
+
+    ''' <summary>An error as SQL Server would number it; SQLite's messages are mapped where the code reads the number.</summary>
+    Public Function Wrap(ex As Exception) As SqlError
+        If TypeOf ex Is SqlError Then Return CType(ex, SqlError)
+        Dim msg = ex.Message
+        If TypeOf ex Is SqliteException Then
+            Dim m = Regex.Match(msg, "UNIQUE constraint failed: (\w+)\.(\w+)((, \w+\.\w+)*)")
+            If m.Success Then Return Duplicate(m.Groups(1).Value, Regex.Matches(m.Value.Substring(m.Value.IndexOf(":"c) + 1), "\.(\w+)").Cast(Of Match).Select(Function(x) x.Groups(1).Value).ToList)
+            m = Regex.Match(msg, "NOT NULL constraint failed: (\w+)\.(\w+)")
+            If m.Success Then Return New SqlError(515, "Cannot insert the value NULL into column '" & m.Groups(2).Value & "', table '" & Database & ".dbo." & m.Groups(1).Value & "'; column does not allow nulls. INSERT fails.")
+            m = Regex.Match(msg, "no such table: (\S+)")
+            If m.Success Then Return New SqlError(208, "Invalid object name '" & m.Groups(1).Value.Replace("main.", "") & "'.")
+            m = Regex.Match(msg, "no such column: (\S+)")
+            If m.Success Then Return New SqlError(207, "Invalid column name '" & m.Groups(1).Value.Split("."c).Last & "'.")
+            m = Regex.Match(msg, "(table|view|index) ""?([^"" ]+)""? already exists")
+            If m.Success Then Return New SqlError(2714, "There is already an object named '" & m.Groups(2).Value & "' in the database.")
+            m = Regex.Match(msg, "CHECK constraint failed: (.*)")
+            If m.Success Then Return New SqlError(547, "The INSERT statement conflicted with the CHECK constraint """ & m.Groups(1).Value.Trim & """.")
+            msg = Regex.Replace(msg, "^[^\r\n]*[\r\n]+", "")
+        ElseIf TypeOf ex Is SqlError Then
+            Return CType(ex, SqlError)
+        Else
+            Console.Error.WriteLine(ex.ToString)
+        End If
+        If ex.InnerException IsNot Nothing AndAlso TypeOf ex.InnerException Is SqlError Then Return CType(ex.InnerException, SqlError)
+        Return New SqlError(50000, msg)
+    End Function
+
+    ''' <summary>A duplicate key: 2601 for a unique index, 2627 for a primary key or unique constraint, as SQL Server tells them.</summary>
+    Private Function Duplicate(table As String, cols As List(Of String)) As SqlError
+        Try
+            Using cmd = Db.CreateCommand
+                cmd.CommandText = "SELECT il.name, il.origin FROM pragma_index_list(@p0) il WHERE il.""unique"" = 1 AND " &
+                                  "(SELECT group_concat(name, ',') FROM (SELECT name FROM pragma_index_info(il.name) ORDER BY seqno)) = @p1"
+                cmd.Parameters.Add(New SqliteParameter("@p0", table))
+                cmd.Parameters.Add(New SqliteParameter("@p1", String.Join(",", cols)))
+                Dim origin = "", ix = ""
+                Using r = cmd.ExecuteReader
+                    If r.Read Then ix = r.GetString(0) : origin = r.GetString(1)
+                End Using
+                If origin = "c" Then
+                    Return New SqlError(2601, "Cannot insert duplicate key row in object 'dbo." & table & "' with unique index '" & ix.Substring(ix.IndexOf("$"c) + 1) & "'.", 14)
+                End If
+                Dim pk = origin = "pk" OrElse (origin = "" AndAlso cols.Count = 1 AndAlso String.Equals(IdentityColumn(table), cols(0), StringComparison.OrdinalIgnoreCase))
+                Return New SqlError(2627, "Violation of " & If(pk, "PRIMARY KEY", "UNIQUE KEY") & " constraint '" & If(pk, "PK_", "UQ_") & table & "'. Cannot insert duplicate key in object 'dbo." & table & "'.", 14)
+            End Using
+        Catch ex As SqliteException
+            Return New SqlError(2601, "Cannot insert duplicate key row in object 'dbo." & table & "'.", 14)
+        End Try
+    End Function
+#End Region
+End Class
