@@ -445,7 +445,7 @@ Public Class Clients_DAO
                     Dim Sort_Flag As Boolean = True
                     If Not IsNothing(SortColumns) Then
                         If SortColumns.Count > 0 Then
-                            .Append(GetSortQuery(SortColumns, RandomResults))
+                            .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                         Else
                             Sort_Flag = False
                         End If
@@ -3198,7 +3198,7 @@ Public Class Clients_DAO
                         With ChecksCommand.Parameters
                             .AddWithValue("@client", _ClientCode)
                             .AddWithValue("@gtype", SystemEnums.EnumGuardTypes.Rec_guardin)
-                            .AddWithValue("@checktype", SystemEnums.EnumCheckType.Acc_Recievable)
+                            .AddWithValue("@checktype", SystemEnums.EnumCheckType.Recievable)
                         End With
                         Dim ChecksReader As SqlDataReader = ChecksCommand.ExecuteReader()
                         If ChecksReader.Read() AndAlso ChecksReader("checkscount") > 0 Then
