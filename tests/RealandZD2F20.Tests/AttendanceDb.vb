@@ -16,8 +16,9 @@ Public Module AttendanceDb
         End Get
     End Property
 
+    ''' <summary>Without pooling: the stand-in opens no second session on a database while another one is open.</summary>
     Public Function ConnectionString() As String
-        Return New SqlConnectionStringBuilder With {.DataSource = Server, .InitialCatalog = DatabaseName, .UserID = Login, .Password = Password}.ConnectionString
+        Return New SqlConnectionStringBuilder With {.DataSource = Server, .InitialCatalog = DatabaseName, .UserID = Login, .Password = Password, .Pooling = False}.ConnectionString
     End Function
 
     ''' <summary>Empties the log and puts in the given records (worker, date and time, auto identified).</summary>

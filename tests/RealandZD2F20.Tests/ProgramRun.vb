@@ -21,6 +21,9 @@ Public Class ProgramRun
 
     ''' <summary>Runs the program; Home is the user's home folder (where its user settings live).</summary>
     Public Shared Function Run(ByVal Argument As String, ByVal Home As String, ParamArray Script() As String) As ProgramRun
+        ' Sessions that this process keeps open (RealandDatabaseUtilities' pooled connections) would
+        ' keep the program from opening its own on the stand-in.
+        Data.SqlClient.SqlConnection.ClearAllPools()
         Dim Info As New ProcessStartInfo("mono")
         Info.Arguments = """" & IO.Path.Combine(Folder, "RealandZD2F20.TestDriver.exe") & """" & If(Argument Is Nothing, "", " " & Argument)
         Info.WorkingDirectory = Folder

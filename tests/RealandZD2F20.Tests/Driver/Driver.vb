@@ -5,6 +5,7 @@
 ''' variable REALAND_DRIVER_SCRIPT and runs once FrmMain is shown:
 '''   set NAME=VALUE        a control's Text, a date picker's Value (yyyy-MM-dd), a check box's Checked
 '''   click NAME            PerformClick on a button, the Click event on anything else
+'''   tab NAME              brings the tab page forward (a button on a hidden page takes no click)
 '''   show NAME.PROP...     prints NAME.PROP...=value (a chain of properties)
 '''   grid NAME COL,COL...  prints a line "ROW v1,v2..." for each row a grid shows (ChildRows,
 '''                         in the order shown), "ROWS n" first
@@ -87,6 +88,9 @@ Module Driver
                 Else
                     GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl, New Object() {EventArgs.Empty})
                 End If
+            Case "tab"
+                Dim Page As TabPage = CType(FindControl(Rest), TabPage)
+                CType(Page.Parent, TabControl).SelectedTab = Page
             Case "show"
                 Dim Parts() As String = Rest.Split("."c)
                 Dim Value As Object = FindControl(Parts(0))
