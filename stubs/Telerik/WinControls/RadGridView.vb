@@ -1348,6 +1348,42 @@ Namespace Telerik.WinControls.UI
                 Grid.RaiseValueChanged(Grid)
             End If
         End Sub
+
+        ''' <summary>
+        ''' A toggled check box cell that is still being edited and not marked dirty: its editor
+        ''' raises ValueChanged, and the value goes to the row unless a handler ended the edit.
+        ''' </summary>
+        Private Sub TakeUpCheckBoxToggle()
+            If Not Dgv.IsCurrentCellInEditMode OrElse Dgv.IsCurrentCellDirty Then Return
+            Dim cell As DataGridViewCheckBoxCell = TryCast(Dgv.CurrentCell, DataGridViewCheckBoxCell)
+            If cell Is Nothing Then Return
+            Dim row As GridViewRowInfo = RowAt(cell.RowIndex)
+            Dim col As GridViewColumn = ColumnAt(cell.ColumnIndex)
+            If Not TypeOf row Is GridViewDataRowInfo OrElse col Is Nothing Then Return
+            Dim edited As Object = cell.EditedFormattedValue
+            Dim newValue As Object
+            If TypeOf edited Is CheckState Then
+                Select Case DirectCast(edited, CheckState)
+                    Case CheckState.Checked : newValue = True
+                    Case CheckState.Unchecked : newValue = False
+                    Case Else : newValue = DBNull.Value
+                End Select
+            Else
+                newValue = CBool(edited)
+            End If
+            Dim current As Object = row.GetCellValue(col)
+            If current Is Nothing OrElse IsDBNull(current) Then current = If(IsDBNull(newValue), newValue, CObj(False))
+            If Object.Equals(current, newValue) Then Return
+            Dim editor As New RadCheckBoxEditor()
+            editor.Value = newValue
+            ActiveEditor = editor
+            Grid.RaiseValueChanged(editor)
+            If Dgv.IsCurrentCellInEditMode Then
+                row.SetCellValue(col, newValue)
+                Grid.RaiseCellValueChanged(New GridViewCellEventArgs(row, col, editor))
+            End If
+            ActiveEditor = Nothing
+        End Sub
 #End Region
 
 #Region "Clicks"
@@ -1378,6 +1414,11 @@ Namespace Telerik.WinControls.UI
 
         Private Sub Dgv_CellContentClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
+            ' Mono toggles a check box cell without marking it dirty (and so without the
+            ' DataGridView's dirty-state event); the toggle is taken up here, once it is done.
+            If TypeOf Dgv.Columns(e.ColumnIndex) Is DataGridViewCheckBoxColumn AndAlso Dgv.IsHandleCreated Then
+                Dgv.BeginInvoke(New MethodInvoker(AddressOf TakeUpCheckBoxToggle))
+            End If
             If TypeOf Dgv.Columns(e.ColumnIndex) Is DataGridViewButtonColumn AndAlso TypeOf RowAt(e.RowIndex) Is GridViewDataRowInfo Then
                 Grid.RaiseCommandCellClick(Grid, ArgsAt(e.RowIndex, e.ColumnIndex))
             End If
