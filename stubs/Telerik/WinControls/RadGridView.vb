@@ -1017,6 +1017,13 @@ Namespace Telerik.WinControls.UI
                 .BackgroundColor = SystemColors.Window
                 .BorderStyle = BorderStyle.None
                 .EditMode = DataGridViewEditMode.EditOnKeystrokeOrF2
+                ' Cells keep dark text whatever ForeColor the grid control is given (as a themed
+                ' Telerik grid does).
+                .DefaultCellStyle.ForeColor = SystemColors.ControlText
+                .DefaultCellStyle.BackColor = SystemColors.Window
+                .DefaultCellStyle.SelectionForeColor = SystemColors.HighlightText
+                .DefaultCellStyle.SelectionBackColor = SystemColors.Highlight
+                .ColumnHeadersDefaultCellStyle.ForeColor = SystemColors.ControlText
             End With
             AddHandler Dgv.CellValueNeeded, AddressOf Dgv_CellValueNeeded
             AddHandler Dgv.CellValuePushed, AddressOf Dgv_CellValuePushed
