@@ -65,8 +65,8 @@ Partial Public Class AddClient
         txtstartdate.Value = CDate(Now.ToShortDateString)
         ' When the "startdate" setup key exists, the opening balance date is forced from it and
         ' cannot be edited.
-        If ZallevexSetupCode.CheckKey("startdate") Then
-            Me.txtstartdate.Value = CDate(getdate(CInt(Val(ZallevexSetupCode.GetKeyValue("startdate")))).ToShortDateString)
+        If SoftexSetupCode.CheckKey("startdate") Then
+            Me.txtstartdate.Value = CDate(getdate(CInt(Val(SoftexSetupCode.GetKeyValue("startdate")))).ToShortDateString)
             DisableLastSettings = True : Me.txtstartdate.Enabled = False
         End If
         Application.DoEvents()
@@ -76,7 +76,7 @@ Partial Public Class AddClient
         End If
         Me.DisableClear = True : Me.DisableLastSettings = True
         ' The route option stays disabled unless the operation module is installed.
-        If ZallevexSetupKeys.IsModuleInstalled_OperationModule Then ChkAddToRoute.Enabled = True
+        If SoftexSetupKeys.IsModuleInstalled_OperationModule Then ChkAddToRoute.Enabled = True
         Me.Cursor = Cursors.Arrow
     End Sub
     Private Function ValidateMe() As Boolean
@@ -87,40 +87,40 @@ Partial Public Class AddClient
         If ChkAddToRoute.Checked AndAlso txtroute.GetCodex = 0 Then Connerror("رجاء إختيار خط السير المطلوب ربط العميل عليه . . . ") : DirectCast(Me.txtroute, Control).Focus() : Return False
         ' The required text fields need at least 5 characters after trimming. For example, "  123
         ' " is rejected.
-        If ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Obligatory_Field_Address) AndAlso txtaddress.Text.Trim.Length < 5 Then Connerror("لا بد من إدخال عنوان العميل . . .") : txtaddress.Focus() : Return False
-        If ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Obligatory_Field_Phone) AndAlso txtphone.Text.Trim.Length < 5 Then Connerror("لا بد من إدخال تليفون العميل . . .") : txtphone.Focus() : Return False
-        If ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Obligatory_Field_Person) AndAlso txtperson.Text.Trim.Length < 5 Then Connerror("لا بد من إدخال إسم الشخص المسئول للعميل . . .") : txtperson.Focus() : Return False
-        If ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Obligatory_Field_Area) AndAlso Me.txtarea.GetCodex = 0 Then Connerror("لا بد من إختيار المنطقة الخاصة بالعميل . . .") : DirectCast(txtarea, Control).Focus() : Return False
-        If ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Obligatory_Field_Ctype) AndAlso Me.txtctype.GetCodex = 0 Then Connerror("لا بد من إختيار التصنيف الخاص بالعميل . . .") : DirectCast(txtctype, Control).Focus() : Return False
-        If ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Obligatory_Field_SalesMan) AndAlso Me.txtsalesman.GetCodex = 0 Then Connerror("لا بد من إختيار موظف المبيعات الخاص بالعميل . . .") : DirectCast(txtsalesman, Control).Focus() : Return False
+        If SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Obligatory_Field_Address) AndAlso txtaddress.Text.Trim.Length < 5 Then Connerror("لا بد من إدخال عنوان العميل . . .") : txtaddress.Focus() : Return False
+        If SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Obligatory_Field_Phone) AndAlso txtphone.Text.Trim.Length < 5 Then Connerror("لا بد من إدخال تليفون العميل . . .") : txtphone.Focus() : Return False
+        If SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Obligatory_Field_Person) AndAlso txtperson.Text.Trim.Length < 5 Then Connerror("لا بد من إدخال إسم الشخص المسئول للعميل . . .") : txtperson.Focus() : Return False
+        If SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Obligatory_Field_Area) AndAlso Me.txtarea.GetCodex = 0 Then Connerror("لا بد من إختيار المنطقة الخاصة بالعميل . . .") : DirectCast(txtarea, Control).Focus() : Return False
+        If SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Obligatory_Field_Ctype) AndAlso Me.txtctype.GetCodex = 0 Then Connerror("لا بد من إختيار التصنيف الخاص بالعميل . . .") : DirectCast(txtctype, Control).Focus() : Return False
+        If SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Obligatory_Field_SalesMan) AndAlso Me.txtsalesman.GetCodex = 0 Then Connerror("لا بد من إختيار موظف المبيعات الخاص بالعميل . . .") : DirectCast(txtsalesman, Control).Focus() : Return False
         ' This is skipped when the code box is disabled, that is, when the constructor preset the
         ' code.
-        If DirectCast(Me.TxtAccCode, Control).Enabled AndAlso ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Obligatory_AccountingCode) AndAlso TxtAccCode.Value <= 0 Then Connerror("لا بد من إدخال الكود المحسابى الخاص بالعميل . . .") : DirectCast(Me.TxtAccCode, Control).Focus() : Return False
+        If DirectCast(Me.TxtAccCode, Control).Enabled AndAlso SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Obligatory_AccountingCode) AndAlso TxtAccCode.Value <= 0 Then Connerror("لا بد من إدخال الكود المحسابى الخاص بالعميل . . .") : DirectCast(Me.TxtAccCode, Control).Focus() : Return False
         ' Each uniqueness check runs only for a non-empty field whose setup key is on. The first
         ' duplicate found stops validation.
         Try
             If txtphone.Text.Trim.Length > 0 AndAlso _
-                ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Unique_Phone) AndAlso _
+                SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Unique_Phone) AndAlso _
                 C.IfRecordExists_Phone_NoExceptionHandling(txtphone.Text.Trim, 0) Then
                 Connerror("يوجد عميل أخر مسجل بنفس رقم الهاتف ، لا يمكن تسجيل أكثر من عميل بنفس الرقم . . . ")
                 Return False
             ElseIf txtfax.Text.Trim.Length > 0 AndAlso _
-                ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Unique_Fax) AndAlso _
+                SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Unique_Fax) AndAlso _
                 C.IfRecordExists_Fax_NoExceptionHandling(txtfax.Text.Trim, 0) Then
                 Connerror("يوجد عميل أخر مسجل بنفس رقم الفاكس ، لا يمكن تسجيل أكثر من عميل بنفس الرقم . . . ")
                 Return False
             ElseIf txtmobile.Text.Trim.Length > 0 AndAlso _
-                ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Unique_Mobile) AndAlso _
+                SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Unique_Mobile) AndAlso _
                 C.IfRecordExists_Mobile_NoExceptionHandling(txtmobile.Text.Trim, 0) Then
                 Connerror("يوجد عميل أخر مسجل بنفس رقم المحمول ، لا يمكن تسجيل أكثر من عميل بنفس الرقم . . . ")
                 Return False
             ElseIf txtcommercialNo.Text.Trim.Length > 0 AndAlso _
-                ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Unique_CommercialRegisterationNo) AndAlso _
+                SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Unique_CommercialRegisterationNo) AndAlso _
                 C.IfRecordExists_CommercialNo_NoExceptionHandling(txtcommercialNo.Text.Trim, 0) Then
                 Connerror("يوجد عميل أخر مسجل بنفس رقم السجل التجارى ، لا يمكن تسجيل أكثر من عميل بنفس الرقم . . . ")
                 Return False
             ElseIf txttaxesno.Text.Trim.Length > 0 AndAlso _
-                ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Client_Unique_TaxesLabelNo) AndAlso _
+                SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Client_Unique_TaxesLabelNo) AndAlso _
                 C.IfRecordExists_TaxesNo_NoExceptionHandling(txttaxesno.Text.Trim, 0) Then
                 Connerror("يوجد عميل أخر مسجل بنفس رقم البطاقة الضريبية ، لا يمكن تسجيل أكثر من عميل بنفس الرقم . . . ")
                 Return False

@@ -176,7 +176,7 @@ Public Class FrmIndustryLocalization
                         ' Factory and outer-station documents are listed only when the industrial
                         ' module is installed. Names for them cannot be edited or reset from here
                         ' otherwise.
-                        If ZallevexSetupKeys.IsModuleInstalled_Industrial Then
+                        If SoftexSetupKeys.IsModuleInstalled_Industrial Then
                             AddDocItemToList_ShortcutMethod(SystemEnums.EnumDocTypes.Raw_Materials_Out_to_Factory)
                             AddDocItemToList_ShortcutMethod(SystemEnums.EnumDocTypes.Raw_Materials_Return_From_Factory_To_Store)
 
@@ -189,7 +189,7 @@ Public Class FrmIndustryLocalization
                         End If
 
                         ' Custom_Doc_1 appears only while its enabling setup key exists.
-                        If ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.Enable_CustomDoc_1_OnSystem) Then
+                        If SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Enable_CustomDoc_1_OnSystem) Then
                             AddDocItemToList_ShortcutMethod(SystemEnums.EnumDocTypes.Custom_Doc_1)
                         End If
 
@@ -224,10 +224,10 @@ Public Class FrmIndustryLocalization
                         ' The key is deleted from the system setup first and the local cache is
                         ' blanked after. If the delete throws, the cache keeps its old value, so
                         ' the two never disagree after a failed delete.
-                        ZallevexSetupCode.DeleteZallevexSetup(ZallevexSetupKeys.GetVoucherOption_KeyName(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName))
+                        SoftexSetupCode.DeleteSoftexSetup(SoftexSetupKeys.GetVoucherOption_KeyName(DocType, SoftexSetupKeys.EnumDocumentOption.Document_CustomName))
                         ' The cache is set to an empty string rather than left alone, so a stale
                         ' custom name is not read back for the rest of the session.
-                        ZallevexSetupCode.UpdateZallevexSetupKeyinLocalCache(ZallevexSetupKeys.GetVoucherOption_KeyName(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName), "")
+                        SoftexSetupCode.UpdateSoftexSetupKeyinLocalCache(SoftexSetupKeys.GetVoucherOption_KeyName(DocType, SoftexSetupKeys.EnumDocumentOption.Document_CustomName), "")
 
                         Softex_Library_Variables_and_Routines.Msg("تم استرجاع القيمة الأساسية بنجاح . . . ")
                     Catch ex As Exception
@@ -247,8 +247,8 @@ Public Class FrmIndustryLocalization
                 If Softex_Library_Variables_and_Routines.Conf("تأكيد حذف اى تسمية لتعريف: " & Lst.Text) Then
                     Cursor = Cursors.WaitCursor
                     Try
-                        ZallevexSetupCode.DeleteZallevexSetup(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)))
-                        ZallevexSetupCode.UpdateZallevexSetupKeyinLocalCache(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), "")
+                        SoftexSetupCode.DeleteSoftexSetup(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)))
+                        SoftexSetupCode.UpdateSoftexSetupKeyinLocalCache(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), "")
 
                         Softex_Library_Variables_and_Routines.Msg("تم استرجاع القيمة الأساسية بنجاح . . . ")
                     Catch ex As Exception
@@ -274,7 +274,7 @@ Public Class FrmIndustryLocalization
                 ' Document names are capped at 50 characters and the prompt is prefilled with the
                 ' current custom name. The entered text is read from UserStr only after getmsg
                 ' returns True.
-                If Softex_Library_Variables_and_Routines.getmsg("تعديل مسمى مستند: " & SharedFunctions.GetDocname(Lst.GetCodex, False), 50, "", ZallevexSetupKeys.GetKeyValue(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName)) Then
+                If Softex_Library_Variables_and_Routines.getmsg("تعديل مسمى مستند: " & SharedFunctions.GetDocname(Lst.GetCodex, False), 50, "", SoftexSetupKeys.GetKeyValue(DocType, SoftexSetupKeys.EnumDocumentOption.Document_CustomName)) Then
                     Cursor = Cursors.WaitCursor
                     Try
                         ' A blank or whitespace-only entry saves nothing and shows no message.
@@ -283,8 +283,8 @@ Public Class FrmIndustryLocalization
                         If Softex_Library_Variables_and_Routines.UserStr.Trim.Length > 0 Then
                             ' The trimmed text is written both to the setup and to the local
                             ' cache, so screens using the cache see the change without a reload.
-                            ZallevexSetupCode.UpdateZallevexKey(ZallevexSetupKeys.GetVoucherOption_KeyName(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName), Softex_Library_Variables_and_Routines.UserStr.Trim)
-                            ZallevexSetupCode.UpdateZallevexSetupKeyinLocalCache(ZallevexSetupKeys.GetVoucherOption_KeyName(DocType, ZallevexSetupKeys.EnumDocumentOption.Document_CustomName), Softex_Library_Variables_and_Routines.UserStr.Trim)
+                            SoftexSetupCode.UpdateSoftexKey(SoftexSetupKeys.GetVoucherOption_KeyName(DocType, SoftexSetupKeys.EnumDocumentOption.Document_CustomName), Softex_Library_Variables_and_Routines.UserStr.Trim)
+                            SoftexSetupCode.UpdateSoftexSetupKeyinLocalCache(SoftexSetupKeys.GetVoucherOption_KeyName(DocType, SoftexSetupKeys.EnumDocumentOption.Document_CustomName), Softex_Library_Variables_and_Routines.UserStr.Trim)
                             Softex_Library_Variables_and_Routines.Msg(MC_SharedTranslation.MC_Translation.InfoMessages.Record_Updated_Successfully_InfoMsg)
                         End If
                     Catch ex As Exception
@@ -301,8 +301,8 @@ Public Class FrmIndustryLocalization
                     Cursor = Cursors.WaitCursor
                     Try
                         If Softex_Library_Variables_and_Routines.UserStr.Trim.Length > 0 Then
-                            ZallevexSetupCode.UpdateZallevexKey(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Softex_Library_Variables_and_Routines.UserStr.Trim)
-                            ZallevexSetupCode.UpdateZallevexSetupKeyinLocalCache(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Softex_Library_Variables_and_Routines.UserStr.Trim)
+                            SoftexSetupCode.UpdateSoftexKey(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Softex_Library_Variables_and_Routines.UserStr.Trim)
+                            SoftexSetupCode.UpdateSoftexSetupKeyinLocalCache(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Softex_Library_Variables_and_Routines.UserStr.Trim)
 
                             Softex_Library_Variables_and_Routines.Msg(MC_SharedTranslation.MC_Translation.InfoMessages.Record_Updated_Successfully_InfoMsg)
                         End If

@@ -869,7 +869,7 @@ Public Class ItemAccount : Implements IDisposable
                         End If
 
                         If Not IsNothing(_DocTypeLst) Then
-                            Dim sb As New Text.StringBuilder
+                            Dim sb As New System.Text.StringBuilder
                             For Each DocTypeID As Integer In _DocTypeLst
                                 If sb.Length > 0 Then sb.Append(",")
                                 sb.Append(DocTypeID)
@@ -923,7 +923,7 @@ Public Class ItemAccount : Implements IDisposable
     Shared Function GetItemInventory_OverStores(ByVal Item As Integer, ByVal C1 As Integer, ByVal C2 As Integer, ByVal ShowC1C2Columns As Boolean, ByVal ShowLockedItemsColumns_ As Boolean, Optional ByVal StoreID As Integer = 0) As DataTable
         Dim QtyTable As New DataTable("d")
         Using CN As New SqlClient.SqlConnection(GetConStr)
-            Dim SQLCMD As New Text.StringBuilder("select store,SUM(qtyin-qtyout)as QTY")
+            Dim SQLCMD As New System.Text.StringBuilder("select store,SUM(qtyin-qtyout)as QTY")
             With SQLCMD
                 ' The group by at the end must name the same extra columns as the select, so both
                 ' use ShowC1C2Columns.

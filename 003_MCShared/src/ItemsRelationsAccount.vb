@@ -35,7 +35,7 @@ Public Class ItemsRelationsAccount
     ''' </summary>
     Public Shared Function AddNew(ByVal Father As Integer, ByVal Son As Integer, ByVal Qty As Decimal) As DataStructures.ObjAddNewResult
         Dim AddNewResultObj As New DataStructures.ObjAddNewResult
-        Using CN As New SqlConnection(ExposeDbCnString(1234))
+        Using CN As New SqlConnection(DB.ExposeDbCnString(1234))
             Dim CMD As SqlCommand
             Try
                 CN.Open()

@@ -117,42 +117,42 @@ Public Class MCBaseForm
         ' OrElse skips the reload when the table is missing, and Reload forces a fresh read. The
         ' same pattern is used by the other CRM lists below.
         If IsNothing(DataLists_GroupsTbl) OrElse Reload Then
-            DataLists_GroupsTbl = SoftexDB.Accounts_Customers.OfflineStorageModule.GetContacts_GroupsTbl_DataLists_CRM
+            DataLists_GroupsTbl = OfflineStorageModule.GetContacts_GroupsTbl_DataLists_CRM
         End If
         Return DataLists_GroupsTbl
     End Function
 
     Protected Function GetDataLists_Sources_CRM(Optional ByVal Reload As Boolean = False) As DataTable
         If IsNothing(DataLists_SourcesTBL) OrElse Reload Then
-            DataLists_SourcesTBL = SoftexDB.Accounts_Customers.OfflineStorageModule.GetContacts_SourcesTbl_DataLists_CRM
+            DataLists_SourcesTBL = OfflineStorageModule.GetContacts_SourcesTbl_DataLists_CRM
         End If
         Return DataLists_SourcesTBL
     End Function
 
     Protected Function GetDataLists_Products_CRM(Optional ByVal Reload As Boolean = False) As DataTable
         If IsNothing(DataLists_ProductsTBL) OrElse Reload Then
-            DataLists_ProductsTBL = SoftexDB.Accounts_Customers.OfflineStorageModule.GetContacts_ProductsTbl_DataLists_CRM
+            DataLists_ProductsTBL = OfflineStorageModule.GetContacts_ProductsTbl_DataLists_CRM
         End If
         Return DataLists_ProductsTBL
     End Function
 
     Protected Function GetDataLists_Stages_CRM(Optional ByVal Reload As Boolean = False) As DataTable
         If IsNothing(DataLists_StagesTBL) OrElse Reload Then
-            DataLists_StagesTBL = SoftexDB.Accounts_Customers.OfflineStorageModule.GetContacts_StagesTbl_DataLists_CRM
+            DataLists_StagesTBL = OfflineStorageModule.GetContacts_StagesTbl_DataLists_CRM
         End If
         Return DataLists_StagesTBL
     End Function
 
     Protected Function GetDataLists_EventsTypes_CRM(Optional ByVal Reload As Boolean = False) As DataTable
         If IsNothing(DataLists_EventsTyptesTBL) OrElse Reload Then
-            DataLists_EventsTyptesTBL = SoftexDB.Accounts_Customers.OfflineStorageModule.GetContacts_EventsTypes_DataLists_CRM
+            DataLists_EventsTyptesTBL = OfflineStorageModule.GetContacts_EventsTypes_DataLists_CRM
         End If
         Return DataLists_EventsTyptesTBL
     End Function
 
     Protected Function GetDataLists_PropertyBags_CRM(Optional ByVal Reload As Boolean = False) As DataTable
         If IsNothing(PropertyBagsTbl) OrElse Reload Then
-            PropertyBagsTbl = SoftexDB.Accounts_Customers.OfflineStorageModule.GetContacts_PropertyBagsTbl_DataLists_CRM
+            PropertyBagsTbl = OfflineStorageModule.GetContacts_PropertyBagsTbl_DataLists_CRM
         End If
         Return PropertyBagsTbl
     End Function
@@ -169,7 +169,7 @@ Public Class MCBaseForm
     ''' </summary>
     Protected Function GetDataLists_BooksList_CRM() As DataTable
         If IsNothing(DataLists_BooksListTBL) Then
-            DataLists_BooksListTBL = SoftexDB.Accounts_Customers.OfflineStorageModule.GetContacts_DataListsTbl_DataLists_CRM
+            DataLists_BooksListTBL = OfflineStorageModule.GetContacts_DataListsTbl_DataLists_CRM
         End If
         Return DataLists_BooksListTBL
     End Function
@@ -444,7 +444,7 @@ Public Class MCBaseForm
     Protected Property GetAlternativeItemCodes(Optional ByVal LoadFromDB_ As Boolean = False) As DataTable
         Get
             If LoadFromDB_ Or IsNothing(_AlternativeCodes) Then
-                _AlternativeCodes = SoftexDB.Items_DAO.ItemAccount.GetItemAlternativeCodesDataTable(0)
+                _AlternativeCodes = ItemAccount.GetItemAlternativeCodesDataTable(0)
             End If
             Return _AlternativeCodes
         End Get

@@ -185,7 +185,7 @@ Partial Public Class POS_DAO
     ''' gives 12.5, "10%" gives 10, and an empty or non-numeric value gives 0.
     ''' </summary>
     Public Shared Function GetAdditionsFixedPrecentage() As Decimal
-        Return CDec(Val(ZallevexSetupKeys.GetKeyValue(ZallevexSetupKeys.EnumZallevexKeyValue.POS_Restaurants_Service_PrecentageCharge)))
+        Return CDec(Val(SoftexSetupKeys.GetKeyValue(SoftexSetupKeys.EnumSoftexKeyValue.POS_Restaurants_Service_PrecentageCharge)))
     End Function
 
 #Region " Load Item "

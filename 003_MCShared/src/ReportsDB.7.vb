@@ -55,9 +55,9 @@ Partial Public Class ReportsDB
                     WorkingWithDualQty = AllowDualQty_
                 Else
                     If WebAccess.Working_Under_WebEnvironment Then
-                        WorkingWithDualQty = ZallevexSetupCode.CheckZallevexSetupKeyExistanceOnServer("allowdualqty")
+                        WorkingWithDualQty = SoftexSetupCode.CheckSoftexSetupKeyExistanceOnServer("allowdualqty")
                     Else
-                        WorkingWithDualQty = ZallevexSetupCode.CheckKey("allowdualqty")
+                        WorkingWithDualQty = SoftexSetupCode.CheckKey("allowdualqty")
                     End If
                 End If
 
@@ -358,9 +358,9 @@ Partial Public Class ReportsDB
                     ' allowdualqty setup key.
                     Dim WorkingWithDualQty As Boolean = False
                     If WebAccess.Working_Under_WebEnvironment Then
-                        WorkingWithDualQty = ZallevexSetupCode.CheckZallevexSetupKeyExistanceOnServer("allowdualqty")
+                        WorkingWithDualQty = SoftexSetupCode.CheckSoftexSetupKeyExistanceOnServer("allowdualqty")
                     Else
-                        WorkingWithDualQty = ZallevexSetupCode.CheckKey("allowdualqty")
+                        WorkingWithDualQty = SoftexSetupCode.CheckKey("allowdualqty")
                     End If
 
                     If WorkingWithDualQty Then

@@ -475,7 +475,7 @@ Public Class ZallevexInventoryAccounting_CalculationClass
         Private Sub ProcessUpdates_InSeperate_Process()
             ' The instance is built on the worker thread with the long-query timeout read from
             ' setup.
-            Dim Cls As New ZallevexInventoryAccounting_CalculationClass(ConnStr, DBName, ActiveLanguage, ZallevexSetupKeys.GetLongQueries_CommandTimeOut(ConnStr))
+            Dim Cls As New ZallevexInventoryAccounting_CalculationClass(ConnStr, DBName, ActiveLanguage, SoftexSetupKeys.GetLongQueries_CommandTimeOut(ConnStr))
             If DocumentID <> 0 Then
                 Try
                     ' The document pass runs only when the document's items still have pending

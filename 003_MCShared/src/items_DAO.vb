@@ -40,18 +40,18 @@ Partial Public Class items_DAO
         Public Shared Function Build_C1C2_Embedded_BarCode(ByVal ItemBarCode_ As String, ByVal C1Code_ As String, ByVal C2Code_ As String) As String
 
             ' Val turns a non-numeric key value into 0, which leaves this part unpadded.
-            Dim itemCodeFixedLenght As String = CompleteBarCodeStringLen(ItemBarCode_.Trim, CInt(Val(ZallevexSetupKeys.GetKeyValue(ZallevexSetupKeys.EnumZallevexKeyValue.BarCode_C1_C2_EmbeddingMode_MainItemCode_FixedLenght))), "0")
+            Dim itemCodeFixedLenght As String = CompleteBarCodeStringLen(ItemBarCode_.Trim, CInt(Val(SoftexSetupKeys.GetKeyValue(SoftexSetupKeys.EnumSoftexKeyValue.BarCode_C1_C2_EmbeddingMode_MainItemCode_FixedLenght))), "0")
 
-            Dim C1Code_FixedLenght As String = CompleteBarCodeStringLen(C1Code_.Trim, CInt(Val(ZallevexSetupKeys.GetKeyValue(ZallevexSetupKeys.EnumZallevexKeyValue.BarCode_C1_Fields_BarCode_FixedLenght))), "0")
+            Dim C1Code_FixedLenght As String = CompleteBarCodeStringLen(C1Code_.Trim, CInt(Val(SoftexSetupKeys.GetKeyValue(SoftexSetupKeys.EnumSoftexKeyValue.BarCode_C1_Fields_BarCode_FixedLenght))), "0")
 
-            Dim C2Code_FixedLenght As String = CompleteBarCodeStringLen(C2Code_.Trim, CInt(Val(ZallevexSetupKeys.GetKeyValue(ZallevexSetupKeys.EnumZallevexKeyValue.BarCode_C2_Fields_BarCode_FixedLenght))), "0")
+            Dim C2Code_FixedLenght As String = CompleteBarCodeStringLen(C2Code_.Trim, CInt(Val(SoftexSetupKeys.GetKeyValue(SoftexSetupKeys.EnumSoftexKeyValue.BarCode_C2_Fields_BarCode_FixedLenght))), "0")
 
-            Dim BarCodeStartDigits As String = ZallevexSetupKeys.GetKeyValue(ZallevexSetupKeys.EnumZallevexKeyValue.BarCode_C1_C2_EmbeddingMode_Identification_Digits)
+            Dim BarCodeStartDigits As String = SoftexSetupKeys.GetKeyValue(SoftexSetupKeys.EnumSoftexKeyValue.BarCode_C1_C2_EmbeddingMode_Identification_Digits)
 
             Dim FinalBarCode As String
 
             ' Only the key's existence is tested, not its value.
-            If ZallevexSetupKeys.IfExists(ZallevexSetupKeys.EnumZallevexKeyValue.BarCode_C1_C2_EmbeddingMode_ShowMainItemCodeFirst) = True Then
+            If SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.BarCode_C1_C2_EmbeddingMode_ShowMainItemCodeFirst) = True Then
                 ' Example: digits "2", item "00045", C1 "07", C2 "3" give "200045073" here and
                 ' "207300045" in the other order.
                 FinalBarCode = BarCodeStartDigits.Trim & itemCodeFixedLenght.Trim & C1Code_FixedLenght.Trim & C2Code_FixedLenght.Trim
@@ -62,11 +62,11 @@ Partial Public Class items_DAO
 
             Return FinalBarCode
 
-            ' Enum  EnumZallevexKeyValue  BarCode_C1_C2_EmbeddingMode_Identification_Digits
-            ' Enum  EnumZallevexKeyValue  BarCode_C1_C2_EmbeddingMode_MainItemCode_FixedLenght
-            ' Enum  EnumZallevexKeyValue  BarCode_C1_Fields_BarCode_FixedLenght
-            ' Enum  EnumZallevexKeyValue  BarCode_C2_Fields_BarCode_FixedLenght
-            ' Enum  EnumZallevexKeyValue  BarCode_C1_C2_EmbeddingMode_ShowMainItemCodeFirst
+            ' Enum  EnumSoftexKeyValue  BarCode_C1_C2_EmbeddingMode_Identification_Digits
+            ' Enum  EnumSoftexKeyValue  BarCode_C1_C2_EmbeddingMode_MainItemCode_FixedLenght
+            ' Enum  EnumSoftexKeyValue  BarCode_C1_Fields_BarCode_FixedLenght
+            ' Enum  EnumSoftexKeyValue  BarCode_C2_Fields_BarCode_FixedLenght
+            ' Enum  EnumSoftexKeyValue  BarCode_C1_C2_EmbeddingMode_ShowMainItemCodeFirst
 
         End Function
 
