@@ -62,11 +62,11 @@ Partial Public Class items_DAO
 
             Return FinalBarCode
 
-            ' Enum  EnumZallevexKeyValue  BarCode_C1_C2_EmbeddingMode_Identification_Digits
-            ' Enum  EnumZallevexKeyValue  BarCode_C1_C2_EmbeddingMode_MainItemCode_FixedLenght
-            ' Enum  EnumZallevexKeyValue  BarCode_C1_Fields_BarCode_FixedLenght
-            ' Enum  EnumZallevexKeyValue  BarCode_C2_Fields_BarCode_FixedLenght
-            ' Enum  EnumZallevexKeyValue  BarCode_C1_C2_EmbeddingMode_ShowMainItemCodeFirst
+            ' Enum  EnumSoftexKeyValue  BarCode_C1_C2_EmbeddingMode_Identification_Digits
+            ' Enum  EnumSoftexKeyValue  BarCode_C1_C2_EmbeddingMode_MainItemCode_FixedLenght
+            ' Enum  EnumSoftexKeyValue  BarCode_C1_Fields_BarCode_FixedLenght
+            ' Enum  EnumSoftexKeyValue  BarCode_C2_Fields_BarCode_FixedLenght
+            ' Enum  EnumSoftexKeyValue  BarCode_C1_C2_EmbeddingMode_ShowMainItemCodeFirst
 
         End Function
 
