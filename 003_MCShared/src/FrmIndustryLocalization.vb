@@ -72,11 +72,11 @@ Public Class FrmIndustryLocalization
                         ' CostAccountPlural
                         ' ActivityAccountSingle
                         ' ActivityAccountPlural
-                        .AddItem("مركز تكلفة - مفرد", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.CostAccountSingle)
-                        .AddItem("مركز تكلفة - جمع", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.CostAccountPlural)
+                        .AddItem("مركز تكلفة - مفرد", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.CostCenter_Single)
+                        .AddItem("مركز تكلفة - جمع", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.CostCenter_Plural)
 
-                        .AddItem("نشاط تحليلى- مفرد", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ActivityAccountSingle)
-                        .AddItem("نشاط تحليلى- جمع", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ActivityAccountPlural)
+                        .AddItem("نشاط تحليلى- مفرد", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Activity_Single)
+                        .AddItem("نشاط تحليلى- جمع", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Activity_Plural)
                     Case EnumOptionType.Items
 
                         ' mainGroupSing
@@ -88,21 +88,21 @@ Public Class FrmIndustryLocalization
                         ' Item_Cl_2_On_ItemVouchers_SI
                         ' Item_Cl_2_On_ItemVouchers_PL
 
-                        .AddItem("المجموعة الرئيسية - تقسيم 1 - مفرد", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.mainGroupSing)
-                        .AddItem("المجموعة الرئيسية - تقسيم 1 - جمع", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.mainGroupPl)
+                        .AddItem("المجموعة الرئيسية - تقسيم 1 - مفرد", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Items_MainGroup_Single)
+                        .AddItem("المجموعة الرئيسية - تقسيم 1 - جمع", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Items_MainGroup_Plural)
 
 
-                        .AddItem("المجموعة الفرعية - تقسيم 2 - مفرد", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.SecondryGroupSingF2)
-                        .AddItem("المجموعة الفرعية - تقسيم 2 - جمع", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.SecondryGroupPlF2)
+                        .AddItem("المجموعة الفرعية - تقسيم 2 - مفرد", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Items_SubGroup_single)
+                        .AddItem("المجموعة الفرعية - تقسيم 2 - جمع", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Items_SubGroup_Plural)
 
 
-                        .AddItem("تصنيف الأصناف (1) على مستندات الحركة اليومية" & " | " & "مثال: اللون" & " | " & "مفرد", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Item_Cl_1_On_ItemVouchers_SI)
-                        .AddItem("تصنيف الأصناف (1) على مستندات الحركة اليومية" & " | " & "مثال: الألوان" & " | " & "جمع", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Item_Cl_1_On_ItemVouchers_PL)
+                        .AddItem("تصنيف الأصناف (1) على مستندات الحركة اليومية" & " | " & "مثال: اللون" & " | " & "مفرد", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ItemMoves_c1_Single)
+                        .AddItem("تصنيف الأصناف (1) على مستندات الحركة اليومية" & " | " & "مثال: الألوان" & " | " & "جمع", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ItemMoves_c1_Plural)
 
-                        .AddItem("تصنيف الأصناف (2) على مستندات الحركة اليومية" & " | " & "مثال: المقاس" & " | " & "مفرد", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Item_Cl_2_On_ItemVouchers_SI)
-                        .AddItem("تصنيف الأصناف (2) على مستندات الحركة اليومية" & " | " & "مثال: المقاسات" & " | " & "جمع", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Item_Cl_2_On_ItemVouchers_PL)
+                        .AddItem("تصنيف الأصناف (2) على مستندات الحركة اليومية" & " | " & "مثال: المقاس" & " | " & "مفرد", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ItemMoves_c2_Single)
+                        .AddItem("تصنيف الأصناف (2) على مستندات الحركة اليومية" & " | " & "مثال: المقاسات" & " | " & "جمع", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ItemMoves_c2_Plural)
 
-                        .AddItem("حقل رقم القطعة ببيانات الصنف" & " | " & "Part No.", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Item_Data_PartNo_Column)
+                        .AddItem("حقل رقم القطعة ببيانات الصنف" & " | " & "Part No.", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.items_PartNo_Field)
 
                         'Selling Prices Captions 
                         ' Default_SellingPrice_1_Lbl
@@ -110,10 +110,10 @@ Public Class FrmIndustryLocalization
                         ' Default_SellingPrice_3_Lbl
                         ' Default_SellingPrice_4_Lbl
 
-                        .AddItem("سعر بيع 1", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Default_SellingPrice_1_Lbl)
-                        .AddItem("سعر بيع 2", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Default_SellingPrice_2_Lbl)
-                        .AddItem("سعر بيع 3", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Default_SellingPrice_3_Lbl)
-                        .AddItem("سعر بيع 4", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Default_SellingPrice_4_Lbl)
+                        .AddItem("سعر بيع 1", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Items_SellPrice_1)
+                        .AddItem("سعر بيع 2", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Items_SellPrice_2)
+                        .AddItem("سعر بيع 3", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Items_SellPrice_3)
+                        .AddItem("سعر بيع 4", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Items_SellPrice_4)
 
                     Case EnumOptionType.Documents
                         ' Store 14 Doc_Store_Name_ColumnCaption 
@@ -133,28 +133,28 @@ Public Class FrmIndustryLocalization
                         ' Item_Discount_Name
                         ' Doc_SalesTaxes_Label_Caption
 
-                        .AddItem("مسمى إسم المخزن على مستندات المخزن", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Doc_Store_Name_ColumnCaption)
-                        .AddItem("مسمى مخزن الصرف على مستندات المخزن", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Doc_StoreTo_ColumnCaption)
-                        .AddItem("مسمى مخزن الإضافة على مستندات المخزن", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Doc_StoreFrom_ColumnCaption)
-                        .AddItem("مسمى عمود رقم التشغيلة بالمستندات", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Doc_Sell_Price_Lot_ColumnCaption)
-                        .AddItem("مسمى عمود ملاحظات الصنف بالمستندات", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Doc_NoteColumn_CustomCaption)
+                        .AddItem("مسمى إسم المخزن على مستندات المخزن", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.StoreName)
+                        .AddItem("مسمى مخزن الصرف على مستندات المخزن", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.StoreOut)
+                        .AddItem("مسمى مخزن الإضافة على مستندات المخزن", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.StoreIn)
+                        .AddItem("مسمى عمود رقم التشغيلة بالمستندات", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.BatchNo)
+                        .AddItem("مسمى عمود ملاحظات الصنف بالمستندات", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ItemRemarks_On_Vouchers)
 
-                        .AddItem("مسمى عمود ضريبة المبيعات داخل المستند", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Doc_Sales_Tax_Label_Caption)
-                        .AddItem("مسمى عمود رقم الصنف داخل المستند عند الطباعة", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Doc_BarCode_ColumnCaption)
+                        .AddItem("مسمى عمود ضريبة المبيعات داخل المستند", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.SalesTaxes_ColumnName_WithinVoucher)
+                        .AddItem("مسمى عمود رقم الصنف داخل المستند عند الطباعة", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ItemRowNo_ColumnName_WithinVoucherPrint)
 
 
-                        .AddItem("مسمى عمود الكمية بالمستندات", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Item_Amount_In_Great_Unit_ColumnCaption)
-                        .AddItem("مسمى عمود العدد | الكمية 2 بالمستندات", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Item_Amount_In_Small_Unit_ColumnCaption)
+                        .AddItem("مسمى عمود الكمية بالمستندات", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Documents_Qty_ColumnTitle)
+                        .AddItem("مسمى عمود العدد | الكمية 2 بالمستندات", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Documents_Qty2_ColumnTitle)
 
-                        .AddItem("مسمى عمود الحقل الإضافى 1 | @a", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.UserField_1_ColumnCaption)
-                        .AddItem("مسمى عمود الحقل الإضافى 2 | @b", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.UserField_2_ColumnCaption)
-                        .AddItem("مسمى عمود الحقل الإضافى 3 | @c", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.UserField_3_ColumnCaption)
+                        .AddItem("مسمى عمود الحقل الإضافى 1 | @a", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ItemMoves_OptionalField1)
+                        .AddItem("مسمى عمود الحقل الإضافى 2 | @b", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ItemMoves_OptionalField2)
+                        .AddItem("مسمى عمود الحقل الإضافى 3 | @c", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ItemMoves_OptionalField3)
 
-                        .AddItem("مسمى خانة الإضافات على مستندات الحركة اليومية للأصناف", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Adds_FieldsInDocs_CustomCaption)
+                        .AddItem("مسمى خانة الإضافات على مستندات الحركة اليومية للأصناف", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Documents_Additions_FieldTitle)
 
-                        .AddItem("مسمى خانة الخصومات على مستندات الحركة اليومية للأصناف", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Decreases_FieldsInDocs_CustomCaption)
-                        .AddItem("مسمى خانة خصم الصنف | الخصم التجارى على كل صنف بالإذن", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Item_Discount_Name)
-                        .AddItem("مسمى خانةإجمالى  ضريبة المبيعات فى ذيل المستند", Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Doc_SalesTaxes_Label_Caption)
+                        .AddItem("مسمى خانة الخصومات على مستندات الحركة اليومية للأصناف", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Documents_Discount_FieldTitle)
+                        .AddItem("مسمى خانة خصم الصنف | الخصم التجارى على كل صنف بالإذن", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.ItemDiscountColumn_OnVoucher)
+                        .AddItem("مسمى خانةإجمالى  ضريبة المبيعات فى ذيل المستند", Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.SalesTaxes_Total_FieldName_OnVoucherFooterPrint)
                     Case EnumOptionType.DocumentNames_Localization
 
                         AddDocItemToList_ShortcutMethod(SystemEnums.EnumDocTypes.Items_In_Doc)
@@ -247,8 +247,8 @@ Public Class FrmIndustryLocalization
                 If Softex_Library_Variables_and_Routines.Conf("تأكيد حذف اى تسمية لتعريف: " & Lst.Text) Then
                     Cursor = Cursors.WaitCursor
                     Try
-                        SoftexSetupCode.DeleteSoftexSetup(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)))
-                        SoftexSetupCode.UpdateSoftexSetupKeyinLocalCache(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), "")
+                        SoftexSetupCode.DeleteSoftexSetup(Softex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields)))
+                        SoftexSetupCode.UpdateSoftexSetupKeyinLocalCache(Softex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), "")
 
                         Softex_Library_Variables_and_Routines.Msg("تم استرجاع القيمة الأساسية بنجاح . . . ")
                     Catch ex As Exception
@@ -297,12 +297,12 @@ Public Class FrmIndustryLocalization
             Else
                 ' Field captions allow 60 characters, ten more than document names. The current
                 ' value is shown as the default.
-                If Softex_Library_Variables_and_Routines.getmsg("تعديل مسمى : " & Lst.Text, 60, "", Zallevex_IndustryLocalization_Setup_Class.GetKeyValue(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields))) Then
+                If Softex_Library_Variables_and_Routines.getmsg("تعديل مسمى : " & Lst.Text, 60, "", Softex_IndustryLocalization_Setup_Class.GetKeyValue(CType(Lst.GetCodex, Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields))) Then
                     Cursor = Cursors.WaitCursor
                     Try
                         If Softex_Library_Variables_and_Routines.UserStr.Trim.Length > 0 Then
-                            SoftexSetupCode.UpdateSoftexKey(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Softex_Library_Variables_and_Routines.UserStr.Trim)
-                            SoftexSetupCode.UpdateSoftexSetupKeyinLocalCache(Zallevex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Zallevex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Softex_Library_Variables_and_Routines.UserStr.Trim)
+                            SoftexSetupCode.UpdateSoftexKey(Softex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Softex_Library_Variables_and_Routines.UserStr.Trim)
+                            SoftexSetupCode.UpdateSoftexSetupKeyinLocalCache(Softex_IndustryLocalization_Setup_Class.GetKeyName(CType(Lst.GetCodex, Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields)), Softex_Library_Variables_and_Routines.UserStr.Trim)
 
                             Softex_Library_Variables_and_Routines.Msg(MC_SharedTranslation.MC_Translation.InfoMessages.Record_Updated_Successfully_InfoMsg)
                         End If
