@@ -28,7 +28,7 @@ Public Class BankAccount
     End Sub
 #End Region
 
-    Public Shared Function GetData_4_Web(ByVal Status As SystemEnums.EnumStatus, ByVal Name As String, ByVal RowNumber As ZallevexDAO.RangeInfo) As DataTable
+    Public Shared Function GetData_4_Web(ByVal Status As SystemEnums.EnumStatus, ByVal Name As String, ByVal RowNumber As SoftexDAO.RangeInfo) As DataTable
         ' Serial 0 is always left out. Rows come sorted by name before any paging.
         Using cDv As New DataView(MC_Shared.OfflineStorageModule.GetBanksTbl, "serial<>0", "name", DataViewRowState.CurrentRows)
             ' The enum is written into the filter as its numeric value.

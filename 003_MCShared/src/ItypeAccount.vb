@@ -7,10 +7,10 @@ Public Class ItypeAccount
     Private ConnStr As String = ""
     Public Sub New(ByVal _ITypeSerial As Integer)
         Serial = _ITypeSerial
-        ConnStr = ExposeDbCnString(1234)
+        ConnStr = DB.ExposeDbCnString(1234)
     End Sub
     Public Sub New()
-        ConnStr = ExposeDbCnString(1234)
+        ConnStr = DB.ExposeDbCnString(1234)
     End Sub
     '-------------------------------------------------------------------------------------------------------------------------------------------------------
 
@@ -263,7 +263,7 @@ Public Class ItypeAccount
     ''' </summary>
     Public Function GetAllIncomeSummaryReport(FromDate As Integer, ToDate As Integer, Optional ByVal Branch As Integer = 0) As DataTable
         Dim DT As New DataTable("d")
-        Using CN As New SqlConnection(ExposeDbCnString(1234))
+        Using CN As New SqlConnection(DB.ExposeDbCnString(1234))
             Try
                 Dim ExtraCond As String = ""
                 ' The @branch parameter is added only under the same condition, so these two lines

@@ -7,7 +7,7 @@ Public Class LoanAccount
     Private ConnStr As String = ""
     Public Sub New(ByVal LoanAccount_ As Integer)
         Serial = LoanAccount_
-        ConnStr = ExposeDbCnString(1234)
+        ConnStr = DB.ExposeDbCnString(1234)
     End Sub
     '-------------------------------------------------------------------------------------------------------------------------------------------------------
 
@@ -24,7 +24,7 @@ Public Class LoanAccount
         Using LoanMoveDaoObj As New LoanMoves_DAO(CN.ConnectionString, CN.Database)
 
 
-            Dim ResultObj As SaveResult
+            Dim ResultObj As SoftexDAO.SaveResult
             Dim NewDocCode As Integer
             ' Code 0 is passed as the first argument, and the text is trimmed before saving.
             ResultObj = LoanMoveDaoObj.SaveData(0, _MoveDate, _Movetext.Trim, _SafeMove, _LoanAmount, _PayBack, LoanAccountCode, CInt(_MoveCode), _Adjustment, DBTrans)

@@ -183,13 +183,13 @@ Public Class SafeAccount
                 Dim ActionCategory As Integer
                 ' The audit text and the delete/cancel category are read on a separate connection,
                 ' outside the transaction. So they must be read before any row is deleted. A move
-                ' with zero qtyin is logged as Delete, any other as Cancel.
+                ' with zero qtyin is logged as Delete, any other as unClear (cancelled cash in).
                 Using SafeMoves_Dao_ As SafeMoves_DAO = New SafeMoves_DAO(GetConStr, DB.GetDBName)
-                    ItemInfo = SafeMoves_Dao_.Row_2_String(SafeMoveSerial_)
+                    ItemInfo = SafeMoves_Dao_.ToString_Details(SafeMoveSerial_)
                     If SafeMoves_Dao_.Qtyin(SafeMoveSerial_) = 0 Then 'delete
-                        ActionCategory = MCUsersLogs_DAO.EnumActionCategory.Delete
+                        ActionCategory = MCUsersLogs_DAO.EnumActionReason.Delete
                     Else 'cancel
-                        ActionCategory = MCUsersLogs_DAO.EnumActionCategory.Cancel
+                        ActionCategory = MCUsersLogs_DAO.EnumActionReason.unClear
                     End If
                 End Using
                 ' CN is opened only when this method owns the transaction. With a caller's
