@@ -58,6 +58,7 @@ Public Module Program
                     Throw New NotSupportedException("The MCServices stand-in does not answer " & Op)
             End Select
         Catch ex As Exception
+            Console.WriteLine(ex.ToString)
             Status = 500
             Reply = New XElement(Soap + "Fault",
                                  New XElement("faultcode", "soap:Server"),
