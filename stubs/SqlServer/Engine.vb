@@ -70,9 +70,8 @@ Public Class Session
         If Regex.IsMatch(database, "[\\/:*?""<>|]") Then Throw New SqlError(4060, "Cannot open database """ & database & """ requested by the login. The login failed.", 11)
         Me.Database = database
         Directory.CreateDirectory(DataDir)
-        Db = New SqliteConnection("Data Source=" & Path.Combine(DataDir, database & ".sqlite") & ";Version=3")
+        Db = New SqliteConnection("Data Source=" & Path.Combine(DataDir, database & ".sqlite") & ";Version=3;Journal Mode=WAL;Default Timeout=30")
         Db.Open()
-        Run("PRAGMA journal_mode=WAL")
         Run("CREATE TABLE IF NOT EXISTS __ss_modules (name TEXT PRIMARY KEY COLLATE NOCASE, kind TEXT, sql TEXT)")
         CacheVersion = -1
     End Sub
@@ -328,8 +327,10 @@ Public Class Session
             Case TypeOf st Is SetIdentityInsertStatement, TypeOf st Is SetTransactionIsolationLevelStatement, TypeOf st Is SetOnOffStatement,
                  TypeOf st Is SetCommandStatement, TypeOf st Is SetTextSizeStatement, TypeOf st Is SetRowCountStatement,
                  TypeOf st Is CreateDatabaseStatement, TypeOf st Is SecurityStatement, TypeOf st Is CreateSchemaStatement,
-                 TypeOf st Is AlterDatabaseStatement, TypeOf st Is CreateLoginStatement, TypeOf st Is CreateUserStatement
-                ' Settings and security have nothing to do here.
+                 TypeOf st Is AlterDatabaseStatement, TypeOf st Is CreateLoginStatement, TypeOf st Is CreateUserStatement,
+                 TypeOf st Is CreateFullTextCatalogStatement, TypeOf st Is CreateFullTextIndexStatement, TypeOf st Is AlterFullTextIndexStatement,
+                 TypeOf st Is DropFullTextIndexStatement, TypeOf st Is DropFullTextCatalogStatement
+                ' Settings, security and full-text indexes have nothing to do here (CONTAINS needs no index).
             Case TypeOf st Is UseStatement
                 Dim old = Database
                 Dim name = CType(st, UseStatement).DatabaseName.Value

@@ -11,7 +11,12 @@ Imports System.Threading
 Imports Mono.Data.Sqlite
 
 Public Module Program
+    ''' <summary>With the "Trace" setting true, each request and error is written to standard error.</summary>
+    Public Trace As Boolean
+
     Public Sub Main(args As String())
+        Trace = String.Equals(ConfigurationManager.AppSettings("Trace"), "true", StringComparison.OrdinalIgnoreCase) OrElse
+                Environment.GetEnvironmentVariable("SQLSERVER_STANDIN_TRACE") = "1"
         Dim port = CInt(If(ConfigurationManager.AppSettings("Port"), "14330"))
         Dim dataDir = If(ConfigurationManager.AppSettings("DataFolder"), "data")
         If args.Length > 0 Then port = CInt(args(0))

@@ -363,6 +363,7 @@ Public Class TdsWriter
 
     Public Sub ErrorToken(e As SqlError)
         HadError = True
+        If Program.Trace Then Console.Error.WriteLine("  error " & e.Number & ": " & e.Message)
         Message(&HAA, e.Number, e.State, e.Severity, e.Message, e.Proc, e.LineNumber)
     End Sub
 
@@ -625,7 +626,9 @@ Public Class TdsConnection
                     Case 1
                         r.SkipAllHeaders()
                         W.InProc = False
-                        Session.RunBatch(r.Unicode((msg.Length - r.Pos) \ 2), W)
+                        Dim sql = r.Unicode((msg.Length - r.Pos) \ 2)
+                        If Program.Trace Then Console.Error.WriteLine("batch: " & sql)
+                        Session.RunBatch(sql, W)
                         W.FinishBatch()
                     Case 3 : Rpc(r)
                     Case 14 : TransactionRequest(r)
@@ -707,6 +710,7 @@ Public Class TdsConnection
         If packetSize < 512 OrElse packetSize > 32767 Then packetSize = 4096
         If tdsVersion < &H72000000UI OrElse tdsVersion > &H74000004UI Then tdsVersion = &H74000004UI
         W.PacketSize = packetSize
+        If Program.Trace Then Console.Error.WriteLine("login " & Str(40) & " to " & database)
         Try
             Session = New Session(database)
             W.LoginAck(tdsVersion, database, packetSize)
@@ -743,6 +747,7 @@ Public Class TdsConnection
         Catch ex As SqlError
             W.ErrorToken(ex) : W.FinishRpc() : Return
         End Try
+        If Program.Trace Then Console.Error.WriteLine("rpc " & name & ": " & String.Join(", ", ps.Select(Function(p) p.Name & "=" & If(IsNull(p.Value), "NULL", ToText(p.Value)))))
         W.InProc = True
         Session.RunRpc(name, ps, W)
         W.FinishRpc()
@@ -752,6 +757,7 @@ Public Class TdsConnection
     Private Sub TransactionRequest(r As TdsReader)
         r.SkipAllHeaders()
         Dim kind = r.U16()
+        If Program.Trace Then Console.Error.WriteLine("transaction request " & kind)
         W.InProc = False
         Try
             Select Case kind

@@ -614,7 +614,7 @@ Public Class Translator
     ''' <summary>The date part named as DATEADD's first argument, which ScriptDom reads as a column name.</summary>
     Private Function DatePart(e As ScalarExpression) As String
         Dim c = TryCast(e, ColumnReferenceExpression)
-        Dim n = If(c IsNot Nothing, c.MultiPartIdentifier.Identifiers.Last.Value, If(TypeOf e Is StringLiteral, CType(e, StringLiteral).Value, ""))
+        Dim n = If(c IsNot Nothing, c.MultiPartIdentifier.Identifiers.Last.Value, If(TypeOf e Is Literal, CType(e, Literal).Value, ""))
         If Not DateParts.ContainsKey(n) Then Throw New SqlError(155, "'" & n & "' is not a recognized datepart option.", 15)
         Return Quote(DateParts(n))
     End Function
