@@ -430,7 +430,7 @@ Public Class Session
             If t Is Nothing Then t = SqlType.Int
             Try
                 For Each r In res.Rows
-                    r(c) = ToType(r(c), t)
+                    r(c) = If(t.IsString AndAlso Not IsNull(r(c)), ToText(r(c)), ToType(r(c), t))
                 Next
             Catch ex As SqlError
                 t = SqlType.NVarCharMax
@@ -628,6 +628,16 @@ Public Class Session
         End Using
         If cols.Count = 0 Then cols = Nothing
         ColumnsCache(table) = cols
+        Dim view = TryCast(GetModule(table, "V"), ViewStatementBody)
+        If cols IsNot Nothing AndAlso view IsNot Nothing AndAlso cols.Any(Function(c) c.Type Is Nothing) Then
+            ' A view's computed columns take their types from its T-SQL.
+            Dim inferred = New Translator(Me, New Frame).Columns(view.SelectStatement.QueryExpression)
+            If inferred IsNot Nothing AndAlso inferred.Count = cols.Count Then
+                For k = 0 To cols.Count - 1
+                    If cols(k).Type Is Nothing Then cols(k).Type = inferred(k).Type
+                Next
+            End If
+        End If
         Return cols
     End Function
 
@@ -682,6 +692,7 @@ Public Class Session
                 If Not TypeOf st Is CreateViewStatement Then Run("DROP VIEW IF EXISTS " & Translator.Id(name))
                 Run("CREATE VIEW " & Translator.Id(name) & If(s.Columns.Count > 0, " (" & String.Join(", ", s.Columns.Select(Function(c) Translator.Id(c.Value))) & ")", "") &
                     " AS " & tr.SelectSql(s.SelectStatement))
+                Run("INSERT OR REPLACE INTO __ss_modules (name, kind, sql) VALUES (@p0, 'V', @p1)", name, f.Text.Substring(st.StartOffset, st.FragmentLength))
             Case TypeOf st Is ProcedureStatementBody
                 Dim s = CType(st, ProcedureStatementBody)
                 SaveModule(s.ProcedureReference.Name.BaseIdentifier.Value, "P", st, f)
@@ -699,6 +710,7 @@ Public Class Session
                         Case TypeOf st Is DropViewStatement
                             If Not s.IsIfExists AndAlso ColumnsOf(name) Is Nothing Then Throw New SqlError(3701, "Cannot drop the view '" & name & "', because it does not exist or you do not have permission.", 11)
                             Run("DROP VIEW IF EXISTS " & Translator.Id(name))
+                            Run("DELETE FROM __ss_modules WHERE name = @p0", name)
                         Case TypeOf st Is DropProcedureStatement, TypeOf st Is DropFunctionStatement
                             RefreshCaches()
                             If Not s.IsIfExists AndAlso Not ModuleCache.ContainsKey(name) Then Throw New SqlError(3701, "Cannot drop the procedure '" & name & "', because it does not exist or you do not have permission.", 11)

@@ -82,7 +82,9 @@ Public Module Functions
             Case "div"
                 If anyNull Then Return DBNull.Value
                 If Num(a(1)) = 0 Then Throw New SqlError(8134, "Divide by zero error encountered.")
-                If TypeOf a(0) Is Long AndAlso TypeOf a(1) Is Long Then Return CLng(a(0)) \ CLng(a(1))
+                Dim whole = If(a.Length > 2, Convert.ToInt64(a(2)) = 0, TypeOf a(0) Is Long AndAlso TypeOf a(1) Is Long)
+                If whole Then Return Decimal.Truncate(CDec(Num(a(0))) / CDec(Num(a(1))))
+                If a.Length > 2 Then Return CDec(Num(a(0))) / CDec(Num(a(1)))
                 Return Num(a(0)) / Num(a(1))
             Case "right"
                 If anyNull Then Return DBNull.Value

@@ -181,6 +181,11 @@ Public Class Translator
                 Return "(" & inner & ") AS " & Id(d.Alias.Value)
             Case TypeOf t Is JoinParenthesisTableReference
                 Return "(" & TableRef(CType(t, JoinParenthesisTableReference).Join) & ")"
+            Case TypeOf t Is InlineDerivedTable
+                Dim d = CType(t, InlineDerivedTable)
+                Dim rows = String.Join(", ", d.RowValues.Select(Function(r) "(" & String.Join(", ", r.ColumnValues.Select(Function(v) Expr(v))) & ")"))
+                Dim cols = String.Join(", ", d.Columns.Select(Function(c, k) "column" & (k + 1) & " AS " & Id(c.Value)))
+                Return "(SELECT " & cols & " FROM (VALUES " & rows & ")) AS " & Id(d.Alias.Value)
             Case TypeOf t Is VariableTableReference
                 Dim v = CType(t, VariableTableReference)
                 Return Id(v.Variable.Name.ToLowerInvariant) & If(v.Alias IsNot Nothing, " AS " & Id(v.Alias.Value), "")
@@ -193,13 +198,13 @@ Public Class Translator
         Dim schema = If(o.SchemaIdentifier Is Nothing, "", o.SchemaIdentifier.Value.ToLowerInvariant)
         Dim name = o.BaseIdentifier.Value.ToLowerInvariant
         Const objects = "SELECT name, rowid AS object_id, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS type, 1 AS schema_id FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite%' AND name NOT LIKE '\_\_ss%' ESCAPE '\'"
-        Const modules = "SELECT name, 100000 + rowid AS object_id, kind AS type, 1 AS schema_id FROM __ss_modules"
+        Const modules = "SELECT name, 100000 + rowid AS object_id, kind AS type, 1 AS schema_id FROM __ss_modules WHERE kind <> 'V'"
         If schema = "sys" Then
             Select Case name
                 Case "objects", "all_objects" : Return objects & " UNION ALL " & modules
                 Case "tables" : Return objects & " AND type = 'table'"
                 Case "views" : Return objects & " AND type = 'view'"
-                Case "procedures" : Return modules & " WHERE kind = 'P'"
+                Case "procedures" : Return modules & " AND kind = 'P'"
                 Case "columns"
                     Return "SELECT m.rowid AS object_id, p.name AS name, p.cid + 1 AS column_id FROM sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type IN ('table','view')"
                 Case "indexes"
@@ -464,7 +469,7 @@ Public Class Translator
     End Function
 
     ''' <summary>The SQL Server type that a T-SQL type reference names.</summary>
-    Public Shared Function TypeOfRef(d As DataTypeReference) As SqlType
+    Public Shared Function TypeOfRef(d As DataTypeReference, Optional inCast As Boolean = False) As SqlType
         Dim sd = TryCast(d, SqlDataTypeReference)
         Dim name As String
         Dim args As New List(Of String)
@@ -479,7 +484,7 @@ Public Class Translator
         Dim t = SqlType.Parse(name & If(args.Count > 0, "(" & String.Join(",", args) & ")", ""))
         If t Is Nothing Then Throw New SqlError(2715, "Column, parameter, or variable: Cannot find data type " & name & ".")
         If args.Count = 0 AndAlso (t.Name = "char" OrElse t.Name = "nchar" OrElse t.Name = "varchar" OrElse t.Name = "nvarchar" OrElse t.Name = "binary" OrElse t.Name = "varbinary") Then
-            t = New SqlType(t.Name, 1)
+            t = New SqlType(t.Name, If(inCast, 30, 1))
         End If
         Return t
     End Function
@@ -528,16 +533,16 @@ Public Class Translator
                 Return "ss('right', " & Expr(p(0)) & ", " & Expr(p(1)) & ")"
             Case TypeOf e Is CastCall
                 Dim c = CType(e, CastCall)
-                Return "ss('cast', '" & TypeOfRef(c.DataType).ToString & "', " & Expr(c.Parameter) & ")"
+                Return "ss('cast', '" & TypeOfRef(c.DataType, True).ToString & "', " & Expr(c.Parameter) & ")"
             Case TypeOf e Is TryCastCall
                 Dim c = CType(e, TryCastCall)
-                Return "ss('trycast', '" & TypeOfRef(c.DataType).ToString & "', " & Expr(c.Parameter) & ")"
+                Return "ss('trycast', '" & TypeOfRef(c.DataType, True).ToString & "', " & Expr(c.Parameter) & ")"
             Case TypeOf e Is ConvertCall
                 Dim c = CType(e, ConvertCall)
-                Return "ss('cast', '" & TypeOfRef(c.DataType).ToString & "', " & Expr(c.Parameter) & If(c.Style IsNot Nothing, ", " & Expr(c.Style), "") & ")"
+                Return "ss('cast', '" & TypeOfRef(c.DataType, True).ToString & "', " & Expr(c.Parameter) & If(c.Style IsNot Nothing, ", " & Expr(c.Style), "") & ")"
             Case TypeOf e Is TryConvertCall
                 Dim c = CType(e, TryConvertCall)
-                Return "ss('trycast', '" & TypeOfRef(c.DataType).ToString & "', " & Expr(c.Parameter) & If(c.Style IsNot Nothing, ", " & Expr(c.Style), "") & ")"
+                Return "ss('trycast', '" & TypeOfRef(c.DataType, True).ToString & "', " & Expr(c.Parameter) & If(c.Style IsNot Nothing, ", " & Expr(c.Style), "") & ")"
             Case TypeOf e Is SearchedCaseExpression
                 Dim c = CType(e, SearchedCaseExpression)
                 Dim sb As New StringBuilder("CASE")
@@ -585,7 +590,9 @@ Public Class Translator
                 If lt IsNot Nothing AndAlso lt.IsDate Then Return "ss('sub', " & l & ", " & r & ")"
                 Return "(" & l & " - " & r & ")"
             Case BinaryExpressionType.Multiply : Return "(" & l & " * " & r & ")"
-            Case BinaryExpressionType.Divide : Return "ss('div', " & l & ", " & r & ")"
+            Case BinaryExpressionType.Divide
+                Dim t = TypeOfExpr(b)
+                Return "ss('div', " & l & ", " & r & If(t Is Nothing, "", If(t.IsInteger, ", 0", ", 1")) & ")"
             Case BinaryExpressionType.Modulo : Return "(" & l & " % " & r & ")"
             Case BinaryExpressionType.BitwiseAnd : Return "(" & l & " & " & r & ")"
             Case BinaryExpressionType.BitwiseOr : Return "(" & l & " | " & r & ")"
@@ -768,6 +775,10 @@ Public Class Translator
                 AddSources(CType(t, JoinTableReference).SecondTableReference, list)
             Case TypeOf t Is JoinParenthesisTableReference
                 AddSources(CType(t, JoinParenthesisTableReference).Join, list)
+            Case TypeOf t Is InlineDerivedTable
+                Dim d = CType(t, InlineDerivedTable)
+                Dim cols = d.Columns.Select(Function(c, k) New ResultColumn(c.Value, TypeOfExpr(d.RowValues(0).ColumnValues(k)))).ToList
+                list.Add(New Source With {.Name = d.Alias.Value, .[Alias] = d.Alias.Value, .Cols = cols})
         End Select
     End Sub
 
@@ -878,11 +889,14 @@ Public Class Translator
                     Dim n = If(l.Name.StartsWith("n") OrElse r.Name.StartsWith("n"), "nvarchar", "varchar")
                     Return New SqlType(n, If(l.Length < 0 OrElse r.Length < 0, -1, Math.Min(l.Length + r.Length, If(n = "nvarchar", 4000, 8000))))
                 End If
+                Dim ops = {"+", "-", "*", "/", "%"}
+                Dim k = Array.IndexOf({BinaryExpressionType.Add, BinaryExpressionType.Subtract, BinaryExpressionType.Multiply, BinaryExpressionType.Divide, BinaryExpressionType.Modulo}, b.BinaryExpressionType)
+                If k >= 0 Then Return SqlType.Arithmetic(ops(k), l, r)
                 Return t
-            Case TypeOf e Is CastCall : Return TypeOfRef(CType(e, CastCall).DataType)
-            Case TypeOf e Is ConvertCall : Return TypeOfRef(CType(e, ConvertCall).DataType)
-            Case TypeOf e Is TryCastCall : Return TypeOfRef(CType(e, TryCastCall).DataType)
-            Case TypeOf e Is TryConvertCall : Return TypeOfRef(CType(e, TryConvertCall).DataType)
+            Case TypeOf e Is CastCall : Return TypeOfRef(CType(e, CastCall).DataType, True)
+            Case TypeOf e Is ConvertCall : Return TypeOfRef(CType(e, ConvertCall).DataType, True)
+            Case TypeOf e Is TryCastCall : Return TypeOfRef(CType(e, TryCastCall).DataType, True)
+            Case TypeOf e Is TryConvertCall : Return TypeOfRef(CType(e, TryConvertCall).DataType, True)
             Case TypeOf e Is LeftFunctionCall, TypeOf e Is RightFunctionCall
                 Return If(TypeOfExpr(If(TypeOf e Is LeftFunctionCall, CType(e, LeftFunctionCall).Parameters(0), CType(e, RightFunctionCall).Parameters(0))), SqlType.VarChar)
             Case TypeOf e Is SearchedCaseExpression

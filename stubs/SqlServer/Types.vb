@@ -129,7 +129,26 @@ Public Class SqlType
     Public Shared Function Higher(a As SqlType, b As SqlType) As SqlType
         If a Is Nothing Then Return b
         If b Is Nothing Then Return a
-        Return If(b.Rank > a.Rank, b, a)
+        Dim h = If(b.Rank > a.Rank, b, a)
+        If a.IsString AndAlso b.IsString Then Return New SqlType(h.Name, If(a.Length < 0 OrElse b.Length < 0, -1, Math.Max(a.Length, b.Length)))
+        Return h
+    End Function
+
+    ''' <summary>The type of a +, -, *, / or % of two numbers, with SQL Server's precision and scale rules for decimals.</summary>
+    Public Shared Function Arithmetic(op As String, a As SqlType, b As SqlType) As SqlType
+        Dim h = Higher(a, b)
+        If Not (a.IsNumber AndAlso b.IsNumber) OrElse Not h.IsExact Then Return h
+        If h.Name.EndsWith("money") AndAlso a.Name = b.Name AndAlso (op = "+" OrElse op = "-") Then Return h
+        Dim ps = Function(t As SqlType) If(t.IsExact, {t.Precision, t.Scale}, {Choose(Array.IndexOf({"bit", "tinyint", "smallint", "int", "bigint"}, t.Name) + 1, 1, 3, 5, 10, 19), 0})
+        Dim x = ps(a), y = ps(b)
+        Dim p, s As Integer
+        Select Case op
+            Case "*" : p = x(0) + y(0) + 1 : s = x(1) + y(1)
+            Case "/" : s = Math.Max(6, x(1) + y(0) + 1) : p = x(0) - x(1) + y(1) + s
+            Case Else : s = Math.Max(x(1), y(1)) : p = Math.Max(x(0) - x(1), y(0) - y(1)) + s + 1
+        End Select
+        If p > 38 Then s = Math.Max(Math.Min(s, 6), s - (p - 38)) : p = 38
+        Return New SqlType("decimal", 0, p, s)
     End Function
 End Class
 
