@@ -21,7 +21,7 @@ End Class
 
 Public Module Functions
     Private ReadOnly Names As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
-        "cast", "trycast", "add", "sub", "div", "right", "charindex", "patindex", "reverse", "replicate", "space", "stuff", "str", "concat",
+        "cast", "trycast", "add", "sub", "div", "right", "replace", "charindex", "patindex", "reverse", "replicate", "space", "stuff", "str", "concat",
         "concat_ws", "char", "nchar", "ascii", "quotename", "format", "datalength", "round", "ceiling", "floor", "power", "sqrt", "sign",
         "exp", "log", "log10", "pi", "rand", "square", "year", "month", "day", "dateadd", "datediff", "datediff_big", "datepart", "datename",
         "eomonth", "datefromparts", "isdate", "isnumeric", "newid", "contains", "freetext", "udf", "object_id", "db_name", "ident_current",
@@ -100,6 +100,10 @@ Public Module Functions
                 If anyNull Then Return DBNull.Value
                 Dim m = Regex.Match(Txt(a(1)), LikeToRegex(Txt(a(0))), RegexOptions.IgnoreCase Or RegexOptions.Singleline)
                 Return If(m.Success, m.Index + 1, 0)
+            Case "replace"
+                If anyNull Then Return DBNull.Value
+                If Txt(a(1)) = "" Then Return Txt(a(0))
+                Return Regex.Replace(Txt(a(0)), Regex.Escape(Txt(a(1))), Txt(a(2)).Replace("$", "$$"), RegexOptions.IgnoreCase)
             Case "reverse" : Return If(anyNull, DBNull.Value, CObj(New String(Txt(a(0)).Reverse.ToArray)))
             Case "replicate" : Return If(anyNull, DBNull.Value, CObj(String.Concat(Enumerable.Repeat(Txt(a(0)), Math.Max(0, Int(a(1)))))))
             Case "space" : Return If(anyNull, DBNull.Value, CObj(New String(" "c, Math.Max(0, Int(a(0))))))

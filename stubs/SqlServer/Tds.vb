@@ -260,7 +260,7 @@ Public Class TdsReader
 
     Private Function ReadDate() As Date
         Dim b = Bytes(3)
-        Return New Date(1, 1, 1).AddDays(b(0) Or (b(1) << 8) Or (b(2) << 16))
+        Return New Date(1, 1, 1).AddDays(CInt(b(0)) Or (CInt(b(1)) << 8) Or (CInt(b(2)) << 16))
     End Function
 
     Private Function ReadTime(len As Integer, scale As Integer) As TimeSpan
@@ -560,11 +560,11 @@ Public Class TdsWriter
         Send()
     End Sub
 
-    ''' <summary>Ends an RPC: the statements' DONEINPROC, RETURNSTATUS and RETURNVALUEs are written; DONEPROC closes.</summary>
-    Public Sub FinishRpc()
+    ''' <summary>Ends an RPC: after its DONEINPROCs, RETURNSTATUS and RETURNVALUEs, a DONEPROC ("more" when another RPC follows).</summary>
+    Public Sub EndRpc(more As Boolean)
         FlushDone(True)
-        Done(&HFE, If(HadError, 2, 0), &HE0, 0)
-        Send()
+        Raw(MakeDone(&HFE, If(HadError, 2, 0) Or If(more, 1, 0), &HE0, 0))
+        HadError = False
     End Sub
 
     Public Sub Attention()
@@ -725,32 +725,40 @@ Public Class TdsConnection
     ''' <summary>RPC: sp_executesql (ProcID 10 or by name) or a stored procedure by name, with its parameters.</summary>
     Private Sub Rpc(r As TdsReader)
         r.SkipAllHeaders()
-        Dim nameLen = r.U16()
-        Dim name As String
-        If nameLen = &HFFFF Then
-            Dim id = r.U16()
-            name = If(id = 10, "sp_executesql", If(id = 13, "sp_prepexec", "sp_" & id))
-        Else
-            name = r.Unicode(nameLen)
-        End If
-        r.U16()
-        Dim ps As New List(Of RpcParam)
-        Try
-            While Not r.AtEnd
-                If r.Data(r.Pos) = &H80 OrElse r.Data(r.Pos) = &HFF Then Exit While
-                Dim p As New RpcParam With {.Name = r.BVarChar()}
-                p.IsOutput = (r.U8() And 1) <> 0
-                p.Info = r.ReadTypeInfo()
-                p.Value = r.ReadValue(p.Info)
-                ps.Add(p)
-            End While
-        Catch ex As SqlError
-            W.ErrorToken(ex) : W.FinishRpc() : Return
-        End Try
-        If Program.Trace Then Console.Error.WriteLine("rpc " & name & ": " & String.Join(", ", ps.Select(Function(p) p.Name & "=" & If(IsNull(p.Value), "NULL", ToText(p.Value)))))
-        W.InProc = True
-        Session.RunRpc(name, ps, W)
-        W.FinishRpc()
+        Do
+            Dim nameLen = r.U16()
+            Dim name As String
+            If nameLen = &HFFFF Then
+                Dim id = r.U16()
+                name = If(id = 10, "sp_executesql", "sp_" & id)
+            Else
+                name = r.Unicode(nameLen)
+            End If
+            r.U16()
+            Dim ps As New List(Of RpcParam)
+            Dim bad As SqlError = Nothing
+            Try
+                While Not r.AtEnd
+                    If r.Data(r.Pos) = &H80 OrElse r.Data(r.Pos) = &HFF Then Exit While
+                    Dim p As New RpcParam With {.Name = r.BVarChar()}
+                    p.IsOutput = (r.U8() And 1) <> 0
+                    p.Info = r.ReadTypeInfo()
+                    p.Value = r.ReadValue(p.Info)
+                    ps.Add(p)
+                End While
+            Catch ex As SqlError
+                bad = ex
+            End Try
+            If Program.Trace Then Console.Error.WriteLine("rpc " & name & ": " & String.Join(", ", ps.Select(Function(p) p.Name & "=" & If(IsNull(p.Value), "NULL", ToText(p.Value)))))
+            W.InProc = True
+            If bad Is Nothing Then Session.RunRpc(name, ps, W) Else W.ErrorToken(bad)
+            ' Several RPCs in one request (a batch of commands) are parted by 0x80 or 0xFF.
+            Dim more = bad Is Nothing AndAlso Not r.AtEnd
+            If more Then r.Pos += 1
+            W.EndRpc(more)
+            If Not more Then Exit Do
+        Loop
+        W.Send()
     End Sub
 
     ''' <summary>Transaction manager request: 5 begin, 7 commit, 8 rollback (SqlConnection.BeginTransaction and SqlTransaction).</summary>

@@ -627,7 +627,7 @@ Public Class Translator
     End Function
 
     Private Shared ReadOnly Native As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
-        {"upper", "upper"}, {"lower", "lower"}, {"ltrim", "ltrim"}, {"rtrim", "rtrim"}, {"trim", "trim"}, {"replace", "replace"},
+        {"upper", "upper"}, {"lower", "lower"}, {"ltrim", "ltrim"}, {"rtrim", "rtrim"}, {"trim", "trim"},
         {"substring", "substr"}, {"abs", "abs"}, {"isnull", "ifnull"}, {"count", "count"}, {"count_big", "count"}, {"sum", "sum"},
         {"min", "min"}, {"max", "max"}, {"row_number", "row_number"}, {"rank", "rank"}, {"dense_rank", "dense_rank"},
         {"ntile", "ntile"}, {"lag", "lag"}, {"lead", "lead"}, {"first_value", "first_value"}, {"last_value", "last_value"},

@@ -36,7 +36,7 @@ Public Class SqlType
     ''' <summary>Reads a type name as written in T-SQL or in a SQLite declaration: "NVARCHAR(50)", "decimal(18, 2)", "INTEGER".</summary>
     Public Shared Function Parse(text As String) As SqlType
         If String.IsNullOrWhiteSpace(text) Then Return Nothing
-        Dim m = Regex.Match(text.Trim.ToLowerInvariant, "^\[?([a-z_ ]+?)\]?\s*(\(\s*(max|\d+)\s*(,\s*(\d+)\s*)?\))?(\s|$)")
+        Dim m = Regex.Match(text.Trim.ToLowerInvariant, "^\[?([a-z][a-z_0-9 ]*?)\]?\s*(\(\s*(max|\d+)\s*(,\s*(\d+)\s*)?\))?(\s|$)")
         If Not m.Success Then Return Nothing
         Dim n = m.Groups(1).Value.Trim
         Dim a = m.Groups(3).Value, b = m.Groups(5).Value
