@@ -70,7 +70,7 @@ Public Class Session
         If Regex.IsMatch(database, "[\\/:*?""<>|]") Then Throw New SqlError(4060, "Cannot open database """ & database & """ requested by the login. The login failed.", 11)
         Me.Database = database
         Directory.CreateDirectory(DataDir)
-        Db = New SqliteConnection("Data Source=" & Path.Combine(DataDir, database & ".sqlite") & ";Version=3;Journal Mode=WAL;Default Timeout=30")
+        Db = New SqliteConnection("Data Source=" & Path.Combine(DataDir, database & ".sqlite") & ";Version=3;Journal Mode=WAL;Default Timeout=20")
         Db.Open()
         Run("CREATE TABLE IF NOT EXISTS __ss_modules (name TEXT PRIMARY KEY COLLATE NOCASE, kind TEXT, sql TEXT)")
         CacheVersion = -1
@@ -885,8 +885,13 @@ Public Class Session
             If m.Success Then Return New SqlError(515, "Cannot insert the value NULL into column '" & m.Groups(2).Value & "', table '" & Database & ".dbo." & m.Groups(1).Value & "'; column does not allow nulls. INSERT fails.")
             m = Regex.Match(msg, "no such table: (\S+)")
             If m.Success Then Return New SqlError(208, "Invalid object name '" & m.Groups(1).Value.Replace("main.", "") & "'.")
-            m = Regex.Match(msg, "no such column: (\S+)")
-            If m.Success Then Return New SqlError(207, "Invalid column name '" & m.Groups(1).Value.Split("."c).Last & "'.")
+            m = Regex.Match(msg, "(no such column: |has no column named )(\S+)")
+            If m.Success Then Return New SqlError(207, "Invalid column name '" & m.Groups(2).Value.Split("."c).Last & "'.")
+            If Regex.IsMatch(msg, "has \d+ columns but \d+ values were supplied|\d+ values for \d+ columns") Then
+                Return New SqlError(213, "Column name or number of supplied values does not match table definition.")
+            End If
+            m = Regex.Match(msg, "no such function: (\S+)")
+            If m.Success Then Return New SqlError(195, "'" & m.Groups(1).Value & "' is not a recognized built-in function name.", 15)
             m = Regex.Match(msg, "(table|view|index) ""?([^"" ]+)""? already exists")
             If m.Success Then Return New SqlError(2714, "There is already an object named '" & m.Groups(2).Value & "' in the database.")
             m = Regex.Match(msg, "CHECK constraint failed: (.*)")
