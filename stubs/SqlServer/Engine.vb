@@ -68,8 +68,12 @@ Public Class Session
 
     Private Sub Open(database As String)
         If Regex.IsMatch(database, "[\\/:*?""<>|]") Then Throw New SqlError(4060, "Cannot open database """ & database & """ requested by the login. The login failed.", 11)
-        Me.Database = database
         Directory.CreateDirectory(DataDir)
+        ' Database names are case-insensitive, as on SQL Server: an existing file of another case is that database.
+        Dim existing = Directory.GetFiles(DataDir, "*.sqlite").Select(Function(p) Path.GetFileNameWithoutExtension(p)).
+                       FirstOrDefault(Function(n) String.Equals(n, database, StringComparison.OrdinalIgnoreCase))
+        If existing IsNot Nothing Then database = existing
+        Me.Database = database
         Db = New SqliteConnection("Data Source=" & Path.Combine(DataDir, database & ".sqlite") & ";Version=3;Journal Mode=WAL;Default Timeout=20")
         Db.Open()
         Run("CREATE TABLE IF NOT EXISTS __ss_modules (name TEXT PRIMARY KEY COLLATE NOCASE, kind TEXT, sql TEXT)")

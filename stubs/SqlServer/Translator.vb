@@ -722,7 +722,7 @@ Public Class Translator
                 Dim agg = If(c.SubqueryComparisonPredicateType = SubqueryComparisonPredicateType.All, "NOT EXISTS", "EXISTS")
                 Dim x = Expr(c.Expression)
                 Dim cond = If(agg = "NOT EXISTS", "NOT (" & x & " " & op & " __v)", x & " " & op & " __v")
-                Return agg & " (SELECT 1 FROM (" & Query(c.Subquery.QueryExpression) & ") AS __q(__v) WHERE " & cond & ")"
+                Return agg & " (WITH __q(__v) AS (" & Query(c.Subquery.QueryExpression) & ") SELECT 1 FROM __q WHERE " & cond & ")"
         End Select
         Throw Unsupported(b.GetType.Name)
     End Function
