@@ -5,7 +5,7 @@
 '   GetZallevexDiffClass_WithServerSelection: the rows of a cached table that changed since the
 '     caller's key (the whole table when the keys differ, nothing when they match), gzipped DataSet
 '     XML, with the table's current key from the database's SyncKeys table.
-' Any other operation gets a SOAP fault. Usage: MCServicesStandIn.exe [prefix]
+' Any other operation gets a SOAP fault. Usage: MCServicesStandIn.exe [prefix [outbox folder]]
 Imports System.Configuration
 Imports System.Data.SqlClient
 Imports System.IO
@@ -19,8 +19,12 @@ Public Module Program
     Private ReadOnly Soap As XNamespace = "http://schemas.xmlsoap.org/soap/envelope/"
     Private ReadOnly Svc As XNamespace = "http://MCServices.softexsw.info/"
 
+    ''' <summary>The folder the e-mails are written to.</summary>
+    Private Outbox As String
+
     Public Function Main(ByVal Args() As String) As Integer
         Dim Prefix As String = If(Args.Length > 0, Args(0), ConfigurationManager.AppSettings("Prefix"))
+        Outbox = Path.GetFullPath(If(Args.Length > 1, Args(1), ConfigurationManager.AppSettings("Outbox")))
         Using Listener As New HttpListener
             Listener.Prefixes.Add(Prefix)
             Listener.Start()
@@ -88,7 +92,6 @@ Public Module Program
         Catch ex As FormatException
             Return False
         End Try
-        Dim Outbox As String = Path.GetFullPath(ConfigurationManager.AppSettings("Outbox"))
         Directory.CreateDirectory(Outbox)
         Dim Eml As New StringBuilder
         Eml.Append("From: ").Append(ConfigurationManager.AppSettings("MailFrom")).Append(vbCrLf)

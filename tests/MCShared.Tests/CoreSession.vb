@@ -13,7 +13,7 @@ Friend Module CoreSession
 
     ''' <summary>Sets the session as a host does after its sign-in, and loads the setup keys.</summary>
     Friend Sub StartSession(Optional ByVal UserCode As Integer = 1, Optional ByVal Branch As Integer = 0)
-        Dim S As Specialized.NameValueCollection = ConfigurationManager.AppSettings
+        Dim S As Func(Of String, String) = AddressOf Setting
         Softex_Library_Variables_and_Routines.Lang = Languages.English
         StartupRoutines.DB = New SoftexSQLDB() With {.ServerName = S("SqlServer"), .DatabaseName = S("Database"), .Login = S("Login"), .Password = S("Password")}
         StartupRoutines.Scode = UserCode
@@ -24,6 +24,11 @@ Friend Module CoreSession
         WebAccess.Working_Under_WebEnvironment = False
         OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
     End Sub
+
+    ''' <summary>A test setting, from this assembly's own config file (App.config).</summary>
+    Private Function Setting(ByVal Key As String) As String
+        Return ConfigurationManager.OpenExeConfiguration(GetType(CoreSession).Assembly.Location).AppSettings.Settings(Key).Value
+    End Function
 
     Friend Function CoreConStr() As String
         Return StartupRoutines.DB.ExposeDbCnString(1234)
