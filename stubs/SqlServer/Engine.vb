@@ -68,11 +68,14 @@ Public Class Session
 
     Private Sub Open(database As String)
         If Regex.IsMatch(database, "[\\/:*?""<>|]") Then Throw New SqlError(4060, "Cannot open database """ & database & """ requested by the login. The login failed.", 11)
-        Me.Database = database
         Directory.CreateDirectory(DataDir)
-        Db = New SqliteConnection("Data Source=" & Path.Combine(DataDir, database & ".sqlite") & ";Version=3")
+        ' Database names are case-insensitive, as on SQL Server: an existing file of another case is that database.
+        Dim existing = Directory.GetFiles(DataDir, "*.sqlite").Select(Function(p) Path.GetFileNameWithoutExtension(p)).
+                       FirstOrDefault(Function(n) String.Equals(n, database, StringComparison.OrdinalIgnoreCase))
+        If existing IsNot Nothing Then database = existing
+        Me.Database = database
+        Db = New SqliteConnection("Data Source=" & Path.Combine(DataDir, database & ".sqlite") & ";Version=3;Journal Mode=WAL;Default Timeout=20")
         Db.Open()
-        Run("PRAGMA journal_mode=WAL")
         Run("CREATE TABLE IF NOT EXISTS __ss_modules (name TEXT PRIMARY KEY COLLATE NOCASE, kind TEXT, sql TEXT)")
         CacheVersion = -1
     End Sub
@@ -328,8 +331,10 @@ Public Class Session
             Case TypeOf st Is SetIdentityInsertStatement, TypeOf st Is SetTransactionIsolationLevelStatement, TypeOf st Is SetOnOffStatement,
                  TypeOf st Is SetCommandStatement, TypeOf st Is SetTextSizeStatement, TypeOf st Is SetRowCountStatement,
                  TypeOf st Is CreateDatabaseStatement, TypeOf st Is SecurityStatement, TypeOf st Is CreateSchemaStatement,
-                 TypeOf st Is AlterDatabaseStatement, TypeOf st Is CreateLoginStatement, TypeOf st Is CreateUserStatement
-                ' Settings and security have nothing to do here.
+                 TypeOf st Is AlterDatabaseStatement, TypeOf st Is CreateLoginStatement, TypeOf st Is CreateUserStatement,
+                 TypeOf st Is CreateFullTextCatalogStatement, TypeOf st Is CreateFullTextIndexStatement, TypeOf st Is AlterFullTextIndexStatement,
+                 TypeOf st Is DropFullTextIndexStatement, TypeOf st Is DropFullTextCatalogStatement
+                ' Settings, security and full-text indexes have nothing to do here (CONTAINS needs no index).
             Case TypeOf st Is UseStatement
                 Dim old = Database
                 Dim name = CType(st, UseStatement).DatabaseName.Value
@@ -429,7 +434,7 @@ Public Class Session
             If t Is Nothing Then t = SqlType.Int
             Try
                 For Each r In res.Rows
-                    r(c) = ToType(r(c), t)
+                    r(c) = If(t.IsString AndAlso Not IsNull(r(c)), ToText(r(c)), ToType(r(c), t))
                 Next
             Catch ex As SqlError
                 t = SqlType.NVarCharMax
@@ -627,6 +632,16 @@ Public Class Session
         End Using
         If cols.Count = 0 Then cols = Nothing
         ColumnsCache(table) = cols
+        Dim view = TryCast(GetModule(table, "V"), ViewStatementBody)
+        If cols IsNot Nothing AndAlso view IsNot Nothing AndAlso cols.Any(Function(c) c.Type Is Nothing) Then
+            ' A view's computed columns take their types from its T-SQL.
+            Dim inferred = New Translator(Me, New Frame).Columns(view.SelectStatement.QueryExpression)
+            If inferred IsNot Nothing AndAlso inferred.Count = cols.Count Then
+                For k = 0 To cols.Count - 1
+                    If cols(k).Type Is Nothing Then cols(k).Type = inferred(k).Type
+                Next
+            End If
+        End If
         Return cols
     End Function
 
@@ -681,6 +696,7 @@ Public Class Session
                 If Not TypeOf st Is CreateViewStatement Then Run("DROP VIEW IF EXISTS " & Translator.Id(name))
                 Run("CREATE VIEW " & Translator.Id(name) & If(s.Columns.Count > 0, " (" & String.Join(", ", s.Columns.Select(Function(c) Translator.Id(c.Value))) & ")", "") &
                     " AS " & tr.SelectSql(s.SelectStatement))
+                Run("INSERT OR REPLACE INTO __ss_modules (name, kind, sql) VALUES (@p0, 'V', @p1)", name, f.Text.Substring(st.StartOffset, st.FragmentLength))
             Case TypeOf st Is ProcedureStatementBody
                 Dim s = CType(st, ProcedureStatementBody)
                 SaveModule(s.ProcedureReference.Name.BaseIdentifier.Value, "P", st, f)
@@ -698,6 +714,7 @@ Public Class Session
                         Case TypeOf st Is DropViewStatement
                             If Not s.IsIfExists AndAlso ColumnsOf(name) Is Nothing Then Throw New SqlError(3701, "Cannot drop the view '" & name & "', because it does not exist or you do not have permission.", 11)
                             Run("DROP VIEW IF EXISTS " & Translator.Id(name))
+                            Run("DELETE FROM __ss_modules WHERE name = @p0", name)
                         Case TypeOf st Is DropProcedureStatement, TypeOf st Is DropFunctionStatement
                             RefreshCaches()
                             If Not s.IsIfExists AndAlso Not ModuleCache.ContainsKey(name) Then Throw New SqlError(3701, "Cannot drop the procedure '" & name & "', because it does not exist or you do not have permission.", 11)
@@ -872,8 +889,13 @@ Public Class Session
             If m.Success Then Return New SqlError(515, "Cannot insert the value NULL into column '" & m.Groups(2).Value & "', table '" & Database & ".dbo." & m.Groups(1).Value & "'; column does not allow nulls. INSERT fails.")
             m = Regex.Match(msg, "no such table: (\S+)")
             If m.Success Then Return New SqlError(208, "Invalid object name '" & m.Groups(1).Value.Replace("main.", "") & "'.")
-            m = Regex.Match(msg, "no such column: (\S+)")
-            If m.Success Then Return New SqlError(207, "Invalid column name '" & m.Groups(1).Value.Split("."c).Last & "'.")
+            m = Regex.Match(msg, "(no such column: |has no column named )(\S+)")
+            If m.Success Then Return New SqlError(207, "Invalid column name '" & m.Groups(2).Value.Split("."c).Last & "'.")
+            If Regex.IsMatch(msg, "has \d+ columns but \d+ values were supplied|\d+ values for \d+ columns") Then
+                Return New SqlError(213, "Column name or number of supplied values does not match table definition.")
+            End If
+            m = Regex.Match(msg, "no such function: (\S+)")
+            If m.Success Then Return New SqlError(195, "'" & m.Groups(1).Value & "' is not a recognized built-in function name.", 15)
             m = Regex.Match(msg, "(table|view|index) ""?([^"" ]+)""? already exists")
             If m.Success Then Return New SqlError(2714, "There is already an object named '" & m.Groups(2).Value & "' in the database.")
             m = Regex.Match(msg, "CHECK constraint failed: (.*)")
