@@ -81,8 +81,17 @@ alter table [suppliers] add [Taxesno] nvarchar(255) null
 GO
 alter table [suppliers] add [Commercialno] nvarchar(255) null
 GO
--- A rental contract's status (GetRentalContractsSummaryReport filters on it).
-alter table [RentalContracts] add [Status] int not null default 0
+-- An item pack's own name, prices, size and the day they last changed
+-- (GetItemsPricesChangedReport_DataTable).
+alter table [itempacks] add [Name] nvarchar(255) null
+GO
+alter table [itempacks] add [Buyprice] decimal(18,4) not null default 0
+GO
+alter table [itempacks] add [Sellprice] decimal(18,4) not null default 0
+GO
+alter table [itempacks] add [Packsize] decimal(18,4) not null default 1
+GO
+alter table [itempacks] add [Lastupdate] int not null default 0
 GO
 -- Fixed assets' cost, type, start day and yearly depreciation % (FixedAssetsEvalDataTable,
 -- dbo.getassetvalue).

@@ -74,7 +74,7 @@ Partial Public Class ReportsDB
                     If _SideCode <> 0 Then .Append(" and sidecode=").Append(_SideCode)
                     If _FromWorker <> 0 Then .Append(" and fromworker=").Append(_FromWorker)
                     If _ToWorker <> 0 Then .Append(" and toworker=").Append(_ToWorker)
-                    If _StatusFilter <> Shared_RentalContractsCode.EnumRentalContractStatus._ShowAll Then .Append(" and status=").Append(CInt(_StatusFilter))
+                    If _StatusFilter <> Shared_RentalContractsCode.EnumRentalContractStatus._ShowAll Then .Append(" and contractstatus=").Append(CInt(_StatusFilter))
                     ' Side type and coin are fixed by the filters, so this gives one summed amount
                     ' per side code. Amounts of different coins are never added together.
                     .Append(" group by sidetype,sidecode")

@@ -88,6 +88,10 @@ Public Class FiguresReportTests
         Assert.Equal(7D, CDec(Row("stock")))
         Assert.Equal(10D, CDec(Row("minstock")))
         Assert.Equal(20D, CDec(Row("orderqty")))
+
+        Dim Batches As DataTable = ReportsDB.GetProfit_AllBatches_WithinDate(D, D + 1, New List(Of Integer), 0, 0, Supplier, 0, 0, 0, 0, 0, 0)
+        Assert.Single(Batches.Rows)
+        Assert.Equal({17D, 51D, 6D, 30D}, {"qtyin", "valuein", "qtyout", "valueout"}.Select(Function(c) CDec(Batches.Rows(0)(c))).ToArray)
     End Sub
 
     <Fact>
@@ -213,14 +217,16 @@ Public Class FiguresReportTests
         Dim D As Integer = StartFigures()
         Dim Client As Integer = Master("clients")
         Dim Car As Integer = Master("vehicles")
-        For Each Amount As Decimal In {300D, 200D}
-            Put("rentalcontracts", "client", Client, "sidetype", CInt(EnumEntityType.Vehicles), "sidecode", Car, "coin", 1, "amount", Amount, "fromdate", D, "todate", D + 3)
+        For Each Contract As Object() In {New Object() {300D, 1, 1}, New Object() {200D, 1, 1}, New Object() {70D, 2, 1}, New Object() {40D, 1, 3}}
+            Put("rentalcontracts", "client", Client, "sidetype", CInt(EnumEntityType.Vehicles), "sidecode", Car, "amount", Contract(0), "coin", Contract(1), "contractstatus", Contract(2), "fromdate", D, "todate", D + 3)
         Next
-        Put("rentalcontracts", "client", Client, "sidetype", CInt(EnumEntityType.Vehicles), "sidecode", Car, "coin", 2, "amount", 70D, "fromdate", D, "todate", D + 3)
 
-        Dim Rows As DataTable = ReportsDB.GetRentalContractsSummaryReport(EnumEntityType.Vehicles, 1, New DataStructures.ObjRangeFilter, New DataStructures.ObjRangeFilter,
-                                                                          Client, 0, Shared_RentalContractsCode.EnumRentalContractStatus._ShowAll, 0, 0)
-        Assert.Equal(500D, CDec(RowOf(Rows, "sidecode", Car)("amount")))
+        Dim All As DataTable = ReportsDB.GetRentalContractsSummaryReport(EnumEntityType.Vehicles, 1, New DataStructures.ObjRangeFilter, New DataStructures.ObjRangeFilter,
+                                                                         Client, 0, Shared_RentalContractsCode.EnumRentalContractStatus._ShowAll, 0, 0)
+        Assert.Equal(540D, CDec(RowOf(All, "sidecode", Car)("amount")))
+        Dim Running As DataTable = ReportsDB.GetRentalContractsSummaryReport(EnumEntityType.Vehicles, 1, New DataStructures.ObjRangeFilter, New DataStructures.ObjRangeFilter,
+                                                                             Client, 0, Shared_RentalContractsCode.EnumRentalContractStatus.Running, 0, 0)
+        Assert.Equal(500D, CDec(RowOf(Running, "sidecode", Car)("amount")))
     End Sub
 
 End Class
