@@ -67,6 +67,15 @@ Friend Module CoreSession
         OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
     End Sub
 
+    ''' <summary>A database on this machine where no server listens (a port just freed).</summary>
+    Friend Function UnreachableDB() As SoftexSQLDB
+        Dim L As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        L.Start()
+        Dim Port As Integer = CType(L.LocalEndpoint, Net.IPEndPoint).Port
+        L.Stop()
+        Return New SoftexSQLDB() With {.ServerName = "127.0.0.1," & Port, .DatabaseName = "MC", .Login = "sa", .Password = "x"}
+    End Function
+
     ''' <summary>Today's day number on the server, as dbo.gdatex gives it.</summary>
     Friend Function ServerDay() As Integer
         Return CInt(CoreSql("select dbo.gdatex(getdate())"))

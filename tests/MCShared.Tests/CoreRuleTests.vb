@@ -1,0 +1,196 @@
+Imports System.Windows.Forms
+Imports MC_Shared
+Imports MC_Shared.MCSecurity.Documents
+Imports SoftexEngine
+Imports Xunit
+
+''' <summary>
+''' The rules and error paths 003's core jobs rest on: the voucher date locks, the time-zone and
+''' coin settings, document names and types by setup, the branch filter and the offline caches,
+''' refused permissions and the per-user discount limit, and the base form's save prompt.
+''' </summary>
+<Collection("Lang")>
+Public Class CoreRuleTests
+
+    Private Shared ReadOnly DayLock As String = SoftexSetupKeys.GetKeyName(SoftexSetupKeys.EnumSoftexKeyValue.Limit_Adding_New_Records_ToCurrentDay)
+    Private Shared ReadOnly MonthLock As String = SoftexSetupKeys.GetKeyName(SoftexSetupKeys.EnumSoftexKeyValue.Limit_Adding_New_Records_ToCurrentMonth)
+    Private Shared ReadOnly TimeZone As String = SoftexSetupKeys.GetKeyName(SoftexSetupKeys.EnumSoftexKeyValue.TimeZone_OffSetHours)
+
+    <Fact>
+    Public Sub VoucherDates_FollowTheDayAndMonthLocksOnTheServerDate()
+        StartSession()
+        Dim Today As Integer = ServerDay()
+        Try
+            Assert.True(SoftexSetupKeys.IsDateValidForNewVoucher_BasedOnSystemSettings(Today - 400))
+            SetSetupKey(DayLock, "1")
+            Assert.True(SoftexSetupKeys.IsDateValidForNewVoucher_BasedOnSystemSettings(Today))
+            Assert.False(SoftexSetupKeys.IsDateValidForNewVoucher_BasedOnSystemSettings(Today - 1))
+            DropSetupKey(DayLock)
+            SetSetupKey(MonthLock, "1")
+            Dim FirstOfMonth As Integer = getdatex(New Date(getdate(Today).Year, getdate(Today).Month, 1))
+            Assert.True(SoftexSetupKeys.IsDateValidForNewVoucher_BasedOnSystemSettings(FirstOfMonth))
+            Assert.False(SoftexSetupKeys.IsDateValidForNewVoucher_BasedOnSystemSettings(FirstOfMonth - 1))
+            Assert.False(SoftexSetupKeys.IsDateValidForNewVoucher_BasedOnSystemSettings(getdatex(getdate(Today).AddYears(-1))))
+        Finally
+            DropSetupKey(DayLock)
+            DropSetupKey(MonthLock)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub VoucherDates_AreRefusedWhenTheServerCannotBeReached()
+        StartSession()
+        SoftexSetupCode.UpdateSoftexSetupKeyinLocalCache(DayLock, "1")
+        Dim Today As Integer = ServerDay()
+        StartupRoutines.DB = UnreachableDB()
+        Assert.False(SoftexSetupKeys.IsDateValidForNewVoucher_BasedOnSystemSettings(Today))
+        StartSession()
+    End Sub
+
+    <Fact>
+    Public Sub TimeZoneOffset_RoundsTheKeyAndShiftsDates()
+        StartSession()
+        Try
+            SetSetupKey(TimeZone, "2.5")
+            Assert.Equal(2, SoftexSetupKeys.GetTimeZone_Offset_Hours)
+            SetSetupKey(TimeZone, "3")
+            Dim Tbl As New DataTable
+            Tbl.Columns.Add("servernow", GetType(Date))
+            Tbl.Rows.Add(#1/5/2024 10:00:00 PM#)
+            SharedFunctions.ShapeDataWithTimeZoneModifier(Tbl, "servernow", True)
+            Assert.Equal(#1/6/2024 1:00:00 AM#, Tbl.Rows(0)("servernow"))
+            WebAccess.Working_Under_WebEnvironment = True
+            Assert.Equal(0, SoftexSetupKeys.GetTimeZone_Offset_Hours)
+        Finally
+            WebAccess.Working_Under_WebEnvironment = False
+            DropSetupKey(TimeZone)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LocalCoin_TakesItsNameFromSetupBeforeTheAssignedOne()
+        StartSession()
+        Try
+            DropSetupKey("localcoinname")
+            SharedFunctions.LocalCoinName = "Pound"
+            Assert.Equal("Pound", SharedFunctions.LocalCoinName)
+            SetSetupKey("localcoinname", "EGP")
+            Assert.Equal("EGP", SharedFunctions.LocalCoinName)
+            Dim Local As DataRow = OfflineStorageModule.GetCoinsTbl().Select("serial=0").Single
+            Assert.Equal("EGP", Local("name"))
+            Assert.Equal(1D, CDec(Local("rate")))
+        Finally
+            SharedFunctions.LocalCoinName = Nothing
+            DropSetupKey("localcoinname")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DocumentNames_AndTypes_FollowTheSetup()
+        StartSession()
+        Dim NameKey As String = SoftexSetupKeys.GetVoucherOption_KeyName(SystemEnums.EnumDocTypes.Sales_Return, SoftexSetupKeys.EnumDocumentOption.Document_CustomName)
+        Try
+            SetSetupKey(NameKey, "Credit Note")
+            Assert.Equal("Credit Note", SharedFunctions.GetDocname(SystemEnums.EnumDocTypes.Sales_Return))
+            Assert.Equal("Sales Return Voucher", SharedFunctions.GetDocname(SystemEnums.EnumDocTypes.Sales_Return, False))
+            SetSetupKey(NameKey, "   ")
+            Assert.Equal("Sales Return Voucher", SharedFunctions.GetDocname(SystemEnums.EnumDocTypes.Sales_Return))
+            DropSetupKey("industrial")
+            Assert.DoesNotContain(CInt(SystemEnums.EnumDocTypes.Production_from_Factory_to_Store), Types())
+            SetSetupKey("industrial", "1")
+            Assert.Contains(CInt(SystemEnums.EnumDocTypes.Production_from_Factory_to_Store), Types())
+        Finally
+            DropSetupKey(NameKey)
+            DropSetupKey("industrial")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Lookups_ShowTheUsersBranchAndTheSharedRowsOnly()
+        Dim Mine As Integer = CoreKey(), Other As Integer = CoreKey()
+        StartSession(Branch:=Mine)
+        Dim Names As String() = {"Safe " & CoreKey(), "Safe " & CoreKey(), "Safe " & CoreKey()}
+        CoreSql("insert into safes (name, status, branch) values (@a, 1, @mine); insert into safes (name, status, branch) values (@b, 1, -1); insert into safes (name, status, branch) values (@c, 1, @other)",
+                "@a", Names(0), "@b", Names(1), "@c", Names(2), "@mine", Mine, "@other", Other)
+        Dim Shown As List(Of String) = OfflineStorageModule.GetSafesTbl().Rows.Cast(Of DataRow).Select(Function(R) CStr(R("name"))).ToList
+        Assert.Contains(Names(0), Shown)
+        Assert.Contains(Names(1), Shown)
+        Assert.DoesNotContain(Names(2), Shown)
+    End Sub
+
+    <Fact>
+    Public Sub Lookups_ComeFromDiskWhenTheServerCannotBeReached()
+        StartSession()
+        Dim Name As String = "Station " & CoreKey()
+        ' The table's key moves on, as UpdateKey does after a change, so the copy is renewed.
+        CoreSql("insert into stations (name, status) values (@n, 1); delete from SyncKeys where TableName='stations'; insert into SyncKeys (TableName, KeyValue) values ('stations', @n)", "@n", Name)
+        Assert.Contains(Name, OfflineStorageModule.GetstationsTbl().Rows.Cast(Of DataRow).Select(Function(R) CStr(R("name"))))
+        StartupRoutines.DB = UnreachableDB()
+        Assert.Contains(Name, OfflineStorageModule.GetstationsTbl().Rows.Cast(Of DataRow).Select(Function(R) CStr(R("name"))))
+        StartSession()
+    End Sub
+
+    <Fact>
+    Public Sub Permissions_RefuseUnlistedTypesAndReadTheUsersDiscountLimit()
+        Dim User As Integer = CoreKey()
+        StartSession(UserCode:=User)
+        GrantedPermissions.UnionWith({395, 396, 397, 398, 399, 400, 401, 402, 403, 404, 405, 406})
+        Assert.False(Document_Security.UserCanOperate(SystemEnums.EnumDocTypes.Importing_SupplierPurchaseInvoice))
+        Assert.False(Document_Security.UserCanView(SystemEnums.EnumDocTypes.Importing_SupplierPurchaseInvoice))
+        GrantedPermissions.Add(840)
+        Assert.True(Document_Security.UserCanView(SystemEnums.EnumDocTypes.Importing_SupplierPurchaseInvoice))
+        CoreSql("insert into SoftUsersAddOns (scode, keyname, keyvalue) values (@u, @k, '12.5')", "@u", User,
+                "@k", SoftUsersAddOns_DAO.SalesRelatedEnums.GetKeyName(SoftUsersAddOns_DAO.SalesRelatedEnums.EnumKeyName.Sales_MaximumDocumentDiscountPrecentage_SalesInvoice))
+        Assert.Equal(12.5D, MC_Shared.MCSecurity.InventoryManagement.Transactions.SalesInvoices.MaxDiscountPrecentage_TotalDocument)
+    End Sub
+
+    <Fact>
+    Public Sub ChildBase_NeitherAsksWhenNothingChangedNorSavesOnNo()
+        StartSession()
+        Using F As New RecordsForm, D As New CoreDialogs("No")
+            F.Show()
+            Application.DoEvents()
+            F.Records.SelectedIndex = 0
+            F.Records.SelectedIndex = 1
+            Assert.Empty(D.Messages)
+            F.Field.Text = "changed"
+            F.Records.SelectedIndex = 0
+            Assert.Single(D.Messages)
+            Assert.Empty(F.Saved)
+            Assert.Equal("Cotton", F.Field.Text)
+        End Using
+    End Sub
+
+    Private Shared Function Types() As List(Of Integer)
+        Return SharedFunctions.GetAllDocTypes_DataTable().Rows.Cast(Of DataRow).Select(Function(R) CInt(R("serial"))).ToList
+    End Function
+
+    ''' <summary>A master/detail screen on ChildBase: two records, one field.</summary>
+    Private Class RecordsForm
+        Inherits ChildBase
+        Public ReadOnly Field As New TextBox With {.Name = "txtname"}
+        Public ReadOnly Saved As New List(Of String)
+        Private ReadOnly Stored As New List(Of String) From {"Cotton", "Linen"}
+        Public Sub New()
+            tab1.TabPages.Add(New TabPage("Record"))
+            tab1.TabPages(0).Controls.Add(Field)
+        End Sub
+        Public ReadOnly Property Records As SoftexCTLS2.ListX2
+            Get
+                Return FormListx
+            End Get
+        End Property
+        Protected Overrides Sub Loaddata()
+            FormListx.Items.Clear()
+            FormListx.AddItem("Cotton", 1)
+            FormListx.AddItem("Linen", 2)
+        End Sub
+        Protected Overrides Sub LoadItem()
+            Field.Text = Stored(FormListx.SelectedIndex)
+        End Sub
+        Protected Overrides Sub SaveData()
+            Saved.Add(Stored(FormListx.SelectedIndex))
+        End Sub
+    End Class
+
+End Class
