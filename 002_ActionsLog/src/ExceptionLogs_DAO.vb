@@ -169,7 +169,7 @@ Public Class ExceptionLogs_DAO
                 .Append("Row_number() over ( order by ")
                 Dim SortColumnExist As Boolean = True
                 If Not IsNothing(SortColumns) AndAlso SortColumns.Count > 0 Then
-                    .Append(GetSortQuery(SortColumns, RandomResults))
+                    .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
                 Else
                     SortColumnExist = False
                 End If

@@ -48,7 +48,7 @@ Namespace SoftexEngine.SoftexCTLS2
         Public Function LockOnKey(ByVal Key As Object) As Boolean
             For i As Integer = 0 To Me.Items.Count - 1
                 Dim Item As ListItem = TryCast(Me.Items(i), ListItem)
-                If Item IsNot Nothing AndAlso Item.Value IsNot Nothing AndAlso Item.Value.ToString = Key.ToString Then
+                If Item IsNot Nothing AndAlso Item.Value IsNot Nothing AndAlso CStr(Item.Value) = CStr(Key) Then
                     Me.SelectedIndex = i
                     Return True
                 End If

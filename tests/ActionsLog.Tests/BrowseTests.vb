@@ -90,7 +90,7 @@ Public Class BrowseTests
     Public Sub The_clip_menu_opens_the_details_and_raw_data_of_the_current_event()
         Using F As FrmSecurityLogs = OpenLog(), D As New Dialogs
             Dim Details As String() = Nothing, RawRows As Integer = -1
-            D.OnForm("FrmSecurityDetails") = Sub(W) Details = CType(W, FrmSecurityDetails).Data1.Rows.Cast(Of GridViewRowInfo).Select(Function(r) r.Cells("KeyName").Value & "=" & r.Cells("KeyValue").Value).ToArray
+            D.OnForm("FrmSecurityDetails") = Sub(W) Details = CType(W, FrmSecurityDetails).Data1.Rows.Cast(Of GridViewRowInfo).Select(Function(r) CStr(r.Cells("KeyName").Value) & "=" & CStr(r.Cells("KeyValue").Value)).ToArray
             D.OnForm("FrmSecurityRawData") = Sub(W) RawRows = CType(W, FrmSecurityRawData).Data1.Rows.Count
             F.GRD.CurrentRow = F.GRD.Rows(1)
             F.MenuViewDetails.PerformClick()
