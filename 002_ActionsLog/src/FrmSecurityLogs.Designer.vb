@@ -295,7 +295,7 @@ Partial Class FrmSecurityLogs
         Me.ChkAdvancedSearch.Name = "ChkAdvancedSearch"
         Me.ChkAdvancedSearch.Size = New System.Drawing.Size(180, 22)
         Me.ChkAdvancedSearch.TabIndex = 14
-        Me.ChkAdvancedSearch.Text = "Filter in the grid"
+        Me.ChkAdvancedSearch.Text = "Advanced Search"
         '
         'GRD
         '
