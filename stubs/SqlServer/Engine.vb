@@ -783,7 +783,7 @@ Public Class Session
                 v = Special(p.Substring(3))
             Else
                 Dim var As Variable = Nothing
-                If Not f.Vars.TryGetValue(p, var) Then Throw New SqlError(137, "Must declare the scalar variable """ & p & """.", 15)
+                If Not f.Vars.TryGetValue(p, var) Then Throw New SqlError(137, "Must declare the scalar variable """ & If(tr.Spelled.ContainsKey(p), tr.Spelled(p), p) & """.", 15)
                 v = var.Value
             End If
             cmd.Parameters.Add(New SqliteParameter(p, ToSqlite(v)))

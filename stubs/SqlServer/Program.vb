@@ -28,7 +28,12 @@ Public Module Program
             LoadScript(script)
         Next
         Dim listener As New TcpListener(IPAddress.Loopback, port)
-        listener.Start()
+        Try
+            listener.Start()
+        Catch ex As SocketException
+            Console.Error.WriteLine("cannot listen on 127.0.0.1," & port & ": " & ex.Message)
+            Environment.Exit(1)
+        End Try
         Console.WriteLine("listening on 127.0.0.1," & port)
         Do
             Dim client = listener.AcceptTcpClient

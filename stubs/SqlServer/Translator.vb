@@ -11,6 +11,8 @@ Public Class Translator
     Private ReadOnly S As Session
     Private ReadOnly F As Frame
     Public ReadOnly Params As New HashSet(Of String)
+    ''' <summary>Each variable's spelling in the statement, for error messages.</summary>
+    Public ReadOnly Spelled As New Dictionary(Of String, String)
     ''' <summary>Row sources of the queries being translated, innermost last, for column types.</summary>
     Private ReadOnly Scopes As New List(Of List(Of Source))
     Private ReadOnly Ctes As New Dictionary(Of String, List(Of ResultColumn))(StringComparer.OrdinalIgnoreCase)
@@ -512,6 +514,7 @@ Public Class Translator
             Case TypeOf e Is VariableReference
                 Dim n = CType(e, VariableReference).Name.ToLowerInvariant
                 Params.Add(n)
+                If Not Spelled.ContainsKey(n) Then Spelled(n) = CType(e, VariableReference).Name
                 Return n
             Case TypeOf e Is GlobalVariableExpression
                 Dim n = CType(e, GlobalVariableExpression).Name.ToLowerInvariant
