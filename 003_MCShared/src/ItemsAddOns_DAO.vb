@@ -120,7 +120,7 @@ Public Class ItemsAddOns_DAO
         Dim IsInTrans As Boolean = False
         ' In a single-line If, everything after Else, including the part after ":", belongs to the
         ' Else branch. So IsInTrans is set only when a transaction was passed in.
-        If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else : Conn = DBTrans.Connection : IsInTrans = True
+        If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else Conn = DBTrans.Connection : IsInTrans = True
         Dim SqlStr As New StringBuilder()
         If Serial = 0 Then
             ' Serial 0 means insert. The new identity comes back through the @newcode output
@@ -170,14 +170,14 @@ Public Class ItemsAddOns_DAO
         Dim ReturnValue As EnumDeleteItemsAddOn = Nothing
         Dim Conn As SqlConnection = Nothing
         Dim IsInTrans As Boolean = False
-        If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else : Conn = DBTrans.Connection : IsInTrans = True
+        If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else Conn = DBTrans.Connection : IsInTrans = True
         Using CMD As New SqlCommand("DELETE FROM ItemsAddOns WHERE Serial=@Serial", Conn)
             CMD.CommandType = CommandType.Text
             With CMD.Parameters
                 .AddWithValue("@Serial", Serial)
             End With
             Try
-                If IsInTrans Then CMD.Transaction = DBTrans Else : Conn.Open()
+                If IsInTrans Then CMD.Transaction = DBTrans Else Conn.Open()
                 CMD.ExecuteNonQuery()
                 If Not IsInTrans Then Conn.Close()
                 ReturnValue = EnumDeleteItemsAddOn.Success
@@ -185,7 +185,7 @@ Public Class ItemsAddOns_DAO
                 LogError(ex, " ::ItemsAddOns.DeleteItem")
                 ' Inside a transaction a new exception is thrown so the enclosing work aborts. The
                 ' original error is kept only in the log.
-                If IsInTrans Then Throw New Exception Else : ReturnValue = EnumDeleteItemsAddOn.Error_
+                If IsInTrans Then Throw New Exception Else ReturnValue = EnumDeleteItemsAddOn.Error_
             Finally
                 If Not IsInTrans Then Conn.Dispose()
             End Try
@@ -196,7 +196,7 @@ Public Class ItemsAddOns_DAO
         Dim ReturnValue As Boolean = False
         Dim Conn As SqlConnection = Nothing
         Dim IsInTrans As Boolean = False
-        If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else : Conn = DBTrans.Connection : IsInTrans = True
+        If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else Conn = DBTrans.Connection : IsInTrans = True
         Try
             ' Both Conn.Open and BeginTransaction run only when no transaction was passed in.
             ' Because DBTrans is ByRef, a caller variable passed as Nothing ends up holding the
@@ -214,7 +214,7 @@ Public Class ItemsAddOns_DAO
             ReturnValue = False
             ' Rollback is done only for a transaction this method opened. A caller's transaction
             ' gets an exception instead.
-            If IsInTrans Then Throw New Exception Else : If Not (IsNothing(DBTrans)) Then DBTrans.Rollback()
+            If IsInTrans Then Throw New Exception Else If Not (IsNothing(DBTrans)) Then DBTrans.Rollback()
         End Try
         Return ReturnValue
     End Function
@@ -328,7 +328,7 @@ Public Class ItemsAddOns_DAO
         End With
         Dim _DataSet As New DataSet("D")
         Dim Conn As SqlConnection = Nothing
-        If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else : Conn = DBTrans.Connection
+        If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else Conn = DBTrans.Connection
         Using CMD As New SqlCommand(SqlStr.ToString, Conn)
             SqlStr = Nothing
             If Params.Count > 0 Then
@@ -381,7 +381,7 @@ Public Class ItemsAddOns_DAO
         SqlUpdate.Append(" where ").Append(GetColumnName(PrimaryColumn)).Append("=@").Append(GetColumnName(PrimaryColumn))
         Dim Conn As SqlConnection = Nothing
         Dim IsinTrans As Boolean = False
-        If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else : Conn = DBTrans.Connection : IsinTrans = True
+        If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else Conn = DBTrans.Connection : IsinTrans = True
         Using CMD As New SqlCommand("", Conn)
             Try
                 If Not IsinTrans Then Conn.Open() : DBTrans = Conn.BeginTransaction()
@@ -391,13 +391,13 @@ Public Class ItemsAddOns_DAO
                         Case DataRowState.Added, DataRowState.Modified
                             ' Insert or update is chosen per row; the parameters are rebuilt for
                             ' every row.
-                            If row.RowState = DataRowState.Added Then CMD.CommandText = SQLInsert.ToString Else : CMD.CommandText = SqlUpdate.ToString
+                            If row.RowState = DataRowState.Added Then CMD.CommandText = SQLInsert.ToString Else CMD.CommandText = SqlUpdate.ToString
                             With CMD.Parameters
                                 .Clear()
                                 For Each Col As EnumColumns In Columns
                                     .AddWithValue("@" & GetColumnName(Col), row(GetColumnName(Col)))
                                 Next
-                                If row.RowState = DataRowState.Added Then .Add("@newcode", SqlDbType.Int).Direction = ParameterDirection.Output Else : .AddWithValue("@" & GetColumnName(PrimaryColumn), row(GetColumnName(PrimaryColumn)))
+                                If row.RowState = DataRowState.Added Then .Add("@newcode", SqlDbType.Int).Direction = ParameterDirection.Output Else .AddWithValue("@" & GetColumnName(PrimaryColumn), row(GetColumnName(PrimaryColumn)))
                             End With
 
                             CMD.ExecuteNonQuery()
@@ -416,7 +416,7 @@ Public Class ItemsAddOns_DAO
                 Return True
             Catch ex As Exception
                 LogError(ex, " ::ItemsAddOns.UpdateDataTable")
-                If IsinTrans Then Throw New Exception Else : If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                If IsinTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
                 Return False
             End Try
         End Using
@@ -474,19 +474,19 @@ Public Class ItemsAddOns_DAO
                 SqlStr.Append("[").Append(ColName).Append("]=@").Append(ColName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
                 Dim Conn As SqlConnection = Nothing
                 Dim InTrans As Boolean = False
-                If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else : Conn = DBTrans.Connection : InTrans = True
+                If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else Conn = DBTrans.Connection : InTrans = True
                 Using CMD As New SqlCommand(SqlStr.ToString, Conn)
 
                     SqlStr = Nothing
                     CMD.Parameters.AddWithValue("@" & ColName, value)
                     Try
-                        If InTrans Then CMD.Transaction = DBTrans Else : Conn.Open()
+                        If InTrans Then CMD.Transaction = DBTrans Else Conn.Open()
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then Conn.Close()
                     Catch ex As Exception
                         ' Outside a transaction a failed update is only logged. The cached value
                         ' below is still changed.
-                        If InTrans Then Throw New Exception Else : LogError(ex, " ::ItemsAddOns.Itemcode")
+                        If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Itemcode")
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
                     End Try
@@ -513,17 +513,17 @@ Public Class ItemsAddOns_DAO
                 SqlStr.Append("[").Append(ColName).Append("]=@").Append(ColName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
                 Dim Conn As SqlConnection = Nothing
                 Dim InTrans As Boolean = False
-                If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else : Conn = DBTrans.Connection : InTrans = True
+                If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else Conn = DBTrans.Connection : InTrans = True
                 Using CMD As New SqlCommand(SqlStr.ToString, Conn)
 
                     SqlStr = Nothing
                     CMD.Parameters.AddWithValue("@" & ColName, value)
                     Try
-                        If InTrans Then CMD.Transaction = DBTrans Else : Conn.Open()
+                        If InTrans Then CMD.Transaction = DBTrans Else Conn.Open()
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then Conn.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception Else : LogError(ex, " ::ItemsAddOns.Status")
+                        If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Status")
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
                     End Try
@@ -548,17 +548,17 @@ Public Class ItemsAddOns_DAO
                 SqlStr.Append("[").Append(ColName).Append("]=@").Append(ColName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
                 Dim Conn As SqlConnection = Nothing
                 Dim InTrans As Boolean = False
-                If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else : Conn = DBTrans.Connection : InTrans = True
+                If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else Conn = DBTrans.Connection : InTrans = True
                 Using CMD As New SqlCommand(SqlStr.ToString, Conn)
 
                     SqlStr = Nothing
                     CMD.Parameters.AddWithValue("@" & ColName, value)
                     Try
-                        If InTrans Then CMD.Transaction = DBTrans Else : Conn.Open()
+                        If InTrans Then CMD.Transaction = DBTrans Else Conn.Open()
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then Conn.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception Else : LogError(ex, " ::ItemsAddOns.Name")
+                        If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Name")
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
                     End Try

@@ -144,7 +144,7 @@ Public Class Suppmoves_DAO
         ' In this single-line If, both statements after Else belong to the Else branch.
         ' UseOpenTrans is therefore True only when a transaction was passed in, and the method
         ' then neither opens, closes nor disposes that connection.
-        If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection : UseOpenTrans = True
+        If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection : UseOpenTrans = True
         Dim sqlTxt As New Text.StringBuilder
 
 
@@ -231,7 +231,7 @@ Public Class Suppmoves_DAO
         Dim Dbcon As SqlConnection = Nothing
         Dim UseOpenTrans As Boolean = False
 
-        If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection : UseOpenTrans = True
+        If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection : UseOpenTrans = True
         Using Dbcmd As New SqlCommand("DELETE FROM Suppmoves WHERE Serial=@Serial", Dbcon)
             Dbcmd.CommandType = CommandType.Text
             With Dbcmd.Parameters()
@@ -278,7 +278,7 @@ Public Class Suppmoves_DAO
         Dim Dbcon As SqlConnection = Nothing
         Dim UseOpenTrans As Boolean = False
 
-        If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection : UseOpenTrans = True
+        If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection : UseOpenTrans = True
         Try
             If Not UseOpenTrans Then
                 Dbcon.Open()
@@ -440,7 +440,7 @@ Public Class Suppmoves_DAO
 
         ' The connection is not opened here. Fill opens a closed connection and closes it again,
         ' and it leaves a transaction's connection open.
-        If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection
+        If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection
         Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
             sqltxt = Nothing
             If PList.Count > 0 Then
@@ -510,7 +510,7 @@ Public Class Suppmoves_DAO
         Dim Dbcon As SqlConnection = Nothing
         Dim UseOpenTrans As Boolean = False
 
-        If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection : UseOpenTrans = True
+        If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection : UseOpenTrans = True
         ' One command is reused for all rows. Its text and parameters are replaced for each row.
         Using DbCmd As New SqlCommand("", Dbcon)
             Try
@@ -739,7 +739,7 @@ Public Class Suppmoves_DAO
                 ' Serial is an Integer, so writing it into the text gives a plain number.
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -803,7 +803,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -860,7 +860,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -917,7 +917,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -974,7 +974,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1031,7 +1031,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1088,7 +1088,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1145,7 +1145,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1202,7 +1202,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1259,7 +1259,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1316,7 +1316,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1373,7 +1373,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1430,7 +1430,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1487,7 +1487,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1544,7 +1544,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1602,7 +1602,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1659,7 +1659,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1716,7 +1716,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1773,7 +1773,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1830,7 +1830,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1887,7 +1887,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -1944,7 +1944,7 @@ Public Class Suppmoves_DAO
 
                 sqltxt.Append("[").Append(StrColumnName).Append("]=@").Append(StrColumnName).Append(" where ").Append(GetColumnName(EnumColumns.Serial)).Append("=").Append(Serial)
 
-                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else : Dbcon = DBTrans.Connection: UseOpenTrans = True
+                If IsNothing(DBTrans) Then Dbcon = New SqlConnection(ConStr) Else Dbcon = DBTrans.Connection: UseOpenTrans = True
                 Using Dbcmd As New SqlCommand(sqltxt.ToString, Dbcon)
                     sqltxt = Nothing
                     With Dbcmd.Parameters()
@@ -2254,7 +2254,7 @@ Public Class Suppmoves_DAO
                 ' A token containing a double quote toggles between quoted and unquoted mode. The
                 ' opening and closing tokens themselves are still appended unchanged.
                 If ss(i).Contains("""") Then
-                    If Quta Then Quta = False Else : Quta = True
+                    If Quta Then Quta = False Else Quta = True
                 End If
 
                 sb.Append(ss(i))
