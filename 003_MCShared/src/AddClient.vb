@@ -153,7 +153,7 @@ Partial Public Class AddClient
                 ' link.
                 If ChkAddToRoute.Checked AndAlso txtroute.GetCodex <> 0 AndAlso Startx <> 0 Then
                     Using DAO As New RouteClients_DAO(DB.ExposeDbCnString(1234), DB.GetDBName)
-                        If DAO.SaveData(0, Startx, Scode, "تم إضافة العميل لخط السير عند إنشاؤه", txtroute.GetCodex, Tr).Result_ <> ZallevexDAO.Result.Success Then Throw New Exception("Internal Dao Error @RouteClients_DAO.SaveData while Tring to Link CLient to Route")
+                        If DAO.SaveData(0, Startx, Scode, "تم إضافة العميل لخط السير عند إنشاؤه", txtroute.GetCodex, Tr).Result_ <> SoftexDAO.Result.Success Then Throw New Exception("Internal Dao Error @RouteClients_DAO.SaveData while Tring to Link CLient to Route")
                     End Using
                 End If
                 ' Commit must come after the route link and before the cache update below, so

@@ -383,7 +383,7 @@ Public Class FrmClientsItemsReservations
     Private Sub BtnAddItem_Click(sender As System.Object, e As System.EventArgs) Handles BtnAddItem.Click
         Using ItemDV As DataView = New DataView(GetItems(False))
             ' Only items with status 1 and of the Item type are offered for locking.
-            ItemDV.RowFilter = "status=1 and itemtype=" & ItemsTypes_DAO.EnumItemType.Item
+            ItemDV.RowFilter = "status=1 and itemtype=" & SystemEnums.ItemType.StandardItem
 
             Dim Item_LI As List(Of SoftexEngine.SoftexCTLS2.ListItem)
             Try
@@ -646,15 +646,15 @@ Public Class FrmClientsItemsReservations
             With Critr
                 ' Three conditions are joined with And: move date between the two pickers,
                 ' document side equal to this client, and document type in the list below.
-                .Add(New ItemMoves_View_DAO.Criteria(ItemMoves_View_DAO.EnumColumns.Movedate, EnumDataType.RangeValues, New RangeInfo(True, getdatex(txtorderHistory_FromDate.Value), getdatex(txtorderHistory_ToDate.Value)), EnumOperation.Between, EnumCondition_And_Or.And_, EnumConditionPosition.NoBrackets, EnumCondition_And_Or.And_))
-                .Add(New ItemMoves_View_DAO.Criteria(ItemMoves_View_DAO.EnumColumns.DocumentSideCode, EnumDataType.Int, ClientID, EnumOperation.Equal, EnumCondition_And_Or.And_, EnumConditionPosition.NoBrackets, EnumCondition_And_Or.And_))
+                .Add(New ItemMoves_View_DAO.Criteria(ItemMoves_View_DAO.EnumColumns.Movedate, SoftexDAO.EnumDataType.RangeValues, New SoftexDAO.RangeInfo(True, getdatex(txtorderHistory_FromDate.Value), getdatex(txtorderHistory_ToDate.Value)), SoftexDAO.EnumOperation.Between, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
+                .Add(New ItemMoves_View_DAO.Criteria(ItemMoves_View_DAO.EnumColumns.DocumentSideCode, SoftexDAO.EnumDataType.Int, ClientID, SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
                 Dim Doctypes As New List(Of Integer)
                 With Doctypes
                     ' Only sales invoices and POS documents count as the client's orders.
-                    .Add(ItemMoves_View_DAO.EnumDocType.SalesInvoices)
-                    .Add(ItemMoves_View_DAO.EnumDocType.POS)
+                    .Add(SystemEnums.EnumDocTypes.Sales_Invoice)
+                    .Add(SystemEnums.EnumDocTypes.Inner_Sales)
                 End With
-                .Add(New ItemMoves_View_DAO.Criteria(ItemMoves_View_DAO.EnumColumns.Doctype, EnumDataType.ListOfInteger, Doctypes, EnumOperation.EqualList, EnumCondition_And_Or.And_, EnumConditionPosition.NoBrackets, EnumCondition_And_Or.And_))
+                .Add(New ItemMoves_View_DAO.Criteria(ItemMoves_View_DAO.EnumColumns.Doctype, SoftexDAO.EnumDataType.ListOfInteger, Doctypes, SoftexDAO.EnumOperation.EqualList, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
             End With
 
             Try

@@ -190,7 +190,7 @@ Public Class FrmPickDoc
     Private Sub FrmDocs_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         ' Users at branch 0 get an all-stores entry with key 0. Other users see only the store
         ' list and must pick a store, as ValidateME requires.
-        If StartupRoutines.UserBranchCode = 0 Then txtstore.LoadData(Getstores(False).DefaultView, MC_Shared.MC_SharedTranslation.MC_Translation.AllData_CommonValues.AllStores(), 0) Else txtstore.LoadData(Getstores(False).DefaultView)
+        If StartupRoutines.UserBranchCode = 0 Then txtstore.LoadData(Getstores(False).DefaultView, MC_SharedTranslation.MC_Translation.AllData_CommonValues.AllStores(), 0) Else txtstore.LoadData(Getstores(False).DefaultView)
         txtdoctype.Select()
     End Sub
 #End Region
@@ -315,22 +315,22 @@ Public Class FrmPickDoc
 
                 With CriteriaList
                     ' The voucher type filter is always applied, so one list never mixes types.
-                    .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Doctype, EnumDataType.Int, txtdoctype.GetCodex, SoftexDAO.EnumOperation.Equal, EnumCondition_And_Or.And_, EnumConditionPosition.NoBrackets, EnumCondition_And_Or.And_))
-                    If txtsidename.GetCodex <> 0 Then .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Sidecode, EnumDataType.Int, txtsidename.GetCodex, SoftexDAO.EnumOperation.Equal, EnumCondition_And_Or.And_, EnumConditionPosition.NoBrackets, EnumCondition_And_Or.And_))
+                    .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Doctype, SoftexDAO.EnumDataType.Int, txtdoctype.GetCodex, SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
+                    If txtsidename.GetCodex <> 0 Then .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Sidecode, SoftexDAO.EnumDataType.Int, txtsidename.GetCodex, SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
                     ' If a party is also chosen in the combo, both conditions are ANDed. A
                     ' different code then returns no rows.
-                    If SpecificSideCode <> 0 Then .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Sidecode, EnumDataType.Int, SpecificSideCode, SoftexDAO.EnumOperation.Equal, EnumCondition_And_Or.And_, EnumConditionPosition.NoBrackets, EnumCondition_And_Or.And_))
+                    If SpecificSideCode <> 0 Then .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Sidecode, SoftexDAO.EnumDataType.Int, SpecificSideCode, SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
 
                     ' A store code of 0 means all stores, so no condition is added.
-                    If txtstore.GetCodex <> 0 Then .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Store, EnumDataType.Int, txtstore.GetCodex, SoftexDAO.EnumOperation.Equal, EnumCondition_And_Or.And_, EnumConditionPosition.NoBrackets, EnumCondition_And_Or.And_))
+                    If txtstore.GetCodex <> 0 Then .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Store, SoftexDAO.EnumDataType.Int, txtstore.GetCodex, SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
 
                     If IsNothing(_DateFilter) = False Then
                         ' A filter object with Enabled = False adds no condition, the same as
                         ' passing Nothing.
-                        If _DateFilter.Enabled = True Then .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Movedate, SoftexDAO.EnumDataType.RangeValues, New SoftexDAO.RangeInfo(True, _DateFilter.FromValue, _DateFilter.ToValue), SoftexDAO.EnumOperation.Between, EnumCondition_And_Or.And_, EnumConditionPosition.NoBrackets, EnumCondition_And_Or.And_))
+                        If _DateFilter.Enabled = True Then .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Movedate, SoftexDAO.EnumDataType.RangeValues, New SoftexDAO.RangeInfo(True, _DateFilter.FromValue, _DateFilter.ToValue), SoftexDAO.EnumOperation.Between, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
                     End If
                     If IsNothing(_CodeFilter) = False Then
-                        If _CodeFilter.Enabled = True Then .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Code, SoftexDAO.EnumDataType.RangeValues, New SoftexDAO.RangeInfo(True, _CodeFilter.FromValue, _CodeFilter.ToValue), SoftexDAO.EnumOperation.Between, EnumCondition_And_Or.And_, EnumConditionPosition.NoBrackets, EnumCondition_And_Or.And_))
+                        If _CodeFilter.Enabled = True Then .Add(New DocumentsView_DAO.Criteria(DocumentsView_DAO.EnumColumns.Code, SoftexDAO.EnumDataType.RangeValues, New SoftexDAO.RangeInfo(True, _CodeFilter.FromValue, _CodeFilter.ToValue), SoftexDAO.EnumOperation.Between, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
                     End If
 
 
@@ -393,7 +393,7 @@ Public Class FrmPickDoc
                 Dim LinkCol As New DataGridViewLinkColumn
                 With LinkCol
                     .Name = "btnselect"
-                    .Text = MC_Shared.MC_SharedTranslation.MC_Translation.ButtonFaces.SelectVoucher()
+                    .Text = MC_SharedTranslation.MC_Translation.ButtonFaces.SelectVoucher()
                     .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
                     .DisplayIndex = CC.index
 
@@ -406,7 +406,7 @@ Public Class FrmPickDoc
                 .Add(LinkCol)
 
 
-                .Add("code", MC_Shared.MC_SharedTranslation.MC_Translation.Fields_Common_use.VoucherNo())
+                .Add("code", MC_SharedTranslation.MC_Translation.Fields_Common_use.VoucherNo())
                 With .Item("code")
                     .DisplayIndex = CC.index
                     .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -415,7 +415,7 @@ Public Class FrmPickDoc
                     .DataPropertyName = .Name
                 End With
 
-                .Add("docdate", MC_Shared.MC_SharedTranslation.MC_Translation.Fields_Common_use.DateField())
+                .Add("docdate", MC_SharedTranslation.MC_Translation.Fields_Common_use.DateField())
                 With .Item("docdate")
                     .DisplayIndex = CC.index
                     .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -428,14 +428,14 @@ Public Class FrmPickDoc
                     .DisplayIndex = CC.index
                     .DataPropertyName = .Name
                 End With
-                .Add("movetext", MC_Shared.MC_SharedTranslation.MC_Translation.Fields_Common_use.Movetext())
+                .Add("movetext", MC_SharedTranslation.MC_Translation.Fields_Common_use.Movetext())
                 With .Item("movetext")
                     .DisplayIndex = CC.index
                     .DataPropertyName = .Name
                 End With
 
                 If ShowDocumentValue = True Then
-                    .Add("net", MC_Shared.MC_SharedTranslation.MC_Translation.Fields_Common_use.NetValue())
+                    .Add("net", MC_SharedTranslation.MC_Translation.Fields_Common_use.NetValue())
                     With .Item("net")
                         .DisplayIndex = CC.index
                         .DataPropertyName = .Name
@@ -449,7 +449,7 @@ Public Class FrmPickDoc
                 End If
 
                 If ShowUnPaid = True Then
-                    .Add("UnpaidAmount", MC_Shared.MC_SharedTranslation.MC_Translation.Fields_Common_use.UnPaid())
+                    .Add("UnpaidAmount", MC_SharedTranslation.MC_Translation.Fields_Common_use.UnPaid())
                     With .Item("UnpaidAmount")
                         .DisplayIndex = CC.index
                         .DataPropertyName = .Name
@@ -459,7 +459,7 @@ Public Class FrmPickDoc
                     End With
                 End If
 
-                .Add("remarks", MC_Shared.MC_SharedTranslation.MC_Translation.Fields_Common_use.Remarks())
+                .Add("remarks", MC_SharedTranslation.MC_Translation.Fields_Common_use.Remarks())
                 With .Item("remarks")
                     .DisplayIndex = CC.index
                     .DataPropertyName = .Name
@@ -525,9 +525,9 @@ Public Class FrmPickDoc
                         ' These codes load active clients and the next codes load active
                         ' suppliers. Any other type loads no list, so the party filter stays at 0.
                         Case 4, 5, 8, 41
-                            txtsidename.LoadData(GetClients(False).DefaultView, "status=" & 1, MC_Shared.MC_SharedTranslation.MC_Translation.AllData_CommonValues.AllData, 0)
+                            txtsidename.LoadData(GetClients(False).DefaultView, "status=" & 1, MC_SharedTranslation.MC_Translation.AllData_CommonValues.AllData, 0)
                         Case 2, 3, 7, 40
-                            txtsidename.LoadData(GetSuppliers(False).DefaultView, "status=" & 1, MC_Shared.MC_SharedTranslation.MC_Translation.AllData_CommonValues.AllData, 0)
+                            txtsidename.LoadData(GetSuppliers(False).DefaultView, "status=" & 1, MC_SharedTranslation.MC_Translation.AllData_CommonValues.AllData, 0)
                     End Select
                     ' Key 0 is the all-data entry added by LoadData, so entering the combo starts
                     ' with no party filter.

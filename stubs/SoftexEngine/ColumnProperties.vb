@@ -6,11 +6,11 @@ Imports Telerik.WinControls
 Namespace SoftexEngine
 
     ''' <summary>
-    ''' TagProperty is a column's tag text, read with GetValue and set with SetValue; a column
+    ''' TagProperty is a column's tag text ("" while untagged), read with GetValue and set with SetValue; a column
     ''' tagged with " sum " is totalled when the grid is exported to a report.
     ''' </summary>
     Partial Public Class ColumnProperties
-        Public Shared ReadOnly TagProperty As RadProperty = RadProperty.Register("Tag", GetType(String), GetType(ColumnProperties))
+        Public Shared ReadOnly TagProperty As RadProperty = RadProperty.Register("Tag", GetType(String), GetType(ColumnProperties), New RadPropertyMetadata(""))
     End Class
 
 End Namespace

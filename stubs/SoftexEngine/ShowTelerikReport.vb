@@ -250,7 +250,7 @@ Namespace SoftexEngine
         Private Sub cmbSort_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
             Try
                 If Source Is Nothing OrElse cmbSort.SelectedItem Is Nothing Then Exit Sub
-                Source.Sort = "[" & CStr(CType(cmbSort.SelectedItem, SoftexCTLS2.ListItem).Value) & "]"
+                Source.Sort = "[" & CStr(CType(cmbSort.SelectedItem, SoftexCTLS2.ListItem).MyValue) & "]"
                 Render()
             Catch ex As Exception
                 LogError(ex.ToString & " :: @FrmTelerikReportViewer.cmbSort_SelectedIndexChanged")

@@ -48,7 +48,7 @@ Namespace SoftexEngine.SoftexCTLS2
         Public Function LockOnKey(ByVal Key As Object) As Boolean
             For i As Integer = 0 To Me.Items.Count - 1
                 Dim Item As ListItem = TryCast(Me.Items(i), ListItem)
-                If Item IsNot Nothing AndAlso Item.Value IsNot Nothing AndAlso Item.Value.ToString = Key.ToString Then
+                If Item IsNot Nothing AndAlso Item.MyValue IsNot Nothing AndAlso CStr(Item.MyValue) = CStr(Key) Then
                     Me.SelectedIndex = i
                     Return True
                 End If
@@ -59,8 +59,8 @@ Namespace SoftexEngine.SoftexCTLS2
         ''' <summary>The selected item's key as a number; 0 when nothing is selected.</summary>
         Public Function GetCodex() As Integer
             Dim Item As ListItem = TryCast(Me.SelectedItem, ListItem)
-            If Item Is Nothing OrElse Item.Value Is Nothing OrElse IsDBNull(Item.Value) Then Return 0
-            Return CInt(Item.Value)
+            If Item Is Nothing OrElse Item.MyValue Is Nothing OrElse IsDBNull(Item.MyValue) Then Return 0
+            Return CInt(Item.MyValue)
         End Function
 
     End Class

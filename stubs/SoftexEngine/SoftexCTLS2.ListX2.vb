@@ -23,8 +23,8 @@ Namespace SoftexEngine.SoftexCTLS2
         ''' <summary>The selected item's key as a number; 0 when nothing is selected.</summary>
         Public Function GetCodex() As Integer
             Dim Item As ListItem = TryCast(Me.SelectedItem, ListItem)
-            If Item Is Nothing OrElse Item.Value Is Nothing OrElse IsDBNull(Item.Value) Then Return 0
-            Return CInt(Item.Value)
+            If Item Is Nothing OrElse Item.MyValue Is Nothing OrElse IsDBNull(Item.MyValue) Then Return 0
+            Return CInt(Item.MyValue)
         End Function
 
         Protected Overrides Sub OnKeyUp(ByVal e As KeyEventArgs)
