@@ -67,12 +67,24 @@ Friend Module CoreSession
         OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
     End Sub
 
-    ''' <summary>A database on this machine where no server listens (a port just freed).</summary>
+    Private Refuser As Net.Sockets.TcpListener
+
+    ''' <summary>
+    ''' A database on this machine whose server hangs up at once (a listener that closes every
+    ''' connection it takes), as a server that can't be reached, without waiting out a connect timeout.
+    ''' </summary>
     Friend Function UnreachableDB() As SoftexSQLDB
-        Dim L As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        L.Start()
-        Dim Port As Integer = CType(L.LocalEndpoint, Net.IPEndPoint).Port
-        L.Stop()
+        If Refuser Is Nothing Then
+            Refuser = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            Refuser.Start()
+            Dim T As New Threading.Thread(Sub()
+                                              Do
+                                                  Refuser.AcceptTcpClient().Close()
+                                              Loop
+                                          End Sub) With {.IsBackground = True}
+            T.Start()
+        End If
+        Dim Port As Integer = CType(Refuser.LocalEndpoint, Net.IPEndPoint).Port
         Return New SoftexSQLDB() With {.ServerName = "127.0.0.1," & Port, .DatabaseName = "MC", .Login = "sa", .Password = "x"}
     End Function
 
