@@ -2,8 +2,8 @@
 ' A cached table is a file <name>.dat beside the program; keysfile.xml holds, per cache, the key
 ' the copy was taken under. The server keeps each table's current key in its SyncKeys table
 ' (a stored procedure UpdateKey_<table> changes it when the table's data changes), so a copy is
-' reloaded when the server's key moved on, and read from disk otherwise or when the server can't
-' be reached. Only the members that the project's files call, written from those callers.
+' reloaded when the server's key moved on (or when the table has no key), and read from disk
+' otherwise or when the server can't be reached. Only the members that the project's files call, written from those callers.
 Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Security.Cryptography
@@ -162,7 +162,8 @@ Namespace SoftexEngine
                 LogError(ex.ToString & " :: @SoftexSyncClass.GetDataTable(" & CacheName & ")")
                 Return ReadTable(CacheName, Encrypt)
             End Try
-            If Not ForceReload AndAlso File.Exists(DataFile(CacheName)) AndAlso ReadKey(CacheName) = ServerKey AndAlso ReadSelect(CacheName) = SelectSql Then
+            ' A table the server keeps no key for can't tell when it changed, so it is always read.
+            If Not ForceReload AndAlso ServerKey.Length > 0 AndAlso File.Exists(DataFile(CacheName)) AndAlso ReadKey(CacheName) = ServerKey AndAlso ReadSelect(CacheName) = SelectSql Then
                 Dim Copy As DataTable = ReadTable(CacheName, Encrypt)
                 If Copy.TableName <> "error" Then
                     WriteLog(CacheName & ": from disk")

@@ -145,6 +145,33 @@ Public Class CoreJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub BlankDocBase_LoadsAppliesSecurityAndRunsTheToolbarKeys()
+        StartSession()
+        Using F As New TestList
+            F.Show()
+            Application.DoEvents()
+            Assert.Equal({"ApplySecurity", "StyleME", "Loaddata", "LoadItem"}, F.Calls.ToArray)
+            F.PressKey(Keys.F4)
+            Assert.Equal("Deleteitem", F.Calls.Last)
+            F.AdjustMenuButtons_Interface(ShowDelete_:=False)
+            F.PressKey(Keys.F4)
+            Assert.Equal(1, F.Calls.Where(Function(C) C = "Deleteitem").Count())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LocalData_KeepsTheTemplatesOfAnEntityUntilReloaded()
+        StartSession()
+        Dim Kind As Integer = CoreKey()
+        Dim Local As New Class_MCLocalData(CoreConStr(), "MC")
+        CoreSql("insert into CustomFieldsTemplates (entitytype, name, datatype, status, category) values (@e, 'Colour', 0, 1, 1)", "@e", Kind)
+        Assert.Single(Local(Kind, 1, True).Rows)
+        CoreSql("insert into CustomFieldsTemplates (entitytype, name, datatype, status, category) values (@e, 'Size', 0, 1, 1)", "@e", Kind)
+        Assert.Single(Local(Kind, 1).Rows)
+        Assert.Equal(2, Local(Kind, 1, True).Rows.Count)
+    End Sub
+
     Private Shared Function Names(ByVal Tbl As DataTable) As List(Of String)
         Return Tbl.Rows.Cast(Of DataRow).Select(Function(R) CStr(R("name"))).ToList
     End Function
@@ -161,6 +188,30 @@ Public Class CoreJobTests
         End Sub
         Public Sub PressExit()
             BtnCancel_ControlAccess.PerformClick()
+        End Sub
+    End Class
+
+    ''' <summary>A list screen of the host program built on BlankDocBase; it records what the base calls.</summary>
+    Private Class TestList
+        Inherits BlankDocBase
+        Public ReadOnly Calls As New List(Of String)
+        Public Overrides Sub ApplySecurity()
+            Calls.Add("ApplySecurity")
+        End Sub
+        Protected Overrides Sub StyleME()
+            Calls.Add("StyleME")
+        End Sub
+        Protected Overrides Sub Loaddata()
+            Calls.Add("Loaddata")
+        End Sub
+        Protected Overrides Sub LoadItem()
+            Calls.Add("LoadItem")
+        End Sub
+        Protected Overrides Sub Deleteitem()
+            Calls.Add("Deleteitem")
+        End Sub
+        Public Sub PressKey(ByVal K As Keys)
+            OnKeyUp(New KeyEventArgs(K))
         End Sub
     End Class
 
