@@ -963,8 +963,7 @@ Partial Public Class CustomFields_DAO
 #Region "Enumerators"
     ''' <summary>
     ''' Stored as integers in the Datatype columns (Text_Type = 0 … Date_Type = 4), so the order
-    ''' must not change. The save and load code compares these integers against
-    ''' CustomFieldsTemplates_DAO.EnumFieldDataType, so the two enums must keep the same values.
+    ''' must not change.
     ''' </summary>
     Public Enum EnumFieldDataType
         Text_Type
@@ -1091,7 +1090,7 @@ Partial Public Class CustomFields_DAO
                         With GetCustomFieldTemplate_BySerial(_CustomFieldID, CustomFieldsTemplatesCache_)
 
                             Select Case .Datatype
-                                Case CustomFieldsTemplates_DAO.EnumFieldDataType.Boolean_Type
+                                Case CustomFields_DAO.EnumFieldDataType.Boolean_Type
                                     ' Booleans are stored as "1" or "0"; LoadCustomFields treats
                                     ' Val = 1 as True.
                                     If tmpRadProp.Value = True Then
@@ -1100,7 +1099,7 @@ Partial Public Class CustomFields_DAO
                                         tmpRadPropValue = "0"
                                     End If
 
-                                Case CustomFieldsTemplates_DAO.EnumFieldDataType.Date_Type
+                                Case CustomFields_DAO.EnumFieldDataType.Date_Type
                                     ' LoadCustomFields reads dates back with getdate(CInt(...)),
                                     ' so this conversion and that one must stay paired.
                                     tmpRadPropValue = getdatex(CDate(tmpRadProp.Value))
@@ -1174,18 +1173,18 @@ Partial Public Class CustomFields_DAO
                 ' read back.
                 tmpradpropitem = New Telerik.WinControls.UI.PropertyStoreItem(CustomFields_DAO.TranslateCustomFieldDataType(tmprow("datatype")), "id" & tmprow("customfield"))
 
-                Select Case CType(tmprow("datatype"), CustomFieldsTemplates_DAO.EnumFieldDataType)
-                    Case CustomFieldsTemplates_DAO.EnumFieldDataType.Boolean_Type
+                Select Case CType(tmprow("datatype"), CustomFields_DAO.EnumFieldDataType)
+                    Case CustomFields_DAO.EnumFieldDataType.Boolean_Type
                         If Val(tmprow("fieldvalue")) = 1 Then
                             tmpradpropitem.Value = True
                         Else
                             tmpradpropitem.Value = False
                         End If
-                    Case CustomFieldsTemplates_DAO.EnumFieldDataType.Date_Type
+                    Case CustomFields_DAO.EnumFieldDataType.Date_Type
                         ' Stored date text is converted back with getdate and shown as a short
                         ' date string.
                         tmpradpropitem.Value = getdate(CInt(tmprow("fieldvalue"))).ToShortDateString
-                    Case CustomFieldsTemplates_DAO.EnumFieldDataType.Decimal_Type, CustomFieldsTemplates_DAO.EnumFieldDataType.Integer_Type, CustomFieldsTemplates_DAO.EnumFieldDataType.Text_Type
+                    Case CustomFields_DAO.EnumFieldDataType.Decimal_Type, CustomFields_DAO.EnumFieldDataType.Integer_Type, CustomFields_DAO.EnumFieldDataType.Text_Type
                         tmpradpropitem.Value = tmprow("fieldvalue")
                 End Select
                 tmpradpropitem.Description = GetCustomFieldTemplate_BySerial(tmprow("customfield"), _CustomFieldsTemplatesCache).Description
