@@ -9,6 +9,19 @@ Imports Xunit
 Public Class DaoTableTests
 
     <Fact>
+    Public Sub Bankmoves_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New Bankmoves_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, K, "Movetext" & T, K, 2.5D, 2.5D, K, K, K, K, K, K, "Sidename" & T, "Movename" & T, K, K, K, 2.5D, K))
+            Assert.Equal("Movetext" & T, D.LoadItem(S).Movetext)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, K, "Movetext2" & T, K, 2.5D, 2.5D, K, K, K, K, K, K, "Sidename" & T, "Movename" & T, K, K, K, 2.5D, K))
+            Assert.Equal("Movetext2" & T, D.LoadItem(S).Movetext)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Banks_DAO_adds_loads_lists_pages_updates_deletes()
         Dim K As Integer = NewKey(), T As String = K.ToString
         Using D As New Banks_DAO(ConStr, DBName)
@@ -87,6 +100,19 @@ Public Class DaoTableTests
     End Sub
 
     <Fact>
+    Public Sub ClientsSubscriptions_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New ClientsSubscriptions_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, K, K, K, "Movetext" & T, 2.5D, K, 2.5D, K, "Remarks" & T, K, K))
+            Assert.Equal("Movetext" & T, D.LoadItem(S).Movetext)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, K, K, K, "Movetext2" & T, 2.5D, K, 2.5D, K, "Remarks" & T, K, K))
+            Assert.Equal("Movetext2" & T, D.LoadItem(S).Movetext)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Cmoves_DAO_adds_loads_lists_pages_updates_deletes()
         Dim K As Integer = NewKey(), T As String = K.ToString
         Using D As New Cmoves_DAO(ConStr, DBName)
@@ -108,6 +134,19 @@ Public Class DaoTableTests
             ListsAndPages(D, S)
             Saved(D.SaveData(S, "Name2" & T, "Treecode" & T, K, K))
             Assert.Equal("Name2" & T, D.LoadItem(S).Name)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CustomFields_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New CustomFields_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, K, K, "Fieldname" & T, "Fieldvalue" & T, K, K, K))
+            Assert.Equal("Fieldname" & T, D.LoadItem(S).Fieldname)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, K, K, "Fieldname2" & T, "Fieldvalue" & T, K, K, K))
+            Assert.Equal("Fieldname2" & T, D.LoadItem(S).Fieldname)
             Deletes(D, S)
         End Using
     End Sub
@@ -243,6 +282,19 @@ Public Class DaoTableTests
     End Sub
 
     <Fact>
+    Public Sub IMLCs_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New IMLCs_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, "Name" & T, "Supplierinvoiceno" & T, "Supplierproformano" & T, "Remarks" & T, K, K, K, "Blno" & T, "Ffname" & T, "Sealinename" & T, "Loadingport" & T, "Arrivalport" & T, 2.5D, "Customsbroker" & T, K, "Customsdocno" & T, K, K, K, K, K))
+            Assert.Equal("Name" & T, D.LoadItem(S).Name)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, "Name2" & T, "Supplierinvoiceno" & T, "Supplierproformano" & T, "Remarks" & T, K, K, K, "Blno" & T, "Ffname" & T, "Sealinename" & T, "Loadingport" & T, "Arrivalport" & T, 2.5D, "Customsbroker" & T, K, "Customsdocno" & T, K, K, K, K, K))
+            Assert.Equal("Name2" & T, D.LoadItem(S).Name)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ImRequiredDocs_DAO_adds_loads_lists_pages_updates_deletes()
         Dim K As Integer = NewKey(), T As String = K.ToString
         Using D As New ImRequiredDocs_DAO(ConStr, DBName)
@@ -269,6 +321,19 @@ Public Class DaoTableTests
     End Sub
 
     <Fact>
+    Public Sub ItemMoves_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New ItemMoves_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, K, K, K, 2.5D, 2.5D, 2.5D, K, K, K, 2.5D, "Movetext" & T, 2.5D, "Batchno" & T, 2.5D, 2.5D, "Remarks" & T, 2.5D, 2.5D, K, 2.5D, K, K, 2.5D, Now, K, K, K, K, K))
+            Assert.Equal("Movetext" & T, D.LoadItem(S).Movetext)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, K, K, K, 2.5D, 2.5D, 2.5D, K, K, K, 2.5D, "Movetext2" & T, 2.5D, "Batchno" & T, 2.5D, 2.5D, "Remarks" & T, 2.5D, 2.5D, K, 2.5D, K, K, 2.5D, Now, K, K, K, K, K))
+            Assert.Equal("Movetext2" & T, D.LoadItem(S).Movetext)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ItemPrices_DAO_adds_loads_lists_pages_updates_deletes()
         Dim K As Integer = NewKey(), T As String = K.ToString
         Using D As New ItemPrices_DAO(ConStr, DBName)
@@ -277,6 +342,19 @@ Public Class DaoTableTests
             ListsAndPages(D, S)
             Saved(D.SaveData(S, K, K, K, K, 2.5D, 2.5D, 2.5D, "Packname2" & T, 2.5D, K, K, K))
             Assert.Equal("Packname2" & T, D.LoadItem(S).Packname)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Items_c1c2_Setup_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New Items_c1c2_Setup_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, K, K, K, 2.5D, 2.5D, 2.5D, 2.5D, 2.5D, K, K))
+            Assert.Equal(2.5D, D.LoadItem(S).BuyPriceModifier)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, K, K, K, 7.5D, 2.5D, 2.5D, 2.5D, 2.5D, K, K))
+            Assert.Equal(7.5D, D.LoadItem(S).BuyPriceModifier)
             Deletes(D, S)
         End Using
     End Sub
@@ -360,6 +438,45 @@ Public Class DaoTableTests
     End Sub
 
     <Fact>
+    Public Sub MCUsersLogs_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New MCUsersLogs_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, K, K, K, "Details" & T, K, K, "Userremarks" & T))
+            Assert.Equal("Details" & T, D.LoadItem(S).Details)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, K, K, K, "Details2" & T, K, K, "Userremarks" & T))
+            Assert.Equal("Details2" & T, D.LoadItem(S).Details)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Pics_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New Pics_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, New Byte() {1, 2, 3}, K, K, K, New Byte() {1, 2, 3}))
+            Assert.Equal(K, D.LoadItem(S).Category)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, New Byte() {1, 2, 3}, K + 1, K, K, New Byte() {1, 2, 3}))
+            Assert.Equal(K + 1, D.LoadItem(S).Category)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub POS_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New POS_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, "Name" & T, K, K, "Passx" & T, K, K, K, K, K, "Setupfields" & T, K))
+            Assert.Equal("Name" & T, D.LoadItem(S).Name)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, "Name2" & T, K, K, "Passx" & T, K, K, K, K, K, "Setupfields" & T, K))
+            Assert.Equal("Name2" & T, D.LoadItem(S).Name)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub POS_Outlets_DAO_adds_loads_lists_pages_updates_deletes()
         Dim K As Integer = NewKey(), T As String = K.ToString
         Using D As New POS_Outlets_DAO(ConStr, DBName)
@@ -381,6 +498,19 @@ Public Class DaoTableTests
             ListsAndPages(D, S)
             Saved(D.SaveData(S, "Code2" & T, K, K, K, K, K, K, K, K, K, K, "Remarks" & T, "Startlocation" & T, "Endlocation" & T, K, K, K, K, K, K, K, 2.5D, K))
             Assert.Equal("Code2" & T, D.LoadItem(S).Code)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Res_TableMoves_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New Res_TableMoves_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, K, K, K, 2.5D, 2.5D, K, K, "Remarks" & T, K, "Groupkey" & T))
+            Assert.Equal("Remarks" & T, D.LoadItem(S).Remarks)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, K, K, K, 2.5D, 2.5D, K, K, "Remarks2" & T, K, "Groupkey" & T))
+            Assert.Equal("Remarks2" & T, D.LoadItem(S).Remarks)
             Deletes(D, S)
         End Using
     End Sub
@@ -446,6 +576,19 @@ Public Class DaoTableTests
             ListsAndPages(D, S)
             Saved(D.SaveData(S, "Name2" & T, K, K, "Remarks" & T, K, K))
             Assert.Equal("Name2" & T, D.LoadItem(S).Name)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Safes_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New Safes_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, "Name" & T, "Remarks" & T, K, K, K, K, K, K))
+            Assert.Equal("Name" & T, D.GetObj(S).Name)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, "Name2" & T, "Remarks" & T, K, K, K, K, K, K))
+            Assert.Equal("Name2" & T, D.GetObj(S).Name)
             Deletes(D, S)
         End Using
     End Sub
