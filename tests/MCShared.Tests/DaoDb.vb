@@ -27,6 +27,19 @@ Friend Module DaoDb
         Return Cn.ConnectionString
     End Function
 
+    ''' <summary>The host's part for the code that reaches the database through the session: StartupRoutines.DB and the setup keys.</summary>
+    Friend Sub HostSession()
+        Dim DB As New SoftexEngine.SoftexSQLDB()
+        With DB
+            .ServerName = ConfigurationManager.AppSettings("SqlServer")
+            .DatabaseName = DBName
+            .Login = ConfigurationManager.AppSettings("Login")
+            .Password = ConfigurationManager.AppSettings("Password")
+        End With
+        StartupRoutines.DB = DB
+        If Not SoftexSetupCode.IsSoftexSetupDataTableLoaded() Then OfflineStorageModule.LoadSoftexSetupDataToMCShared()
+    End Sub
+
     Private ReadOnly Rnd As New Random()
 
     ''' <summary>A number of its own for each test (codes, names), so tests never meet.</summary>

@@ -48,6 +48,19 @@ Public Class DaoTableTests
     End Sub
 
     <Fact>
+    Public Sub Clients_DAO_adds_loads_lists_pages_updates_deletes()
+        Dim K As Integer = NewKey(), T As String = K.ToString
+        Using D As New Clients_DAO(ConStr, DBName)
+            Dim S As Integer = Added(D.SaveData(0, "Name" & T, "Phone" & T, "Fax" & T, "Mobile" & T, "Address" & T, "Person" & T, 2.5D, K, K, K, K, K, "Taxesno" & T, "Commercialno" & T, "Email" & T, K, K, K, K, K, K, K, "ManualCode" & T, 2.5D, K))
+            Assert.Equal("Name" & T, D.LoadItem(S).Name)
+            ListsAndPages(D, S)
+            Saved(D.SaveData(S, "Name2" & T, "Phone" & T, "Fax" & T, "Mobile" & T, "Address" & T, "Person" & T, 2.5D, K, K, K, K, K, "Taxesno" & T, "Commercialno" & T, "Email" & T, K, K, K, K, K, K, K, "ManualCode" & T, 2.5D, K))
+            Assert.Equal("Name2" & T, D.LoadItem(S).Name)
+            Deletes(D, S)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClientsAssets_DAO_adds_loads_lists_pages_updates_deletes()
         Dim K As Integer = NewKey(), T As String = K.ToString
         Using D As New ClientsAssets_DAO(ConStr, DBName)

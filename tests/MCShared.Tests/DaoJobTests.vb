@@ -1,0 +1,234 @@
+Imports System.Data.SqlClient
+Imports MC_Shared
+Imports Xunit
+
+''' <summary>
+''' The DAOs' own jobs beyond keeping their rows (the survey's job lists), one test each, through
+''' the first commit's code against the stand-in.
+''' </summary>
+Public Class DaoJobTests
+
+    Public Sub New()
+        HostSession()
+    End Sub
+
+    Private Shared Function Count(ByVal Table As String, ByVal Where As String, ByVal Value As Integer) As Integer
+        Return CInt(Scalar("select count(*) from [" & Table & "] where " & Where & "=@v", New SqlParameter("@v", Value)))
+    End Function
+
+    <Fact>
+    Public Sub Bankmoves_DeleteBankMoveVoucher_deletes_the_voucher_its_postings_and_logs_why()
+        Dim K As Integer = NewKey()
+        Dim Check As Integer
+        Using C As New Checks_DAO(ConStr, DBName)
+            Check = Added(C.SaveData(0, 45100, 300D, "payer", "bank", 2, 0, 1, "", "M" & K, 0, K, "closed", 45050, 0, 1D))
+        End Using
+        Using D As New Bankmoves_DAO(ConStr, DBName)
+            ' A voucher collecting a cheque into the account, with a posting in every ledger.
+            Dim V As Integer = Added(D.SaveData(0, 45050, "collect", K, 300D, 0D, 0, 0, 1, SystemEnums.EnumBankMovesCodes.CollectingChecksintoAccount, Check, 5, "side", "move", 0, 0, 0, 1D, 0))
+            Using M As New Cmoves_DAO(ConStr, DBName)
+                Added(M.SaveData(0, 45050, 5, 0, 0, "", 0D, 300D, 0D, 0D, 3, 0, V, 0, 0, 0, Now, 0, 0, 1D, 0, 0, 1))
+            End Using
+            Using M As New Suppmoves_DAO(ConStr, DBName)
+                Added(M.SaveData(0, 45050, 5, 0, 0, "", 0D, 10D, 0D, 0D, 1, 0, V, 0, 0, 0, 0, 0, 1D, 0, 0, 1))
+            End Using
+            Using M As New Income_DAO(ConStr, DBName)
+                Added(M.SaveData(0, 45050, 1, "", 0, 0, V, 5D, 0, 1D, 0, 0, 0, 0))
+            End Using
+            InsertRow("expenses", "Bankmove", V, "Amount", 2D)
+            InsertRow("treemoves", "Bankmove", V, "Debit", 2D)
+            Dim Kept As Integer = InsertRow("expenses", "Bankmove", V + 1000000, "Amount", 2D)
+
+            Assert.True(D.DeleteBankMoveVoucher(V, True, 1, DeleteReason_:="entered twice " & K))
+
+            For Each T As String In {"Cmoves", "Suppmoves", "Income", "expenses", "treemoves"}
+                Assert.Equal(0, Count(T, "Bankmove", V))
+            Next
+            Assert.Equal(0, Count("Bankmoves", "Serial", V))
+            Assert.Equal(1, Count("expenses", "Serial", Kept))
+            ' The cheque it collected is back under collection, and the log says why (money came in: unClear).
+            Assert.Equal(CInt(SystemEnums.EnumCheckStatus.Under_Collection_in_Bank), CInt(Scalar("select status from checks where serial=@s", New SqlParameter("@s", Check))))
+            Assert.Equal(CInt(MCUsersLogs_DAO.EnumActionReason.unClear), CInt(Scalar("select actiontype from MCUsersLogs where sidecode=@s and userremarks=@r", New SqlParameter("@s", V), New SqlParameter("@r", "entered twice " & K))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Bankmoves_DeleteBankMoveVoucher_takes_the_other_side_of_a_transfer_with_it()
+        Dim K As Integer = NewKey()
+        Using D As New Bankmoves_DAO(ConStr, DBName)
+            Dim Out_ As Integer = Added(D.SaveData(0, 45050, "to", K, 0D, 100D, 0, 0, 1, SystemEnums.EnumBankMovesCodes.BankTransfers, 0, 0, "", "", 0, 0, 0, 1D, 0))
+            Dim In_ As Integer = Added(D.SaveData(0, 45050, "from", K + 1, 100D, 0D, 0, 0, 1, SystemEnums.EnumBankMovesCodes.BankTransfers, 0, 0, "", "", 0, 0, 0, 1D, 0))
+            InsertRow("acctranslinks", "t1name", "bankmoves", "t1serial", Out_, "t2name", "bankmoves", "t2serial", In_, "data1", "swift", "data2", "swift")
+            Assert.True(D.DeleteBankMoveVoucher(Out_, True, 1))
+            Assert.Equal(0, Count("Bankmoves", "Serial", In_))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Banks_UserCanDeleteBankAccount_only_without_moves_or_cheques()
+        Dim K As Integer = NewKey()
+        Using D As New Banks_DAO(ConStr, DBName)
+            Dim Bank As Integer = Added(D.SaveData(0, "bank " & K, "", "", "", "", "", "", 1, 1, 1))
+            Assert.True(D.UserCanDeleteBankAccount(Bank))
+            InsertRow("Checks", "Bank", Bank, "Amount", 1D)
+            Assert.False(D.UserCanDeleteBankAccount(Bank))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Clients_gives_a_clients_balance_and_statistics()
+        Dim K As Integer = NewKey()
+        Dim Client As Integer = InsertRow("Clients", "Name", "client " & K, "Status", 1)
+        ' Two sales invoices: 100 on day 45010, paid 60 in cash (45020) and 40 by cheques (45030);
+        ' 50 on day 45015, unpaid. Three item lines.
+        Dim Doc1, Doc2 As Integer
+        Using D As New Documents_DAO(ConStr, DBName)
+            Doc1 = Added(D.SaveData(0, 45010, K, SystemEnums.EnumDocTypes.Sales_Invoice, 0, Client, 100D, 0D, 0D, 0D, "", 1, "", 0, 0, 1, 0, Now, 0, 0D, 0D, 45010, 0, 0D, 0, 0, 0, 1D, 0, 0, "", "", 0D, 0, 0, 0D))
+            Doc2 = Added(D.SaveData(0, 45015, K + 1, SystemEnums.EnumDocTypes.Sales_Invoice, 0, Client, 50D, 0D, 0D, 0D, "", 1, "", 0, 0, 1, 0, Now, 0, 0D, 0D, 45015, 0, 0D, 0, 0, 0, 1D, 0, 0, "", "", 0D, 0, 0, 0D))
+        End Using
+        InsertRow("Itemmoves", "Document", Doc1, "Itemcode", 1, "Qtyout", 1D)
+        InsertRow("Itemmoves", "Document", Doc1, "Itemcode", 2, "Qtyout", 1D)
+        InsertRow("Itemmoves", "Document", Doc2, "Itemcode", 1, "Qtyout", 1D)
+        Using M As New Cmoves_DAO(ConStr, DBName)
+            Added(M.SaveData(0, 45010, Client, Doc1, 0, "", 100D, 0D, 0D, 0D, SystemEnums.EnumCmovesCodes.SalesDocument, 0, 0, 0, 0, 0, Now, 0, 0, 1D, 0, 0, 1))
+            Added(M.SaveData(0, 45015, Client, Doc2, 0, "", 50D, 0D, 0D, 0D, SystemEnums.EnumCmovesCodes.SalesDocument, 0, 0, 0, 0, 0, Now, 0, 0, 1D, 0, 0, 1))
+            Added(M.SaveData(0, 45020, Client, Doc1, 1, "", 0D, 60D, 0D, 0D, SystemEnums.EnumCmovesCodes.CashPayment, 0, 0, 0, 0, 0, Now, 0, 0, 1D, 0, 0, 1))
+            Added(M.SaveData(0, 45030, Client, Doc1, 0, "", 0D, 40D, 0D, 0D, SystemEnums.EnumCmovesCodes.ChecksPayments, 0, 0, 0, 0, 0, Now, 0, 0, 1D, 0, 0, 1))
+        End Using
+        Using D As New Clients_DAO(ConStr, DBName)
+            Assert.Equal(3, D.GetDifferentItemsCountSold_NoExceptionHandling(Client, 45000, 45100))
+            Dim Stats As Clients_DAO.AccountStatsDates_DataObj = D.GetAccountStats_DatesSummary_WithExceptionHandling(New DataStructures.ObjRangeFilter(False, 0, 0), Client)
+            Assert.Equal({45010, 45015, 2, 45020, 45030, 2}, {Stats.FirstSaleDate, Stats.LastSaleDate, Stats.SalesDocCount, Stats.FirstPaymentDate, Stats.LastPaymentDate, Stats.PaymentsCount})
+            Assert.Equal(75D, Stats.SalesDocAverage)
+            Dim Payments As Clients_DAO.ClientPaymentAnalysis_DataObj = D.GetClientPaymentsAnalysis_WithExceptionHandling(Client, 45000, 45100)
+            Assert.Equal({60D, 40D, 0D}, {Payments.CashPayment, Payments.RecievablesPayments, Payments.OtherPayments})
+            ' Only the settled invoice counts: paid in full 20 days after it.
+            Assert.Equal(20D, D.GetInvoicesPaymentDurationInDays_WithExceptionHandling(Client, 45000, 45100))
+        End Using
+        Assert.Equal(50D, Clients_DAO.GetClientBalance_OnDate(Client, 45100))
+    End Sub
+
+    <Fact>
+    Public Sub POS_permissions_come_from_the_terminals_setup_fields_and_balances_from_its_safe_moves()
+        Assert.True(POS_DAO.CheckSec_SetupFields("0100", POS_DAO.EnumPOS_Security_Options.AllowToReprintDocument))
+        Assert.False(POS_DAO.CheckSec_SetupFields("0100", POS_DAO.EnumPOS_Security_Options.PrintClientNameOnReciept))
+        Assert.False(POS_DAO.CheckSec_SetupFields("01", POS_DAO.EnumPOS_Security_Options.Restaurants_AllowDeleteOrderItems))
+        Dim K As Integer = NewKey()
+        Using D As New POS_DAO(ConStr, DBName)
+            Dim Pos As Integer = Added(D.SaveData(0, "pos " & K, 1, 1, "pw", 0, 0, 0, 0, 1, "0100", 1))
+            InsertRow("Safemoves", "Pos", Pos, "Qtyin", 70D, "Qtyout", 0D)
+            InsertRow("Safemoves", "Pos", Pos, "Qtyin", 0D, "Qtyout", 20D)
+            Dim Row As DataRow = D.GetPosBalanceReports_DataTable().Select("serial=" & Pos)(0)
+            Assert.Equal(50D, CDec(Row("b")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Restaurant_tables_go_from_ordering_to_collection_to_free()
+        Dim K As Integer = NewKey(), Outlet As Integer = K, T1, T2, Item1, Item2 As Integer
+        Using T As New Res_Tables_DAO(ConStr, DBName)
+            T1 = Added(T.SaveData(0, "t1 " & K, 1, 1, Outlet, 1, 4, "", 0))
+            T2 = Added(T.SaveData(0, "t2 " & K, 1, 1, Outlet, 1, 4, "", 0))
+        End Using
+        Dim Status = Function(Table As Integer) CInt(Res_Tables_DAO.GetAllActiveTablesOperationStatus_NoExceptionHandling(Outlet, Table).Rows(0)("opstatus"))
+        Assert.Equal(CInt(SystemEnums.EnumRestaurantTableOperationStatus.Available), Status(T1))
+        Using M As New Res_TableMoves_DAO(ConStr, DBName)
+            Item1 = Added(M.SaveData(0, T1, 0, 1, 2D, 5D, 0, 0, "", 0, ""))
+            Item2 = Added(M.SaveData(0, T1, 0, 2, 1D, 5D, 0, 0, "", 0, ""))
+        End Using
+        Assert.Equal(CInt(SystemEnums.EnumRestaurantTableOperationStatus.Working), Status(T1))
+        Using Cn As New SqlConnection(ConStr)
+            Cn.Open()
+            Dim Tr As SqlTransaction = Cn.BeginTransaction()
+            ' One item moves to the other table; the bill of the first covers what is left on it.
+            Res_TableMoves_DAO.TransferTableOrderItem_ToAnotherTable_NoExceptionHandling(Item2, T2, Tr)
+            Res_Tables_DAO.UpdateAllTableItemsFromPendingToUnderCollection_NoExceptionHandling(T1, 77, Tr, 1)
+            Tr.Commit()
+        End Using
+        Assert.Equal(CInt(SystemEnums.EnumRestaurantTableOperationStatus.CashPending), Status(T1))
+        Assert.Equal(77, Res_Tables_DAO.GetTableUnderCollectionDocSerial_NoException(T1))
+        Assert.Equal(CInt(SystemEnums.EnumRestaurantTableOperationStatus.Working), Status(T2))
+        Using Cn As New SqlConnection(ConStr)
+            Cn.Open()
+            Dim Tr As SqlTransaction = Cn.BeginTransaction()
+            Res_Tables_DAO.CollectPaymentAndClearTable(T1, 77, Tr)
+            Tr.Commit()
+        End Using
+        Assert.Equal(CInt(SystemEnums.EnumRestaurantTableOperationStatus.Available), Status(T1))
+        Assert.Equal(77, CInt(Scalar("select document from Res_TableMoves where serial=@s", New SqlParameter("@s", Item1))))
+        ' A bill that expects more items than the table holds is refused.
+        Using Cn As New SqlConnection(ConStr)
+            Cn.Open()
+            Dim Tr As SqlTransaction = Cn.BeginTransaction()
+            Assert.ThrowsAny(Of Exception)(Sub() Res_Tables_DAO.UpdateAllTableItemsFromPendingToUnderCollection_NoExceptionHandling(T2, 78, Tr, 2))
+            Tr.Rollback()
+        End Using
+        Res_TableMoves_DAO.CloseTableItemOrder_NoExceptionHandling(Item2)
+        Assert.False(IsDBNull(Scalar("select closetime from Res_TableMoves where serial=@s", New SqlParameter("@s", Item2))))
+    End Sub
+
+    <Fact>
+    Public Sub Safes_can_be_deleted_only_without_vouchers_and_the_delete_is_logged()
+        Dim K As Integer = NewKey()
+        Using D As New Safes_DAO(ConStr, DBName)
+            Dim Safe As Integer = Added(D.SaveData(0, "safe " & K, "", 1, 1, K, 0, 1, 100))
+            Assert.Equal(Safe, Safes_DAO.GetSafeAccountID_ViaCode(K.ToString, ConStr))
+            InsertRow("Safemoves", "Safe", Safe, "Movecode", SystemEnums.EnumSafeMovesCodes.Starting_Balance, "Qtyin", 10D)
+            Assert.False(D.HasRelatedVouchers_noExHandling(Safe).Enabled)
+            InsertRow("Safemoves", "Safe", Safe, "Movecode", SystemEnums.EnumSafeMovesCodes.Clients, "Qtyin", 10D)
+            InsertRow("Guards", "Safe", Safe)
+            Dim Related As SoftexEngine.OptionalParameters.OptionalString = D.HasRelatedVouchers_noExHandling(Safe)
+            Assert.True(Related.Enabled)
+            Assert.Equal(2, Related.Value.Split(New String() {Environment.NewLine}, StringSplitOptions.None).Length)
+            Assert.Equal(Safes_DAO.EnumDeleteSafe.Success, D.DeleteItem_LogDeleteReason(Safe, 1, "closed " & K, "safe " & K))
+            Assert.Equal(0, Count("Safes", "Serial", Safe))
+            Assert.Equal(1, CInt(Scalar("select count(*) from MCUsersLogs where sidecode=@s and userremarks=@r", New SqlParameter("@s", Safe), New SqlParameter("@r", "closed " & K))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Items_c1c2_Setup_adds_the_variants_price_modifiers()
+        Dim K As Integer = NewKey(), Item As Integer = K
+        Using D As New Items_c1c2_Setup_DAO(ConStr, DBName)
+            Added(D.SaveData(0, Item, SystemEnums.EnumEntityType.ItemMoves_C1, 3, 1D, 2D, 0D, 0D, 0D, 1, 1))
+            Added(D.SaveData(0, Item, SystemEnums.EnumEntityType.ItemMoves_C2, 4, 10D, 20D, 0D, 0D, 0D, 1, 1))
+            Assert.Equal(22D, D.Get_andCalculate_PriceModifier_PerUnit(Item, 3, 4, items_DAO.EnumColumns.Sellprice))
+            Assert.Equal(1D, D.Get_andCalculate_PriceModifier_PerUnit(Item, 3, 0, items_DAO.EnumColumns.Buyprice))
+            Assert.True(D.Validate_ItemHas_C1C2_SetupRecord_NoExceptionHandling(Item, 3, 4))
+            Assert.False(D.Validate_ItemHas_C1C2_SetupRecord_NoExceptionHandling(Item, 3, 5))
+            Using Cn As New SqlConnection(ConStr)
+                Cn.Open()
+                Dim Tr As SqlTransaction = Cn.BeginTransaction()
+                D.DeleteRecordsInTrans_NoExHandling(Item, SystemEnums.EnumEntityType.ItemMoves_C1, Tr)
+                Tr.Commit()
+            End Using
+            Assert.Equal(20D, D.Get_andCalculate_PriceModifier_PerUnit(Item, 3, 4, items_DAO.EnumColumns.Sellprice))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SoftUsersAddOns_keeps_one_value_per_user_key()
+        Dim K As Integer = NewKey(), Key As String = SoftUsersAddOns_DAO.SalesRelatedEnums.GetKeyName(SoftUsersAddOns_DAO.SalesRelatedEnums.EnumKeyName.Sales_MaximumItemPriceDiscountPrecentage_SalesInvoice)
+        Assert.Equal("SR_2#P", Key)
+        Using D As New SoftUsersAddOns_DAO(ConStr, DBName)
+            Assert.True(D.UpdateUserKeyValue_WithExceptionHandling(K, Key, "10", True))
+            Assert.True(D.UpdateUserKeyValue_WithExceptionHandling(K, Key, "15", True))
+            Assert.Equal("15", D.GetUserKeyValue_NoExceptionHandling(K, Key, False))
+            Assert.Equal(1, D.GetUserAddonsKeyValue_DataTable_NoExceptionHandling(K, True).Rows.Count)
+            Assert.True(D.DeleteUserSpecificKey_WithExceptionHandling(K, Key, True))
+            Assert.Equal("", D.GetUserKeyValue_NoExceptionHandling(K, Key, True))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ItemMoves_finds_a_batch_number()
+        Dim K As Integer = NewKey()
+        InsertRow("Itemmoves", "Itemcode", K, "Batchno", "B" & K, "Store", 2, "Document", 9)
+        Using D As New ItemMoves_DAO(ConStr, DBName)
+            Assert.True(D.IfExists_BatchNo_NoExHandling("B" & K, K))
+            Assert.False(D.IfExists_BatchNo_NoExHandling("B" & K, K, 3))
+            Assert.False(D.IfExists_BatchNo_NoExHandling("B" & K, K, DocumentIDToExclude_:=9))
+        End Using
+    End Sub
+
+End Class
