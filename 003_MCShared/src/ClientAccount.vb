@@ -497,7 +497,7 @@ Public Class ClientAccount
                     Rdr.Close() : Rdr = Nothing
                     CN.Close()
                     CM.CommandText = "Select movedate,movetext,invoices,returned,payments,discount" & IIf(ShowDocument, ",document", "") & ",coinrate from cmoves where client=@client and movedate between @Startx and @Endx and coin=@coin order by movedate,serial"
-                    CM.Parameters.AddWithValue("@endx", SoftexEngine.Softex_Library_Variables_and_Routines.Endx)
+                    CM.Parameters.AddWithValue("@endx", ToDate)
                     Using DA As New SqlDataAdapter(CM)
                         DA.Fill(dt)
                     End Using

@@ -48,7 +48,7 @@ Public Class StationAccount
                     cm.CommandText = "Select movedate,movetext,invoices,returned,payments,discount" _
                         & IIf(ShowDocument, ",document", "") _
                         & " from stationmoves where station=@serial and movedate between @Startx and @Endx"
-                    cm.Parameters.AddWithValue("@endx", Endx)
+                    cm.Parameters.AddWithValue("@endx", ToDate)
 
                     ' Sorting by serial after movedate keeps moves on the same date in a fixed
                     ' order from run to run.
