@@ -13,7 +13,7 @@ Friend Module CoreSession
 
     ''' <summary>Sets the session as a host does after its sign-in, and loads the setup keys.</summary>
     Friend Sub StartSession(Optional ByVal UserCode As Integer = 1, Optional ByVal Branch As Integer = 0)
-        Dim S As Specialized.NameValueCollection = ConfigurationManager.AppSettings
+        Dim S As Func(Of String, String) = AddressOf Setting
         Softex_Library_Variables_and_Routines.Lang = Languages.English
         StartupRoutines.DB = New SoftexSQLDB() With {.ServerName = S("SqlServer"), .DatabaseName = S("Database"), .Login = S("Login"), .Password = S("Password")}
         StartupRoutines.Scode = UserCode
@@ -24,6 +24,11 @@ Friend Module CoreSession
         WebAccess.Working_Under_WebEnvironment = False
         OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
     End Sub
+
+    ''' <summary>A test setting, from this assembly's own config file (App.config).</summary>
+    Private Function Setting(ByVal Key As String) As String
+        Return ConfigurationManager.OpenExeConfiguration(GetType(CoreSession).Assembly.Location).AppSettings.Settings(Key).Value
+    End Function
 
     Friend Function CoreConStr() As String
         Return StartupRoutines.DB.ExposeDbCnString(1234)
@@ -61,6 +66,15 @@ Friend Module CoreSession
         CoreSql("delete from softexsetup where keyname=@k", "@k", Name)
         OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
     End Sub
+
+    ''' <summary>A database on this machine where no server listens (a port just freed).</summary>
+    Friend Function UnreachableDB() As SoftexSQLDB
+        Dim L As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        L.Start()
+        Dim Port As Integer = CType(L.LocalEndpoint, Net.IPEndPoint).Port
+        L.Stop()
+        Return New SoftexSQLDB() With {.ServerName = "127.0.0.1," & Port, .DatabaseName = "MC", .Login = "sa", .Password = "x"}
+    End Function
 
     ''' <summary>Today's day number on the server, as dbo.gdatex gives it.</summary>
     Friend Function ServerDay() As Integer
