@@ -11,7 +11,12 @@ Imports System.Threading
 Imports Mono.Data.Sqlite
 
 Public Module Program
+    ''' <summary>With the "Trace" setting true, each request and error is written to standard error.</summary>
+    Public Trace As Boolean
+
     Public Sub Main(args As String())
+        Trace = String.Equals(ConfigurationManager.AppSettings("Trace"), "true", StringComparison.OrdinalIgnoreCase) OrElse
+                Environment.GetEnvironmentVariable("SQLSERVER_STANDIN_TRACE") = "1"
         Dim port = CInt(If(ConfigurationManager.AppSettings("Port"), "14330"))
         Dim dataDir = If(ConfigurationManager.AppSettings("DataFolder"), "data")
         If args.Length > 0 Then port = CInt(args(0))
@@ -23,7 +28,12 @@ Public Module Program
             LoadScript(script)
         Next
         Dim listener As New TcpListener(IPAddress.Loopback, port)
-        listener.Start()
+        Try
+            listener.Start()
+        Catch ex As SocketException
+            Console.Error.WriteLine("cannot listen on 127.0.0.1," & port & ": " & ex.Message)
+            Environment.Exit(1)
+        End Try
         Console.WriteLine("listening on 127.0.0.1," & port)
         Do
             Dim client = listener.AcceptTcpClient

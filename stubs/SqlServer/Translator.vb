@@ -11,6 +11,8 @@ Public Class Translator
     Private ReadOnly S As Session
     Private ReadOnly F As Frame
     Public ReadOnly Params As New HashSet(Of String)
+    ''' <summary>Each variable's spelling in the statement, for error messages.</summary>
+    Public ReadOnly Spelled As New Dictionary(Of String, String)
     ''' <summary>Row sources of the queries being translated, innermost last, for column types.</summary>
     Private ReadOnly Scopes As New List(Of List(Of Source))
     Private ReadOnly Ctes As New Dictionary(Of String, List(Of ResultColumn))(StringComparer.OrdinalIgnoreCase)
@@ -181,6 +183,11 @@ Public Class Translator
                 Return "(" & inner & ") AS " & Id(d.Alias.Value)
             Case TypeOf t Is JoinParenthesisTableReference
                 Return "(" & TableRef(CType(t, JoinParenthesisTableReference).Join) & ")"
+            Case TypeOf t Is InlineDerivedTable
+                Dim d = CType(t, InlineDerivedTable)
+                Dim rows = String.Join(", ", d.RowValues.Select(Function(r) "(" & String.Join(", ", r.ColumnValues.Select(Function(v) Expr(v))) & ")"))
+                Dim cols = String.Join(", ", d.Columns.Select(Function(c, k) "column" & (k + 1) & " AS " & Id(c.Value)))
+                Return "(SELECT " & cols & " FROM (VALUES " & rows & ")) AS " & Id(d.Alias.Value)
             Case TypeOf t Is VariableTableReference
                 Dim v = CType(t, VariableTableReference)
                 Return Id(v.Variable.Name.ToLowerInvariant) & If(v.Alias IsNot Nothing, " AS " & Id(v.Alias.Value), "")
@@ -193,13 +200,13 @@ Public Class Translator
         Dim schema = If(o.SchemaIdentifier Is Nothing, "", o.SchemaIdentifier.Value.ToLowerInvariant)
         Dim name = o.BaseIdentifier.Value.ToLowerInvariant
         Const objects = "SELECT name, rowid AS object_id, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS type, 1 AS schema_id FROM sqlite_master WHERE type IN ('table','view') AND name NOT LIKE 'sqlite%' AND name NOT LIKE '\_\_ss%' ESCAPE '\'"
-        Const modules = "SELECT name, 100000 + rowid AS object_id, kind AS type, 1 AS schema_id FROM __ss_modules"
+        Const modules = "SELECT name, 100000 + rowid AS object_id, kind AS type, 1 AS schema_id FROM __ss_modules WHERE kind <> 'V'"
         If schema = "sys" Then
             Select Case name
                 Case "objects", "all_objects" : Return objects & " UNION ALL " & modules
                 Case "tables" : Return objects & " AND type = 'table'"
                 Case "views" : Return objects & " AND type = 'view'"
-                Case "procedures" : Return modules & " WHERE kind = 'P'"
+                Case "procedures" : Return modules & " AND kind = 'P'"
                 Case "columns"
                     Return "SELECT m.rowid AS object_id, p.name AS name, p.cid + 1 AS column_id FROM sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type IN ('table','view')"
                 Case "indexes"
@@ -464,7 +471,7 @@ Public Class Translator
     End Function
 
     ''' <summary>The SQL Server type that a T-SQL type reference names.</summary>
-    Public Shared Function TypeOfRef(d As DataTypeReference) As SqlType
+    Public Shared Function TypeOfRef(d As DataTypeReference, Optional inCast As Boolean = False) As SqlType
         Dim sd = TryCast(d, SqlDataTypeReference)
         Dim name As String
         Dim args As New List(Of String)
@@ -479,7 +486,7 @@ Public Class Translator
         Dim t = SqlType.Parse(name & If(args.Count > 0, "(" & String.Join(",", args) & ")", ""))
         If t Is Nothing Then Throw New SqlError(2715, "Column, parameter, or variable: Cannot find data type " & name & ".")
         If args.Count = 0 AndAlso (t.Name = "char" OrElse t.Name = "nchar" OrElse t.Name = "varchar" OrElse t.Name = "nvarchar" OrElse t.Name = "binary" OrElse t.Name = "varbinary") Then
-            t = New SqlType(t.Name, 1)
+            t = New SqlType(t.Name, If(inCast, 30, 1))
         End If
         Return t
     End Function
@@ -507,6 +514,7 @@ Public Class Translator
             Case TypeOf e Is VariableReference
                 Dim n = CType(e, VariableReference).Name.ToLowerInvariant
                 Params.Add(n)
+                If Not Spelled.ContainsKey(n) Then Spelled(n) = CType(e, VariableReference).Name
                 Return n
             Case TypeOf e Is GlobalVariableExpression
                 Dim n = CType(e, GlobalVariableExpression).Name.ToLowerInvariant
@@ -528,16 +536,16 @@ Public Class Translator
                 Return "ss('right', " & Expr(p(0)) & ", " & Expr(p(1)) & ")"
             Case TypeOf e Is CastCall
                 Dim c = CType(e, CastCall)
-                Return "ss('cast', '" & TypeOfRef(c.DataType).ToString & "', " & Expr(c.Parameter) & ")"
+                Return "ss('cast', '" & TypeOfRef(c.DataType, True).ToString & "', " & Expr(c.Parameter) & ")"
             Case TypeOf e Is TryCastCall
                 Dim c = CType(e, TryCastCall)
-                Return "ss('trycast', '" & TypeOfRef(c.DataType).ToString & "', " & Expr(c.Parameter) & ")"
+                Return "ss('trycast', '" & TypeOfRef(c.DataType, True).ToString & "', " & Expr(c.Parameter) & ")"
             Case TypeOf e Is ConvertCall
                 Dim c = CType(e, ConvertCall)
-                Return "ss('cast', '" & TypeOfRef(c.DataType).ToString & "', " & Expr(c.Parameter) & If(c.Style IsNot Nothing, ", " & Expr(c.Style), "") & ")"
+                Return "ss('cast', '" & TypeOfRef(c.DataType, True).ToString & "', " & Expr(c.Parameter) & If(c.Style IsNot Nothing, ", " & Expr(c.Style), "") & ")"
             Case TypeOf e Is TryConvertCall
                 Dim c = CType(e, TryConvertCall)
-                Return "ss('trycast', '" & TypeOfRef(c.DataType).ToString & "', " & Expr(c.Parameter) & If(c.Style IsNot Nothing, ", " & Expr(c.Style), "") & ")"
+                Return "ss('trycast', '" & TypeOfRef(c.DataType, True).ToString & "', " & Expr(c.Parameter) & If(c.Style IsNot Nothing, ", " & Expr(c.Style), "") & ")"
             Case TypeOf e Is SearchedCaseExpression
                 Dim c = CType(e, SearchedCaseExpression)
                 Dim sb As New StringBuilder("CASE")
@@ -585,7 +593,9 @@ Public Class Translator
                 If lt IsNot Nothing AndAlso lt.IsDate Then Return "ss('sub', " & l & ", " & r & ")"
                 Return "(" & l & " - " & r & ")"
             Case BinaryExpressionType.Multiply : Return "(" & l & " * " & r & ")"
-            Case BinaryExpressionType.Divide : Return "ss('div', " & l & ", " & r & ")"
+            Case BinaryExpressionType.Divide
+                Dim t = TypeOfExpr(b)
+                Return "ss('div', " & l & ", " & r & If(t Is Nothing, "", If(t.IsInteger, ", 0", ", 1")) & ")"
             Case BinaryExpressionType.Modulo : Return "(" & l & " % " & r & ")"
             Case BinaryExpressionType.BitwiseAnd : Return "(" & l & " & " & r & ")"
             Case BinaryExpressionType.BitwiseOr : Return "(" & l & " | " & r & ")"
@@ -614,13 +624,13 @@ Public Class Translator
     ''' <summary>The date part named as DATEADD's first argument, which ScriptDom reads as a column name.</summary>
     Private Function DatePart(e As ScalarExpression) As String
         Dim c = TryCast(e, ColumnReferenceExpression)
-        Dim n = If(c IsNot Nothing, c.MultiPartIdentifier.Identifiers.Last.Value, If(TypeOf e Is StringLiteral, CType(e, StringLiteral).Value, ""))
+        Dim n = If(c IsNot Nothing, c.MultiPartIdentifier.Identifiers.Last.Value, If(TypeOf e Is Literal, CType(e, Literal).Value, ""))
         If Not DateParts.ContainsKey(n) Then Throw New SqlError(155, "'" & n & "' is not a recognized datepart option.", 15)
         Return Quote(DateParts(n))
     End Function
 
     Private Shared ReadOnly Native As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
-        {"upper", "upper"}, {"lower", "lower"}, {"ltrim", "ltrim"}, {"rtrim", "rtrim"}, {"trim", "trim"}, {"replace", "replace"},
+        {"upper", "upper"}, {"lower", "lower"}, {"ltrim", "ltrim"}, {"rtrim", "rtrim"}, {"trim", "trim"},
         {"substring", "substr"}, {"abs", "abs"}, {"isnull", "ifnull"}, {"count", "count"}, {"count_big", "count"}, {"sum", "sum"},
         {"min", "min"}, {"max", "max"}, {"row_number", "row_number"}, {"rank", "rank"}, {"dense_rank", "dense_rank"},
         {"ntile", "ntile"}, {"lag", "lag"}, {"lead", "lead"}, {"first_value", "first_value"}, {"last_value", "last_value"},
@@ -715,7 +725,7 @@ Public Class Translator
                 Dim agg = If(c.SubqueryComparisonPredicateType = SubqueryComparisonPredicateType.All, "NOT EXISTS", "EXISTS")
                 Dim x = Expr(c.Expression)
                 Dim cond = If(agg = "NOT EXISTS", "NOT (" & x & " " & op & " __v)", x & " " & op & " __v")
-                Return agg & " (SELECT 1 FROM (" & Query(c.Subquery.QueryExpression) & ") AS __q(__v) WHERE " & cond & ")"
+                Return agg & " (WITH __q(__v) AS (" & Query(c.Subquery.QueryExpression) & ") SELECT 1 FROM __q WHERE " & cond & ")"
         End Select
         Throw Unsupported(b.GetType.Name)
     End Function
@@ -768,6 +778,10 @@ Public Class Translator
                 AddSources(CType(t, JoinTableReference).SecondTableReference, list)
             Case TypeOf t Is JoinParenthesisTableReference
                 AddSources(CType(t, JoinParenthesisTableReference).Join, list)
+            Case TypeOf t Is InlineDerivedTable
+                Dim d = CType(t, InlineDerivedTable)
+                Dim cols = d.Columns.Select(Function(c, k) New ResultColumn(c.Value, TypeOfExpr(d.RowValues(0).ColumnValues(k)))).ToList
+                list.Add(New Source With {.Name = d.Alias.Value, .[Alias] = d.Alias.Value, .Cols = cols})
         End Select
     End Sub
 
@@ -878,11 +892,14 @@ Public Class Translator
                     Dim n = If(l.Name.StartsWith("n") OrElse r.Name.StartsWith("n"), "nvarchar", "varchar")
                     Return New SqlType(n, If(l.Length < 0 OrElse r.Length < 0, -1, Math.Min(l.Length + r.Length, If(n = "nvarchar", 4000, 8000))))
                 End If
+                Dim ops = {"+", "-", "*", "/", "%"}
+                Dim k = Array.IndexOf({BinaryExpressionType.Add, BinaryExpressionType.Subtract, BinaryExpressionType.Multiply, BinaryExpressionType.Divide, BinaryExpressionType.Modulo}, b.BinaryExpressionType)
+                If k >= 0 Then Return SqlType.Arithmetic(ops(k), l, r)
                 Return t
-            Case TypeOf e Is CastCall : Return TypeOfRef(CType(e, CastCall).DataType)
-            Case TypeOf e Is ConvertCall : Return TypeOfRef(CType(e, ConvertCall).DataType)
-            Case TypeOf e Is TryCastCall : Return TypeOfRef(CType(e, TryCastCall).DataType)
-            Case TypeOf e Is TryConvertCall : Return TypeOfRef(CType(e, TryConvertCall).DataType)
+            Case TypeOf e Is CastCall : Return TypeOfRef(CType(e, CastCall).DataType, True)
+            Case TypeOf e Is ConvertCall : Return TypeOfRef(CType(e, ConvertCall).DataType, True)
+            Case TypeOf e Is TryCastCall : Return TypeOfRef(CType(e, TryCastCall).DataType, True)
+            Case TypeOf e Is TryConvertCall : Return TypeOfRef(CType(e, TryConvertCall).DataType, True)
             Case TypeOf e Is LeftFunctionCall, TypeOf e Is RightFunctionCall
                 Return If(TypeOfExpr(If(TypeOf e Is LeftFunctionCall, CType(e, LeftFunctionCall).Parameters(0), CType(e, RightFunctionCall).Parameters(0))), SqlType.VarChar)
             Case TypeOf e Is SearchedCaseExpression
