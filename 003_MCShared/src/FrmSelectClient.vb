@@ -257,8 +257,8 @@ Public Class FrmSelectClient
                 .Add("Address", GetType(String))
             End With
         Else
-            ' The grid is unbound while the rows are cleared and refilled, then bound again below.
-            Grd.DataSource = Nothing
+            ' The grid stays bound while the rows are cleared and refilled: unbinding it would drop
+            ' the columns StyleGrid set up (Mono's grid removes generated columns on unbinding).
             Tablex.Rows.Clear()
             LoadData()
         End If
@@ -279,7 +279,7 @@ Public Class FrmSelectClient
             .DefaultCellStyle.ForeColor = Color.Black
             Dim GridIndex As New SoftexEngine.GridStyleCounter
 
-            With .Columns("name")
+            With .Columns("Name")
                 .HeaderText = MC_SharedTranslation.MC_Translation.Fields_Common_use.ClientName
                 With .DefaultCellStyle
                     .BackColor = Color.SteelBlue
@@ -313,7 +313,7 @@ Public Class FrmSelectClient
                 .DisplayIndex = GridIndex.index
             End With
             ' Serial is hidden but kept, because SaveData reads it from the selected row.
-            .Columns("serial").Visible = False
+            .Columns("Serial").Visible = False
         End With
     End Sub
 

@@ -1,0 +1,72 @@
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' What the screen tests do in the user's place: find a screen's controls by name as they stand on
+''' it, press its buttons and keys, let its events run, and read what it shows. A copy of the screen
+''' is saved as PNG (SCREEN_SHOTS names the folder) when a test asks, to look at it once.
+''' </summary>
+Friend Module ScreenDriver
+
+    ''' <summary>The control named Name on the form (searched through every container).</summary>
+    Friend Function Ctl(Of T As Control)(ByVal Frm As Control, ByVal Name As String) As T
+        Dim Found() As Control = Frm.Controls.Find(Name, True)
+        Assert.True(Found.Length > 0, "no control " & Name & " on " & Frm.Name)
+        Return CType(Found(0), T)
+    End Function
+
+    ''' <summary>Presses the button named Name (a Button or a RadButton), then lets the screen work.</summary>
+    Friend Sub Press(ByVal Frm As Control, ByVal Name As String)
+        Dim B As Control = Ctl(Of Control)(Frm, Name)
+        If TypeOf B Is IButtonControl Then CType(B, IButtonControl).PerformClick() Else B.GetType.GetMethod("PerformClick").Invoke(B, Nothing)
+        Idle()
+    End Sub
+
+    ''' <summary>Gives the screen's events and timers their turn.</summary>
+    Friend Sub Idle()
+        For i As Integer = 1 To 5
+            Application.DoEvents()
+        Next
+    End Sub
+
+    ''' <summary>Shows the form (not modal), lets it load and paint.</summary>
+    Friend Sub Open(ByVal Frm As Form)
+        Frm.Show()
+        Idle()
+    End Sub
+
+    ''' <summary>Enters a control as the user does (its Enter event loads its list).</summary>
+    Friend Sub Enter(ByVal Frm As Form, ByVal Name As String)
+        Dim C As Control = Ctl(Of Control)(Frm, Name)
+        C.Focus()
+        C.GetType.GetMethod("OnEnter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(C, {EventArgs.Empty})
+        Idle()
+    End Sub
+
+    ''' <summary>
+    ''' Tells the lookup caches on disk that these tables changed, as the host's UpdateKey_&lt;table&gt;
+    ''' procedures do: a new key for each in SyncKeys.
+    ''' </summary>
+    Friend Sub Touch(ByVal ParamArray Tables() As String)
+        For Each T As String In Tables
+            CoreSql("delete from SyncKeys where TableName=@t; insert into SyncKeys (TableName, KeyValue) values (@t, convert(nvarchar(50), newid()))", "@t", T)
+        Next
+    End Sub
+
+    ''' <summary>Saves a copy of the screen as SCREEN_SHOTS/Name.png when SCREEN_SHOTS is set.</summary>
+    Friend Sub Shot(ByVal Frm As Form, ByVal Name As String)
+        Dim Folder As String = Environment.GetEnvironmentVariable("SCREEN_SHOTS")
+        If String.IsNullOrEmpty(Folder) Then Return
+        Idle()
+        Frm.Activate()
+        Idle()
+        Using B As New Bitmap(Frm.Width, Frm.Height)
+            Using G As Graphics = Graphics.FromImage(B)
+                G.CopyFromScreen(Frm.Location, Point.Empty, Frm.Size)
+            End Using
+            IO.Directory.CreateDirectory(Folder)
+            B.Save(IO.Path.Combine(Folder, Name & ".png"), Imaging.ImageFormat.Png)
+        End Using
+    End Sub
+
+End Module

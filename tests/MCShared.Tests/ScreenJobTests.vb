@@ -1,0 +1,63 @@
+Imports System.Windows.Forms
+Imports MC_Shared
+Imports SoftexEngine
+Imports SoftexEngine.SoftexCTLS2
+Imports Xunit
+
+''' <summary>
+''' One test per screen of 003 (issue 11), each opened as the MC programs open it, on rows the test
+''' puts in the stand-in: the test sets the fields, presses the button and reads the result.
+''' </summary>
+<Collection("Lang")>
+Public Class ScreenJobTests
+
+    <Fact>
+    Public Sub AddClient_AddsTheClientAndLinksItToTheRoute()
+        StartSession()
+        SetSetupKey("Mnu_operation", "1")
+        Dim K As String = CoreKey().ToString
+        Dim City As Integer = InsertRow("cities", "Name", "City " & K)
+        Dim Route As Integer = InsertRow("Routes", "Name", "Route " & K, "Status", 1, "Branch", -1)
+        Touch("cities", "routes")
+        Using F As New AddClient With {.AskAgainAfterSave = False}
+            Open(F)
+            Ctl(Of TextBox)(F, "txtname").Text = "Client " & K
+            Ctl(Of TextBox)(F, "txtphone").Text = "555" & K
+            Ctl(Of RadioButton)(F, "chkpaymenttype_Credit").Checked = True
+            Ctl(Of DecimalX)(F, "txtclimit").Value = 2500D
+            Enter(F, "txtcity")
+            Assert.True(Ctl(Of ComboX2)(F, "txtcity").LockOnKey(City))
+            Ctl(Of CheckBox)(F, "ChkAddToRoute").Checked = True
+            Enter(F, "txtroute")
+            Assert.True(Ctl(Of ComboX2)(F, "txtroute").LockOnKey(Route))
+            Shot(F, "AddClient")
+            Press(F, "BtnSave")
+            Assert.False(F.Visible)
+            Dim Serial As Integer = F.NewAdded_ClientSerial
+            Assert.Equal("Client " & K, CoreSql("select name from clients where serial=@s and city=@c and climit=2500", "@s", Serial, "@c", City))
+            Assert.Equal(Serial, CInt(CoreSql("select client from RouteClients where route=@r", "@r", Route)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectClient_FindsTheClientByNameAndPicksIt()
+        StartSession()
+        Dim K As String = CoreKey().ToString
+        Dim Other As Integer = InsertRow("clients", "Name", "Other " & K, "Status", 1, "Branch", -1, "City", 0, "Area", 0)
+        Dim Serial As Integer = InsertRow("clients", "Name", "Nile Traders " & K, "Phone", "0100" & K, "Status", 1, "Branch", -1, "City", 0, "Area", 0, "Address", "Corniche")
+        OfflineStorageModule.UpdateKey("clients")
+        Using F As New FrmSelectClient()
+            Open(F)
+            Ctl(Of TextBox)(F, "txtname").Text = "Nile Traders " & K
+            Press(F, "btnsearch")
+            Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "Grd")
+            Assert.Equal(1, Grd.Rows.Count)
+            Shot(F, "FrmSelectClient")
+            Press(F, "BtnSave")
+            Assert.False(F.Visible)
+            Assert.Equal(Serial, Startx)
+            Assert.Equal("Nile Traders " & K, UserStr)
+        End Using
+    End Sub
+
+End Class
