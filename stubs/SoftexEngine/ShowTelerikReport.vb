@@ -1,9 +1,12 @@
 ' Stand-in for the maker's engine library (SoftexEngine): its Telerik report viewer. Telerik
-' Reporting's renderer can't be had, so the viewer shows a report plainly: its title, a grid of its
-' DataSource's rows with the detail section's columns (headers from the header band printed on
-' every page, in the order the cells are docked), a row per group when the report groups, the
-' totals of its "=sum(Field)" cells, and its paper. Expressions are evaluated simply: literal text,
-' "=Field", "=sum(Field)", "=Namespace.Class.Function(Field)", "'text'" joined with "+", "=now()".
+' Reporting's renderer can't be had, so the viewer shows a report plainly: its title, its pictures,
+' the fields of its header sections above, a grid of its DataSource's rows with the detail
+' section's visible columns (headers from the header band printed on every page, in the order the
+' cells are docked, panels taken in their place), a row per group when the report groups, the
+' totals of its "=sum(Field)" cells, the fields of its footer sections below, and its paper.
+' Expressions are evaluated simply: literal text, fields, numbers and 'text' with + - * / and
+' brackets, "=sum(Field)", "=RowNumber()", "=now()", PageNumber and PageCount (one page), and
+' "=Namespace.Class.Function(Field)".
 ' Only the members that the project's files call, written from those callers.
 Imports Telerik.Reporting
 
@@ -36,21 +39,35 @@ Namespace SoftexEngine
 
     End Module
 
-    ''' <summary>The report viewer: the report drawn plainly as a title, a grid and its totals.</summary>
+    ''' <summary>The report viewer: the report drawn plainly as a title, its fields, a grid and its totals.</summary>
     Partial Public Class FrmTelerikReportViewer
         Inherits Form
 
 #Region "Variables"
         Public ReadOnly Report As Report
-        ''' <summary>The report as shown: one text per cell, detail rows then group and total rows.</summary>
+        ''' <summary>The report as shown: one text per cell (each column captioned with its header), detail rows then group and total rows.</summary>
         Public ReadOnly Rendered As New DataTable("Report")
+        ''' <summary>
+        ''' The report's fields outside its rows, as shown: each visible text box of the other
+        ''' sections (Section, Name, Text), header sections first, then the footers; and the plain
+        ''' texts of the detail band.
+        ''' </summary>
+        Public ReadOnly Fields As New DataTable("Fields")
+        ''' <summary>The pictures shown: each visible picture box holding an image, by its name.</summary>
+        Public ReadOnly Pictures As New Dictionary(Of String, Image)
         Private ReadOnly lbltitle As New Label
         Private ReadOnly lblfooter As New Label
+        Private ReadOnly txtheader As New System.Windows.Forms.TextBox
+        Private ReadOnly txtfooter As New System.Windows.Forms.TextBox
+        Private ReadOnly PnlPictures As New FlowLayoutPanel
         Private ReadOnly Grd As New DataGridView
         Private ReadOnly cmbSort As New ComboBox
         Private Columns As New List(Of TextBox)
         Private Headers As New List(Of String)
+        Private HeaderCells As List(Of TextBox)
         Private Source As DataView
+        Private Rows As New List(Of DataRowView)
+        Private RowNumber As Integer
         Private Culture As Globalization.CultureInfo
 #End Region
 
@@ -77,6 +94,19 @@ Namespace SoftexEngine
             lblfooter.Height = 24
             lblfooter.TextAlign = ContentAlignment.MiddleCenter
 
+            For Each T As System.Windows.Forms.TextBox In {txtheader, txtfooter}
+                T.Multiline = True
+                T.ReadOnly = True
+                T.ScrollBars = ScrollBars.Vertical
+                T.Height = 110
+                T.BackColor = Color.White
+            Next
+            txtheader.Dock = DockStyle.Top
+            txtfooter.Dock = DockStyle.Bottom
+            PnlPictures.Dock = DockStyle.Top
+            PnlPictures.AutoSize = True
+            PnlPictures.WrapContents = False
+
             With Grd
                 .Dock = DockStyle.Fill
                 .ReadOnly = True
@@ -97,12 +127,23 @@ Namespace SoftexEngine
                 AddHandler cmbSort.SelectedIndexChanged, AddressOf cmbSort_SelectedIndexChanged
                 Controls.Add(cmbSort)
             End If
+            Controls.Add(txtheader)
+            Controls.Add(PnlPictures)
             Controls.Add(lbltitle)
+            Controls.Add(txtfooter)
             Controls.Add(lblfooter)
 
             Source = ToView(Rep.DataSource)
             Render()
         End Sub
+
+        ''' <summary>The text a field of the report shows (by its item name); Nothing when it isn't shown.</summary>
+        Public Function FieldText(ByVal Name As String) As String
+            For Each R As DataRow In Fields.Rows
+                If String.Equals(CStr(R("Name")), Name, StringComparison.OrdinalIgnoreCase) Then Return CStr(R("Text"))
+            Next
+            Return Nothing
+        End Function
 
 #Region "Rendering"
         ''' <summary>The report's rows as a view: a DataView as it is, a DataTable's default view.</summary>
@@ -114,38 +155,80 @@ Namespace SoftexEngine
         End Function
 
         ''' <summary>
-        ''' The cells of a band from left to right, as docking lays them: the cells docked left in
-        ''' the order added, then the filling ones, then those docked right from the last added.
+        ''' The items of a band or panel from left to right, as docking lays them: those docked left
+        ''' or placed in the order added, then the filling ones, then those docked right from the
+        ''' last added.
         ''' </summary>
-        Private Shared Function LaidOut(ByVal S As SectionBase) As List(Of TextBox)
-            Dim Boxes As List(Of TextBox) = S.Items.OfType(Of TextBox)().ToList
-            Dim Result As New List(Of TextBox)
-            Result.AddRange(Boxes.Where(Function(b) b.Dock = DockStyle.Left OrElse b.Dock = DockStyle.None OrElse b.Dock = DockStyle.Top OrElse b.Dock = DockStyle.Bottom))
-            Result.AddRange(Boxes.Where(Function(b) b.Dock = DockStyle.Fill))
-            Dim Rights As List(Of TextBox) = Boxes.Where(Function(b) b.Dock = DockStyle.Right).ToList
+        Private Shared Function LaidOutItems(ByVal Owner As ReportItemBase) As List(Of ReportItem)
+            Dim Items As List(Of ReportItem) = Owner.Items.OfType(Of ReportItem)().ToList
+            Dim Result As New List(Of ReportItem)
+            Result.AddRange(Items.Where(Function(b) b.Dock = DockStyle.Left OrElse b.Dock = DockStyle.None OrElse b.Dock = DockStyle.Top OrElse b.Dock = DockStyle.Bottom))
+            Result.AddRange(Items.Where(Function(b) b.Dock = DockStyle.Fill))
+            Dim Rights As List(Of ReportItem) = Items.Where(Function(b) b.Dock = DockStyle.Right).ToList
             Rights.Reverse()
             Result.AddRange(Rights)
             Return Result
         End Function
 
-        ''' <summary>Draws the report into Rendered and binds the grid to it.</summary>
+        ''' <summary>
+        ''' The visible cells of a band from left to right: its text boxes, and those of its visible
+        ''' panels in the panel's place.
+        ''' </summary>
+        Private Shared Function LaidOut(ByVal S As ReportItemBase) As List(Of TextBox)
+            Dim Result As New List(Of TextBox)
+            For Each Item As ReportItem In LaidOutItems(S)
+                If Not Item.Visible Then Continue For
+                If TypeOf Item Is TextBox Then
+                    Result.Add(CType(Item, TextBox))
+                ElseIf TypeOf Item Is Panel Then
+                    Result.AddRange(LaidOut(Item))
+                End If
+            Next
+            Return Result
+        End Function
+
+        ''' <summary>Draws the report into Rendered and Fields and binds the grid to them.</summary>
         Private Sub Render()
             Rendered.Clear()
             Rendered.Columns.Clear()
             Grd.Columns.Clear()
             Columns.Clear()
             Headers.Clear()
+            HeaderCells = Nothing
+            Rows.Clear()
+            If Source IsNot Nothing Then
+                For Each R As DataRowView In Source
+                    Rows.Add(R)
+                Next
+            End If
 
             Dim Detail As DetailSection = Report.Items.OfType(Of DetailSection)().FirstOrDefault
-            If Detail Is Nothing Then Exit Sub
+            If Detail IsNot Nothing AndAlso Detail.Visible Then RenderRows(Detail)
+            RenderFields()
+            RenderPictures()
+            Grd.DataSource = Rendered
+
+            ' Footer: the report footer's text, the paper and its orientation.
+            Dim FooterText As String = ""
+            For Each S As ReportFooterSection In Report.Items.OfType(Of ReportFooterSection)()
+                If S.Visible Then
+                    For Each T As TextBox In S.Items.OfType(Of TextBox)()
+                        FooterText &= CStr(Evaluate(T.Value, Nothing)) & "   "
+                    Next
+                End If
+            Next
+            lblfooter.Text = FooterText & "[" & Report.PageSettings.PaperKind.ToString & If(Report.PageSettings.Landscape, ", landscape", "") & "]"
+        End Sub
+
+        ''' <summary>The detail rows, the group rows and the totals row into Rendered.</summary>
+        Private Sub RenderRows(ByVal Detail As DetailSection)
             Dim Cells As List(Of TextBox) = LaidOut(Detail)
 
             ' The header band: a group or page header printed on every page, cell for cell with the detail.
-            Dim HeaderCells As List(Of TextBox) = Nothing
             For Each S As SectionBase In Report.Items.OfType(Of SectionBase)()
                 If (TypeOf S Is GroupHeaderSection AndAlso S.PrintOnEveryPage) OrElse TypeOf S Is PageHeaderSection Then
                     Dim H As List(Of TextBox) = LaidOut(S)
-                    If H.Count = Cells.Count Then HeaderCells = H : Exit For
+                    If H.Count = Cells.Count AndAlso H.Count > 0 Then HeaderCells = H : Exit For
                 End If
             Next
 
@@ -161,82 +244,132 @@ Namespace SoftexEngine
                 C.DefaultCellStyle.Alignment = ToAlignment(Cells(i).Style.TextAlign)
                 C.SortMode = DataGridViewColumnSortMode.NotSortable
                 Grd.Columns.Add(C)
-                Rendered.Columns.Add(C.Name, GetType(String))
+                Rendered.Columns.Add(C.Name, GetType(String)).Caption = C.HeaderText
             Next
 
-            If Source IsNot Nothing Then
-                ' Groups with fields: rows sorted by them, a row with the group's header text where one begins.
-                Dim GroupFields As New List(Of String)
-                Dim GroupHeaders As New List(Of TextBox)
-                For Each G As Group In Report.Groups
-                    If G.Grouping.Count > 0 Then
-                        GroupFields.AddRange(G.Grouping.Select(Function(x) x.TrimStart("="c).Trim))
-                        If G.GroupHeader IsNot Nothing AndAlso G.GroupHeader.Visible Then
-                            GroupHeaders.AddRange(G.GroupHeader.Items.OfType(Of TextBox)().Where(Function(t) Not String.IsNullOrEmpty(t.Value)))
-                        End If
+            If Source Is Nothing Then Exit Sub
+            ' Groups with fields: rows sorted by them, a row with the group's header text where one begins.
+            Dim GroupFields As New List(Of String)
+            Dim GroupHeaders As New List(Of TextBox)
+            For Each G As Group In Report.Groups
+                If G.Grouping.Count > 0 Then
+                    GroupFields.AddRange(G.Grouping.Select(Function(x) x.TrimStart("="c).Trim))
+                    If G.GroupHeader IsNot Nothing AndAlso G.GroupHeader.Visible Then
+                        GroupHeaders.AddRange(G.GroupHeader.Items.OfType(Of TextBox)().Where(Function(t) Not String.IsNullOrEmpty(t.Value)))
                     End If
-                Next
-                Dim Rows As New List(Of DataRowView)
-                For Each R As DataRowView In Source
-                    Rows.Add(R)
-                Next
-                If GroupFields.Count > 0 Then
-                    Rows = Rows.OrderBy(Function(r) String.Join(ChrW(1), GroupFields.Select(Function(f) CStr(ValueOf(r, f))))).ToList
                 End If
-
-                Dim LastKey As String = Nothing
-                For Each R As DataRowView In Rows
-                    If GroupFields.Count > 0 AndAlso GroupHeaders.Count > 0 AndAlso Rendered.Columns.Count > 0 Then
-                        Dim Key As String = String.Join(ChrW(1), GroupFields.Select(Function(f) CStr(ValueOf(R, f))))
-                        If Key <> LastKey Then
-                            Dim GR As DataRow = Rendered.NewRow
-                            GR(0) = String.Join(" ", GroupHeaders.Select(Function(t) Show(t, Evaluate(t.Value, R))))
-                            Rendered.Rows.Add(GR)
-                            LastKey = Key
-                        End If
-                    End If
-                    Dim NR As DataRow = Rendered.NewRow
-                    For c As Integer = 0 To Columns.Count - 1
-                        NR(c) = Show(Columns(c), Evaluate(Columns(c).Value, R))
-                    Next
-                    Rendered.Rows.Add(NR)
-                Next
-
-                ' Totals: the "=sum(Field)" cells of the visible footers, under the column of that field.
-                Dim Sums As New List(Of TextBox)
-                For Each S As GroupFooterSection In Report.Items.OfType(Of GroupFooterSection)()
-                    If S.Visible Then Sums.AddRange(S.Items.OfType(Of TextBox)().Where(Function(t) AggregateOf(t.Value) IsNot Nothing))
-                Next
-                If Sums.Count > 0 Then
-                    Dim TR As DataRow = Rendered.NewRow
-                    For Each T As TextBox In Sums
-                        Dim Field As String = AggregateOf(T.Value)
-                        For c As Integer = 0 To Columns.Count - 1
-                            If String.Equals(FieldOf(Columns(c).Value), Field, StringComparison.OrdinalIgnoreCase) Then
-                                Dim Total As Decimal = 0
-                                For Each R As DataRowView In Rows
-                                    If Not IsDBNull(ValueOf(R, Field)) AndAlso IsNumeric(ValueOf(R, Field)) Then Total += CDec(ValueOf(R, Field))
-                                Next
-                                TR(c) = Show(T, Total)
-                            End If
-                        Next
-                    Next
-                    Rendered.Rows.Add(TR)
-                End If
+            Next
+            If GroupFields.Count > 0 Then
+                Rows = Rows.OrderBy(Function(r) String.Join(ChrW(1), GroupFields.Select(Function(f) CStr(ValueOf(r, f))))).ToList
             End If
 
-            Grd.DataSource = Rendered
+            Dim LastKey As String = Nothing
+            RowNumber = 0
+            For Each R As DataRowView In Rows
+                If GroupFields.Count > 0 AndAlso GroupHeaders.Count > 0 AndAlso Rendered.Columns.Count > 0 Then
+                    Dim Key As String = String.Join(ChrW(1), GroupFields.Select(Function(f) CStr(ValueOf(R, f))))
+                    If Key <> LastKey Then
+                        Dim GR As DataRow = Rendered.NewRow
+                        GR(0) = String.Join(" ", GroupHeaders.Select(Function(t) Show(t, Evaluate(t.Value, R))))
+                        Rendered.Rows.Add(GR)
+                        LastKey = Key
+                    End If
+                End If
+                RowNumber += 1
+                Dim NR As DataRow = Rendered.NewRow
+                For c As Integer = 0 To Columns.Count - 1
+                    NR(c) = Show(Columns(c), Evaluate(Columns(c).Value, R))
+                Next
+                Rendered.Rows.Add(NR)
+            Next
 
-            ' Footer: the report footer's text, the paper and its orientation.
-            Dim FooterText As String = ""
-            For Each S As ReportFooterSection In Report.Items.OfType(Of ReportFooterSection)()
-                If S.Visible Then
-                    For Each T As TextBox In S.Items.OfType(Of TextBox)()
-                        FooterText &= CStr(Evaluate(T.Value, Nothing)) & "   "
+            ' Totals: the "=sum(Field)" cells of the visible footers, under the column of that field.
+            Dim Sums As New List(Of TextBox)
+            For Each S As GroupFooterSection In Report.Items.OfType(Of GroupFooterSection)()
+                If S.Visible Then Sums.AddRange(LaidOut(S).Where(Function(t) AggregateOf(t.Value) IsNot Nothing))
+            Next
+            If Sums.Count > 0 Then
+                Dim TR As DataRow = Rendered.NewRow
+                For Each T As TextBox In Sums
+                    Dim Field As String = AggregateOf(T.Value)
+                    For c As Integer = 0 To Columns.Count - 1
+                        If String.Equals(FieldOf(Columns(c).Value), Field, StringComparison.OrdinalIgnoreCase) Then TR(c) = Show(T, Evaluate(T.Value, Nothing))
                     Next
+                Next
+                Rendered.Rows.Add(TR)
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' The fields outside the rows: the visible text boxes of the header sections (page, report,
+        ''' group headers but the column captions and the headers of grouped rows), then those of the
+        ''' footers (group, report, page), into Fields and the two text panes.
+        ''' </summary>
+        Private Sub RenderFields()
+            Fields.Clear()
+            If Fields.Columns.Count = 0 Then
+                Fields.Columns.Add("Section", GetType(String))
+                Fields.Columns.Add("Name", GetType(String))
+                Fields.Columns.Add("Text", GetType(String))
+            End If
+            Dim Grouped As New List(Of SectionBase)
+            For Each G As Group In Report.Groups
+                If G.Grouping.Count > 0 AndAlso G.GroupHeader IsNot Nothing Then Grouped.Add(G.GroupHeader)
+            Next
+            Dim Sections As List(Of SectionBase) = Report.Items.OfType(Of SectionBase)().ToList
+            Dim Order() As Type = {GetType(PageHeaderSection), GetType(ReportHeaderSection), GetType(GroupHeaderSection),
+                                   GetType(GroupFooterSection), GetType(ReportFooterSection), GetType(PageFooterSection)}
+            Dim HeaderLines As New List(Of String), FooterLines As New List(Of String)
+            ' A detail band of plain texts (a notice printed once) shows them as fields too.
+            For Each S As DetailSection In Sections.OfType(Of DetailSection)()
+                If Not S.Visible Then Continue For
+                For Each T As TextBox In LaidOut(S)
+                    If Not If(T.Value, "").TrimStart.StartsWith("=") Then Fields.Rows.Add(S.Name, T.Name, Show(T, T.Value))
+                Next
+            Next
+            For o As Integer = 0 To Order.Length - 1
+                For Each S As SectionBase In Sections.Where(Function(x) x.GetType Is Order(o))
+                    If Not S.Visible OrElse Grouped.Contains(S) Then Continue For
+                    For Each T As TextBox In LaidOut(S)
+                        If HeaderCells IsNot Nothing AndAlso HeaderCells.Contains(T) Then Continue For
+                        Dim Shown As String = Show(T, Evaluate(T.Value, Nothing))
+                        Fields.Rows.Add(S.Name, T.Name, Shown)
+                        If Shown.Trim.Length = 0 Then Continue For
+                        If o < 3 Then HeaderLines.Add(Shown) Else FooterLines.Add(Shown)
+                    Next
+                Next
+            Next
+            txtheader.Text = String.Join(Environment.NewLine, HeaderLines)
+            txtfooter.Text = String.Join(Environment.NewLine, FooterLines)
+            txtheader.Visible = HeaderLines.Count > 0
+            txtfooter.Visible = FooterLines.Count > 0
+        End Sub
+
+        ''' <summary>The visible picture boxes that hold an image (logos, header and footer pictures), shown above.</summary>
+        Private Sub RenderPictures()
+            Pictures.Clear()
+            PnlPictures.Controls.Clear()
+            For Each S As SectionBase In Report.Items.OfType(Of SectionBase)()
+                If S.Visible Then AddPictures(S)
+            Next
+            PnlPictures.Visible = Pictures.Count > 0
+        End Sub
+
+        Private Sub AddPictures(ByVal Owner As ReportItemBase)
+            For Each Item As ReportItem In Owner.Items.OfType(Of ReportItem)()
+                If Not Item.Visible Then Continue For
+                If TypeOf Item Is Telerik.Reporting.PictureBox AndAlso TypeOf CType(Item, Telerik.Reporting.PictureBox).Value Is Image Then
+                    Dim Img As Image = CType(CType(Item, Telerik.Reporting.PictureBox).Value, Image)
+                    Pictures(Item.Name) = Img
+                    Dim P As New System.Windows.Forms.PictureBox
+                    P.Image = Img
+                    P.SizeMode = PictureBoxSizeMode.Zoom
+                    P.Size = New Size(Math.Min(Img.Width, 400), Math.Min(Img.Height, 100))
+                    PnlPictures.Controls.Add(P)
+                ElseIf TypeOf Item Is Panel Then
+                    AddPictures(Item)
                 End If
             Next
-            lblfooter.Text = FooterText & "[" & Report.PageSettings.PaperKind.ToString & If(Report.PageSettings.Landscape, ", landscape", "") & "]"
         End Sub
 
         Private Shared Function ToAlignment(ByVal A As Telerik.Reporting.Drawing.HorizontalAlign) As DataGridViewContentAlignment
@@ -294,56 +427,201 @@ Namespace SoftexEngine
         End Function
 
         ''' <summary>
-        ''' The value of a cell's expression for a row: text not starting with "=" is itself; terms
-        ''' joined by "+" are added (numbers) or joined (text).
+        ''' The value of a cell's expression for a row (Nothing outside the rows): text not starting
+        ''' with "=" is itself; an expression that can't be read is shown as written.
         ''' </summary>
         Private Function Evaluate(ByVal Expr As String, ByVal R As DataRowView) As Object
             If Expr Is Nothing OrElse Not Expr.TrimStart.StartsWith("=") Then Return Expr
-            Dim Terms As New List(Of Object)
-            For Each Term As String In SplitTerms(Expr.TrimStart.Substring(1))
-                Terms.Add(EvaluateTerm(Term.Trim, R))
-            Next
-            If Terms.Count = 1 Then Return Terms(0)
-            If Terms.All(Function(t) t IsNot Nothing AndAlso Not IsDBNull(t) AndAlso Not TypeOf t Is String AndAlso IsNumeric(t)) Then
-                Return Terms.Sum(Function(t) CDec(t))
-            End If
-            Return String.Concat(Terms.Select(Function(t) If(t Is Nothing OrElse IsDBNull(t), "", Convert.ToString(t, Culture))))
+            Try
+                Dim P As New ExpressionReader(Expr.TrimStart.Substring(1), Me)
+                Dim Node As Func(Of DataRowView, Object) = P.ReadAll
+                Return Node(R)
+            Catch ex As FormatException
+                Return Expr
+            End Try
         End Function
 
-        ''' <summary>Splits at "+" outside quotes and brackets.</summary>
-        Private Shared Function SplitTerms(ByVal E As String) As List(Of String)
-            Dim Result As New List(Of String)
-            Dim Depth As Integer = 0, Quoted As Boolean = False, Start As Integer = 0
-            For i As Integer = 0 To E.Length - 1
-                Select Case E(i)
-                    Case "'"c : Quoted = Not Quoted
-                    Case "("c : If Not Quoted Then Depth += 1
-                    Case ")"c : If Not Quoted Then Depth -= 1
-                    Case "+"c
-                        If Not Quoted AndAlso Depth = 0 Then
-                            Result.Add(E.Substring(Start, i - Start))
-                            Start = i + 1
-                        End If
+        Private Shared Function IsNumber(ByVal V As Object) As Boolean
+            Return TypeOf V Is Decimal OrElse TypeOf V Is Double OrElse TypeOf V Is Single OrElse TypeOf V Is Integer OrElse
+                   TypeOf V Is Long OrElse TypeOf V Is Short OrElse TypeOf V Is Byte
+        End Function
+
+        ''' <summary>"+": numbers are added, text is joined (an empty value joins as nothing).</summary>
+        Private Function Plus(ByVal A As Object, ByVal B As Object) As Object
+            If IsNumber(A) AndAlso IsNumber(B) Then Return CDec(A) + CDec(B)
+            If TypeOf A Is String OrElse TypeOf B Is String OrElse TypeOf A Is Date OrElse TypeOf B Is Date Then
+                Return AsText(A) & AsText(B)
+            End If
+            Return Nothing
+        End Function
+
+        Private Function AsText(ByVal V As Object) As String
+            If V Is Nothing OrElse IsDBNull(V) Then Return ""
+            Return Convert.ToString(V, Culture)
+        End Function
+
+        ''' <summary>- * /: on numbers only; an empty value or a division by zero gives an empty value.</summary>
+        Private Shared Function Arith(ByVal Op As Char, ByVal A As Object, ByVal B As Object) As Object
+            If Not IsNumber(A) OrElse Not IsNumber(B) Then Return Nothing
+            Select Case Op
+                Case "-"c : Return CDec(A) - CDec(B)
+                Case "*"c : Return CDec(A) * CDec(B)
+                Case Else : If CDec(B) = 0 Then Return Nothing Else Return CDec(A) / CDec(B)
+            End Select
+        End Function
+
+        ''' <summary>
+        ''' Reads an expression into a function of the row: numbers, 'text', fields, brackets,
+        ''' + - * /, and calls: RowNumber(), Now(), sum(x) over the report's rows, and a user
+        ''' function named with its class. PageNumber and PageCount are 1 (one page).
+        ''' </summary>
+        Private Class ExpressionReader
+            Private ReadOnly E As String
+            Private ReadOnly V As FrmTelerikReportViewer
+            Private Pos As Integer
+
+            Public Sub New(ByVal Expr As String, ByVal Viewer As FrmTelerikReportViewer)
+                E = Expr
+                V = Viewer
+            End Sub
+
+            Public Function ReadAll() As Func(Of DataRowView, Object)
+                Dim N As Func(Of DataRowView, Object) = ReadSum()
+                SkipSpaces()
+                If Pos < E.Length Then Throw New FormatException(E)
+                Return N
+            End Function
+
+            Private Sub SkipSpaces()
+                While Pos < E.Length AndAlso Char.IsWhiteSpace(E(Pos))
+                    Pos += 1
+                End While
+            End Sub
+
+            Private Function Peek() As Char
+                SkipSpaces()
+                Return If(Pos < E.Length, E(Pos), ChrW(0))
+            End Function
+
+            Private Function ReadSum() As Func(Of DataRowView, Object)
+                Dim Left As Func(Of DataRowView, Object) = ReadProduct()
+                While Peek() = "+"c OrElse Peek() = "-"c
+                    Dim Op As Char = E(Pos) : Pos += 1
+                    Left = Combine(Op, Left, ReadProduct())
+                End While
+                Return Left
+            End Function
+
+            Private Function ReadProduct() As Func(Of DataRowView, Object)
+                Dim Left As Func(Of DataRowView, Object) = ReadUnary()
+                While Peek() = "*"c OrElse Peek() = "/"c
+                    Dim Op As Char = E(Pos) : Pos += 1
+                    Left = Combine(Op, Left, ReadUnary())
+                End While
+                Return Left
+            End Function
+
+            ''' <summary>Two operands joined by an operator.</summary>
+            Private Function Combine(ByVal Op As Char, ByVal A As Func(Of DataRowView, Object), ByVal B As Func(Of DataRowView, Object)) As Func(Of DataRowView, Object)
+                If Op = "+"c Then Return Function(r) V.Plus(A(r), B(r))
+                Return Function(r) Arith(Op, A(r), B(r))
+            End Function
+
+            Private Function ReadUnary() As Func(Of DataRowView, Object)
+                If Peek() = "-"c Then
+                    Pos += 1
+                    Dim A As Func(Of DataRowView, Object) = ReadUnary()
+                    Return Function(r) Arith("-"c, 0D, A(r))
+                End If
+                Return ReadPrimary()
+            End Function
+
+            Private Function ReadPrimary() As Func(Of DataRowView, Object)
+                Dim C As Char = Peek()
+                If C = "("c Then
+                    Pos += 1
+                    Dim Inner As Func(Of DataRowView, Object) = ReadSum()
+                    If Peek() <> ")"c Then Throw New FormatException(E)
+                    Pos += 1
+                    Return Inner
+                End If
+                If C = "'"c Then
+                    Dim Close As Integer = E.IndexOf("'"c, Pos + 1)
+                    If Close < 0 Then Throw New FormatException(E)
+                    Dim Lit As String = E.Substring(Pos + 1, Close - Pos - 1)
+                    Pos = Close + 1
+                    Return Function(r) Lit
+                End If
+                If Char.IsDigit(C) OrElse C = "."c Then
+                    Dim Start As Integer = Pos
+                    While Pos < E.Length AndAlso (Char.IsDigit(E(Pos)) OrElse E(Pos) = "."c)
+                        Pos += 1
+                    End While
+                    Dim Num As Decimal = Decimal.Parse(E.Substring(Start, Pos - Start), Globalization.CultureInfo.InvariantCulture)
+                    Return Function(r) Num
+                End If
+                If Char.IsLetter(C) OrElse C = "_"c OrElse C = "["c Then Return ReadName()
+                Throw New FormatException(E)
+            End Function
+
+            ''' <summary>A field, a name, or a call with its arguments.</summary>
+            Private Function ReadName() As Func(Of DataRowView, Object)
+                Dim Name As String
+                If E(Pos) = "["c Then
+                    Dim Close As Integer = E.IndexOf("]"c, Pos)
+                    If Close < 0 Then Throw New FormatException(E)
+                    Name = E.Substring(Pos + 1, Close - Pos - 1)
+                    Pos = Close + 1
+                Else
+                    Dim Start As Integer = Pos
+                    While Pos < E.Length AndAlso (Char.IsLetterOrDigit(E(Pos)) OrElse E(Pos) = "_"c OrElse E(Pos) = "."c)
+                        Pos += 1
+                    End While
+                    Name = E.Substring(Start, Pos - Start)
+                End If
+
+                If Peek() = "("c Then
+                    Pos += 1
+                    Dim Args As New List(Of Func(Of DataRowView, Object))
+                    If Peek() <> ")"c Then
+                        Args.Add(ReadSum())
+                        While Peek() = ","c
+                            Pos += 1
+                            Args.Add(ReadSum())
+                        End While
+                    End If
+                    If Peek() <> ")"c Then Throw New FormatException(E)
+                    Pos += 1
+                    Return MakeCall(Name, Args)
+                End If
+
+                Select Case Name.ToLowerInvariant
+                    Case "pagenumber", "pagecount" : Return Function(r) 1D
                 End Select
-            Next
-            Result.Add(E.Substring(Start))
-            Return Result
-        End Function
+                Return Function(r)
+                           If r IsNot Nothing AndAlso r.DataView.Table.Columns.Contains(Name) Then Return r(Name)
+                           Return Name
+                       End Function
+            End Function
 
-        Private Function EvaluateTerm(ByVal T As String, ByVal R As DataRowView) As Object
-            If T.Length >= 2 AndAlso T.StartsWith("'") AndAlso T.EndsWith("'") Then Return T.Substring(1, T.Length - 2)
-            Dim N As Decimal
-            If Decimal.TryParse(T, Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, N) Then Return N
-            If T.Equals("now()", StringComparison.OrdinalIgnoreCase) Then Return Now
-            Dim P As Integer = T.IndexOf("("c)
-            If P > 0 AndAlso T.EndsWith(")") Then
-                Dim Fn As String = T.Substring(0, P).Trim
-                Dim Arg As Object = EvaluateTerm(T.Substring(P + 1, T.Length - P - 2).Trim, R)
-                Return CallFunction(Fn, Arg)
-            End If
-            If R IsNot Nothing AndAlso R.DataView.Table.Columns.Contains(T) Then Return R(T)
-            Return T
-        End Function
+            Private Function MakeCall(ByVal Fn As String, ByVal Args As List(Of Func(Of DataRowView, Object))) As Func(Of DataRowView, Object)
+                Dim Arg As Func(Of DataRowView, Object) = If(Args.Count > 0, Args(0), Function(r) Nothing)
+                Select Case Fn.ToLowerInvariant
+                    Case "rownumber" : Return Function(r) CDec(V.RowNumber)
+                    Case "now" : Return Function(r) Now
+                    Case "sum"
+                        Return Function(r)
+                                   Dim Total As Decimal = 0
+                                   For Each Row As DataRowView In V.Rows
+                                       Dim X As Object = Arg(Row)
+                                       If IsNumber(X) Then Total += CDec(X)
+                                   Next
+                                   Return Total
+                               End Function
+                End Select
+                Return Function(r) CallFunction(Fn, Arg(r))
+            End Function
+        End Class
 
         ''' <summary>
         ''' A user function named with its class ("ElvaTra.Report3.GetAmount"): the Shared method of

@@ -1,0 +1,121 @@
+Imports System.Configuration
+Imports MC_Shared
+Imports SoftexEngine
+Imports SoftexEngine.Softex_Library_Variables_and_Routines
+Imports Telerik.Reporting
+Imports Xunit
+
+''' <summary>
+''' What the report tests do in the MC program's place: the session (the MC database on the SQL
+''' Server stand-in, from App.config; the setup keys loaded from it), the setup keys a report
+''' reads, the pictures of genericpics, and a report shown through the engine's ShowTelerikReport
+''' and read back from its viewer.
+''' </summary>
+Friend Module ReportSession
+
+    ''' <summary>The host's session: the database from App.config, then the setup keys from it.</summary>
+    Friend Sub StartSession()
+        Dim S As Specialized.NameValueCollection = ConfigurationManager.AppSettings
+        StartupRoutines.DB = New SoftexSQLDB() With {.ServerName = S("SqlServer"), .DatabaseName = S("Database"), .Login = S("Login"), .Password = S("Password")}
+        Lang = Languages.Arabic
+        OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
+        Assert.True(SoftexSetupCode.IsSoftexSetupDataTableLoaded)
+    End Sub
+
+    ''' <summary>Sets the setup keys (name, value) on the server, removes those given as Nothing, and reloads them as the host does.</summary>
+    Friend Sub SetKeys(ByVal ParamArray NamesAndValues() As String)
+        For i As Integer = 0 To NamesAndValues.Length - 1 Step 2
+            If NamesAndValues(i + 1) Is Nothing Then
+                SoftexSetupCode.DeleteSoftexSetup(NamesAndValues(i))
+            Else
+                SoftexSetupCode.UpdateSoftexKey(NamesAndValues(i), NamesAndValues(i + 1))
+            End If
+        Next
+        OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
+    End Sub
+
+    ''' <summary>A picture of the given height as PNG bytes, as genericpics keeps it.</summary>
+    Friend Function PictureBytes(ByVal Width As Integer, ByVal Height As Integer) As Byte()
+        Using B As New Bitmap(Width, Height)
+            Using Ms As New IO.MemoryStream
+                B.Save(Ms, Imaging.ImageFormat.Png)
+                Return Ms.ToArray
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>Puts the only picture of a type and side into genericpics (Nothing clears them).</summary>
+    Friend Sub SetPicture(ByVal PicType As SystemEnums.EnumGenericPicType, ByVal SideCode As Integer, ByVal Pic() As Byte)
+        Using GP As New GenericPic
+            If Pic Is Nothing Then
+                Assert.True(GP.Delete(PicType, SideCode))
+            Else
+                Assert.True(GP.AddNew(Pic, PicType, SideCode, True))
+            End If
+        End Using
+        ClearPictureCache()
+    End Sub
+
+    ''' <summary>
+    ''' Removes the pictures the reports cached in temp\docs under the program's folder (under a
+    ''' test, the test host's), so each test starts as a machine that printed none, and none stay.
+    ''' </summary>
+    Friend Sub ClearPictureCache()
+        Dim Prefix As String = Application.StartupPath & "\temp\docs\"
+        Dim Folder As String = IO.Path.GetDirectoryName(Prefix)
+        If Not IO.Directory.Exists(Folder) Then Exit Sub
+        For Each F As String In IO.Directory.GetFiles(Folder)
+            If F.StartsWith(Prefix) Then IO.File.Delete(F)
+        Next
+    End Sub
+
+    ''' <summary>Shows the report through ShowTelerikReport and gives back the viewer it opened (the caller closes it).</summary>
+    Friend Function Shown(ByVal Rep As Report, ByVal Title As String) As FrmTelerikReportViewer
+        For Each Old As FrmTelerikReportViewer In Application.OpenForms.OfType(Of FrmTelerikReportViewer)().ToList
+            Old.Close()
+        Next
+        ShowTelerikReport(Rep, Title)
+        Return Application.OpenForms.OfType(Of FrmTelerikReportViewer)().Single
+    End Function
+
+    ''' <summary>The texts of one column of the shown rows, by its header.</summary>
+    Friend Function ColumnTexts(ByVal V As FrmTelerikReportViewer, ByVal Header As String) As String()
+        Dim C As DataColumn = V.Rendered.Columns.Cast(Of DataColumn).Single(Function(x) x.Caption = Header)
+        Return V.Rendered.Rows.Cast(Of DataRow).Select(Function(R) CStr(If(IsDBNull(R(C)), "", R(C)))).ToArray
+    End Function
+
+    ''' <summary>The headers of the shown columns, left to right.</summary>
+    Friend Function ColumnHeaders(ByVal V As FrmTelerikReportViewer) As String()
+        Return V.Rendered.Columns.Cast(Of DataColumn).Select(Function(x) x.Caption).ToArray
+    End Function
+
+    ''' <summary>An item of the report by its name, through its sections and panels.</summary>
+    Friend Function Item(Of T As ReportItemBase)(ByVal Owner As ReportItemBase, ByVal Name As String) As T
+        For Each I As ReportItemBase In Owner.Items
+            If I.Name = Name Then Return CType(I, T)
+            Dim Inner As T = Item(Of T)(I, Name)
+            If Inner IsNot Nothing Then Return Inner
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>A document's lines as the invoices print them: code, partno, name, unit, qty, price, salestaxes (%), remarks.</summary>
+    Friend Function Lines(ByVal ParamArray Rows()() As Object) As DataTable
+        Dim T As New DataTable("lines")
+        T.Columns.Add("serial", GetType(Integer))
+        T.Columns.Add("code", GetType(Integer))
+        T.Columns.Add("partno", GetType(String))
+        T.Columns.Add("name", GetType(String))
+        T.Columns.Add("itemname", GetType(String))
+        T.Columns.Add("unit", GetType(String))
+        T.Columns.Add("qty", GetType(Decimal))
+        T.Columns.Add("price", GetType(Decimal))
+        T.Columns.Add("salestaxes", GetType(Decimal))
+        T.Columns.Add("remarks", GetType(String))
+        For Each R As Object() In Rows
+            T.Rows.Add(T.Rows.Count + 1, R(0), R(1), R(2), R(2), R(3), R(4), R(5), R(6), R(7))
+        Next
+        Return T
+    End Function
+
+End Module
