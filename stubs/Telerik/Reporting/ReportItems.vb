@@ -113,9 +113,11 @@ Namespace Telerik.Reporting
         Public Sizing As ImageSizeMode = ImageSizeMode.AutoSize
     End Class
 
-    ''' <summary>A drawn shape (line, rectangle).</summary>
+    ''' <summary>A drawn shape (line, rectangle): ShapeType is the kind.</summary>
     Partial Public Class Shape
         Inherits ReportItem
+
+        Public ShapeType As Telerik.Reporting.Drawing.Shapes.ShapeBase
     End Class
 
 End Namespace
