@@ -14,16 +14,17 @@ Imports Xunit
 Friend Module ReportSession
 
     ''' <summary>The host's session: the database from App.config, then the setup keys from it.</summary>
-    Friend Sub StartSession()
-        Dim S As Specialized.NameValueCollection = ConfigurationManager.AppSettings
-        StartupRoutines.DB = New SoftexSQLDB() With {.ServerName = S("SqlServer"), .DatabaseName = S("Database"), .Login = S("Login"), .Password = S("Password")}
+    Friend Sub StartReportSession()
+        Dim S As KeyValueConfigurationCollection = ConfigurationManager.OpenExeConfiguration(GetType(ReportSession).Assembly.Location).AppSettings.Settings
+        StartupRoutines.DB = New SoftexSQLDB() With {.ServerName = S("SqlServer").Value, .DatabaseName = S("Database").Value, .Login = S("Login").Value, .Password = S("Password").Value}
+        WebAccess.Working_Under_WebEnvironment = False
         Lang = Languages.Arabic
         OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
         Assert.True(SoftexSetupCode.IsSoftexSetupDataTableLoaded)
     End Sub
 
     ''' <summary>Sets the setup keys (name, value) on the server, removes those given as Nothing, and reloads them as the host does.</summary>
-    Friend Sub SetKeys(ByVal ParamArray NamesAndValues() As String)
+    Friend Sub SetReportKeys(ByVal ParamArray NamesAndValues() As String)
         For i As Integer = 0 To NamesAndValues.Length - 1 Step 2
             If NamesAndValues(i + 1) Is Nothing Then
                 SoftexSetupCode.DeleteSoftexSetup(NamesAndValues(i))
@@ -35,7 +36,7 @@ Friend Module ReportSession
     End Sub
 
     ''' <summary>A picture of the given height as PNG bytes, as genericpics keeps it.</summary>
-    Friend Function PictureBytes(ByVal Width As Integer, ByVal Height As Integer) As Byte()
+    Friend Function ReportPictureBytes(ByVal Width As Integer, ByVal Height As Integer) As Byte()
         Using B As New Bitmap(Width, Height)
             Using Ms As New IO.MemoryStream
                 B.Save(Ms, Imaging.ImageFormat.Png)
@@ -45,7 +46,7 @@ Friend Module ReportSession
     End Function
 
     ''' <summary>Puts the only picture of a type and side into genericpics (Nothing clears them).</summary>
-    Friend Sub SetPicture(ByVal PicType As SystemEnums.EnumGenericPicType, ByVal SideCode As Integer, ByVal Pic() As Byte)
+    Friend Sub SetReportPicture(ByVal PicType As SystemEnums.EnumGenericPicType, ByVal SideCode As Integer, ByVal Pic() As Byte)
         Using GP As New GenericPic
             If Pic Is Nothing Then
                 Assert.True(GP.Delete(PicType, SideCode))
@@ -53,14 +54,14 @@ Friend Module ReportSession
                 Assert.True(GP.AddNew(Pic, PicType, SideCode, True))
             End If
         End Using
-        ClearPictureCache()
+        ClearReportPictureCache()
     End Sub
 
     ''' <summary>
     ''' Removes the pictures the reports cached in temp\docs under the program's folder (under a
     ''' test, the test host's), so each test starts as a machine that printed none, and none stay.
     ''' </summary>
-    Friend Sub ClearPictureCache()
+    Friend Sub ClearReportPictureCache()
         Dim Prefix As String = Application.StartupPath & "\temp\docs\"
         Dim Folder As String = IO.Path.GetDirectoryName(Prefix)
         If Not IO.Directory.Exists(Folder) Then Exit Sub
@@ -70,7 +71,7 @@ Friend Module ReportSession
     End Sub
 
     ''' <summary>Shows the report through ShowTelerikReport and gives back the viewer it opened (the caller closes it).</summary>
-    Friend Function Shown(ByVal Rep As Report, ByVal Title As String) As FrmTelerikReportViewer
+    Friend Function ShownReport(ByVal Rep As Report, ByVal Title As String) As FrmTelerikReportViewer
         For Each Old As FrmTelerikReportViewer In Application.OpenForms.OfType(Of FrmTelerikReportViewer)().ToList
             Old.Close()
         Next
@@ -79,28 +80,28 @@ Friend Module ReportSession
     End Function
 
     ''' <summary>The texts of one column of the shown rows, by its header.</summary>
-    Friend Function ColumnTexts(ByVal V As FrmTelerikReportViewer, ByVal Header As String) As String()
+    Friend Function ReportColumnTexts(ByVal V As FrmTelerikReportViewer, ByVal Header As String) As String()
         Dim C As DataColumn = V.Rendered.Columns.Cast(Of DataColumn).Single(Function(x) x.Caption = Header)
         Return V.Rendered.Rows.Cast(Of DataRow).Select(Function(R) CStr(If(IsDBNull(R(C)), "", R(C)))).ToArray
     End Function
 
     ''' <summary>The headers of the shown columns, left to right.</summary>
-    Friend Function ColumnHeaders(ByVal V As FrmTelerikReportViewer) As String()
+    Friend Function ReportColumnHeaders(ByVal V As FrmTelerikReportViewer) As String()
         Return V.Rendered.Columns.Cast(Of DataColumn).Select(Function(x) x.Caption).ToArray
     End Function
 
     ''' <summary>An item of the report by its name, through its sections and panels.</summary>
-    Friend Function Item(Of T As ReportItemBase)(ByVal Owner As ReportItemBase, ByVal Name As String) As T
+    Friend Function ReportItem(Of T As ReportItemBase)(ByVal Owner As ReportItemBase, ByVal Name As String) As T
         For Each I As ReportItemBase In Owner.Items
             If I.Name = Name Then Return CType(I, T)
-            Dim Inner As T = Item(Of T)(I, Name)
+            Dim Inner As T = ReportItem(Of T)(I, Name)
             If Inner IsNot Nothing Then Return Inner
         Next
         Return Nothing
     End Function
 
     ''' <summary>A document's lines as the invoices print them: code, partno, name, unit, qty, price, salestaxes (%), remarks.</summary>
-    Friend Function Lines(ByVal ParamArray Rows()() As Object) As DataTable
+    Friend Function ReportLines(ByVal ParamArray Rows()() As Object) As DataTable
         Dim T As New DataTable("lines")
         T.Columns.Add("serial", GetType(Integer))
         T.Columns.Add("code", GetType(Integer))

@@ -19,17 +19,17 @@ Public Class ReportTests
     Private Const PartnoHeader As String = "رقم القطعه" & vbCrLf & "Part no"
 
     Public Sub New()
-        StartSession()
-        ClearPictureCache()
+        StartReportSession()
+        ClearReportPictureCache()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ClearPictureCache()
+        ClearReportPictureCache()
     End Sub
 
     ''' <summary>A sales invoice of two lines (4 x 25.50 and 10 x 3.00 at 14% tax): items 132, taxes 18.48.</summary>
     Private Function TwoLines() As DataTable
-        Return Lines({101, "P-1", "Bolt", "pc", 4D, 25.5D, 14D, ""}, {102, "P-2", "Nut", "box", 10D, 3D, 14D, ""})
+        Return ReportLines({101, "P-1", "Bolt", "pc", 4D, 25.5D, 14D, ""}, {102, "P-2", "Nut", "box", 10D, 3D, 14D, ""})
     End Function
 
     Private Function Invoice(ByVal Remarks As String, Optional ByVal ShowSalesTaxes As Boolean = True, Optional ByVal ShowFooter As Boolean = True) As CYVELIAInvoice
@@ -40,17 +40,17 @@ Public Class ReportTests
 #Region "Each report, from a document"
     <Fact>
     Public Sub CYVELIAInvoice_shows_the_invoice_lines_client_totals_and_logo()
-        SetKeys("ShowPartnoInInvoices", "1", "ShowCodeInInvoices", "1", "ShowSalesTaxesTotalOnly", Nothing, "footerheight", Nothing)
-        SetPicture(StoreHeader, 4, PictureBytes(300, 120))
-        Dim V As FrmTelerikReportViewer = Shown(Invoice("Deliver by Sunday"), "Invoice 7")
+        SetReportKeys("ShowPartnoInInvoices", "1", "ShowCodeInInvoices", "1", "ShowSalesTaxesTotalOnly", Nothing, "footerheight", Nothing)
+        SetReportPicture(StoreHeader, 4, ReportPictureBytes(300, 120))
+        Dim V As FrmTelerikReportViewer = ShownReport(Invoice("Deliver by Sunday"), "Invoice 7")
         Try
-            Assert.Equal({"Bolt", "Nut"}, ColumnTexts(V, ItemNameHeader))
-            Assert.Equal({"101", "102"}, ColumnTexts(V, "كود"))
-            Assert.Equal({"P-1", "P-2"}, ColumnTexts(V, PartnoHeader))
-            Assert.Equal({"4.00", "10.00"}, ColumnTexts(V, "كميه"))
-            Assert.Equal({"102.00", "30.00"}, ColumnTexts(V, "إجمالى"))
-            Assert.Equal({"14.28", "4.20"}, ColumnTexts(V, "قيمة" & vbCrLf & "ض.م."))
-            Assert.Equal({"116.28", "34.20"}, ColumnTexts(V, "إجمالى + ض.م."))
+            Assert.Equal({"Bolt", "Nut"}, ReportColumnTexts(V, ItemNameHeader))
+            Assert.Equal({"101", "102"}, ReportColumnTexts(V, "كود"))
+            Assert.Equal({"P-1", "P-2"}, ReportColumnTexts(V, PartnoHeader))
+            Assert.Equal({"4.00", "10.00"}, ReportColumnTexts(V, "كميه"))
+            Assert.Equal({"102.00", "30.00"}, ReportColumnTexts(V, "إجمالى"))
+            Assert.Equal({"14.28", "4.20"}, ReportColumnTexts(V, "قيمة" & vbCrLf & "ض.م."))
+            Assert.Equal({"116.28", "34.20"}, ReportColumnTexts(V, "إجمالى + ض.م."))
 
             Assert.Equal("فاتورة مبيعات : 7", V.FieldText("txttitle"))
             Assert.Equal(": " & New Date(2024, 3, 5).ToShortDateString, V.FieldText("txtedate"))
@@ -70,13 +70,13 @@ Public Class ReportTests
 
     <Fact>
     Public Sub OperationDocPrintRPT_shows_the_documents_lines_store_side_and_due_date()
-        Dim Doc As DataTable = Lines({7, "A-7", "Cable", "m", 12.5D, 0D, 0D, "cut in two"}, {8, "", "Clip", "pc", 40D, 0D, 0D, ""})
+        Dim Doc As DataTable = ReportLines({7, "A-7", "Cable", "m", 12.5D, 0D, 0D, "cut in two"}, {8, "", "Clip", "pc", 40D, 0D, 0D, ""})
         Dim Move As Integer = getdatex(New Date(2024, 6, 1)), Due As Integer = getdatex(New Date(2024, 6, 15))
-        Dim V As FrmTelerikReportViewer = Shown(New OperationDocPrintRPT("أمر تشغيل 12", Doc, Move, Due, "Workshop", "Delta Works", "Urgent"), "Operation 12")
+        Dim V As FrmTelerikReportViewer = ShownReport(New OperationDocPrintRPT("أمر تشغيل 12", Doc, Move, Due, "Workshop", "Delta Works", "Urgent"), "Operation 12")
         Try
-            Assert.Equal({"Cable", "Clip"}, ColumnTexts(V, ItemNameHeader))
-            Assert.Equal({"12.50", "40.00"}, ColumnTexts(V, "كميه"))
-            Assert.Equal({"cut in two", ""}, ColumnTexts(V, "ملاحظات"))
+            Assert.Equal({"Cable", "Clip"}, ReportColumnTexts(V, ItemNameHeader))
+            Assert.Equal({"12.50", "40.00"}, ReportColumnTexts(V, "كميه"))
+            Assert.Equal({"cut in two", ""}, ReportColumnTexts(V, "ملاحظات"))
             Assert.Equal("أمر تشغيل 12", V.FieldText("txttitle"))
             Assert.Equal("تاريخ : " & New Date(2024, 6, 1).ToShortDateString, V.FieldText("txtdate"))
             Assert.Equal("تاريخ الاستحقاق/التنفيذ : " & New Date(2024, 6, 15).ToShortDateString, V.FieldText("txtduedate"))
@@ -92,7 +92,7 @@ Public Class ReportTests
     Public Sub RptTaxesDiscountDocument_prints_the_notice_once_with_the_discount_in_words()
         Dim Rep As New RptTaxesDiscountDocument(getdatex(New Date(2024, 2, 1)), "Sample Co.", "10 Sample Road", "15, 16", 1234.5D, 24690D, "جنيه", "قرش",
                                                 "Delta Supplies", "3 Port St.", "F-77", "R-88")
-        Dim V As FrmTelerikReportViewer = Shown(Rep, "Notice")
+        Dim V As FrmTelerikReportViewer = ShownReport(Rep, "Notice")
         Try
             Assert.Equal(1, V.Rendered.Rows.Count)
             Assert.Equal("فقط ألف ومائتان وأربعة وثلاثون جنيه وخمسون قرش لا غير", V.FieldText("txtTafkit"))
@@ -114,31 +114,31 @@ Public Class ReportTests
     <Fact>
     Public Sub Setup_keys_switch_the_invoice_columns()
         ' Without the part number and code keys those columns are not printed.
-        SetKeys("ShowPartnoInInvoices", Nothing, "ShowCodeInInvoices", Nothing, "ShowSalesTaxesTotalOnly", Nothing)
-        Dim V As FrmTelerikReportViewer = Shown(Invoice(""), "Invoice")
+        SetReportKeys("ShowPartnoInInvoices", Nothing, "ShowCodeInInvoices", Nothing, "ShowSalesTaxesTotalOnly", Nothing)
+        Dim V As FrmTelerikReportViewer = ShownReport(Invoice(""), "Invoice")
         Try
-            Assert.DoesNotContain(PartnoHeader, ColumnHeaders(V))
-            Assert.DoesNotContain("كود", ColumnHeaders(V))
-            Assert.Contains("إجمالى + ض.م.", ColumnHeaders(V))
+            Assert.DoesNotContain(PartnoHeader, ReportColumnHeaders(V))
+            Assert.DoesNotContain("كود", ReportColumnHeaders(V))
+            Assert.Contains("إجمالى + ض.م.", ReportColumnHeaders(V))
         Finally
             V.Close()
         End Try
 
         ' With the tax-total-only key the tax columns of the lines go, the tax totals stay.
-        SetKeys("ShowPartnoInInvoices", "1", "ShowSalesTaxesTotalOnly", "1")
-        V = Shown(Invoice(""), "Invoice")
+        SetReportKeys("ShowPartnoInInvoices", "1", "ShowSalesTaxesTotalOnly", "1")
+        V = ShownReport(Invoice(""), "Invoice")
         Try
-            Assert.Contains(PartnoHeader, ColumnHeaders(V))
-            Assert.DoesNotContain("كود", ColumnHeaders(V))
-            Assert.DoesNotContain("إجمالى + ض.م.", ColumnHeaders(V))
-            Assert.DoesNotContain("%" & vbCrLf & "ض.م.", ColumnHeaders(V))
+            Assert.Contains(PartnoHeader, ReportColumnHeaders(V))
+            Assert.DoesNotContain("كود", ReportColumnHeaders(V))
+            Assert.DoesNotContain("إجمالى + ض.م.", ReportColumnHeaders(V))
+            Assert.DoesNotContain("%" & vbCrLf & "ض.م.", ReportColumnHeaders(V))
             Assert.Equal(Format(18.48D, "##,##0.00"), V.FieldText("txtsalestaxesamounttotal"))
         Finally
             V.Close()
         End Try
 
         ' Taxes not shown: no tax column nor tax total, yet the tax is in the net.
-        V = Shown(Invoice("", ShowSalesTaxes:=False), "Invoice")
+        V = ShownReport(Invoice("", ShowSalesTaxes:=False), "Invoice")
         Try
             Assert.Null(V.FieldText("txtsalestaxesamounttotal"))
             Assert.Null(V.FieldText("txtitemstotalplussalestaxes"))
@@ -150,15 +150,15 @@ Public Class ReportTests
 
     <Fact>
     Public Sub Invoice_totals_add_taxes_and_additions_and_take_the_discount()
-        SetKeys("ShowSalesTaxesTotalOnly", Nothing)
-        Dim V As FrmTelerikReportViewer = Shown(Invoice(""), "Invoice")
+        SetReportKeys("ShowSalesTaxesTotalOnly", Nothing)
+        Dim V As FrmTelerikReportViewer = ShownReport(Invoice(""), "Invoice")
         Try
             ' 132 + 5 + 18.48 - 2
             Assert.Equal(Format(153.48D, "##,##0.00"), V.FieldText("txtnet"))
             Assert.Equal(Format(2D, "##,##0.00"), V.FieldText("txtdiscount"))
             Assert.Equal(Format(5D, "##,##0.00"), V.FieldText("txtadditions"))
             ' The lines' totals with tax add up to items plus taxes.
-            Assert.Equal(150.48D, ColumnTexts(V, "إجمالى + ض.م.").Sum(Function(x) Decimal.Parse(x)))
+            Assert.Equal(150.48D, ReportColumnTexts(V, "إجمالى + ض.م.").Sum(Function(x) Decimal.Parse(x)))
         Finally
             V.Close()
         End Try
@@ -166,16 +166,16 @@ Public Class ReportTests
 
     <Fact>
     Public Sub Blank_remarks_and_no_footer_take_their_space_away_and_the_footer_height_key_sets_it()
-        SetKeys("footerheight", "3.5")
+        SetReportKeys("footerheight", "3.5")
         Dim WithRemarks As CYVELIAInvoice = Invoice("Remark")
         Dim Blank As CYVELIAInvoice = Invoice("  ")
-        Dim RemarksHeight As Double = Item(Of Panel)(WithRemarks, "PanelRemarks").Height.To(Drawing.UnitType.Cm).Value
-        Assert.False(Item(Of Panel)(Blank, "PanelRemarks").Visible)
-        Assert.Equal(Item(Of ReportFooterSection)(WithRemarks, "ReportFooterSection").Height.To(Drawing.UnitType.Cm).Value - RemarksHeight,
-                     Item(Of ReportFooterSection)(Blank, "ReportFooterSection").Height.To(Drawing.UnitType.Cm).Value, 6)
-        Assert.Equal(3.5, Item(Of PageFooterSection)(WithRemarks, "PageFooterSection").Height.To(Drawing.UnitType.Cm).Value, 6)
-        Assert.False(Item(Of PageFooterSection)(Invoice("", ShowFooter:=False), "PageFooterSection").Visible)
-        SetKeys("footerheight", Nothing)
+        Dim RemarksHeight As Double = ReportItem(Of Panel)(WithRemarks, "PanelRemarks").Height.To(Drawing.UnitType.Cm).Value
+        Assert.False(ReportItem(Of Panel)(Blank, "PanelRemarks").Visible)
+        Assert.Equal(ReportItem(Of ReportFooterSection)(WithRemarks, "ReportFooterSection").Height.To(Drawing.UnitType.Cm).Value - RemarksHeight,
+                     ReportItem(Of ReportFooterSection)(Blank, "ReportFooterSection").Height.To(Drawing.UnitType.Cm).Value, 6)
+        Assert.Equal(3.5, ReportItem(Of PageFooterSection)(WithRemarks, "PageFooterSection").Height.To(Drawing.UnitType.Cm).Value, 6)
+        Assert.False(ReportItem(Of PageFooterSection)(Invoice("", ShowFooter:=False), "PageFooterSection").Visible)
+        SetReportKeys("footerheight", Nothing)
     End Sub
 
     <Theory>
@@ -187,7 +187,7 @@ Public Class ReportTests
     <InlineData("0.75", "فقط صفر جنيه وخمسة وسبعون قرش لا غير")>
     Public Sub The_amount_in_words_spells_pounds_and_piasters(ByVal Amount As String, ByVal Words As String)
         Dim Rep As New RptTaxesDiscountDocument(0, "Co", "Addr", "1", Decimal.Parse(Amount, Globalization.CultureInfo.InvariantCulture), 0D, "جنيه", "قرش", "S", "A", "F", "R")
-        Dim V As FrmTelerikReportViewer = Shown(Rep, "Words")
+        Dim V As FrmTelerikReportViewer = ShownReport(Rep, "Words")
         Try
             Assert.Equal(Words, V.FieldText("txtTafkit"))
         Finally
@@ -197,19 +197,19 @@ Public Class ReportTests
 
     <Fact>
     Public Sub The_logo_comes_from_genericpics_capped_at_200_pixels_and_without_one_the_header_shrinks()
-        SetPicture(StoreHeader, 4, PictureBytes(200, 500))
+        SetReportPicture(StoreHeader, 4, ReportPictureBytes(200, 500))
         Dim Tall As CYVELIAInvoice = Invoice("")
-        Assert.Equal(200.0, Item(Of Telerik.Reporting.PictureBox)(Tall, "logoimage").Height.To(Drawing.UnitType.Pixel).Value, 6)
-        Assert.Equal(500, CType(Item(Of Telerik.Reporting.PictureBox)(Tall, "logoimage").Value, Image).Height)
+        Assert.Equal(200.0, ReportItem(Of Telerik.Reporting.PictureBox)(Tall, "logoimage").Height.To(Drawing.UnitType.Pixel).Value, 6)
+        Assert.Equal(500, CType(ReportItem(Of Telerik.Reporting.PictureBox)(Tall, "logoimage").Value, Image).Height)
 
-        SetPicture(StoreHeader, 4, Nothing)
+        SetReportPicture(StoreHeader, 4, Nothing)
         Dim None As CYVELIAInvoice = Invoice("")
-        Dim Logo As Telerik.Reporting.PictureBox = Item(Of Telerik.Reporting.PictureBox)(None, "logoimage")
+        Dim Logo As Telerik.Reporting.PictureBox = ReportItem(Of Telerik.Reporting.PictureBox)(None, "logoimage")
         Assert.False(Logo.Visible)
         ' The header lost the logo's designer height; with the tall logo it holds 200 pixels in its place.
-        Assert.Equal(Item(Of PageHeaderSection)(Tall, "pageHeader").Height.To(Drawing.UnitType.Pixel).Value - 200.0,
-                     Item(Of PageHeaderSection)(None, "pageHeader").Height.To(Drawing.UnitType.Pixel).Value, 3)
-        Dim V As FrmTelerikReportViewer = Shown(None, "No logo")
+        Assert.Equal(ReportItem(Of PageHeaderSection)(Tall, "pageHeader").Height.To(Drawing.UnitType.Pixel).Value - 200.0,
+                     ReportItem(Of PageHeaderSection)(None, "pageHeader").Height.To(Drawing.UnitType.Pixel).Value, 3)
+        Dim V As FrmTelerikReportViewer = ShownReport(None, "No logo")
         Try
             Assert.False(V.Pictures.ContainsKey("logoimage"))
         Finally
