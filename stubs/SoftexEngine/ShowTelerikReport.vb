@@ -172,16 +172,16 @@ Namespace SoftexEngine
 
         ''' <summary>
         ''' The visible cells of a band from left to right: its text boxes, and those of its visible
-        ''' panels in the panel's place.
+        ''' panels in the panel's place. With Hidden, the hidden ones too.
         ''' </summary>
-        Private Shared Function LaidOut(ByVal S As ReportItemBase) As List(Of TextBox)
+        Private Shared Function LaidOut(ByVal S As ReportItemBase, Optional ByVal Hidden As Boolean = False) As List(Of TextBox)
             Dim Result As New List(Of TextBox)
             For Each Item As ReportItem In LaidOutItems(S)
-                If Not Item.Visible Then Continue For
+                If Not Item.Visible AndAlso Not Hidden Then Continue For
                 If TypeOf Item Is TextBox Then
                     Result.Add(CType(Item, TextBox))
                 ElseIf TypeOf Item Is Panel Then
-                    Result.AddRange(LaidOut(Item))
+                    Result.AddRange(LaidOut(Item, Hidden))
                 End If
             Next
             Return Result
@@ -222,17 +222,25 @@ Namespace SoftexEngine
 
         ''' <summary>The detail rows, the group rows and the totals row into Rendered.</summary>
         Private Sub RenderRows(ByVal Detail As DetailSection)
-            Dim Cells As List(Of TextBox) = LaidOut(Detail)
+            ' Every cell, shown or hidden, so that the header band pairs with it cell for cell.
+            Dim Cells As List(Of TextBox) = LaidOut(Detail, True)
+            Dim Shown As List(Of TextBox) = LaidOut(Detail)
 
-            ' The header band: a group or page header printed on every page, cell for cell with the detail.
+            ' The header band: a group header printed on every page or heading all the rows (its group
+            ' groups by nothing), or the page header, cell for cell with the detail.
+            Dim Heads As New List(Of SectionBase)
+            For Each G As Group In Report.Groups
+                If G.Grouping.Count = 0 AndAlso G.GroupHeader IsNot Nothing Then Heads.Add(G.GroupHeader)
+            Next
             For Each S As SectionBase In Report.Items.OfType(Of SectionBase)()
-                If (TypeOf S Is GroupHeaderSection AndAlso S.PrintOnEveryPage) OrElse TypeOf S Is PageHeaderSection Then
-                    Dim H As List(Of TextBox) = LaidOut(S)
+                If (TypeOf S Is GroupHeaderSection AndAlso (S.PrintOnEveryPage OrElse Heads.Contains(S))) OrElse TypeOf S Is PageHeaderSection Then
+                    Dim H As List(Of TextBox) = LaidOut(S, True)
                     If H.Count = Cells.Count AndAlso H.Count > 0 Then HeaderCells = H : Exit For
                 End If
             Next
 
             For i As Integer = 0 To Cells.Count - 1
+                If Not Shown.Contains(Cells(i)) Then Continue For ' a hidden column
                 If String.IsNullOrEmpty(Cells(i).Value) Then Continue For ' a spacer
                 Columns.Add(Cells(i))
                 Headers.Add(If(HeaderCells IsNot Nothing, HeaderCells(i).Value, FieldOf(Cells(i).Value)))

@@ -35,6 +35,22 @@ Friend Module ReportSession
         OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
     End Sub
 
+    ''' <summary>Puts one row of a document's data in a table (Name, Value, Name, Value ...); gives back its serial.</summary>
+    Friend Function ReportRow(ByVal Table As String, ByVal ParamArray NamesAndValues() As Object) As Integer
+        Dim Names As New List(Of String)
+        Using Cn As New SqlClient.SqlConnection(StartupRoutines.DB.ExposeDbCnString(1234))
+            Using Cmd As New SqlClient.SqlCommand("", Cn)
+                For i As Integer = 0 To NamesAndValues.Length - 1 Step 2
+                    Names.Add(CStr(NamesAndValues(i)))
+                    Cmd.Parameters.AddWithValue("@" & CStr(NamesAndValues(i)), NamesAndValues(i + 1))
+                Next
+                Cmd.CommandText = "insert into [" & Table & "] ([" & String.Join("],[", Names) & "]) values (@" & String.Join(",@", Names) & "); select @@identity"
+                Cn.Open()
+                Return CInt(Cmd.ExecuteScalar)
+            End Using
+        End Using
+    End Function
+
     ''' <summary>A picture of the given height as PNG bytes, as genericpics keeps it.</summary>
     Friend Function ReportPictureBytes(ByVal Width As Integer, ByVal Height As Integer) As Byte()
         Using B As New Bitmap(Width, Height)
