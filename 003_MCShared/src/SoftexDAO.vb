@@ -61,6 +61,16 @@ Public Class SoftexDAO
     End Function
 
     Public Shared Sub LogError(ExceptionStr As Exception, LocationStr As String)
+        ' In the web environment the text also carries the stack trace and, when present, the
+        ' inner exception's message, and goes to ActionsLog's exception log (as ZallevexDAO does).
+        If WebAccess.Working_Under_WebEnvironment = True Then
+            Dim WholeInfoStr As String = Environment.NewLine & "Exception ToString: " & ExceptionStr.ToString & Environment.NewLine & "Exception Call Tracing: " & ExceptionStr.StackTrace & Environment.NewLine & "Exception Message: " & ExceptionStr.Message & Environment.NewLine
+            If Not IsNothing(ExceptionStr.InnerException) Then
+                WholeInfoStr = WholeInfoStr & "Inner Exception: " & ExceptionStr.InnerException.Message
+            End If
+            ActionsLog.ExceptionLogs.ThrowException(WholeInfoStr & Environment.NewLine & Environment.NewLine & "-------------------- Remarks By Zallevex Operator: " & LocationStr, "ActionsLog DLL")
+            Return
+        End If
         ' The location is appended after " :: @" so the log shows where the exception was
         ' caught.
         Dim ErrTxt As String = ExceptionStr.ToString() + " :: @" + LocationStr

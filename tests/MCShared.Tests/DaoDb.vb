@@ -10,19 +10,24 @@ Imports Xunit
 ''' </summary>
 Friend Module DaoDb
 
+    ''' <summary>A setting of this test assembly's own config file (read there, as a web context in a test would hide AppSettings).</summary>
+    Private Function Setting(ByVal Key As String) As String
+        Return ConfigurationManager.OpenExeConfiguration(GetType(DaoDb).Assembly.Location).AppSettings.Settings(Key).Value
+    End Function
+
     Friend ReadOnly Property DBName As String
         Get
-            Return ConfigurationManager.AppSettings("Database")
+            Return Setting("Database")
         End Get
     End Property
 
     Friend Function ConStr() As String
         Dim Cn As New SqlClient.SqlConnectionStringBuilder
         With Cn
-            .DataSource = ConfigurationManager.AppSettings("SqlServer")
+            .DataSource = Setting("SqlServer")
             .InitialCatalog = DBName
-            .UserID = ConfigurationManager.AppSettings("Login")
-            .Password = ConfigurationManager.AppSettings("Password")
+            .UserID = Setting("Login")
+            .Password = Setting("Password")
         End With
         Return Cn.ConnectionString
     End Function
@@ -31,10 +36,10 @@ Friend Module DaoDb
     Friend Sub HostSession()
         Dim DB As New SoftexEngine.SoftexSQLDB()
         With DB
-            .ServerName = ConfigurationManager.AppSettings("SqlServer")
+            .ServerName = Setting("SqlServer")
             .DatabaseName = DBName
-            .Login = ConfigurationManager.AppSettings("Login")
-            .Password = ConfigurationManager.AppSettings("Password")
+            .Login = Setting("Login")
+            .Password = Setting("Password")
         End With
         StartupRoutines.DB = DB
         If Not SoftexSetupCode.IsSoftexSetupDataTableLoaded() Then OfflineStorageModule.LoadSoftexSetupDataToMCShared()

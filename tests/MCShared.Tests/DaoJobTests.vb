@@ -223,11 +223,11 @@ Public Class DaoJobTests
     <Fact>
     Public Sub ItemMoves_finds_a_batch_number()
         Dim K As Integer = NewKey()
-        InsertRow("Itemmoves", "Itemcode", K, "Batchno", "B" & K, "Store", 2, "Document", 9)
+        InsertRow("Itemmoves", "Itemcode", K, "Batchno", "B" & K, "Store", 2, "Document", K)
         Using D As New ItemMoves_DAO(ConStr, DBName)
             Assert.True(D.IfExists_BatchNo_NoExHandling("B" & K, K))
             Assert.False(D.IfExists_BatchNo_NoExHandling("B" & K, K, 3))
-            Assert.False(D.IfExists_BatchNo_NoExHandling("B" & K, K, DocumentIDToExclude_:=9))
+            Assert.False(D.IfExists_BatchNo_NoExHandling("B" & K, K, DocumentIDToExclude_:=K))
         End Using
     End Sub
 

@@ -126,4 +126,30 @@ Public Class DaoSessionJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub On_the_web_a_DAO_error_goes_to_the_exception_log()
+        Dim Logged = Function() CInt(Scalar("select count(*) from ExceptionsLog where Source='ActionsLog DLL' and Description like '%Banks.LoadItem%'"))
+        Dim Before As Integer = Logged()
+        ' A database without the Banks table: LoadItem fails and logs.
+        Dim NoTables As New SqlClient.SqlConnectionStringBuilder(ConStr) With {.InitialCatalog = "DaoNoTables"}
+        Dim Ctx As New Web.HttpContext(New Web.HttpRequest("", "http://localhost/", ""), New Web.HttpResponse(New IO.StringWriter()))
+        Web.SessionState.SessionStateUtility.AddHttpSessionStateToContext(Ctx, New Web.SessionState.HttpSessionStateContainer("dao", New Web.SessionState.SessionStateItemCollection(), New Web.HttpStaticObjectsCollection(), 10, True,
+                                                                          Web.HttpCookieMode.UseCookies, Web.SessionState.SessionStateMode.InProc, False))
+        Ctx.Session("SessionInfo") = New ActionsLog.WebAccess.SessionInfo With {.Server = StartupRoutines.DB.ServerName, .DbName = DBName, .DBType = ActionsLog.WebAccess.EnumDBType.MarketControl}
+        Web.HttpContext.Current = Ctx
+        ActionsLog.Initilization.Initialize_EventsLog(StartupRoutines.DB, 1, "web", Nothing)
+        ActionsLog.WebAccess.Working_Under_WebEnvironment = True
+        MC_Shared.WebAccess.Working_Under_WebEnvironment = True
+        Try
+            Using D As New Banks_DAO(NoTables.ConnectionString, "DaoNoTables")
+                Assert.Null(D.LoadItem(1))
+            End Using
+        Finally
+            MC_Shared.WebAccess.Working_Under_WebEnvironment = False
+            ActionsLog.WebAccess.Working_Under_WebEnvironment = False
+            Web.HttpContext.Current = Nothing
+        End Try
+        Assert.Equal(Before + 1, Logged())
+    End Sub
+
 End Class
