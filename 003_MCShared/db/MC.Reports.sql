@@ -1,7 +1,9 @@
 -- 003's report queries (ReportsDB*.vb) and inventory costing (InventoryAccounting,
--- ZallevexInventoryAccounting_CalculationClass): the views and the scalar dbo.* functions they read,
--- the FIFO layers procedure, and the few tables and columns they read that no other script ships.
--- Plainest working form, with the behaviour their names and callers imply.
+-- ZallevexInventoryAccounting_CalculationClass): the views and the scalar dbo.* functions they read
+-- that MC.Ledgers.sql (the accounts' balances, invoice settlement, average and FIFO prices,
+-- getfifodetails) does not ship, and the few tables and columns they read that no other script
+-- ships. Plainest working form, with the behaviour their names and callers imply. Loads after
+-- MC.Core, MC.Daos* and MC.Ledgers, whose tables it reads.
 -- Conventions the callers fix: dates are day numbers (dbo.gdatex, days since 1 Jan 1900); a client's
 -- or supplier's balance is invoices - payments - discount - returned; a store of 0 or null means
 -- every store; stock is qtyin - qtyout.
@@ -9,24 +11,6 @@
 -- ============================================================================================
 -- Tables the reports read that no other script ships
 -- ============================================================================================
--- Outer stations' ledger (GetOuterStationsActivityReport, dbo.GetStationBalanceOn).
-create table [stationmoves] (
-    [Serial] int identity(1,1) not null primary key,
-    [Movedate] int null,
-    [Station] int null,
-    [Document] int null,
-    [Safemove] int null,
-    [Movetext] nvarchar(max) null,
-    [Invoices] decimal(18,4) not null default 0,
-    [Payments] decimal(18,4) not null default 0,
-    [Returned] decimal(18,4) not null default 0,
-    [Discount] decimal(18,4) not null default 0,
-    [Movecode] int null,
-    [Adjustment] int null,
-    [Servernow] datetime not null default getdate()
-)
-GO
-
 -- Adjustment (journal) vouchers and their lines (GetAdjustmentsPrintReport_*).
 create table [adjustments] (
     [Serial] int identity(1,1) not null primary key,
@@ -58,29 +42,6 @@ GO
 -- Columns the reports read on tables other scripts ship (one column a batch, so a column that
 -- the table's own script adds later only makes that one batch fail)
 -- ============================================================================================
--- Partners' drawings (GetDrawersBalancesReport, GetDrawerDetailedAccountStatment_DataTable,
--- GetDrawersActivitySummary_DataTable); DrawerAccount writes the same columns.
-alter table [drawings] add [Drawer] int null
-GO
-alter table [drawings] add [Deposits] decimal(18,4) not null default 0
-GO
-alter table [drawings] add [Withdrawals] decimal(18,4) not null default 0
-GO
--- Expenses with their cost centre, activity and expense voucher (ccview,
--- GetRelatedExpensesDetailsDataTable); EtypeAccount writes the same columns.
-alter table [expenses] add [Cc] int not null default 0
-GO
-alter table [expenses] add [Activity] int not null default 0
-GO
-alter table [expenses] add [Expmove] int not null default 0
-GO
-alter table [expenses] add [Adjustment] int not null default 0
-GO
--- Suppliers' tax and commercial numbers (GetPurchasesTaxesDiscountLegalReportFullDataTable).
-alter table [suppliers] add [Taxesno] nvarchar(255) null
-GO
-alter table [suppliers] add [Commercialno] nvarchar(255) null
-GO
 -- An item pack's own name, prices, size and the day they last changed
 -- (GetItemsPricesChangedReport_DataTable).
 alter table [itempacks] add [Name] nvarchar(255) null
@@ -181,17 +142,6 @@ begin
 end
 GO
 
--- How many items carry this code (more than 1: a duplicated code).
-create function [dbo].[GetItemStringCodeHeadCount] (@code nvarchar(255))
-returns int
-as
-begin
-    declare @r int
-    select @r = count(*) from items where code = @code
-    return @r
-end
-GO
-
 -- -1 when the item's stock in the store is below zero on some day of the interval, else 1.
 create function [dbo].[ValidateItemTransOverStore_NegativeBalance] (@itemcode int, @store int, @fromdatex int, @todatex int)
 returns int
@@ -219,127 +169,25 @@ end
 GO
 
 -- ============================================================================================
--- Costs: FIFO. The receipts (moves with qtyin) up to the day are layers in day and move order;
--- the issues up to the day (moves with only qtyout) use them up oldest first.
+-- Costs (the FIFO layers as MC.Ledgers.sql's getfifodetails makes them: the moves in, in day and
+-- move order; the moves out use them up from the oldest)
 -- ============================================================================================
--- The FIFO layers still in stock on a day: serial (the layer's order), price, qty.
-create procedure [getfifodetails]
-    @codex int,
-    @storecode int,
-    @tilldate int
-as
-begin
-    declare @out decimal(18,4)
-    select @out = isnull(sum(qtyout), 0) from itemmoves
-    where itemcode = @codex and movedate <= @tilldate and (isnull(@storecode, 0) = 0 or store = @storecode)
-      and isnull(qtyin, 0) = 0 and isnull(qtyout, 0) <> 0
-    select row_number() over (order by movedate, imserial) as serial, price,
-           case when cum - qtyin >= @out then qtyin else cum - @out end as qty
-    from (select serial as imserial, movedate, isnull(price, 0) as price, qtyin,
-                 sum(qtyin) over (order by movedate, serial) as cum
-          from itemmoves
-          where itemcode = @codex and movedate <= @tilldate and (isnull(@storecode, 0) = 0 or store = @storecode)
-            and isnull(qtyin, 0) <> 0 and qtyin <> isnull(qtyout, 0)) layers
-    where cum > @out
-    order by movedate, imserial
-end
-GO
-
 -- The FIFO cost of the stock left on a day: its layers' value over their quantity.
 create function [dbo].[GetFIFOPrice] (@itemcode int, @datex int, @store int)
 returns decimal(18,4)
 as
 begin
     declare @out decimal(18,4), @v decimal(18,4), @q decimal(18,4)
-    select @out = isnull(sum(qtyout), 0) from itemmoves
-    where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store)
-      and isnull(qtyin, 0) = 0 and isnull(qtyout, 0) <> 0
+    select @out = isnull(sum(qtyout - qtyin), 0) from itemmoves
+    where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store) and qtyout > qtyin
     select @v = sum(price * rest), @q = sum(rest)
-    from (select price, case when cum - qtyin >= @out then qtyin else cum - @out end as rest
-          from (select isnull(price, 0) as price, qtyin, sum(qtyin) over (order by movedate, serial) as cum
+    from (select price, case when cum - q >= @out then q else cum - @out end as rest
+          from (select isnull(price, 0) as price, qtyin - qtyout as q, sum(qtyin - qtyout) over (order by movedate, serial) as cum
                 from itemmoves
-                where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store)
-                  and isnull(qtyin, 0) <> 0 and qtyin <> isnull(qtyout, 0)) layers
+                where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store) and qtyin > qtyout) layers
           where cum > @out) r
     if isnull(@q, 0) = 0 return 0
     return @v / @q
-end
-GO
-
--- The FIFO cost of issuing @qty on a day: the next @qty units of the oldest layers, per unit.
-create function [dbo].[GetFIFOPriceForQty] (@itemcode int, @datex int, @store int, @qty decimal(18,4))
-returns decimal(18,4)
-as
-begin
-    declare @out decimal(18,4), @v decimal(18,4), @q decimal(18,4)
-    select @out = isnull(sum(qtyout), 0) from itemmoves
-    where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store)
-      and isnull(qtyin, 0) = 0 and isnull(qtyout, 0) <> 0
-    select @v = sum(price * (hi - lo)), @q = sum(hi - lo)
-    from (select price,
-                 case when cum < @out + @qty then cum else @out + @qty end as hi,
-                 case when cum - qtyin > @out then cum - qtyin else @out end as lo
-          from (select isnull(price, 0) as price, qtyin, sum(qtyin) over (order by movedate, serial) as cum
-                from itemmoves
-                where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store)
-                  and isnull(qtyin, 0) <> 0 and qtyin <> isnull(qtyout, 0)) layers) r
-    where hi > lo
-    if isnull(@q, 0) = 0 return 0
-    return @v / @q
-end
-GO
-
--- The same for a document's own issue: the stock as it stood without that document's moves.
-create function [dbo].[GetFIFOPriceForQtyForDoc] (@itemcode int, @datex int, @store int, @qty decimal(18,4), @document int)
-returns decimal(18,4)
-as
-begin
-    declare @out decimal(18,4), @v decimal(18,4), @q decimal(18,4)
-    select @out = isnull(sum(qtyout), 0) from itemmoves
-    where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store)
-      and isnull(qtyin, 0) = 0 and isnull(qtyout, 0) <> 0 and isnull(document, 0) <> @document
-    select @v = sum(price * (hi - lo)), @q = sum(hi - lo)
-    from (select price,
-                 case when cum < @out + @qty then cum else @out + @qty end as hi,
-                 case when cum - qtyin > @out then cum - qtyin else @out end as lo
-          from (select isnull(price, 0) as price, qtyin, sum(qtyin) over (order by movedate, serial) as cum
-                from itemmoves
-                where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store)
-                  and isnull(qtyin, 0) <> 0 and qtyin <> isnull(qtyout, 0) and isnull(document, 0) <> @document) layers) r
-    where hi > lo
-    if isnull(@q, 0) = 0 return 0
-    return @v / @q
-end
-GO
-
--- ============================================================================================
--- Costs: average buy price. Once the moves carry their average price (itemmoves.avgbprice, which
--- ZallevexInventoryAccounting_CalculationClass recalculates), the running average on a day is
--- the stock's value at those prices over its quantity; before that, the receipts' average.
--- ============================================================================================
-create function [dbo].[GetItemAvgBPriceOnDate] (@store int, @itemcode int, @datex int)
-returns decimal(18,4)
-as
-begin
-    declare @r decimal(18,4)
-    if exists (select 1 from itemmoves where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store)
-                 and isnull(qtyin, 0) <> isnull(qtyout, 0) and avgbprice is null)
-        select @r = sum(qtyin * isnull(price, 0)) / nullif(sum(qtyin), 0) from itemmoves
-        where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store)
-          and isnull(qtyin, 0) > 0 and qtyin <> isnull(qtyout, 0)
-    else
-        select @r = sum((isnull(qtyin, 0) - isnull(qtyout, 0)) * avgbprice) / nullif(sum(isnull(qtyin, 0) - isnull(qtyout, 0)), 0) from itemmoves
-        where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store)
-          and isnull(qtyin, 0) <> isnull(qtyout, 0)
-    return isnull(@r, 0)
-end
-GO
-
-create function [dbo].[GetAVGBPrice] (@itemcode int, @datex int, @store int)
-returns decimal(18,4)
-as
-begin
-    return dbo.GetItemAvgBPriceOnDate(@store, @itemcode, @datex)
 end
 GO
 
@@ -356,19 +204,7 @@ begin
 end
 GO
 
--- The last purchase price up to a day, and the last sale price.
-create function [dbo].[GetLastBPrice] (@itemcode int, @datex int)
-returns decimal(18,4)
-as
-begin
-    declare @r decimal(18,4)
-    select top 1 @r = m.price from itemmoves m inner join documents d on d.serial = m.document
-    where m.itemcode = @itemcode and m.movedate <= @datex and d.doctype in (2, 7) and isnull(m.qtyin, 0) > 0
-    order by m.movedate desc, m.serial desc
-    return isnull(@r, 0)
-end
-GO
-
+-- The last sale price.
 create function [dbo].[GetLastSPrice] (@itemcode int)
 returns decimal(18,4)
 as
@@ -378,132 +214,6 @@ begin
     where m.itemcode = @itemcode and d.doctype in (4, 8) and isnull(m.qtyout, 0) > 0
     order by m.movedate desc, m.serial desc
     return isnull(@r, 0)
-end
-GO
-
--- A sale move's unit price net of the discounts asked for (1 = apply): the line's price already
--- has its inline discount off (itemmoves.discount is the unit's inline discount); the document's
--- discounts 1-3 and its other discount are shared over its lines by their part of its amount.
-create function [dbo].[GetItemMoveNetPrice] (@serial bigint, @discount1 int, @discount2 int, @discount3 int, @inline int, @other int)
-returns decimal(18,4)
-as
-begin
-    declare @price decimal(18,4), @line decimal(18,4), @amount decimal(18,4), @off decimal(18,4)
-    select @price = isnull(m.price, 0), @line = isnull(m.discount, 0), @amount = isnull(d.amount, 0),
-           @off = case when @discount1 = 1 then isnull(d.discount1, 0) else 0 end
-                + case when @discount2 = 1 then isnull(d.discount2, 0) else 0 end
-                + case when @discount3 = 1 then isnull(d.discount3, 0) else 0 end
-                + case when @other = 1 then isnull(d.discount, 0) else 0 end
-    from itemmoves m left join documents d on d.serial = m.document
-    where m.serial = @serial
-    declare @r decimal(18,4)
-    set @r = case when @inline = 1 then @price else @price + @line end
-    if @amount <> 0 set @r = @r - @price * @off / @amount
-    return isnull(@r, 0)
-end
-GO
-
--- ============================================================================================
--- Documents: what was paid, discounted and returned against an invoice (client or supplier)
--- ============================================================================================
-create function [dbo].[GetInvoicePayment] (@document int)
-returns decimal(18,4)
-as
-begin
-    return isnull((select sum(payments) from cmoves where document = @document), 0)
-         + isnull((select sum(payments) from suppmoves where document = @document), 0)
-end
-GO
-
--- The discount allowed on the invoice (its taxes discount apart).
-create function [dbo].[GetInvoiceDiscount] (@document int)
-returns decimal(18,4)
-as
-begin
-    return isnull((select sum(discount) from cmoves where document = @document and isnull(movecode, 0) <> 8), 0)
-         + isnull((select sum(discount) from suppmoves where document = @document and isnull(movecode, 0) <> 8), 0)
-end
-GO
-
--- The taxes discount (move code 8) posted on the invoice.
-create function [dbo].[GetInvoiceTaxesDiscount] (@document int)
-returns decimal(18,4)
-as
-begin
-    return isnull((select sum(discount) from cmoves where sourcedoc = @document and movecode = 8), 0)
-         + isnull((select sum(discount) from suppmoves where sourcedoc = @document and movecode = 8), 0)
-end
-GO
-
--- What the return documents made on this invoice (their moves' source document) gave back.
-create function [dbo].[GetInvoiceReturn] (@document int)
-returns decimal(18,4)
-as
-begin
-    return isnull((select sum(returned) from cmoves where sourcedoc = @document), 0)
-         + isnull((select sum(returned) from suppmoves where sourcedoc = @document), 0)
-end
-GO
-
-create function [dbo].[GetInvoiceUnpaid] (@document int)
-returns decimal(18,4)
-as
-begin
-    declare @net decimal(18,4)
-    select @net = isnull(amount, 0) + isnull(salestaxes, 0) + isnull(additions, 0) - isnull(discount, 0) from documents where serial = @document
-    return isnull(@net, 0) - dbo.GetInvoicePayment(@document) - dbo.GetInvoiceDiscount(@document)
-         - dbo.GetInvoiceTaxesDiscount(@document) - dbo.GetInvoiceReturn(@document)
-end
-GO
-
--- The inline (line) discounts of a document: each line's unit discount times its quantity.
-create function [dbo].[GetDocumentInlineDiscount] (@document int)
-returns decimal(18,4)
-as
-begin
-    return isnull((select sum(isnull(discount, 0) * case when isnull(qtyin, 0) = isnull(qtyout, 0) then isnull(qtyin, 0) else isnull(qtyin, 0) + isnull(qtyout, 0) end)
-                   from itemmoves where document = @document), 0)
-         + isnull((select sum(isnull(discount, 0) * isnull(qty, 0)) from docs where document = @document), 0)
-end
-GO
-
--- The card company's commission on what a POS document took by card.
-create function [dbo].[GetDocumentVisaDiscountOnPOS] (@document int)
-returns decimal(18,4)
-as
-begin
-    declare @r decimal(18,4)
-    select @r = isnull(visapayment, 0) * isnull(visacommission, 0) / 100 from documents where serial = @document
-    return isnull(@r, 0)
-end
-GO
-
--- ============================================================================================
--- Balances on a day
--- ============================================================================================
-create function [dbo].[GetClientBalanceOn] (@client int, @datex int)
-returns decimal(18,4)
-as
-begin
-    return isnull((select sum(isnull(invoices, 0) - isnull(payments, 0) - isnull(discount, 0) - isnull(returned, 0))
-                   from cmoves where client = @client and movedate <= @datex), 0)
-end
-GO
-
-create function [dbo].[GetSupplierBalanceOn] (@supplier int, @datex int)
-returns decimal(18,4)
-as
-begin
-    return isnull((select sum(isnull(invoices, 0) - isnull(payments, 0) - isnull(discount, 0) - isnull(returned, 0))
-                   from suppmoves where supplier = @supplier and movedate <= @datex), 0)
-end
-GO
-
-create function [dbo].[GetStationBalanceOn] (@station int, @datex int)
-returns decimal(18,4)
-as
-begin
-    return isnull((select sum(invoices - payments - returned - discount) from stationmoves where station = @station and movedate <= @datex), 0)
 end
 GO
 
@@ -610,13 +320,6 @@ select i.serial, i.name, i.code, i.supplier, i.maingroup, i.subgroup, i.group3, 
        isnull((select sum(isnull(m.qtyin, 0) - isnull(m.qtyout, 0)) from itemmoves m where m.itemcode = i.serial), 0) as stock
 from items i
 where i.status = 1 and isnull(i.itemtype, 1) <> 2
-GO
-
--- The client types a client is also linked to, with their tree codes.
-create view [View_ClientsRelatedCtypes] as
-select r.serial, r.client, r.ctype_ as ctype, t.treecode, t.name
-from ClientsRelatedCtypes r
-inner join ctypes t on t.serial = r.ctype_
 GO
 
 -- Each route visit with what the client bought that day (sales invoices and inner sales).

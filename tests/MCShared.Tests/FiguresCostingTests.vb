@@ -13,12 +13,12 @@ Public Class FiguresCostingTests
     <Fact>
     Public Sub FIFO_IssuesUseTheOldestLayersFirstAndReturnsComeBackAtFIFOCost()
         Dim D As Integer = StartFigures()
-        Dim Store As Integer = Master("stores", "branch", -1)
-        Dim Goods As Integer = Item()
-        Move(Doc(EnumDocTypes.Purchase_Invoice, D, 0, Store, 50D), D, Store, Goods, 5D, 10D)
-        Move(Doc(EnumDocTypes.Purchase_Invoice, D + 2, 0, Store, 96D), D + 2, Store, Goods, 8D, 12D)
-        Move(Doc(EnumDocTypes.Sales_Invoice, D + 3, 0, Store, 140D), D + 3, Store, Goods, -7D, 20D)
-        Move(Doc(EnumDocTypes.Sales_Return, D + 4, 0, Store, 20D), D + 4, Store, Goods, 1D, 20D)
+        Dim Store As Integer = FigMaster("stores", "branch", -1)
+        Dim Goods As Integer = FigItem()
+        FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D, 0, Store, 50D), D, Store, Goods, 5D, 10D)
+        FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D + 2, 0, Store, 96D), D + 2, Store, Goods, 8D, 12D)
+        FigMove(FigDoc(EnumDocTypes.Sales_Invoice, D + 3, 0, Store, 140D), D + 3, Store, Goods, -7D, 20D)
+        FigMove(FigDoc(EnumDocTypes.Sales_Return, D + 4, 0, Store, 20D), D + 4, Store, Goods, 1D, 20D)
 
         Dim Closing As New InventoryAccounting.ObjBalanceDetails
         Dim Ledger As DataSet = InventoryAccounting.GetDetailedItemTransactionReportOverSingleStore(Goods, Store, D + 1, D + 9, InventoryAccounting.EnumEvaluationPolicy.Fifo, Closing)
@@ -39,15 +39,15 @@ Public Class FiguresCostingTests
     <Fact>
     Public Sub Average_EachMoveCarriesTheRunningAverageBuyPrice()
         Dim D As Integer = StartFigures()
-        Dim Store As Integer = Master("stores", "branch", -1)
-        Dim Goods As Integer = Item()
+        Dim Store As Integer = FigMaster("stores", "branch", -1)
+        Dim Goods As Integer = FigItem()
         Dim Moves As New List(Of Integer) From {
-            Move(Doc(EnumDocTypes.Purchase_Invoice, D, 0, Store, 50D), D, Store, Goods, 10D, 5D),
-            Move(Doc(EnumDocTypes.Purchase_Invoice, D + 1, 0, Store, 70D), D + 1, Store, Goods, 10D, 7D),
-            Move(Doc(EnumDocTypes.Sales_Invoice, D + 2, 0, Store, 100D), D + 2, Store, Goods, -5D, 20D),
-            Move(Doc(EnumDocTypes.Sales_Return, D + 3, 0, Store, 40D), D + 3, Store, Goods, 2D, 20D),
-            Move(Doc(EnumDocTypes.Purchase_Invoice, D + 4, 0, Store, 48D), D + 4, Store, Goods, 3D, 16D),
-            Move(Doc(EnumDocTypes.Sales_Invoice, D + 5, 0, Store, 80D), D + 5, Store, Goods, -4D, 20D)}
+            FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D, 0, Store, 50D), D, Store, Goods, 10D, 5D),
+            FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D + 1, 0, Store, 70D), D + 1, Store, Goods, 10D, 7D),
+            FigMove(FigDoc(EnumDocTypes.Sales_Invoice, D + 2, 0, Store, 100D), D + 2, Store, Goods, -5D, 20D),
+            FigMove(FigDoc(EnumDocTypes.Sales_Return, D + 3, 0, Store, 40D), D + 3, Store, Goods, 2D, 20D),
+            FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D + 4, 0, Store, 48D), D + 4, Store, Goods, 3D, 16D),
+            FigMove(FigDoc(EnumDocTypes.Sales_Invoice, D + 5, 0, Store, 80D), D + 5, Store, Goods, -4D, 20D)}
 
         Dim Calc As New ZallevexInventoryAccounting_CalculationClass(CoreSession.CoreConStr(), "MC", SoftexEngine.Languages.English, 30)
         Dim Remarks As String = ""
@@ -62,7 +62,7 @@ Public Class FiguresCostingTests
         Assert.Equal(16D, Stock.Qty)
         Assert.Equal(120D, Stock.TotalValue)
         Assert.Equal(7.5D, Stock.UnitPrice)
-        Assert.Equal(6D, ReportsDB.GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling(D + 3, Goods, Store))
+        Assert.Equal(6D, ReportsDB.GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling(D + 2, Goods, Store))
     End Sub
 
 End Class

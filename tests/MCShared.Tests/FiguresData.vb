@@ -18,7 +18,7 @@ Friend Module FiguresData
     ''' Inserts a row (column, value, column, value ...) and gives back its identity (0 for a table
     ''' without one).
     ''' </summary>
-    Friend Function Put(ByVal Table As String, ByVal ParamArray ColumnsAndValues() As Object) As Integer
+    Friend Function FigPut(ByVal Table As String, ByVal ParamArray ColumnsAndValues() As Object) As Integer
         Dim Cols As New List(Of String), Pars As New List(Of String)
         Using Cn As New SqlConnection(CoreSession.CoreConStr())
             Using Cmd As New SqlCommand("", Cn)
@@ -36,38 +36,38 @@ Friend Module FiguresData
     End Function
 
     ''' <summary>A master row with a name of its own (clients, suppliers, stores, safes ...).</summary>
-    Friend Function Master(ByVal Table As String, ByVal ParamArray MoreColumnsAndValues() As Object) As Integer
+    Friend Function FigMaster(ByVal Table As String, ByVal ParamArray MoreColumnsAndValues() As Object) As Integer
         Dim All As New List(Of Object) From {"name", Table & " " & CoreSession.CoreKey(), "status", 1}
         All.AddRange(MoreColumnsAndValues)
-        Return Put(Table, All.ToArray)
+        Return FigPut(Table, All.ToArray)
     End Function
 
     ''' <summary>A document (its type, day, side, store; more columns as pairs).</summary>
-    Friend Function Doc(ByVal DocType As SystemEnums.EnumDocTypes, ByVal Day As Integer, ByVal Side As Integer, ByVal Store As Integer, ByVal Amount As Decimal, ByVal ParamArray MoreColumnsAndValues() As Object) As Integer
+    Friend Function FigDoc(ByVal DocType As SystemEnums.EnumDocTypes, ByVal Day As Integer, ByVal Side As Integer, ByVal Store As Integer, ByVal Amount As Decimal, ByVal ParamArray MoreColumnsAndValues() As Object) As Integer
         Dim All As New List(Of Object) From {"doctype", CInt(DocType), "movedate", Day, "code", CoreSession.CoreKey() Mod 100000, "sidecode", Side, "store", Store,
                                              "amount", Amount, "salestaxes", 0D, "discount", 0D, "additions", 0D, "hasmovement", 1}
         All.AddRange(MoreColumnsAndValues)
-        Return Put("documents", All.ToArray)
+        Return FigPut("documents", All.ToArray)
     End Function
 
     ''' <summary>An item move of a document: in (Qty > 0) or out (Qty &lt; 0) at a price.</summary>
-    Friend Function Move(ByVal Document As Integer, ByVal Day As Integer, ByVal Store As Integer, ByVal Item As Integer, ByVal Qty As Decimal, ByVal Price As Decimal) As Integer
-        Return Put("itemmoves", "document", Document, "movedate", Day, "store", Store, "itemcode", Item,
+    Friend Function FigMove(ByVal Document As Integer, ByVal Day As Integer, ByVal Store As Integer, ByVal Item As Integer, ByVal Qty As Decimal, ByVal Price As Decimal) As Integer
+        Return FigPut("itemmoves", "document", Document, "movedate", Day, "store", Store, "itemcode", Item,
                    "qtyin", If(Qty > 0, Qty, 0D), "qtyout", If(Qty < 0, -Qty, 0D), "price", Price, "discount", 0D, "salestaxes", 0D)
     End Function
 
     ''' <summary>A standard, active item.</summary>
-    Friend Function Item(ByVal ParamArray MoreColumnsAndValues() As Object) As Integer
+    Friend Function FigItem(ByVal ParamArray MoreColumnsAndValues() As Object) As Integer
         Dim All As New List(Of Object) From {"itemtype", CInt(SystemEnums.ItemType.StandardItem), "code", "I" & CoreSession.CoreKey()}
         All.AddRange(MoreColumnsAndValues)
-        Return Master("items", All.ToArray)
+        Return FigMaster("items", All.ToArray)
     End Function
 
     ''' <summary>A client ledger move (cmoves): invoices, payments, discount, returned, as pairs.</summary>
-    Friend Function ClientMove(ByVal Client As Integer, ByVal Day As Integer, ByVal ParamArray ColumnsAndValues() As Object) As Integer
+    Friend Function FigClientMove(ByVal Client As Integer, ByVal Day As Integer, ByVal ParamArray ColumnsAndValues() As Object) As Integer
         Dim All As New List(Of Object) From {"client", Client, "movedate", Day, "invoices", 0D, "payments", 0D, "discount", 0D, "returned", 0D,
                                              "movecode", 0, "document", 0, "sourcedoc", 0, "safemove", 0, "guard", 0, "bankmove", 0, "recno", 0, "adjustment", 0}
-        Return Put("cmoves", Merge(All, ColumnsAndValues))
+        Return FigPut("cmoves", Merge(All, ColumnsAndValues))
     End Function
 
     ''' <summary>Pairs laid over defaults: a column given again replaces its default.</summary>
@@ -84,7 +84,7 @@ Friend Module FiguresData
     End Function
 
     ''' <summary>The one row of a report table whose column equals the value.</summary>
-    Friend Function RowOf(ByVal Tbl As DataTable, ByVal Column As String, ByVal Value As Object) As DataRow
+    Friend Function FigRow(ByVal Tbl As DataTable, ByVal Column As String, ByVal Value As Object) As DataRow
         Xunit.Assert.NotNull(Tbl)
         Dim Rows As DataRow() = Tbl.Select(Column & "=" & CStr(Value))
         Xunit.Assert.Single(Rows)
