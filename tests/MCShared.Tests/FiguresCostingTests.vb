@@ -65,4 +65,34 @@ Public Class FiguresCostingTests
         Assert.Equal(6D, ReportsDB.GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling(D + 2, Goods, Store))
     End Sub
 
+    <Fact>
+    Public Sub LandedCost_UnitCostIsTheInvoiceAtTheLCRatePlusTheCustomsAndExpensesLaidOnTheItem()
+        Dim D As Integer = StartFigures()
+        Dim Supplier As Integer = FigMaster("suppliers")
+        Dim Contract As Integer = FigPut("ImContracts", "name", "C" & CoreSession.CoreKey(), "supplier", Supplier, "coin", 2, "coinrate", 2D, "movedate", D, "status", 1)
+        Dim LC As Integer = FigPut("IMLCs", "name", "LC" & CoreSession.CoreKey(), "imcontract", Contract, "coinrate", 2D, "status", 1)
+        Dim Big As Integer = FigItem(), Small As Integer = FigItem()
+        Dim Invoice As Integer = FigDoc(EnumDocTypes.Importing_SupplierPurchaseInvoice, D, Supplier, 0, 600D, "basedocument", LC, "hasmovement", 0, "coin", 2, "coinrate", 1D)
+        FigPut("docs", "document", Invoice, "itemcode", Big, "qty", 10D, "price", 50D, "packsize", 1D, "packcode", 0)
+        FigPut("docs", "document", Invoice, "itemcode", Small, "qty", 5D, "price", 20D, "packsize", 1D, "packcode", 0)
+        Dim Freight As Integer = FigPut("entities", "name", "Freight", "type", CInt(EnumEntityType.Import_Etypes))
+        Dim Duty As Integer = FigPut("entities", "name", "Duty", "type", CInt(EnumEntityType.Import_Etypes))
+        FigPut("IMExpMoves", "lc", LC, "movedate", D, "amount", 300D, "coin", 1, "coinrate", 1D, "imetype", Freight, "IMExpClassType", CInt(IMExpMoves_DAO.EnumIMExpMoves_Category.LC_Expenses))
+        FigPut("IMExpMoves", "lc", LC, "movedate", D, "amount", 200D, "coin", 1, "coinrate", 1D, "imetype", Duty, "IMExpClassType", CInt(IMExpMoves_DAO.EnumIMExpMoves_Category.Customs))
+        For Each Share As Object() In {New Object() {Big, Freight, 0, 200D}, New Object() {Small, Freight, 0, 100D}, New Object() {Big, Duty, 3, 150D}, New Object() {Small, Duty, 3, 50D}}
+            FigPut("LCExpDetails", "lc", LC, "itemcode", Share(0), "imetype", Share(1), "imexpcategory", Share(2), "amount", Share(3))
+        Next
+
+        Dim Items As DataTable = OfflineStorageModule.GetItemsTbl("", "", False, False)
+        Dim Etypes As DataTable = OfflineStorageModule.GetEntitiesTbl(EnumEntityType.Import_Etypes, False)
+        Dim Sheet As DataTable = New IMLC_DataProcessor(CoreSession.CoreConStr(), LC, "MC", Items, Nothing, Etypes).FinalPricingSheet
+        Assert.NotNull(Sheet)
+        ' Big: 10 x 50 at rate 2 = 1000, customs 150, freight 200: 1350, 135 a unit; Small: 200 + 50 + 100 = 350, 70 a unit.
+        Assert.Equal(1000D, CDec(FigRow(Sheet, "itemcode", Big)("totalcost")))
+        Assert.Equal(150D, CDec(FigRow(Sheet, "itemcode", Big)("totalcustoms")))
+        Assert.Equal(1350D, CDec(FigRow(Sheet, "itemcode", Big)("netcost")))
+        Assert.Equal(135D, CDec(FigRow(Sheet, "itemcode", Big)("unitcost")))
+        Assert.Equal(70D, CDec(FigRow(Sheet, "itemcode", Small)("unitcost")))
+    End Sub
+
 End Class

@@ -45,15 +45,17 @@ Friend Module FiguresData
     ''' <summary>A document (its type, day, side, store; more columns as pairs).</summary>
     Friend Function FigDoc(ByVal DocType As SystemEnums.EnumDocTypes, ByVal Day As Integer, ByVal Side As Integer, ByVal Store As Integer, ByVal Amount As Decimal, ByVal ParamArray MoreColumnsAndValues() As Object) As Integer
         Dim All As New List(Of Object) From {"doctype", CInt(DocType), "movedate", Day, "code", CoreSession.CoreKey() Mod 100000, "sidecode", Side, "store", Store,
-                                             "amount", Amount, "salestaxes", 0D, "discount", 0D, "additions", 0D, "hasmovement", 1}
-        All.AddRange(MoreColumnsAndValues)
-        Return FigPut("documents", All.ToArray)
+                                             "amount", Amount, "salestaxes", 0D, "discount", 0D, "additions", 0D, "hasmovement", 1,
+                                             "InventorySideCode", 0, "remarks", "", "scode", 1, "movetext", "", "basedocument", 0, "salesman", 0, "pos", 0, "posunpaid", 0D,
+                                             "safemove", 0, "discount1", 0D, "discount2", 0D, "discount3", 0D, "duedate", Day, "docclass", 0, "shift", 0, "cc", 0,
+                                             "coin", 1, "coinrate", 1D, "activity", 0}
+        Return FigPut("documents", Merge(All, MoreColumnsAndValues))
     End Function
 
     ''' <summary>An item move of a document: in (Qty > 0) or out (Qty &lt; 0) at a price.</summary>
     Friend Function FigMove(ByVal Document As Integer, ByVal Day As Integer, ByVal Store As Integer, ByVal Item As Integer, ByVal Qty As Decimal, ByVal Price As Decimal) As Integer
         Return FigPut("itemmoves", "document", Document, "movedate", Day, "store", Store, "itemcode", Item,
-                   "qtyin", If(Qty > 0, Qty, 0D), "qtyout", If(Qty < 0, -Qty, 0D), "price", Price, "discount", 0D, "salestaxes", 0D)
+                   "qtyin", If(Qty > 0, Qty, 0D), "qtyout", If(Qty < 0, -Qty, 0D), "price", Price, "discount", 0D, "salestaxes", 0D, "c1", 0, "c2", 0)
     End Function
 
     ''' <summary>A standard, active item.</summary>
@@ -66,7 +68,7 @@ Friend Module FiguresData
     ''' <summary>A client ledger move (cmoves): invoices, payments, discount, returned, as pairs.</summary>
     Friend Function FigClientMove(ByVal Client As Integer, ByVal Day As Integer, ByVal ParamArray ColumnsAndValues() As Object) As Integer
         Dim All As New List(Of Object) From {"client", Client, "movedate", Day, "invoices", 0D, "payments", 0D, "discount", 0D, "returned", 0D,
-                                             "movecode", 0, "document", 0, "sourcedoc", 0, "safemove", 0, "guard", 0, "bankmove", 0, "recno", 0, "adjustment", 0}
+                                             "movecode", 0, "document", 0, "sourcedoc", 0, "safemove", 0, "guard", 0, "bankmove", 0, "recno", 0, "adjustment", 0, "coin", 1, "coinrate", 1D}
         Return FigPut("cmoves", Merge(All, ColumnsAndValues))
     End Function
 
