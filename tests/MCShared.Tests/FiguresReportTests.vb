@@ -88,6 +88,8 @@ Public Class FiguresReportTests
         Assert.Equal(7D, CDec(Row("stock")))
         Assert.Equal(10D, CDec(Row("minstock")))
         Assert.Equal(20D, CDec(Row("orderqty")))
+        FastCache.AttachItemData(Shortage, OfflineStorageModule.GetItemsTbl("", "", False, False), "serial", True, True)
+        Assert.Equal(CoreSession.CoreSql("select name + '|' + code from items where serial=@s", "@s", Lacking), Row("name") & "|" & Row("code"))
 
         Dim Batches As DataTable = ReportsDB.GetProfit_AllBatches_WithinDate(D, D + 1, New List(Of Integer), 0, 0, Supplier, 0, 0, 0, 0, 0, 0)
         Assert.Single(Batches.Rows)
