@@ -189,11 +189,12 @@ Public Class FiguresReportTests
         FigClientMove(Client, D, "safemove", Over, "payments", 520D, "discount", -20D)
 
         Dim Closing As DataTable = ReportsDB.GetPOSReviseReport_CashClosingBalance(D, D, Pos)
-        Assert.Equal(2, Closing.Rows.Count)
-        Assert.Equal(50D, CDec(FigRow(Closing, "safemove", Lacking)("shortage")))
-        Assert.Equal(0D, CDec(FigRow(Closing, "safemove", Lacking)("surplus")))
-        Assert.Equal(20D, CDec(FigRow(Closing, "safemove", Over)("surplus")))
-        Assert.Equal(950D, CDec(FigRow(Closing, "safemove", Lacking)("payments")))
+        Closing.DefaultView.RowFilter = "movedate=" & D
+        Assert.Equal(2, Closing.DefaultView.Count)
+        Assert.Equal(50D, CDec(FigRow(Closing, "movedate=" & D & " and safemove", Lacking)("shortage")))
+        Assert.Equal(0D, CDec(FigRow(Closing, "movedate=" & D & " and safemove", Lacking)("surplus")))
+        Assert.Equal(20D, CDec(FigRow(Closing, "movedate=" & D & " and safemove", Over)("surplus")))
+        Assert.Equal(950D, CDec(FigRow(Closing, "movedate=" & D & " and safemove", Lacking)("payments")))
     End Sub
 
     <Fact>
