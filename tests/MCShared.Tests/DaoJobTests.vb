@@ -4,8 +4,10 @@ Imports Xunit
 
 ''' <summary>
 ''' The DAOs' own jobs beyond keeping their rows (the survey's job lists), one test each, through
-''' the first commit's code against the stand-in.
+''' the first commit's code against the stand-in. They use the session (StartupRoutines.DB, setup
+''' keys, the lookup caches), so they run in the "Lang" collection with the other tests that do.
 ''' </summary>
+<Collection("Lang")>
 Public Class DaoJobTests
 
     Public Sub New()

@@ -126,6 +126,23 @@ Public Class DaoSessionJobTests
         End Using
     End Sub
 
+End Class
+
+''' <summary>
+''' Runs alone, after the parallel tests: it switches the process to the web environment, which
+''' every DAO's LogError and the shared connection string read.
+''' </summary>
+<CollectionDefinition("Web", DisableParallelization:=True)>
+Public Class WebCollection
+End Class
+
+<Collection("Web")>
+Public Class DaoWebTests
+
+    Public Sub New()
+        HostSession()
+    End Sub
+
     <Fact>
     Public Sub On_the_web_a_DAO_error_goes_to_the_exception_log()
         Dim Logged = Function() CInt(Scalar("select count(*) from ExceptionsLog where Source='ActionsLog DLL' and Description like '%Banks.LoadItem%'"))
