@@ -233,4 +233,187 @@ Public Class DaoJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DocClasses_lists_classes_by_category_and_refuses_to_delete_used_ones()
+        Dim K As Integer = NewKey()
+        Using D As New DocClasses_DAO(ConStr, DBName)
+            Dim Cat As DocClasses_DAO.EnumDocClassesCategories = DocClasses_DAO.EnumDocClassesCategories.Sales_and_SalesReturn_Documents
+            Dim Used As Integer = Added(D.SaveData(0, "b class " & K, Cat))
+            Dim Free As Integer = Added(D.SaveData(0, "a class " & K, Cat))
+            Dim Mine = D.GetDocClasses(Cat).Rows.Cast(Of DataRow)().Where(Function(R) CStr(R("name")).EndsWith(" " & K)).Select(Function(R) CStr(R("name"))).ToArray()
+            Assert.Equal({"a class " & K, "b class " & K}, Mine)
+            InsertRow("Documents", "Docclass", Used)
+            Assert.False(D.CanDelete_WithoutExceptionHandling(Used, Cat))
+            Assert.True(D.CanDelete_WithoutExceptionHandling(Free, Cat))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GuardChecksView_finds_cheques_by_manual_number_and_gives_a_banks_next_cheque_number()
+        Dim K As Integer = NewKey(), Bank As Integer = K
+        For Each No As String In {"07", "12", "x9"}
+            Dim Guard As Integer, Check As Integer
+            Using G As New Guards_DAO(ConStr, DBName)
+                Guard = Added(G.SaveData(0, 45000, SystemEnums.EnumGuardTypes.Pay_GuardOut, K, "", 1, 1, 7, "supplier", "payment", "", 0, 0, 0, 0, 1D))
+            End Using
+            Using C As New Checks_DAO(ConStr, DBName)
+                Check = Added(C.SaveData(0, 45100, 10D, "", "", 0, 0, SystemEnums.EnumCheckType.Payable, "", No, 0, Bank, "", 0, 0, 1D))
+            End Using
+            InsertRow("guardchecks", "guard", Guard, "check", Check)
+        Next
+        Using V As New GuardChecksView_DAO(ConStr, DBName)
+            Assert.Equal(13, V.GetNextPayableCheckManualNoForBank(Bank))
+            Dim Found As List(Of GuardChecksView_DAO.GuardChecksViewInfo) = V.GetChecksInformationListByCheckManualCode(12, Bank, SystemEnums.EnumGuardTypes.Pay_GuardOut)
+            Assert.Single(Found)
+            Assert.Equal(10D, Found(0).Amount)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub IMExpMoves_reads_and_deletes_one_vouchers_moves()
+        Dim K As Integer = NewKey()
+        Using D As New IMExpMoves_DAO(ConStr, DBName)
+            Added(D.SaveData(0, 45000, 1, "customs", 5D, 0, 1D, 1, 0, 0, 0, 0, 0, 0, 0, K))
+            Added(D.SaveData(0, 45000, 1, "freight", 7D, 0, 1D, 1, 0, 0, 0, 0, 0, 0, 0, K))
+            Dim Other As Integer = Added(D.SaveData(0, 45000, 1, "other", 1D, 0, 1D, 1, 0, 0, 0, 0, 0, 0, 0, K + 1))
+            Assert.Equal(2, D.GetImExpMovesForSepcificVoucher_NoExHandling(K, False).Rows.Count)
+            Using Cn As New SqlConnection(ConStr)
+                Cn.Open()
+                Dim Tr As SqlTransaction = Cn.BeginTransaction()
+                D.DeleteIMExpMovesForSpecificVoucher_InTrans_NoExHandling(K, Tr)
+                Tr.Commit()
+            End Using
+            Assert.Equal(0, D.GetImExpMovesForSepcificVoucher_NoExHandling(K, True).Rows.Count)
+            Assert.Equal(Other, D.LoadItem(Other).Serial)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ItemPrices_switches_off_every_offer_on_an_item()
+        Dim K As Integer = NewKey()
+        Using D As New ItemPrices_DAO(ConStr, DBName)
+            Dim A As Integer = Added(D.SaveData(0, 45000, 45100, K, SystemEnums.EnumItemPriceStatus.Active, 9D, 1D, 5D, "", 0D, 0, 0, 0))
+            Dim B As Integer = Added(D.SaveData(0, 45000, 45100, K, SystemEnums.EnumItemPriceStatus.LimitedTime, 8D, 6D, 9D, "", 0D, 0, 0, 0))
+            Using Cn As New SqlConnection(ConStr)
+                Cn.Open()
+                Dim Tr As SqlTransaction = Cn.BeginTransaction()
+                D.Disable_AllSpecialOffers_OnSpecificItem_InTrans_NoExHandling(K, Tr)
+                Tr.Commit()
+            End Using
+            Assert.Equal(CInt(SystemEnums.EnumItemPriceStatus.NotActive), D.LoadItem(A).Status)
+            Assert.Equal(CInt(SystemEnums.EnumItemPriceStatus.NotActive), D.LoadItem(B).Status)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LoanMoves_allows_deleting_a_loan_account_with_only_its_starting_balance()
+        Dim K As Integer = NewKey()
+        Using D As New LoanMoves_DAO(ConStr, DBName)
+            Added(D.SaveData(0, 45000, "start", 0, 100D, 0D, K, SystemEnums.EnumLoans_and_Cares_MoveCodes.Starting_Balance, 0))
+            Assert.True(D.CanDeleteLoanAccount_WithExceptionHandling(K))
+            Added(D.SaveData(0, 45001, "paid", 0, 0D, 10D, K, 1, 0))
+            Assert.False(D.CanDeleteLoanAccount_WithExceptionHandling(K))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImItems_gives_an_items_price_for_a_side()
+        Dim K As Integer = NewKey()
+        Using D As New ImItems_DAO(ConStr, DBName)
+            Added(D.SaveData(0, K, 12.5D, 1D, 0D, "", SystemEnums.EnumEntityType.Banks, 3, 1D, 0))
+        End Using
+        Assert.Equal(12.5D, ImItems_DAO.GetItemPrice(K, SystemEnums.EnumEntityType.Banks, 3))
+        Assert.Equal(0D, ImItems_DAO.GetItemPrice(K, SystemEnums.EnumEntityType.Banks, 4))
+    End Sub
+
+    <Fact>
+    Public Sub RentalContracts_gives_the_next_numeric_code_and_the_linked_sales_document()
+        Dim K As Integer = NewKey()
+        Using D As New RentalContracts_DAO(ConStr, DBName)
+            Dim NextCode As Integer = D.GetNextManualCode
+            Assert.True(NextCode > 0)
+            Dim Doc As Integer = InsertRow("Documents", "Code", K)
+            Dim Contract As Integer = Added(D.SaveData(0, CStr(NextCode), 45000, 0, 45010, 0, 0, 0, 0, 0, 0, 1, "", "", "", 0, 0, 0, 0, 0, Doc, 0, 0D, 0))
+            Added(D.SaveData(0, "R" & K, 45000, 0, 45010, 0, 0, 0, 0, 0, 0, 1, "", "", "", 0, 0, 0, 0, 0, K, 0, 0D, 0))
+            Assert.Equal(NextCode + 1, D.GetNextManualCode)
+            Assert.Equal(Doc, D.GetLinkedSalesDocSerial(Contract))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StoresCustomItemLimits_lists_and_clears_an_items_limits_over_the_branchs_stores()
+        Dim K As Integer = NewKey()
+        Dim Here As Integer = InsertRow("stores", "Name", "here " & K, "Branch", K)
+        Dim There As Integer = InsertRow("stores", "Name", "there " & K, "Branch", K + 1)
+        Using D As New StoresCustomItemLimits_DAO(ConStr, DBName)
+            Added(D.SaveData(0, K, Here, 1D, 9D, 3D, 1))
+            Added(D.SaveData(0, K, There, 2D, 8D, 4D, 1))
+            Assert.Equal(2, D.GetItemLimitsOverAllStores(K).Rows.Count)
+            Using Cn As New SqlConnection(ConStr)
+                Cn.Open()
+                Dim Tr As SqlTransaction = Cn.BeginTransaction()
+                D.DeleteItemStoresLimitSetup_InTrans_NoExeptionHandling(K, K, Tr)
+                Tr.Commit()
+            End Using
+            Dim Left As DataTable = D.GetItemLimitsOverAllStores(K)
+            Assert.Equal(There, CInt(Left.Rows.Cast(Of DataRow)().Single()("Store")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClientsItemsLocks_reports_reservations_by_client_status_and_expiry()
+        Dim K As Integer = NewKey(), Today As Integer = SoftexEngine.Softex_Library_Variables_and_Routines.getdatex(Now)
+        Using D As New ClientsItemsLocks_DAO(ConStr, DBName)
+            Added(D.SaveData(0, K, 1, 1, 2D, 1D, 0, 1, ClientsItemsLocks_DAO.EnumLockStatus.Locked, "", Today + 5))
+            Added(D.SaveData(0, K, 2, 1, 2D, 1D, 0, 1, ClientsItemsLocks_DAO.EnumLockStatus.Locked, "", Today - 5))
+            Added(D.SaveData(0, K, 3, 1, 2D, 1D, 0, 1, ClientsItemsLocks_DAO.EnumLockStatus.Unlocked, "", Today + 5))
+            Dim Items = Function(Status As ClientsItemsLocks_DAO.EnumLockStatus, Valid As Boolean, Expired As Boolean) String.Join(",",
+                            D.GetLockedItems_DataTable(K, Status, Valid, Expired, New SoftexDAO.RangeInfo(True, Today, Today), 0, 0).Rows.Cast(Of DataRow)().Select(Function(R) CStr(R("itemcode"))).OrderBy(Function(X) X))
+            Assert.Equal("1,2", Items(ClientsItemsLocks_DAO.EnumLockStatus.Locked, True, True))
+            Assert.Equal("1", Items(ClientsItemsLocks_DAO.EnumLockStatus.Locked, True, False))
+            Assert.Equal("2", Items(ClientsItemsLocks_DAO.EnumLockStatus.Locked, False, True))
+            Assert.Equal("1,2,3", Items(ClientsItemsLocks_DAO.EnumLockStatus.Filter_ShowAll, True, True))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Items_are_found_by_code_and_added_through_UpdateDataTable()
+        Dim K As Integer = NewKey()
+        Using D As New items_DAO(ConStr, DBName)
+            Dim Cols As New List(Of items_DAO.EnumColumns) From {items_DAO.EnumColumns.Serial, items_DAO.EnumColumns.Name, items_DAO.EnumColumns.Code, items_DAO.EnumColumns.Sellprice}
+            Dim Tbl As DataTable = D.GetDataTable(Cols, New List(Of items_DAO.Criteria) From {New items_DAO.Criteria(items_DAO.EnumColumns.Serial, SoftexDAO.EnumDataType.Int, -1, SoftexDAO.EnumOperation.Equal)}).Tables(0)
+            Dim Row As DataRow = Tbl.NewRow()
+            Row("Serial") = 0 : Row("Name") = "item " & K : Row("Code") = "C" & K : Row("Sellprice") = 4.5D
+            Tbl.Rows.Add(Row)
+            Assert.True(D.UpdateDataTable(Tbl, Cols.Skip(1).ToList(), items_DAO.EnumColumns.Serial))
+            Dim Item As Integer = CInt(Row("Serial"))
+            Assert.Equal(Item, D.GetItemSerial_ByCode("C" & K))
+            Assert.Equal(0, D.GetItemSerial_ByCode("none " & K))
+            Assert.Equal(4.5D, D.LoadItem(Item).Sellprice)
+            ListsAndPages(D, Item)
+            Deletes(D, Item)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Pics_gives_the_pictures_of_a_documents_items_and_shrinks_pictures()
+        Dim K As Integer = NewKey()
+        Dim Doc As Integer = InsertRow("Documents", "Code", K)
+        InsertRow("Itemmoves", "Document", Doc, "Itemcode", K)
+        InsertRow("docs", "Document", Doc, "Itemcode", K + 1)
+        Using D As New Pics_DAO(ConStr, DBName)
+            Using Big As New Drawing.Bitmap(600, 450)
+                Dim Small As Drawing.Image = D.GetThumbnail(Big)
+                Assert.Equal(New Drawing.Size(150, 112), Small.Size)
+                Dim Bytes() As Byte = D.GetByteArray_FromImage(Small)
+                For Each Item As Integer In {K, K + 1, K + 2}
+                    Added(D.SaveData(0, Bytes, Pics_DAO.EnumPicCategory.ItemsPics, Item, 1, Bytes))
+                Next
+            End Using
+            Dim Found As DataTable = D.GetItemsPicsForSpecificDocumnet(Doc, True, False)
+            Assert.Equal({K, K + 1}, Found.Rows.Cast(Of DataRow)().Select(Function(R) CInt(R("itemcode"))).OrderBy(Function(X) X).ToArray())
+            Assert.True(Found.Columns.Contains("smallpic"))
+        End Using
+    End Sub
+
 End Class
