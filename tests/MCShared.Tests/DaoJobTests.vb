@@ -416,4 +416,72 @@ Public Class DaoJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub IMLCs_finds_an_LCs_final_purchase_invoice_finalization_voucher_and_container_items()
+        Dim K As Integer = NewKey(), Lc As Integer
+        Using D As New IMLCs_DAO(ConStr, DBName)
+            Lc = Added(D.SaveData(0, "lc " & K, "", "", "", 0, 0, 0, "", "", "", "", "", 2D, "", 0, "", 0, 0, 0, 1, 1))
+        End Using
+        Dim Invoice, Final As Integer
+        Using D As New Documents_DAO(ConStr, DBName)
+            Invoice = Added(D.SaveData(0, 45000, K, SystemEnums.EnumDocTypes.Importing_SupplierPurchaseInvoice, 0, 0, 30D, 0D, 0D, 0D, "", 1, "", Lc, 0, 1, 0, Now, 0, 0D, 0D, 45000, 0, 0D, 0, 0, 1, 2D, 0, 0, "", "", 0D, 0, 0, 0D))
+            Final = Added(D.SaveData(0, 45010, K, SystemEnums.EnumDocTypes.LC_Finalization_Voucher, 0, 0, 0D, 0D, 0D, 0D, "", 1, "", Lc, 0, 1, 0, Now, 0, 0D, 0D, 45010, 0, 0D, 0, 0, 0, 1D, 0, 0, "", "", 0D, 0, 0, 0D))
+        End Using
+        InsertRow("docs", "Document", Invoice, "Itemcode", K, "Qty", 3D, "Price", 10D)
+        Using C As New ImConItems_DAO(ConStr, DBName)
+            Added(C.SaveData(0, K, 3D, 1D, 0, 2D, 1D, "", 1, Lc, 0))
+        End Using
+        Assert.Equal(Invoice, IMLCs_DAO.GetFinalPurchaseInvoice_DocSerial(Lc))
+        Assert.Equal(Final, IMLCs_DAO.GetLCFinalizationVoucher_DocSerial(Lc))
+        Assert.Equal(10D, CDec(IMLCs_DAO.GetFinalPurchaseInvoice_ItemsDataTable(Lc).Rows(0)("price")))
+        Assert.Equal(5D, CDec(IMLCs_DAO.GetFinalPurchaseInvoice_ItemsDataTable(Lc, False).Rows(0)("price")))
+        Assert.Equal(3D, CDec(IMLCs_DAO.GetLcContainerItems_ItemsDataTable(Lc).Rows(0)("qty")))
+        Assert.Equal(0, IMLCs_DAO.GetFinalPurchaseInvoice_DocSerial(Lc + 1000000))
+    End Sub
+
+    <Fact>
+    Public Sub SafeMoves_reads_cash_vouchers_edits_a_column_and_sums_one_up()
+        Dim K As Integer = NewKey(), Safe As Integer
+        Using S As New Safes_DAO(ConStr, DBName)
+            Safe = Added(S.SaveData(0, "safe " & K, "", 1, 0, K, 0, 1, 100))
+        End Using
+        Dim Move As Integer = InsertRow("Safemoves", "Safe", Safe, "Code", K, "Qtyin", 250D, "Qtyout", 0D, "Movedate", 45000, "Sidename", "client " & K, "Movetext", "paid", "Coin", 0, "Coinrate", 1D, "Scode", 1)
+        Using D As New SafeMoves_DAO(ConStr, DBName)
+            Assert.Equal(250D, D.LoadItem(Move).Qtyin)
+            Dim Cols As New List(Of SafeMoves_DAO.EnumColumns) From {SafeMoves_DAO.EnumColumns.Serial, SafeMoves_DAO.EnumColumns.Qtyin, SafeMoves_DAO.EnumColumns.Sidename}
+            Dim Filters As New List(Of SafeMoves_DAO.Criteria) From {New SafeMoves_DAO.Criteria(SafeMoves_DAO.EnumColumns.Safe, SoftexDAO.EnumDataType.Int, Safe, SoftexDAO.EnumOperation.Equal)}
+            Assert.Equal(Move, CInt(D.GetDataTable(Cols, Filters).Tables("d0").Rows(0)("Serial")))
+            Assert.Equal(1, CInt(D.GetDataTable(Cols, Filters, New SoftexDAO.RangeInfo(True, 1, 1)).Tables("d1").Rows(0)("RowsCount")))
+            D.Movetext(Move) = "paid in full"
+            Assert.Equal("paid in full", D.LoadItem(Move).Movetext)
+            Dim Text As String = D.ToString_Details(Move)
+            Assert.Contains("safe " & K, Text)
+            Assert.Contains("client " & K, Text)
+            Assert.Contains("250.00", Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Bank_vouchers_and_client_subscriptions_sum_themselves_up()
+        Dim K As Integer = NewKey()
+        Using B As New Banks_DAO(ConStr, DBName)
+            Dim Bank As Integer = Added(B.SaveData(0, "bank " & K, "", "", "", "", "", "", 1, 0, 1))
+            Using D As New Bankmoves_DAO(ConStr, DBName)
+                Dim V As Integer = Added(D.SaveData(0, 45050, "deposit", Bank, 300D, 0D, 0, 0, 1, SystemEnums.EnumBankMovesCodes.Cash_WithDrawals_and_Deposits, 0, 5, "client " & K, "", 0, 0, 0, 1D, 0))
+                Dim Text As String = D.ToString_Details(V)
+                Assert.Contains("client " & K, Text)
+                Assert.Contains("deposit", Text)
+                Assert.Contains("300.00", Text)
+            End Using
+        End Using
+        Dim Client As Integer = InsertRow("Clients", "Name", "client " & K, "Status", 1)
+        Using S As New ClientsSubscriptions_DAO(ConStr, DBName)
+            Dim Sub_ As Integer = Added(S.SaveData(0, 45000, 45365, 0, "yearly service", 120D, 0, 1D, Client, "", 1, SystemEnums.EnumStatus.Active))
+            Dim Text As String = ClientsSubscriptions_DAO.ToStringDetails(S.LoadItem(Sub_))
+            Assert.Contains("client " & K, Text)
+            Assert.Contains("yearly service", Text)
+            Assert.Contains("120.00", Text)
+        End Using
+    End Sub
+
 End Class
