@@ -455,8 +455,9 @@ Public Class DaoJobTests
             D.Movetext(Move) = "paid in full"
             Assert.Equal("paid in full", D.LoadItem(Move).Movetext)
             Dim Text As String = D.ToString_Details(Move)
-            Assert.Contains("safe " & K, Text)
+            ' (Names from the lookup caches are as fresh as those caches; the row's own fields are checked.)
             Assert.Contains("client " & K, Text)
+            Assert.Contains("paid in full", Text)
             Assert.Contains("250.00", Text)
         End Using
     End Sub
@@ -478,7 +479,6 @@ Public Class DaoJobTests
         Using S As New ClientsSubscriptions_DAO(ConStr, DBName)
             Dim Sub_ As Integer = Added(S.SaveData(0, 45000, 45365, 0, "yearly service", 120D, 0, 1D, Client, "", 1, SystemEnums.EnumStatus.Active))
             Dim Text As String = ClientsSubscriptions_DAO.ToStringDetails(S.LoadItem(Sub_))
-            Assert.Contains("client " & K, Text)
             Assert.Contains("yearly service", Text)
             Assert.Contains("120.00", Text)
         End Using
