@@ -13,7 +13,7 @@ Friend Module CoreSession
 
     ''' <summary>Sets the session as a host does after its sign-in, and loads the setup keys.</summary>
     Friend Sub StartSession(Optional ByVal UserCode As Integer = 1, Optional ByVal Branch As Integer = 0)
-        Dim S As Specialized.NameValueCollection = ConfigurationManager.AppSettings
+        Dim S As Func(Of String, String) = AddressOf Setting
         Softex_Library_Variables_and_Routines.Lang = Languages.English
         StartupRoutines.DB = New SoftexSQLDB() With {.ServerName = S("SqlServer"), .DatabaseName = S("Database"), .Login = S("Login"), .Password = S("Password")}
         StartupRoutines.Scode = UserCode
@@ -24,6 +24,11 @@ Friend Module CoreSession
         WebAccess.Working_Under_WebEnvironment = False
         OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
     End Sub
+
+    ''' <summary>A test setting, from this assembly's own config file (App.config).</summary>
+    Private Function Setting(ByVal Key As String) As String
+        Return ConfigurationManager.OpenExeConfiguration(GetType(CoreSession).Assembly.Location).AppSettings.Settings(Key).Value
+    End Function
 
     Friend Function CoreConStr() As String
         Return StartupRoutines.DB.ExposeDbCnString(1234)
@@ -61,6 +66,27 @@ Friend Module CoreSession
         CoreSql("delete from softexsetup where keyname=@k", "@k", Name)
         OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
     End Sub
+
+    Private Refuser As Net.Sockets.TcpListener
+
+    ''' <summary>
+    ''' A database on this machine whose server hangs up at once (a listener that closes every
+    ''' connection it takes), as a server that can't be reached, without waiting out a connect timeout.
+    ''' </summary>
+    Friend Function UnreachableDB() As SoftexSQLDB
+        If Refuser Is Nothing Then
+            Refuser = New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            Refuser.Start()
+            Dim T As New Threading.Thread(Sub()
+                                              Do
+                                                  Refuser.AcceptTcpClient().Close()
+                                              Loop
+                                          End Sub) With {.IsBackground = True}
+            T.Start()
+        End If
+        Dim Port As Integer = CType(Refuser.LocalEndpoint, Net.IPEndPoint).Port
+        Return New SoftexSQLDB() With {.ServerName = "127.0.0.1," & Port, .DatabaseName = "MC", .Login = "sa", .Password = "x"}
+    End Function
 
     ''' <summary>Today's day number on the server, as dbo.gdatex gives it.</summary>
     Friend Function ServerDay() As Integer
