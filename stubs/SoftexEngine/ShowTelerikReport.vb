@@ -57,8 +57,9 @@ Namespace SoftexEngine
         Public ReadOnly Pictures As New Dictionary(Of String, Image)
         Private ReadOnly lbltitle As New Label
         Private ReadOnly lblfooter As New Label
-        Private ReadOnly txtheader As New System.Windows.Forms.TextBox
-        Private ReadOnly txtfooter As New System.Windows.Forms.TextBox
+        ''' <summary>The fields of the header sections above the rows and of the footers below, a line each.</summary>
+        Private ReadOnly GrdHeader As New DataGridView
+        Private ReadOnly GrdFooter As New DataGridView
         Private ReadOnly PnlPictures As New FlowLayoutPanel
         Private ReadOnly Grd As New DataGridView
         Private ReadOnly cmbSort As New ComboBox
@@ -94,15 +95,24 @@ Namespace SoftexEngine
             lblfooter.Height = 24
             lblfooter.TextAlign = ContentAlignment.MiddleCenter
 
-            For Each T As System.Windows.Forms.TextBox In {txtheader, txtfooter}
-                T.Multiline = True
-                T.ReadOnly = True
-                T.ScrollBars = ScrollBars.Vertical
-                T.Height = 110
-                T.BackColor = Color.White
+            For Each G As DataGridView In {GrdHeader, GrdFooter}
+                G.ReadOnly = True
+                G.AllowUserToAddRows = False
+                G.AllowUserToDeleteRows = False
+                G.RowHeadersVisible = False
+                G.ColumnHeadersVisible = False
+                G.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+                G.CellBorderStyle = DataGridViewCellBorderStyle.None
+                G.BackgroundColor = Color.White
+                G.Height = 120
+                G.Columns.Add("Line", "")
+                G.Columns(0).SortMode = DataGridViewColumnSortMode.NotSortable
+                ' Lines as printed, left to right, set against the report's side.
+                G.RightToLeft = RightToLeft.No
+                If Culture.TextInfo.IsRightToLeft Then G.Columns(0).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             Next
-            txtheader.Dock = DockStyle.Top
-            txtfooter.Dock = DockStyle.Bottom
+            GrdHeader.Dock = DockStyle.Top
+            GrdFooter.Dock = DockStyle.Bottom
             PnlPictures.Dock = DockStyle.Top
             PnlPictures.AutoSize = True
             PnlPictures.WrapContents = False
@@ -127,10 +137,10 @@ Namespace SoftexEngine
                 AddHandler cmbSort.SelectedIndexChanged, AddressOf cmbSort_SelectedIndexChanged
                 Controls.Add(cmbSort)
             End If
-            Controls.Add(txtheader)
+            Controls.Add(GrdHeader)
             Controls.Add(PnlPictures)
             Controls.Add(lbltitle)
-            Controls.Add(txtfooter)
+            Controls.Add(GrdFooter)
             Controls.Add(lblfooter)
 
             Source = ToView(Rep.DataSource)
@@ -156,13 +166,14 @@ Namespace SoftexEngine
 
         ''' <summary>
         ''' The items of a band or panel from left to right, as docking lays them: those docked left
-        ''' or placed in the order added, then the filling ones, then those docked right from the
-        ''' last added.
+        ''' (or top, bottom) in the order added, those placed by their place (top to bottom, then
+        ''' left to right), then the filling ones, then those docked right from the last added.
         ''' </summary>
         Private Shared Function LaidOutItems(ByVal Owner As ReportItemBase) As List(Of ReportItem)
             Dim Items As List(Of ReportItem) = Owner.Items.OfType(Of ReportItem)().ToList
             Dim Result As New List(Of ReportItem)
-            Result.AddRange(Items.Where(Function(b) b.Dock = DockStyle.Left OrElse b.Dock = DockStyle.None OrElse b.Dock = DockStyle.Top OrElse b.Dock = DockStyle.Bottom))
+            Result.AddRange(Items.Where(Function(b) b.Dock = DockStyle.Left OrElse b.Dock = DockStyle.Top OrElse b.Dock = DockStyle.Bottom))
+            Result.AddRange(Items.Where(Function(b) b.Dock = DockStyle.None).OrderBy(Function(b) b.Location.Y.To(Telerik.Reporting.Drawing.UnitType.Mm).Value).ThenBy(Function(b) b.Location.X.To(Telerik.Reporting.Drawing.UnitType.Mm).Value))
             Result.AddRange(Items.Where(Function(b) b.Dock = DockStyle.Fill))
             Dim Rights As List(Of ReportItem) = Items.Where(Function(b) b.Dock = DockStyle.Right).ToList
             Rights.Reverse()
@@ -311,7 +322,7 @@ Namespace SoftexEngine
         ''' <summary>
         ''' The fields outside the rows: the visible text boxes of the header sections (page, report,
         ''' group headers but the column captions and the headers of grouped rows), then those of the
-        ''' footers (group, report, page), into Fields and the two text panes.
+        ''' footers (group, report, page), into Fields and the two panes.
         ''' </summary>
         Private Sub RenderFields()
             Fields.Clear()
@@ -338,20 +349,45 @@ Namespace SoftexEngine
             For o As Integer = 0 To Order.Length - 1
                 For Each S As SectionBase In Sections.Where(Function(x) x.GetType Is Order(o))
                     If Not S.Visible OrElse Grouped.Contains(S) Then Continue For
+                    ' The cells side by side on one line of the pane (a caption beside its value),
+                    ' left to right as printed.
+                    Dim Lines As New List(Of List(Of String)), LastKey As String = Nothing
                     For Each T As TextBox In LaidOut(S)
                         If HeaderCells IsNot Nothing AndAlso HeaderCells.Contains(T) Then Continue For
                         Dim Shown As String = Show(T, Evaluate(T.Value, Nothing))
                         Fields.Rows.Add(S.Name, T.Name, Shown)
                         If Shown.Trim.Length = 0 Then Continue For
-                        If o < 3 Then HeaderLines.Add(Shown) Else FooterLines.Add(Shown)
+                        Dim Key As String = LineOf(T)
+                        If Key <> LastKey Then Lines.Add(New List(Of String)) : LastKey = Key
+                        Lines(Lines.Count - 1).Add(Shown.Replace(vbCrLf, " ").Replace(vbCr, " ").Replace(vbLf, " "))
+                    Next
+                    For Each L As List(Of String) In Lines
+                        If o < 3 Then HeaderLines.Add(String.Join("  ", L)) Else FooterLines.Add(String.Join("  ", L))
                     Next
                 Next
             Next
-            txtheader.Text = String.Join(Environment.NewLine, HeaderLines)
-            txtfooter.Text = String.Join(Environment.NewLine, FooterLines)
-            txtheader.Visible = HeaderLines.Count > 0
-            txtfooter.Visible = FooterLines.Count > 0
+            GrdHeader.Rows.Clear()
+            GrdFooter.Rows.Clear()
+            For Each L As String In HeaderLines
+                GrdHeader.Rows.Add(L)
+            Next
+            For Each L As String In FooterLines
+                GrdFooter.Rows.Add(L)
+            Next
+            GrdHeader.Visible = HeaderLines.Count > 0
+            GrdFooter.Visible = FooterLines.Count > 0
         End Sub
+
+        ''' <summary>
+        ''' The line of a pane a cell shows on: cells side by side in one panel share it; a cell
+        ''' docked at the top or bottom, or placed lower down, has a line of its own.
+        ''' </summary>
+        Private Shared Function LineOf(ByVal T As TextBox) As String
+            Dim Owner As String = If(T.Parent Is Nothing, "", T.Parent.GetHashCode.ToString)
+            If T.Dock = DockStyle.Top OrElse T.Dock = DockStyle.Bottom Then Return Owner & "/" & T.GetHashCode.ToString
+            If T.Dock = DockStyle.None Then Return Owner & "@" & Math.Round(T.Location.Y.To(Telerik.Reporting.Drawing.UnitType.Mm).Value).ToString
+            Return Owner
+        End Function
 
         ''' <summary>The visible picture boxes that hold an image (logos, header and footer pictures), shown above.</summary>
         Private Sub RenderPictures()
