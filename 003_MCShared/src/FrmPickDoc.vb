@@ -391,6 +391,9 @@ Public Class FrmPickDoc
                 .Clear()
                 Dim CC As New SoftexEngine.GridStyleCounter
                 Dim LinkCol As New DataGridViewLinkColumn
+                ' The column is added before its text is set (Mono's link column repaints its grid
+                ' when the text changes, and has none until it is added).
+                .Add(LinkCol)
                 With LinkCol
                     .Name = "btnselect"
                     .Text = MC_SharedTranslation.MC_Translation.ButtonFaces.SelectVoucher()
@@ -403,7 +406,6 @@ Public Class FrmPickDoc
                     .HeaderText = ""
                     .DefaultCellStyle.Padding = New Padding(2)
                 End With
-                .Add(LinkCol)
 
 
                 .Add("code", MC_SharedTranslation.MC_Translation.Fields_Common_use.VoucherNo())

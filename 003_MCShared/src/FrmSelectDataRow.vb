@@ -64,6 +64,9 @@ Public Class FrmSelectDataRow
 
 
                 Dim NewCol As New DataGridViewLinkColumn
+                ' The column is added before its text is set (Mono's link column repaints its grid
+                ' when the text changes, and has none until it is added).
+                data1.Columns.Add(NewCol)
                 With NewCol
                     .HeaderText = "إختيار"
                     .DisplayIndex = 1
@@ -74,7 +77,6 @@ Public Class FrmSelectDataRow
                     .DefaultCellStyle.BackColor = Color.Gainsboro
                     .Name = "btnselect"
                 End With
-                data1.Columns.Add(NewCol)
 
                 .Add(DisplayName, Title)
 
@@ -123,6 +125,9 @@ Public Class FrmSelectDataRow
 
 
                 Dim NewCol As New DataGridViewLinkColumn
+                ' The column is added before its text is set (Mono's link column repaints its grid
+                ' when the text changes, and has none until it is added).
+                data1.Columns.Add(NewCol)
                 With NewCol
                     .HeaderText = "إختيار"
                     .DisplayIndex = 1
@@ -133,7 +138,6 @@ Public Class FrmSelectDataRow
                     .DefaultCellStyle.BackColor = Color.Gainsboro
                     .Name = "btnselect"
                 End With
-                data1.Columns.Add(NewCol)
 
                 .Add("name", TitleString)
 

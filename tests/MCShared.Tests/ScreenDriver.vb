@@ -43,6 +43,20 @@ Friend Module ScreenDriver
         Idle()
     End Sub
 
+    ''' <summary>Clicks a cell of a grid as the user does (CellClick, then CellContentClick).</summary>
+    Friend Sub ClickCell(ByVal Grid As DataGridView, ByVal Column As String, ByVal Row As Integer)
+        Dim E As New DataGridViewCellEventArgs(Grid.Columns(Column).Index, Row)
+        Grid.CurrentCell = Grid.Rows(Row).Cells(Column)
+        Raise(Grid, "OnCellClick", E)
+        Raise(Grid, "OnCellContentClick", E)
+        Idle()
+    End Sub
+
+    ''' <summary>Runs a control's protected On... method (the event as the control raises it).</summary>
+    Friend Sub Raise(ByVal Target As Object, ByVal Method As String, ByVal Args As Object)
+        Target.GetType.GetMethod(Method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public, Nothing, {Args.GetType}, Nothing).Invoke(Target, {Args})
+    End Sub
+
     ''' <summary>
     ''' Tells the lookup caches on disk that these tables changed, as the host's UpdateKey_&lt;table&gt;
     ''' procedures do: a new key for each in SyncKeys.
@@ -70,3 +84,41 @@ Friend Module ScreenDriver
     End Sub
 
 End Module
+
+''' <summary>
+''' Acts in a modal window the screen opens (a dialog or message box), as the user would: when a
+''' form named Name shows, runs Act on it once, from a timer on the test's thread while the modal
+''' window runs its message loop. Texts holds what the message boxes said.
+''' </summary>
+Friend Class WhenOpen
+    Implements IDisposable
+
+    Private ReadOnly Name As String
+    Private ReadOnly Act As Action(Of Form)
+    Public Done As Integer
+    Private WithEvents Tick As New Timer With {.Interval = 50}
+
+    Public Sub New(ByVal Name_ As String, ByVal Act_ As Action(Of Form))
+        Name = Name_
+        Act = Act_
+        Tick.Start()
+    End Sub
+
+    Private Sub Tick_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tick.Tick
+        For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
+            If F.Visible AndAlso F.Name = Name AndAlso F.Modal Then
+                Tick.Stop()
+                Done += 1
+                Act(F)
+                Tick.Start()
+                Return
+            End If
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Tick.Stop()
+        Tick.Dispose()
+    End Sub
+
+End Class

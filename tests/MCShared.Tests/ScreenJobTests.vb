@@ -60,4 +60,36 @@ Public Class ScreenJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PickDoc_ListsTheVouchersInTheNumberRangeAndPicksOne()
+        StartSession()
+        GrantedPermissions.Add(415)
+        Dim K As String = CoreKey().ToString
+        Dim Store As Integer = InsertRow("stores", "Name", "Store " & K, "Status", 1, "Branch", -1)
+        Touch("stores")
+        Dim Day As Integer = getdatex(Today)
+        Dim Doc As Integer = InsertRow("Documents", "Code", 125, "Doctype", 4, "Store", Store, "Movedate", Day, "Sidecode", 77, "Salesman", 3, "Amount", 900D, "Movetext", "Invoice " & K)
+        InsertRow("Documents", "Code", 300, "Doctype", 4, "Store", Store, "Movedate", Day, "Sidecode", 78, "Salesman", 3, "Amount", 50D)
+        InsertRow("Documents", "Code", 126, "Doctype", 5, "Store", Store, "Movedate", Day, "Sidecode", 77, "Salesman", 3, "Amount", 10D)
+        Using F As New FrmPickDoc(SystemEnums.EnumDocTypes.Sales_Invoice), Boxes As New CoreDialogs, Range As New WhenOpen("FrmGet2Values", Sub(D)
+                                                                                                         CType(D.Controls("TxtFrom"), NumericUpDown).Value = 100
+                                                                                                         CType(D.Controls("TxtTo"), NumericUpDown).Value = 200
+                                                                                                         CType(D.Controls("BtnOK"), Button).PerformClick()
+                                                                                                     End Sub)
+            Open(F)
+            Assert.True(Ctl(Of ComboX2)(F, "txtstore").LockOnKey(Store))
+            Press(F, "BtnFilterByCode")
+            Dim Grd As DataGridView = Ctl(Of DataGridView)(F, "Grd")
+            Assert.Equal(1, Grd.Rows.Count)
+            Shot(F, "FrmPickDoc")
+            ClickCell(Grd, "btnselect", 0)
+            Assert.False(F.Visible)
+            Assert.Equal(Doc, F.SelectedDocSerial)
+            Assert.Equal(125, F.SelectedDocCode)
+            Assert.Equal(77, F.SelectedDocSideCode)
+            Assert.Equal(3, F.SelectedSalesManCode)
+            Assert.Empty(Boxes.Messages)
+        End Using
+    End Sub
+
 End Class
