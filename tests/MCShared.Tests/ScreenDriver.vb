@@ -52,6 +52,24 @@ Friend Module ScreenDriver
         Idle()
     End Sub
 
+    ''' <summary>The menu item named Name on a tool strip of the form (searched through its drop-downs).</summary>
+    Friend Function MenuItem(ByVal Frm As Control, ByVal Strip As String, ByVal Name As String) As ToolStripItem
+        Dim Found As ToolStripItem = FindItem(Ctl(Of ToolStrip)(Frm, Strip).Items, Name)
+        Assert.True(Found IsNot Nothing, "no menu item " & Name)
+        Return Found
+    End Function
+
+    Private Function FindItem(ByVal Items As ToolStripItemCollection, ByVal Name As String) As ToolStripItem
+        For Each I As ToolStripItem In Items
+            If I.Name = Name Then Return I
+            If TypeOf I Is ToolStripDropDownItem Then
+                Dim Inner As ToolStripItem = FindItem(CType(I, ToolStripDropDownItem).DropDownItems, Name)
+                If Inner IsNot Nothing Then Return Inner
+            End If
+        Next
+        Return Nothing
+    End Function
+
     ''' <summary>Runs a control's protected On... method (the event as the control raises it).</summary>
     Friend Sub Raise(ByVal Target As Object, ByVal Method As String, ByVal Args As Object)
         Target.GetType.GetMethod(Method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public, Nothing, {Args.GetType}, Nothing).Invoke(Target, {Args})
@@ -65,6 +83,18 @@ Friend Module ScreenDriver
         For Each T As String In Tables
             CoreSql("delete from SyncKeys where TableName=@t; insert into SyncKeys (TableName, KeyValue) values (@t, convert(nvarchar(50), newid()))", "@t", T)
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Forgets what settings.xml keeps for a form (its text boxes from the last close), as on a
+    ''' machine where the form was never used.
+    ''' </summary>
+    Friend Sub ForgetSettings(ByVal FormName As String)
+        Dim File As String = SoftexEngine.FormSettings.SettingsFile
+        If Not IO.File.Exists(File) Then Return
+        Dim Doc As XDocument = XDocument.Load(File)
+        Doc.Root.Elements("setting").Where(Function(x) CStr(x.Attribute("key")).StartsWith(FormName & ".")).Remove()
+        Doc.Save(File)
     End Sub
 
     ''' <summary>Saves a copy of the screen as SCREEN_SHOTS/Name.png when SCREEN_SHOTS is set.</summary>

@@ -92,4 +92,58 @@ Public Class ScreenJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FindItem_SearchesByNameAndGivesBackTheChosenItems()
+        StartSession()
+        Dim K As String = CoreKey().ToString
+        Dim A As Integer = InsertRow("items", "Name", "Bolt " & K & " M8", "Code", "B8-" & K, "Status", 1)
+        Dim B As Integer = InsertRow("items", "Name", "Bolt " & K & " M10", "Code", "B10-" & K, "Status", 1)
+        InsertRow("items", "Name", "Bolt " & K & " M12", "Code", "B12-" & K, "Status", 0)
+        InsertRow("items", "Name", "Nut " & K, "Code", "N8-" & K, "Status", 1)
+        Touch("items")
+        ForgetSettings("FrmFindItem")
+        Dim Chosen As List(Of SoftexCTLS2.ListItem)
+        Using Boxes As New CoreDialogs, Finder As New WhenOpen("FrmFindItem", Sub(F)
+                                                                                   Ctl(Of RadioButton)(F, "chkcontains").Checked = True
+                                                                                   Ctl(Of TextBox)(F, "txtname").Text = "Bolt " & K
+                                                                                   Press(F, "btnfind")
+                                                                                   Ctl(Of DataGridView)(F, "data1").SelectAll()
+                                                                                   Shot(F, "FrmFindItem")
+                                                                                   Press(F, "btnfind")
+                                                                               End Sub)
+            Chosen = SharedFunctions.GetItem(OfflineStorageModule.GetItemsTbl(), SystemEnums.ItemFilterType.AllItems)
+            Assert.Equal(1, Finder.Done)
+            Assert.Empty(Boxes.Messages)
+        End Using
+        Assert.Equal({A, B}, Chosen.Select(Function(I) CInt(I.MyValue)).OrderBy(Function(x) x).ToArray)
+        Assert.Contains("Bolt " & K & " M10", Chosen.Select(Function(I) I.MyText))
+    End Sub
+
+    <Fact>
+    Public Sub SelectDataRow_PicksTheSupplierThatFindItemFiltersBy()
+        StartSession()
+        Dim K As String = CoreKey().ToString
+        Dim Supplier As Integer = InsertRow("suppliers", "Name", "Supplier " & K, "Status", 1, "Branch", -1)
+        Dim Item As Integer = InsertRow("items", "Name", "Valve " & K, "Code", "V-" & K, "Status", 1, "Supplier", Supplier)
+        InsertRow("items", "Name", "Pump " & K, "Code", "P-" & K, "Status", 1, "Supplier", 0)
+        Touch("items", "suppliers")
+        Using F As New FrmFindItem, Boxes As New CoreDialogs, Pick As New WhenOpen("FrmSelectDataRow", Sub(D)
+                                                                                                           Dim G As DataGridView = Ctl(Of DataGridView)(D, "data1")
+                                                                                                           Dim Row As Integer = G.Rows.Cast(Of DataGridViewRow).First(Function(R) CStr(R.Cells("name").Value) = "Supplier " & K).Index
+                                                                                                           Shot(D, "FrmSelectDataRow")
+                                                                                                           ClickCell(G, "btnselect", Row)
+                                                                                                       End Sub)
+            F.LoadItems(OfflineStorageModule.GetItemsTbl())
+            Open(F)
+            MenuItem(F, "FastSearchMenu", "Fastsuppliersearch").PerformClick()
+            Idle()
+            Assert.Equal(1, Pick.Done)
+            Dim Shown As DataGridView = Ctl(Of DataGridView)(F, "data1")
+            Dim Names As String() = Shown.Rows.Cast(Of DataGridViewRow).Select(Function(R) CStr(R.Cells(2).Value)).ToArray
+            Assert.Contains("Valve " & K, Names)
+            Assert.DoesNotContain("Pump " & K, Names)
+            Assert.Empty(Boxes.Messages)
+        End Using
+    End Sub
+
 End Class
