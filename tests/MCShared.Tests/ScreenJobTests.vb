@@ -146,4 +146,81 @@ Public Class ScreenJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TreeQuickSearch_FindsTheNodeAndPicksIt()
+        StartSession()
+        Using F As New FrmTreeQuickSearch(Tree()), Boxes As New CoreDialogs
+            Open(F)
+            Ctl(Of TextBox)(F, "txtname").Text = "Ban"
+            Press(F, "BtnFind")
+            Shot(F, "FrmTreeQuickSearch")
+            Press(F, "BtnSave")
+            Assert.Equal(3, Startx)
+            Assert.Equal("Bank", UserStr)
+            Assert.True(F.IsDisposed OrElse Not F.Visible)
+            Assert.Empty(Boxes.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditCCAndActivity_GivesBackTheChosenCostCentreAndActivity()
+        StartSession()
+        Dim K As String = CoreKey().ToString
+        Dim Centre As Integer = InsertRow("entities", "Name", "Centre " & K, "Type", CInt(SystemEnums.EnumEntityType.CostCenter))
+        Dim Activity As Integer = InsertRow("entities", "Name", "Activity " & K, "Type", CInt(SystemEnums.EnumEntityType.Activites_Analysis))
+        Touch("entities")
+        Dim CC As Integer = 0, Act As Integer = 0
+        Using Boxes As New CoreDialogs, Choose As New WhenOpen("FrmEditCCAndActivity", Sub(F)
+                                                                                               Assert.True(Ctl(Of ComboX2)(F, "txtCC").LockOnKey(Centre))
+                                                                                               Assert.True(Ctl(Of ComboX2)(F, "txtActivities").LockOnKey(Activity))
+                                                                                               Shot(F, "FrmEditCCAndActivity")
+                                                                                               Press(F, "BtnSave")
+                                                                                           End Sub)
+            Assert.True(SharedFunctions.SelectCCAndActivity(CC, Act, "Cost centre"))
+            Assert.Equal(1, Choose.Done)
+        End Using
+        Assert.Equal(Centre, CC)
+        Assert.Equal(Activity, Act)
+    End Sub
+
+    <Fact>
+    Public Sub FilterComboItems_FiltersTheItemsAndSetsTheCombo()
+        StartSession()
+        Using Host As New Form, Combo As New ComboX2
+            Host.Controls.Add(Combo)
+            Combo.AddItem("Cairo", 1) : Combo.AddItem("Alexandria", 2) : Combo.AddItem("Aswan", 3) : Combo.AddItem("Giza", 4)
+            Using F As New FrmFilterComboItems(Combo, "City")
+                Open(F)
+                Ctl(Of TextBox)(F, "TxtSearch_Contains").Text = "as"
+                Idle()
+                Dim Lst As Telerik.WinControls.UI.RadListControl = Ctl(Of Telerik.WinControls.UI.RadListControl)(F, "LST")
+                Assert.Equal({"Aswan"}, Lst.Items.Select(Function(I) I.Text).ToArray)
+                Lst.SelectedItem = Lst.Items(0)
+                Shot(F, "FrmFilterComboItems")
+                Press(F, "BtnSave")
+            End Using
+            Assert.Equal(3, Combo.GetCodex)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextPadViewer_ShowsTheTextReadOnly()
+        Using F As New FrmTextPadViewer("Error details", "line one" & vbCrLf & "line two", "Viewer")
+            Open(F)
+            Shot(F, "FrmTextPadViewer")
+            Dim T As TextBox = Ctl(Of TextBox)(F, "TxtDetails")
+            Assert.Equal("line one" & vbCrLf & "line two", T.Text)
+            Assert.True(T.ReadOnly)
+            Assert.Equal("Viewer", F.Text)
+        End Using
+    End Sub
+
+    ''' <summary>A small tree: Assets (Cash, Bank) and Liabilities.</summary>
+    Private Shared Function Tree() As DataTable
+        Dim T As New DataTable
+        T.Columns.Add("serial", GetType(Integer)) : T.Columns.Add("name", GetType(String)) : T.Columns.Add("father", GetType(Integer))
+        T.Rows.Add(1, "Assets", 0) : T.Rows.Add(2, "Cash", 1) : T.Rows.Add(3, "Bank", 1) : T.Rows.Add(4, "Liabilities", 0)
+        Return T
+    End Function
+
 End Class
