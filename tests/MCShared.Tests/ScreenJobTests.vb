@@ -215,6 +215,32 @@ Public Class ScreenJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub IndustryLocalization_RenamesACaptionAndResetsIt()
+        StartSession()
+        Dim Field As Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields = Softex_IndustryLocalization_Setup_Class.EnumLocalizationFields.Items_SubGroup_single
+        Dim Key As String = Softex_IndustryLocalization_Setup_Class.GetKeyName(Field)
+        DropSetupKey(Key)
+        Using F As New FrmIndustryLocalization, Boxes As New CoreDialogs("Yes"), Name As New WhenOpen("FrmGetMsg", Sub(D)
+                                                                                                                       CType(D.Controls("TxtValue"), TextBox).Text = "  Fabric  "
+                                                                                                                       CType(D.Controls("BtnOK"), Button).PerformClick()
+                                                                                                                   End Sub)
+            Open(F)
+            Ctl(Of ComboX2)(F, "txttype").LockOnKey(FrmIndustryLocalization.EnumOptionType.Items)
+            Dim Lst As ListX2 = Ctl(Of ListX2)(F, "Lst")
+            Lst.SelectedItem = Lst.Items.Cast(Of ListItem).First(Function(I) CInt(I.MyValue) = Field)
+            Shot(F, "FrmIndustryLocalization")
+            Press(F, "BtModify")
+            Assert.Equal(1, Name.Done)
+            Assert.Equal("Fabric", CoreSql("select keyvalue from softexsetup where keyname=@k", "@k", Key))
+            Assert.Equal("Fabric", Softex_IndustryLocalization_Setup_Class.GetItems_SubGroup_Single)
+            Press(F, "btnreset")
+            Assert.Null(CoreSql("select keyvalue from softexsetup where keyname=@k", "@k", Key))
+            Assert.Equal("Sub Group", Softex_IndustryLocalization_Setup_Class.GetItems_SubGroup_Single)
+            Assert.Equal(3, Boxes.Messages.Count)
+        End Using
+    End Sub
+
     ''' <summary>A small tree: Assets (Cash, Bank) and Liabilities.</summary>
     Private Shared Function Tree() As DataTable
         Dim T As New DataTable
