@@ -70,6 +70,17 @@ Friend Module ScreenDriver
         Return Nothing
     End Function
 
+    ''' <summary>Clicks a cell of a Telerik grid (its row becomes the current one), as the user does.</summary>
+    Friend Sub ClickCell(ByVal Grid As Telerik.WinControls.UI.RadGridView, ByVal Column As String, ByVal Row As Integer)
+        Grid.CurrentRow = Grid.Rows(Row)
+        ClickCell(Grid.Controls.OfType(Of DataGridView).First, Column, Row)
+    End Sub
+
+    ''' <summary>A menu item of a form's context menu (a component, not among its controls).</summary>
+    Friend Function MenuOf(ByVal Frm As Form, ByVal Name As String) As ToolStripMenuItem
+        Return CType(Frm.GetType.GetProperty(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(Frm), ToolStripMenuItem)
+    End Function
+
     ''' <summary>Runs a control's protected On... method (the event as the control raises it).</summary>
     Friend Sub Raise(ByVal Target As Object, ByVal Method As String, ByVal Args As Object)
         Target.GetType.GetMethod(Method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public, Nothing, {Args.GetType}, Nothing).Invoke(Target, {Args})

@@ -241,6 +241,65 @@ Public Class ScreenJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ClientsItemsReservations_LocksAnOrderedItemFromAStoresFreeStock()
+        StartSession()
+        GrantedPermissions.Add(830)
+        Dim K As String = CoreKey().ToString, Today_ As Integer = getdatex(Today)
+        Dim Client As Integer = InsertRow("clients", "Name", "Client " & K, "Status", 1, "Branch", -1)
+        Dim Store As Integer = InsertRow("stores", "Name", "Store " & K, "Status", 1, "Branch", -1)
+        Dim Item As Integer = InsertRow("items", "Name", "Cable " & K, "Code", "C-" & K, "Status", 1, "Itemtype", 1)
+        Dim Invoice As Integer = InsertRow("Documents", "Code", 41, "Doctype", CInt(SystemEnums.EnumDocTypes.Sales_Invoice), "Store", Store, "Movedate", Today_ - 3, "Sidecode", Client, "Coin", 0, "Coinrate", 1D)
+        InsertRow("Itemmoves", "Movedate", Today_ - 5, "Store", Store, "Itemcode", Item, "Qtyin", 10D, "Qtyout", 0D, "Price", 4D, "Document", 0)
+        InsertRow("Itemmoves", "Movedate", Today_ - 3, "Store", Store, "Itemcode", Item, "Qtyin", 0D, "Qtyout", 2D, "Price", 6D, "Document", Invoice)
+        InsertRow("ClientsItemsLocks", "ClientID", Client, "ItemCode", Item, "Store", Store, "QTY", 1D, "Scode", 1, "LockStatus", 1, "LockValidTill", Today_ + 10)
+        Touch("stores", "items")
+        Using F As New FrmClientsItemsReservations(Client, "Client " & K), Boxes As New CoreDialogs, Qty As New WhenOpen("FrmGetMsg", Sub(D)
+                                                                                                                                        CType(D.Controls("TxtValue"), TextBox).Text = "2"
+                                                                                                                                        CType(D.Controls("BtnOK"), Button).PerformClick()
+                                                                                                                                    End Sub)
+            Open(F)
+            Dim Locks As Telerik.WinControls.UI.RadGridView = Ctl(Of Telerik.WinControls.UI.RadGridView)(F, "GRD_LockedItems")
+            Assert.Equal(1, Locks.Rows.Count)
+            Shot(F, "FrmClientsItemsReservations.Locks")
+            Ctl(Of Telerik.WinControls.UI.RadPageView)(F, "RadPagesControl").SelectedPage = Ctl(Of Telerik.WinControls.UI.RadPageViewPage)(F, "TabClientCommonItems")
+            Press(F, "BtnLoadOrdersHistory")
+            Dim Orders As Telerik.WinControls.UI.RadGridView = Ctl(Of Telerik.WinControls.UI.RadGridView)(F, "GrdOrdersHistory")
+            Assert.Equal(1, Orders.Rows.Count)
+            Shot(F, "FrmClientsItemsReservations.Orders")
+            ClickCell(Orders, "btnlockitem", 0)
+            ' The free stock: 10 in, 2 sold, 1 locked.
+            Dim StoreButton As Button = Ctl(Of Button)(F, "btnstore_" & Store)
+            Assert.Contains("7.00", StoreButton.Text)
+            Shot(F, "FrmClientsItemsReservations.Stock")
+            StoreButton.PerformClick()
+            Idle()
+            Assert.Equal(1, Qty.Done)
+            Assert.Equal(2, Locks.Rows.Count)
+            Assert.Equal(Today_ + 30, CInt(CoreSql("select LockValidTill from ClientsItemsLocks where ClientID=@c and QTY=2", "@c", Client)))
+            Assert.Single(Boxes.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClientsItemsReservations_DeletesTheUsersOwnLock()
+        StartSession()
+        GrantedPermissions.Add(833)
+        Dim K As String = CoreKey().ToString
+        Dim Client As Integer = InsertRow("clients", "Name", "Client " & K, "Status", 1, "Branch", -1)
+        Dim Lock As Integer = InsertRow("ClientsItemsLocks", "ClientID", Client, "ItemCode", 0, "Store", 0, "QTY", 3D, "Scode", 1, "LockStatus", 1, "LockValidTill", getdatex(Today) + 5)
+        Using F As New FrmClientsItemsReservations(Client, "Client " & K), Boxes As New CoreDialogs("Yes")
+            Open(F)
+            Dim Locks As Telerik.WinControls.UI.RadGridView = Ctl(Of Telerik.WinControls.UI.RadGridView)(F, "GRD_LockedItems")
+            Locks.CurrentRow = Locks.Rows(0)
+            MenuOf(F, "MnuDeleteLockedItems").PerformClick()
+            Idle()
+            Assert.Equal(0, Locks.Rows.Count)
+            Assert.Equal(0, CInt(CoreSql("select count(*) from ClientsItemsLocks where Serial=@s", "@s", Lock)))
+            Assert.Equal(2, Boxes.Messages.Count)
+        End Using
+    End Sub
+
     ''' <summary>A small tree: Assets (Cash, Bank) and Liabilities.</summary>
     Private Shared Function Tree() As DataTable
         Dim T As New DataTable
