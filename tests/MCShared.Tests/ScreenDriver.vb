@@ -129,7 +129,8 @@ End Module
 ''' <summary>
 ''' Acts in a modal window the screen opens (a dialog or message box), as the user would: when a
 ''' form named Name shows, runs Act on it once, from a timer on the test's thread while the modal
-''' window runs its message loop. Texts holds what the message boxes said.
+''' window runs its message loop. A form is named by its Name or its type's name (Mono's file
+''' dialogs: "DialogForm").
 ''' </summary>
 Friend Class WhenOpen
     Implements IDisposable
@@ -147,7 +148,7 @@ Friend Class WhenOpen
 
     Private Sub Tick_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tick.Tick
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-            If F.Visible AndAlso F.Name = Name AndAlso F.Modal Then
+            If F.Visible AndAlso (F.Name = Name OrElse F.GetType.Name = Name) AndAlso F.Modal Then
                 Tick.Stop()
                 Done += 1
                 Act(F)
@@ -161,5 +162,13 @@ Friend Class WhenOpen
         Tick.Stop()
         Tick.Dispose()
     End Sub
+
+    ''' <summary>Answers a save-file dialog (Mono's) with the file name, and presses Save.</summary>
+    Public Shared Function SaveAs(ByVal FileName As String) As WhenOpen
+        Return New WhenOpen("DialogForm", Sub(D)
+                                              D.Controls.OfType(Of ComboBox).First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
+                                              D.Controls.OfType(Of Button).First(Function(B) B.Text = "Save").PerformClick()
+                                          End Sub)
+    End Function
 
 End Class

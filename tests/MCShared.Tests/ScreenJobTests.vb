@@ -300,6 +300,73 @@ Public Class ScreenJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DynamicRadGrid_ShowsTheTableAsAskedAndSavesItToExcel()
+        StartSession()
+        Dim Sum As New SummaryRowFormatStrings(enumFormatStrings.DecimalFormat, Telerik.WinControls.UI.GridAggregateFunction.Sum)
+        Dim Columns As New List(Of ColumnsSettings) From {
+            New ColumnsSettings("branch", "Branch", UseInGrouping:=True),
+            New ColumnsSettings("name", "Client", NewIndex:=0, ColWidth:=120),
+            New ColumnsSettings("amount", "Amount", ColFormat:=enumFormatStrings.DecimalFormat, SummaryRowSettings:=Sum)}
+        Dim File As String = IO.Path.Combine(IO.Path.GetTempPath, "scr-grid-" & CoreKey() & ".xls")
+        Using F As New FrmDynamicRadGrid(New StandAloneGridFormOptions("Balances", Balances(), "name", True, True, True, True, False, True, Columns, True)),
+              Boxes As New CoreDialogs, Save As WhenOpen = WhenOpen.SaveAs(File)
+            Open(F)
+            Dim Grid As Telerik.WinControls.UI.RadGridView = Ctl(Of Telerik.WinControls.UI.RadGridView)(F, "Data1")
+            Assert.Equal("Client", Grid.Columns("name").HeaderText)
+            Assert.Equal(0, Grid.Columns("name").Index)
+            Assert.Equal("{0:N2}", Grid.Columns("amount").FormatString)
+            Assert.False(Grid.Columns("serial").IsVisible)
+            Assert.Equal(1, Grid.GroupDescriptors.Count)
+            Assert.Equal("Sum = " & 1250.5D.ToString("N2"), Grid.SummaryRowsBottom(0)(0).GetSummaryText(Grid.Rows, Grid.Columns("amount")))
+            Ctl(Of CheckBox)(F, "chkAdvancesSearch").Checked = True
+            Assert.True(Grid.EnableFiltering)
+            Shot(F, "FrmDynamicRadGrid")
+            Press(F, "btnsave")
+            Assert.Equal(1, Save.Done)
+            Dim Sheet As String = IO.File.ReadAllText(File)
+            Assert.Contains("Balances", Sheet)
+            Assert.Contains("Nile Traders", Sheet)
+            Assert.Single(Boxes.Messages)
+        End Using
+        IO.File.Delete(File)
+    End Sub
+
+    <Fact>
+    Public Sub DynamicRadGridReports_ShowsNameAndTheCustomFieldsAndSavesThemToExcel()
+        StartSession()
+        Dim T As New DataTable
+        T.Columns.Add("serial", GetType(Integer)) : T.Columns.Add("name", GetType(String))
+        T.Columns.Add("dcol1", GetType(String)).Caption = "Tax card" : T.Columns.Add("other", GetType(String))
+        T.Rows.Add(1, "Nile Traders", "TX-11", "hidden") : T.Rows.Add(2, "Delta Foods", "TX-12", "hidden")
+        Dim File As String = IO.Path.Combine(IO.Path.GetTempPath, "scr-fields-" & CoreKey() & ".xls")
+        Using F As New FrmDynamicRadGridReports("Custom fields", T, FrmDynamicRadGridReports.EnumReportType.CustomFieldsReport),
+              Boxes As New CoreDialogs, Save As WhenOpen = WhenOpen.SaveAs(File)
+            Open(F)
+            Dim Grid As Telerik.WinControls.UI.RadGridView = Ctl(Of Telerik.WinControls.UI.RadGridView)(F, "GRD")
+            Assert.Equal({"name", "dcol1"}, Grid.Columns.Cast(Of Telerik.WinControls.UI.GridViewColumn).Select(Function(C) C.Name).ToArray)
+            Assert.Equal("Tax card", Grid.Columns("dcol1").HeaderText)
+            Assert.Equal(2, Grid.Rows.Count)
+            Shot(F, "FrmDynamicRadGridReports")
+            Press(F, "btnsave")
+            Assert.Equal(1, Save.Done)
+            Dim Sheet As String = IO.File.ReadAllText(File)
+            Assert.Contains("TX-12", Sheet)
+            Assert.DoesNotContain("hidden", Sheet)
+            Assert.Single(Boxes.Messages)
+        End Using
+        IO.File.Delete(File)
+    End Sub
+
+    ''' <summary>Client balances in two branches (serial is not shown).</summary>
+    Private Shared Function Balances() As DataTable
+        Dim T As New DataTable
+        T.Columns.Add("serial", GetType(Integer)) : T.Columns.Add("branch", GetType(String))
+        T.Columns.Add("name", GetType(String)) : T.Columns.Add("amount", GetType(Decimal))
+        T.Rows.Add(1, "Cairo", "Nile Traders", 1000D) : T.Rows.Add(2, "Cairo", "Delta Foods", 0D) : T.Rows.Add(3, "Alexandria", "Sea Port", 250.5D)
+        Return T
+    End Function
+
     ''' <summary>A small tree: Assets (Cash, Bank) and Liabilities.</summary>
     Private Shared Function Tree() As DataTable
         Dim T As New DataTable
