@@ -1,0 +1,142 @@
+Imports System.Windows.Forms
+Imports MC_Shared
+Imports SoftexEngine
+Imports SoftexEngine.SoftexCTLS2
+Imports Telerik.WinControls.UI
+Imports Xunit
+
+''' <summary>
+''' The rules the screens' jobs rest on (issue 11): checks that refuse, what a filter passes on, what
+''' is kept between openings, and the grid helper RadGridViewEvents.
+''' </summary>
+<Collection("Lang")>
+Public Class ScreenRuleTests
+
+    <Fact>
+    Public Sub AddClient_RefusesADuplicatePhoneAndARouteNotChosen()
+        StartSession()
+        Dim K As String = CoreKey().ToString
+        InsertRow("clients", "Name", "First " & K, "Phone", "777" & K, "Status", 1, "Branch", -1)
+        SetSetupKey(SoftexSetupKeys.GetKeyName(SoftexSetupKeys.EnumSoftexKeyValue.Client_Unique_Phone), "1")
+        SetSetupKey("Mnu_operation", "1")
+        Try
+            Using F As New AddClient With {.AskAgainAfterSave = False}, Boxes As New CoreDialogs
+                Open(F)
+                Ctl(Of TextBox)(F, "txtname").Text = "Second " & K
+                Ctl(Of TextBox)(F, "txtphone").Text = "777" & K
+                Press(F, "BtnSave")
+                Ctl(Of TextBox)(F, "txtphone").Text = ""
+                Ctl(Of CheckBox)(F, "ChkAddToRoute").Checked = True
+                Press(F, "BtnSave")
+                Assert.Equal(2, Boxes.Messages.Count)
+                Assert.True(F.Visible)
+                Assert.Equal(0, CInt(CoreSql("select count(*) from clients where name=@n", "@n", "Second " & K)))
+            End Using
+        Finally
+            DropSetupKey(SoftexSetupKeys.GetKeyName(SoftexSetupKeys.EnumSoftexKeyValue.Client_Unique_Phone))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TreeQuickSearch_RefusesANodeWithChildrenUnlessAllowed()
+        StartSession()
+        Using F As New FrmTreeQuickSearch(Tree()), Boxes As New CoreDialogs
+            Open(F)
+            Ctl(Of TextBox)(F, "txtname").Text = "Assets"
+            Press(F, "BtnFind")
+            Startx = 0
+            Press(F, "BtnSave")
+            Assert.Single(Boxes.Messages)
+            Assert.Equal(0, Startx)
+            F.AllowSelectionOfNodeWithChildren = True
+            Press(F, "BtnSave")
+            Assert.Equal(1, Startx)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DynamicRadGrid_PrintsOnlyTheRowsTheFilterRowPassesThroughElvaTra()
+        StartSession()
+        Dim Columns As New List(Of ColumnsSettings) From {New ColumnsSettings("name", "Client"), New ColumnsSettings("amount", "Amount")}
+        Using F As New FrmDynamicRadGrid(New StandAloneGridFormOptions("Balances", Balances(), ShowAdvancedSearch_:=True, LstOfDisplayingColumns_:=Columns, PrintToTelerikReport_:=True)),
+              Size As New WhenOpen("FrmChooseRepSize", Sub(D)
+                                                           Ctl(Of RadioButton)(D, "chkA4").Checked = True
+                                                           Press(D, "btnsave")
+                                                       End Sub)
+            Open(F)
+            Ctl(Of CheckBox)(F, "chkAdvancesSearch").Checked = True
+            Idle()
+            Dim Shown As DataGridView = Ctl(Of RadGridView)(F, "Data1").Controls.OfType(Of DataGridView).First
+            Shown.Rows(0).Cells("name").Value = "Nile"
+            Idle()
+            Press(F, "btnPrintReport")
+            Dim Viewer As FrmTelerikReportViewer = Application.OpenForms.OfType(Of FrmTelerikReportViewer).Single
+            Try
+                Dim Texts As String = String.Join("|", Viewer.Rendered.Rows.Cast(Of DataRow).SelectMany(Function(R) R.ItemArray.Select(Function(V) Convert.ToString(V))))
+                Assert.Contains("Nile Traders", Texts)
+                Assert.DoesNotContain("Sea Port", Texts)
+            Finally
+                Viewer.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DynamicRadGrid_KeepsTheUsersColumnWidthsForTheNextOpening()
+        StartSession()
+        Dim Columns As New List(Of ColumnsSettings) From {New ColumnsSettings("name", "Client"), New ColumnsSettings("amount", "Amount")}
+        Dim Title As String = "Widths " & CoreKey()
+        Using F As New FrmDynamicRadGrid(New StandAloneGridFormOptions(Title, Balances(), LstOfDisplayingColumns_:=Columns, BestFitColumn_:=False, Scode_:=7))
+            Open(F)
+            Ctl(Of RadGridView)(F, "Data1").Columns("name").Width = 333
+            F.Close()
+        End Using
+        Using Same As New FrmDynamicRadGrid(New StandAloneGridFormOptions(Title, Balances(), LstOfDisplayingColumns_:=Columns, BestFitColumn_:=False, Scode_:=7)),
+              Other As New FrmDynamicRadGrid(New StandAloneGridFormOptions(Title, Balances(), LstOfDisplayingColumns_:=Columns, BestFitColumn_:=False, Scode_:=8))
+            Open(Same) : Open(Other)
+            Assert.Equal(333, Ctl(Of RadGridView)(Same, "Data1").Columns("name").Width)
+            Assert.Equal(80, Ctl(Of RadGridView)(Other, "Data1").Columns("name").Width)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RadGridViewEvents_FillsTheFreeWidthAndBestFitsOnlyTaggedColumnsAfterAnEdit()
+        Using Host As New Form With {.Width = 700, .Height = 300}, Grid As New RadGridView With {.Dock = DockStyle.Fill}, Events As New RadGridViewEvents
+            Host.Controls.Add(Grid)
+            Grid.DataSource = Balances()
+            Open(Host)
+            Grid.Columns("serial").Width = 40 : Grid.Columns("branch").Width = 90 : Grid.Columns("amount").Width = 20
+            Grid.Columns("amount").SetValue(ColumnProperties.TagProperty, "BestFit")
+            Events.AddEventsToGrid(Grid, "name", AddResize:=True, BestFitcolumns:=True)
+            Host.Width = 800
+            Idle()
+            Dim Free As Integer = Grid.Width - (40 - 1) - (90 - 1) - (20 - 1) - Grid.TableElement.RowHeaderColumnWidth
+            If Grid.ViewDefinition IsNot Nothing Then Free -= 1
+            If Grid.GridViewElement.TableElement.VScrollBar.Visibility = Telerik.WinControls.ElementVisibility.Visible Then Free -= Grid.GridViewElement.TableElement.VScrollBar.Size.Width
+            Assert.Equal(Math.Max(Free, 150), Grid.Columns("name").Width)
+            Dim Cells As DataGridView = Grid.Controls.OfType(Of DataGridView).First
+            Raise(Cells, "OnCellEndEdit", New DataGridViewCellEventArgs(Grid.Columns("branch").Index, 0))
+            Assert.Equal(90, Grid.Columns("branch").Width)
+            Raise(Cells, "OnCellEndEdit", New DataGridViewCellEventArgs(Grid.Columns("amount").Index, 0))
+            Assert.True(Grid.Columns("amount").Width > 20)
+        End Using
+    End Sub
+
+    ''' <summary>Client balances in two branches.</summary>
+    Private Shared Function Balances() As DataTable
+        Dim T As New DataTable
+        T.Columns.Add("serial", GetType(Integer)) : T.Columns.Add("branch", GetType(String))
+        T.Columns.Add("name", GetType(String)) : T.Columns.Add("amount", GetType(Decimal))
+        T.Rows.Add(1, "Cairo", "Nile Traders", 1000D) : T.Rows.Add(2, "Cairo", "Delta Foods", 0D) : T.Rows.Add(3, "Alexandria", "Sea Port", 250.5D)
+        Return T
+    End Function
+
+    ''' <summary>A small tree: Assets (Cash, Bank) and Liabilities.</summary>
+    Private Shared Function Tree() As DataTable
+        Dim T As New DataTable
+        T.Columns.Add("serial", GetType(Integer)) : T.Columns.Add("name", GetType(String)) : T.Columns.Add("father", GetType(Integer))
+        T.Rows.Add(1, "Assets", 0) : T.Rows.Add(2, "Cash", 1) : T.Rows.Add(3, "Bank", 1) : T.Rows.Add(4, "Liabilities", 0)
+        Return T
+    End Function
+
+End Class
