@@ -127,10 +127,10 @@ Friend Module ScreenDriver
 End Module
 
 ''' <summary>
-''' Acts in a modal window the screen opens (a dialog or message box), as the user would: when a
-''' form named Name shows, runs Act on it once, from a timer on the test's thread while the modal
-''' window runs its message loop. A form is named by its Name or its type's name (Mono's file
-''' dialogs: "DialogForm").
+''' Acts in a modal window the screen opens (a dialog), as the user would: each time a window named
+''' Name shows, runs Act on it once, from a timer on the test's thread while the modal window runs
+''' its message loop. A window is named by its Name or its type's name (Mono's file dialogs:
+''' "DialogForm").
 ''' </summary>
 Friend Class WhenOpen
     Implements IDisposable
@@ -138,6 +138,7 @@ Friend Class WhenOpen
     Private ReadOnly Name As String
     Private ReadOnly Act As Action(Of Form)
     Public Done As Integer
+    Private ReadOnly Seen As New HashSet(Of Form)
     Private WithEvents Tick As New Timer With {.Interval = 50}
 
     Public Sub New(ByVal Name_ As String, ByVal Act_ As Action(Of Form))
@@ -148,8 +149,9 @@ Friend Class WhenOpen
 
     Private Sub Tick_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tick.Tick
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
-            If F.Visible AndAlso (F.Name = Name OrElse F.GetType.Name = Name) AndAlso F.Modal Then
+            If F.Visible AndAlso (F.Name = Name OrElse F.GetType.Name = Name) AndAlso F.Modal AndAlso Not Seen.Contains(F) Then
                 Tick.Stop()
+                Seen.Add(F)
                 Done += 1
                 Act(F)
                 Tick.Start()

@@ -38,6 +38,75 @@ Public Class ScreenRuleTests
     End Sub
 
     <Fact>
+    Public Sub SelectClient_AddsANewClientThroughAddClient()
+        StartSession()
+        GrantedPermissions.Add(32)
+        Dim K As String = CoreKey().ToString
+        Using F As New FrmSelectClient(), Boxes As New CoreDialogs, Add As New WhenOpen("AddClient", Sub(D)
+                                                                                                           Ctl(Of TextBox)(D, "txtname").Text = "Walk-in " & K
+                                                                                                           Press(D, "BtnSave")
+                                                                                                       End Sub)
+            Open(F)
+            Assert.True(Ctl(Of Button)(F, "BtnAddNewClient").Visible)
+            Press(F, "BtnAddNewClient")
+            Assert.Equal(1, Add.Done)
+            Assert.True(F.IsNewClientAdded)
+            Assert.False(F.Visible)
+            Assert.Equal(1, CInt(CoreSql("select count(*) from clients where name=@n", "@n", "Walk-in " & K)))
+            Assert.Empty(Boxes.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PickDoc_ListsOnlyTheVouchersOfTheDateRange()
+        StartSession()
+        GrantedPermissions.Add(415)
+        Dim K As String = CoreKey().ToString
+        Dim Store As Integer = InsertRow("stores", "Name", "Store " & K, "Status", 1, "Branch", -1)
+        Touch("stores")
+        InsertRow("Documents", "Code", 501, "Doctype", 4, "Store", Store, "Movedate", getdatex(Today), "Sidecode", 0, "Salesman", 0)
+        InsertRow("Documents", "Code", 502, "Doctype", 4, "Store", Store, "Movedate", getdatex(Today.AddDays(-40)), "Sidecode", 0, "Salesman", 0)
+        Using F As New FrmPickDoc(SystemEnums.EnumDocTypes.Sales_Invoice), Boxes As New CoreDialogs, Range As New WhenOpen("FrmGet2Values", Sub(D)
+                                                                                                                                                  CType(D.Controls("DtFrom"), DateTimePicker).Value = Today.AddDays(-7)
+                                                                                                                                                  CType(D.Controls("BtnOK"), Button).PerformClick()
+                                                                                                                                              End Sub)
+            Open(F)
+            Ctl(Of ComboX2)(F, "txtstore").LockOnKey(Store)
+            Press(F, "BtnFilterByDate")
+            Assert.Equal({501}, Ctl(Of DataGridView)(F, "Grd").Rows.Cast(Of DataGridViewRow).Select(Function(R) CInt(R.Cells("code").Value)).ToArray)
+            Assert.Empty(Boxes.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FindItem_FiltersByTheGroupPickedInTheTree()
+        StartSession()
+        Dim K As String = CoreKey().ToString
+        Dim Root As Integer = InsertRow("treegroups", "Name", "Tools " & K, "Father", 0, "Treetext", "T" & K)
+        InsertRow("treegroups", "Name", "Drills " & K, "Father", Root, "Treetext", "T" & K & ".1")
+        Dim Other As Integer = InsertRow("treegroups", "Name", "Paints " & K, "Father", 0, "Treetext", "P" & K)
+        InsertRow("items", "Name", "Drill " & K, "Code", "D-" & K, "Status", 1, "Treetext", "T" & K & ".1")
+        InsertRow("items", "Name", "Brush " & K, "Code", "R-" & K, "Status", 1, "Treetext", "P" & K)
+        Touch("items")
+        Using F As New FrmFindItem, Boxes As New CoreDialogs
+            F.LoadItems(OfflineStorageModule.GetItemsTbl())
+            Open(F)
+            Raise(Ctl(Of Label)(F, "Label5"), "OnClick", EventArgs.Empty)
+            Dim Groups As TreeView = Ctl(Of TreeView)(F, "list1")
+            Dim Tools As TreeNode = Groups.Nodes.Cast(Of TreeNode).First(Function(N) CInt(N.Tag) = Root)
+            Assert.Equal("Tools " & K & "   (1)", Tools.Text)
+            Groups.SelectedNode = Tools
+            Idle()
+            Assert.Equal(1, Tools.Nodes.Count)
+            Shot(F, "FrmFindItem.Tree")
+            Press(F, "Button2")
+            Dim Names As String() = Ctl(Of DataGridView)(F, "data1").Rows.Cast(Of DataGridViewRow).Select(Function(R) CStr(R.Cells(2).Value)).ToArray
+            Assert.Equal({"Drill " & K}, Names)
+            Assert.Empty(Boxes.Messages)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TreeQuickSearch_RefusesANodeWithChildrenUnlessAllowed()
         StartSession()
         Using F As New FrmTreeQuickSearch(Tree()), Boxes As New CoreDialogs
