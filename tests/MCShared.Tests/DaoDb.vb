@@ -10,22 +10,40 @@ Imports Xunit
 ''' </summary>
 Friend Module DaoDb
 
+    ''' <summary>A setting of this test assembly's own config file (read there, as a web context in a test would hide AppSettings).</summary>
+    Private Function Setting(ByVal Key As String) As String
+        Return ConfigurationManager.OpenExeConfiguration(GetType(DaoDb).Assembly.Location).AppSettings.Settings(Key).Value
+    End Function
+
     Friend ReadOnly Property DBName As String
         Get
-            Return ConfigurationManager.AppSettings("Database")
+            Return Setting("Database")
         End Get
     End Property
 
     Friend Function ConStr() As String
         Dim Cn As New SqlClient.SqlConnectionStringBuilder
         With Cn
-            .DataSource = ConfigurationManager.AppSettings("SqlServer")
+            .DataSource = Setting("SqlServer")
             .InitialCatalog = DBName
-            .UserID = ConfigurationManager.AppSettings("Login")
-            .Password = ConfigurationManager.AppSettings("Password")
+            .UserID = Setting("Login")
+            .Password = Setting("Password")
         End With
         Return Cn.ConnectionString
     End Function
+
+    ''' <summary>The host's part for the code that reaches the database through the session: StartupRoutines.DB and the setup keys.</summary>
+    Friend Sub HostSession()
+        Dim DB As New SoftexEngine.SoftexSQLDB()
+        With DB
+            .ServerName = Setting("SqlServer")
+            .DatabaseName = DBName
+            .Login = Setting("Login")
+            .Password = Setting("Password")
+        End With
+        StartupRoutines.DB = DB
+        If Not SoftexSetupCode.IsSoftexSetupDataTableLoaded() Then OfflineStorageModule.LoadSoftexSetupDataToMCShared()
+    End Sub
 
     Private ReadOnly Rnd As New Random()
 
