@@ -1,17 +1,6 @@
 -- What 003's screens read beside the core and DAO schemas, each in the plainest form its callers
 -- need.
 
--- FrmFindItem's group tree shows each group with its number of child groups.
-create function [dbo].[gettreechildnodes] (@serial int)
-returns int
-as
-begin
-    declare @n int
-    select @n = count(*) from [treegroups] where [Father] = @serial
-    return @n
-end
-GO
-
 -- FrmFindItem filters the items it is given by the picked group's treetext (the item's place in
 -- the group tree, as treegroups.treetext spells it).
 alter table [items] add [Treetext] nvarchar(max) null
