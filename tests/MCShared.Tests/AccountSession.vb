@@ -14,14 +14,19 @@ Friend Module AccountSession
     ''' <summary>The user every posting is stamped with.</summary>
     Friend Const User As Integer = 7
 
+    ''' <summary>A setting of this test assembly's own config file (a web context in another test hides AppSettings).</summary>
+    Private Function Setting(ByVal Key As String) As String
+        Return ConfigurationManager.OpenExeConfiguration(GetType(AccountLedgerTests).Assembly.Location).AppSettings.Settings(Key).Value
+    End Function
+
     ''' <summary>Sets the session: database, user, setup keys (name, value, name, value ...).</summary>
     Friend Sub Start(ByVal ParamArray KeysAndValues() As String)
         Dim Db As New SoftexEngine.SoftexSQLDB
         With Db
-            .ServerName = ConfigurationManager.AppSettings("SqlServer")
-            .DatabaseName = ConfigurationManager.AppSettings("Database")
-            .Login = ConfigurationManager.AppSettings("Login")
-            .Password = ConfigurationManager.AppSettings("Password")
+            .ServerName = Setting("SqlServer")
+            .DatabaseName = Setting("Database")
+            .Login = Setting("Login")
+            .Password = Setting("Password")
         End With
         StartupRoutines.DB = Db
         StartupRoutines.Scode = User

@@ -78,10 +78,15 @@ Friend Module ReportSession
     ''' test, the test host's), so each test starts as a machine that printed none, and none stay.
     ''' </summary>
     Friend Sub ClearReportPictureCache()
+        ' With MONO_IOMAP the backslash path is a real temp/docs folder; without it, files named with backslashes.
         Dim Prefix As String = Application.StartupPath & "\temp\docs\"
-        Dim Folder As String = IO.Path.GetDirectoryName(Prefix)
-        If Not IO.Directory.Exists(Folder) Then Exit Sub
-        For Each F As String In IO.Directory.GetFiles(Folder)
+        Dim Folder As String = IO.Path.Combine(Application.StartupPath, "temp", "docs")
+        If IO.Directory.Exists(Folder) Then
+            For Each F As String In IO.Directory.GetFiles(Folder)
+                IO.File.Delete(F)
+            Next
+        End If
+        For Each F As String In IO.Directory.GetFiles(Application.StartupPath)
             If F.StartsWith(Prefix) Then IO.File.Delete(F)
         Next
     End Sub
