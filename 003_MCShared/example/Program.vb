@@ -7,8 +7,9 @@ Imports SoftexEngine
 ''' Does the host program's part for MC_Shared: sets the session from the settings (database, user,
 ''' language, branch, permissions), registers with ActionsLog, loads the setup keys, and then opens
 ''' the screen or calls the member named on the command line:
-'''   MCSharedExample [--data file.sql] Screen              opens MC_Shared's form Screen
+'''   MCSharedExample [--data file.sql] Screen [args]       opens MC_Shared's form or report Screen
 '''   MCSharedExample [--data file.sql] Class.Member [args] calls a shared member and prints the result
+''' A form or report is made by its constructor that takes the args; a table arg is the select that reads it.
 ''' --data first runs a T-SQL file (batches split by GO) on the database: the data to work on.
 ''' </summary>
 Module Program
@@ -43,8 +44,16 @@ Module Program
         Dim Lib_ As Assembly = GetType(StartupRoutines).Assembly
         Dim Name As String = A(0)
         Dim FormType As Type = Lib_.GetType("MC_Shared." & Name)
-        If FormType IsNot Nothing AndAlso GetType(Form).IsAssignableFrom(FormType) Then
-            Application.Run(CType(Activator.CreateInstance(FormType), Form))
+        If FormType IsNot Nothing AndAlso (GetType(Form).IsAssignableFrom(FormType) OrElse GetType(Telerik.Reporting.Report).IsAssignableFrom(FormType)) Then
+            ' The constructor that takes the arguments given after the name.
+            Dim Ctor As ConstructorInfo = FormType.GetConstructors().First(Function(C) C.GetParameters.Length = A.Count - 1)
+            Dim Made As Object = Ctor.Invoke(Ctor.GetParameters.Select(Function(P, I) ToValue(A(I + 1), P.ParameterType)).ToArray)
+            If TypeOf Made Is Form Then
+                Application.Run(CType(Made, Form))
+            Else
+                ShowTelerikReport(CType(Made, Telerik.Reporting.Report), Name)
+                Application.Run(Application.OpenForms.OfType(Of FrmTelerikReportViewer)().Single)
+            End If
             Return 0
         End If
 
@@ -63,6 +72,14 @@ Module Program
     ''' <summary>A command-line text as a parameter's type (numbers, True/False, enum names, text).</summary>
     Private Function ToValue(ByVal Text As String, ByVal T As Type) As Object
         If T.IsEnum Then Return [Enum].Parse(T, Text)
+        If T Is GetType(DataTable) Then
+            ' A table argument is given as the select that reads it.
+            Dim Tbl As New DataTable
+            Using Da As New SqlClient.SqlDataAdapter(Text, StartupRoutines.DB.ExposeDbCnString(1234))
+                Da.Fill(Tbl)
+            End Using
+            Return Tbl
+        End If
         Return Convert.ChangeType(Text, T, Globalization.CultureInfo.InvariantCulture)
     End Function
 
