@@ -378,17 +378,37 @@ begin
 end
 GO
 
--- The moving average buy price of an item on a day, in one store (null: all stores): each move
--- in, in date order, averages its price with the stock held; moves out leave it as it is; a
--- move in on no stock starts the average again at its price.
+-- Order of a document's moves within a day: stock that enters at its own cost first (items in,
+-- purchases, opening balances, production, imports), then returns and transfers (which enter at
+-- the running cost), then the issues.
+create function [dbo].[GetDocumentMoveOrder] (@doctype int, @serial int)
+returns int
+as
+begin
+    if @doctype in (0, 2, 7, 13, 14, 17, 18, 20, 27, 28) return 0
+    if @doctype in (3, 5, 6, 12) return 1
+    return 2
+end
+GO
+
+-- The moving average buy price of an item on a day, in one store (null: all stores), as
+-- ZallevexInventoryAccounting_CalculationClass replays it: the moves in date order (within a day
+-- by dbo.GetDocumentMoveOrder, then qtyout, then document); each move in averages its price with
+-- the stock held, a sales return coming back at the running average and a transfer in at the
+-- sender's average (the avgbprice stored on the transfer's move out); moves out leave it as it
+-- is; a move in on no stock starts the average again at its price.
 create function [dbo].[getavgbprice] (@itemcode int, @ondate int, @store int)
 returns decimal(18,4)
 as
 begin
-    declare @moves table ([N] int, [Qin] decimal(18,4), [Qout] decimal(18,4), [Price] decimal(18,4))
-    insert into @moves ([N], [Qin], [Qout], [Price])
-    select row_number() over (order by [Movedate], [Serial]), isnull([Qtyin], 0), isnull([Qtyout], 0), isnull([Price], 0)
-    from [Itemmoves] where [Itemcode] = @itemcode and [Movedate] <= @ondate and (@store is null or [Store] = @store)
+    declare @moves table ([N] int, [Qin] decimal(18,4), [Qout] decimal(18,4), [Price] decimal(18,4), [Doctype] int, [Sentavg] decimal(18,4))
+    insert into @moves ([N], [Qin], [Qout], [Price], [Doctype], [Sentavg])
+    select row_number() over (order by m.[Movedate], dbo.GetDocumentMoveOrder(d.[Doctype], m.[Serial]), m.[Qtyout], m.[Document], m.[Serial]),
+           isnull(m.[Qtyin], 0), isnull(m.[Qtyout], 0), isnull(m.[Price], 0), d.[Doctype],
+           case d.[Doctype] when 6 then (select top 1 isnull(o.[Avgbprice], 0) from [Itemmoves] o
+                                         where o.[Document] = m.[Document] and o.[Itemcode] = m.[Itemcode] and o.[Qtyin] = 0) end
+    from [Itemmoves] m inner join [Documents] d on d.[Serial] = m.[Document]
+    where m.[Itemcode] = @itemcode and m.[Movedate] <= @ondate and (@store is null or m.[Store] = @store)
     declare @i int, @count int, @qty decimal(18,6), @avg decimal(18,6), @qin decimal(18,4), @qout decimal(18,4), @price decimal(18,4)
     set @i = 1
     set @qty = 0
@@ -396,7 +416,8 @@ begin
     select @count = count(*) from @moves
     while @i <= @count
     begin
-        select @qin = [Qin], @qout = [Qout], @price = [Price] from @moves where [N] = @i
+        select @qin = [Qin], @qout = [Qout], @price = case [Doctype] when 5 then @avg when 6 then isnull([Sentavg], 0) else [Price] end
+        from @moves where [N] = @i
         if @qin > @qout
         begin
             if @qty > 0
@@ -473,8 +494,9 @@ begin
 end
 GO
 
--- The FIFO layers of an item still held in a store (0: all stores) on a day: the move that
--- brought each in, its price and the quantity left of it, oldest first.
+-- The FIFO layers of an item still held in a store (0: all stores) on a day: each layer's place
+-- in date order (serial, which InventoryAccounting sorts the layers by), its day, its price and
+-- the quantity left of it, oldest first.
 create procedure [getfifodetails]
     @codex int = 0,
     @storecode int = 0,
@@ -488,7 +510,7 @@ begin
         select [Serial], [Movedate], [Price], [Qtyin] - [Qtyout] as [q], sum([Qtyin] - [Qtyout]) over (order by [Movedate], [Serial]) as [c]
         from [Itemmoves]
         where [Itemcode] = @codex and [Movedate] <= @tilldate and (@storecode = 0 or [Store] = @storecode) and [Qtyin] > [Qtyout])
-    select [Serial] as [serial], [Movedate] as [movedate], [Price] as [price],
+    select row_number() over (order by [Movedate], [Serial]) as [serial], [Movedate] as [movedate], [Price] as [price],
            case when [c] - [q] >= @out then [q] else [c] - @out end as [qty]
     from [l] where [c] > @out
     order by [Movedate], [Serial]

@@ -92,19 +92,6 @@ begin
 end
 GO
 
--- Order of a document's moves within a day: stock that enters at its own cost first (items in,
--- purchases, opening balances, production, imports), then returns and transfers (which enter at
--- the running cost), then the issues.
-create function [dbo].[GetDocumentMoveOrder] (@doctype int, @serial int)
-returns int
-as
-begin
-    if @doctype in (0, 2, 7, 13, 14, 17, 18, 20, 27, 28) return 0
-    if @doctype in (3, 5, 6, 12) return 1
-    return 2
-end
-GO
-
 -- An item's own minimum, maximum and re-order quantities, or the store's where one is set.
 create function [dbo].[GetItemMinQtyPerStore] (@itemcode int, @store int)
 returns decimal(18,4)
@@ -191,15 +178,21 @@ begin
 end
 GO
 
--- The receipts' average price of a batch up to a day.
+-- The receipts' average price of a batch up to a day, as the average cost takes them
+-- (dbo.getavgbprice): a sales return comes back at the average, so it leaves the average as it
+-- is and is left out; a transfer in comes at the sender's average (the avgbprice stored on the
+-- transfer's move out).
 create function [dbo].[GetBatchAVGBPrice] (@batchno nvarchar(255), @datex int, @store int)
 returns decimal(18,4)
 as
 begin
     declare @r decimal(18,4)
-    select @r = sum(qtyin * isnull(price, 0)) / nullif(sum(qtyin), 0) from itemmoves
-    where batchno = @batchno and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store)
-      and isnull(qtyin, 0) > 0 and qtyin <> isnull(qtyout, 0)
+    select @r = sum(m.qtyin * case d.doctype when 6 then isnull((select top 1 isnull(o.avgbprice, 0) from itemmoves o
+                                                               where o.document = m.document and o.itemcode = m.itemcode and o.qtyin = 0), 0)
+                                             else isnull(m.price, 0) end) / nullif(sum(m.qtyin), 0)
+    from itemmoves m inner join documents d on d.serial = m.document
+    where m.batchno = @batchno and m.movedate <= @datex and (isnull(@store, 0) = 0 or m.store = @store)
+      and isnull(m.qtyin, 0) > 0 and m.qtyin <> isnull(m.qtyout, 0) and d.doctype <> 5
     return isnull(@r, 0)
 end
 GO

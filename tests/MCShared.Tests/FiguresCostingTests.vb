@@ -16,6 +16,8 @@ Public Class FiguresCostingTests
         Dim Store As Integer = FigMaster("stores", "branch", -1)
         Dim Goods As Integer = FigItem()
         FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D, 0, Store, 50D), D, Store, Goods, 5D, 10D)
+        ' Entered after the day's purchase, dated the day before it: the older layer.
+        FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D - 1, 0, Store, 24D), D - 1, Store, Goods, 3D, 8D)
         FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D + 2, 0, Store, 96D), D + 2, Store, Goods, 8D, 12D)
         FigMove(FigDoc(EnumDocTypes.Sales_Invoice, D + 3, 0, Store, 140D), D + 3, Store, Goods, -7D, 20D)
         FigMove(FigDoc(EnumDocTypes.Sales_Return, D + 4, 0, Store, 20D), D + 4, Store, Goods, 1D, 20D)
@@ -24,16 +26,17 @@ Public Class FiguresCostingTests
         Dim Ledger As DataSet = InventoryAccounting.GetDetailedItemTransactionReportOverSingleStore(Goods, Store, D + 1, D + 9, InventoryAccounting.EnumEvaluationPolicy.Fifo, Closing)
         Assert.NotNull(Ledger)
         Dim Moves As DataTable = Ledger.Tables("moves")
-        ' Opening 5 at 10; in 8 at 12; the issue of 7 as 5 at 10 and 2 at 12; the return of 1 at 12.
-        Assert.Equal({"5|10|0|0", "8|12|0|0", "0|0|5|10", "0|0|2|12", "1|12|0|0"},
+        ' Opening 8 (3 at 8, 5 at 10) at 9.25; in 8 at 12; the issue of 7 as 3 at 8 and 4 at 10, in
+        ' date order; the return of 1 at the next layer's 10.
+        Assert.Equal({"8|9.25|0|0", "8|12|0|0", "0|0|3|8", "0|0|4|10", "1|10|0|0"},
                      Moves.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("qtyin")).ToString("0.##") & "|" & CDec(r("pricein")).ToString("0.##") & "|" &
                                                                     CDec(r("qtyout")).ToString("0.##") & "|" & CDec(r("priceout")).ToString("0.##")).ToArray)
-        Assert.Equal(7D, Closing.Balance)
-        Assert.Equal(84D, Closing.Value)
-        Assert.Equal(12D, Closing.Price)
+        Assert.Equal(10D, Closing.Balance)
+        Assert.Equal(116D, Closing.Value)
+        Assert.Equal(11.6D, Closing.Price)
         Dim Layers As DataTable = Ledger.Tables("stocks")
-        Assert.Equal(7D, CDec(Layers.Compute("sum(qty)", "")))
-        Assert.Equal(0, Layers.Select("price<>12").Length)
+        Assert.Equal(10D, CDec(Layers.Compute("sum(qty)", "")))
+        Assert.Equal(2D, CDec(Layers.Compute("sum(qty)", "price=10")))
     End Sub
 
     <Fact>
@@ -48,13 +51,19 @@ Public Class FiguresCostingTests
             FigMove(FigDoc(EnumDocTypes.Sales_Return, D + 3, 0, Store, 40D), D + 3, Store, Goods, 2D, 20D),
             FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D + 4, 0, Store, 48D), D + 4, Store, Goods, 3D, 16D),
             FigMove(FigDoc(EnumDocTypes.Sales_Invoice, D + 5, 0, Store, 80D), D + 5, Store, Goods, -4D, 20D)}
+        ' A transfer of 2 to a second store that holds 2 bought at 9; the transfer's line price is not its cost.
+        Dim Store2 As Integer = FigMaster("stores", "branch", -1)
+        FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D, 0, Store2, 18D), D, Store2, Goods, 2D, 9D)
+        Dim Transfer As Integer = FigDoc(EnumDocTypes.Inner_Transfer, D + 6, Store2, Store, 0D)
+        Moves.Add(FigMove(Transfer, D + 6, Store, Goods, -2D, 99D))
+        FigMove(Transfer, D + 6, Store2, Goods, 2D, 99D)
 
         Dim Calc As New ZallevexInventoryAccounting_CalculationClass(CoreSession.CoreConStr(), "MC", SoftexEngine.Languages.English, 30)
         Dim Remarks As String = ""
-        Assert.Equal(6, Calc.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(Goods, Store, Remarks, False))
+        Assert.Equal(7, Calc.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(Goods, Store, Remarks, False))
         Assert.Equal("", Remarks)
-        ' Receipts at their own price, the sale and the return at the running average (6, then 7.5 after 3 at 16).
-        Assert.Equal({5D, 7D, 6D, 6D, 16D, 7.5D},
+        ' Receipts at their own price, the sales, the return and the transfer out at the running average (6, then 7.5 after 3 at 16).
+        Assert.Equal({5D, 7D, 6D, 6D, 16D, 7.5D, 7.5D},
                      Moves.Select(Function(m) CDec(CoreSession.CoreSql("select avgbprice from itemmoves where serial=@s", "@s", m))).ToArray)
         Assert.Equal(0, Calc.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(Goods, Store, Remarks, False))
 
@@ -62,7 +71,33 @@ Public Class FiguresCostingTests
         Assert.Equal(16D, Stock.Qty)
         Assert.Equal(120D, Stock.TotalValue)
         Assert.Equal(7.5D, Stock.UnitPrice)
+        ' dbo.GetItemAvgBPriceOnDate gives the same: the return comes back at 6 and leaves it there.
         Assert.Equal(6D, ReportsDB.GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling(D + 2, Goods, Store))
+        Assert.Equal(6D, ReportsDB.GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling(D + 3, Goods, Store))
+        Assert.Equal(7.5D, ReportsDB.GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling(D + 5, Goods, Store))
+        ' The second store takes the transfer in at the sender's 7.5: (2 x 9 + 2 x 7.5) / 4.
+        Calc.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(Goods, Store2, Remarks, False)
+        Assert.Equal(8.25D, Calc.GetItemEvalValue_AvgPriceOnDate_OnStore(Goods, Store2, D + 6).UnitPrice)
+        Assert.Equal(8.25D, ReportsDB.GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling(D + 6, Goods, Store2))
+    End Sub
+
+    <Fact>
+    Public Sub Average_ABatchIsPricedOnItsReceiptsWithoutItsSalesReturns()
+        Dim D As Integer = StartFigures()
+        Dim Store As Integer = FigMaster("stores", "branch", -1)
+        Dim Supplier As Integer = FigMaster("suppliers")
+        Dim Goods As Integer = FigItem("supplier", Supplier)
+        Dim Batch As String = "B" & CoreSession.CoreKey()
+        For Each Move As Integer In {FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D, 0, Store, 50D), D, Store, Goods, 10D, 5D),
+                                     FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D + 1, 0, Store, 70D), D + 1, Store, Goods, 10D, 7D),
+                                     FigMove(FigDoc(EnumDocTypes.Sales_Invoice, D + 2, 0, Store, 100D), D + 2, Store, Goods, -5D, 20D),
+                                     FigMove(FigDoc(EnumDocTypes.Sales_Return, D + 3, 0, Store, 40D), D + 3, Store, Goods, 2D, 20D)}
+            CoreSession.CoreSql("update itemmoves set batchno=@b where serial=@s", "@b", Batch, "@s", Move)
+        Next
+        ' 10 at 5 and 10 at 7; the return of 2 at its sale price of 20 is no purchase.
+        Dim Row As DataRow = FigRow(ReportsDB.GetInventoryBatchesEvalReportOnDate(Store, D + 3, EnumStockPricingPolicy.AVGPrice, 0, 0, 0, 0, Supplier, 0, 0), "batchno", "'" & Batch & "'")
+        Assert.Equal(17D, CDec(Row("qty")))
+        Assert.Equal(6D, CDec(Row("price")))
     End Sub
 
     <Fact>
