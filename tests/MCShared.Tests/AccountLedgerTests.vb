@@ -11,9 +11,9 @@ Imports Xunit
 <Collection("Lang")>
 Public Class AccountLedgerTests
 
-    ''' <summary>A money column of a statement row; a move posted without it (a kill-debt move has only its discount) counts 0.</summary>
+    ''' <summary>A money column of a statement row.</summary>
     Private Shared Function Money(ByVal R As DataRow, ByVal Col As String) As Decimal
-        Return If(IsDBNull(R(Col)), 0D, CDec(R(Col)))
+        Return CDec(R(Col))
     End Function
 
     <Fact>
@@ -34,6 +34,8 @@ Public Class AccountLedgerTests
             Assert.Equal(5, St.Rows.Count)
             Assert.Equal(500D, CDec(St.Rows(4)("invoices")))
             Assert.Equal(535D, St.Rows.Cast(Of DataRow).Sum(Function(R) Money(R, "invoices") - Money(R, "payments") - Money(R, "returned") - Money(R, "discount")))
+            ' Opened after the kill-debt move (its other amounts 0 by default), the statement starts from the balance it left.
+            Assert.Equal(535D, CDec(Acc.GetAccountStatmentReport(135, 200).Rows.Cast(Of DataRow).Single()("invoices")))
         End Using
         Assert.Equal(800D, Amount("select dbo.GetClientBalanceOn(@c, 115)", P("@c", Client)))
         Assert.Equal(535D, Amount("select dbo.GetClientBalanceOn(@c, 200)", P("@c", Client)))
