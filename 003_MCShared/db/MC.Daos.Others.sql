@@ -146,7 +146,7 @@ select d.[Movedate], d.[Serial], d.[Code], d.[Doctype], d.[Store], d.[Salestaxes
        d.[Salesman],
        isnull(d.[Amount], 0) + isnull(d.[Salestaxes], 0) + isnull(d.[Additions], 0) - isnull(d.[Discount], 0) - isnull(d.[Discount1], 0) - isnull(d.[Discount2], 0) - isnull(d.[Discount3], 0) as [Net],
        d.[Servernow], d.[VisaPayment], d.[Discount1], d.[Discount2], d.[Duedate], d.[Docclass], d.[Discount3], d.[Movetext], s.[Name] as [Storename],
-       d.[Coin], d.[Coinrate], d.[Pos], d.[Hasmovement], d.[Remarks], d.[Basedocument],
+       d.[Coin], d.[Coinrate], d.[Pos], d.[Hasmovement], d.[Remarks], d.[Basedocument], d.[Safemove], d.[Visatype], d.[PosUnPaid],
        isnull((select sum(m.[Payments]) from [Cmoves] m where m.[Document] = d.[Serial] and m.[Safemove] <> 0), 0) as [CashPayments],
        isnull((select sum(m.[Discount]) from [Cmoves] m where m.[Document] = d.[Serial]), 0) as [InvoiceDiscount],
        isnull((select sum(m.[Payments]) from [Cmoves] m where m.[Document] = d.[Serial]), 0) as [TotalPayments],
