@@ -213,6 +213,17 @@ Public Class FiguresReportTests
         Assert.Equal(200D, CDec(Row("customs")))
         Assert.Equal(0D, CDec(Row("salestaxes")))
         Assert.Equal(5000D, CDec(Row("cost")))
+
+        ' The statement: the goods that came in on the LC take its balance down.
+        Dim ItemsIn As Integer = FigDoc(EnumDocTypes.Items_In_Doc, D + 1, 0, 0, 450D, "basedocument", LC)
+        FigDoc(EnumDocTypes.ExWork_Invoice, D + 2, 0, 0, 30D, "basedocument", LC)
+        Dim Statement As DataTable = ReportsDB.GetLCDetailedStatmentReport_DataTable(LC, D + 1, D + 5, New List(Of IMExpMoves_DAO.EnumIMExpMoves_Category))
+        Assert.Equal({500D, 50D, 20D}, Statement.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("balance"))).ToArray)
+        Assert.Equal(SharedFunctions.GetDocname(EnumDocTypes.Items_In_Doc, True) & " : " & CInt(CoreSession.CoreSql("select code from documents where serial=@s", "@s", ItemsIn)),
+                     CStr(Statement.Rows(1)("movetext")))
+        ' Filtered on a class of expenses, it holds that class's moves alone.
+        Dim Customs As DataTable = ReportsDB.GetLCDetailedStatmentReport_DataTable(LC, D, D + 5, New List(Of IMExpMoves_DAO.EnumIMExpMoves_Category) From {IMExpMoves_DAO.EnumIMExpMoves_Category.Customs})
+        Assert.Equal(200D, CDec(Customs.Rows.Cast(Of DataRow).Single()("balance")))
     End Sub
 
     <Fact>
