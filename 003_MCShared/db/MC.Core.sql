@@ -276,7 +276,14 @@ create table [itempacks] (
     [Itemcode] int null,
     [Packtype] int null,
     [Qty] decimal(18,4) null,
-    [Code] nvarchar(255) null
+    [Code] nvarchar(255) null,
+    -- An item pack's own name, prices, size and the day they last changed
+    -- (GetItemsPricesChangedReport_DataTable).
+    [Name] nvarchar(255) null,
+    [Buyprice] decimal(18,4) not null default 0,
+    [Sellprice] decimal(18,4) not null default 0,
+    [Packsize] decimal(18,4) not null default 1,
+    [Lastupdate] int not null default 0
 )
 GO
 
@@ -358,7 +365,13 @@ create table [FixedAssets] (
     [Code] int null,
     [DeprExpenseAccCode] nvarchar(255) null,
     [AccumulatedDeprAccCode] nvarchar(255) null,
-    [Branch] int not null default -1
+    [Branch] int not null default -1,
+    -- Fixed assets' cost, type, start day and yearly depreciation % (FixedAssetsEvalDataTable,
+    -- dbo.getassetvalue).
+    [Totalvalue] decimal(18,4) not null default 0,
+    [Assettype] int not null default 0,
+    [Startdate] int not null default 0,
+    [Deprrate] decimal(18,4) not null default 0
 )
 GO
 

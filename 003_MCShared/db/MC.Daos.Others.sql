@@ -9,7 +9,20 @@ create table [stores] (
     [Serial] int identity(1,1) not null primary key,
     [Name] nvarchar(255) null,
     [Branch] int null,
-    [Status] int null
+    [Status] int null,
+    [Address] nvarchar(max) null,
+    [Remarks] nvarchar(max) null,
+    [Allowpurchases] int null,
+    [Allowsales] int null,
+    [Allowpurchasesreturn] int null,
+    [Allowsalesreturn] int null,
+    [Allowconsume] int null,
+    [Allowproduce] int null,
+    [Allowproduceout] int null,
+    [Allowconsumeout] int null,
+    [Code] int null,
+    [Startcode] int null,
+    [Endcode] int null
 )
 GO
 
@@ -20,7 +33,17 @@ create table [suppliers] (
     [Code] int null,
     [Allowcoin] int null,
     [Branch] int null,
-    [Climit] decimal(18,4) null
+    [Climit] decimal(18,4) null,
+    [Phone] nvarchar(255) null,
+    [Fax] nvarchar(255) null,
+    [Mobile] nvarchar(255) null,
+    [Address] nvarchar(max) null,
+    [Person] nvarchar(255) null,
+    [Commercialno] nvarchar(255) null,
+    [Taxesno] nvarchar(255) null,
+    [Freedays] int null,
+    [Workinghours] nvarchar(255) null,
+    [Weekenddays] nvarchar(255) null
 )
 GO
 
@@ -75,7 +98,10 @@ create table [docs] (
     [C1] int null,
     [C2] int null,
     [InventorySideCode] int null,
-    [Servernow] datetime not null default getdate()
+    [Servernow] datetime not null default getdate(),
+    [OptionalValue1] nvarchar(255) null,
+    [OptionalValue2] nvarchar(255) null,
+    [OptionalValue3] nvarchar(255) null
 )
 GO
 
@@ -96,7 +122,15 @@ create table [expenses] (
     [Safemove] int null,
     [Guard] int null,
     [Bankmove] int null,
-    [Servernow] datetime not null default getdate()
+    [Servernow] datetime not null default getdate(),
+    [Expmove] int null,
+    [Cc] int null,
+    [Coin] int null,
+    [Coinrate] decimal(18,4) null,
+    [Activity] int null,
+    [Adjustment] int null,
+    [Prodorder] int null,
+    [Document] int null
 )
 GO
 
@@ -107,7 +141,16 @@ create table [drawings] (
     [Amount] decimal(18,4) null,
     [Safemove] int null,
     [Bankmove] int null,
-    [Servernow] datetime not null default getdate()
+    [Servernow] datetime not null default getdate(),
+    [Drawer] int null,
+    [Guard] int null,
+    [Check] int null,
+    [Deposits] decimal(18,4) null,
+    [Withdrawals] decimal(18,4) null,
+    [Movecode] int null,
+    [Adjustment] int null,
+    [Coin] int null,
+    [Coinrate] decimal(18,4) null
 )
 GO
 
@@ -120,7 +163,8 @@ create table [treemoves] (
     [Credit] decimal(18,4) null,
     [Safemove] int null,
     [Bankmove] int null,
-    [Servernow] datetime not null default getdate()
+    [Servernow] datetime not null default getdate(),
+    [Movetxt] nvarchar(max) null
 )
 GO
 

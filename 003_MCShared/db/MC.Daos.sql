@@ -278,7 +278,8 @@ create table [Documents] (
     [Visacommission] decimal(18,4) null,
     [InventorySideCode] int null,
     [Vehicle] int null,
-    [VisaPayment] decimal(18,4) null
+    [VisaPayment] decimal(18,4) null,
+    [PosUnPaid] decimal(18,4) null default 0
 )
 GO
 
@@ -486,7 +487,10 @@ create table [Itemmoves] (
     [LinkedTransType] int null,
     [LinkedTransID] int null,
     [C1] int null,
-    [C2] int null
+    [C2] int null,
+    [OptionalValue1] nvarchar(255) null,
+    [OptionalValue2] nvarchar(255) null,
+    [OptionalValue3] nvarchar(255) null
 )
 GO
 

@@ -2,39 +2,14 @@
 -- SupplierAccount, SafeAccount, BankAccount, GuardAccount, DrawerAccount, EtypeAccount,
 -- ItypeAccount, LoanAccount, POS_Account, StoreAndStationAccount, ItemAccount,
 -- ItemsRelationsAccount, DocumentAccount_Base and the small shared modules): the ledgers and
--- tables no other MC.*.sql ships, the columns they write on tables the DAO schema keeps, their
--- stored procedures (Add<X> returning the new serial in @newcode), the dbo functions their SQL
--- calls (balances, invoice settlement, average and FIFO prices) and the view they read.
+-- tables no other MC.*.sql ships, their stored procedures (Add<X> returning the new serial in
+-- @newcode), the dbo functions their SQL calls (balances, invoice settlement, average and FIFO
+-- prices) and the view they read.
 -- T-SQL for SQL Server; the SQL Server stand-in (stubs/SqlServer) loads it at start. The file is
--- named so that it loads after MC.Core.sql and MC.Daos*.sql, whose tables it extends.
+-- named so that it loads after MC.Core.sql and MC.Daos*.sql, whose tables it uses.
 -- Dates are day numbers (int, days since 1 Jan 1900), as the code keeps them. Every procedure
 -- parameter has a default, because each caller sends only the ones it fills.
 
--- ============================================================================================
--- Columns the accounts write on tables the DAO schema keeps
--- ============================================================================================
-alter table [Documents] add [PosUnPaid] decimal(18,4) null default 0
-GO
-alter table [Itemmoves] add [OptionalValue1] nvarchar(255) null, [OptionalValue2] nvarchar(255) null, [OptionalValue3] nvarchar(255) null
-GO
-alter table [docs] add [OptionalValue1] nvarchar(255) null, [OptionalValue2] nvarchar(255) null, [OptionalValue3] nvarchar(255) null
-GO
-alter table [suppliers] add [Phone] nvarchar(255) null, [Fax] nvarchar(255) null, [Mobile] nvarchar(255) null, [Address] nvarchar(max) null,
-    [Person] nvarchar(255) null, [Commercialno] nvarchar(255) null, [Taxesno] nvarchar(255) null, [Freedays] int null,
-    [Workinghours] nvarchar(255) null, [Weekenddays] nvarchar(255) null
-GO
-alter table [stores] add [Address] nvarchar(max) null, [Remarks] nvarchar(max) null, [Allowpurchases] int null, [Allowsales] int null,
-    [Allowpurchasesreturn] int null, [Allowsalesreturn] int null, [Allowconsume] int null, [Allowproduce] int null,
-    [Allowproduceout] int null, [Allowconsumeout] int null, [Code] int null, [Startcode] int null, [Endcode] int null
-GO
-alter table [expenses] add [Expmove] int null, [Cc] int null, [Coin] int null, [Coinrate] decimal(18,4) null, [Activity] int null,
-    [Adjustment] int null, [Prodorder] int null, [Document] int null
-GO
-alter table [drawings] add [Drawer] int null, [Guard] int null, [Check] int null, [Deposits] decimal(18,4) null, [Withdrawals] decimal(18,4) null,
-    [Movecode] int null, [Adjustment] int null, [Coin] int null, [Coinrate] decimal(18,4) null
-GO
-alter table [treemoves] add [Movetxt] nvarchar(max) null
-GO
 -- A second store with the same name fails with 2601, which StoreAccount.AddEditRecord reports as
 -- SavedBefore.
 create unique index [IX_stores_Name] on [stores] ([Name])

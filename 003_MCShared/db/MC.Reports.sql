@@ -1,8 +1,8 @@
 -- 003's report queries (ReportsDB*.vb) and inventory costing (InventoryAccounting,
 -- ZallevexInventoryAccounting_CalculationClass): the views and the scalar dbo.* functions they read
 -- that MC.Ledgers.sql (the accounts' balances, invoice settlement, average and FIFO prices,
--- getfifodetails) does not ship, and the few tables and columns they read that no other script
--- ships. Plainest working form, with the behaviour their names and callers imply. Loads after
+-- getfifodetails) does not ship, and the few tables they read that no other script ships.
+-- Plainest working form, with the behaviour their names and callers imply. Loads after
 -- MC.Core, MC.Daos* and MC.Ledgers, whose tables it reads.
 -- Conventions the callers fix: dates are day numbers (dbo.gdatex, days since 1 Jan 1900); a client's
 -- or supplier's balance is invoices - payments - discount - returned; a store of 0 or null means
@@ -36,33 +36,6 @@ create table [adjmoves] (
     [Cc] int null,
     [Activity] int null
 )
-GO
-
--- ============================================================================================
--- Columns the reports read on tables other scripts ship (one column a batch, so a column that
--- the table's own script adds later only makes that one batch fail)
--- ============================================================================================
--- An item pack's own name, prices, size and the day they last changed
--- (GetItemsPricesChangedReport_DataTable).
-alter table [itempacks] add [Name] nvarchar(255) null
-GO
-alter table [itempacks] add [Buyprice] decimal(18,4) not null default 0
-GO
-alter table [itempacks] add [Sellprice] decimal(18,4) not null default 0
-GO
-alter table [itempacks] add [Packsize] decimal(18,4) not null default 1
-GO
-alter table [itempacks] add [Lastupdate] int not null default 0
-GO
--- Fixed assets' cost, type, start day and yearly depreciation % (FixedAssetsEvalDataTable,
--- dbo.getassetvalue).
-alter table [FixedAssets] add [Totalvalue] decimal(18,4) not null default 0
-GO
-alter table [FixedAssets] add [Assettype] int not null default 0
-GO
-alter table [FixedAssets] add [Startdate] int not null default 0
-GO
-alter table [FixedAssets] add [Deprrate] decimal(18,4) not null default 0
 GO
 
 -- ============================================================================================
