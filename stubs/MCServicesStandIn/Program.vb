@@ -1,4 +1,4 @@
-' Stand-in for the MCServices SOAP web service (http://MCServices.softexsw.info/), which can't be
+' Stand-in for the MCServices SOAP web service, which can't be
 ' had. It answers the two operations that 003 calls, as the proxy (003 MCServices/Service.vb) sends
 ' them (SOAP 1.1, document/literal, wrapped):
 '   SendInstantEmail: writes the message as an .eml file into the outbox folder.
