@@ -102,7 +102,7 @@ Public Class Session
 
     Public Sub Close()
         Try
-            If TranCount > 0 Then Run("ROLLBACK")
+            If TranCount > 0 Then Undo()
             Db.Close()
         Catch ex As Exception
         End Try
@@ -181,10 +181,10 @@ Public Class Session
     Public Sub Reset(w As TdsWriter)
         Current = Me : Me.W = w
         Try
-            If TranCount > 0 Then Run("ROLLBACK") : TranCount = 0
+            If TranCount > 0 Then Undo()
             Dim temps As New List(Of String)
             Using cmd = Db.CreateCommand
-                cmd.CommandText = "SELECT name FROM sqlite_temp_master WHERE type = 'table'"
+                cmd.CommandText = "SELECT name FROM sqlite_temp_master WHERE type = 'table' AND name NOT LIKE '\_\_ss%' ESCAPE '\'"
                 Using r = cmd.ExecuteReader
                     While r.Read : temps.Add(r.GetString(0)) : End While
                 End Using
@@ -198,10 +198,16 @@ Public Class Session
 #End Region
 
 #Region "Transactions"
+    ' A client's transaction takes no SQLite lock, so other sessions can write while it is open, as on
+    ' SQL Server (which locks rows, not the database): each of its statements commits on its own, and this
+    ' connection's temp triggers write the inverse of every row it changes into temp.__ss_undo. COMMIT
+    ' forgets that log; ROLLBACK runs it backwards, in one SQLite transaction.
+    Private UndoSchema As Long = -1
+
     Public Sub BeginTran(w As TdsWriter)
         Me.W = w
         If TranCount = 0 Then
-            Run("BEGIN IMMEDIATE")
+            StartUndo()
             TranId = Threading.Interlocked.Increment(TranCounter)
             w.TranChange(8, TranId)
         End If
@@ -213,7 +219,8 @@ Public Class Session
         If TranCount = 0 Then Throw New SqlError(3902, "The COMMIT TRANSACTION request has no corresponding BEGIN TRANSACTION.")
         TranCount -= 1
         If TranCount = 0 Then
-            Run("COMMIT")
+            Run("DELETE FROM temp.__ss_tran")
+            Run("DELETE FROM temp.__ss_undo")
             w.TranChange(9, TranId)
         End If
     End Sub
@@ -221,9 +228,80 @@ Public Class Session
     Public Sub RollbackTran(w As TdsWriter)
         Me.W = w
         If TranCount = 0 Then Throw New SqlError(3903, "The ROLLBACK TRANSACTION request has no corresponding BEGIN TRANSACTION.")
-        TranCount = 0
-        Run("ROLLBACK")
+        Undo()
         w.TranChange(10, TranId)
+    End Sub
+
+    ''' <summary>Switches the undo log on; first (and after any change of the database's schema) gives every table its triggers.</summary>
+    Private Sub StartUndo()
+        Dim version = Convert.ToInt64(Scalar("PRAGMA main.schema_version"))
+        If version <> UndoSchema Then
+            Run("CREATE TEMP TABLE IF NOT EXISTS __ss_undo (seq INTEGER PRIMARY KEY, sql TEXT)")
+            Run("CREATE TEMP TABLE IF NOT EXISTS __ss_tran (n INTEGER)")
+            Dim triggers As New List(Of String), tables As New List(Of String)
+            Using cmd = Db.CreateCommand
+                cmd.CommandText = "SELECT type, name FROM sqlite_temp_master WHERE type = 'trigger' AND name LIKE '\_\_ss\_undo%' ESCAPE '\' UNION ALL " &
+                                  "SELECT type, name FROM sqlite_master WHERE type = 'table' AND name NOT LIKE 'sqlite%' AND name NOT LIKE '\_\_ss%' ESCAPE '\'"
+                Using r = cmd.ExecuteReader
+                    While r.Read
+                        If r.GetString(0) = "trigger" Then triggers.Add(r.GetString(1)) Else tables.Add(r.GetString(1))
+                    End While
+                End Using
+            End Using
+            For Each t In triggers : Run("DROP TRIGGER temp." & Translator.Id(t)) : Next
+            For Each t In tables : UndoTriggers(t) : Next
+            UndoSchema = version
+        End If
+        Run("INSERT INTO temp.__ss_tran VALUES (1)")
+    End Sub
+
+    ''' <summary>The three triggers that log the inverse of an insert, update and delete on a table (rows are found again by rowid).</summary>
+    Private Sub UndoTriggers(table As String)
+        Dim cols As New List(Of String)
+        Using cmd = Db.CreateCommand
+            cmd.CommandText = "SELECT name FROM pragma_table_info(@p0)"
+            cmd.Parameters.Add(New SqliteParameter("@p0", table))
+            Using r = cmd.ExecuteReader
+                While r.Read : cols.Add(r.GetString(0)) : End While
+            End Using
+        End Using
+        ' Names go into the logged SQL as literal text, values through quote().
+        Dim Lit = Function(sql As String) "'" & sql.Replace("'", "''") & "'"
+        Dim t = Translator.Id(table)
+        Dim Head = Function(kind As String, timing As String) "CREATE TEMP TRIGGER " & Translator.Id("__ss_undo_" & kind & "_" & table) & " " & timing & " ON main." & t &
+                                                                  " WHEN EXISTS (SELECT 1 FROM temp.__ss_tran) BEGIN INSERT INTO __ss_undo (sql) VALUES ("
+        Run(Head("i", "AFTER INSERT") & Lit("DELETE FROM main." & t & " WHERE rowid = ") & " || new.rowid); END")
+        Run(Head("u", "AFTER UPDATE") & Lit("UPDATE main." & t & " SET rowid = ") & " || old.rowid" &
+            String.Concat(cols.Select(Function(c) " || " & Lit(", " & Translator.Id(c) & " = ") & " || quote(old." & Translator.Id(c) & ")")) &
+            " || " & Lit(" WHERE rowid = ") & " || new.rowid); END")
+        Run(Head("d", "BEFORE DELETE") & Lit("INSERT INTO main." & t & " (rowid" & String.Concat(cols.Select(Function(c) ", " & Translator.Id(c))) & ") VALUES (") &
+            " || old.rowid" & String.Concat(cols.Select(Function(c) " || ',' || quote(old." & Translator.Id(c) & ")")) & " || ')'); END")
+    End Sub
+
+    ''' <summary>Rolls the open transaction back: its logged inverses, newest first. A row another session has taken since is left to it.</summary>
+    Private Sub Undo()
+        TranCount = 0
+        Run("DELETE FROM temp.__ss_tran")
+        Dim steps As New List(Of String)
+        Using cmd = Db.CreateCommand
+            cmd.CommandText = "SELECT sql FROM temp.__ss_undo ORDER BY seq DESC"
+            Using r = cmd.ExecuteReader
+                While r.Read : steps.Add(r.GetString(0)) : End While
+            End Using
+        End Using
+        Run("BEGIN IMMEDIATE")
+        Try
+            For Each s In steps
+                Try
+                    Run(s)
+                Catch ex As SqliteException
+                    If Program.Trace Then Console.Error.WriteLine("rollback: " & s & ": " & ex.Message)
+                End Try
+            Next
+            Run("DELETE FROM temp.__ss_undo")
+        Finally
+            Run("COMMIT")
+        End Try
     End Sub
 #End Region
 
@@ -338,7 +416,7 @@ Public Class Session
             Case TypeOf st Is UseStatement
                 Dim old = Database
                 Dim name = CType(st, UseStatement).DatabaseName.Value
-                If TranCount > 0 Then Run("ROLLBACK") : TranCount = 0
+                If TranCount > 0 Then Undo()
                 Db.Close()
                 Open(name)
                 W.EnvChange(1, name, old)
