@@ -76,6 +76,7 @@ Public Class Session
         Me.Database = database
         Db = New SqliteConnection("Data Source=" & Path.Combine(DataDir, database & ".sqlite") & ";Version=3;Journal Mode=WAL;Default Timeout=20")
         Db.Open()
+        UndoSchema = -1
         Run("CREATE TABLE IF NOT EXISTS __ss_modules (name TEXT PRIMARY KEY COLLATE NOCASE, kind TEXT, sql TEXT)")
         CacheVersion = -1
     End Sub
@@ -232,27 +233,34 @@ Public Class Session
         w.TranChange(10, TranId)
     End Sub
 
-    ''' <summary>Switches the undo log on; first (and after any change of the database's schema) gives every table its triggers.</summary>
+    ''' <summary>Switches the undo log on.</summary>
     Private Sub StartUndo()
-        Dim version = Convert.ToInt64(Scalar("PRAGMA main.schema_version"))
-        If version <> UndoSchema Then
-            Run("CREATE TEMP TABLE IF NOT EXISTS __ss_undo (seq INTEGER PRIMARY KEY, sql TEXT)")
-            Run("CREATE TEMP TABLE IF NOT EXISTS __ss_tran (n INTEGER)")
-            Dim triggers As New List(Of String), tables As New List(Of String)
-            Using cmd = Db.CreateCommand
-                cmd.CommandText = "SELECT type, name FROM sqlite_temp_master WHERE type = 'trigger' AND name LIKE '\_\_ss\_undo%' ESCAPE '\' UNION ALL " &
-                                  "SELECT type, name FROM sqlite_master WHERE type = 'table' AND name NOT LIKE 'sqlite%' AND name NOT LIKE '\_\_ss%' ESCAPE '\'"
-                Using r = cmd.ExecuteReader
-                    While r.Read
-                        If r.GetString(0) = "trigger" Then triggers.Add(r.GetString(1)) Else tables.Add(r.GetString(1))
-                    End While
-                End Using
-            End Using
-            For Each t In triggers : Run("DROP TRIGGER temp." & Translator.Id(t)) : Next
-            For Each t In tables : UndoTriggers(t) : Next
-            UndoSchema = version
-        End If
+        SyncUndo()
         Run("INSERT INTO temp.__ss_tran VALUES (1)")
+    End Sub
+
+    ''' <summary>
+    ''' Gives every table its undo triggers, first and again after any change of the database's schema
+    ''' (by any session: a trigger left on a table made anew would stop the writes to it).
+    ''' </summary>
+    Private Sub SyncUndo()
+        Dim version = Convert.ToInt64(Scalar("PRAGMA main.schema_version"))
+        If version = UndoSchema Then Return
+        Run("CREATE TEMP TABLE IF NOT EXISTS __ss_undo (seq INTEGER PRIMARY KEY, sql TEXT)")
+        Run("CREATE TEMP TABLE IF NOT EXISTS __ss_tran (n INTEGER)")
+        Dim triggers As New List(Of String), tables As New List(Of String)
+        Using cmd = Db.CreateCommand
+            cmd.CommandText = "SELECT type, name FROM sqlite_temp_master WHERE type = 'trigger' AND name LIKE '\_\_ss\_undo%' ESCAPE '\' UNION ALL " &
+                              "SELECT type, name FROM sqlite_master WHERE type = 'table' AND name NOT LIKE 'sqlite%' AND name NOT LIKE '\_\_ss%' ESCAPE '\'"
+            Using r = cmd.ExecuteReader
+                While r.Read
+                    If r.GetString(0) = "trigger" Then triggers.Add(r.GetString(1)) Else tables.Add(r.GetString(1))
+                End While
+            End Using
+        End Using
+        For Each t In triggers : Run("DROP TRIGGER temp." & Translator.Id(t)) : Next
+        For Each t In tables : UndoTriggers(t) : Next
+        UndoSchema = version
     End Sub
 
     ''' <summary>The three triggers that log the inverse of an insert, update and delete on a table (rows are found again by rowid).</summary>
@@ -282,6 +290,7 @@ Public Class Session
     Private Sub Undo()
         TranCount = 0
         Run("DELETE FROM temp.__ss_tran")
+        SyncUndo()
         Dim steps As New List(Of String)
         Using cmd = Db.CreateCommand
             cmd.CommandText = "SELECT sql FROM temp.__ss_undo ORDER BY seq DESC"
@@ -806,6 +815,7 @@ Public Class Session
                 Next
             Case TypeOf st Is TruncateTableStatement
                 Dim name = Translator.TableName(CType(st, TruncateTableStatement).TableName)
+                If UndoSchema <> -1 Then SyncUndo()
                 Run("DELETE FROM " & Translator.Id(name))
                 Run("DELETE FROM sqlite_sequence WHERE name = @p0", name)
             Case TypeOf st Is AlterTableAddTableElementStatement
@@ -918,6 +928,7 @@ Public Class Session
     End Function
 
     Private Function NonQuery(sql As String, tr As Translator, f As Frame) As Integer
+        If UndoSchema <> -1 Then SyncUndo()
         Using cmd = Db.CreateCommand
             cmd.CommandText = sql
             Bind(cmd, tr, f)
