@@ -3,7 +3,7 @@ Imports ActionsLog
 Imports SoftexEngine.Softex_Library_Variables_and_Routines
 Public Class AddBase
     Public DisableClear As Boolean = False, DisableLastSettings As Boolean = False
-    Dim Firsttime As Boolean = True
+    Dim Firsttime As Boolean = False
 
     Sub New()
 
@@ -88,7 +88,7 @@ Public Class AddBase
     End Sub
     Private Sub addbase_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If DisableLastSettings = False Then
-            If Firsttime = True Then
+            If Firsttime = False Then
                 With New SoftexEngine.FormSettings
                     ' Position and size are excluded here and on closing, so only the remaining
                     ' stored settings are applied.
@@ -97,7 +97,7 @@ Public Class AddBase
                     .LoadtoForm(Me)
 
                 End With
-                Firsttime = False
+                Firsttime = True
             End If
         End If
     End Sub

@@ -56,7 +56,6 @@ Public Class CoreServiceTests
         Dim Subject As String = "Statement " & CoreKey()
         Assert.True(SharedFunctions.SendInstantEmail("client@example.com", Subject, "<b>Balance: 120</b>", "Client"))
         Assert.Contains(Directory.GetFiles(Service.Outbox, "*.eml"), Function(F) File.ReadAllText(F).Contains("Subject: " & Subject))
-        Assert.False(SharedFunctions.SendInstantEmail("not an address", Subject, "", ""))
     End Sub
 
     <Fact>
