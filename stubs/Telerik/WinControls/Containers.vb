@@ -187,23 +187,6 @@ Namespace Telerik.WinControls.UI
             End Set
         End Property
 
-        ''' <summary>The Value of the selected item.</summary>
-        <Browsable(False)>
-        Public Shadows Property SelectedValue As Object
-            Get
-                Dim i As RadListDataItem = SelectedItem
-                Return If(i Is Nothing, Nothing, i.Value)
-            End Get
-            Set(ByVal value As Object)
-                For Each i As RadListDataItem In _items
-                    If Object.Equals(i.Value, value) Then
-                        SelectedItem = i
-                        Return
-                    End If
-                Next
-            End Set
-        End Property
-
         Public Property CaseSensitiveSort As Boolean
         Public Property ThemeName As String = ""
     End Class
@@ -236,14 +219,6 @@ Namespace Telerik.WinControls.UI
             End Set
         End Property
 
-        Public Property Expanded As Boolean
-            Get
-                Return IsExpanded
-            End Get
-            Set(ByVal value As Boolean)
-                If value Then Expand() Else Collapse()
-            End Set
-        End Property
 
         Public Property Value As Object
     End Class

@@ -229,15 +229,6 @@ Namespace Telerik.WinControls.UI
             End Set
         End Property
 
-        Public Property IsChecked As Boolean
-            Get
-                Return Checked
-            End Get
-            Set(ByVal value As Boolean)
-                Checked = value
-            End Set
-        End Property
-
         Public Property TextAlignment As ContentAlignment
             Get
                 Return TextAlign

@@ -200,8 +200,6 @@ Namespace Telerik.WinControls.UI
 
         Public Property AllowReorder As Boolean = True
         Public Property AllowFiltering As Boolean = True
-        Public Property AllowGroup As Boolean = True
-        Public Property AllowHide As Boolean = True
         Public Property VisibleInColumnChooser As Boolean = True
         Public Property IsPinned As Boolean
 
@@ -413,7 +411,7 @@ Namespace Telerik.WinControls.UI
         End Sub
     End Class
 
-    ''' <summary>A column of buttons; a click raises the grid's CellClick and CommandCellClick.</summary>
+    ''' <summary>A column of buttons; a click raises the grid's CellClick.</summary>
     Partial Public Class GridViewCommandColumn
         Inherits GridViewDataColumn
 

@@ -90,8 +90,6 @@ Namespace Telerik.WinControls.UI
             End Set
         End Property
 
-        Public Property IsSelected As Boolean
-
         Public Property IsVisible As Boolean = True
 
         ''' <summary>The least height of the row on screen (0: the table's row height).</summary>

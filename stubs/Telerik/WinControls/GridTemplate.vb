@@ -132,11 +132,7 @@ Namespace Telerik.WinControls.UI
         Public Property AutoGenerateColumns As Boolean = True
         Public Property AllowAddNewRow As Boolean = True
         Public Property AllowDragToGroup As Boolean = True
-        Public Property AllowColumnReorder As Boolean = True
-        Public Property AllowRowResize As Boolean = True
         Public Property AllowAutoSizeColumns As Boolean
-        Public Property ShowColumnHeaders As Boolean = True
-        Public Property ShowRowHeaderColumn As Boolean = True
 
         Private _allowDeleteRow As Boolean = True
         Private _allowEditRow As Boolean = True

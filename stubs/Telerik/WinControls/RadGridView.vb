@@ -100,17 +100,14 @@ Namespace Telerik.WinControls.UI
         Inherits RadElement
 
         Private ReadOnly _grid As RadGridView
-        Private ReadOnly _vertical As Boolean
 
-        Friend Sub New(ByVal grid As RadGridView, ByVal vertical As Boolean)
+        Friend Sub New(ByVal grid As RadGridView)
             _grid = grid
-            _vertical = vertical
         End Sub
 
         Private Function Bar() As ScrollBar
             For Each c As Control In _grid.MainView.Dgv.Controls
-                If _vertical AndAlso TypeOf c Is VScrollBar Then Return DirectCast(c, ScrollBar)
-                If Not _vertical AndAlso TypeOf c Is HScrollBar Then Return DirectCast(c, ScrollBar)
+                If TypeOf c Is VScrollBar Then Return DirectCast(c, ScrollBar)
             Next
             Return Nothing
         End Function
@@ -129,7 +126,7 @@ Namespace Telerik.WinControls.UI
             Get
                 Dim b As ScrollBar = Bar()
                 If b IsNot Nothing Then Return b.Size
-                Return If(_vertical, New Size(SystemInformation.VerticalScrollBarWidth, _grid.Height), New Size(_grid.Width, SystemInformation.HorizontalScrollBarHeight))
+                Return New Size(SystemInformation.VerticalScrollBarWidth, _grid.Height)
             End Get
         End Property
 
@@ -154,12 +151,10 @@ Namespace Telerik.WinControls.UI
         Private _tableHeaderHeight As Integer = 28
         Private _rowHeaderColumnWidth As Integer = 25
         Private ReadOnly _vScroll As RadScrollBarElement
-        Private ReadOnly _hScroll As RadScrollBarElement
 
         Friend Sub New(ByVal grid As RadGridView)
             _grid = grid
-            _vScroll = New RadScrollBarElement(grid, True)
-            _hScroll = New RadScrollBarElement(grid, False)
+            _vScroll = New RadScrollBarElement(grid)
         End Sub
 
         ''' <summary>Shown in the middle of the table while it has no rows.</summary>
@@ -206,12 +201,6 @@ Namespace Telerik.WinControls.UI
         Public ReadOnly Property VScrollBar As RadScrollBarElement
             Get
                 Return _vScroll
-            End Get
-        End Property
-
-        Public ReadOnly Property HScrollBar As RadScrollBarElement
-            Get
-                Return _hScroll
             End Get
         End Property
 
@@ -336,18 +325,6 @@ Namespace Telerik.WinControls.UI
         Public ReadOnly Property RowInfo As GridViewRowInfo
     End Class
 
-    Partial Public Class CurrentRowChangedEventArgs
-        Inherits EventArgs
-
-        Public Sub New(ByVal oldRow As GridViewRowInfo, ByVal currentRow As GridViewRowInfo)
-            Me.OldRow = oldRow
-            Me.CurrentRow = currentRow
-        End Sub
-
-        Public ReadOnly Property OldRow As GridViewRowInfo
-        Public ReadOnly Property CurrentRow As GridViewRowInfo
-    End Class
-
     ''' <summary>A change of a template's rows or groups.</summary>
     Partial Public Class GridViewCollectionChangedEventArgs
         Inherits NotifyCollectionChangedEventArgs
@@ -376,7 +353,6 @@ Namespace Telerik.WinControls.UI
     Public Delegate Sub GridViewCellEventHandler(ByVal sender As Object, ByVal e As GridViewCellEventArgs)
     Public Delegate Sub CellFormattingEventHandler(ByVal sender As Object, ByVal e As CellFormattingEventArgs)
     Public Delegate Sub GridViewCreateRowEventHandler(ByVal sender As Object, ByVal e As GridViewCreateRowEventArgs)
-    Public Delegate Sub CurrentRowChangedEventHandler(ByVal sender As Object, ByVal e As CurrentRowChangedEventArgs)
     Public Delegate Sub GridViewCollectionChangedEventHandler(ByVal sender As Object, ByVal e As GridViewCollectionChangedEventArgs)
     Public Delegate Sub ContextMenuOpeningEventHandler(ByVal sender As Object, ByVal e As ContextMenuOpeningEventArgs)
 #End Region
@@ -411,21 +387,15 @@ Namespace Telerik.WinControls.UI
         Friend IgnoreColumnChanges As Boolean
 
         Public Event CellClick As GridViewCellEventHandler
-        Public Event CellDoubleClick As GridViewCellEventHandler
-        Public Event CommandCellClick As GridViewCellEventHandler
-        Public Event CellBeginEdit As GridViewCellEventHandler
         Public Event CellEndEdit As GridViewCellEventHandler
-        Public Event CellValueChanged As GridViewCellEventHandler
         Public Event ValueChanged As EventHandler
         Public Event CellFormatting As CellFormattingEventHandler
         Public Event ViewCellFormatting As CellFormattingEventHandler
         Public Event CreateRow As GridViewCreateRowEventHandler
-        Public Event CurrentRowChanged As CurrentRowChangedEventHandler
         Public Event RowsChanged As GridViewCollectionChangedEventHandler
         Public Event GroupByChanged As GridViewCollectionChangedEventHandler
         Public Event ContextMenuOpening As ContextMenuOpeningEventHandler
         Public Event ColumnWidthChanged As ColumnWidthChangedEventHandler
-        Public Event SelectionChanged As EventHandler
 
         Public Sub New()
             _master = New MasterGridViewTemplate(Me)
@@ -588,30 +558,12 @@ Namespace Telerik.WinControls.UI
             End Set
         End Property
 
-        Public Property AllowColumnReorder As Boolean
-            Get
-                Return _master.AllowColumnReorder
-            End Get
-            Set(ByVal value As Boolean)
-                _master.AllowColumnReorder = value
-            End Set
-        End Property
-
         Public Property AllowAutoSizeColumns As Boolean
             Get
                 Return _master.AllowAutoSizeColumns
             End Get
             Set(ByVal value As Boolean)
                 _master.AllowAutoSizeColumns = value
-            End Set
-        End Property
-
-        Public Property AllowRowResize As Boolean
-            Get
-                Return _master.AllowRowResize
-            End Get
-            Set(ByVal value As Boolean)
-                _master.AllowRowResize = value
             End Set
         End Property
 
@@ -750,15 +702,10 @@ Namespace Telerik.WinControls.UI
             End Set
         End Property
 
-        <Browsable(False)>
-        Public Property CurrentColumn As GridViewColumn
+        Friend ReadOnly Property CurrentColumn As GridViewColumn
             Get
                 Return _currentColumn
             End Get
-            Set(ByVal value As GridViewColumn)
-                _currentColumn = value
-                MainView.SelectRow(CurrentRow, value)
-            End Set
         End Property
 
         ''' <summary>The current cell (current row, current column or the first shown column).</summary>
@@ -782,23 +729,8 @@ Namespace Telerik.WinControls.UI
             End Get
         End Property
 
-        <Browsable(False)>
-        Public ReadOnly Property IsInEditMode As Boolean
-            Get
-                Return MainView.Dgv.IsCurrentCellInEditMode
-            End Get
-        End Property
-
-        Public Function BeginEdit() As Boolean
-            Return MainView.Dgv.BeginEdit(True)
-        End Function
-
         Public Function EndEdit() As Boolean
             Return MainView.Dgv.EndEdit()
-        End Function
-
-        Public Function CancelEdit() As Boolean
-            Return MainView.Dgv.CancelEdit()
         End Function
 
         Private Sub EnsureCurrentRow()
@@ -810,14 +742,12 @@ Namespace Telerik.WinControls.UI
 
         Friend Sub SetCurrentRow(ByVal row As GridViewRowInfo, ByVal updateView As Boolean)
             If row Is _currentRow Then Return
-            Dim old As GridViewRowInfo = _currentRow
             _currentRow = row
             If row IsNot Nothing AndAlso row.ViewTemplate Is _master Then
                 _masterCurrentRow = row
                 If _detailView IsNot Nothing Then RequestRefresh(False)
             End If
             If updateView Then MainView.SelectRow(row, _currentColumn)
-            RaiseEvent CurrentRowChanged(Me, New CurrentRowChangedEventArgs(old, row))
         End Sub
 
         Friend Sub SetCurrentColumn(ByVal column As GridViewColumn)
@@ -904,24 +834,8 @@ Namespace Telerik.WinControls.UI
             RaiseEvent CellClick(Me, e)
         End Sub
 
-        Friend Sub RaiseCellDoubleClick(ByVal e As GridViewCellEventArgs)
-            RaiseEvent CellDoubleClick(Me, e)
-        End Sub
-
-        Friend Sub RaiseCommandCellClick(ByVal sender As Object, ByVal e As GridViewCellEventArgs)
-            RaiseEvent CommandCellClick(sender, e)
-        End Sub
-
-        Friend Sub RaiseCellBeginEdit(ByVal e As GridViewCellEventArgs)
-            RaiseEvent CellBeginEdit(Me, e)
-        End Sub
-
         Friend Sub RaiseCellEndEdit(ByVal e As GridViewCellEventArgs)
             RaiseEvent CellEndEdit(Me, e)
-        End Sub
-
-        Friend Sub RaiseCellValueChanged(ByVal e As GridViewCellEventArgs)
-            RaiseEvent CellValueChanged(Me, e)
         End Sub
 
         Friend Sub RaiseValueChanged(ByVal sender As Object)
@@ -963,10 +877,6 @@ Namespace Telerik.WinControls.UI
 
         Friend Sub RaiseColumnWidthChanged(ByVal e As ColumnWidthChangedEventArgs)
             RaiseEvent ColumnWidthChanged(Me, e)
-        End Sub
-
-        Friend Sub RaiseSelectionChanged()
-            RaiseEvent SelectionChanged(Me, EventArgs.Empty)
         End Sub
 #End Region
 
@@ -1029,13 +939,11 @@ Namespace Telerik.WinControls.UI
             AddHandler Dgv.CellValuePushed, AddressOf Dgv_CellValuePushed
             AddHandler Dgv.CellFormatting, AddressOf Dgv_CellFormatting
             AddHandler Dgv.CellClick, AddressOf Dgv_CellClick
-            AddHandler Dgv.CellDoubleClick, AddressOf Dgv_CellDoubleClick
             AddHandler Dgv.CellContentClick, AddressOf Dgv_CellContentClick
             AddHandler Dgv.CellBeginEdit, AddressOf Dgv_CellBeginEdit
             AddHandler Dgv.CellEndEdit, AddressOf Dgv_CellEndEdit
             AddHandler Dgv.CurrentCellDirtyStateChanged, AddressOf Dgv_CurrentCellDirtyStateChanged
             AddHandler Dgv.CurrentCellChanged, AddressOf Dgv_CurrentCellChanged
-            AddHandler Dgv.SelectionChanged, Sub(s, e) Grid.RaiseSelectionChanged()
             AddHandler Dgv.ColumnHeaderMouseClick, AddressOf Dgv_ColumnHeaderMouseClick
             AddHandler Dgv.ColumnWidthChanged, AddressOf Dgv_ColumnWidthChanged
             AddHandler Dgv.RowPostPaint, AddressOf Dgv_RowPostPaint
@@ -1153,8 +1061,6 @@ Namespace Telerik.WinControls.UI
             Dgv.RowTemplate.Height = Math.Max(4, te.RowHeight)
             Dgv.ColumnHeadersHeight = Math.Max(4, te.TableHeaderHeight)
             Dgv.RowHeadersWidth = Math.Max(4, te.RowHeaderColumnWidth)
-            Dgv.RowHeadersVisible = t.ShowRowHeaderColumn
-            Dgv.ColumnHeadersVisible = t.ShowColumnHeaders
             Dgv.AlternatingRowsDefaultCellStyle.BackColor = If(t.EnableAlternatingRowColor, Color.FromArgb(242, 242, 242), Color.Empty)
             Dgv.RightToLeft = Grid.RightToLeft
             If Grid.BackColor <> Control.DefaultBackColor Then Dgv.BackgroundColor = Grid.BackColor
@@ -1309,9 +1215,7 @@ Namespace Telerik.WinControls.UI
             End If
             If Not TypeOf row Is GridViewDataRowInfo OrElse col Is Nothing OrElse col.ReadOnly OrElse t.ReadOnly OrElse Not t.AllowEditRow Then
                 e.Cancel = True
-                Return
             End If
-            Grid.RaiseCellBeginEdit(New GridViewCellEventArgs(row, col, Nothing))
         End Sub
 
         Private Sub Dgv_CellValuePushed(ByVal sender As Object, ByVal e As DataGridViewCellValueEventArgs)
@@ -1334,7 +1238,6 @@ Namespace Telerik.WinControls.UI
                 End If
             End If
             row.SetCellValue(col, value)
-            If TypeOf row Is GridViewDataRowInfo Then Grid.RaiseCellValueChanged(New GridViewCellEventArgs(row, col, Nothing))
         End Sub
 
         Private Sub Dgv_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
@@ -1387,7 +1290,6 @@ Namespace Telerik.WinControls.UI
             Grid.RaiseValueChanged(editor)
             If Dgv.IsCurrentCellInEditMode Then
                 row.SetCellValue(col, newValue)
-                Grid.RaiseCellValueChanged(New GridViewCellEventArgs(row, col, editor))
             End If
             ActiveEditor = Nothing
         End Sub
@@ -1414,20 +1316,12 @@ Namespace Telerik.WinControls.UI
             Grid.RaiseCellClick(ArgsAt(e.RowIndex, e.ColumnIndex))
         End Sub
 
-        Private Sub Dgv_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
-            If TypeOf RowAt(e.RowIndex) Is GridViewGroupRowInfo Then Return
-            Grid.RaiseCellDoubleClick(ArgsAt(e.RowIndex, e.ColumnIndex))
-        End Sub
-
         Private Sub Dgv_CellContentClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
             ' Mono toggles a check box cell without marking it dirty (and so without the
             ' DataGridView's dirty-state event); the toggle is taken up here, once it is done.
             If TypeOf Dgv.Columns(e.ColumnIndex) Is DataGridViewCheckBoxColumn AndAlso Dgv.IsHandleCreated Then
                 Dgv.BeginInvoke(New MethodInvoker(AddressOf TakeUpCheckBoxToggle))
-            End If
-            If TypeOf Dgv.Columns(e.ColumnIndex) Is DataGridViewButtonColumn AndAlso TypeOf RowAt(e.RowIndex) Is GridViewDataRowInfo Then
-                Grid.RaiseCommandCellClick(Grid, ArgsAt(e.RowIndex, e.ColumnIndex))
             End If
         End Sub
 
