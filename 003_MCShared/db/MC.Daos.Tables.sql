@@ -549,7 +549,9 @@ create table [Items] (
     [Costcoin] int null,
     [Exwork] decimal(18,4) null,
     [DiffCacheTime] int null,
-    [Unit] nvarchar(255) null
+    [Unit] nvarchar(255) null,
+    -- the item's place in the group tree, as treegroups.treetext spells it (FrmFindItem's group filter)
+    [Treetext] nvarchar(max) null
 )
 GO
 
