@@ -811,9 +811,11 @@ Public Class Actions_DTC : Inherits ActionsLog.MainClass
             '/////////////////////////////////////// Agents Moves ////////////////////////////////////////////
             .Add("All Agents Moves (Invoices & Payments)", EnumActions.Files_AgentsMoves_All, EnumActions.AllActions)
             ' Parent here is Files_AgentsMoves_All (299), and the display texts are "Create & Post
-            ' Invoice" and "Cancel Agent Invoices".
+            ' Invoice/Payment" and "Cancel Agent Invoices/Payments".
             .Add("Create & Post Invoice", EnumActions.Files_AgentsMoves_AddInvoice, EnumActions.Files_AgentsMoves_All)
+            .Add("Create & Post Payment", EnumActions.Files_AgentsMoves_AddPayment, EnumActions.Files_AgentsMoves_All)
             .Add("Cancel Agent Invoices", EnumActions.Files_AgentsMoves_DeleteInvoice, EnumActions.Files_AgentsMoves_All)
+            .Add("Cancel Agent Payments", EnumActions.Files_AgentsMoves_DeletePayment, EnumActions.Files_AgentsMoves_All)
 
             .Add("All Branches Actions", EnumActions.Branches_All, EnumActions.AllActions)
             .Add("Add Branch", EnumActions.Branches_Add, EnumActions.Branches_All)

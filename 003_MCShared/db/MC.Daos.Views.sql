@@ -43,12 +43,12 @@ left join [Items] i on i.[Serial] = m.[Itemcode]
 left join [RentalContracts] r on r.[Serial] = m.[Rentalcontract]
 left join [Documents] b on b.[Serial] = d.[Basedocument]
 GO
--- Portfolio vouchers with their safe's name and the count and total of their cheques.
+-- Portfolio vouchers with their safe's name (blank with no safe) and the count and total of their cheques.
 create view [GuardsView] as
 select g.[Movedate], g.[Serial], g.[Gtype], g.[Code], g.[Movecode], g.[Sidecode], g.[Sidename], g.[Movename],
        isnull((select sum(k.[Amount]) from [guardchecks] gc inner join [Checks] k on k.[Serial] = gc.[check] where gc.[guard] = g.[Serial]), 0) as [Amount],
        (select count(*) from [guardchecks] gc where gc.[guard] = g.[Serial]) as [Qty],
-       g.[Safe], g.[Movetext], s.[Name] as [Safename], g.[Cc], g.[Scode], g.[Servernow], g.[Activity], g.[Coin], g.[Coinrate], g.[Remarks]
+       g.[Safe], g.[Movetext], isnull(s.[Name], '') as [Safename], g.[Cc], g.[Scode], g.[Servernow], g.[Activity], g.[Coin], g.[Coinrate], g.[Remarks]
 from [Guards] g
 left join [Safes] s on s.[Serial] = g.[Safe]
 GO

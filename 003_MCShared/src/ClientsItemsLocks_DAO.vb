@@ -1472,17 +1472,15 @@ Public Class ClientsItemsLocks_DAO
                             ParamName = GetSqlParameterName(ParamsNames, GetColumnName(item.ColName))
                             Select Case item.Operation
                                 Case EnumOperation.Contains
-                                    ' Contains values are first rewritten by GetSearchQuery, then
-                                    ' wrapped like any Txt value. KeyValue must not be Nothing for
-                                    ' Txt, because ToString is called on it.
+                                    ' Contains values are first rewritten by GetSearchQuery. KeyValue
+                                    ' must not be Nothing for Txt, because ToString is called on it.
                                     PList.Add(New System.Data.SqlClient.SqlParameter("@" & ParamName, GetSearchQuery(item.KeyValue.ToString, item.ContainsType)))
                                 Case Else
                                     PList.Add(New System.Data.SqlClient.SqlParameter("@" & ParamName, item.KeyValue.ToString))
                             End Select
-                            ' Txt values are always wrapped as '%'+@p+'%', for Contains as well as
-                            ' other operations. A Remarks criterion with "abc" writes Remarks, its
-                            ' operator, then '%'+@Remarks+'%', with @Remarks = abc.
-                            .Append("'%'+@").Append(ParamName).Append("+'%'")
+                            ' Like values are wrapped as '%'+@p+'%'. A Remarks Like criterion with
+                            ' "abc" writes Remarks like '%'+@Remarks+'%', with @Remarks = abc.
+                            If item.Operation = EnumOperation.Like_ Then .Append("'%'+@").Append(ParamName).Append("+'%'") Else .Append("@").Append(ParamName)
                         Case EnumDataType.ListOfInteger
                             .Append(GetSerialsStrFromList(item.KeyValue))
                         Case EnumDataType.Int

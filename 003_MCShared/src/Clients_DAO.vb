@@ -2757,10 +2757,9 @@ Public Class Clients_DAO
                                         Case Else
                                             PList.Add(New SqlClient.SqlParameter("@" & KeyValueTmp, Filter.KeyValue.ToString))
                                     End Select
-                                    ' Every Txt value is wrapped in '%' literals whatever the
-                                    ' operation. For a Name filter with value ab, the SQL ends in
-                                    ' '%'+@Name+'%' and @Name holds ab.
-                                    .Append("'%'+@").Append(KeyValueTmp).Append("+'%'")
+                                    ' A Like value is wrapped in '%' literals. For a Name filter with
+                                    ' value ab, the SQL ends in '%'+@Name+'%' and @Name holds ab.
+                                    If Filter.Operation = EnumOperation.Like_ Then .Append("'%'+@").Append(KeyValueTmp).Append("+'%'") Else .Append("@").Append(KeyValueTmp)
                                 Case EnumDataType.ListOfInteger
                                     .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Integer))))
                                 Case EnumDataType.Int

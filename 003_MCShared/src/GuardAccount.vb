@@ -148,10 +148,10 @@ Public Class GuardAccount
                 If _Safe <> 0 Then .Add(New Checks_DAO.Criteria(Checks_DAO.EnumColumns.Safe, SoftexDAO.EnumDataType.Int, _Safe, SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
                 ' A disabled filter adds no condition, so its FromDate and ToDate are ignored.
                 If _PayDateFilter.Enabled = True Then
-                    .Add(New Checks_DAO.Criteria(Checks_DAO.EnumColumns.Paydate, SoftexDAO.EnumDataType.RangeValues, New DataStructures.ObjRangeFilter(True, _PayDateFilter.FromDate, _PayDateFilter.ToDate), SoftexDAO.EnumOperation.Between, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
+                    .Add(New Checks_DAO.Criteria(Checks_DAO.EnumColumns.Paydate, SoftexDAO.EnumDataType.RangeValues, New SoftexDAO.RangeInfo(True, _PayDateFilter.FromDate, _PayDateFilter.ToDate), SoftexDAO.EnumOperation.Between, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
                 End If
                 If _CloseDateFilter.Enabled = True Then
-                    .Add(New Checks_DAO.Criteria(Checks_DAO.EnumColumns.Closedate, SoftexDAO.EnumDataType.RangeValues, New DataStructures.ObjRangeFilter(True, _CloseDateFilter.FromDate, _CloseDateFilter.ToDate), SoftexDAO.EnumOperation.Between, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
+                    .Add(New Checks_DAO.Criteria(Checks_DAO.EnumColumns.Closedate, SoftexDAO.EnumDataType.RangeValues, New SoftexDAO.RangeInfo(True, _CloseDateFilter.FromDate, _CloseDateFilter.ToDate), SoftexDAO.EnumOperation.Between, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))
                 End If
                 If _Coin.Enabled = True Then
                     .Add(New Checks_DAO.Criteria(Checks_DAO.EnumColumns.Coin, SoftexDAO.EnumDataType.Int, _Coin.Value, SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.NoBrackets, SoftexDAO.EnumCondition_And_Or.And_))

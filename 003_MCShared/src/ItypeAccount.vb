@@ -108,7 +108,8 @@ Public Class ItypeAccount
 
     Public Class ObjIncomeRecord
         Public serial, movedate, itype As Integer, movetext As String = ""
-        Public safemove, guard, bankmove, amount, coin, coinrate, cc, activity As Integer
+        Public safemove, guard, bankmove, coin, cc, activity As Integer
+        Public amount, coinrate As Decimal
         Public servernow As Date
         Public adjustment As Integer
     End Class

@@ -1247,7 +1247,7 @@ Public Class Maingroups_DAO
                                     Case Else
                                         PList.Add(New SqlClient.SqlParameter("@" & ParamName, fltr.KeyValue.ToString))
                                 End Select
-                                .Append("'%'+@").Append(ParamName).Append("+'%'")
+                                If fltr.Operation = EnumOperation.Like_ Then .Append("'%'+@").Append(ParamName).Append("+'%'") Else .Append("@").Append(ParamName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(fltr.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int

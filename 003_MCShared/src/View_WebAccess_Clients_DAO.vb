@@ -541,10 +541,9 @@ Public Class View_WebAccess_Clients_DAO
                                     Case Else
                                         PList.Add(New SqlParameter("@" & paramName, filter_.KeyValue.ToString))
                                 End Select
-                                ' Every Txt value is wrapped in '%' on both sides, whatever the
-                                ' operation. For example, value abc on Name is sent as
-                                ' '%'+@Name+'%' with @Name = abc.
-                                .Append("'%'+@").Append(paramName).Append("+'%'")
+                                ' A Like value is wrapped in '%' on both sides. For example, value
+                                ' abc on Name is sent as '%'+@Name+'%' with @Name = abc.
+                                If filter_.Operation = EnumOperation.Like_ Then .Append("'%'+@").Append(paramName).Append("+'%'") Else .Append("@").Append(paramName)
                             Case SoftexDAO.EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(filter_.KeyValue, List(Of Integer))))
                             Case SoftexDAO.EnumDataType.Int

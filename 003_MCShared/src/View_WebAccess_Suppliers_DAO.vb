@@ -513,8 +513,8 @@ Public Class View_WebAccess_Suppliers_DAO
                                 Else
                                     PList.Add(New SqlParameter("@" & PName, filter.KeyValue.ToString))
                                 End If
-                                ' Every text filter's value is wrapped in % on both sides.
-                                .Append("'%'+@").Append(PName).Append("+'%'")
+                                ' A Like filter's value is wrapped in % on both sides.
+                                If filter.Operation = EnumOperation.Like_ Then .Append("'%'+@").Append(PName).Append("+'%'") Else .Append("@").Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(filter.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int

@@ -22,6 +22,8 @@ Public Class CatalogueTests
                 End If
             Next
             Assert.Equal("Add Branch", CStr(Tbl.Select("serial=" & CInt(Actions_DTC.EnumActions.Branches_Add)).Single()("name")))
+            ' Every action but AllActions (0, the root) has its row.
+            Assert.Empty([Enum].GetValues(GetType(Actions_DTC.EnumActions)).Cast(Of Integer).Where(Function(V) V <> 0 AndAlso Tbl.Select("serial=" & V).Length = 0))
         End Using
     End Sub
 

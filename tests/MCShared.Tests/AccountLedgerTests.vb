@@ -199,6 +199,9 @@ Public Class AccountLedgerTests
         Dim Basic As GuardAccount.ObjGuardBasicData = GuardAccount.GetGuardBasicData(Guard)
         Assert.Equal(1300D, Basic.Amount)
         Assert.Equal(1D, Basic.CoinRate)
+        ' A voucher with no safe (safe 0) has a blank safe name.
+        Dim NoSafe As Integer = Posted(Function(Cn, Tr) GuardAccount.AddNewGuardinTrans(50, SystemEnums.EnumGuardTypes.Rec_guardin, Code + 1, 1, 1, "client", "payment", "no safe", 0, 0, 0, Cn, Tr, 0, 0D))
+        Assert.Equal("", GuardAccount.GetGuardBasicData(NoSafe).SafeName)
         Posted(Function(Cn, Tr)
                    GuardAccount.UpdateCheckStatusinTrans(Checks(0), 2, 80, "collected", Cn, Tr)
                    Return 0
@@ -207,6 +210,11 @@ Public Class AccountLedgerTests
         Dim InSafe As DataTable = GuardAccount.GetChecksData(SystemEnums.EnumCheckType.Recievable, 0, Safe, SystemEnums.EnumCheckStatus.In_safe, New DataStructures.ObjDateFilter, New DataStructures.ObjDateFilter,
                                                              New SoftexEngine.OptionalParameters.OptionalInteger(False, 0), 0)
         Assert.Equal(Checks(1), CInt(InSafe.Rows.Cast(Of DataRow).Single()("serial")))
+        ' By pay date (60 of 55..65) and by close date (80 of 75..85), whatever their status.
+        Dim ByDates = Function(Pay As DataStructures.ObjDateFilter, Closed As DataStructures.ObjDateFilter) CInt(GuardAccount.GetChecksData(SystemEnums.EnumCheckType.Recievable, 0, Safe, SystemEnums.EnumCheckStatus.ShowAll, Pay, Closed,
+                                                             New SoftexEngine.OptionalParameters.OptionalInteger(False, 0), 0).Rows.Cast(Of DataRow).Single()("serial"))
+        Assert.Equal(Checks(1), ByDates(New DataStructures.ObjDateFilter(True, 55, 65), New DataStructures.ObjDateFilter))
+        Assert.Equal(Checks(0), ByDates(New DataStructures.ObjDateFilter, New DataStructures.ObjDateFilter(True, 75, 85)))
         ' A cheque in a foreign coin without a rate is refused before anything is written.
         Assert.ThrowsAny(Of Exception)(Sub() Posted(Function(Cn, Tr) GuardAccount.AddNewCheckRecordinTrans(1, 1D, "", "", 0, 1, "", Safe, Cn, Tr, 3, 0D, 0)))
     End Sub
@@ -219,7 +227,7 @@ Public Class AccountLedgerTests
                    DrawerAccount.AddDrawingsinTrans(K, 10, "in", 0, 0, 0, 0, 100D, 0D, SystemEnums.EnumDrawingsMoveCodes.Starting_Balance, 0, 0, 1D, Cn, Tr)
                    DrawerAccount.AddDrawingsinTrans(K, 11, "out", 0, 0, 0, 0, 0D, 30D, 1, 0, 0, 1D, Cn, Tr)
                    ItypeAccount.AddIncomeRecordinTrans(K, 10, 40D, "rent", 0, 0, 0, 0, 0, Cn, Tr, 0, 1D, 0, 0)
-                   ItypeAccount.AddIncomeRecordinTrans(K, 12, 60D, "rent", 0, 0, 0, 0, 0, Cn, Tr, 0, 1D, 0, 0)
+                   ItypeAccount.AddIncomeRecordinTrans(K, 12, 60.5D, "rent", 0, 0, 0, 0, 0, Cn, Tr, 0, 1.25D, 0, 0)
                    LoanAccount.AddLoanMoveinTrans(K, 10, " loan ", 0, 500D, 0D, SystemEnums.EnumLoans_and_Cares_MoveCodes.Starting_Balance, 0, Cn, Tr)
                    LoanAccount.AddLoanMoveinTrans(K, 11, "back", 0, 0D, 120D, 1, 0, Cn, Tr)
                    Return 0
@@ -233,6 +241,8 @@ Public Class AccountLedgerTests
                                                                        0, New List(Of ItypeAccount.SortColumn) From {New ItypeAccount.SortColumn(ItypeAccount.EnumColumns.movedate, True)})
             Assert.Equal({12, 10}, Rows.Rows.Cast(Of DataRow).Select(Function(R) CInt(R("movedate"))).ToArray)
             Assert.Equal(40D, CDec(Acc.GetAllIncomeSummaryReport(10, 11).Select("itype=" & K)(0)("b")))
+            Dim Income As ItypeAccount.ObjIncomeRecord = Acc.GetIncomeRecordDataObj(CInt(Scalar("select serial from income where itype=@k and movedate=12", P("@k", K))))
+            Assert.Equal({60.5D, 1.25D}, New Decimal() {Income.amount, Income.coinrate})
         End Using
     End Sub
 

@@ -101,16 +101,16 @@ Friend Module DaoDb
         Return [Enum].Parse(DaoType.GetNestedType("EnumColumns"), Name, True)
     End Function
 
-    ''' <summary>One Criteria of the DAO: Column = Value (an Int).</summary>
-    Friend Function Equal(ByVal DaoType As Type, ByVal Column As String, ByVal Value As Object) As Object
+    ''' <summary>One Criteria of the DAO: Column = Value (an Int), or another data type and operation.</summary>
+    Friend Function Equal(ByVal DaoType As Type, ByVal Column As String, ByVal Value As Object, Optional ByVal Kind As String = "Int", Optional ByVal Op As String = "Equal") As Object
         Dim CritType As Type = DaoType.GetNestedType("Criteria")
         Dim Ctor As ConstructorInfo = CritType.GetConstructors().First(Function(C) C.GetParameters().Length >= 4)
         Dim Ps() As ParameterInfo = Ctor.GetParameters()
         Dim Args(Ps.Length - 1) As Object
         Args(0) = Col(DaoType, Column)
-        Args(1) = [Enum].Parse(Ps(1).ParameterType, "Int")
+        Args(1) = [Enum].Parse(Ps(1).ParameterType, Kind)
         Args(2) = Value
-        Args(3) = [Enum].Parse(Ps(3).ParameterType, "Equal")
+        Args(3) = [Enum].Parse(Ps(3).ParameterType, Op)
         For i As Integer = 4 To Ps.Length - 1
             Args(i) = Ps(i).DefaultValue
         Next
@@ -131,8 +131,8 @@ Friend Module DaoDb
         Return M.Invoke(Dao, Args)
     End Function
 
-    ''' <summary>The rows GetDataTable (GetDataTbl) gives where Column = Key, all columns, optionally paged.</summary>
-    Friend Function Listed(ByVal Dao As Object, ByVal Column As String, ByVal Key As Object, Optional ByVal Paged As Boolean = False) As DataSet
+    ''' <summary>The rows GetDataTable (GetDataTbl) gives where Column = Key (or Kind and Op), all columns, optionally paged.</summary>
+    Friend Function Listed(ByVal Dao As Object, ByVal Column As String, ByVal Key As Object, Optional ByVal Paged As Boolean = False, Optional ByVal Kind As String = "Int", Optional ByVal Op As String = "Equal") As DataSet
         Dim T As Type = Dao.GetType()
         Dim M As MethodInfo = T.GetMethods().First(Function(X) (X.Name = "GetDataTable" OrElse X.Name = "GetDataTbl") AndAlso X.GetParameters().Length >= 5)
         Dim Ps() As ParameterInfo = M.GetParameters()
@@ -141,7 +141,7 @@ Friend Module DaoDb
             Args(i) = If(IsDBNull(Ps(i).DefaultValue), Nothing, Ps(i).DefaultValue)
         Next
         Args(0) = AllCols(T)
-        Args(1) = Equal(T, Column, Key)
+        Args(1) = Equal(T, Column, Key, Kind, Op)
         If Paged Then
             ' Page 1 of one row, numbered by the key column descending.
             Args(2) = Activator.CreateInstance(Ps(2).ParameterType, True, 1, 1)

@@ -80,6 +80,25 @@ Public Class DaoRuleTests
         End Using
     End Sub
 
+    ''' <summary>A text column filtered by Equal and by Contains finds its row in the DAOs that name their text parameters by GetSqlParameterName.</summary>
+    <Fact>
+    Public Sub Text_filters_find_the_row_by_Equal_and_Contains()
+        Dim T As String = "text" & NewKey()
+        Dim Client As Integer = InsertRow("Clients", "Name", T, "Status", 1)
+        Dim Supplier As Integer = InsertRow("suppliers", "Name", T, "Status", 1)
+        For Each R As Tuple(Of Object, String, Integer) In {Tuple.Create(Of Object, String, Integer)(New Clients_DAO(ConStr, DBName), "Name", Client),
+                Tuple.Create(Of Object, String, Integer)(New ClientsItemsLocks_DAO(ConStr, DBName), "Remarks", InsertRow("ClientsItemsLocks", "Remarks", T)),
+                Tuple.Create(Of Object, String, Integer)(New Maingroups_DAO(ConStr, DBName), "Name", InsertRow("Maingroups", "Name", T)),
+                Tuple.Create(Of Object, String, Integer)(New View_WebAccess_Clients_DAO(ConStr, DBName), "Name", Client),
+                Tuple.Create(Of Object, String, Integer)(New View_WebAccess_Suppliers_DAO(ConStr, DBName), "Name", Supplier)}
+            For Each Op As String In {"Equal", "Contains"}
+                Dim Rows As DataTable = Listed(R.Item1, R.Item2, T, Kind:="Txt", Op:=Op).Tables("d0")
+                Assert.Equal({R.Item3}, Rows.Rows.Cast(Of DataRow)().Select(Function(X) CInt(X("Serial"))).ToArray())
+            Next
+            R.Item1.Dispose()
+        Next
+    End Sub
+
     <Fact>
     Public Sub Paging_gives_the_page_and_RowsCount_top_random_and_group_by()
         Dim K As Integer = NewKey()
