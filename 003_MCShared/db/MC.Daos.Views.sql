@@ -65,12 +65,12 @@ GO
 -- (EnumIMExpMoves_Category), and the goods that came in on it (items-in vouchers and ex-work
 -- invoices based on the LC, as the other LC vouchers are), at their net value.
 create view [View_LCs_DetailedStatments] as
-select e.[Movedate], e.[Movetext], isnull(e.[Amount], 0) * isnull(e.[Coinrate], 1) as [Expense], cast(0 as decimal(18,4)) as [Valuein],
+select e.[Movedate], e.[Movetext], isnull(e.[Amount], 0) as [Expense], cast(0 as decimal(18,4)) as [Valuein],
        e.[Lc], 'E' as [Flag], e.[IMExpClassType] as [imexpclasstype]
 from [IMExpMoves] e
 union all
 select d.[Movedate], convert(nvarchar(50), d.[Code]), cast(0 as decimal(18,4)),
-       (isnull(d.[Amount], 0) + isnull(d.[Additions], 0) + isnull(d.[Salestaxes], 0) - isnull(d.[Discount], 0)) * isnull(d.[Coinrate], 1),
+       isnull(d.[Amount], 0) + isnull(d.[Additions], 0) + isnull(d.[Salestaxes], 0) - isnull(d.[Discount], 0),
        d.[Basedocument], case d.[Doctype] when 0 then 'itemsin' else 'exworkinvoice' end, cast(null as int)
 from [Documents] d
 where d.[Doctype] in (0, 32) and d.[Basedocument] <> 0

@@ -370,8 +370,9 @@ GO
 -- ZallevexInventoryAccounting_CalculationClass replays it: the moves in date order (within a day
 -- by dbo.GetDocumentMoveOrder, then qtyout, then document); each move in averages its price with
 -- the stock held, a sales return coming back at the running average and a transfer in at the
--- sender's average (the avgbprice stored on the transfer's move out); moves out leave it as it
--- is; a move in on no stock starts the average again at its price.
+-- sender's average (the avgbprice stored on the transfer's move out), but the first move at its
+-- own price; moves out leave it as it is; a move in on no stock starts the average again at its
+-- price.
 create function [dbo].[getavgbprice] (@itemcode int, @ondate int, @store int)
 returns decimal(18,4)
 as
@@ -391,7 +392,7 @@ begin
     select @count = count(*) from @moves
     while @i <= @count
     begin
-        select @qin = [Qin], @qout = [Qout], @price = case [Doctype] when 5 then @avg when 6 then isnull([Sentavg], 0) else [Price] end
+        select @qin = [Qin], @qout = [Qout], @price = case when @i = 1 then [Price] when [Doctype] = 5 then @avg when [Doctype] = 6 then isnull([Sentavg], 0) else [Price] end
         from @moves where [N] = @i
         if @qin > @qout
         begin
@@ -419,9 +420,10 @@ end
 GO
 
 -- The FIFO unit price of a quantity of an item on a day, in one store (null: all stores). The
--- moves in make the stock layers in date order, the moves out use them up from the oldest; the
--- quantity is priced from the oldest layers still held, and what goes beyond them at the last
--- price in.
+-- moves in make the stock layers in date order (a return at the FIFO cost of its quantity on its
+-- day, without its own voucher, as InventoryAccounting re-prices it), the moves out use them up
+-- from the oldest; the quantity is priced from the oldest layers still held, and what goes beyond
+-- them at the last price in.
 create function [dbo].[GetFIFOPriceForQty] (@itemcode int, @ondate int, @store int, @qty decimal(18,4))
 returns decimal(18,4)
 as
@@ -435,7 +437,9 @@ begin
     set @last = isnull(@last, 0)
     if @qty <= 0 return @last
     ;with [l] as (
-        select [Qtyin] - [Qtyout] as [q], [Price] as [p], sum([Qtyin] - [Qtyout]) over (order by [Movedate], [Serial]) as [c]
+        select [Qtyin] - [Qtyout] as [q], case when (select d.[Doctype] from [Documents] d where d.[Serial] = [Itemmoves].[Document]) in (3, 5, 12)
+                                               then dbo.GetFIFOPriceForQtyForDoc([Itemcode], [Movedate], @store, [Qtyin] - [Qtyout], [Document]) else [Price] end as [p],
+               sum([Qtyin] - [Qtyout]) over (order by [Movedate], [Serial]) as [c]
         from [Itemmoves]
         where [Itemcode] = @itemcode and [Movedate] <= @ondate and (@store is null or [Store] = @store) and [Qtyin] > [Qtyout])
     select @cost = isnull(sum([p] * ((case when [c] < @out + @qty then [c] else @out + @qty end) - (case when [c] - [q] > @out then [c] - [q] else @out end))), 0),
@@ -470,8 +474,8 @@ end
 GO
 
 -- The FIFO layers of an item still held in a store (0: all stores) on a day: each layer's place
--- in date order (serial, which InventoryAccounting sorts the layers by), its day, its price and
--- the quantity left of it, oldest first.
+-- in date order (serial, which InventoryAccounting sorts the layers by), its day, its price (a
+-- return's as dbo.GetFIFOPriceForQty layers it) and the quantity left of it, oldest first.
 create procedure [getfifodetails]
     @codex int = 0,
     @storecode int = 0,
@@ -482,7 +486,9 @@ begin
     select @out = isnull(sum([Qtyout] - [Qtyin]), 0) from [Itemmoves]
     where [Itemcode] = @codex and [Movedate] <= @tilldate and (@storecode = 0 or [Store] = @storecode) and [Qtyout] > [Qtyin]
     ;with [l] as (
-        select [Serial], [Movedate], [Price], [Qtyin] - [Qtyout] as [q], sum([Qtyin] - [Qtyout]) over (order by [Movedate], [Serial]) as [c]
+        select [Serial], [Movedate], case when (select d.[Doctype] from [Documents] d where d.[Serial] = [Itemmoves].[Document]) in (3, 5, 12)
+                                          then dbo.GetFIFOPriceForQtyForDoc([Itemcode], [Movedate], nullif(@storecode, 0), [Qtyin] - [Qtyout], [Document]) else [Price] end as [Price],
+               [Qtyin] - [Qtyout] as [q], sum([Qtyin] - [Qtyout]) over (order by [Movedate], [Serial]) as [c]
         from [Itemmoves]
         where [Itemcode] = @codex and [Movedate] <= @tilldate and (@storecode = 0 or [Store] = @storecode) and [Qtyin] > [Qtyout])
     select row_number() over (order by [Movedate], [Serial]) as [serial], [Movedate] as [movedate], [Price] as [price],

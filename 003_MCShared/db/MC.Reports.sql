@@ -130,7 +130,7 @@ GO
 
 -- ============================================================================================
 -- Costs (the FIFO layers as MC.Ledgers.sql's getfifodetails makes them: the moves in, in day and
--- move order; the moves out use them up from the oldest)
+-- move order, a return at the FIFO cost of its quantity; the moves out use them up from the oldest)
 -- ============================================================================================
 -- The FIFO cost of the stock left on a day: its layers' value over their quantity.
 create function [dbo].[GetFIFOPrice] (@itemcode int, @datex int, @store int)
@@ -142,7 +142,9 @@ begin
     where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store) and qtyout > qtyin
     select @v = sum(price * rest), @q = sum(rest)
     from (select price, case when cum - q >= @out then q else cum - @out end as rest
-          from (select isnull(price, 0) as price, qtyin - qtyout as q, sum(qtyin - qtyout) over (order by movedate, serial) as cum
+          from (select case when (select d.doctype from documents d where d.serial = itemmoves.document) in (3, 5, 12)
+                            then dbo.GetFIFOPriceForQtyForDoc(itemcode, movedate, nullif(@store, 0), qtyin - qtyout, document) else isnull(price, 0) end as price,
+                       qtyin - qtyout as q, sum(qtyin - qtyout) over (order by movedate, serial) as cum
                 from itemmoves
                 where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store) and qtyin > qtyout) layers
           where cum > @out) r

@@ -154,7 +154,8 @@ Partial Public Class ReportsDB
                 ' DocCount ignores the item and main-group filters, so a visit still counts as
                 ' successful when its documents hold none of the filtered items.
                 sb.Append(",(select COUNT(*) from documents d where d.doctype in (4,8) and d.sidecode=rm.client and d.movedate=rm.movedate) as DocCount")
-                sb.Append(",isnull((select SUM(amount-discount+additions+salestaxes) from documents d where d.doctype in (4,8) and d.sidecode=rm.client and d.movedate=rm.movedate" & _WhereItemsClause & "),0) as DocValue")
+                ' With a filter, DocValue sums the documents that hold a filtered item.
+                sb.Append(",isnull((select SUM(amount-discount+additions+salestaxes) from documents d where d.doctype in (4,8) and d.sidecode=rm.client and d.movedate=rm.movedate" & IIf(_WhereItemsClause = "", "", " and d.serial in (select im.document from itemmoves im where 1=1" & _WhereItemsClause & ")") & "),0) as DocValue")
                 sb.Append(",isnull((select SUM(im.qtyout * im.price) from documents d inner join itemmoves im on im.document=d.serial where d.doctype in (4,8) and d.sidecode=rm.client and d.movedate=rm.movedate" & _WhereItemsClause & "),0) as itemsvalue")
                 sb.Append(",isnull((select SUM(im.qtyout) from documents d inner join itemmoves im on im.document=d.serial where d.doctype in (4,8) and d.sidecode=rm.client and d.movedate=rm.movedate" & _WhereItemsClause & "),0) as ItemsQty")
                 ' Counts distinct item codes sold to the client that day, not item lines.

@@ -313,15 +313,20 @@ Public Module SystemEnums
         IMEXP_Closing = 14
     End Enum
 
-    ''' <summary>safemoves.movecode. 0 is a plain cash move.</summary>
+    ''' <summary>
+    ''' safemoves.movecode. 0 is a plain cash move. The numbers the cash summary reads
+    ''' (ReportsDB.GetTransSummaryReport): -1 the opening balance, 1 clients, 30/31 loans and
+    ''' custodies, 52 cash collection of receivable cheques, 53 cash payment of payable ones (2 is
+    ''' suppliers, 3 general expenses); the exchange codes take numbers it does not read.
+    ''' </summary>
     Public Enum EnumSafeMovesCodes
         Clients = 1
-        Starting_Balance = 2
-        Exchange_Currency = 3
-        Loans_and_Cares_In = 4
-        Loans_and_Cares_out = 5
-        Check_Gaba = 6
-        Check_Bsta = 7
+        Starting_Balance = -1
+        Exchange_Currency = 4
+        Loans_and_Cares_In = 30
+        Loans_and_Cares_out = 31
+        Check_Gaba = 53
+        Check_Bsta = 52
         Currency_Exchange_1 = 8
     End Enum
 

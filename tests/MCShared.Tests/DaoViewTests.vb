@@ -191,7 +191,7 @@ Public Class DaoViewTests
         End Using
         Using V As New View_LCs_DetailedStatments_DAO(ConStr, DBName)
             ListsAndPages(V, K, "Lc")
-            Assert.Equal(5D, CDec(Listed(V, "Lc", K).Tables("d0").Rows(0)("Expense")))
+            Assert.Equal(2.5D, CDec(Listed(V, "Lc", K).Tables("d0").Rows(0)("Expense")))
         End Using
     End Sub
 

@@ -37,6 +37,15 @@ Public Class FiguresCostingTests
         Dim Layers As DataTable = Ledger.Tables("stocks")
         Assert.Equal(10D, CDec(Layers.Compute("sum(qty)", "")))
         Assert.Equal(2D, CDec(Layers.Compute("sum(qty)", "price=10")))
+
+        ' A later day opens on the same layers: the return is held at 10, not at its sale price.
+        Dim Later As New InventoryAccounting.ObjBalanceDetails
+        Ledger = InventoryAccounting.GetDetailedItemTransactionReportOverSingleStore(Goods, Store, D + 5, D + 9, InventoryAccounting.EnumEvaluationPolicy.Fifo, Later)
+        Assert.Equal({10D, 116D}, {Later.Balance, Later.Value})
+        Assert.Equal(2D, CDec(Ledger.Tables("stocks").Compute("sum(qty)", "price=10")))
+        Using Item As New ItemAccount(Goods)
+            Assert.Equal(11.6D, Item.FIFOPriceOnDateForQty(D + 4, 10D, Store))
+        End Using
     End Sub
 
     <Fact>
@@ -57,6 +66,11 @@ Public Class FiguresCostingTests
         Dim Transfer As Integer = FigDoc(EnumDocTypes.Inner_Transfer, D + 6, Store2, Store, 0D)
         Moves.Add(FigMove(Transfer, D + 6, Store, Goods, -2D, 99D))
         FigMove(Transfer, D + 6, Store2, Goods, 2D, 99D)
+        ' A third store whose first move is a transfer in takes it at the move's own price.
+        Dim Store3 As Integer = FigMaster("stores", "branch", -1)
+        Dim Transfer2 As Integer = FigDoc(EnumDocTypes.Inner_Transfer, D + 7, Store3, Store2, 0D)
+        FigMove(Transfer2, D + 7, Store2, Goods, -1D, 9.5D)
+        Dim FirstIn As Integer = FigMove(Transfer2, D + 7, Store3, Goods, 1D, 9.5D)
 
         Dim Calc As New ZallevexInventoryAccounting_CalculationClass(CoreSession.CoreConStr(), "MC", SoftexEngine.Languages.English, 30)
         Dim Remarks As String = ""
@@ -79,6 +93,9 @@ Public Class FiguresCostingTests
         Calc.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(Goods, Store2, Remarks, False)
         Assert.Equal(8.25D, Calc.GetItemEvalValue_AvgPriceOnDate_OnStore(Goods, Store2, D + 6).UnitPrice)
         Assert.Equal(8.25D, ReportsDB.GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling(D + 6, Goods, Store2))
+        Calc.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(Goods, Store3, Remarks, False)
+        Assert.Equal(9.5D, CDec(CoreSession.CoreSql("select avgbprice from itemmoves where serial=@s", "@s", FirstIn)))
+        Assert.Equal(9.5D, ReportsDB.GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling(D + 7, Goods, Store3))
     End Sub
 
     <Fact>

@@ -50,7 +50,7 @@ Public Class FiguresReportTests
         Dim D As Integer = StartFigures()
         Dim Route As Integer = FigMaster("routes")
         Dim Buyer As Integer = FigMaster("clients"), Other As Integer = FigMaster("clients")
-        Dim Sold As Integer = FigItem()
+        Dim Sold As Integer = FigItem(), Unsold As Integer = FigItem()
         FigPut("routemoves", "route", Route, "client", Buyer, "movedate", D, "salesman", 0, "driver", 0, "vehicle", 0, "supervisor", 0)
         FigPut("routemoves", "route", Route, "client", Other, "movedate", D, "salesman", 0, "driver", 0, "vehicle", 0, "supervisor", 0)
         FigMove(FigDoc(EnumDocTypes.Sales_Invoice, D, Buyer, 0, 500D), D, 0, Sold, -2D, 250D)
@@ -62,6 +62,11 @@ Public Class FiguresReportTests
         Assert.Equal(500D, CDec(Row("itemsvalue")))
         Assert.Equal(500D, CDec(Row("netdocvalue")))
         Assert.Equal(1, CInt(Row("itemscount")))
+
+        ' Visit by visit, on an item: the sales documents that hold it.
+        Row = FigRow(ReportsDB.GetDetailedRouteMovesVisitsReports(D, D, Route, 0, 0, 0, 0, 0, 0, 0, 0, Sold, True, True), "client", Buyer)
+        Assert.Equal({500D, 500D, 2D}, {"docvalue", "itemsvalue", "itemsqty"}.Select(Function(c) CDec(Row(c))).ToArray)
+        Assert.Equal(0D, CDec(FigRow(ReportsDB.GetDetailedRouteMovesVisitsReports(D, D, Route, 0, 0, 0, 0, 0, 0, 0, 0, Unsold, True, True), "client", Buyer)("docvalue")))
     End Sub
 
     <Fact>
@@ -114,8 +119,8 @@ Public Class FiguresReportTests
     Public Sub Safes_StatementFromItsOpeningAndBalance()
         Dim D As Integer = StartFigures()
         Dim Safe As Integer = FigMaster("safes", "branch", -1)
-        For Each M As Decimal() In {New Decimal() {D, 1000, 0}, New Decimal() {D + 1, 0, 200}, New Decimal() {D + 5, 300, 0}, New Decimal() {D + 6, 0, 100}}
-            FigPut("safemoves", "safe", Safe, "movedate", CInt(M(0)), "qtyin", M(1), "qtyout", M(2), "code", CoreSession.CoreKey() Mod 1000, "coin", 1, "coinrate", 1D, "movecode", 0)
+        For Each M As Decimal() In {New Decimal() {D, 1000, 0, CInt(EnumSafeMovesCodes.Starting_Balance)}, New Decimal() {D + 1, 0, 200, 0}, New Decimal() {D + 5, 300, 0, 0}, New Decimal() {D + 6, 0, 100, 0}}
+            FigPut("safemoves", "safe", Safe, "movedate", CInt(M(0)), "qtyin", M(1), "qtyout", M(2), "code", CoreSession.CoreKey() Mod 1000, "coin", 1, "coinrate", 1D, "movecode", CInt(M(3)), "sidecode", 0)
         Next
 
         Dim Statement As DataTable = ReportsDB.GetSafeAccountStatment(Safe, D + 5, D + 6, New OptionalInteger(False, 0))
@@ -126,6 +131,10 @@ Public Class FiguresReportTests
 
         Assert.Equal(1000D, CDec(FigRow(ReportsDB.GetSafesBalancesReport(New OptionalInteger(False, 0)), "serial", Safe)("balance")))
         Assert.Equal(800D, CDec(FigRow(ReportsDB.GetSafesBalancesReport(New OptionalInteger(True, D + 4)), "serial", Safe)("balance")))
+
+        ' The cash summary shows the opening balance as one, not as a supplier's.
+        Dim Summary As DataTable = ReportsDB.GetTransSummaryReport(New DataStructures.ObjRangeFilter(True, D, D + 6), True, False, False, False, 0, Safe, 0)
+        Assert.Equal(1000D, CDec(FigRow(Summary, "subgroup", "'رصيد أول المدة'")("qtyin")))
     End Sub
 
     <Fact>
@@ -205,20 +214,22 @@ Public Class FiguresReportTests
         Dim LC As Integer = FigPut("IMLCs", "name", "LC" & CoreSession.CoreKey(), "imcontract", Contract, "coinrate", 1D, "status", 1)
         FigPut("IMExpMoves", "lc", LC, "movedate", D, "amount", 300D, "coin", 1, "coinrate", 1D, "IMExpClassType", CInt(IMExpMoves_DAO.EnumIMExpMoves_Category.LC_Expenses))
         FigPut("IMExpMoves", "lc", LC, "movedate", D, "amount", 200D, "coin", 1, "coinrate", 1D, "IMExpClassType", CInt(IMExpMoves_DAO.EnumIMExpMoves_Category.Customs))
+        ' A fee of 100 USD at 50, kept in local money.
+        FigPut("IMExpMoves", "lc", LC, "movedate", D, "amount", 5000D, "coin", 2, "coinrate", 50D, "IMExpClassType", CInt(IMExpMoves_DAO.EnumIMExpMoves_Category.LC_Expenses))
         FigPut("IMExpMoves", "lc", LC, "movedate", D + 9, "amount", 999D, "coin", 1, "coinrate", 1D, "IMExpClassType", CInt(IMExpMoves_DAO.EnumIMExpMoves_Category.Customs))
         FigDoc(EnumDocTypes.Importing_SupplierPurchaseInvoice, D, Supplier, 0, 5000D, "basedocument", LC)
 
         Dim Row As DataRow = FigRow(ReportsDB.GetLCsBalancesReport_TillDate(D + 1, Supplier, New OptionalInteger(False, 0), 0, LC, EnumStatus.ShowAll), "serial", LC)
-        Assert.Equal(300D, CDec(Row("expenses")))
+        Assert.Equal(5300D, CDec(Row("expenses")))
         Assert.Equal(200D, CDec(Row("customs")))
         Assert.Equal(0D, CDec(Row("salestaxes")))
         Assert.Equal(5000D, CDec(Row("cost")))
 
         ' The statement: the goods that came in on the LC take its balance down.
         Dim ItemsIn As Integer = FigDoc(EnumDocTypes.Items_In_Doc, D + 1, 0, 0, 450D, "basedocument", LC)
-        FigDoc(EnumDocTypes.ExWork_Invoice, D + 2, 0, 0, 30D, "basedocument", LC)
+        FigDoc(EnumDocTypes.ExWork_Invoice, D + 2, 0, 0, 30D, "basedocument", LC, "coin", 2, "coinrate", 50D)
         Dim Statement As DataTable = ReportsDB.GetLCDetailedStatmentReport_DataTable(LC, D + 1, D + 5, New List(Of IMExpMoves_DAO.EnumIMExpMoves_Category))
-        Assert.Equal({500D, 50D, 20D}, Statement.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("balance"))).ToArray)
+        Assert.Equal({5500D, 5050D, 5020D}, Statement.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("balance"))).ToArray)
         Assert.Equal(SharedFunctions.GetDocname(EnumDocTypes.Items_In_Doc, True) & " : " & CInt(CoreSession.CoreSql("select code from documents where serial=@s", "@s", ItemsIn)),
                      CStr(Statement.Rows(1)("movetext")))
         ' Filtered on a class of expenses, it holds that class's moves alone.
