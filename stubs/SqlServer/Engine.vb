@@ -29,7 +29,6 @@ Public Class ProcArg
     Public Name As String
     Public Value As Object
     Public IsOutput As Boolean
-    Public Target As String
 End Class
 
 ''' <summary>What SQLite gave back for a query: column names, declared types and rows.</summary>
@@ -55,24 +54,24 @@ Public Class Session
     Private TranCount As Integer
     Private TranId As Long
     Private NoCount As Boolean
-    Private LastError As SqlError
     Private Depth As Integer
     Private CacheVersion As Integer = -1
     Private ReadOnly ColumnsCache As New Dictionary(Of String, List(Of ResultColumn))(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly IdentityCache As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly ModuleCache As New Dictionary(Of String, String())(StringComparer.OrdinalIgnoreCase)
 
-    Public Sub New(database As String)
-        Open(database)
+    ''' <summary>Opens a database; only a schema script (Create) makes a new one, a login opens one that is there.</summary>
+    Public Sub New(database As String, Optional create As Boolean = False)
+        Open(database, create)
     End Sub
 
-    Private Sub Open(database As String)
+    Private Sub Open(database As String, create As Boolean)
         If Regex.IsMatch(database, "[\\/:*?""<>|]") Then Throw New SqlError(4060, "Cannot open database """ & database & """ requested by the login. The login failed.", 11)
         Directory.CreateDirectory(DataDir)
         ' Database names are case-insensitive, as on SQL Server: an existing file of another case is that database.
         Dim existing = Directory.GetFiles(DataDir, "*.sqlite").Select(Function(p) Path.GetFileNameWithoutExtension(p)).
                        FirstOrDefault(Function(n) String.Equals(n, database, StringComparison.OrdinalIgnoreCase))
-        If existing IsNot Nothing Then database = existing
+        If existing IsNot Nothing Then database = existing Else If Not create Then Throw New SqlError(4060, "Cannot open database """ & database & """ requested by the login. The login failed.", 11)
         Me.Database = database
         Db = New SqliteConnection("Data Source=" & Path.Combine(DataDir, database & ".sqlite") & ";Version=3;Journal Mode=WAL;Default Timeout=20")
         Db.Open()
@@ -304,7 +303,6 @@ Public Class Session
                 Try
                     Run(s)
                 Catch ex As SqliteException
-                    If Program.Trace Then Console.Error.WriteLine("rollback: " & s & ": " & ex.Message)
                 End Try
             Next
             Run("DELETE FROM temp.__ss_undo")
@@ -346,9 +344,16 @@ Public Class Session
             Case TypeOf st Is DeclareTableVariableStatement
                 Dim b = CType(st, DeclareTableVariableStatement).Body
                 Dim name = b.VariableName.Value.ToLowerInvariant
-                Run("DROP TABLE IF EXISTS temp." & Translator.Id(name))
-                Run(tr.CreateTableSql(name, b.Definition, Nothing))
-                SchemaChanged()
+                Dim sql = tr.CreateTableSql(name, b.Definition, Nothing)
+                ' A function called for each row of a select declares its table again while the select reads:
+                ' SQLite drops no table then, so the table of the same columns is emptied instead.
+                If Equals(Scalar("SELECT 'CREATE TEMP ' || substr(sql, 8) FROM sqlite_temp_master WHERE type = 'table' AND name = @p0", name), sql) Then
+                    Run("DELETE FROM temp." & Translator.Id(name))
+                Else
+                    Run("DROP TABLE IF EXISTS temp." & Translator.Id(name))
+                    Run(sql)
+                    SchemaChanged()
+                End If
             Case TypeOf st Is SetVariableStatement
                 Dim s = CType(st, SetVariableStatement)
                 If s.Expression Is Nothing Then Throw Translator.Unsupported("this SET")
@@ -375,43 +380,9 @@ Public Class Session
                 Dim e = CType(st, ReturnStatement).Expression
                 If e IsNot Nothing Then f.ReturnValue = Evaluate(e, f)
                 f.Returned = True
-            Case TypeOf st Is ExecuteStatement : ExecExecute(CType(st, ExecuteStatement), f)
             Case TypeOf st Is BeginTransactionStatement : BeginTran(W)
             Case TypeOf st Is CommitTransactionStatement : CommitTran(W)
             Case TypeOf st Is RollbackTransactionStatement : RollbackTran(W)
-            Case TypeOf st Is SaveTransactionStatement
-            Case TypeOf st Is TryCatchStatement
-                Dim s = CType(st, TryCatchStatement)
-                Try
-                    RunList(s.TryStatements.Statements, f)
-                Catch ex As Exception
-                    LastError = Wrap(ex)
-                    RunList(s.CatchStatements.Statements, f)
-                End Try
-            Case TypeOf st Is PrintStatement : W.Info(ToText(Evaluate(CType(st, PrintStatement).Expression, f)))
-            Case TypeOf st Is RaiseErrorStatement
-                Dim s = CType(st, RaiseErrorStatement)
-                Dim msg = Evaluate(s.FirstParameter, f)
-                Dim text = ToText(msg)
-                Dim args = s.OptionalParameters.Select(Function(p) Evaluate(p, f)).ToList
-                Dim k = 0
-                text = Regex.Replace(text, "%[-+ 0#]*\d*(\.\d+)?[dislux]", Function(m)
-                                                                          k += 1
-                                                                          Return If(k <= args.Count, ToText(args(k - 1)), m.Value)
-                                                                      End Function)
-                Dim sev = CInt(ToType(Evaluate(s.SecondParameter, f), SqlType.Int))
-                If sev <= 10 Then
-                    W.Info(text)
-                Else
-                    Throw New SqlError(If(TypeOf msg Is String, 50000, CInt(ToType(msg, SqlType.Int))), text, CByte(Math.Min(sev, 25)))
-                End If
-            Case TypeOf st Is ThrowStatement
-                Dim s = CType(st, ThrowStatement)
-                If s.ErrorNumber Is Nothing Then
-                    If LastError IsNot Nothing Then Throw LastError
-                    Throw New SqlError(10704, "To rethrow an error, a THROW statement must be used inside a CATCH block.")
-                End If
-                Throw New SqlError(CInt(ToType(Evaluate(s.ErrorNumber, f), SqlType.Int)), ToText(Evaluate(s.Message, f)))
             Case TypeOf st Is PredicateSetStatement
                 Dim s = CType(st, PredicateSetStatement)
                 If s.Options.HasFlag(SetOptions.NoCount) Then NoCount = s.IsOn
@@ -422,13 +393,6 @@ Public Class Session
                  TypeOf st Is CreateFullTextCatalogStatement, TypeOf st Is CreateFullTextIndexStatement, TypeOf st Is AlterFullTextIndexStatement,
                  TypeOf st Is DropFullTextIndexStatement, TypeOf st Is DropFullTextCatalogStatement
                 ' Settings, security and full-text indexes have nothing to do here (CONTAINS needs no index).
-            Case TypeOf st Is UseStatement
-                Dim old = Database
-                Dim name = CType(st, UseStatement).DatabaseName.Value
-                If TranCount > 0 Then Undo()
-                Db.Close()
-                Open(name)
-                W.EnvChange(1, name, old)
             Case Else : ExecDdl(st, f, tr)
         End Select
     End Sub
@@ -532,61 +496,6 @@ Public Class Session
             cols.Add(New ResultColumn(res.Names(c), t))
         Next
         Return cols
-    End Function
-
-    Private Sub ExecExecute(st As ExecuteStatement, f As Frame)
-        Dim spec = st.ExecuteSpecification
-        Dim strs = TryCast(spec.ExecutableEntity, ExecutableStringList)
-        If strs IsNot Nothing Then
-            Dim text = String.Concat(strs.Strings.Select(Function(s) ToText(Evaluate(s, f))))
-            RunText(text, New Frame)
-            Return
-        End If
-        Dim pr = CType(spec.ExecutableEntity, ExecutableProcedureReference)
-        Dim name As String
-        If pr.ProcedureReference.ProcedureVariable IsNot Nothing Then
-            name = ProcName(ToText(Evaluate(pr.ProcedureReference.ProcedureVariable, f)))
-        Else
-            name = pr.ProcedureReference.ProcedureReference.Name.BaseIdentifier.Value
-        End If
-        Dim args = pr.Parameters.Select(Function(p) New ProcArg With {
-            .Name = p.Variable?.Name, .Value = Evaluate(p.ParameterValue, f), .IsOutput = p.IsOutput,
-            .Target = If(TypeOf p.ParameterValue Is VariableReference, CType(p.ParameterValue, VariableReference).Name, Nothing)}).ToList
-        Dim inner As Frame
-        If name.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase) Then
-            inner = New Frame
-            Dim declared = DeclaredParams(If(args.Count > 1, ToText(args(1).Value), ""))
-            Dim rest = args.Skip(2).ToList
-            For k = 0 To declared.Count - 1
-                Dim d = declared(k)
-                Dim a = rest.FirstOrDefault(Function(x) String.Equals(x.Name, d.Item1, StringComparison.OrdinalIgnoreCase))
-                If a Is Nothing AndAlso k < rest.Count AndAlso rest(k).Name Is Nothing Then a = rest(k) : a.Name = d.Item1
-                inner.Vars(d.Item1) = New Variable(d.Item2, If(a Is Nothing, DBNull.Value, ToType(a.Value, d.Item2)))
-            Next
-            RunText(ToText(args(0).Value), inner)
-            args = rest
-        Else
-            inner = CallProc(name, args)
-        End If
-        For Each a In args.Where(Function(x) x.IsOutput AndAlso x.Target IsNot Nothing)
-            Dim target As Variable = Nothing, src As Variable = Nothing
-            If f.Vars.TryGetValue(a.Target, target) AndAlso a.Name IsNot Nothing AndAlso inner.Vars.TryGetValue(a.Name, src) Then
-                target.Value = ToType(src.Value, target.Type)
-            End If
-        Next
-        If spec.Variable IsNot Nothing Then
-            Dim v As Variable = Nothing
-            If f.Vars.TryGetValue(spec.Variable.Name, v) Then v.Value = ToType(inner.ReturnValue, v.Type)
-        End If
-    End Sub
-
-    ''' <summary>The parameters declared in sp_executesql's second argument: "@a int, @b nvarchar(10) output".</summary>
-    Private Shared Function DeclaredParams(decl As String) As List(Of Tuple(Of String, SqlType))
-        Dim list As New List(Of Tuple(Of String, SqlType))
-        For Each m As Match In Regex.Matches(decl, "(@\w+)\s+(\w+(\s*\([^)]*\))?)", RegexOptions.IgnoreCase)
-            list.Add(Tuple.Create(m.Groups(1).Value, If(SqlType.Parse(m.Groups(2).Value), SqlType.NVarCharMax)))
-        Next
-        Return list
     End Function
 
     Private Shared Function ProcName(name As String) As String
@@ -738,21 +647,6 @@ Public Class Session
         Return cols.FirstOrDefault(Function(c) String.Equals(c.Name, col, StringComparison.OrdinalIgnoreCase))?.Type
     End Function
 
-    ''' <summary>OBJECT_ID: a number for a table, view, procedure or function of that name ('tempdb..#t' too), else null.</summary>
-    Public Function ObjectId(name As String) As Object
-        Dim n = ProcName(name)
-        Dim v = Scalar("SELECT rowid FROM sqlite_master WHERE name = @p0 AND type IN ('table','view') UNION ALL " &
-                       "SELECT -rowid FROM sqlite_temp_master WHERE name = @p0 AND type = 'table' UNION ALL " &
-                       "SELECT 100000 + rowid FROM __ss_modules WHERE name = @p0", n)
-        Return If(v Is Nothing, DBNull.Value, v)
-    End Function
-
-    ''' <summary>IDENT_CURRENT: the last identity value given in a table.</summary>
-    Public Function IdentCurrent(table As String) As Object
-        Dim v = Scalar("SELECT seq FROM sqlite_sequence WHERE name = @p0", ProcName(table))
-        Return If(v Is Nothing, DBNull.Value, v)
-    End Function
-
     ''' <summary>The identity column of a table (its INTEGER PRIMARY KEY), or Nothing.</summary>
     Public Function IdentityColumn(table As String) As String
         ColumnsOf(table)
@@ -790,54 +684,6 @@ Public Class Session
             Case TypeOf st Is FunctionStatementBody
                 Dim s = CType(st, FunctionStatementBody)
                 SaveModule(s.Name.BaseIdentifier.Value, "FN", st, f)
-            Case TypeOf st Is DropObjectsStatement
-                Dim s = CType(st, DropObjectsStatement)
-                For Each o In s.Objects
-                    Dim name = Translator.TableName(o)
-                    Select Case True
-                        Case TypeOf st Is DropTableStatement
-                            If Not s.IsIfExists AndAlso ColumnsOf(name) Is Nothing Then Throw New SqlError(3701, "Cannot drop the table '" & name & "', because it does not exist or you do not have permission.", 11)
-                            Run("DROP TABLE IF EXISTS " & Translator.Id(name))
-                        Case TypeOf st Is DropViewStatement
-                            If Not s.IsIfExists AndAlso ColumnsOf(name) Is Nothing Then Throw New SqlError(3701, "Cannot drop the view '" & name & "', because it does not exist or you do not have permission.", 11)
-                            Run("DROP VIEW IF EXISTS " & Translator.Id(name))
-                            Run("DELETE FROM __ss_modules WHERE name = @p0", name)
-                        Case TypeOf st Is DropProcedureStatement, TypeOf st Is DropFunctionStatement
-                            RefreshCaches()
-                            If Not s.IsIfExists AndAlso Not ModuleCache.ContainsKey(name) Then Throw New SqlError(3701, "Cannot drop the procedure '" & name & "', because it does not exist or you do not have permission.", 11)
-                            Run("DELETE FROM __ss_modules WHERE name = @p0", name)
-                        Case Else : Throw Translator.Unsupported(st.GetType.Name)
-                    End Select
-                Next
-            Case TypeOf st Is DropIndexStatement
-                For Each c In CType(st, DropIndexStatement).DropIndexClauses.OfType(Of DropIndexClause)
-                    Run("DROP INDEX IF EXISTS " & Translator.Id(Translator.TableName(c.Object) & "$" & c.Index.Value))
-                Next
-            Case TypeOf st Is TruncateTableStatement
-                Dim name = Translator.TableName(CType(st, TruncateTableStatement).TableName)
-                If UndoSchema <> -1 Then SyncUndo()
-                Run("DELETE FROM " & Translator.Id(name))
-                Run("DELETE FROM sqlite_sequence WHERE name = @p0", name)
-            Case TypeOf st Is AlterTableAddTableElementStatement
-                Dim s = CType(st, AlterTableAddTableElementStatement)
-                Dim name = Translator.TableName(s.SchemaObjectName)
-                For Each c In s.Definition.ColumnDefinitions
-                    Run("ALTER TABLE " & Translator.Id(name) & " ADD COLUMN " & tr.ColumnSql(c, Nothing))
-                Next
-                For Each k In s.Definition.TableConstraints.OfType(Of UniqueConstraintDefinition)
-                    Dim ixName = If(k.ConstraintIdentifier?.Value, "UQ_" & name & "_" & SchemaVersion)
-                    Run("CREATE UNIQUE INDEX " & Translator.Id(name & "$" & ixName) & " ON " & Translator.Id(name) & " (" &
-                        String.Join(", ", k.Columns.Select(Function(c) Translator.Id(c.Column.MultiPartIdentifier.Identifiers.Last.Value))) & ")")
-                Next
-            Case TypeOf st Is AlterTableDropTableElementStatement
-                Dim s = CType(st, AlterTableDropTableElementStatement)
-                For Each el In s.AlterTableDropTableElements
-                    If el.TableElementType = TableElementType.Column Then
-                        Run("ALTER TABLE " & Translator.Id(Translator.TableName(s.SchemaObjectName)) & " DROP COLUMN " & Translator.Id(el.Name.Value))
-                    End If
-                Next
-            Case TypeOf st Is AlterTableConstraintModificationStatement, TypeOf st Is AlterTableStatement
-                ' Foreign keys and checks switched on or off: SQLite keeps none of them.
             Case Else : Throw Translator.Unsupported(st.GetType.Name)
         End Select
         SchemaChanged()
@@ -882,17 +728,7 @@ Public Class Session
         Select Case name
             Case "identity" : Return LastIdentity
             Case "rowcount" : Return RowCount
-            Case "error" : Return 0
             Case "trancount" : Return TranCount
-            Case "spid" : Return 51
-            Case "version" : Return "Microsoft SQL Server 2012 - 11.0 (SQL Server stand-in over SQLite)"
-            Case "servername" : Return "STANDIN"
-            Case "error_message" : Return If(LastError Is Nothing, DBNull.Value, CObj(LastError.Message))
-            Case "error_number" : Return If(LastError Is Nothing, DBNull.Value, CObj(LastError.Number))
-            Case "error_severity" : Return If(LastError Is Nothing, DBNull.Value, CObj(CInt(LastError.Severity)))
-            Case "error_state" : Return If(LastError Is Nothing, DBNull.Value, CObj(CInt(LastError.State)))
-            Case "error_line" : Return If(LastError Is Nothing, DBNull.Value, CObj(LastError.LineNumber))
-            Case "error_procedure" : Return If(LastError Is Nothing, DBNull.Value, CObj(LastError.Proc))
         End Select
         Return DBNull.Value
     End Function

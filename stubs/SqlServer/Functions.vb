@@ -5,7 +5,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
-''' <summary>SQLite's view of the T-SQL functions: ss('dateadd', 'day', 1, d) and so on.</summary>
+''' <summary>SQLite's view of the T-SQL functions: ss('datediff', 'day', a, b) and so on.</summary>
 <SqliteFunction(Name:="ss", Arguments:=-1, FuncType:=FunctionType.Scalar)>
 Public Class SsFunction
     Inherits SqliteFunction
@@ -21,11 +21,7 @@ End Class
 
 Public Module Functions
     Private ReadOnly Names As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
-        "cast", "trycast", "add", "sub", "div", "right", "replace", "charindex", "patindex", "reverse", "replicate", "space", "stuff", "str", "concat",
-        "concat_ws", "char", "nchar", "ascii", "quotename", "format", "datalength", "round", "ceiling", "floor", "power", "sqrt", "sign",
-        "exp", "log", "log10", "pi", "rand", "square", "year", "month", "day", "dateadd", "datediff", "datediff_big", "datepart", "datename",
-        "eomonth", "datefromparts", "isdate", "isnumeric", "newid", "contains", "freetext", "udf", "object_id", "db_name", "ident_current",
-        "object_name", "suser_sname", "suser_name", "host_name", "app_name", "user_name", "system_user", "choose", "avg"}
+        "cast", "trycast", "add", "sub", "div", "replace", "datediff", "isnumeric", "newid", "contains", "udf", "avg"}
 
     Public Function Known(name As String) As Boolean
         Return Names.Contains(name)
@@ -86,129 +82,20 @@ Public Module Functions
                 If whole Then Return Decimal.Truncate(CDec(Num(a(0))) / CDec(Num(a(1))))
                 If a.Length > 2 Then Return CDec(Num(a(0))) / CDec(Num(a(1)))
                 Return Num(a(0)) / Num(a(1))
-            Case "right"
-                If anyNull Then Return DBNull.Value
-                Dim s = Txt(a(0)), n = Int(a(1))
-                Return If(n <= 0, "", If(n >= s.Length, s, s.Substring(s.Length - n)))
-            Case "charindex"
-                If anyNull Then Return DBNull.Value
-                Dim start = If(a.Length > 2, Math.Max(1, Int(a(2))), 1)
-                Dim s = Txt(a(1))
-                If start > s.Length Then Return 0
-                Return s.IndexOf(Txt(a(0)), start - 1, StringComparison.OrdinalIgnoreCase) + 1
-            Case "patindex"
-                If anyNull Then Return DBNull.Value
-                Dim m = Regex.Match(Txt(a(1)), LikeToRegex(Txt(a(0))), RegexOptions.IgnoreCase Or RegexOptions.Singleline)
-                Return If(m.Success, m.Index + 1, 0)
             Case "replace"
                 If anyNull Then Return DBNull.Value
                 If Txt(a(1)) = "" Then Return Txt(a(0))
                 Return Regex.Replace(Txt(a(0)), Regex.Escape(Txt(a(1))), Txt(a(2)).Replace("$", "$$"), RegexOptions.IgnoreCase)
-            Case "reverse" : Return If(anyNull, DBNull.Value, CObj(New String(Txt(a(0)).Reverse.ToArray)))
-            Case "replicate" : Return If(anyNull, DBNull.Value, CObj(String.Concat(Enumerable.Repeat(Txt(a(0)), Math.Max(0, Int(a(1)))))))
-            Case "space" : Return If(anyNull, DBNull.Value, CObj(New String(" "c, Math.Max(0, Int(a(0))))))
-            Case "stuff"
-                If IsNull(a(0)) OrElse IsNull(a(1)) OrElse IsNull(a(2)) Then Return DBNull.Value
-                Dim s = Txt(a(0)), start = Int(a(1)), len = Int(a(2))
-                If start < 1 OrElse start > s.Length OrElse len < 0 Then Return DBNull.Value
-                Return s.Substring(0, start - 1) & If(IsNull(a(3)), "", Txt(a(3))) & s.Substring(Math.Min(s.Length, start - 1 + len))
-            Case "str"
-                If IsNull(a(0)) Then Return DBNull.Value
-                Dim len = If(a.Length > 1, Int(a(1)), 10), dec = If(a.Length > 2, Int(a(2)), 0)
-                Dim s = Math.Round(Num(a(0)), dec, MidpointRounding.AwayFromZero).ToString("F" & dec, Inv)
-                Return If(s.Length > len, New String("*"c, len), s.PadLeft(len))
-            Case "concat" : Return String.Concat(a.Select(Function(x) If(IsNull(x), "", Txt(x))))
-            Case "concat_ws" : Return String.Join(Txt(a(0)), a.Skip(1).Where(Function(x) Not IsNull(x)).Select(Function(x) Txt(x)))
-            Case "char", "nchar" : Return If(anyNull, DBNull.Value, CObj(ChrW(Int(a(0))).ToString))
-            Case "ascii" : Return If(anyNull OrElse Txt(a(0)) = "", DBNull.Value, CObj(AscW(Txt(a(0))(0))))
-            Case "quotename" : Return If(anyNull, DBNull.Value, CObj("[" & Txt(a(0)).Replace("]", "]]") & "]"))
-            Case "format"
-                If IsNull(a(0)) Then Return DBNull.Value
-                Dim v = a(0)
-                If TypeOf v Is String AndAlso IsDateText(v) Then v = ToDate(v)
-                Return CType(If(TypeOf v Is String, CObj(CDec(Num(v))), v), IFormattable).ToString(Txt(a(1)), Inv)
-            Case "datalength"
-                If anyNull Then Return DBNull.Value
-                If TypeOf a(0) Is Byte() Then Return CType(a(0), Byte()).Length
-                If TypeOf a(0) Is String Then Return CStr(a(0)).Length * 2
-                Return 8
-            Case "round"
-                If anyNull Then Return DBNull.Value
-                Dim n = If(a.Length > 1, Int(a(1)), 0)
-                Dim trunc = a.Length > 2 AndAlso Int(a(2)) <> 0
-                Dim d = CDec(Num(a(0)))
-                Dim p = CDec(Math.Pow(10, Math.Abs(n)))
-                Dim r As Decimal
-                If n >= 0 Then
-                    r = If(trunc, Decimal.Truncate(d * p) / p, Math.Round(d, Math.Min(n, 28), MidpointRounding.AwayFromZero))
-                Else
-                    r = If(trunc, Decimal.Truncate(d / p) * p, Math.Round(d / p, MidpointRounding.AwayFromZero) * p)
-                End If
-                If TypeOf a(0) Is Long Then Return CLng(r)
-                Return CDbl(r)
-            Case "ceiling" : Return If(anyNull, DBNull.Value, If(TypeOf a(0) Is Long, a(0), CObj(Math.Ceiling(Num(a(0))))))
-            Case "floor" : Return If(anyNull, DBNull.Value, If(TypeOf a(0) Is Long, a(0), CObj(Math.Floor(Num(a(0))))))
-            Case "power" : Return If(anyNull, DBNull.Value, CObj(Math.Pow(Num(a(0)), Num(a(1)))))
-            Case "sqrt" : Return If(anyNull, DBNull.Value, CObj(Math.Sqrt(Num(a(0)))))
-            Case "square" : Return If(anyNull, DBNull.Value, CObj(Num(a(0)) * Num(a(0))))
-            Case "sign" : Return If(anyNull, DBNull.Value, CObj(Math.Sign(Num(a(0)))))
-            Case "exp" : Return If(anyNull, DBNull.Value, CObj(Math.Exp(Num(a(0)))))
-            Case "log" : Return If(anyNull, DBNull.Value, CObj(If(a.Length > 1, Math.Log(Num(a(0)), Num(a(1))), Math.Log(Num(a(0))))))
-            Case "log10" : Return If(anyNull, DBNull.Value, CObj(Math.Log10(Num(a(0)))))
-            Case "pi" : Return Math.PI
-            Case "rand" : Return New Random().NextDouble
-            Case "year" : Return If(anyNull, DBNull.Value, CObj(ToDate(a(0)).Year))
-            Case "month" : Return If(anyNull, DBNull.Value, CObj(ToDate(a(0)).Month))
-            Case "day" : Return If(anyNull, DBNull.Value, CObj(ToDate(a(0)).Day))
-            Case "dateadd"
-                If anyNull Then Return DBNull.Value
-                Return DateAdd(CStr(a(0)), Num(a(1)), ToDate(a(2)))
-            Case "datediff", "datediff_big"
+            Case "datediff"
                 If anyNull Then Return DBNull.Value
                 Return DateDiff(CStr(a(0)), ToDate(a(1)), ToDate(a(2)))
-            Case "datepart"
-                If anyNull Then Return DBNull.Value
-                Return DatePart(CStr(a(0)), ToDate(a(1)))
-            Case "datename"
-                If anyNull Then Return DBNull.Value
-                Dim d = ToDate(a(1))
-                Select Case CStr(a(0))
-                    Case "month" : Return d.ToString("MMMM", Inv)
-                    Case "weekday" : Return d.ToString("dddd", Inv)
-                    Case Else : Return DatePart(CStr(a(0)), d).ToString
-                End Select
-            Case "eomonth"
-                If IsNull(a(0)) Then Return DBNull.Value
-                Dim d = ToDate(a(0)).AddMonths(If(a.Length > 1, Int(a(1)), 0))
-                Return New Date(d.Year, d.Month, Date.DaysInMonth(d.Year, d.Month))
-            Case "datefromparts" : Return If(anyNull, DBNull.Value, CObj(New Date(Int(a(0)), Int(a(1)), Int(a(2)))))
-            Case "isdate"
-                If anyNull Then Return 0
-                Try
-                    ToDate(If(TypeOf a(0) Is String, a(0), "x"))
-                    Return 1
-                Catch ex As SqlError
-                    Return 0
-                End Try
             Case "isnumeric"
                 If anyNull Then Return 0
                 Dim d As Double
                 Return If(TypeOf a(0) Is Long OrElse TypeOf a(0) Is Double OrElse Double.TryParse(Txt(a(0)).Trim, NumberStyles.Float Or NumberStyles.AllowThousands Or NumberStyles.AllowCurrencySymbol, Inv, d), 1, 0)
             Case "newid" : Return Guid.NewGuid
             Case "contains" : Return If(anyNull, 0, If(FullText.Matches(Txt(a(0)), Txt(a(1))), 1, 0))
-            Case "freetext" : Return If(anyNull, 0, If(FullText.Words(Txt(a(1))).Any(Function(w) FullText.HasWord(Txt(a(0)), w)), 1, 0))
             Case "udf" : Return Session.Current.CallFunction(CStr(a(0)), a.Skip(1).ToArray)
-            Case "object_id" : Return Session.Current.ObjectId(Txt(a(0)))
-            Case "db_name" : Return Session.Current.Database
-            Case "ident_current" : Return Session.Current.IdentCurrent(Txt(a(0)))
-            Case "object_name" : Return DBNull.Value
-            Case "suser_sname", "suser_name", "user_name", "system_user" : Return "sa"
-            Case "host_name" : Return Environment.MachineName
-            Case "app_name" : Return ".Net SqlClient Data Provider"
-            Case "choose"
-                If IsNull(a(0)) Then Return DBNull.Value
-                Dim k = Int(a(0))
-                Return If(k >= 1 AndAlso k < a.Length, a(k), DBNull.Value)
         End Select
         Throw New SqlError(195, "'" & name & "' is not a recognized built-in function name.", 15)
     End Function
@@ -231,34 +118,6 @@ Public Module Functions
         Return s
     End Function
 
-    Private Function LikeToRegex(pattern As String) As String
-        Dim sb As New StringBuilder
-        For Each ch In pattern
-            Select Case ch
-                Case "%"c : sb.Append(".*")
-                Case "_"c : sb.Append(".")
-                Case "["c, "]"c : sb.Append(ch)
-                Case Else : sb.Append(Regex.Escape(ch.ToString))
-            End Select
-        Next
-        Return sb.ToString
-    End Function
-
-    Private Function DateAdd(part As String, n As Double, d As Date) As Date
-        Dim k = CInt(Math.Truncate(n))
-        Select Case part
-            Case "year" : Return d.AddYears(k)
-            Case "quarter" : Return d.AddMonths(3 * k)
-            Case "month" : Return d.AddMonths(k)
-            Case "dayofyear", "day", "weekday" : Return d.AddDays(k)
-            Case "week" : Return d.AddDays(7 * k)
-            Case "hour" : Return d.AddHours(k)
-            Case "minute" : Return d.AddMinutes(k)
-            Case "second" : Return d.AddSeconds(k)
-            Case Else : Return d.AddMilliseconds(k)
-        End Select
-    End Function
-
     ''' <summary>DATEDIFF counts the boundaries crossed between the two dates, as SQL Server does.</summary>
     Private Function DateDiff(part As String, a As Date, b As Date) As Long
         Select Case part
@@ -278,21 +137,6 @@ Public Module Functions
         Return New Date(d.Ticks - d.Ticks Mod unit)
     End Function
 
-    Private Function DatePart(part As String, d As Date) As Integer
-        Select Case part
-            Case "year" : Return d.Year
-            Case "quarter" : Return (d.Month - 1) \ 3 + 1
-            Case "month" : Return d.Month
-            Case "dayofyear" : Return d.DayOfYear
-            Case "day" : Return d.Day
-            Case "week" : Return CultureInfo.InvariantCulture.Calendar.GetWeekOfYear(d, CalendarWeekRule.FirstDay, DayOfWeek.Sunday)
-            Case "weekday" : Return CInt(d.DayOfWeek) + 1
-            Case "hour" : Return d.Hour
-            Case "minute" : Return d.Minute
-            Case "second" : Return d.Second
-            Case Else : Return d.Millisecond
-        End Select
-    End Function
 End Module
 
 ''' <summary>

@@ -1,7 +1,8 @@
 ' Stand-in for SQL Server (which can't be had): the program. It listens on 127.0.0.1 at the port of its
-' setting (App.config "Port", or the first argument), keeps one SQLite file per database in the data
-' folder (the "DataFolder" setting, or the second argument), and first loads the T-SQL scripts named
-' after them (each file's name before its first dot is the database; batches are split on GO lines).
+' setting (App.config "Port", or the first argument), takes the logins of its settings, keeps one SQLite
+' file per database in the data folder (the "DataFolder" setting, or the second argument), and first
+' loads the T-SQL scripts named after them (each file's name before its first dot is the database;
+' batches are split on GO lines). Only those databases are opened.
 Imports System.Configuration
 Imports System.IO
 Imports System.Net
@@ -11,12 +12,13 @@ Imports System.Threading
 Imports Mono.Data.Sqlite
 
 Public Module Program
-    ''' <summary>With the "Trace" setting true, each request and error is written to standard error.</summary>
-    Public Trace As Boolean
+    ''' <summary>The logins it takes ("Logins" setting, SQL Server authentication) and their password ("Password").</summary>
+    Public Logins As String()
+    Public Password As String
 
     Public Sub Main(args As String())
-        Trace = String.Equals(ConfigurationManager.AppSettings("Trace"), "true", StringComparison.OrdinalIgnoreCase) OrElse
-                Environment.GetEnvironmentVariable("SQLSERVER_STANDIN_TRACE") = "1"
+        Logins = If(ConfigurationManager.AppSettings("Logins"), "").Split(","c)
+        Password = ConfigurationManager.AppSettings("Password")
         Dim port = CInt(If(ConfigurationManager.AppSettings("Port"), "14330"))
         Dim dataDir = If(ConfigurationManager.AppSettings("DataFolder"), "data")
         If args.Length > 0 Then port = CInt(args(0))
@@ -46,7 +48,7 @@ Public Module Program
     ''' <summary>Runs a schema script into the database its file name gives, batch by batch; errors are reported and skipped.</summary>
     Private Sub LoadScript(file As String)
         Dim database = Path.GetFileName(file).Split("."c)(0)
-        Dim s As New Session(database)
+        Dim s As New Session(database, True)
         Dim w As New TdsWriter(Stream.Null)
         Dim lines = IO.File.ReadAllLines(file)
         Dim batch As New List(Of String)

@@ -363,12 +363,7 @@ Public Class TdsWriter
 
     Public Sub ErrorToken(e As SqlError)
         HadError = True
-        If Program.Trace Then Console.Error.WriteLine("  error " & e.Number & ": " & e.Message)
         Message(&HAA, e.Number, e.State, e.Severity, e.Message, e.Proc, e.LineNumber)
-    End Sub
-
-    Public Sub Info(text As String)
-        Message(&HAB, 0, 1, 0, text, "", 1)
     End Sub
 
     Private Sub Message(token As Byte, number As Integer, state As Byte, severity As Byte, text As String, proc As String, line As Integer)
@@ -627,7 +622,6 @@ Public Class TdsConnection
                         r.SkipAllHeaders()
                         W.InProc = False
                         Dim sql = r.Unicode((msg.Length - r.Pos) \ 2)
-                        If Program.Trace Then Console.Error.WriteLine("batch: " & sql)
                         Session.RunBatch(sql, W)
                         W.FinishBatch()
                     Case 3 : Rpc(r)
@@ -696,7 +690,7 @@ Public Class TdsConnection
         W.Send()
     End Sub
 
-    ''' <summary>LOGIN7: any login is accepted; the database named in it is opened (created when new).</summary>
+    ''' <summary>LOGIN7: a login and password of the settings; the database named in it is opened (one the scripts made).</summary>
     Private Sub Login(r As TdsReader)
         r.Pos = 4
         Dim tdsVersion = r.U32()
@@ -705,13 +699,17 @@ Public Class TdsConnection
                       Dim off = BitConverter.ToUInt16(r.Data, at), len = BitConverter.ToUInt16(r.Data, at + 2)
                       Return Encoding.Unicode.GetString(r.Data, off, len * 2)
                   End Function
+        Dim user = Str(40)
+        ' The password comes with each byte XORed with A5 and its halves swapped.
+        Dim password = Encoding.Unicode.GetString(r.Data.Skip(BitConverter.ToUInt16(r.Data, 44)).Take(BitConverter.ToUInt16(r.Data, 46) * 2).
+                                                  Select(Function(b) CByte((((b Xor &HA5) >> 4) Or ((b Xor &HA5) << 4)) And &HFF)).ToArray)
         Dim database = Str(68)
         If database = "" Then database = "master"
         If packetSize < 512 OrElse packetSize > 32767 Then packetSize = 4096
         If tdsVersion < &H72000000UI OrElse tdsVersion > &H74000004UI Then tdsVersion = &H74000004UI
         W.PacketSize = packetSize
-        If Program.Trace Then Console.Error.WriteLine("login " & Str(40) & " to " & database)
         Try
+            If Not Program.Logins.Contains(user, StringComparer.OrdinalIgnoreCase) OrElse password <> Program.Password Then Throw New SqlError(18456, "Login failed for user '" & user & "'.", 14)
             Session = New Session(database)
             W.LoginAck(tdsVersion, database, packetSize)
         Catch ex As SqlError
@@ -749,7 +747,6 @@ Public Class TdsConnection
             Catch ex As SqlError
                 bad = ex
             End Try
-            If Program.Trace Then Console.Error.WriteLine("rpc " & name & ": " & String.Join(", ", ps.Select(Function(p) p.Name & "=" & If(IsNull(p.Value), "NULL", ToText(p.Value)))))
             W.InProc = True
             If bad Is Nothing Then Session.RunRpc(name, ps, W) Else W.ErrorToken(bad)
             ' Several RPCs in one request (a batch of commands) are parted by 0x80 or 0xFF.
@@ -765,7 +762,6 @@ Public Class TdsConnection
     Private Sub TransactionRequest(r As TdsReader)
         r.SkipAllHeaders()
         Dim kind = r.U16()
-        If Program.Trace Then Console.Error.WriteLine("transaction request " & kind)
         W.InProc = False
         Try
             Select Case kind

@@ -531,9 +531,6 @@ Public Class Translator
             Case TypeOf e Is LeftFunctionCall
                 Dim p = CType(e, LeftFunctionCall).Parameters
                 Return "substr(" & Expr(p(0)) & ", 1, " & Expr(p(1)) & ")"
-            Case TypeOf e Is RightFunctionCall
-                Dim p = CType(e, RightFunctionCall).Parameters
-                Return "ss('right', " & Expr(p(0)) & ", " & Expr(p(1)) & ")"
             Case TypeOf e Is CastCall
                 Dim c = CType(e, CastCall)
                 Return "ss('cast', '" & TypeOfRef(c.DataType, True).ToString & "', " & Expr(c.Parameter) & ")"
@@ -655,11 +652,9 @@ Public Class Translator
                 Case "getutcdate", "sysutcdatetime" : sql = "strftime('%Y-%m-%d %H:%M:%f', 'now')"
                 Case "scope_identity"
                     Params.Add("@__identity") : sql = "@__identity"
-                Case "dateadd", "datediff", "datepart", "datename", "datediff_big"
+                Case "datediff"
                     sql = "ss(" & Quote(name) & ", " & DatePart(ps(0)) & ", " & args(1) & ")"
-                Case "error_message", "error_number", "error_severity", "error_state", "error_line", "error_procedure"
-                    Params.Add("@__" & name) : sql = "@__" & name
-                Case "contains", "freetext" : Throw Unsupported(name & " here")
+                Case "contains" : Throw Unsupported(name & " here")
                 Case Else
                     If Not Functions.Known(name) Then Throw New SqlError(195, "'" & fc.FunctionName.Value & "' is not a recognized built-in function name.", 15)
                     sql = "ss(" & Quote(name) & If(ps.Count > 0, ", " & args(0), "") & ")"
@@ -716,9 +711,9 @@ Public Class Translator
             Case TypeOf b Is ExistsPredicate : Return "EXISTS (" & Query(CType(b, ExistsPredicate).Subquery.QueryExpression) & ")"
             Case TypeOf b Is FullTextPredicate
                 Dim c = CType(b, FullTextPredicate)
-                Dim fn = If(c.FullTextFunctionType = FullTextFunctionType.FreeText, "'freetext'", "'contains'")
+                If c.FullTextFunctionType = FullTextFunctionType.FreeText Then Throw Unsupported("FREETEXT")
                 Dim v = Expr(c.Value)
-                Return "(" & String.Join(" OR ", c.Columns.Select(Function(col) "ss(" & fn & ", " & Expr(col) & ", " & v & ")")) & ")"
+                Return "(" & String.Join(" OR ", c.Columns.Select(Function(col) "ss('contains', " & Expr(col) & ", " & v & ")")) & ")"
             Case TypeOf b Is SubqueryComparisonPredicate
                 Dim c = CType(b, SubqueryComparisonPredicate)
                 Dim op = Pred(New BooleanComparisonExpression With {.ComparisonType = c.ComparisonType, .FirstExpression = New IntegerLiteral With {.Value = "0"}, .SecondExpression = New IntegerLiteral With {.Value = "0"}}).Split(" "c)(1)
@@ -878,7 +873,6 @@ Public Class Translator
             Case TypeOf e Is GlobalVariableExpression
                 Select Case CType(e, GlobalVariableExpression).Name.ToLowerInvariant
                     Case "@@identity" : Return New SqlType("numeric", 0, 38, 0)
-                    Case "@@version", "@@servername" : Return SqlType.NVarChar
                     Case Else : Return SqlType.Int
                 End Select
             Case TypeOf e Is ParenthesisExpression : Return TypeOfExpr(CType(e, ParenthesisExpression).Expression)
@@ -935,27 +929,20 @@ Public Class Translator
         Dim p0 = If(fc.Parameters.Count > 0, TypeOfExpr(fc.Parameters(0)), Nothing)
         If fc.CallTarget IsNot Nothing OrElse S.IsFunction(name) Then Return S.FunctionReturnType(name)
         Select Case name
-            Case "count", "datediff", "datepart", "year", "month", "day", "len", "charindex", "patindex", "datalength", "ascii", "unicode",
-                 "isnumeric", "isdate", "object_id", "error_number", "error_severity", "error_state", "error_line", "sign"
-                Return If(name = "sign" AndAlso p0 IsNot Nothing, p0, SqlType.Int)
-            Case "count_big", "row_number", "rank", "dense_rank", "ntile", "datediff_big" : Return SqlType.BigInt
+            Case "count", "datediff", "len", "unicode", "isnumeric"
+                Return SqlType.Int
+            Case "count_big", "row_number", "rank", "dense_rank", "ntile" : Return SqlType.BigInt
             Case "sum", "avg"
                 If p0 IsNot Nothing AndAlso p0.IsExact Then Return New SqlType(p0.Name, 0, 38, p0.Scale)
                 If p0 IsNot Nothing AndAlso (p0.Name = "tinyint" OrElse p0.Name = "smallint" OrElse p0.Name = "bit") Then Return SqlType.Int
                 Return p0
-            Case "min", "max", "abs", "round", "ceiling", "floor", "isnull", "first_value", "last_value", "lag", "lead"
+            Case "min", "max", "abs", "isnull", "first_value", "last_value", "lag", "lead"
                 Return p0
             Case "getdate", "getutcdate", "sysdatetime", "sysutcdatetime", "current_timestamp" : Return SqlType.DateTime
-            Case "dateadd"
-                Dim t = If(fc.Parameters.Count > 2, TypeOfExpr(fc.Parameters(2)), Nothing)
-                Return If(t IsNot Nothing AndAlso t.IsDate, t, SqlType.DateTime)
-            Case "eomonth", "datefromparts" : Return New SqlType("date")
             Case "newid" : Return SqlType.UniqueIdentifier
-            Case "upper", "lower", "ltrim", "rtrim", "trim", "substring", "replace", "reverse", "replicate", "stuff"
+            Case "upper", "lower", "ltrim", "rtrim", "trim", "substring", "replace"
                 Return If(p0 IsNot Nothing AndAlso p0.IsString, p0, SqlType.VarChar)
-            Case "space", "char", "str" : Return SqlType.VarChar
-            Case "power", "sqrt", "exp", "log", "log10", "pi", "rand", "square" : Return SqlType.Float
-            Case "scope_identity", "ident_current" : Return New SqlType("numeric", 0, 38, 0)
+            Case "scope_identity" : Return New SqlType("numeric", 0, 38, 0)
             Case Else : Return SqlType.NVarChar
         End Select
     End Function

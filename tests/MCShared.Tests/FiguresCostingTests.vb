@@ -79,6 +79,20 @@ Public Class FiguresCostingTests
         Calc.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(Goods, Store2, Remarks, False)
         Assert.Equal(8.25D, Calc.GetItemEvalValue_AvgPriceOnDate_OnStore(Goods, Store2, D + 6).UnitPrice)
         Assert.Equal(8.25D, ReportsDB.GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling(D + 6, Goods, Store2))
+
+        ' The stock of a store at the average price, item by item (dbo.getavgbprice on each row):
+        ' 10 at 5 and 10 at 7 give 20 at 6; 4 at 3 and 4 at 6, less 2 sold, give 6 at 4.5.
+        Dim Store3 As Integer = FigMaster("stores", "branch", -1)
+        Dim First As Integer = FigItem(), Second As Integer = FigItem()
+        FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D, 0, Store3, 50D), D, Store3, First, 10D, 5D)
+        FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D, 0, Store3, 12D), D, Store3, Second, 4D, 3D)
+        FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D + 1, 0, Store3, 70D), D + 1, Store3, First, 10D, 7D)
+        FigMove(FigDoc(EnumDocTypes.Purchase_Invoice, D + 1, 0, Store3, 24D), D + 1, Store3, Second, 4D, 6D)
+        FigMove(FigDoc(EnumDocTypes.Sales_Invoice, D + 2, 0, Store3, 20D), D + 2, Store3, Second, -2D, 10D)
+        Dim Valued As DataSet = ReportsDB.GetInventoryAccountingReportOnAvgBPrice(D + 3, D + 3, Store3, 0, False, True)
+        Assert.NotNull(Valued)
+        Assert.Equal({"20|6", "6|4.5"}, {First, Second}.Select(Function(i) CDec(FigRow(Valued.Tables("items"), "serial", i)("startb")).ToString("0.##") & "|" &
+                                                                             CDec(FigRow(Valued.Tables("items"), "serial", i)("price")).ToString("0.##")).ToArray)
     End Sub
 
     <Fact>

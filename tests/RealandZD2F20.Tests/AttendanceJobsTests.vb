@@ -42,15 +42,18 @@ Public Class AttendanceJobsTests
     End Sub
 
     <Fact>
-    Public Sub ConnectAndList_RejectsAStartAfterTheEnd_AndSaysWhenNoRecordsAreFound()
+    Public Sub ConnectAndList_RejectsAWrongPasswordOrDatabase_AndAStartAfterTheEnd_AndSaysWhenNoRecordsAreFound()
         SeedMarch()
 
-        Dim Run = ProgramRun.Run("listtest", ProgramRun.NewHome(), Lines(ProgramRun.ConnectionLines(), Dates("2024-03-02", "2024-03-01"),
+        Dim Run = ProgramRun.Run("listtest", ProgramRun.NewHome(), Lines(ProgramRun.ConnectionLines(), Dates("2024-03-01", "2024-03-02"),
+                                 {"set txtPassword=wrong", "click btnConnectAndFilter", "show TAttendance.SelectedTab.Name",
+                                  "set txtPassword=" & AttendanceDb.Password, "set txtDBName=NoSuchClock", "click btnConnectAndFilter", "show TAttendance.SelectedTab.Name",
+                                  "set txtDBName=" & AttendanceDb.DatabaseName}, Dates("2024-03-02", "2024-03-01"),
                                  {"click btnConnectAndFilter", "show TAttendance.SelectedTab.Name"}, Dates("2024-04-01", "2024-04-30"),
                                  {"click btnConnectAndFilter", "show Grd.TableElement.Text", "show TAttendance.SelectedTab.Name", Grid, "close"}))
 
-        Assert.Equal({"RealandZD2F20: Please Selected Valid Dates!"}, Run.Messages())
-        Assert.Equal({"TConnect", "TSheet"}, Run.ShownAll("TAttendance.SelectedTab.Name"))
+        Assert.Equal({": Unexpected Error Occurd!", ": Unexpected Error Occurd!", "RealandZD2F20: Please Selected Valid Dates!"}, Run.Messages())
+        Assert.Equal({"TConnect", "TConnect", "TConnect", "TSheet"}, Run.ShownAll("TAttendance.SelectedTab.Name"))
         Assert.Equal("No Data Were Found In The Selected Dates", Run.Shown("Grd.TableElement.Text"))
         Assert.Empty(Run.GridRows())
     End Sub
