@@ -46,15 +46,13 @@ Namespace SoftexEngine
 #Region "Variables"
         Public ReadOnly Report As Report
         ''' <summary>The report as shown: one text per cell (each column captioned with its header), detail rows then group and total rows.</summary>
-        Public ReadOnly Rendered As New DataTable("Report")
+        Private ReadOnly Rendered As New DataTable("Report")
         ''' <summary>
         ''' The report's fields outside its rows, as shown: each visible text box of the other
         ''' sections (Section, Name, Text), header sections first, then the footers; and the plain
         ''' texts of the detail band.
         ''' </summary>
         Public ReadOnly Fields As New DataTable("Fields")
-        ''' <summary>The pictures shown: each visible picture box holding an image, by its name.</summary>
-        Public ReadOnly Pictures As New Dictionary(Of String, Image)
         Private ReadOnly lbltitle As New Label
         Private ReadOnly lblfooter As New Label
         ''' <summary>The fields of the header sections above the rows and of the footers below, a line each.</summary>
@@ -391,12 +389,11 @@ Namespace SoftexEngine
 
         ''' <summary>The visible picture boxes that hold an image (logos, header and footer pictures), shown above.</summary>
         Private Sub RenderPictures()
-            Pictures.Clear()
             PnlPictures.Controls.Clear()
             For Each S As SectionBase In Report.Items.OfType(Of SectionBase)()
                 If S.Visible Then AddPictures(S)
             Next
-            PnlPictures.Visible = Pictures.Count > 0
+            PnlPictures.Visible = PnlPictures.Controls.Count > 0
         End Sub
 
         Private Sub AddPictures(ByVal Owner As ReportItemBase)
@@ -404,8 +401,7 @@ Namespace SoftexEngine
                 If Not Item.Visible Then Continue For
                 If TypeOf Item Is Telerik.Reporting.PictureBox AndAlso TypeOf CType(Item, Telerik.Reporting.PictureBox).Value Is Image Then
                     Dim Img As Image = CType(CType(Item, Telerik.Reporting.PictureBox).Value, Image)
-                    Pictures(Item.Name) = Img
-                    Dim P As New System.Windows.Forms.PictureBox
+                    Dim P As New System.Windows.Forms.PictureBox With {.Name = Item.Name}
                     P.Image = Img
                     P.SizeMode = PictureBoxSizeMode.Zoom
                     P.Size = New Size(Math.Min(Img.Width, 400), Math.Min(Img.Height, 100))

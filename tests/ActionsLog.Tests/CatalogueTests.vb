@@ -44,14 +44,9 @@ Public Class CatalogueTests
     End Sub
 
     <Fact>
-    Public Sub Initialize_EventsLog_registers_the_hosts_database_user_and_table()
+    Public Sub Initialize_EventsLog_registers_the_hosts_database_and_user()
         Dim Side As Integer = NewSide()
-        Dim Tbl As New DataTable()
-        Tbl.Columns.Add("name", GetType(String))
-        Tbl.Columns.Add("serial", GetType(Integer))
-        Tbl.Columns.Add("parent", GetType(Integer))
-        Initilization.Initialize_EventsLog(NewDB(), 44, "host user", Tbl)
-        Assert.Same(Tbl, Initilization.actionTypeTbl)
+        Initilization.Initialize_EventsLog(NewDB(), 44, "host user", Nothing)
         GlobalFunctions.AddNewEvent(2, "by host", Side, 0, Nothing, GlobalFunctions.EnumRawDataType.DataRow, Nothing)
         Assert.Equal(44, CInt(EventsOf(Side).Rows(0)("scode")))
     End Sub

@@ -1,16 +1,9 @@
 Imports SoftexEngine
 Imports Xunit
 
-''' <summary>Job 7: the connection string on the desktop and on the web.</summary>
+''' <summary>Job 7: the connection string on the web (on the desktop it is the registered database, which every event test writes to).</summary>
 <Collection("Lang")>
 Public Class ConnectionTests
-
-    <Fact>
-    Public Sub On_the_desktop_the_registered_database_gives_the_connection()
-        Dim DB As SoftexSQLDB = NewDB()
-        Initilization.Initialize_EventsLog(DB, 1, "u", Nothing)
-        Assert.Equal(DB.ExposeDbCnString(1234), GlobalFunctions.GetConStr())
-    End Sub
 
     <Fact>
     Public Sub On_the_web_the_session_gives_the_connection_and_events_are_kept_without_snapshots()

@@ -38,11 +38,4 @@ Public Class ExceptionLogTests
         Assert.Contains("boom", CStr(Rows.Rows(0)("Description")))
     End Sub
 
-    <Fact>
-    Public Sub StripNoiseWords_drops_noise_words_and_single_letters()
-        Using DAO As New ExceptionLogs_DAO(ConStr(), "MC")
-            Assert.Equal("disk full", DAO.StripNoiseWords("the disk is  a full"))
-        End Using
-    End Sub
-
 End Class

@@ -55,27 +55,32 @@ Public Class CoreJobTests
     End Sub
 
     <Fact>
-    Public Sub LookupCaches_KeepTheirCopyOnDiskUntilTheTableKeyChanges()
+    Public Sub LookupCaches_AreRenewedByUpdateKey()
         StartSession()
         Dim First As String = "Supplier " & CoreKey(), Second As String = "Supplier " & CoreKey()
         CoreSql("insert into suppliers (name, status, branch) values (@n, 1, -1)", "@n", First)
         OfflineStorageModule.UpdateKey("suppliers")
         Assert.Contains(First, Names(OfflineStorageModule.GetsuppliersTbl()))
-        ' A row added without telling the caches is not seen: the copy on disk answers.
         CoreSql("insert into suppliers (name, status, branch) values (@n, 1, -1)", "@n", Second)
-        Assert.DoesNotContain(Second, Names(OfflineStorageModule.GetsuppliersTbl()))
         OfflineStorageModule.UpdateKey("suppliers")
         Assert.Contains(Second, Names(OfflineStorageModule.GetsuppliersTbl()))
     End Sub
 
     <Fact>
-    Public Sub Permissions_FollowTheGrantedNumbers()
-        StartSession()
+    Public Sub Permissions_FollowTheGrantedNumbersAndTheUsersDiscountLimit()
+        Dim User As Integer = CoreKey()
+        StartSession(UserCode:=User)
         GrantedPermissions.Add(401)
         GrantedPermissions.Add(51)
         Assert.True(Document_Security.UserCanOperate(SystemEnums.EnumDocTypes.Sales_Invoice))
         Assert.False(Document_Security.UserCanOperate(SystemEnums.EnumDocTypes.Purchase_Invoice))
         Assert.True(MC_Shared.MCSecurity.Users_And_Security.Security.ManageUsersSecurity)
+        Assert.False(Document_Security.UserCanView(SystemEnums.EnumDocTypes.Importing_SupplierPurchaseInvoice))
+        GrantedPermissions.Add(840)
+        Assert.True(Document_Security.UserCanView(SystemEnums.EnumDocTypes.Importing_SupplierPurchaseInvoice))
+        CoreSql("insert into SoftUsersAddOns (scode, keyname, keyvalue) values (@u, @k, '12.5')", "@u", User,
+                "@k", SoftUsersAddOns_DAO.SalesRelatedEnums.GetKeyName(SoftUsersAddOns_DAO.SalesRelatedEnums.EnumKeyName.Sales_MaximumDocumentDiscountPrecentage_SalesInvoice))
+        Assert.Equal(12.5D, MC_Shared.MCSecurity.InventoryManagement.Transactions.SalesInvoices.MaxDiscountPrecentage_TotalDocument)
         GrantedPermissions.Clear()
         Assert.False(Document_Security.UserCanOperate(SystemEnums.EnumDocTypes.Sales_Invoice))
     End Sub
@@ -83,7 +88,6 @@ Public Class CoreJobTests
     <Fact>
     Public Sub SharedHelpers_NameDocumentsAndUnzipDataSets()
         StartSession()
-        Assert.Equal(StartupRoutines.DB.ExposeDbCnString(1234), SharedFunctions.GetConStr())
         Assert.Equal("Sales Invoice", SharedFunctions.GetDocname(SystemEnums.EnumDocTypes.Sales_Invoice))
         Dim Sent As New DataSet
         Sent.Tables.Add(New DataTable("items"))

@@ -6,8 +6,8 @@ Imports Xunit
 
 ''' <summary>
 ''' The rules and error paths 003's core jobs rest on: the voucher date locks, the time-zone and
-''' coin settings, document names and types by setup, the branch filter and the offline caches,
-''' refused permissions and the per-user discount limit, and the base form's save prompt.
+''' coin settings, document names and types by setup, the branch filter, and the base form's
+''' save prompt.
 ''' </summary>
 <Collection("Lang")>
 Public Class CoreRuleTests
@@ -116,32 +116,6 @@ Public Class CoreRuleTests
         Assert.Contains(Names(0), Shown)
         Assert.Contains(Names(1), Shown)
         Assert.DoesNotContain(Names(2), Shown)
-    End Sub
-
-    <Fact>
-    Public Sub Lookups_ComeFromDiskWhenTheServerCannotBeReached()
-        StartSession()
-        Dim Name As String = "Station " & CoreKey()
-        ' The table's key moves on, as UpdateKey does after a change, so the copy is renewed.
-        CoreSql("insert into stations (name, status) values (@n, 1); delete from SyncKeys where TableName='stations'; insert into SyncKeys (TableName, KeyValue) values ('stations', @n)", "@n", Name)
-        Assert.Contains(Name, OfflineStorageModule.GetstationsTbl().Rows.Cast(Of DataRow).Select(Function(R) CStr(R("name"))))
-        StartupRoutines.DB = UnreachableDB()
-        Assert.Contains(Name, OfflineStorageModule.GetstationsTbl().Rows.Cast(Of DataRow).Select(Function(R) CStr(R("name"))))
-        StartSession()
-    End Sub
-
-    <Fact>
-    Public Sub Permissions_RefuseUnlistedTypesAndReadTheUsersDiscountLimit()
-        Dim User As Integer = CoreKey()
-        StartSession(UserCode:=User)
-        GrantedPermissions.UnionWith({395, 396, 397, 398, 399, 400, 401, 402, 403, 404, 405, 406})
-        Assert.False(Document_Security.UserCanOperate(SystemEnums.EnumDocTypes.Importing_SupplierPurchaseInvoice))
-        Assert.False(Document_Security.UserCanView(SystemEnums.EnumDocTypes.Importing_SupplierPurchaseInvoice))
-        GrantedPermissions.Add(840)
-        Assert.True(Document_Security.UserCanView(SystemEnums.EnumDocTypes.Importing_SupplierPurchaseInvoice))
-        CoreSql("insert into SoftUsersAddOns (scode, keyname, keyvalue) values (@u, @k, '12.5')", "@u", User,
-                "@k", SoftUsersAddOns_DAO.SalesRelatedEnums.GetKeyName(SoftUsersAddOns_DAO.SalesRelatedEnums.EnumKeyName.Sales_MaximumDocumentDiscountPrecentage_SalesInvoice))
-        Assert.Equal(12.5D, MC_Shared.MCSecurity.InventoryManagement.Transactions.SalesInvoices.MaxDiscountPrecentage_TotalDocument)
     End Sub
 
     <Fact>

@@ -103,9 +103,9 @@ Public Class ReportDocumentTests
             Assert.Equal("Delivery note", V.FieldText("txtdocnameenglish"))
             Assert.Equal("5 River St.", V.FieldText("txtaddress"))
             Assert.Equal("0123 456", V.FieldText("txtphone"))
-            Assert.Equal(90, V.Pictures("piclogo").Height)
-            Assert.Equal(60, V.Pictures("ReportFooterImg").Height)
-            Assert.Equal(30, V.Pictures("PageFooterImage").Height)
+            Assert.Equal(90, ReportPicture(V, "piclogo").Height)
+            Assert.Equal(60, ReportPicture(V, "ReportFooterImg").Height)
+            Assert.Equal(30, ReportPicture(V, "PageFooterImage").Height)
         Finally
             V.Close()
         End Try
@@ -122,7 +122,7 @@ Public Class ReportDocumentTests
             Assert.DoesNotContain("الوزن / كجم" & vbCrLf & "weight/ Kg.", ReportColumnHeaders(V))
             Assert.DoesNotContain("الوحدة" & vbCrLf & "Unit", ReportColumnHeaders(V))
             Assert.DoesNotContain("Part no.    رقم القطعه", ReportColumnHeaders(V))
-            Assert.Equal(2, V.Rendered.Rows.Count)
+            Assert.Equal(2, ReportGrid(V).Rows.Count)
         Finally
             V.Close()
         End Try

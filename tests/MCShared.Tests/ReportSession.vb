@@ -100,15 +100,26 @@ Friend Module ReportSession
         Return Application.OpenForms.OfType(Of FrmTelerikReportViewer)().Single
     End Function
 
+    ''' <summary>The grid of the report's rows, as the viewer shows it.</summary>
+    Friend Function ReportGrid(ByVal V As FrmTelerikReportViewer) As DataGridView
+        Return V.Controls.OfType(Of DataGridView).Single(Function(G) G.Dock = DockStyle.Fill)
+    End Function
+
     ''' <summary>The texts of one column of the shown rows, by its header.</summary>
     Friend Function ReportColumnTexts(ByVal V As FrmTelerikReportViewer, ByVal Header As String) As String()
-        Dim C As DataColumn = V.Rendered.Columns.Cast(Of DataColumn).Single(Function(x) x.Caption = Header)
-        Return V.Rendered.Rows.Cast(Of DataRow).Select(Function(R) CStr(If(IsDBNull(R(C)), "", R(C)))).ToArray
+        Dim C As DataGridViewColumn = ReportGrid(V).Columns.Cast(Of DataGridViewColumn).Single(Function(x) x.HeaderText = Header)
+        Return ReportGrid(V).Rows.Cast(Of DataGridViewRow).Select(Function(R) Convert.ToString(R.Cells(C.Index).Value)).ToArray
     End Function
 
     ''' <summary>The headers of the shown columns, left to right.</summary>
     Friend Function ReportColumnHeaders(ByVal V As FrmTelerikReportViewer) As String()
-        Return V.Rendered.Columns.Cast(Of DataColumn).Select(Function(x) x.Caption).ToArray
+        Return ReportGrid(V).Columns.Cast(Of DataGridViewColumn).Select(Function(x) x.HeaderText).ToArray
+    End Function
+
+    ''' <summary>The picture the viewer shows for the report's picture box of that name; Nothing when none is shown.</summary>
+    Friend Function ReportPicture(ByVal V As FrmTelerikReportViewer, ByVal Name As String) As Image
+        Dim Found() As Control = V.Controls.Find(Name, True)
+        Return If(Found.Length = 0, Nothing, CType(Found(0), System.Windows.Forms.PictureBox).Image)
     End Function
 
     ''' <summary>An item of the report by its name, through its sections and panels.</summary>

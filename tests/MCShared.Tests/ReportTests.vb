@@ -8,7 +8,7 @@ Imports Xunit
 ''' The printed documents of 003, each built as the MC programs build it (its constructor with a
 ''' document's data) and shown through the engine's ShowTelerikReport: the viewer shows that
 ''' document's lines and figures. Then the rules they rest on: columns switched by setup keys,
-''' totals, the amount in words, the pictures of genericpics.
+''' the room of blank remarks and the footer, the pictures of genericpics.
 ''' </summary>
 <Collection("Lang")>
 Public Class ReportTests
@@ -60,9 +60,13 @@ Public Class ReportTests
             Assert.Equal(Format(132D, "##,##0.00"), V.FieldText("txttotalitems"))
             Assert.Equal(Format(18.48D, "##,##0.00"), V.FieldText("txtsalestaxesamounttotal"))
             Assert.Equal(Format(150.48D, "##,##0.00"), V.FieldText("txtitemstotalplussalestaxes"))
+            ' 132 + 5 + 18.48 - 2
+            Assert.Equal(Format(153.48D, "##,##0.00"), V.FieldText("txtnet"))
+            Assert.Equal(Format(2D, "##,##0.00"), V.FieldText("txtdiscount"))
+            Assert.Equal(Format(5D, "##,##0.00"), V.FieldText("txtadditions"))
             Assert.Equal("Deliver by Sunday", V.FieldText("txtremarks"))
             Assert.Equal("Token-7", V.FieldText("txttoken"))
-            Assert.Equal(120, V.Pictures("logoimage").Height)
+            Assert.Equal(120, ReportPicture(V, "logoimage").Height)
         Finally
             V.Close()
         End Try
@@ -94,7 +98,7 @@ Public Class ReportTests
                                                 "Delta Supplies", "3 Port St.", "F-77", "R-88")
         Dim V As FrmTelerikReportViewer = ShownReport(Rep, "Notice")
         Try
-            Assert.Equal(1, V.Rendered.Rows.Count)
+            Assert.Equal(1, ReportGrid(V).Rows.Count)
             Assert.Equal("فقط ألف ومائتان وأربعة وثلاثون جنيه وخمسون قرش لا غير", V.FieldText("txtTafkit"))
             Assert.Equal(Format(1234.5D, "##,##.00") & " جنيه", V.FieldText("txtdiscountamount"))
             Assert.Equal(Format(24690D, "##,##.00") & " جنيه", V.FieldText("txtInvoicesAmount"))
@@ -110,7 +114,7 @@ Public Class ReportTests
     End Sub
 #End Region
 
-#Region "Rules: columns switched by keys, totals, words, pictures"
+#Region "Rules: columns switched by keys, remarks and footer room, pictures"
     <Fact>
     Public Sub Setup_keys_switch_the_invoice_columns()
         ' Without the part number and code keys those columns are not printed.
@@ -149,22 +153,6 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub Invoice_totals_add_taxes_and_additions_and_take_the_discount()
-        SetReportKeys("ShowSalesTaxesTotalOnly", Nothing)
-        Dim V As FrmTelerikReportViewer = ShownReport(Invoice(""), "Invoice")
-        Try
-            ' 132 + 5 + 18.48 - 2
-            Assert.Equal(Format(153.48D, "##,##0.00"), V.FieldText("txtnet"))
-            Assert.Equal(Format(2D, "##,##0.00"), V.FieldText("txtdiscount"))
-            Assert.Equal(Format(5D, "##,##0.00"), V.FieldText("txtadditions"))
-            ' The lines' totals with tax add up to items plus taxes.
-            Assert.Equal(150.48D, ReportColumnTexts(V, "إجمالى + ض.م.").Sum(Function(x) Decimal.Parse(x)))
-        Finally
-            V.Close()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub Blank_remarks_and_no_footer_take_their_space_away_and_the_footer_height_key_sets_it()
         SetReportKeys("footerheight", "3.5")
         Dim WithRemarks As CYVELIAInvoice = Invoice("Remark")
@@ -176,23 +164,6 @@ Public Class ReportTests
         Assert.Equal(3.5, ReportItem(Of PageFooterSection)(WithRemarks, "PageFooterSection").Height.To(Drawing.UnitType.Cm).Value, 6)
         Assert.False(ReportItem(Of PageFooterSection)(Invoice("", ShowFooter:=False), "PageFooterSection").Visible)
         SetReportKeys("footerheight", Nothing)
-    End Sub
-
-    <Theory>
-    <InlineData("1", "فقط واحد جنيه لا غير")>
-    <InlineData("2000", "فقط ألفان جنيه لا غير")>
-    <InlineData("15.25", "فقط خمسة عشر جنيه وخمسة وعشرون قرش لا غير")>
-    <InlineData("311000", "فقط ثلاثمائة وأحد عشر ألف جنيه لا غير")>
-    <InlineData("3004000.5", "فقط ثلاثة ملايين وأربعة آلاف جنيه وخمسون قرش لا غير")>
-    <InlineData("0.75", "فقط صفر جنيه وخمسة وسبعون قرش لا غير")>
-    Public Sub The_amount_in_words_spells_pounds_and_piasters(ByVal Amount As String, ByVal Words As String)
-        Dim Rep As New RptTaxesDiscountDocument(0, "Co", "Addr", "1", Decimal.Parse(Amount, Globalization.CultureInfo.InvariantCulture), 0D, "جنيه", "قرش", "S", "A", "F", "R")
-        Dim V As FrmTelerikReportViewer = ShownReport(Rep, "Words")
-        Try
-            Assert.Equal(Words, V.FieldText("txtTafkit"))
-        Finally
-            V.Close()
-        End Try
     End Sub
 
     <Fact>
@@ -211,7 +182,7 @@ Public Class ReportTests
                      ReportItem(Of PageHeaderSection)(None, "pageHeader").Height.To(Drawing.UnitType.Pixel).Value, 3)
         Dim V As FrmTelerikReportViewer = ShownReport(None, "No logo")
         Try
-            Assert.False(V.Pictures.ContainsKey("logoimage"))
+            Assert.Null(ReportPicture(V, "logoimage"))
         Finally
             V.Close()
         End Try

@@ -141,7 +141,7 @@ Public Class ScreenRuleTests
             Press(F, "btnPrintReport")
             Dim Viewer As FrmTelerikReportViewer = Application.OpenForms.OfType(Of FrmTelerikReportViewer).Single
             Try
-                Dim Texts As String = String.Join("|", Viewer.Rendered.Rows.Cast(Of DataRow).SelectMany(Function(R) R.ItemArray.Select(Function(V) Convert.ToString(V))))
+                Dim Texts As String = String.Join("|", ReportGrid(Viewer).Rows.Cast(Of DataGridViewRow).SelectMany(Function(R) R.Cells.Cast(Of DataGridViewCell).Select(Function(C) Convert.ToString(C.Value))))
                 Assert.Contains("Nile Traders", Texts)
                 Assert.DoesNotContain("Sea Port", Texts)
             Finally

@@ -22,7 +22,7 @@ Public Class AttendanceJobsTests
 
     Private Shared Sub SeedMarch()
         Seed(Record(2, #3/1/2024 8:00:00 AM#), Record(1, #3/2/2024 9:00:00 AM#), Record(1, #3/1/2024 5:00:00 PM#),
-             Record(3, #3/5/2024 8:00:00 AM#), Record(4, #2/29/2024 11:59:00 PM#))
+             Record(3, #3/5/2024 8:00:00 AM#, True), Record(4, #2/29/2024 11:59:00 PM#))
     End Sub
 
     <Fact>
@@ -56,15 +56,17 @@ Public Class AttendanceJobsTests
     End Sub
 
     <Fact>
-    Public Sub Filter_ListsAgainWithOtherDates()
+    Public Sub Filter_ListsAgainWithOtherDatesAndOnlyAutoIdentifiedRecordsWhenTicked()
         SeedMarch()
 
         Dim Run = ProgramRun.Run("filtertest", ProgramRun.NewHome(), Lines(ProgramRun.ConnectionLines(), Dates("2024-03-01", "2024-03-01"),
-                                 {"click btnConnectAndFilter", Grid, "tab TConnect"}, Dates("2024-03-02", "2024-03-05"), {"click btnFilter", Grid, "close"}))
+                                 {"click btnConnectAndFilter", Grid, "tab TConnect"}, Dates("2024-03-02", "2024-03-05"), {"click btnFilter", Grid, "tab TConnect",
+                                  "set ChkAutoIdentification=True", "click btnFilter", Grid, "close"}))
 
         Assert.Empty(Run.Messages())
         Assert.Equal({Row(1, 1, #3/1/2024 5:00:00 PM#), Row(2, 2, #3/1/2024 8:00:00 AM#)}, Run.GridRows(0))
         Assert.Equal({Row(1, 1, #3/2/2024 9:00:00 AM#), Row(2, 3, #3/5/2024 8:00:00 AM#)}, Run.GridRows(1))
+        Assert.Equal({Row(1, 3, #3/5/2024 8:00:00 AM#)}, Run.GridRows(2))
     End Sub
 
     <Fact>

@@ -10,16 +10,8 @@ Namespace Telerik.WinControls.UI
 
 #Region "Page view"
     ''' <summary>Which buttons a page view's strip shows.</summary>
-    <Flags()>
     Public Enum StripViewButtons
-        None = 0
-        LeftScroll = 1
-        RightScroll = 2
-        Scroll = 3
-        Close = 4
-        ItemList = 8
         Auto = 16
-        All = 15
     End Enum
 
     ''' <summary>The strip of tabs of a page view (its first child element).</summary>

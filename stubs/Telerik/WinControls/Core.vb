@@ -3,56 +3,21 @@
 ' grid columns and the engine's ColumnProperties.TagProperty use, and the plain elements
 ' (RootElement, ButtonElement ...) that the designers set. Each element forwards to the WinForms
 ' control it stands on.
-Imports System.ComponentModel
 
 Namespace Telerik.WinControls
 
     ''' <summary>Whether an element shows (the callers compare it with 0 for Visible).</summary>
     Public Enum ElementVisibility
         Visible = 0
-        Hidden = 1
         Collapsed = 2
-    End Enum
-
-    ''' <summary>Options of a registered property (kept, no layout engine reads them here).</summary>
-    <Flags()>
-    Public Enum ElementPropertyOptions
-        None = 0
-        AffectsLayout = 1
-        AffectsMeasure = 2
-        AffectsArrange = 4
-        AffectsParentMeasure = 8
-        AffectsParentArrange = 16
-        AffectsDisplay = 32
-        InvalidatesLayout = 64
-        CanInheritValue = 128
     End Enum
 
     ''' <summary>The default value of a registered property.</summary>
     Partial Public Class RadPropertyMetadata
         Public Property DefaultValue As Object
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal defaultValue As Object)
             Me.DefaultValue = defaultValue
-        End Sub
-    End Class
-
-    ''' <summary>Metadata of an element property: a default value and options.</summary>
-    Partial Public Class RadElementPropertyMetadata
-        Inherits RadPropertyMetadata
-
-        Public Property Options As ElementPropertyOptions
-
-        Public Sub New(ByVal defaultValue As Object)
-            MyBase.New(defaultValue)
-        End Sub
-
-        Public Sub New(ByVal defaultValue As Object, ByVal options As ElementPropertyOptions)
-            MyBase.New(defaultValue)
-            Me.Options = options
         End Sub
     End Class
 
@@ -62,15 +27,11 @@ Namespace Telerik.WinControls
     ''' </summary>
     Partial Public Class RadProperty
         Public ReadOnly Property Name As String
-        Public ReadOnly Property PropertyType As Type
-        Public ReadOnly Property OwnerType As Type
         Public ReadOnly Property Metadata As RadPropertyMetadata
 
-        Private Sub New(ByVal name As String, ByVal propertyType As Type, ByVal ownerType As Type, ByVal metadata As RadPropertyMetadata)
+        Private Sub New(ByVal name As String, ByVal metadata As RadPropertyMetadata)
             Me.Name = name
-            Me.PropertyType = propertyType
-            Me.OwnerType = ownerType
-            Me.Metadata = If(metadata, New RadPropertyMetadata())
+            Me.Metadata = metadata
         End Sub
 
         ''' <summary>The value GetValue gives while none was set.</summary>
@@ -81,11 +42,7 @@ Namespace Telerik.WinControls
         End Property
 
         Public Shared Function Register(ByVal name As String, ByVal propertyType As Type, ByVal ownerType As Type, ByVal typeMetadata As RadPropertyMetadata) As RadProperty
-            Return New RadProperty(name, propertyType, ownerType, typeMetadata)
-        End Function
-
-        Public Shared Function Register(ByVal name As String, ByVal propertyType As Type, ByVal ownerType As Type) As RadProperty
-            Return New RadProperty(name, propertyType, ownerType, Nothing)
+            Return New RadProperty(name, typeMetadata)
         End Function
 
         Public Overrides Function ToString() As String
@@ -93,18 +50,14 @@ Namespace Telerik.WinControls
         End Function
     End Class
 
-    ''' <summary>Says which property of a RadObject changed, with its old and new value.</summary>
+    ''' <summary>Says which property of a RadObject changed.</summary>
     Partial Public Class RadPropertyChangedEventArgs
         Inherits EventArgs
 
         Public ReadOnly Property [Property] As RadProperty
-        Public ReadOnly Property OldValue As Object
-        Public ReadOnly Property NewValue As Object
 
-        Public Sub New(ByVal [property] As RadProperty, ByVal oldValue As Object, ByVal newValue As Object)
+        Public Sub New(ByVal [property] As RadProperty)
             Me.Property = [property]
-            Me.OldValue = oldValue
-            Me.NewValue = newValue
         End Sub
     End Class
 
@@ -114,12 +67,9 @@ Namespace Telerik.WinControls
     ''' An object that keeps values by RadProperty and tells when one changes.
     ''' </summary>
     Partial Public Class RadObject
-        Implements INotifyPropertyChanged
-
         Private ReadOnly _values As New Dictionary(Of RadProperty, Object)
 
         Public Event RadPropertyChanged As RadPropertyChangedEventHandler
-        Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
         ''' <summary>The value set for the property, or its default value.</summary>
         Public Overridable Function GetValue(ByVal [property] As RadProperty) As Object
@@ -132,22 +82,12 @@ Namespace Telerik.WinControls
             Dim oldValue As Object = GetValue([property])
             _values([property]) = value
             If Not Object.Equals(oldValue, value) Then
-                OnPropertyChanged(New RadPropertyChangedEventArgs([property], oldValue, value))
-            End If
-        End Sub
-
-        ''' <summary>Forgets the set value, so the default shows again.</summary>
-        Public Overridable Sub ResetValue(ByVal [property] As RadProperty)
-            Dim oldValue As Object = GetValue([property])
-            _values.Remove([property])
-            If Not Object.Equals(oldValue, [property].DefaultValue) Then
-                OnPropertyChanged(New RadPropertyChangedEventArgs([property], oldValue, [property].DefaultValue))
+                OnPropertyChanged(New RadPropertyChangedEventArgs([property]))
             End If
         End Sub
 
         Protected Overridable Sub OnPropertyChanged(ByVal e As RadPropertyChangedEventArgs)
             RaiseEvent RadPropertyChanged(Me, e)
-            RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(e.Property.Name))
         End Sub
     End Class
 

@@ -150,75 +150,28 @@ Namespace Telerik.WinControls.Data
         End Sub
     End Class
 
-    ''' <summary>How a filter compares a value.</summary>
-    Public Enum FilterOperator
-        None = 0
-        IsLike = 1
-        IsNotLike = 2
-        IsLessThan = 3
-        IsLessThanOrEqualTo = 4
-        IsEqualTo = 5
-        IsNotEqualTo = 6
-        IsGreaterThanOrEqualTo = 7
-        IsGreaterThan = 8
-        StartsWith = 9
-        EndsWith = 10
-        Contains = 11
-        NotContains = 12
-        IsNull = 13
-        IsNotNull = 14
-        IsContainedIn = 15
-        IsNotContainedIn = 16
-    End Enum
-
-    ''' <summary>Keeps the items whose property matches the value (an empty value keeps all).</summary>
+    ''' <summary>Keeps the items whose property contains the value (an empty value keeps all).</summary>
     Partial Public Class FilterDescriptor
         Public Property PropertyName As String = ""
-        Public Property [Operator] As FilterOperator = FilterOperator.Contains
         Public Property Value As Object
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal propertyName As String, ByVal filterOperator As FilterOperator, ByVal value As Object)
-            Me.PropertyName = propertyName
-            Me.Operator = filterOperator
-            Me.Value = value
-        End Sub
 
         ''' <summary>Whether a text passes this filter.</summary>
         Public Function Matches(ByVal text As String) As Boolean
             Dim v As String = If(Value Is Nothing, "", Value.ToString())
-            If v.Length = 0 Then Return True
-            text = If(text, "")
-            Select Case [Operator]
-                Case FilterOperator.StartsWith : Return text.StartsWith(v, StringComparison.CurrentCultureIgnoreCase)
-                Case FilterOperator.EndsWith : Return text.EndsWith(v, StringComparison.CurrentCultureIgnoreCase)
-                Case FilterOperator.IsEqualTo : Return String.Equals(text, v, StringComparison.CurrentCultureIgnoreCase)
-                Case FilterOperator.IsNotEqualTo : Return Not String.Equals(text, v, StringComparison.CurrentCultureIgnoreCase)
-                Case FilterOperator.NotContains : Return text.IndexOf(v, StringComparison.CurrentCultureIgnoreCase) < 0
-                Case Else : Return text.IndexOf(v, StringComparison.CurrentCultureIgnoreCase) >= 0
-            End Select
+            Return v.Length = 0 OrElse If(text, "").IndexOf(v, StringComparison.CurrentCultureIgnoreCase) >= 0
         End Function
     End Class
 
     Partial Public Class FilterDescriptorCollection
         Inherits Collection(Of FilterDescriptor)
-
-        Public Overloads Sub Add(ByVal propertyName As String, ByVal filterOperator As FilterOperator, ByVal value As Object)
-            Add(New FilterDescriptor(propertyName, filterOperator, value))
-        End Sub
     End Class
 
     ''' <summary>What happened to a collection.</summary>
     Public Enum NotifyCollectionChangedAction
         Add = 0
         Remove = 1
-        Replace = 2
         Move = 3
         Reset = 4
-        Batch = 5
-        ItemChanging = 6
         ItemChanged = 7
     End Enum
 

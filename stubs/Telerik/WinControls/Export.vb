@@ -12,20 +12,7 @@ Namespace Telerik.WinControls.UI.Export
     ''' <summary>How a column's values are written to Excel.</summary>
     Public Enum DisplayFormatType
         None = 0
-        GeneralDate = 1
-        LongDate = 2
-        MediumDate = 3
-        ShortDate = 4
-        LongTime = 5
-        MediumTime = 6
-        ShortTime = 7
         ShortDateTime = 8
-        Currency = 9
-        Standard = 10
-        Scientific = 11
-        Fixed = 12
-        GeneralNumber = 13
-        Percent = 14
         Text = 15
         Custom = 16
     End Enum
@@ -68,9 +55,6 @@ Namespace Telerik.WinControls.UI.Export
             Dim position As Integer = 0
             Do
                 Dim table As New TableElement With {.Name = If(tables.Count = 0, SheetName & "1", SheetName & (tables.Count + 1).ToString())}
-                For Each c As GridViewDataColumn In columns
-                    table.ColumnWidths.Add(c.Width * 0.75)
-                Next
                 table.ColumnCount = columns.Count
                 _currentTable = table
                 RaiseEvent ExcelTableCreated(Me, New ExcelTableCreatedEventArgs(table, tables.Count))
@@ -163,7 +147,6 @@ Namespace Telerik.WinControls.UI.Export
                 Return style
             End If
             Dim f As Font = _grid.Font
-            style.FontStyle.FontName = f.Name
             style.FontStyle.Size = f.SizeInPoints
             style.AlignmentElement.VerticalAlignment = VerticalAlignmentType.Center
             If header Then
@@ -202,27 +185,10 @@ Namespace Telerik.WinControls.UI.Export
             If c.ExcelExportFormatString.Length > 0 Then
                 fmt = c.ExcelExportFormatString
             ElseIf TypeOf value Is DateTime Then
-                Select Case c.ExcelExportType
-                    Case DisplayFormatType.ShortDate : fmt = "Short Date"
-                    Case DisplayFormatType.LongDate : fmt = "Long Date"
-                    Case DisplayFormatType.MediumDate : fmt = "Medium Date"
-                    Case DisplayFormatType.ShortTime : fmt = "Short Time"
-                    Case DisplayFormatType.LongTime : fmt = "Long Time"
-                    Case DisplayFormatType.MediumTime : fmt = "Medium Time"
-                    Case Else
-                        fmt = InnerFormat(c.FormatString)
-                        If fmt.Length <= 1 Then fmt = If(fmt = "d", "Short Date", "General Date")
-                End Select
+                fmt = InnerFormat(c.FormatString)
+                If fmt.Length <= 1 Then fmt = If(fmt = "d", "Short Date", "General Date")
             ElseIf GridViewTemplate.IsNumericType(value.GetType()) Then
-                Select Case c.ExcelExportType
-                    Case DisplayFormatType.Currency : fmt = "Currency"
-                    Case DisplayFormatType.Standard : fmt = "Standard"
-                    Case DisplayFormatType.Scientific : fmt = "Scientific"
-                    Case DisplayFormatType.Fixed : fmt = "Fixed"
-                    Case DisplayFormatType.Percent : fmt = "Percent"
-                    Case DisplayFormatType.GeneralNumber : fmt = "General Number"
-                    Case Else : fmt = NumberFormatFor(InnerFormat(c.FormatString))
-                End Select
+                fmt = NumberFormatFor(InnerFormat(c.FormatString))
             End If
             style.NumberFormat.FormatString = fmt
             Return data
@@ -308,11 +274,6 @@ Namespace Telerik.WinControls.UI.Export
                     w.WriteStartElement("", "Worksheet", SS)
                     w.WriteAttributeString("ss", "Name", SS, Clean(t.Name))
                     w.WriteStartElement("", "Table", SS)
-                    For Each width As Double In t.ColumnWidths
-                        w.WriteStartElement("", "Column", SS)
-                        w.WriteAttributeString("ss", "Width", SS, width.ToString("0.##", CultureInfo.InvariantCulture))
-                        w.WriteEndElement()
-                    Next
                     For Each r As RowElement In t.Rows
                         w.WriteStartElement("", "Row", SS)
                         If r.Height > 0 Then
@@ -381,48 +342,22 @@ Namespace Telerik.WinControls.UI.Export.ExcelML
         Left = 1
         Center = 2
         Right = 3
-        Fill = 4
-        Justify = 5
-        CenterAcrossSelection = 6
-        Distributed = 7
     End Enum
 
     Public Enum VerticalAlignmentType
         Automatic = 0
-        Top = 1
-        Bottom = 2
         Center = 3
-        Justify = 4
-        Distributed = 5
     End Enum
 
     Public Enum InteriorPatternType
         None = 0
         Solid = 1
-        Gray75 = 2
-        Gray50 = 3
-        Gray25 = 4
-        Gray125 = 5
-        Gray0625 = 6
-        HorzStripe = 7
-        VertStripe = 8
-        ReverseDiagStripe = 9
-        DiagStripe = 10
-        DiagCross = 11
-        ThickDiagCross = 12
-        ThinHorzStripe = 13
-        ThinVertStripe = 14
-        ThinReverseDiagStripe = 15
-        ThinDiagStripe = 16
-        ThinHorzCross = 17
-        ThinDiagCross = 18
     End Enum
 
-    ''' <summary>A sheet's table: its column widths (points) and rows.</summary>
+    ''' <summary>A sheet's table: its name and rows.</summary>
     Partial Public Class TableElement
         Public Property Name As String = "Sheet1"
         Public ReadOnly Property Rows As New List(Of RowElement)
-        Public ReadOnly Property ColumnWidths As New List(Of Double)
         Friend ColumnCount As Integer
     End Class
 
@@ -449,7 +384,6 @@ Namespace Telerik.WinControls.UI.Export.ExcelML
         Public Property HorizontalAlignment As HorizontalAlignmentType = HorizontalAlignmentType.Automatic
         Public Property VerticalAlignment As VerticalAlignmentType = VerticalAlignmentType.Automatic
         Public Property WrapText As Boolean
-        Public Property Rotate As Integer
     End Class
 
     ''' <summary>The background of a cell (no colour: none).</summary>
@@ -459,12 +393,9 @@ Namespace Telerik.WinControls.UI.Export.ExcelML
     End Class
 
     Partial Public Class FontStyleElement
-        Public Property FontName As String = ""
         Public Property Size As Single
         Public Property Color As Color = Color.Empty
         Public Property Bold As Boolean
-        Public Property Italic As Boolean
-        Public Property Underline As Boolean
     End Class
 
     ''' <summary>An Excel number format ("Short Date", "#,##0.00", "dd/MM/yyyy HH:mm" ...).</summary>
@@ -490,15 +421,11 @@ Namespace Telerik.WinControls.UI.Export.ExcelML
                 If .HorizontalAlignment <> HorizontalAlignmentType.Automatic Then sb.Append("h=").Append(.HorizontalAlignment).Append(";"c)
                 If .VerticalAlignment <> VerticalAlignmentType.Automatic Then sb.Append("v=").Append(.VerticalAlignment).Append(";"c)
                 If .WrapText Then sb.Append("w;")
-                If .Rotate <> 0 Then sb.Append("r=").Append(.Rotate).Append(";"c)
             End With
             With FontStyle
-                If .FontName.Length > 0 Then sb.Append("fn=").Append(.FontName).Append(";"c)
                 If .Size > 0 Then sb.Append("fs=").Append(.Size.ToString(CultureInfo.InvariantCulture)).Append(";"c)
                 If Not .Color.IsEmpty Then sb.Append("fc=").Append(Hex(.Color)).Append(";"c)
                 If .Bold Then sb.Append("b;")
-                If .Italic Then sb.Append("i;")
-                If .Underline Then sb.Append("u;")
             End With
             If Not InteriorStyle.Color.IsEmpty AndAlso InteriorStyle.Pattern <> InteriorPatternType.None Then
                 sb.Append("ic=").Append(Hex(InteriorStyle.Color)).Append(",").Append(InteriorStyle.Pattern).Append(";"c)
@@ -512,24 +439,20 @@ Namespace Telerik.WinControls.UI.Export.ExcelML
             w.WriteStartElement("", "Style", SS)
             w.WriteAttributeString("ss", "ID", SS, id)
             With AlignmentElement
-                If .HorizontalAlignment <> HorizontalAlignmentType.Automatic OrElse .VerticalAlignment <> VerticalAlignmentType.Automatic OrElse .WrapText OrElse .Rotate <> 0 Then
+                If .HorizontalAlignment <> HorizontalAlignmentType.Automatic OrElse .VerticalAlignment <> VerticalAlignmentType.Automatic OrElse .WrapText Then
                     w.WriteStartElement("", "Alignment", SS)
                     If .HorizontalAlignment <> HorizontalAlignmentType.Automatic Then w.WriteAttributeString("ss", "Horizontal", SS, .HorizontalAlignment.ToString())
                     If .VerticalAlignment <> VerticalAlignmentType.Automatic Then w.WriteAttributeString("ss", "Vertical", SS, .VerticalAlignment.ToString())
                     If .WrapText Then w.WriteAttributeString("ss", "WrapText", SS, "1")
-                    If .Rotate <> 0 Then w.WriteAttributeString("ss", "Rotate", SS, .Rotate.ToString(CultureInfo.InvariantCulture))
                     w.WriteEndElement()
                 End If
             End With
             With FontStyle
-                If .FontName.Length > 0 OrElse .Size > 0 OrElse Not .Color.IsEmpty OrElse .Bold OrElse .Italic OrElse .Underline Then
+                If .Size > 0 OrElse Not .Color.IsEmpty OrElse .Bold Then
                     w.WriteStartElement("", "Font", SS)
-                    If .FontName.Length > 0 Then w.WriteAttributeString("ss", "FontName", SS, .FontName)
                     If .Size > 0 Then w.WriteAttributeString("ss", "Size", SS, .Size.ToString("0.##", CultureInfo.InvariantCulture))
                     If Not .Color.IsEmpty Then w.WriteAttributeString("ss", "Color", SS, Hex(.Color))
                     If .Bold Then w.WriteAttributeString("ss", "Bold", SS, "1")
-                    If .Italic Then w.WriteAttributeString("ss", "Italic", SS, "1")
-                    If .Underline Then w.WriteAttributeString("ss", "Underline", SS, "Single")
                     w.WriteEndElement()
                 End If
             End With

@@ -24,29 +24,27 @@ Namespace Telerik.WinControls.UI
 
     ''' <summary>What a click selects.</summary>
     Public Enum GridViewSelectionMode
-        None = 0
         FullRowSelect = 1
         CellSelect = 2
     End Enum
 
     ''' <summary>
-    ''' A grid column. Its look (header, width, visibility, alignment, format) is kept as
-    ''' RadProperty values, so a change raises RadPropertyChanged and the grid redraws.
+    ''' A grid column. A change of its look (header, width, visibility, alignment, format) redraws
+    ''' the grid; a change of IsVisible also raises RadPropertyChanged (RadGridViewEvents listens).
     ''' </summary>
     Partial Public Class GridViewColumn
         Inherits RadObject
 
-        Public Shared ReadOnly HeaderTextProperty As RadProperty = RadProperty.Register("HeaderText", GetType(String), GetType(GridViewColumn), New RadPropertyMetadata(""))
-        Public Shared ReadOnly WidthProperty As RadProperty = RadProperty.Register("Width", GetType(Integer), GetType(GridViewColumn), New RadPropertyMetadata(100))
-        Public Shared ReadOnly MinWidthProperty As RadProperty = RadProperty.Register("MinWidth", GetType(Integer), GetType(GridViewColumn), New RadPropertyMetadata(20))
-        Public Shared ReadOnly MaxWidthProperty As RadProperty = RadProperty.Register("MaxWidth", GetType(Integer), GetType(GridViewColumn), New RadPropertyMetadata(0))
         Public Shared ReadOnly IsVisibleProperty As RadProperty = RadProperty.Register("IsVisible", GetType(Boolean), GetType(GridViewColumn), New RadPropertyMetadata(True))
-        Public Shared ReadOnly ReadOnlyProperty As RadProperty = RadProperty.Register("ReadOnly", GetType(Boolean), GetType(GridViewColumn), New RadPropertyMetadata(False))
-        Public Shared ReadOnly TextAlignmentProperty As RadProperty = RadProperty.Register("TextAlignment", GetType(ContentAlignment), GetType(GridViewColumn), New RadPropertyMetadata(ContentAlignment.MiddleLeft))
-        Public Shared ReadOnly WrapTextProperty As RadProperty = RadProperty.Register("WrapText", GetType(Boolean), GetType(GridViewColumn), New RadPropertyMetadata(False))
-        Public Shared ReadOnly AllowResizeProperty As RadProperty = RadProperty.Register("AllowResize", GetType(Boolean), GetType(GridViewColumn), New RadPropertyMetadata(True))
-        Public Shared ReadOnly AllowSortProperty As RadProperty = RadProperty.Register("AllowSort", GetType(Boolean), GetType(GridViewColumn), New RadPropertyMetadata(True))
-        Public Shared ReadOnly ImageLayoutProperty As RadProperty = RadProperty.Register("ImageLayout", GetType(ImageLayout), GetType(GridViewColumn), New RadPropertyMetadata(ImageLayout.None))
+        Private _headerText As String = ""
+        Private _width As Integer = 100
+        Private _minWidth As Integer = 20
+        Private _readOnly As Boolean
+        Private _textAlignment As ContentAlignment = ContentAlignment.MiddleLeft
+        Private _wrapText As Boolean
+        Private _allowResize As Boolean = True
+        Private _allowSort As Boolean = True
+        Private _imageLayout As ImageLayout = ImageLayout.None
 
         Private _name As String = ""
         Private _fieldName As String = ""
@@ -96,41 +94,30 @@ Namespace Telerik.WinControls.UI
 
         Public Property HeaderText As String
             Get
-                Return CStr(GetValue(HeaderTextProperty))
+                Return _headerText
             End Get
             Set(ByVal value As String)
-                SetValue(HeaderTextProperty, If(value, ""))
+                Store(_headerText, If(value, ""))
             End Set
         End Property
 
         Public Property Width As Integer
             Get
-                Return CInt(GetValue(WidthProperty))
+                Return _width
             End Get
             Set(ByVal value As Integer)
                 If value < MinWidth Then value = MinWidth
-                If MaxWidth > 0 AndAlso value > MaxWidth Then value = MaxWidth
-                SetValue(WidthProperty, value)
+                Store(_width, value)
             End Set
         End Property
 
         Public Property MinWidth As Integer
             Get
-                Return CInt(GetValue(MinWidthProperty))
+                Return _minWidth
             End Get
             Set(ByVal value As Integer)
-                SetValue(MinWidthProperty, value)
+                Store(_minWidth, value)
                 If Width < value Then Width = value
-            End Set
-        End Property
-
-        Public Property MaxWidth As Integer
-            Get
-                Return CInt(GetValue(MaxWidthProperty))
-            End Get
-            Set(ByVal value As Integer)
-                SetValue(MaxWidthProperty, value)
-                If value > 0 AndAlso Width > value Then Width = value
             End Set
         End Property
 
@@ -145,56 +132,56 @@ Namespace Telerik.WinControls.UI
 
         Public Property [ReadOnly] As Boolean
             Get
-                Return CBool(GetValue(ReadOnlyProperty))
+                Return _readOnly
             End Get
             Set(ByVal value As Boolean)
-                SetValue(ReadOnlyProperty, value)
+                Store(_readOnly, value)
             End Set
         End Property
 
         Public Property TextAlignment As ContentAlignment
             Get
-                Return CType(GetValue(TextAlignmentProperty), ContentAlignment)
+                Return _textAlignment
             End Get
             Set(ByVal value As ContentAlignment)
-                SetValue(TextAlignmentProperty, value)
+                Store(_textAlignment, value)
             End Set
         End Property
 
         Public Property WrapText As Boolean
             Get
-                Return CBool(GetValue(WrapTextProperty))
+                Return _wrapText
             End Get
             Set(ByVal value As Boolean)
-                SetValue(WrapTextProperty, value)
+                Store(_wrapText, value)
             End Set
         End Property
 
         Public Property AllowResize As Boolean
             Get
-                Return CBool(GetValue(AllowResizeProperty))
+                Return _allowResize
             End Get
             Set(ByVal value As Boolean)
-                SetValue(AllowResizeProperty, value)
+                Store(_allowResize, value)
             End Set
         End Property
 
         Public Property AllowSort As Boolean
             Get
-                Return CBool(GetValue(AllowSortProperty))
+                Return _allowSort
             End Get
             Set(ByVal value As Boolean)
-                SetValue(AllowSortProperty, value)
+                Store(_allowSort, value)
             End Set
         End Property
 
         ''' <summary>How an image in the column's cells is laid out.</summary>
         Public Property ImageLayout As ImageLayout
             Get
-                Return CType(GetValue(ImageLayoutProperty), ImageLayout)
+                Return _imageLayout
             End Get
             Set(ByVal value As ImageLayout)
-                SetValue(ImageLayoutProperty, value)
+                Store(_imageLayout, value)
             End Set
         End Property
 
@@ -256,6 +243,13 @@ Namespace Telerik.WinControls.UI
 
         Private Sub Changed()
             If OwnerTemplate IsNot Nothing Then OwnerTemplate.OnColumnsChanged()
+        End Sub
+
+        ''' <summary>Keeps a new value of the column's look and redraws the grid when it differs.</summary>
+        Private Sub Store(Of T)(ByRef field As T, ByVal value As T)
+            If Object.Equals(field, value) Then Return
+            field = value
+            Changed()
         End Sub
 
         Public Overrides Function ToString() As String
