@@ -87,6 +87,10 @@ Public Class AddBase
         End Try
     End Sub
     Private Sub addbase_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        ' A dialog that hides itself ends its ShowDialog. Mono enables the forms ShowDialog disabled
+        ' only when the dialog closes, so it is closed too (a closed dialog is not disposed: the
+        ' caller still reads it).
+        If Not Me.Visible AndAlso Me.Modal Then Me.Close()
         If DisableLastSettings = False Then
             If Firsttime = False Then
                 With New SoftexEngine.FormSettings

@@ -138,7 +138,7 @@ Friend Class WhenOpen
     Private ReadOnly Name As String
     Private ReadOnly Act As Action(Of Form)
     Public Done As Integer
-    Private ReadOnly Seen As New HashSet(Of Form)
+    Private ReadOnly Seen As New HashSet(Of Form), Sighted As New HashSet(Of Form)
     Private WithEvents Tick As New Timer With {.Interval = 50}
 
     Public Sub New(ByVal Name_ As String, ByVal Act_ As Action(Of Form))
@@ -150,6 +150,9 @@ Friend Class WhenOpen
     Private Sub Tick_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tick.Tick
         For Each F As Form In Application.OpenForms.Cast(Of Form).ToList
             If F.Visible AndAlso (F.Name = Name OrElse F.GetType.Name = Name) AndAlso F.Modal AndAlso Not Seen.Contains(F) Then
+                ' Acts from the tick after the one that first saw the window: a Load that lets the
+                ' timer run (DoEvents) has ended by then, as it has before a user can act.
+                If Sighted.Add(F) Then Return
                 Tick.Stop()
                 Seen.Add(F)
                 Done += 1

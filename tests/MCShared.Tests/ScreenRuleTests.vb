@@ -51,6 +51,7 @@ Public Class ScreenRuleTests
             Press(F, "BtnAddNewClient")
             Assert.Equal(1, Add.Done)
             Assert.True(F.IsNewClientAdded)
+            Assert.True(F.Enabled)
             Assert.False(F.Visible)
             Assert.Equal(1, CInt(CoreSql("select count(*) from clients where name=@n", "@n", "Walk-in " & K)))
             Assert.Empty(Boxes.Messages)
