@@ -71,14 +71,22 @@ Module Program
 
     ''' <summary>A command-line text as a parameter's type (numbers, True/False, enum names, text).</summary>
     Private Function ToValue(ByVal Text As String, ByVal T As Type) As Object
+        ' A ByRef parameter's type is DataTable&, Integer& ...: the value is of its element type.
+        If T.IsByRef Then T = T.GetElementType
         If T.IsEnum Then Return [Enum].Parse(T, Text)
-        If T Is GetType(DataTable) Then
-            ' A table argument is given as the select that reads it.
+        If T Is GetType(DataTable) OrElse T Is GetType(StandAloneGridFormOptions) OrElse T Is GetType(SoftexCTLS2.ComboX2) Then
+            ' A table argument is given as the select that reads it; so are a grid screen's options
+            ' (the table it shows, with its search, Excel and report tools) and a combo (the rows it
+            ' lists: serial, name).
             Dim Tbl As New DataTable
             Using Da As New SqlClient.SqlDataAdapter(Text, StartupRoutines.DB.ExposeDbCnString(1234))
                 Da.Fill(Tbl)
             End Using
-            Return Tbl
+            If T Is GetType(StandAloneGridFormOptions) Then Return New StandAloneGridFormOptions("", Tbl, ShowAdvancedSearch_:=True, ExportToExcelFile_:=True, PrintToTelerikReport_:=True)
+            If T Is GetType(DataTable) Then Return Tbl
+            Dim Combo As New SoftexCTLS2.ComboX2
+            Combo.LoadData(Tbl.DefaultView)
+            Return Combo
         End If
         Return Convert.ChangeType(Text, T, Globalization.CultureInfo.InvariantCulture)
     End Function

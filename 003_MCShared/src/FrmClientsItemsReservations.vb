@@ -47,6 +47,8 @@ Public Class FrmClientsItemsReservations
             ' The order history starts on the last 30 days.
             .LockOnKey(EnumtxtClientOrderHistory_DateFilter.Last30Days)
         End With
+        ' The base form's Load would clear every combo, this choice among them.
+        Me.DisableClear = True
         '----------------------------------------------------------------
         ApplySecurity()
     End Sub

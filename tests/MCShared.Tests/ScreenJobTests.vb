@@ -263,6 +263,7 @@ Public Class ScreenJobTests
             Assert.Equal(1, Locks.Rows.Count)
             Shot(F, "FrmClientsItemsReservations.Locks")
             Ctl(Of Telerik.WinControls.UI.RadPageView)(F, "RadPagesControl").SelectedPage = Ctl(Of Telerik.WinControls.UI.RadPageViewPage)(F, "TabClientCommonItems")
+            Assert.Equal(0, Ctl(Of ComboX2)(F, "txtClientOrderHistory_DateFilter").SelectedIndex)
             Press(F, "BtnLoadOrdersHistory")
             Dim Orders As Telerik.WinControls.UI.RadGridView = Ctl(Of Telerik.WinControls.UI.RadGridView)(F, "GrdOrdersHistory")
             Assert.Equal(1, Orders.Rows.Count)
