@@ -1,5 +1,6 @@
 -- Data for the 003 example (MCSharedExample --data sample-data.sql ...): setup keys, a few lookup
--- rows in two branches. The setup keys are replaced; the rows are added on each run.
+-- rows in two branches, stores, items, clients and stock. The setup keys are replaced; the rows are
+-- added on each run.
 delete from softexsetup where keyname in ('industrial', 'Importing', 'localcoinname', 'd_stock_policy', 'LF:1')
 insert into softexsetup (keyname, keyvalue) values ('industrial', '1')
 insert into softexsetup (keyname, keyvalue) values ('Importing', '1')

@@ -100,7 +100,7 @@ Public Module Program
         Eml.Append("Date: ").Append(Now.ToUniversalTime.ToString("r")).Append(vbCrLf)
         Eml.Append("Content-Type: text/html; charset=utf-8").Append(vbCrLf).Append(vbCrLf)
         Eml.Append(Body)
-        File.WriteAllText(Path.Combine(Outbox, Now.ToString("yyyyMMddHHmmssfff") & "-" & Guid.NewGuid.ToString("N") & ".eml"), Eml.ToString, Encoding.UTF8)
+        File.WriteAllText(Path.Combine(Outbox, Now.ToString("yyyyMMddHHmmssfff") & "-" & Guid.NewGuid.ToString("N") & ".eml"), Eml.ToString, New UTF8Encoding(False))
         Return True
     End Function
 

@@ -76,24 +76,14 @@ Namespace SoftexEngine
         End Sub
 
         ''' <summary>
-        ''' Takes in the changed rows that came from the web service instead of reading the server:
-        ''' a row whose serial the copy holds replaces it, any other is added. The copy is saved
+        ''' Takes in the rows that came from the web service instead of reading the server. The
+        ''' service (stubs/MCServicesStandIn) sends the table's rows as the server holds them now,
+        ''' so they replace the copy, and a row deleted on the server leaves it. The copy is saved
         ''' with NewKeyValue_ as its key and returned. ItemStore_ (the service's second table) is not
         ''' kept by this stand-in.
         ''' </summary>
         Public Function GetDataTable_Without_GetDataFromServer(ByVal Changes_ As DataTable, ByVal ItemStore_ As DataTable, ByVal NewKeyValue_ As String) As DataTable
-            Dim Copy As DataTable = CacheFiles.ReadTable(CacheName, Encrypt)
-            If Copy.TableName = "error" OrElse Not Copy.Columns.Contains("serial") OrElse Not Changes_.Columns.Contains("serial") Then
-                Copy = Changes_.Copy
-            Else
-                Copy.PrimaryKey = New DataColumn() {Copy.Columns("serial")}
-                Copy.BeginLoadData()
-                For Each R As DataRow In Changes_.Rows
-                    Copy.LoadDataRow(Copy.Columns.Cast(Of DataColumn).Select(Function(C) If(Changes_.Columns.Contains(C.ColumnName), R(C.ColumnName), DBNull.Value)).ToArray, LoadOption.OverwriteChanges)
-                Next
-                Copy.EndLoadData()
-                Copy.PrimaryKey = Nothing
-            End If
+            Dim Copy As DataTable = Changes_.Copy
             Copy.TableName = CacheName
             CacheFiles.WriteTable(CacheName, Copy, Encrypt)
             CacheFiles.WriteKey(CacheName, NewKeyValue_, "select * from [" & TableName & "]")

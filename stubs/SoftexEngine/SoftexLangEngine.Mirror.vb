@@ -51,7 +51,7 @@ Namespace SoftexLangEngine
 
         Private Shared Sub ApplyTexts(ByVal Parent As Control, ByVal Texts As Dictionary(Of String, String), ByVal Tip As ToolTip)
             Dim T As String = Nothing
-            For Each Kind As ResourcesEngine.TextType In {ResourcesEngine.TextType.label, ResourcesEngine.TextType.Control, ResourcesEngine.TextType.Common_Phrase}
+            For Each Kind As ResourcesEngine.TextType In {ResourcesEngine.TextType.label, ResourcesEngine.TextType.Control, ResourcesEngine.TextType.Common_Phrase, ResourcesEngine.TextType.Mirror}
                 If Texts.TryGetValue(ResourcesEngine.EntryName(Parent.Name, Kind), T) Then Parent.Text = T
             Next
             If Tip IsNot Nothing Then

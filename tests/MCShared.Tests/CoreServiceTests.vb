@@ -74,6 +74,10 @@ Public Class CoreServiceTests
             Dim Now_ As List(Of String) = Names(OfflineStorageModule.GetClientsTbl())
             Assert.Contains(First, Now_)
             Assert.Contains(Second, Now_)
+            ' A client deleted on the server leaves the cache with the next refresh.
+            CoreSql("delete from clients where name=@n", "@n", First)
+            OfflineStorageModule.UpdateKey("clients")
+            Assert.DoesNotContain(First, Names(OfflineStorageModule.GetClientsTbl()))
         Finally
             OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
         End Try
