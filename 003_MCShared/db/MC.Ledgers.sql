@@ -420,10 +420,9 @@ end
 GO
 
 -- The FIFO unit price of a quantity of an item on a day, in one store (null: all stores). The
--- moves in make the stock layers in date order (a return at the FIFO cost of its quantity on its
--- day, without its own voucher, as InventoryAccounting re-prices it), the moves out use them up
--- from the oldest; the quantity is priced from the oldest layers still held, and what goes beyond
--- them at the last price in.
+-- moves in make the stock layers in date order (priced by dbo.GetFIFOLayerPrice), the moves out
+-- use them up from the oldest; the quantity is priced from the oldest layers still held, and what
+-- goes beyond them at the last price in.
 create function [dbo].[GetFIFOPriceForQty] (@itemcode int, @ondate int, @store int, @qty decimal(18,4))
 returns decimal(18,4)
 as
@@ -437,8 +436,7 @@ begin
     set @last = isnull(@last, 0)
     if @qty <= 0 return @last
     ;with [l] as (
-        select [Qtyin] - [Qtyout] as [q], case when (select d.[Doctype] from [Documents] d where d.[Serial] = [Itemmoves].[Document]) in (3, 5, 12)
-                                               then dbo.GetFIFOPriceForQtyForDoc([Itemcode], [Movedate], @store, [Qtyin] - [Qtyout], [Document]) else [Price] end as [p],
+        select [Qtyin] - [Qtyout] as [q], dbo.GetFIFOLayerPrice([Itemcode], [Movedate], @store, [Qtyin] - [Qtyout], [Document], [Price]) as [p],
                sum([Qtyin] - [Qtyout]) over (order by [Movedate], [Serial]) as [c]
         from [Itemmoves]
         where [Itemcode] = @itemcode and [Movedate] <= @ondate and (@store is null or [Store] = @store) and [Qtyin] > [Qtyout])
@@ -473,6 +471,17 @@ begin
 end
 GO
 
+-- The price of a FIFO layer (a move in): a sales return's at the FIFO cost of its quantity on its
+-- day, without its own voucher, as InventoryAccounting re-prices it; any other move's its own.
+create function [dbo].[GetFIFOLayerPrice] (@itemcode int, @ondate int, @store int, @qty decimal(18,4), @document int, @price decimal(18,4))
+returns decimal(18,4)
+as
+begin
+    return case when (select [Doctype] from [Documents] where [Serial] = @document) in (3, 5, 12)
+                then dbo.GetFIFOPriceForQtyForDoc(@itemcode, @ondate, @store, @qty, @document) else @price end
+end
+GO
+
 -- The FIFO layers of an item still held in a store (0: all stores) on a day: each layer's place
 -- in date order (serial, which InventoryAccounting sorts the layers by), its day, its price (a
 -- return's as dbo.GetFIFOPriceForQty layers it) and the quantity left of it, oldest first.
@@ -486,8 +495,7 @@ begin
     select @out = isnull(sum([Qtyout] - [Qtyin]), 0) from [Itemmoves]
     where [Itemcode] = @codex and [Movedate] <= @tilldate and (@storecode = 0 or [Store] = @storecode) and [Qtyout] > [Qtyin]
     ;with [l] as (
-        select [Serial], [Movedate], case when (select d.[Doctype] from [Documents] d where d.[Serial] = [Itemmoves].[Document]) in (3, 5, 12)
-                                          then dbo.GetFIFOPriceForQtyForDoc([Itemcode], [Movedate], nullif(@storecode, 0), [Qtyin] - [Qtyout], [Document]) else [Price] end as [Price],
+        select [Serial], [Movedate], dbo.GetFIFOLayerPrice([Itemcode], [Movedate], nullif(@storecode, 0), [Qtyin] - [Qtyout], [Document], [Price]) as [Price],
                [Qtyin] - [Qtyout] as [q], sum([Qtyin] - [Qtyout]) over (order by [Movedate], [Serial]) as [c]
         from [Itemmoves]
         where [Itemcode] = @codex and [Movedate] <= @tilldate and (@storecode = 0 or [Store] = @storecode) and [Qtyin] > [Qtyout])

@@ -142,8 +142,7 @@ begin
     where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store) and qtyout > qtyin
     select @v = sum(price * rest), @q = sum(rest)
     from (select price, case when cum - q >= @out then q else cum - @out end as rest
-          from (select case when (select d.doctype from documents d where d.serial = itemmoves.document) in (3, 5, 12)
-                            then dbo.GetFIFOPriceForQtyForDoc(itemcode, movedate, nullif(@store, 0), qtyin - qtyout, document) else isnull(price, 0) end as price,
+          from (select dbo.GetFIFOLayerPrice(itemcode, movedate, nullif(@store, 0), qtyin - qtyout, document, isnull(price, 0)) as price,
                        qtyin - qtyout as q, sum(qtyin - qtyout) over (order by movedate, serial) as cum
                 from itemmoves
                 where itemcode = @itemcode and movedate <= @datex and (isnull(@store, 0) = 0 or store = @store) and qtyin > qtyout) layers
