@@ -139,23 +139,23 @@ Partial Public Class FrmMain
                     Dim Str_Name As String = Ds.Tables(0).TableName.Replace("/", "-")
                     Str_Name = Str_Name.Replace(":", "-")
 
-                    ' The backup is written only after the clear succeeds, so a failed clear
-                    ' leaves no backup file behind.
+                    ' The backup is written before the clear, so the log is only emptied once
+                    ' its rows are safely on disk.
+                    If IO.File.Exists(Application.StartupPath & "\Backups") = False Then
+                        IO.Directory.CreateDirectory(Application.StartupPath & "\Backups")
+                    End If
+                    Dim Str_Path As String = (Application.StartupPath & "\Backups\" & Str_Name) & ".xml"
+                    ' Dispose releases the handle from Create so WriteXml can open the same
+                    ' file.
+                    IO.File.Create(Str_Path).Dispose()
+
+                    'Creating And Writing To The Backup File
+                    'Creating And Writing To The Backup File
+                    'Creating And Writing To The Backup File
+                    Ds.WriteXml(Str_Path)
                     If DBUtility.ClearTable = False Then
                         MsgBox("Couldn't Delete Log!")
                     Else
-                        If IO.File.Exists(Application.StartupPath & "\Backups") = False Then
-                            IO.Directory.CreateDirectory(Application.StartupPath & "\Backups")
-                        End If
-                        Dim Str_Path As String = (Application.StartupPath & "\Backups\" & Str_Name) & ".xml"
-                        ' Dispose releases the handle from Create so WriteXml can open the same
-                        ' file.
-                        IO.File.Create(Str_Path).Dispose()
-
-                        'Creating And Writing To The Backup File
-                        'Creating And Writing To The Backup File
-                        'Creating And Writing To The Backup File
-                        Ds.WriteXml(Str_Path)
                         Grd.DataSource = Nothing
                     End If
                 Catch ex As UnauthorizedAccessException
@@ -332,6 +332,7 @@ Partial Public Class FrmMain
             SortedDscr_Dates.Direction = ListSortDirection.Ascending
 
             ' Rows are ordered by worker first and then by date within each worker.
+            .MasterTemplate.SortDescriptors.Clear()
             .MasterTemplate.SortDescriptors.AddRange(New SortDescriptor() {SortedDscr_Worker, SortedDscr_Dates})
 
             'Sorting
