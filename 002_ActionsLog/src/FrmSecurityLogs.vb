@@ -443,7 +443,7 @@ Public Class FrmSecurityLogs
                 Case "Description"
                     cellElement.DataItem = "Description"
                     e.ExcelStyleElement.AlignmentElement.WrapText = True
-                Case "NewDetailsStr"
+                Case "DynamicDetailsStr"
                     cellElement.DataItem = "Raw Data"
                     e.ExcelStyleElement.AlignmentElement.WrapText = True
 
@@ -683,15 +683,16 @@ Public Class FrmSecurityLogs
                         AddHandler exporter.ExcelTableCreated, AddressOf exporter_ExcelTableCreated
 
                         exporter.RunExport(dlg.FileName)
-                        GRD.Columns.Remove("DynamicDetailsStr")
-                        GRD.BestFitColumns()
-                        GRD.EndUpdate()
 
                         MsgBox("Data Exported Successfully . . .")
 
                     Catch ex As Exception
                         LogError(ex.ToString)
                         Connerror("")
+                    Finally
+                        GRD.Columns.Remove("DynamicDetailsStr")
+                        GRD.BestFitColumns()
+                        GRD.EndUpdate()
                     End Try
                 End If
             End Using
