@@ -34,8 +34,8 @@ Public Class FrmSecurityRawData
 #End Region
 #Region "Methods"
     Public Sub ViewRawData()
-        ' Starts as a new instance so rdc is not Nothing if deserializing fails; the error is only
-        ' logged and the grid setup below still runs.
+        ' Starts as a new instance so rdc is not Nothing; if deserializing fails the error is
+        ' logged and the grid setup below is skipped.
         Dim rdc As New RawDataClass
         Try
             Using serializer As New SerializeClass
@@ -48,6 +48,7 @@ Public Class FrmSecurityRawData
             End Using
         Catch ex As Exception
             LogError(ex.ToString())
+            Return
         End Try
         With rdc
             Select Case rawDataType
