@@ -139,7 +139,7 @@ Public Module GlobalFunctions
     ''' </summary>
     Private Function FileToByte(ByVal filePath As String) As Byte()
         Dim FS As New FileStream(filePath, FileMode.Open, FileAccess.Read)
-        Dim B(FS.Length) As Byte
+        Dim B(FS.Length - 1) As Byte
         Try
             FS.Read(B, 0, FS.Length)
         Catch ex As Exception
