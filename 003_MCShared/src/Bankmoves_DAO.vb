@@ -581,6 +581,7 @@ Public Class Bankmoves_DAO
             ' leaves the rollback to the caller.
             If IncludedInTrans Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            concnx.Dispose()
         End Try
         Return RetObj
     End Function
@@ -769,7 +770,7 @@ Public Class Bankmoves_DAO
             sb_Query.Append("[").Append(GetColumnName(Col)).Append("]").Append(",")
             If sb_Params_val.Length <> 0 Then sb_Params_val.Append(",")
             sb_Params_val.Append("@").Append(GetColumnName(Col))
-            sb_Query_Update.Append(GetColumnName(Col)).Append("=@").Append(GetColumnName(Col)).Append(",")
+            sb_Query_Update.Append("[").Append(GetColumnName(Col)).Append("]=@").Append(GetColumnName(Col)).Append(",")
         Next
         sb_Query.Remove(sb_Query.Length - 1, 1)
         sb_Query.Append(") values (").Append(sb_Params_val.ToString).Append("); set @newcode=@@identity")
@@ -836,6 +837,7 @@ Public Class Bankmoves_DAO
                 RetObj = False
                 If IncludedInTrans Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                concnx.Dispose()
             End Try
         End Using
         Return RetObj
@@ -1123,7 +1125,7 @@ Public Class Bankmoves_DAO
                         Select Case Filter.ColName
                             Case EnumColumns.NoColumnName
                             Case Else
-                                .Append(GetColumnName(Filter.ColName))
+                                .Append("[").Append(GetColumnName(Filter.ColName)).Append("]")
                         End Select
 
                         Select Case Filter.Operation
@@ -1302,10 +1304,11 @@ Public Class Bankmoves_DAO
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
                         ' Inside a caller's transaction, a failed write raises a new, empty
-                        ' exception. Outside one, it is only logged and the setter returns
-                        ' normally.
+                        ' exception. Outside one, it is logged and then raised the same way, so the
+                        ' cache below is not updated.
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Movedate")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
