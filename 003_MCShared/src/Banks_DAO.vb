@@ -11,7 +11,7 @@ Public Class Banks_DAO
     End Enum
     ''' <summary>
     ''' Cache for the column property getters and setters. LoadItem and the setters fill it and
-    ''' Dispose clears it. It is not tied to one Serial.
+    ''' Dispose clears it. The getters use it only for the Serial it holds.
     ''' </summary>
     Private DataObj As bankInfo = Nothing
 
@@ -326,6 +326,7 @@ Public Class Banks_DAO
             If IsPartOfTransaction Then Throw New Exception()
             ' DBTrans is still Nothing here if opening the connection failed.
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            Cn.Dispose()
         End Try
         Return RetObj
     End Function
@@ -344,7 +345,9 @@ Public Class Banks_DAO
         Cols.Add(EnumColumns.Serial)
 
         Dim Serials As New List(Of Integer)
-        For Each Row As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Data As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Data.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Data.Tables(0).Rows
             Serials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
         Next
 
@@ -428,9 +431,14 @@ Public Class Banks_DAO
 
             StrBuider.Append(") as 'RowNumber'")
         Else
-            ' Without paging, this removes the comma after the last column. In paged mode the
-            ' Row_number column follows the comma instead.
-            StrBuider.Remove(StrBuider.Length - 1, 1)
+            ' Without paging, this removes the comma after the last column, or selects all
+            ' columns when Cols is empty. In paged mode the Row_number column follows the comma
+            ' instead.
+            If Cols.Count > 0 Then
+                StrBuider.Remove(StrBuider.Length - 1, 1)
+            Else
+                StrBuider.Append("*")
+            End If
         End If
 
         ' Every query starts from Serial<>0, and each criterion's And/Or joins onto that. An OR_
@@ -642,6 +650,7 @@ Public Class Banks_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    Cn.Dispose()
                 End If
 
             End Try
@@ -735,13 +744,13 @@ Public Class Banks_DAO
 #Region "Get & Set Column Data"
     ''' <summary>
     ''' This is the default member, so dao(serial) reads Name. All column properties share one
-    ''' pattern. The getter returns the cached object's field whenever an object is cached, whatever
-    ''' Serial is passed, and loads Serial into the cache only when none is. The setter writes the
+    ''' pattern. The getter returns the cached object's field when the cached object holds the
+    ''' Serial passed, and otherwise loads Serial into the cache. The setter writes the
     ''' single column when UpdateDB is True and updates the cache when UpdateInternalObj is True.
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Name
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
             ' LoadItem returns Nothing when the load fails, and reading .Name from it then throws.
             Return LoadItem(Serial, True).Name
         End Get
@@ -775,10 +784,11 @@ Public Class Banks_DAO
 
                     Catch ex As Exception
                         ' Inside a transaction the failure is thrown on, without its details, so
-                        ' the caller can roll back. Otherwise it is only logged, and the cache
-                        ' below is still updated with the new value.
+                        ' the caller can roll back. Otherwise it is logged and then thrown on, so
+                        ' the cache below is not updated.
                         If IsPartOfTransaction Then Throw New Exception()
                         LogError(ex, " ::Banks.Name")
+                        Throw New Exception()
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -786,9 +796,9 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                ' A cache object created here has only this field set. Its other fields keep their
-                ' defaults and its Serial stays 0.
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                ' A cache object created here has only this field and Serial set. Its other fields
+                ' keep their defaults.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
         End Set
@@ -796,7 +806,7 @@ Public Class Banks_DAO
 
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Remarks
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
             Return LoadItem(Serial, True).Remarks
         End Get
         Set(ByVal value As String)
@@ -830,6 +840,7 @@ Public Class Banks_DAO
                     Catch ex As Exception
                         If IsPartOfTransaction Then Throw New Exception()
                         LogError(ex, " ::Banks.Remarks")
+                        Throw New Exception()
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -837,7 +848,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -845,7 +856,7 @@ Public Class Banks_DAO
 
     Public Property Accno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Accno
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Accno
             Return LoadItem(Serial, True).Accno
         End Get
         Set(ByVal value As String)
@@ -879,6 +890,7 @@ Public Class Banks_DAO
                     Catch ex As Exception
                         If IsPartOfTransaction Then Throw New Exception()
                         LogError(ex, " ::Banks.Accno")
+                        Throw New Exception()
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -886,7 +898,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Accno = value
             End If
         End Set
@@ -894,7 +906,7 @@ Public Class Banks_DAO
 
     Public Property Phone(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Phone
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Phone
             Return LoadItem(Serial, True).Phone
         End Get
         Set(ByVal value As String)
@@ -928,6 +940,7 @@ Public Class Banks_DAO
                     Catch ex As Exception
                         If IsPartOfTransaction Then Throw New Exception()
                         LogError(ex, " ::Banks.Phone")
+                        Throw New Exception()
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -935,7 +948,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Phone = value
             End If
         End Set
@@ -943,7 +956,7 @@ Public Class Banks_DAO
 
     Public Property Fax(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fax
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fax
             Return LoadItem(Serial, True).Fax
         End Get
         Set(ByVal value As String)
@@ -977,6 +990,7 @@ Public Class Banks_DAO
                     Catch ex As Exception
                         If IsPartOfTransaction Then Throw New Exception()
                         LogError(ex, " ::Banks.Fax")
+                        Throw New Exception()
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -984,7 +998,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Fax = value
             End If
         End Set
@@ -992,7 +1006,7 @@ Public Class Banks_DAO
 
     Public Property Swiftdata(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Swiftdata
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Swiftdata
             Return LoadItem(Serial, True).Swiftdata
         End Get
         Set(ByVal value As String)
@@ -1026,6 +1040,7 @@ Public Class Banks_DAO
                     Catch ex As Exception
                         If IsPartOfTransaction Then Throw New Exception()
                         LogError(ex, " ::Banks.Swiftdata")
+                        Throw New Exception()
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1033,7 +1048,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Swiftdata = value
             End If
         End Set
@@ -1041,7 +1056,7 @@ Public Class Banks_DAO
 
     Public Property Person(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Person
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Person
             Return LoadItem(Serial, True).Person
         End Get
         Set(ByVal value As String)
@@ -1075,6 +1090,7 @@ Public Class Banks_DAO
                     Catch ex As Exception
                         If IsPartOfTransaction Then Throw New Exception()
                         LogError(ex, " ::Banks.Person")
+                        Throw New Exception()
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1082,7 +1098,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Person = value
             End If
         End Set
@@ -1090,7 +1106,7 @@ Public Class Banks_DAO
 
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Status
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
             Return LoadItem(Serial, True).Status
         End Get
         Set(ByVal value As Integer)
@@ -1124,6 +1140,7 @@ Public Class Banks_DAO
                     Catch ex As Exception
                         If IsPartOfTransaction Then Throw New Exception()
                         LogError(ex, " ::Banks.Status")
+                        Throw New Exception()
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1131,7 +1148,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Status = value
             End If
         End Set
@@ -1139,7 +1156,7 @@ Public Class Banks_DAO
 
     Public Property Branch(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Branch
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Branch
             Return LoadItem(Serial, True).Branch
         End Get
         Set(ByVal value As Integer)
@@ -1173,6 +1190,7 @@ Public Class Banks_DAO
                     Catch ex As Exception
                         If IsPartOfTransaction Then Throw New Exception()
                         LogError(ex, " ::Banks.Branch")
+                        Throw New Exception()
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1180,7 +1198,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Branch = value
             End If
         End Set
@@ -1188,7 +1206,7 @@ Public Class Banks_DAO
 
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Code
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
             Return LoadItem(Serial, True).Code
         End Get
         Set(ByVal value As Integer)
@@ -1222,6 +1240,7 @@ Public Class Banks_DAO
                     Catch ex As Exception
                         If IsPartOfTransaction Then Throw New Exception()
                         LogError(ex, " ::Banks.Code")
+                        Throw New Exception()
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1229,7 +1248,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Code = value
             End If
         End Set
@@ -1371,16 +1390,16 @@ Public Class Banks_DAO
 
                         Select Case Criterion.DataType
                             Case EnumDataType.Txt
+                                ' The parameter name is the column name followed by the number of
+                                ' parameters already in PList, so each Txt criterion has its own name.
+                                Dim PName As String = "@" & GetColumnName(Criterion.ColName) & PList.Count
                                 Select Case Criterion.Operation
                                     Case EnumOperation.Contains
-                                        ' The parameter name is the column name alone, so two Txt
-                                        ' criteria on the same column in one query produce the
-                                        ' same parameter name twice.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Criterion.ColName), GetSearchQuery(CStr(Criterion.KeyValue.ToString), Criterion.ContainsType)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(CStr(Criterion.KeyValue.ToString), Criterion.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Criterion.ColName), CStr(Criterion.KeyValue.ToString)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, CStr(Criterion.KeyValue.ToString)))
                                 End Select
-                                .Append("@").Append(GetColumnName(Criterion.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Criterion.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
