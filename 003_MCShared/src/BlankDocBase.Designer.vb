@@ -33,7 +33,8 @@ Partial Class BlankDocBase
         Me.btnhelp = New Telerik.WinControls.UI.RadButton
         Me.btnexit = New Telerik.WinControls.UI.RadButton
         Me.btnmenu = New System.Windows.Forms.PictureBox
-        Me.ToolTip1 = New System.Windows.Forms.ToolTip
+        Me.components = New System.ComponentModel.Container
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
         Me.TopPanel_BaseClass.SuspendLayout()
         Me.BtnHolderPanel.SuspendLayout()
         CType(Me.btnaddnew, System.ComponentModel.ISupportInitialize).BeginInit()
