@@ -48,7 +48,10 @@ Partial Public Class CYVELIAInvoice
                 Using OnScreenImage1 As System.IO.MemoryStream = SoftexEngine.Softex_Library_Variables_and_Routines.GetMemStreamFromFile(GenericPicFilePath)
                     ' Copying into a new Bitmap keeps the logo usable after the Using block
                     ' disposes the stream, since Image.FromStream needs its stream left open.
-                    Dim OnScreenBMP1 As New Bitmap(Image.FromStream(OnScreenImage1))
+                    Dim OnScreenBMP1 As Bitmap
+                    Using SourceImage1 As Image = Image.FromStream(OnScreenImage1)
+                        OnScreenBMP1 = New Bitmap(SourceImage1)
+                    End Using
                     Dim ImageHeight = OnScreenBMP1.Height
                     ' The logo is never taller than 200 pixels. A 500-pixel image gets a 200-pixel
                     ' box, and a 120-pixel image keeps 120.
