@@ -337,6 +337,7 @@ Public Class Checks_DAO
                 ' DBTrans is still Nothing when Open failed before BeginTransaction, so there is
                 ' nothing to roll back.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                cn.Dispose()
             End If
         End Try
         Return Result
@@ -354,7 +355,9 @@ Public Class Checks_DAO
         Dim ColList As New List(Of EnumColumns)
         ColList.Add(EnumColumns.Serial)
         Dim SerialsList As New List(Of Integer)
-        For Each Row As DataRow In GetDataTable(ColList, Filters, Nothing, Nothing, Nothing, False, Nothing, DBTrans).Tables(0).Rows
+        Dim ds As DataSet = GetDataTable(ColList, Filters, Nothing, Nothing, Nothing, False, Nothing, DBTrans)
+        If ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In ds.Tables(0).Rows
             SerialsList.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(SerialsList, DBTrans) Then
@@ -596,6 +599,7 @@ Public Class Checks_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    cn.Dispose()
                 End If
             End Try
         End Using
@@ -786,9 +790,10 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         ' Inside a caller's transaction the error is rethrown before it is logged,
                         ' and before the cache update below runs. Outside a transaction the error
-                        ' is only logged, and the cache is still updated.
+                        ' is logged and then rethrown, so the cache is not updated.
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Paydate")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
