@@ -6,7 +6,7 @@ Public Class ClientsProjects_DAO
 
 #Region " --- Variables --- "
    ''' <summary>
-   ''' A single cached record shared by all property getters and setters. It is not keyed by Serial.
+   ''' A single cached record shared by all property getters and setters. It holds one Serial at a time.
    ''' </summary>
    Private DataObj As ClientsProjectInfo = Nothing
 
@@ -303,8 +303,8 @@ Public Class ClientsProjects_DAO
       Try
          If Not InsideTrans Then
             Conn.Open()
-            ' DBTrans is ByRef, so the caller's variable receives this local transaction even when
-            ' the caller passed Nothing.
+            ' DBTrans is ByRef, so the caller's variable holds this local transaction during the
+            ' call. It is set back to Nothing before returning.
             DBTrans = Conn.BeginTransaction()
          End If
          ' An empty list commits an empty transaction and returns True.
@@ -328,6 +328,8 @@ Public Class ClientsProjects_DAO
          Else
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
          End If
+      Finally
+         If Not InsideTrans Then DBTrans = Nothing : Conn.Dispose()
       End Try
       Return Result
    End Function
@@ -436,6 +438,7 @@ Public Class ClientsProjects_DAO
             If RowNumber.Enable Then
                .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
             End If
+            .Append(" order by RowNumber")
             ' Tmp holds everything up to ")select ", which is the whole WITH block. Appending it
             ' again after ";" repeats the CTE, so a second result set (table d1) holds the total
             ' matching row count while table d0 holds only the page. For example, a range of 11 to
@@ -549,9 +552,13 @@ Public Class ClientsProjects_DAO
                      End If
                   Case DataRowState.Deleted
                      ' Deleted rows expose only their original values, so the key is read from
-                     ' DataRowVersion.Original. Inside this transaction DeleteItem throws on
-                     ' failure, which rolls back the whole table.
-                     DeleteItem(row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                     ' DataRowVersion.Original. A failed delete throws, which rolls back the
+                     ' whole table.
+                     Comm.CommandText = "DELETE FROM ClientsProjects WHERE [" & GetColumnName(PrimaryColumn) & "]=@" & GetColumnName(PrimaryColumn)
+                     With Comm.Parameters : .Clear()
+                        .AddWithValue("@" & GetColumnName(PrimaryColumn), row(GetColumnName(PrimaryColumn), DataRowVersion.Original))
+                     End With
+                     Comm.ExecuteNonQuery()
                End Select
             Next
             If Not InsideTrans Then
@@ -567,6 +574,8 @@ Public Class ClientsProjects_DAO
             Else
                If Not IsNothing(DBTrans) Then DBTrans.Rollback()
             End If
+         Finally
+            If Not InsideTrans Then Conn.Dispose()
          End Try
       End Using
       Return Result
@@ -645,6 +654,11 @@ Public Class ClientsProjects_DAO
 #End Region
 
 #Region " --- Field Properties --- "
+   Private Function GetCachedItem(ByVal Serial As Int32) As ClientsProjectInfo
+      If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+      If IsNothing(DataObj) Then Throw New Exception("ClientsProjects record could not be loaded")
+      Return DataObj
+   End Function
    ''' <summary>
    ''' As the default property, Name can be read and set as dao(serial) without naming it.
    ''' </summary>
@@ -652,9 +666,9 @@ Public Class ClientsProjects_DAO
                                              , Optional ByVal UpdateInternalObj As Boolean = True _
                                              , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
       Get
-         ' Once DataObj is set, the getter returns the cached record and ignores the Serial
-         ' argument. Loading also replaces the cache with the record for that Serial.
-         If Not IsNothing(DataObj) Then Return DataObj.Name Else Return LoadItem(Serial).Name
+         ' The getter returns the cached record when it holds this Serial. Otherwise it loads
+         ' the record for that Serial, which also replaces the cache.
+         Return GetCachedItem(Serial).Name
       End Get
       Set(ByVal Value As String)
          If UpdateDB Then
@@ -677,8 +691,8 @@ Public Class ClientsProjects_DAO
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
                   ' Inside a caller's transaction the error is thrown again so the caller can roll
-                  ' back. Without one it is only logged and the setter returns normally.
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Name")
+                  ' back. Without one it is logged and then thrown, so the cached copy is not changed.
+                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Name") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -686,8 +700,8 @@ Public Class ClientsProjects_DAO
          End If
          If UpdateInternalObj Then
             ' UpdateDB False with UpdateInternalObj True changes only the cached copy. The cache
-            ' is created empty if nothing was loaded before.
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            ' is created empty for this Serial if nothing was loaded before or it holds another Serial.
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Name = Value
          End If
       End Set
@@ -696,7 +710,7 @@ Public Class ClientsProjects_DAO
                                            , Optional ByVal UpdateInternalObj As Boolean = True _
                                            , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Scode Else Return LoadItem(Serial).Scode
+         Return GetCachedItem(Serial).Scode
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -714,14 +728,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Scode")
+                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Scode") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Scode = Value
          End If
       End Set
@@ -730,7 +744,7 @@ Public Class ClientsProjects_DAO
                                              , Optional ByVal UpdateInternalObj As Boolean = True _
                                              , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Clientasset Else Return LoadItem(Serial).Clientasset
+         Return GetCachedItem(Serial).Clientasset
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -748,14 +762,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Clientasset")
+                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Clientasset") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Clientasset = Value
          End If
       End Set
@@ -764,7 +778,7 @@ Public Class ClientsProjects_DAO
                                            , Optional ByVal UpdateInternalObj As Boolean = True _
                                            , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Status Else Return LoadItem(Serial).Status
+         Return GetCachedItem(Serial).Status
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -782,14 +796,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Status")
+                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Status") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Status = Value
          End If
       End Set
@@ -798,7 +812,7 @@ Public Class ClientsProjects_DAO
                                                        , Optional ByVal UpdateInternalObj As Boolean = True _
                                                        , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Emailconnector Else Return LoadItem(Serial).Emailconnector
+         Return GetCachedItem(Serial).Emailconnector
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -816,14 +830,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Emailconnector")
+                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Emailconnector") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Emailconnector = Value
          End If
       End Set
@@ -832,7 +846,7 @@ Public Class ClientsProjects_DAO
                                        , Optional ByVal UpdateInternalObj As Boolean = True _
                                        , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Worker Else Return LoadItem(Serial).Worker
+         Return GetCachedItem(Serial).Worker
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -850,14 +864,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Worker")
+                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Worker") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Worker = Value
          End If
       End Set
@@ -866,7 +880,7 @@ Public Class ClientsProjects_DAO
                                                      , Optional ByVal UpdateInternalObj As Boolean = True _
                                                      , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Plannedstart Else Return LoadItem(Serial).Plannedstart
+         Return GetCachedItem(Serial).Plannedstart
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -884,14 +898,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Plannedstart")
+                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Plannedstart") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Plannedstart = Value
          End If
       End Set
@@ -900,7 +914,7 @@ Public Class ClientsProjects_DAO
                                                    , Optional ByVal UpdateInternalObj As Boolean = True _
                                                    , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Plannedend Else Return LoadItem(Serial).Plannedend
+         Return GetCachedItem(Serial).Plannedend
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -918,14 +932,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Plannedend")
+                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Plannedend") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Plannedend = Value
          End If
       End Set
@@ -934,7 +948,7 @@ Public Class ClientsProjects_DAO
                                                , Optional ByVal UpdateInternalObj As Boolean = True _
                                                , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Remarks Else Return LoadItem(Serial).Remarks
+         Return GetCachedItem(Serial).Remarks
       End Get
       Set(ByVal Value As String)
          If UpdateDB Then
@@ -952,14 +966,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Remarks")
+                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Remarks") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Remarks = Value
          End If
       End Set
@@ -968,7 +982,7 @@ Public Class ClientsProjects_DAO
                                                   , Optional ByVal UpdateInternalObj As Boolean = True _
                                                   , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Notifylist Else Return LoadItem(Serial).Notifylist
+         Return GetCachedItem(Serial).Notifylist
       End Get
       Set(ByVal Value As String)
          If UpdateDB Then
@@ -986,14 +1000,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Notifylist")
+                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Notifylist") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Notifylist = Value
          End If
       End Set
@@ -1002,7 +1016,7 @@ Public Class ClientsProjects_DAO
                                                   , Optional ByVal UpdateInternalObj As Boolean = True _
                                                   , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Servernow Else Return LoadItem(Serial).Servernow
+         Return GetCachedItem(Serial).Servernow
       End Get
       Set(ByVal Value As Date)
          If UpdateDB Then
@@ -1020,14 +1034,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Servernow")
+                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Servernow") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Servernow = Value
          End If
       End Set
