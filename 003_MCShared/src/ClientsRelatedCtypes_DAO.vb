@@ -242,6 +242,7 @@ Public Class ClientsRelatedCtypes_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                Cn.Dispose()
             End If
         End Try
         Return result
@@ -480,7 +481,7 @@ Public Class ClientsRelatedCtypes_DAO
                             ' A deleted row's current values cannot be read, so the key comes from
                             ' the Original version. DBTrans is always set here, so DeleteItem
                             ' throws on failure and the whole batch rolls back.
-                            DeleteItem(CType(i(GetColumnName(PrimaryColumn), DataRowVersion.Original), Integer), DBTrans)
+                            DeleteItem(CType(i(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), Integer), DBTrans)
                     End Select
                 Next
                 If CnIsItParamter = False Then
@@ -495,6 +496,7 @@ Public Class ClientsRelatedCtypes_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    Cn.Dispose()
                 End If
             End Try
         End Using
@@ -548,9 +550,9 @@ Public Class ClientsRelatedCtypes_DAO
     ''' </summary>
     Default Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' Once DataObj is loaded, the getter returns the cached value whatever Serial is
-            ' passed. It reads the database only while nothing is cached.
-            If Not IsNothing(DataObj) Then
+            ' The getter returns the cached value only when DataObj holds the passed Serial.
+            ' Otherwise it reads the database.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 ' LoadItem returns Nothing on a database error, and then this read throws. A
@@ -584,10 +586,11 @@ Public Class ClientsRelatedCtypes_DAO
                         If CnIsItParamter = False Then Cn.Close()
                     Catch ex As Exception
                         ' Inside a caller's transaction the failure is rethrown and the original
-                        ' exception is lost. Without one it is only logged, but DataObj is still
-                        ' updated below.
+                        ' exception is lost. Without one it is logged and rethrown, so DataObj is
+                        ' not updated below.
                         If CnIsItParamter = True Then Throw New Exception
                         LogError(ex, " ::ClientsRelatedCtypes.Scode")
+                        Throw
                     Finally
                         If CnIsItParamter = False Then Cn.Dispose()
                     End Try
