@@ -300,6 +300,8 @@ Public Class CustomFieldsTemplates_DAO
             Else
                 If (Not IsNothing(DBTrans)) Then DBTrans.Rollback()
             End If
+        Finally
+            If Not UseTrans Then SqlCon.Dispose()
         End Try
         Return Res
     End Function
@@ -316,7 +318,9 @@ Public Class CustomFieldsTemplates_DAO
         Dim Serials As New List(Of Int32)
         Dim Row As DataRow
 
-        For Each Row In GetDataTable(Cols, Filters, DBTrans:=DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, DBTrans:=DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row In Ds.Tables(0).Rows
             Serials.Add(CType(Row(GetColumnName(EnumColumns.Serial)), Int32))
         Next
 
@@ -581,6 +585,8 @@ Public Class CustomFieldsTemplates_DAO
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
                 End If
+            Finally
+                If Not UseTrans Then SqlCon.Dispose()
             End Try
         End Using
         UpdateDataTable = ResuFlag
@@ -652,7 +658,7 @@ Public Class CustomFieldsTemplates_DAO
             ' returned, whichever record it came from. Only when nothing is cached is the record
             ' loaded, and LoadItem then caches it by default.
             If Not IsNothing(DataObj) Then Return DataObj.Entitytype
-            Return LoadItem(Serial).Entitytype
+            Return LoadCheckedItem(Serial).Entitytype
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -688,13 +694,14 @@ Public Class CustomFieldsTemplates_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Entitytype")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
                     End Try
                 End Using
             End If
-            ' The cache is updated even when the database update above failed and was only logged.
+            ' The cache is updated only when the database update above succeeded or was skipped.
             If UpdateInternalObj Then
                 ' If nothing was cached, a blank object is created that holds only this field.
                 ' Later getters then return its defaults for the other fields instead of loading
@@ -710,7 +717,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Description(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) Then Return DataObj.Description
-            Return LoadItem(Serial).Description
+            Return LoadCheckedItem(Serial).Description
         End Get
         Set(ByVal Value As String)
             If (UpdateDB) Then
@@ -744,6 +751,7 @@ Public Class CustomFieldsTemplates_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Description")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -762,7 +770,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Scode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
             If Not IsNothing(DataObj) Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -796,6 +804,7 @@ Public Class CustomFieldsTemplates_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Scode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -814,7 +823,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Servernow(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
             If Not IsNothing(DataObj) Then Return DataObj.Servernow
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal Value As Date)
             If (UpdateDB) Then
@@ -848,6 +857,7 @@ Public Class CustomFieldsTemplates_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Servernow")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -866,7 +876,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Name(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) Then Return DataObj.Name
-            Return LoadItem(Serial).Name
+            Return LoadCheckedItem(Serial).Name
         End Get
         Set(ByVal Value As String)
             If (UpdateDB) Then
@@ -900,6 +910,7 @@ Public Class CustomFieldsTemplates_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Name")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -918,7 +929,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Datatype(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
             If Not IsNothing(DataObj) Then Return DataObj.Datatype
-            Return LoadItem(Serial).Datatype
+            Return LoadCheckedItem(Serial).Datatype
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -952,6 +963,7 @@ Public Class CustomFieldsTemplates_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Datatype")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -970,7 +982,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Status(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
             If Not IsNothing(DataObj) Then Return DataObj.Status
-            Return LoadItem(Serial).Status
+            Return LoadCheckedItem(Serial).Status
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -1004,6 +1016,7 @@ Public Class CustomFieldsTemplates_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Status")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -1022,7 +1035,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Category(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
             If Not IsNothing(DataObj) Then Return DataObj.Category
-            Return LoadItem(Serial).Category
+            Return LoadCheckedItem(Serial).Category
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -1056,6 +1069,7 @@ Public Class CustomFieldsTemplates_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Category")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -1177,13 +1191,12 @@ Public Class CustomFieldsTemplates_DAO
                     Select Case Item.DataType
                         Case EnumDataType.Txt
                             Select Case Item.Operation
-                                ' Text values become parameters named after the column, for
-                                ' example @Name. A Contains value is first turned into a search
+                                ' Text values become numbered parameters, for example
+                                ' @FilterValue0. A Contains value is first turned into a search
                                 ' expression by GetSearchQuery.
-                                Case EnumOperation.Contains : PList.Add(New SqlParameter("@" & GetColumnName(Item.ColName), GetSearchQuery(Item.KeyValue.ToString(), Item.ContainsType)))
-                                Case Else : PList.Add(New SqlParameter("@" & GetColumnName(Item.ColName), Item.KeyValue.ToString()))
+                                Case EnumOperation.Contains : SqlQry.Append(AddFilterParameter(GetSearchQuery(Item.KeyValue.ToString(), Item.ContainsType), PList))
+                                Case Else : SqlQry.Append(AddFilterParameter(Item.KeyValue.ToString(), PList))
                             End Select
-                            SqlQry.Append("@").Append(GetColumnName(Item.ColName))
                         Case EnumDataType.ListOfInteger : SqlQry.Append(GetSerialsStrFromList(CType(Item.KeyValue, List(Of Integer))))
                         ' Int values are written into the SQL as literal digits, not as
                         ' parameters.
@@ -1211,6 +1224,13 @@ Public Class CustomFieldsTemplates_DAO
             Next
         End If
         Return FilterStr.ToString()
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As CustomFieldsTemplateInfo
+        Dim Obj As CustomFieldsTemplateInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("CustomFieldsTemplates.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
     End Function
 
     Private Function AddFilterParameter(ByVal Value As Object, ByRef PList As List(Of SqlParameter)) As String
