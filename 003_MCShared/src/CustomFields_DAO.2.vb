@@ -257,6 +257,7 @@ Partial Public Class CustomFields_DAO
             ' opened here is rolled back.
             If InternalTrans Then Throw New Exception()
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            Con.Dispose()
 
         End Try
 
@@ -585,6 +586,7 @@ Partial Public Class CustomFields_DAO
                 ' is rolled back.
                 If InternaConnection Then Throw New Exception()
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBcon.Dispose()
 
                 Return False
             End Try
@@ -1064,7 +1066,8 @@ Partial Public Class CustomFields_DAO
                     .Add(New Criteria(CustomFields_DAO.EnumColumns.Sidecode, SoftexDAO.EnumDataType.Int, SideCode_, SoftexDAO.EnumOperation.Equal))
                     .Add(New Criteria(CustomFields_DAO.EnumColumns.Entitytype, SoftexDAO.EnumDataType.Int, EntityType_, SoftexDAO.EnumOperation.Equal))
                 End With
-                CustomFields_DAO_Obj.DeleteSomeItems(FiltersList, DBTrans_)
+                Dim tmpDeleteTrans As SqlClient.SqlTransaction = DBTrans_
+                CustomFields_DAO_Obj.DeleteSomeItems(FiltersList, tmpDeleteTrans)
 
                 Dim tmpRadProp As Telerik.WinControls.UI.PropertyGridItem
                 Dim tmpRadPropValue As String
