@@ -169,6 +169,7 @@ Partial Public Class CustomFields_DAO
             ' The cache is updated even when UpdateDB is False or the database write failed, so
             ' the cache can differ from the stored row.
             If UpdateInternalObj Then
+                If IsNothing(DataObj) Then LoadItem(Serial)
                 If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
                 DataObj.Entitytype = value
             End If
@@ -236,6 +237,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
+                If IsNothing(DataObj) Then LoadItem(Serial)
                 If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
                 DataObj.Sidecode = value
             End If
@@ -303,6 +305,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
+                If IsNothing(DataObj) Then LoadItem(Serial)
                 If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
                 DataObj.Fieldname = value
             End If
@@ -371,6 +374,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
+                If IsNothing(DataObj) Then LoadItem(Serial)
                 If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
                 DataObj.Fieldvalue = value
             End If
@@ -438,6 +442,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
+                If IsNothing(DataObj) Then LoadItem(Serial)
                 If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
                 DataObj.Datatype = value
             End If
@@ -505,6 +510,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
+                If IsNothing(DataObj) Then LoadItem(Serial)
                 If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
                 DataObj.Scode = value
             End If
@@ -573,6 +579,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
+                If IsNothing(DataObj) Then LoadItem(Serial)
                 If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
                 DataObj.Servernow = value
             End If
@@ -641,6 +648,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
+                If IsNothing(DataObj) Then LoadItem(Serial)
                 If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
                 DataObj.Customfield = value
             End If
