@@ -198,6 +198,7 @@ Public Class Docs_View_DAO
                     ' gives rows 21 through 40, twenty rows.
                     .Append(" where RowNumber between ").Append(CType(RowNumber.FromValue, Integer)).Append(" and ").Append(CType(RowNumber.ToValue, Integer))
                 End If
+                .Append(" order by RowNumber")
                 ' Two statements run in one batch: the page, then the total filtered row count.
                 ' Fill puts them in two tables, renamed d0 and d1 below, so d1 holds a single
                 ' RowsCount value.
