@@ -288,7 +288,7 @@ Public Class DocumentAccount_Base
                         ' Stored price is after discount, so the pre-discount pack price adds the
                         ' discount back before multiplying by packsize.
                         .Append("السعر قبل الخصم: " & Val((r("price") + r("discount")) * r("packsize")).ToString("0.00"))
-                        .Append("  | قيمة الخصم: " & Val(r("discount") / r("packsize")).ToString("0.00") & " | " & Val(r("discountprecentage")).ToString("0.00") & "%")
+                        .Append("  | قيمة الخصم: " & Val(r("discount") * r("packsize")).ToString("0.00") & " | " & Val(r("discountprecentage")).ToString("0.00") & "%")
                         .Append(Environment.NewLine)
                     End If
                     If Not r("salestaxes") = 0 Then .Append(" | " & MC_Translation.Keyword_SalesTaxes & ": " & CDec(r("salestaxes")).ToString("0.00") & "%")
@@ -1819,9 +1819,9 @@ Public Class DocumentAccount_Base
                             End Select
 
                             If Not AvgCostOnTransDate = r("price") Then
-                                ' The stored price is cost divided by packsize. Example: 24 with
-                                ' packsize 12 stores 2.
-                                ItmDao.Price(r("serial")) = AvgCostOnTransDate / r("packsize")
+                                ' The stored price is per base unit, the same unit as the
+                                ' cost, so the cost is stored as it is.
+                                ItmDao.Price(r("serial")) = AvgCostOnTransDate
                             End If
                         Finally
                             If Not IsNothing(ItmAccount) Then ItmAccount.Dispose()
