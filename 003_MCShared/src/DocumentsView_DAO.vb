@@ -688,9 +688,9 @@ Public Class DocumentsView_DAO
 						End Select
 					End If
 				End If
-				' A token containing a quote toggles phrase mode. A word that both opens and
+				' Each quote in a token toggles phrase mode. A word that both opens and
 				' closes a quote, such as "big", toggles it twice: on, then back off.
-				If StrArr(i).Contains("""") Then
+				If (StrArr(i).Length - StrArr(i).Replace("""", "").Length) Mod 2 = 1 Then
 					If IsDoubleQutaExists Then
 						IsDoubleQutaExists = False
 					Else
