@@ -217,6 +217,7 @@ Public Module FastCache
 
                     If Display_Pack Then
                         For Each dr In TBL_.Rows
+                            If dr.RowState = DataRowState.Deleted Then Continue For
                             itid = dr(ItemSerialColName_)
                             ' packsize is an Integer, so the value from Val is rounded to a
                             ' whole number.
@@ -226,10 +227,10 @@ Public Module FastCache
                             ' For example, qty 24 with packsize 12 becomes 2.
                             If packsize <= 0 Then packsize = 1
                             'processing item calculated columns 
-                            If QtyColName_.Trim.Length > 0 Then dr(QtyColName_) /= packsize
+                            If QtyColName_.Trim.Length > 0 AndAlso Not IsDBNull(dr(QtyColName_)) Then dr(QtyColName_) /= packsize
                             If Not IsNothing(ColsToProcess_SecondaryColumns_) Then
                                 For Each col In ColsToProcess_SecondaryColumns_
-                                    If col.Trim.Length > 0 Then dr(col) /= packsize
+                                    If col.Trim.Length > 0 AndAlso Not IsDBNull(dr(col)) Then dr(col) /= packsize
                                 Next
                             End If
                         Next
@@ -264,16 +265,16 @@ Public Module FastCache
 
 
         'step 1:
-        AttachItemData(_TBL, _ItemsCache, _ItemSerialColumn, False, False, , True, True, True)
+        AttachItemData(_TBL, _ItemsCache, _ItemSerialColumn, False, False, , False, True, True)
 
-        ' The AttachItemData call above adds the unit and packsize columns and commits the
-        ' table.
+        ' The AttachItemData call above adds the unit and packsize columns without committing
+        ' the table.
         Dim currentrow As DataRow
         For Each currentrow In _TBL.Rows
             If Not currentrow.RowState = DataRowState.Deleted Then
 
                 'step2:get the pack size of the item 
-                If Not (currentrow("packsize") = 1 OrElse currentrow("packsize") = 0) Then
+                If Not IsDBNull(currentrow("packsize")) AndAlso Not (currentrow("packsize") = 1 OrElse currentrow("packsize") = 0) Then
                     'check pack size if it is one or zero do not touch rows
 
                     'step 3:
@@ -292,7 +293,7 @@ Public Module FastCache
                     'step 4:
                     'Append unit name
                     If Not IsNothing(_UnitAppendBeforeItemName_ItemcolumnName) AndAlso
-                    _UnitAppendBeforeItemName_ItemcolumnName.Enabled Then currentrow.Item(_UnitAppendBeforeItemName_ItemcolumnName.Value) &= GetPackNameSizeString(currentrow.Item("unit"), currentrow.Item("packsize"))
+                    _UnitAppendBeforeItemName_ItemcolumnName.Enabled Then currentrow.Item(_UnitAppendBeforeItemName_ItemcolumnName.Value) &= GetPackNameSizeString(currentrow.Item("unit").ToString(), currentrow.Item("packsize"))
 
                     'step 5
                     'process prices
