@@ -423,8 +423,16 @@ Public Class FrmClientsItemsReservations
                 ' and store buttons report that no item is selected.
                 .Tag = "0"
             End With
-            ' Old store buttons are taken off the panel before the new set is added.
+            ' Old store buttons are taken off the panel before the new set is added, and are
+            ' disposed once the current event has finished.
+            Dim OldBtns As New List(Of Control)
+            For Each OldCtl As Control In Me.PanelFlow_ItemsStocks.Controls
+                OldBtns.Add(OldCtl)
+            Next
             Me.PanelFlow_ItemsStocks.Controls.Clear()
+            If OldBtns.Count > 0 Then
+                Me.BeginInvoke(New Action(Of List(Of Control))(AddressOf DisposeOldStoreButtons), OldBtns)
+            End If
             'gathering data
             Dim Dt As DataTable
             Dt = ItemAccount.GetItemInventory_OverStores(CInt(ItemCode_), 0, 0, False, True, 0)
@@ -553,10 +561,18 @@ Public Class FrmClientsItemsReservations
         Catch Ex As Exception
             Dim Str As String = Ex.ToString & " :: @" & Me.Name & " .BtnDynamicAdd_Click"
             LogError(Str)
+            Connerror("")
         Finally
             Me.Cursor = Cursors.Arrow
         End Try
 
+    End Sub
+
+    Private Sub DisposeOldStoreButtons(ByVal OldBtns_ As List(Of Control))
+        For Each OldCtl As Control In OldBtns_
+            RemoveHandler OldCtl.Click, AddressOf Me.BtnDynamicAdd_Click
+            OldCtl.Dispose()
+        Next
     End Sub
 
     Private Sub BtnRefereshITemsBalances_Click(sender As System.Object, e As System.EventArgs) Handles BtnRefereshITemsBalances.Click
