@@ -131,6 +131,7 @@ Public Class FrmDynamicRadGrid
         If Me.Data1.Rows.Count <> 0 Then
             If Not IsNothing(Me.FrmSettings) Then
                 'Get grouping list in case of report printing
+                Me.ReportGrouping = Nothing
                 If Me.Data1.GroupDescriptors.Count > 0 Then
                     ' Grouped columns are collected in grid column order, not in the order of the
                     ' group descriptors.
@@ -443,7 +444,7 @@ Public Class FrmDynamicRadGrid
     End Sub
     Private Sub FrmDynamicRadGrid_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Me.Cursor = Cursors.WaitCursor
-        If Not IsNothing(Me.FrmSettings) Then
+        If Not IsNothing(Me.FrmSettings) AndAlso Not IsNothing(Me.FrmSettings.GridDataSource) Then
             Dim TlStyleManager As New SoftexEngine.SoftexGridStyler(Me.Data1, Me.FrmSettings.Scode)
             TlStyleManager.SaveTelerikStyles()
         End If
