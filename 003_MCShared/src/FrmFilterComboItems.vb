@@ -33,7 +33,7 @@ Public Class FrmFilterComboItems
         If OverrideTitle_Optional.Trim.Length > 0 Then
             lbltitle.Text = OverrideTitle_Optional
         End If
-        ' With no items, ActiveCTL stays Nothing and the form closes straight away.
+        ' With no items, ActiveCTL stays Nothing and the form closes as soon as it is shown.
         If CTL_.Items.Count > 0 Then
             FormMode = EnumFormMode.ComboX2
             ActiveCTL = CTL_
@@ -53,7 +53,7 @@ Public Class FrmFilterComboItems
             LST.EndUpdate()
         Else
             Msg(NoRecordsAvailableForSearch, "", Nothing, False)
-            Close()
+            AddHandler Me.Shown, Sub() Close()
         End If
     End Sub
 
@@ -100,7 +100,7 @@ Public Class FrmFilterComboItems
 
                 Select Case FormMode
                     Case EnumFormMode.ComboX2
-                        For Each Row As ListItem In CType(ActiveCTL, ComboX2).Items
+                        For Each Row As ListItem In CType(ActiveCTL, ComboX2).Items.OfType(Of ListItem)()
                             AddRadItem(LST, Row.MyText, Row.MyValue, False)
                         Next
                         ' Exit Sub inside the Try still runs the Finally, so EndUpdate and the
@@ -112,7 +112,7 @@ Public Class FrmFilterComboItems
 
                 Select Case FormMode
                     Case EnumFormMode.ComboX2
-                        For Each Row As ListItem In CType(ActiveCTL, ComboX2).Items
+                        For Each Row As ListItem In CType(ActiveCTL, ComboX2).Items.OfType(Of ListItem)()
                             ' Both sides are lower-cased, so the match ignores case. It matches
                             ' anywhere in the text, not only at the start.
                             If Row.MyText.ToLower.Contains(Username) Then
