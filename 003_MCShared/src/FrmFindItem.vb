@@ -304,11 +304,11 @@ Public Class FrmFindItem
     End Sub
 
     Protected Overrides Sub SaveData()
-        ' This needs a selected row. If the filter matched nothing, the search state is reset and
-        ' the search text is selected so the user can retype. Otherwise IfCancel is cleared and
-        ' the form is only hidden, which keeps the grid and its selection readable through
-        ' GetSelectedItems.
-        If data1.SelectedRows.Count > 0 And data1.Rows.Count > 0 Then
+        ' If the filter matched nothing, the search state is reset and
+        ' the search text is selected so the user can retype. Otherwise a selected row is needed,
+        ' IfCancel is cleared and the form is only hidden, which keeps the grid and its selection
+        ' readable through GetSelectedItems.
+        If data1.SelectedRows.Count > 0 Or ItemsView.Count = 0 Then
             If ItemsView.Count = 0 Then
                 EnterPressed = 0
                 If txtname.Text.Length Then txtname.SelectAll()
