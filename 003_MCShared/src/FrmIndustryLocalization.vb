@@ -158,7 +158,6 @@ Public Class FrmIndustryLocalization
                     Case EnumOptionType.DocumentNames_Localization
 
                         AddDocItemToList_ShortcutMethod(SystemEnums.EnumDocTypes.Items_In_Doc)
-                        AddDocItemToList_ShortcutMethod(SystemEnums.EnumDocTypes.Items_In_Doc)
                         AddDocItemToList_ShortcutMethod(SystemEnums.EnumDocTypes.Items_Out_Doc)
                         AddDocItemToList_ShortcutMethod(SystemEnums.EnumDocTypes.Inner_Transfer)
                         AddDocItemToList_ShortcutMethod(SystemEnums.EnumDocTypes.Items_Conversion_And_Processing_Document)
