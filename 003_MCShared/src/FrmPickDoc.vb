@@ -488,11 +488,11 @@ Public Class FrmPickDoc
                 DR = GetDataRowByGridRowIndex(Grd, e.RowIndex)
 
                 ' Each of these fields is converted to Integer. A DBNull in salesman or sidecode
-                ' throws, the error is only logged, and the form stays open with nothing returned.
+                ' is returned as 0.
                 _SelectedDocSerial = DR.Item("serial")
                 _SelectedDocCode = DR.Item("code")
-                _SelectedSalesMan = DR.Item("salesman")
-                _SelectedDocSideCode = DR.Item("sidecode")
+                _SelectedSalesMan = If(IsDBNull(DR.Item("salesman")), 0, CInt(DR.Item("salesman")))
+                _SelectedDocSideCode = If(IsDBNull(DR.Item("sidecode")), 0, CInt(DR.Item("sidecode")))
                 UserStr = txtdoctype.Text & " " & DR.Item("code")
                 IfCancel = False
                 ' Hide is used rather than Close, so the form and the values picked above stay
