@@ -34,7 +34,7 @@ Public Class FrmSelectClient
         If Grd_RowCount > 0 Then
             Dim Grd_CurrentRowIndex As Integer
             If Not IsNothing(Grd.CurrentRow) Then Grd_CurrentRowIndex = Grd.CurrentRow.Index
-            If Grd_CurrentRowIndex + Index_Plus <= Grd_RowCount And Grd_CurrentRowIndex + Index_Plus >= 0 Then
+            If Grd_CurrentRowIndex + Index_Plus < Grd_RowCount And Grd_CurrentRowIndex + Index_Plus >= 0 Then
                 Grd.CurrentCell = Grd.Rows.Item(Grd_CurrentRowIndex + Index_Plus).Cells(0)
             End If
         End If
@@ -88,7 +88,7 @@ Public Class FrmSelectClient
         ' Choosing a city reloads the areas for it. Before the city list is loaded, the area list
         ' is left alone.
         If txtcity.IsListLoaded Then
-            txtarea.LoadData(GetAreas(False).DefaultView, "city=" & txtcity.GetCodex, "جميع المناطق", 0)
+            txtarea.LoadData(GetAreas(False).DefaultView, If(txtcity.GetCodex <> 0, "city=" & txtcity.GetCodex, ""), "جميع المناطق", 0)
         End If
         Me.Cursor = Cursors.Arrow
     End Sub
