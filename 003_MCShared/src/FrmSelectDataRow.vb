@@ -36,15 +36,15 @@ Public Class FrmSelectDataRow
             data1.AutoGenerateColumns = False
             If ShowUndefinedZeroSelection Then
 
-                ' Copying the table means adding the "undefined" row never changes the caller's
-                ' table. The grid then shows the copy's default view.
-                Dim tbl1 As DataTable = Datax.Table.Copy
+                ' Copying the view's rows (its filter and sort kept) means adding the "undefined"
+                ' row never changes the caller's table. The grid then shows the copy's default view.
+                Dim tbl1 As DataTable = Datax.ToTable
                 Dim NewRow1 As DataRow = tbl1.NewRow
                 With NewRow1
 
-                    ' The source table must have "name" and "serial" columns. If either is
+                    ' The source table must have the display column and a "serial" column. If either is
                     ' missing, the error is logged and the grid is left without a data source.
-                    .Item("name") = "غير محدد"
+                    .Item(DisplayName) = "غير محدد"
                     .Item("serial") = 0
 
                 End With
@@ -197,7 +197,7 @@ Public Class FrmSelectDataRow
             Case DisplayFieldName
                 ' The "undefined" row is recognised only by this text, which must match the text
                 ' written in LoadData. Only cells in the DisplayFieldName column are checked.
-                If e.Value = "غير محدد" Then
+                If Convert.ToString(e.Value) = "غير محدد" Then
                     e.CellStyle.BackColor = Color.Silver
                     e.CellStyle.ForeColor = Color.Blue
                 End If
