@@ -176,10 +176,10 @@ Public Class FrmTreeQuickSearch
                         FirstNodeMatch = Nodex
                     End If
                     Nodex.ForeColor = Color.Red
-                Else
-                    Nodex.ForeColor = Tree1.ForeColor
                     Nodex.EnsureVisible()
                     Nodex.Selected = True
+                Else
+                    Nodex.ForeColor = Tree1.ForeColor
                 End If
                 If Nodex.Nodes.Count > 0 Then
                     MarkNodesContaining(_Str, Nodex)
