@@ -11,7 +11,8 @@ Public Class GenericEvents
         FlagType = Flag
         _Description = Description
 
-        Dim Nt As New Threading.Thread(AddressOf SaveData)
+        Dim Ev As New GenericEvents With {._SideCode = SideCode, .FlagType = Flag, ._Description = Description}
+        Dim Nt As New Threading.Thread(AddressOf Ev.SaveData)
         Try
             Nt.Start()
         Catch ex As Exception
