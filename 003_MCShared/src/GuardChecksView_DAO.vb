@@ -365,9 +365,10 @@ Public Class GuardChecksView_DAO
                         End Select
                     End If
                 End If
-                ' Any token containing a quote opens or closes a phrase. Quotes must come in
-                ' pairs, or the rest of the string is treated as a phrase.
-                If _Strs(index).Contains("""") Then
+                ' A token with an odd number of quotes opens or closes a phrase, so a single
+                ' quoted word leaves the phrase state as it was. Quotes must come in pairs, or
+                ' the rest of the string is treated as a phrase.
+                If (_Strs(index).Length - _Strs(index).Replace("""", "").Length) Mod 2 = 1 Then
                     If _flagIsPhrase = True Then _flagIsPhrase = False Else _flagIsPhrase = True
                 End If
                 strCmd.Append(_Strs(index))
@@ -561,7 +562,7 @@ Public Class GuardChecksView_DAO
             Try
                 ' Only numeric manual numbers of Pay_GuardOut cheques for this bank count. isnull
                 ' turns a bank with none into 0, so its first number is 1.
-                Using _Cmd = New SqlCommand("select isnull(max(manualno),0) from GuardChecksView where ISNUMERIC(manualno)=1 and gtype=@gtype and bank=@bank", _Con)
+                Using _Cmd = New SqlCommand("select isnull(max(case when ISNUMERIC(manualno)=1 then cast(manualno as float) end),0) from GuardChecksView where ISNUMERIC(manualno)=1 and gtype=@gtype and bank=@bank", _Con)
                     With _Cmd.Parameters
                         .AddWithValue("@gtype", SystemEnums.EnumGuardTypes.Pay_GuardOut)
                         .AddWithValue("@bank", _BankCode)
