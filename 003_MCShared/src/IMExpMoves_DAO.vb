@@ -311,6 +311,8 @@ Public Class IMExpMoves_DAO
             ' caller. With its own transaction it rolls back and returns False.
             If InTrans Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+        Finally
+            If Not InTrans Then Con.Dispose()
         End Try
         Return Done
     End Function
@@ -326,7 +328,9 @@ Public Class IMExpMoves_DAO
         Cols = New List(Of EnumColumns)
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
-        For Each Row As DataRow In GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             Serials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
@@ -435,6 +439,7 @@ Public Class IMExpMoves_DAO
                     ' page is FromValue 21 and ToValue 30.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(CTEStr).Append(" count(*) as RowsCount from tbl")
                 CTEStr = Nothing
             End If
@@ -558,7 +563,7 @@ Public Class IMExpMoves_DAO
                             ' The current values of a deleted row cannot be read, so the key comes
                             ' from its Original version. DeleteItem gets the transaction, so a
                             ' failed delete throws and rolls the batch back.
-                            DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
                 If Not InTrans Then
@@ -571,6 +576,8 @@ Public Class IMExpMoves_DAO
                 Done = False
                 If InTrans Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            Finally
+                If Not InTrans Then Con.Dispose()
             End Try
         End Using
         Return Done
@@ -784,13 +791,13 @@ Public Class IMExpMoves_DAO
 
     ''' <summary>
     ''' As the default property, dao(Serial) reads or writes Movedate. The getter returns the cached
-    ''' record whenever one is held, whatever Serial is passed. Only with no cache does it call
-    ''' LoadItem, which also caches the result. The setter updates this column for Serial, an
+    ''' record when it holds this Serial. Otherwise it calls LoadItem, which also caches the
+    ''' result. The setter updates this column for Serial, an
     ''' Integer joined into the SQL as digits, and then updates the cache.
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Movedate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate
             Return LoadItem(Serial, True).Movedate
         End Get
         Set(ByVal value As Integer)
@@ -823,10 +830,11 @@ Public Class IMExpMoves_DAO
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
                         ' Inside a caller's transaction the failure is rethrown before the cache
-                        ' is touched. On its own connection it is only logged, and the cache below
-                        ' is still updated.
+                        ' is touched. On its own connection it is logged and rethrown, so the
+                        ' cache below is not updated either.
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Movedate")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
@@ -835,7 +843,7 @@ Public Class IMExpMoves_DAO
             If UpdateInternalObj Then
                 ' With no cached record, a blank one is created holding only this field. Later
                 ' gets of other fields then return defaults instead of loading.
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Movedate = value
             End If
         End Set
@@ -846,7 +854,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Lc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Lc
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Lc
             Return LoadItem(Serial, True).Lc
         End Get
         Set(ByVal value As Integer)
@@ -878,13 +886,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Lc")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Lc = value
             End If
         End Set
@@ -895,7 +904,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Movetext
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext
             Return LoadItem(Serial, True).Movetext
         End Get
         Set(ByVal value As String)
@@ -927,13 +936,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Movetext")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Movetext = value
             End If
         End Set
@@ -944,7 +954,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Amount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Amount
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
             Return LoadItem(Serial, True).Amount
         End Get
         Set(ByVal value As Decimal)
@@ -976,13 +986,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Amount")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Amount = value
             End If
         End Set
@@ -993,7 +1004,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Coin
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin
             Return LoadItem(Serial, True).Coin
         End Get
         Set(ByVal value As Integer)
@@ -1025,13 +1036,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Coin")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Coin = value
             End If
         End Set
@@ -1042,7 +1054,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Coinrate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate
             Return LoadItem(Serial, True).Coinrate
         End Get
         Set(ByVal value As Decimal)
@@ -1074,13 +1086,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Coinrate")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Coinrate = value
             End If
         End Set
@@ -1091,7 +1104,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
             Return LoadItem(Serial, True).Scode
         End Get
         Set(ByVal value As Integer)
@@ -1123,13 +1136,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Scode")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -1140,7 +1154,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
             Return LoadItem(Serial, True).Servernow
         End Get
         Set(ByVal value As Date)
@@ -1172,13 +1186,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Servernow")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -1189,7 +1204,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Imetype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Imetype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Imetype
             Return LoadItem(Serial, True).Imetype
         End Get
         Set(ByVal value As Integer)
@@ -1221,13 +1236,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Imetype")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Imetype = value
             End If
         End Set
@@ -1238,7 +1254,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Safemove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Safemove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove
             Return LoadItem(Serial, True).Safemove
         End Get
         Set(ByVal value As Integer)
@@ -1270,13 +1286,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Safemove")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Safemove = value
             End If
         End Set
@@ -1287,7 +1304,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Bankmove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Bankmove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Bankmove
             Return LoadItem(Serial, True).Bankmove
         End Get
         Set(ByVal value As Integer)
@@ -1319,13 +1336,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Bankmove")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Bankmove = value
             End If
         End Set
@@ -1336,7 +1354,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Guard(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Guard
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Guard
             Return LoadItem(Serial, True).Guard
         End Get
         Set(ByVal value As Integer)
@@ -1368,13 +1386,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Guard")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Guard = value
             End If
         End Set
@@ -1385,7 +1404,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Adjustment(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Adjustment
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Adjustment
             Return LoadItem(Serial, True).Adjustment
         End Get
         Set(ByVal value As Integer)
@@ -1417,13 +1436,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Adjustment")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Adjustment = value
             End If
         End Set
@@ -1434,7 +1454,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property IMExpClassType(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.IMExpClassType
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.IMExpClassType
             Return LoadItem(Serial, True).IMExpClassType
         End Get
         Set(ByVal value As Integer)
@@ -1466,13 +1486,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.IMExpClassType")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.IMExpClassType = value
             End If
         End Set
@@ -1483,7 +1504,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property AdjMoveID(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.AdjMoveID
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.AdjMoveID
             Return LoadItem(Serial, True).AdjMoveID
         End Get
         Set(ByVal value As Integer)
@@ -1515,13 +1536,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.AdjMoveID")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.AdjMoveID = value
             End If
         End Set
@@ -1532,7 +1554,7 @@ Public Class IMExpMoves_DAO
     ''' </summary>
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Document
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document
             Return LoadItem(Serial, True).Document
         End Get
         Set(ByVal value As Integer)
@@ -1564,13 +1586,14 @@ Public Class IMExpMoves_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::IMExpMoves.Document")
+                        Throw
                     Finally
                         If Not InTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMExpMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
                 DataObj.Document = value
             End If
         End Set
@@ -1789,14 +1812,14 @@ Public Class IMExpMoves_DAO
     End Function
 
     ''' <summary>
-    ''' Builds a full-text condition from words split on single spaces. Outside quotes, words are
+    ''' Builds a full-text condition from words split on spaces. Outside quotes, words are
     ''' joined by And or Or as ContainsType says, with no joiner for other values. Inside a quoted
     ''' phrase, words are joined by near. With And_, cheap "red car" fast becomes cheap And "red
     ''' near car" And fast.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SQLStr As New StringBuilder
-        Dim WordsList() As String = Str.Split(" "c)
+        Dim WordsList() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim ExactPhraseFlag As Boolean = False
         With SQLStr
@@ -1820,7 +1843,7 @@ Public Class IMExpMoves_DAO
                     End If
                 End If
 
-                If WordsList(i).Contains("""") Then
+                If (WordsList(i).Length - WordsList(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If ExactPhraseFlag Then
                         ExactPhraseFlag = False
                     Else
@@ -1840,7 +1863,7 @@ Public Class IMExpMoves_DAO
     ''' ignores case, so "The red car" becomes "red car".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim noisewords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim noisewords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim result As String = System.Text.RegularExpressions.Regex.Replace(s, noisewords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         result = System.Text.RegularExpressions.Regex.Replace(result, "\s+", " ")
         Return result.Trim
