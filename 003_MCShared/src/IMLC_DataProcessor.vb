@@ -170,6 +170,8 @@ Public Class IMLC_DataProcessor
     Private Sub AddItemToTotalItemsTBL(TBLData As DataTable, _ItemCode As Integer, _InvoiceQty As Decimal, _ContainerQty As Decimal, _PackSize As Decimal, _PackCode As Integer, _price As Decimal, _totalvolume As Decimal, _totalWeight As Decimal)
 
         Dim NewRow_ As Boolean = False
+        ' A pack size of 0 means the quantity is already in single pieces.
+        If _PackSize = 0 Then _PackSize = 1
         Dim Row_ As DataRow
         ' The filter is built from an Integer, so no quoting is needed.
         Dim Rows_ As DataRow() = TBLData.Select("itemcode=" & _ItemCode)
@@ -682,7 +684,7 @@ Public Class IMLC_DataProcessor
         As Decimal
         Get
             ' A type with no dcol column returns 0 instead of failing inside Compute.
-            If IsNothing(_BreakDownDataTable.Columns("dcol" & _ImEtype)) Then
+            If IsNothing(_BreakDownDataTable.Columns("dcol" & _ImEtype)) OrElse _BreakDownDataTable.Rows.Count = 0 Then
                 Return 0
             End If
 
