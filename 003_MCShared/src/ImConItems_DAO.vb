@@ -325,8 +325,8 @@ Public Class ImConItems_DAO
             Con = DBTrans.Connection
             WithTrans = True
         End If
-        ' With no transaction given, one is begun here and written back through the ByRef DBTrans,
-        ' so the whole list is deleted or none of it is. An empty list commits nothing and returns
+        ' With no transaction given, one is begun here and used for every delete, so the whole
+        ' list is deleted or none of it is. An empty list commits nothing and returns
         ' True.
         Try
             If Not WithTrans Then
@@ -344,6 +344,7 @@ Public Class ImConItems_DAO
             If Not WithTrans Then
                 DBTrans.Commit()
                 Con.Close()
+                DBTrans = Nothing
             End If
             IsDeleted = True
         Catch ex As Exception
@@ -357,7 +358,10 @@ Public Class ImConItems_DAO
             ' Only a transaction begun here is rolled back, because the caller's case threw above.
             If Not IsNothing(DBTrans) Then
                 DBTrans.Rollback()
+                DBTrans = Nothing
             End If
+        Finally
+            If Not WithTrans Then Con.Dispose()
         End Try
         Return IsDeleted
     End Function
@@ -374,7 +378,9 @@ Public Class ImConItems_DAO
         ' The Serials are read inside the same transaction, so rows changed earlier in it are
         ' seen. Nothing or an empty Filters list matches every row with a nonzero Serial, so all
         ' of them are deleted.
-        For Each Dr As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Dr As DataRow In Ds.Tables(0).Rows
             Serials.Add(Dr(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
@@ -492,6 +498,7 @@ Public Class ImConItems_DAO
                     ' so 100 rows.
                     .Append(" where RowNumber between ").Append(CType(RowNumber.FromValue, Integer)).Append(" and ").Append(CType(RowNumber.ToValue, Integer))
                 End If
+                .Append(" order by RowNumber")
                 ' The second statement repeats the CTE and counts every row matching the filters,
                 ' ignoring the range and TOP. It becomes table d1.
                 .Append(";").Append(TblQuery).Append(" count(*) as RowsCount from tbl")
@@ -630,7 +637,7 @@ Public Class ImConItems_DAO
                             ' A Deleted row's current values cannot be read, so its key comes from
                             ' the Original version. Inside the transaction, DeleteItem throws on
                             ' failure.
-                            DeleteItem(RowTb(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(RowTb(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not WithTrans Then
@@ -651,6 +658,8 @@ Public Class ImConItems_DAO
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
                 End If
+            Finally
+                If Not WithTrans Then Con.Dispose()
             End Try
         End Using
         Return IsCommit
@@ -757,10 +766,9 @@ Public Class ImConItems_DAO
     ''' <remarks>Update if [Ref Obj Not Nothing (loaded by other property)] and [Update DB = True] and [Update Obj = True].</remarks>
     Default Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get 'Get 
-            ' Once DataObj holds anything, this returns the cached value whatever Serial is
-            ' passed. The row is loaded only while DataObj is Nothing, and LoadItem then caches
-            ' that row for later calls.
-            If Not IsNothing(DataObj) Then
+            ' The cached value is returned only when DataObj holds this Serial. Otherwise the row
+            ' is loaded, and LoadItem then caches that row for later calls.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
                 ' LoadItem returns Nothing when the read fails, and an object with default values
@@ -798,23 +806,24 @@ Public Class ImConItems_DAO
                     Catch ex As Exception
                         ' Inside a transaction an empty exception is thrown so the caller can roll
                         ' back, and the original is not logged on this path. Without a transaction
-                        ' the failure is only logged and the setter returns normally.
+                        ' the failure is logged and rethrown.
                         If WithTrans Then
                             Throw New Exception
                         End If
                         LogError(ex, " ::ImConItems.Itemcode")
+                        Throw
                     Finally
                         If Not WithTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
-            ' This also runs after a failed update without a transaction, so the cached value can
-            ' differ from the stored row.
+            ' A failed update throws above, so this runs only after a successful update or when
+            ' UpdateDB is False.
             If UpdateInternalObj Then
                 ' A new object gets only this field. Later getters return it with default values
                 ' for the other fields and no longer load the row.
-                If IsNothing(DataObj) Then
-                    DataObj = New ImConItemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImConItemInfo() With {.Serial = Serial}
                 End If
                 DataObj.Itemcode = value
             End If
@@ -826,9 +835,9 @@ Public Class ImConItems_DAO
     ''' <remarks>Update if [Ref Obj Not Nothing (loaded by other property)] and [Update DB = True] and [Update Obj = True].</remarks>
     Public Property Qty(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get 'Get 
-            ' Returns the cached DataObj value whatever Serial is passed, under the same rules as
+            ' Returns the cached DataObj value when it holds this Serial, under the same rules as
             ' Itemcode.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty
             Else
                 Return LoadItem(Serial).Qty
@@ -860,20 +869,21 @@ Public Class ImConItems_DAO
                         If Not WithTrans Then Con.Close()
 
                     Catch ex As Exception
-                        ' Only the transaction path reports failure, by throwing. Otherwise the
-                        ' error is logged and the cache below is still updated.
+                        ' The transaction path throws a bare exception. Otherwise the error is
+                        ' logged and rethrown, so the cache below is not updated.
                         If WithTrans Then
                             Throw New Exception
                         End If
                         LogError(ex, " ::ImConItems.Qty")
+                        Throw
                     Finally
                         If Not WithTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImConItemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImConItemInfo() With {.Serial = Serial}
                 End If
                 DataObj.Qty = value
             End If
@@ -885,9 +895,9 @@ Public Class ImConItems_DAO
     ''' <remarks>Update if [Ref Obj Not Nothing (loaded by other property)] and [Update DB = True] and [Update Obj = True].</remarks>
     Public Property Packsize(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get 'Get 
-            ' Returns the cached DataObj value whatever Serial is passed, under the same rules as
+            ' Returns the cached DataObj value when it holds this Serial, under the same rules as
             ' Itemcode.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
                 Return LoadItem(Serial).Packsize
@@ -923,14 +933,15 @@ Public Class ImConItems_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ImConItems.Packsize")
+                        Throw
                     Finally
                         If Not WithTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImConItemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImConItemInfo() With {.Serial = Serial}
                 End If
                 DataObj.Packsize = value
             End If
@@ -942,9 +953,9 @@ Public Class ImConItems_DAO
     ''' <remarks>Update if [Ref Obj Not Nothing (loaded by other property)] and [Update DB = True] and [Update Obj = True].</remarks>
     Public Property Packcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get 'Get 
-            ' Returns the cached DataObj value whatever Serial is passed, under the same rules as
+            ' Returns the cached DataObj value when it holds this Serial, under the same rules as
             ' Itemcode.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packcode
             Else
                 Return LoadItem(Serial).Packcode
@@ -980,14 +991,15 @@ Public Class ImConItems_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ImConItems.Packcode")
+                        Throw
                     Finally
                         If Not WithTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImConItemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImConItemInfo() With {.Serial = Serial}
                 End If
                 DataObj.Packcode = value
             End If
@@ -999,9 +1011,9 @@ Public Class ImConItems_DAO
     ''' <remarks>Update if [Ref Obj Not Nothing (loaded by other property)] and [Update DB = True] and [Update Obj = True].</remarks>
     Public Property Weight(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get 'Get 
-            ' Returns the cached DataObj value whatever Serial is passed, under the same rules as
+            ' Returns the cached DataObj value when it holds this Serial, under the same rules as
             ' Itemcode.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Weight
             Else
                 Return LoadItem(Serial).Weight
@@ -1037,14 +1049,15 @@ Public Class ImConItems_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ImConItems.Weight")
+                        Throw
                     Finally
                         If Not WithTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImConItemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImConItemInfo() With {.Serial = Serial}
                 End If
                 DataObj.Weight = value
             End If
@@ -1056,9 +1069,9 @@ Public Class ImConItems_DAO
     ''' <remarks>Update if [Ref Obj Not Nothing (loaded by other property)] and [Update DB = True] and [Update Obj = True].</remarks>
     Public Property Volume(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get 'Get 
-            ' Returns the cached DataObj value whatever Serial is passed, under the same rules as
+            ' Returns the cached DataObj value when it holds this Serial, under the same rules as
             ' Itemcode.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Volume
             Else
                 Return LoadItem(Serial).Volume
@@ -1094,14 +1107,15 @@ Public Class ImConItems_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ImConItems.Volume")
+                        Throw
                     Finally
                         If Not WithTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImConItemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImConItemInfo() With {.Serial = Serial}
                 End If
                 DataObj.Volume = value
             End If
@@ -1113,9 +1127,9 @@ Public Class ImConItems_DAO
     ''' <remarks>Update if [Ref Obj Not Nothing (loaded by other property)] and [Update DB = True] and [Update Obj = True].</remarks>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get 'Get 
-            ' Returns the cached DataObj value whatever Serial is passed, under the same rules as
+            ' Returns the cached DataObj value when it holds this Serial, under the same rules as
             ' Itemcode.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Return LoadItem(Serial).Remarks
@@ -1151,14 +1165,15 @@ Public Class ImConItems_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ImConItems.Remarks")
+                        Throw
                     Finally
                         If Not WithTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImConItemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImConItemInfo() With {.Serial = Serial}
                 End If
                 DataObj.Remarks = value
             End If
@@ -1170,9 +1185,9 @@ Public Class ImConItems_DAO
     ''' <remarks>Update if [Ref Obj Not Nothing (loaded by other property)] and [Update DB = True] and [Update Obj = True].</remarks>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get 'Get 
-            ' Returns the cached DataObj value whatever Serial is passed. A field never loaded or
+            ' Returns the cached DataObj value when it holds this Serial. A field never loaded or
             ' set reads as DateTime.MinValue.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
                 Return LoadItem(Serial).Servernow
@@ -1210,14 +1225,15 @@ Public Class ImConItems_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ImConItems.Servernow")
+                        Throw
                     Finally
                         If Not WithTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImConItemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImConItemInfo() With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -1229,9 +1245,9 @@ Public Class ImConItems_DAO
     ''' <remarks>Update if [Ref Obj Not Nothing (loaded by other property)] and [Update DB = True] and [Update Obj = True].</remarks>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get 'Get 
-            ' Returns the cached DataObj value whatever Serial is passed, under the same rules as
+            ' Returns the cached DataObj value when it holds this Serial, under the same rules as
             ' Itemcode.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 Return LoadItem(Serial).Scode
@@ -1267,14 +1283,15 @@ Public Class ImConItems_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ImConItems.Scode")
+                        Throw
                     Finally
                         If Not WithTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImConItemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImConItemInfo() With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -1286,9 +1303,9 @@ Public Class ImConItems_DAO
     ''' <remarks>Update if [Ref Obj Not Nothing (loaded by other property)] and [Update DB = True] and [Update Obj = True].</remarks>
     Public Property Lc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get 'Get 
-            ' Returns the cached DataObj value whatever Serial is passed, under the same rules as
+            ' Returns the cached DataObj value when it holds this Serial, under the same rules as
             ' Itemcode.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Lc
             Else
                 Return LoadItem(Serial).Lc
@@ -1324,14 +1341,15 @@ Public Class ImConItems_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ImConItems.Lc")
+                        Throw
                     Finally
                         If Not WithTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImConItemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImConItemInfo() With {.Serial = Serial}
                 End If
                 DataObj.Lc = value
             End If
@@ -1343,9 +1361,9 @@ Public Class ImConItems_DAO
     ''' <remarks>Update if [Ref Obj Not Nothing (loaded by other property)] and [Update DB = True] and [Update Obj = True].</remarks>
     Public Property Container(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get 'Get 
-            ' Returns the cached DataObj value whatever Serial is passed, under the same rules as
+            ' Returns the cached DataObj value when it holds this Serial, under the same rules as
             ' Itemcode.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Container
             Else
                 Return LoadItem(Serial).Container
@@ -1381,14 +1399,15 @@ Public Class ImConItems_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ImConItems.Container")
+                        Throw
                     Finally
                         If Not WithTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImConItemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImConItemInfo() With {.Serial = Serial}
                 End If
                 DataObj.Container = value
             End If
@@ -1520,14 +1539,12 @@ Public Class ImConItems_DAO
                             Case EnumDataType.Txt
                                 Select Case Criteria.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after the column. Two Txt
-                                        ' criteria on the same column would therefore add the same
-                                        ' parameter name twice.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Criteria.ColName), GetSearchQuery(Criteria.KeyValue.ToString(), Criteria.ContainsType)))
+                                        ' Txt parameters get numbered names, so two Txt criteria
+                                        ' on the same column each have their own parameter.
+                                        .Append(AddFilterParameter(GetSearchQuery(Criteria.KeyValue.ToString(), Criteria.ContainsType), PList))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Criteria.ColName), Criteria.KeyValue.ToString()))
+                                        .Append(AddFilterParameter(Criteria.KeyValue.ToString(), PList))
                                 End Select
-                                .Append("@").Append(GetColumnName(Criteria.ColName))
                             Case EnumDataType.ListOfInteger
                                 ' ListOfInteger and Int values are written into the SQL text as
                                 ' literals, not as parameters. KeyValue must convert to these
@@ -1578,9 +1595,9 @@ Public Class ImConItems_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SqlFinal As New StringBuilder
-        ' The string is split on single spaces only. Consecutive spaces give empty words, and each
-        ' of them still gets a connector.
-        Dim words() As String = Str.Split(New Char() {" "})
+        ' The string is split on spaces, and the empty words that consecutive spaces would give
+        ' are dropped.
+        Dim words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim WithIn_Quotation As Boolean = False
         With SqlFinal
@@ -1601,9 +1618,9 @@ Public Class ImConItems_DAO
                         End Select
                     End If
                 End If
-                ' Any word containing a quote toggles the phrase state, including a word quoted at
-                ' both ends such as "one" in quotes.
-                If words(i).Contains("""") Then 'start quotation
+                ' A word with an odd number of quotes toggles the phrase state, so a word quoted at
+                ' both ends such as "one" in quotes leaves it as it was.
+                If (words(i).Length - words(i).Replace("""", "").Length) Mod 2 = 1 Then 'start quotation
                     If WithIn_Quotation Then
                         WithIn_Quotation = False
                     Else
@@ -1624,7 +1641,7 @@ Public Class ImConItems_DAO
     ''' <returns>string value removed from it noise words.</returns>
     ''' <remarks></remarks>
     Public Function StripNoiseWords(ByVal s As String) As String
-        ' The list holds common English words, the digits 0 to 9 and single letters other than i.
+        ' The list holds common English words, the digits 0 to 9 and single letters.
         ' \b keeps matches to whole words, so 1 matches on its own but not inside 12. The $ in the
         ' list is the regex end-of-input anchor, not a dollar sign.
         Dim sList As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|" & _
@@ -1633,9 +1650,9 @@ Public Class ImConItems_DAO
                       "its|just|like|make|many|me|might|more|most|much|must|my|" & _
                       "never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|" & _
                       "should|since|so|some|still|such|take|than|that|the|their|them|then|" & _
-                      "there|these| they|this|those|through|to|too|under|up|use|very|want|was|" & _
+                      "there|these|they|this|those|through|to|too|under|up|use|very|want|was|" & _
                       "way|we|well|were|what|when|where|which|while|who|will|with|would|you|" & _
-                      "your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+                      "your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         ' Each match, together with one space on either side, becomes one space. "the red box"
         ' becomes " red box", which the last two steps reduce to "red box".
