@@ -336,6 +336,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DBTrans) Then
                 DBTrans.Rollback()
             End If
+            Connection.Dispose()
         End Try
 
 
@@ -352,7 +353,10 @@ Public Class ImContainers_DAO
         Dim SerialsForDeleting As New List(Of Integer)
 
         'Get Serials to delete them
-        For Each rw As DataRow In GetDataTable(SelectColumns, Filters, Nothing, Nothing, DBTrans:=DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(SelectColumns, Filters, Nothing, Nothing, DBTrans:=DBTrans)
+        ' A failed read without a transaction gives a DataSet with no tables; nothing is deleted.
+        If Ds.Tables.Count = 0 Then Return False
+        For Each rw As DataRow In Ds.Tables(0).Rows
             ' The lookup runs in the same transaction as the deletes, so rows written earlier in
             ' that transaction are seen.
             SerialsForDeleting.Add(rw.Item(GetColumnName(EnumColumns.Serial)))
@@ -486,6 +490,7 @@ Public Class ImContainers_DAO
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
 
+                .Append(" order by RowNumber")
                 ' This gives a second statement in the same batch, so the DataSet holds two
                 ' tables: d0 is the page and d1 is a single RowsCount value. Callers that page
                 ' read the total from Tables(1).
@@ -630,7 +635,7 @@ Public Class ImContainers_DAO
                             ' A deleted row's current values can't be read in ADO.NET, so the key
                             ' comes from the Original version. Inside this transaction DeleteItem
                             ' throws on failure, which leads to the rollback below.
-                            DeleteItem(rw.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(rw.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
 
@@ -651,6 +656,7 @@ Public Class ImContainers_DAO
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
                 End If
+                Connection.Dispose()
             End Try
         End Using
         Return RVal
@@ -743,9 +749,9 @@ Public Class ImContainers_DAO
     ''' </summary>
     Default Public Property Containerno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            ' Whenever any object is cached, its value is returned and the Serial argument is
-            ' ignored. Only with an empty cache is the row loaded, and then cached.
-            If Not IsNothing(DataObj) Then
+            ' When the cached object holds this Serial, its value is returned. Otherwise the row is
+            ' loaded, and then cached.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Containerno
             End If
             Return LoadItem(Serial).Containerno
@@ -787,6 +793,7 @@ Public Class ImContainers_DAO
                             Throw New Exception()
                         End If
                         LogError(ex, " ::ImContainers.Containerno")
+                        Throw
                     Finally
                         If IsExistTrans = False Then
                             Connection.Dispose()
@@ -799,8 +806,8 @@ Public Class ImContainers_DAO
             If UpdateInternalObj Then
                 ' If nothing was cached, a new object is made with only this field set. The other
                 ' getters then return defaults instead of loading the row.
-                If IsNothing(DataObj) Then
-                    DataObj = New ImContainerInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImContainerInfo() With {.Serial = Serial}
                 End If
                 DataObj.Containerno = Value
             End If
@@ -811,7 +818,7 @@ Public Class ImContainers_DAO
     ''' </summary>
     Public Property Lc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Lc
             End If
             Return LoadItem(Serial).Lc
@@ -852,6 +859,7 @@ Public Class ImContainers_DAO
                             Throw New Exception()
                         End If
                         LogError(ex, " ::ImContainers.Lc")
+                        Throw
                     Finally
                         If IsExistTrans = False Then
                             Connection.Dispose()
@@ -862,8 +870,8 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImContainerInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImContainerInfo() With {.Serial = Serial}
                 End If
                 DataObj.Lc = Value
             End If
@@ -874,7 +882,7 @@ Public Class ImContainers_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
             Return LoadItem(Serial).Scode
@@ -915,6 +923,7 @@ Public Class ImContainers_DAO
                             Throw New Exception()
                         End If
                         LogError(ex, " ::ImContainers.Scode")
+                        Throw
                     Finally
                         If IsExistTrans = False Then
                             Connection.Dispose()
@@ -925,8 +934,8 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImContainerInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImContainerInfo() With {.Serial = Serial}
                 End If
                 DataObj.Scode = Value
             End If
@@ -937,7 +946,7 @@ Public Class ImContainers_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
             Return LoadItem(Serial).Servernow
@@ -978,6 +987,7 @@ Public Class ImContainers_DAO
                             Throw New Exception()
                         End If
                         LogError(ex, " ::ImContainers.Servernow")
+                        Throw
                     Finally
                         If IsExistTrans = False Then
                             Connection.Dispose()
@@ -988,8 +998,8 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImContainerInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImContainerInfo() With {.Serial = Serial}
                 End If
                 DataObj.Servernow = Value
             End If
@@ -1000,7 +1010,7 @@ Public Class ImContainers_DAO
     ''' </summary>
     Public Property Packinglistno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packinglistno
             End If
             Return LoadItem(Serial).Packinglistno
@@ -1041,6 +1051,7 @@ Public Class ImContainers_DAO
                             Throw New Exception()
                         End If
                         LogError(ex, " ::ImContainers.Packinglistno")
+                        Throw
                     Finally
                         If IsExistTrans = False Then
                             Connection.Dispose()
@@ -1051,8 +1062,8 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImContainerInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImContainerInfo() With {.Serial = Serial}
                 End If
                 DataObj.Packinglistno = Value
             End If
@@ -1063,7 +1074,7 @@ Public Class ImContainers_DAO
     ''' </summary>
     Public Property Markings(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Markings
             End If
             Return LoadItem(Serial).Markings
@@ -1104,6 +1115,7 @@ Public Class ImContainers_DAO
                             Throw New Exception()
                         End If
                         LogError(ex, " ::ImContainers.Markings")
+                        Throw
                     Finally
                         If IsExistTrans = False Then
                             Connection.Dispose()
@@ -1114,8 +1126,8 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImContainerInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImContainerInfo() With {.Serial = Serial}
                 End If
                 DataObj.Markings = Value
             End If
@@ -1126,7 +1138,7 @@ Public Class ImContainers_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
             Return LoadItem(Serial).Remarks
@@ -1167,6 +1179,7 @@ Public Class ImContainers_DAO
                             Throw New Exception()
                         End If
                         LogError(ex, " ::ImContainers.Remarks")
+                        Throw
                     Finally
                         If IsExistTrans = False Then
                             Connection.Dispose()
@@ -1177,8 +1190,8 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ImContainerInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ImContainerInfo() With {.Serial = Serial}
                 End If
                 DataObj.Remarks = Value
             End If
@@ -1303,14 +1316,14 @@ Public Class ImContainers_DAO
                             Case EnumDataType.Txt
                                 Select Case Col.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after the column, such as
-                                        ' @Containerno. Two Txt criteria on the same column in one
-                                        ' filter list would produce the same parameter name twice.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName), GetSearchQuery(Col.KeyValue.ToString, Col.ContainsType))) ' Contains condition
+                                        ' Txt parameters are named after the column and numbered
+                                        ' by their place in PList, such as @Containerno0, so two
+                                        ' Txt criteria on the same column get distinct names.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName) & PList.Count, GetSearchQuery(Col.KeyValue.ToString, Col.ContainsType))) ' Contains condition
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName), Col.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName) & PList.Count, Col.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Col.ColName))
+                                .Append("@").Append(GetColumnName(Col.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Col.KeyValue))
                             Case EnumDataType.Int
@@ -1352,14 +1365,14 @@ Public Class ImContainers_DAO
         Return Name
     End Function
     ''' <summary>
-    ''' The text is split on single spaces, and words are joined by " And " or " Or " according to
-    ''' ContainsType. Inside a quoted phrase they are joined by " near " instead. For example, "red
-    ''' box" lid with And_ becomes "red near box" And lid. Any other ContainsType joins words with
-    ''' no separator.
+    ''' The text is split on spaces, dropping empty words, and words are joined by " And " or " Or "
+    ''' according to ContainsType. Inside a quoted phrase they are joined by " near " instead. For
+    ''' example, "red box" lid with And_ becomes "red near box" And lid. Any other ContainsType
+    ''' joins words with no separator.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim strBuilder As New System.Text.StringBuilder
-        Dim Words() As String = Str.Split(" ")
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim I As Integer = 0
         Dim Near As Boolean = False
         With strBuilder
@@ -1380,7 +1393,7 @@ Public Class ImContainers_DAO
                     End If
 
                 End If
-                If Words(I).Contains("""") Then
+                If (Words(I).Length - Words(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If Near Then
                         Near = False
                     Else
@@ -1403,7 +1416,7 @@ Public Class ImContainers_DAO
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
 
-        Dim noisewords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim noisewords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         Dim result As String = Regex.Replace(s, noisewords, " ", RegexOptions.IgnoreCase)
         result = Regex.Replace(result, "\s+", " ")
