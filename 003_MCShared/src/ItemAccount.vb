@@ -177,7 +177,6 @@ Public Class ItemAccount : Implements IDisposable
 
                         For Each Row As DataRow In InventoryDetailsDataTable.Rows
                             If Row.Item("itemcode") = Serial Then
-                                ItemBalanceResult = New ObjStockBalance
                                 With ItemBalanceResult
                                     .Qty += Row.Item("qty")
                                     .Qty2 += Row.Item("qty2")
@@ -1215,6 +1214,7 @@ Public Class ItemAccount : Implements IDisposable
                     CN.Close()
                 Catch ex As Exception
                     LogError(ex.ToString + " ::: MC_Shared.ItemAccount.ValidateAlternativeCodes")
+                    If CN.State = ConnectionState.Open Then CN.Close()
                     Row.RowError = "لم يتم التأكد من الكود . . . "
                 End Try
             Next
