@@ -177,7 +177,8 @@ Public Class ItypeAccount
                         Case EnumDataType.Criteria
 
                         Case Else
-                            .Append(Crit.KeyValue)
+                            ListParm.Add(New SqlParameter(ParmName, Crit.KeyValue))
+                            .Append(ParmName)
                     End Select
                 Next
             End If
