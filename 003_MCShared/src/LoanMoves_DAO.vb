@@ -265,6 +265,8 @@ Public Class LoanMoves_DAO
             ' With a caller's transaction, the caller decides: the failure is passed up and
             ' nothing is rolled back here.
             If CurrentTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+        Finally
+            If Not CurrentTrans Then Con.Dispose()
         End Try
         Return Result
     End Function
@@ -281,7 +283,9 @@ Public Class LoanMoves_DAO
         Dim Serials As New List(Of Integer)
         ' The connection may carry DBTrans, so the select must run in that transaction. It then
         ' also sees rows changed earlier in it.
-        For Each Row As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             Serials.Add(CInt(Row(Me.GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then Result = True
@@ -396,6 +400,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                     ' 21 to 30, the third page of ten.
                     .Append(" where RowNumber between ").Append(CType(RowNumber.FromValue, Integer)).Append(" and ").Append(CType(RowNumber.ToValue, Integer))
                 End If
+                .Append(" order by RowNumber")
                 ' The second statement reuses the CTE text captured in Tmp before any top or
                 ' between was added, so RowsCount counts every filtered row, not just the page.
                 ' With paging the DataSet holds two tables: d0 with the page rows plus a RowNumber
@@ -509,7 +514,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                             ' A deleted row's current values cannot be read, so its key comes from
                             ' the Original version. Given a transaction, DeleteItem throws on
                             ' failure, which rolls back the whole batch.
-                            DeleteItem(CInt(row(Me.GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            DeleteItem(CInt(row(Me.GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
                 If Not CurrentTrans Then
@@ -523,6 +528,11 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                 ' With a caller's transaction, the failure is passed up. Otherwise the transaction
                 ' opened here is rolled back and False is returned.
                 If CurrentTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            Finally
+                If Not CurrentTrans Then
+                    DBTrans = Nothing
+                    Con.Dispose()
+                End If
             End Try
 
         End Using
@@ -617,13 +627,12 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes Movedate. The getter returns the cached row
-    ''' whenever one exists, whatever Serial is passed; Serial is used only to load when nothing is
-    ''' cached. UpdateDB False changes only the cache, and UpdateInternalObj False writes only the
-    ''' database.
+    ''' when it holds this Serial; otherwise it loads Serial, which also caches that row. UpdateDB
+    ''' False changes only the cache, and UpdateInternalObj False writes only the database.
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Movedate Else Return LoadItem(Serial).Movedate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate Else Return LoadItem(Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -648,10 +657,11 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         _Comm.ExecuteNonQuery()
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
-                        ' Inside a caller's transaction the error is thrown. Otherwise it is only
-                        ' logged, and the cache below is still updated, so the cache can hold a
-                        ' value the database did not store.
+                        ' Inside a caller's transaction the error is thrown. Otherwise it is
+                        ' logged and rethrown, so the cache below never holds a value the
+                        ' database did not store.
                         If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Movedate")
+                        Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
                     End Try
@@ -660,7 +670,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
             If UpdateInternalObj Then
                 ' With nothing cached, a blank row is created. Later getters for other columns
                 ' then return defaults, not database values, until LoadItem runs again.
-                If IsNothing(DataObj) Then DataObj = New LoanMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
                 DataObj.Movedate = value
             End If
         End Set
@@ -672,7 +682,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Movetext Else Return LoadItem(Serial).Movetext
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext Else Return LoadItem(Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -696,13 +706,14 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
                         If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Movetext")
+                        Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
                 DataObj.Movetext = value
             End If
         End Set
@@ -710,7 +721,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Safemove(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Safemove Else Return LoadItem(Serial).Safemove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove Else Return LoadItem(Serial).Safemove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -734,13 +745,14 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
                         If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Safemove")
+                        Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
                 DataObj.Safemove = value
             End If
         End Set
@@ -748,7 +760,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Loan(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Loan Else Return LoadItem(Serial).Loan
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Loan Else Return LoadItem(Serial).Loan
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -772,13 +784,14 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
                         If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Loan")
+                        Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
                 DataObj.Loan = value
             End If
         End Set
@@ -786,7 +799,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Payment(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Payment Else Return LoadItem(Serial).Payment
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Payment Else Return LoadItem(Serial).Payment
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -810,13 +823,14 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
                         If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Payment")
+                        Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
                 DataObj.Payment = value
             End If
         End Set
@@ -824,7 +838,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Loancode(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Loancode Else Return LoadItem(Serial).Loancode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Loancode Else Return LoadItem(Serial).Loancode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -848,13 +862,14 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
                         If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Loancode")
+                        Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
                 DataObj.Loancode = value
             End If
         End Set
@@ -862,7 +877,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Movecode(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Movecode Else Return LoadItem(Serial).Movecode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movecode Else Return LoadItem(Serial).Movecode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -886,13 +901,14 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
                         If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Movecode")
+                        Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
                 DataObj.Movecode = value
             End If
         End Set
@@ -900,7 +916,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Adjustment(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Adjustment Else Return LoadItem(Serial).Adjustment
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Adjustment Else Return LoadItem(Serial).Adjustment
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -924,13 +940,14 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
                         If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Adjustment")
+                        Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
                 DataObj.Adjustment = value
             End If
         End Set
@@ -1098,15 +1115,14 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                                 Select Case Cr.Operation
                                     Case EnumOperation.Contains
                                         ' Txt values are sent as parameters named after their
-                                        ' column. One filter list can therefore hold only one Txt
-                                        ' criterion per column, since a second one would add the
-                                        ' same parameter name. For Contains, the value is first
-                                        ' rewritten by GetSearchQuery.
-                                        PList.Add(New SqlClient.SqlParameter("@" & Me.GetColumnName(Cr.ColName), Me.GetSearchQuery(Cr.KeyValue.ToString, Cr.ContainsType)))
+                                        ' column and numbered by their place in PList, so two Txt
+                                        ' criteria on one column get distinct names. For Contains,
+                                        ' the value is first rewritten by GetSearchQuery.
+                                        PList.Add(New SqlClient.SqlParameter("@" & Me.GetColumnName(Cr.ColName) & PList.Count, Me.GetSearchQuery(Cr.KeyValue.ToString, Cr.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & Me.GetColumnName(Cr.ColName), Cr.KeyValue.ToString))
+                                        PList.Add(New SqlClient.SqlParameter("@" & Me.GetColumnName(Cr.ColName) & PList.Count, Cr.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(Me.GetColumnName(Cr.ColName))
+                                .Append("@").Append(Me.GetColumnName(Cr.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Cr.KeyValue, List(Of Integer))))
 
@@ -1150,7 +1166,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
     ''' <returns>Sql Search strings</returns>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim _strSQL As New System.Text.StringBuilder
-        Dim StringParts() As String = Str.Split(" "c)
+        Dim StringParts() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim Counter As Integer = 0
         Dim OpenDblQuotes As Boolean = False
         With _strSQL
@@ -1169,8 +1185,9 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         End Select
                     End If
                 End If
-                If StringParts(Counter).Contains("""") Then
-                    ' A token containing a quote opens or closes a quoted phrase. The toggle runs
+                If (StringParts(Counter).Length - StringParts(Counter).Replace("""", "").Length) Mod 2 = 1 Then
+                    ' A token with an odd number of quotes opens or closes a quoted phrase; one
+                    ' quoted at both ends does neither. The toggle runs
                     ' after that token's joiner is written, so the first word of a phrase still
                     ' gets And or Or before it.
                     If OpenDblQuotes Then OpenDblQuotes = False Else OpenDblQuotes = True
@@ -1194,9 +1211,9 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
          "because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|" & _
          "get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|" & _
          "might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|" & _
-         "since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|" & _
+         "since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|" & _
          "too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|" & _
-         "your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+         "your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         ' Each match, together with its surrounding spaces, becomes one space. The next line
         ' collapses runs of spaces, and Trim removes them at both ends.
