@@ -144,7 +144,7 @@ Implements IDisposable
         If Serial = 0 Then
             str.Append("Insert Into Loans (").Append("[" & GetColumnName(EnumColumns.Name)).Append("],").Append("[" & GetColumnName(EnumColumns.Status)).Append("],").Append("[" & GetColumnName(EnumColumns.Remarks)).Append("],").Append("[" & GetColumnName(EnumColumns.Code)).Append("],").Append("[" & GetColumnName(EnumColumns.Branch)).Append("],").Append("[" & GetColumnName(EnumColumns.Scode)).Append("]) Values (").Append("@Name,").Append("@Status,").Append("@Remarks,").Append("@Code,").Append("@Branch,").Append("@Scode) set @newcode=@@identity")
         Else
-            str.Append("UPDATE Loans SET [").Append(GetColumnName(EnumColumns.Name)).Append("]= @Name,").Append("[" & GetColumnName(EnumColumns.Status)).Append("]= @Status,").Append("[" & GetColumnName(EnumColumns.Remarks)).Append("]= @Remarks,").Append("[" & GetColumnName(EnumColumns.Code)).Append("]= @Code,").Append("[" & GetColumnName(EnumColumns.Branch)).Append("]= @Branch").Append(" where Serial=@Serial")
+            str.Append("UPDATE Loans SET [").Append(GetColumnName(EnumColumns.Name)).Append("]= @Name,").Append("[" & GetColumnName(EnumColumns.Status)).Append("]= @Status,").Append("[" & GetColumnName(EnumColumns.Remarks)).Append("]= @Remarks,").Append("[" & GetColumnName(EnumColumns.Code)).Append("]= @Code,").Append("[" & GetColumnName(EnumColumns.Branch)).Append("]= @Branch,").Append("[" & GetColumnName(EnumColumns.Scode)).Append("]= @Scode").Append(" where Serial=@Serial")
         End If
 
         Using cmd As New SqlCommand(str.ToString, conn)
@@ -277,6 +277,7 @@ Implements IDisposable
             ' signals that it is needed.
             If Blnkeeptransopen Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            conn.Dispose()
         End Try
 
         Return Result
@@ -293,7 +294,9 @@ Implements IDisposable
         Dim Serials As New List(Of Int32)
 
         Dim DRow As DataRow
-        For Each DRow In GetDataTable(Cols, Filters, , , , False, , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , False, , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each DRow In Ds.Tables(0).Rows
             Serials.Add(DRow(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then Result = True
@@ -390,6 +393,7 @@ Implements IDisposable
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue)
                 End If
+                .Append(" order by RowNumber")
                 ' Example with paging from 11 to 20: "with tbl as (select Name,Serial,Row_number()
                 ' over ( order by serial) as 'RowNumber' From [Loans] where Serial<>0 )select *
                 ' from tbl where RowNumber between 11 and 20;" followed by the same CTE text and
@@ -517,7 +521,7 @@ Implements IDisposable
                         Case DataRowState.Deleted
                             ' A deleted row's current values cannot be read, so the key is taken
                             ' from its Original version.
-                            DeleteItem(Drow(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(Drow(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not Blnkeeptransopen Then
@@ -530,6 +534,7 @@ Implements IDisposable
                 Result_ = False
                 If Blnkeeptransopen Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                conn.Dispose()
             End Try
         End Using
         Return Result_
@@ -592,12 +597,11 @@ Implements IDisposable
 
     ''' <summary>
     ''' Default member, so loans(serial) reads or writes Name. The getter returns the cached DataObj
-    ''' whenever one exists, whatever Serial is passed. Serial is used only to load when nothing is
-    ''' cached.
+    ''' when it holds this Serial. Otherwise it loads Serial, which also caches that row.
     ''' </summary>
     Default Public Property Name(Serial As Int32, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
                 Return LoadItem(Serial).Name
@@ -630,31 +634,32 @@ Implements IDisposable
                     Catch ex As Exception
                         ' Inside a caller's transaction the failure is raised as a bare Exception
                         ' so the caller can roll back, and nothing is logged on that path. Outside
-                        ' a transaction the error is logged and swallowed.
+                        ' a transaction the error is logged and rethrown.
                         If BlnkeeptransOpen Then Throw New Exception
                         LogError(ex, " ::Loans.Name")
+                        Throw
                     Finally
                         If Not BlnkeeptransOpen Then conn.Dispose()
                     End Try
                 End Using
             End If
-            ' Runs even when the write above failed outside a transaction. On an empty cache it
-            ' creates a blank LoanInfo holding only this field, so later getters return defaults
-            ' for the other fields instead of loading the row.
+            ' Runs only when the write above succeeded or UpdateDB is False. On an empty cache, or
+            ' one holding another Serial, it creates a blank LoanInfo holding only this field, so
+            ' later getters return defaults for the other fields instead of loading the row.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Same pattern as Name: the cached value wins over Serial, and the same transaction and cache
-    ''' rules apply. The same holds for the properties below.
+    ''' Same pattern as Name: the cached value is used only for its own Serial, and the same
+    ''' transaction and cache rules apply. The same holds for the properties below.
     ''' </summary>
     Public Property Status(Serial As Int32, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
                 Return LoadItem(Serial).Status
@@ -684,13 +689,14 @@ Implements IDisposable
                     Catch ex As Exception
                         If BlnkeeptransOpen Then Throw New Exception
                         LogError(ex, " ::Loans.Status")
+                        Throw
                     Finally
                         If Not BlnkeeptransOpen Then conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
                 DataObj.Status = value
             End If
         End Set
@@ -698,7 +704,7 @@ Implements IDisposable
 
     Public Property Remarks(Serial As Int32, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Return LoadItem(Serial).Remarks
@@ -728,13 +734,14 @@ Implements IDisposable
                     Catch ex As Exception
                         If BlnkeeptransOpen Then Throw New Exception
                         LogError(ex, " ::Loans.Remarks")
+                        Throw
                     Finally
                         If Not BlnkeeptransOpen Then conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -742,7 +749,7 @@ Implements IDisposable
 
     Public Property Code(Serial As Int32, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
                 Return LoadItem(Serial).Code
@@ -772,13 +779,14 @@ Implements IDisposable
                     Catch ex As Exception
                         If BlnkeeptransOpen Then Throw New Exception
                         LogError(ex, " ::Loans.Code")
+                        Throw
                     Finally
                         If Not BlnkeeptransOpen Then conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
                 DataObj.Code = value
             End If
         End Set
@@ -786,7 +794,7 @@ Implements IDisposable
 
     Public Property Branch(Serial As Int32, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             Else
                 Return LoadItem(Serial).Branch
@@ -816,13 +824,14 @@ Implements IDisposable
                     Catch ex As Exception
                         If BlnkeeptransOpen Then Throw New Exception
                         LogError(ex, " ::Loans.Branch")
+                        Throw
                     Finally
                         If Not BlnkeeptransOpen Then conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
                 DataObj.Branch = value
             End If
         End Set
@@ -830,7 +839,7 @@ Implements IDisposable
 
     Public Property Scode(Serial As Int32, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 Return LoadItem(Serial).Scode
@@ -860,13 +869,14 @@ Implements IDisposable
                     Catch ex As Exception
                         If BlnkeeptransOpen Then Throw New Exception
                         LogError(ex, " ::Loans.Scode")
+                        Throw
                     Finally
                         If Not BlnkeeptransOpen Then conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -874,7 +884,7 @@ Implements IDisposable
 
     Public Property Servernow(Serial As Int32, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
                 Return LoadItem(Serial).Servernow
@@ -904,13 +914,14 @@ Implements IDisposable
                     Catch ex As Exception
                         If BlnkeeptransOpen Then Throw New Exception
                         LogError(ex, " ::Loans.Servernow")
+                        Throw
                     Finally
                         If Not BlnkeeptransOpen Then conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LoanInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -1026,13 +1037,14 @@ Implements IDisposable
                             Case EnumDataType.Txt
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        ' Parameters are named after the column, so at most one
-                                        ' Txt filter per column belongs in one filter list.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        ' Parameters are named after the column and numbered by
+                                        ' their place in PList, so one column may carry several
+                                        ' Txt filters.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Filter.KeyValue))
                             Case EnumDataType.Int
@@ -1069,9 +1081,8 @@ Implements IDisposable
     ''' </summary>
     Private Function GetSearchQuery(Str As String, Optional ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim StrResult As New StringBuilder
-        ' Splits on single spaces only. Repeated spaces give empty tokens, and each of them still
-        ' receives a connector.
-        Dim Strarr() As String = Str.Split(" ")
+        ' Splits on spaces, dropping the empty tokens that repeated spaces would give.
+        Dim Strarr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Int32 = 0
         Dim InDoubleQuotes As Boolean = False
 
@@ -1090,9 +1101,10 @@ Implements IDisposable
                         End Select
                     End If
                 End If
-                ' The quote state flips after the connector for this token was chosen. The
-                ' connector before an opening token therefore follows the outside rule.
-                If Strarr(i).Contains("""") Then
+                ' The quote state flips, for a token with an odd number of quotes, after the
+                ' connector for this token was chosen. The connector before an opening token
+                ' therefore follows the outside rule.
+                If (Strarr(i).Length - Strarr(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If InDoubleQuotes Then
                         InDoubleQuotes = False
                     Else
@@ -1111,7 +1123,7 @@ Implements IDisposable
     ''' most one whitespace on either side. Example: "The car and a loan" becomes "car loan".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim noiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|" + "another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|" + "being|between|both|but|by|came|can|come|could|did|do|does|" + "each|else|for|from|get|got|has|had|he|have|her|here|him|" + "himself|his|how|if|in|into|is|it|its|just|like|make|many|me|" + "might|more|most|much|must|my|never|no|now|of|on|only|or|" + "other|our|out|over|re|said|same|see|should|since|so|some|" + "still|such|take|than|that|the|their|them|then|there|these|" + "they|this|those|through|to|too|under|up|use|very|want|was|" + "way|we|well|were|what|when|where|which|while|who|will|with|" + "would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|" + "y|z)" + "\b\s?"
+        Dim noiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|" + "another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|" + "being|between|both|but|by|came|can|come|could|did|do|does|" + "each|else|for|from|get|got|has|had|he|have|her|here|him|" + "himself|his|how|if|in|into|is|it|its|just|like|make|many|me|" + "might|more|most|much|must|my|never|no|now|of|on|only|or|" + "other|our|out|over|re|said|same|see|should|since|so|some|" + "still|such|take|than|that|the|their|them|then|there|these|" + "they|this|those|through|to|too|under|up|use|very|want|was|" + "way|we|well|were|what|when|where|which|while|who|will|with|" + "would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|" + "y|z)" + "\b\s?"
 
         Dim modified_s As String
 
@@ -1145,8 +1157,8 @@ Implements IDisposable
 
 
     ''' <summary>
-    ''' One cache per DAO instance, shared by LoadItem and the column properties and not keyed by
-    ''' Serial.
+    ''' One cache per DAO instance, shared by LoadItem and the column properties. The properties use
+    ''' it only for its own Serial.
     ''' </summary>
     Private DataObj As LoanInfo = Nothing
     Private disposedValue As Boolean = False
