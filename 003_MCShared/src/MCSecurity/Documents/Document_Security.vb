@@ -315,7 +315,7 @@ Public Class Document_Security
                 Case 6
                     Return checksec(59)
                 Case 50
-                    Return checksec(11)
+                    Return checksec(116)
                 Case 60
                     Return checksec(119)
                 Case 53
