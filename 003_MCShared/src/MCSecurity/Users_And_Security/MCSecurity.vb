@@ -281,7 +281,6 @@ Namespace MCSecurity.Industrial_Module_Permissions
 
     Public Class Management_Permissions
         Public Shared Function SecManage_ManufacturingandProductionCosting_MasterPermission() As Boolean
-            MsgBox(Softex_Library_Variables_and_Routines.checksec(315))
             Return Softex_Library_Variables_and_Routines.checksec(315)
         End Function
     End Class
@@ -519,7 +518,7 @@ Namespace MCSecurity.MaintenanceReports.FixedAssets
             Return checksec(718)
         End Function
         Public Shared Function Sec_ManageFiles() As Boolean
-            Return checksec(718)
+            Return checksec(719)
         End Function
     End Class
 End Namespace
