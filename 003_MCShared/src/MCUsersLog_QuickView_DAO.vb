@@ -148,6 +148,7 @@ Public Class MCUsersLog_QuickView_DAO
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ") _
                     .Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The second statement repeats the whole CTE text captured before top and the
                 ' RowNumber range were added, so RowsCount counts every filtered row, not just the
                 ' page. The DataSet then holds two tables: the page rows and a one-row count.
@@ -449,7 +450,7 @@ Public Class MCUsersLog_QuickView_DAO
                     Select Case ct.Operation
                         Case EnumOperation.Contains
                             ' For Contains the operator comes first and the column and value
-                            ' become its arguments, e.g. contains(Userremarks, @Userremarks).
+                            ' become its arguments, e.g. contains(Userremarks, @Userremarks0).
                             .Append(GetOperation(ct.Operation)).Append("(")
                     End Select
 
@@ -475,15 +476,15 @@ Public Class MCUsersLog_QuickView_DAO
                     'note that text is passed as a parameter and int value is appended directly
                     Select Case ct.DataType
                         Case EnumDataType.Txt
-
+                            Dim pName As String = "@" & GetColumnName(ct.ColName) & PList.Count
                             If ct.Operation = EnumOperation.Contains Then
                                 'in case of contains, the Getsearchquery() will prepare string of Ands or Or Of Near statment
-                                PList.Add(New SqlParameter("@" & GetColumnName(ct.ColName), GetSearchQuery(ct.KeyValue.ToString(), ct.ContainsType)))
+                                PList.Add(New SqlParameter(pName, GetSearchQuery(ct.KeyValue.ToString(), ct.ContainsType)))
                             Else
                                 'in case of text use ToString as the parameter value
-                                PList.Add(New SqlParameter("@" & GetColumnName(ct.ColName), ct.KeyValue.ToString()))
+                                PList.Add(New SqlParameter(pName, ct.KeyValue.ToString()))
                             End If
-                            .Append("@").Append(GetColumnName(ct.ColName))
+                            .Append(pName)
                         Case EnumDataType.ListOfInteger
                             .Append(GetSerialsStrFromList(ct.KeyValue))
 
@@ -531,16 +532,16 @@ Public Class MCUsersLog_QuickView_DAO
     ''' <remarks></remarks>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim strbl As New StringBuilder()
-        ' Splits on single spaces only, so double spaces yield empty tokens that still get a
-        ' joiner. A Nothing argument throws here.
-        Dim substr() As String = Str.Split(" "c)
+        ' Splits on spaces, dropping the empty tokens that repeated spaces would give.
+        ' A Nothing argument throws here.
+        Dim substr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim IsNearCondition As Boolean = False
         With strbl
-            ' Tokens are joined with And/Or per ContainsType. A token containing a double quote
-            ' toggles near mode, in which tokens are joined with " near " instead, unless either
-            ' side is a lone quote. Example with And_: red "big car" blue gives red And "big near
-            ' car" And blue.
+            ' Tokens are joined with And/Or per ContainsType. A token with an odd number of double
+            ' quotes toggles near mode, in which tokens are joined with " near " instead, unless
+            ' either side is a lone quote. Example with And_: red "big car" blue gives red And
+            ' "big near car" And blue.
             While i < substr.Length
                 If i <> 0 Then
                     If IsNearCondition Then
@@ -556,7 +557,7 @@ Public Class MCUsersLog_QuickView_DAO
                         End Select
                     End If
                 End If
-                If (substr(i).Contains("""")) Then
+                If (substr(i).Length - substr(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If IsNearCondition Then
                         IsNearCondition = False
                     Else
@@ -580,11 +581,11 @@ Public Class MCUsersLog_QuickView_DAO
         "he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|" + _
         "many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|" + _
         "our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|" + _
-        "the|their|them|then|there|these| they|this|those|through|to|too|under|up|" + _
+        "the|their|them|then|there|these|they|this|those|through|to|too|under|up|" + _
         "use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|" + _
-        "with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        "with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
-        ' Each listed word, single letter except i, or digit is removed whole-word and
+        ' Each listed word, single letter, or digit is removed whole-word and
         ' case-insensitively, with up to one whitespace on each side. Example: "The report of 2
         ' users" becomes "report users" after compressing and trimming.
         Dim R As String = Regex.Replace(s, removelist, " ", RegexOptions.IgnoreCase)
