@@ -108,7 +108,9 @@ IIf(BranchFilter_POS_ = 0, "", " and serial in (select inp.serial from pos inp w
                 Using CmdDA As New SqlClient.SqlDataAdapter("", Cn)
                     If SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Enable_PosMachine_Continous_Cross_Shifts_Balances) = True Then
                         ' d.pos<>0 leaves out documents not raised at a till.
-                        CmdDA.SelectCommand.CommandText = "select p.name,p.serial,sum(d.visapayment-dbo.GetDocumentVisaDiscountOnPOS(d.serial)) as balance from documents d inner join pos p on p.serial=d.pos where d.movedate<=@movedate and d.safemove=0 and d.pos<>0 and p.status=" & CInt(Status) & _
+                        CmdDA.SelectCommand.CommandText = "select p.name,p.serial,sum(d.visapayment-dbo.GetDocumentVisaDiscountOnPOS(d.serial)) as balance from documents d inner join pos p on p.serial=d.pos where d.movedate<=@movedate and d.safemove=0 and d.pos<>0" & _
+    IIf(Status = SystemEnums.EnumStatus.ShowAll, "", " and p.status=" & CInt(Status)) & _
+    IIf(POS = 0, "", " and p.serial=@pos") & _
     IIf(_BranchFilter_POS = 0, "", " and p.branch=" & _BranchFilter_POS) & _
                         " group by p.serial,p.name"
                     Else
@@ -116,13 +118,15 @@ IIf(BranchFilter_POS_ = 0, "", " and serial in (select inp.serial from pos inp w
                         CmdDA.SelectCommand.CommandText = _
 "select name,serial,balance from (SELECT P.name,P.serial,P.client,ISNULL(SUM(d.visapayment), 0) " & _
     "AS balance FROM clients C INNER JOIN documentsView D ON C.serial=D.sidecode INNER JOIN dbo.pos P ON D.pos=P.serial WHERE D.safemove=0 and D.visatype<>0" & _
-  " and D.movedate<=@movedate and p.status=" & _
-    CInt(Status) & _
+  " and D.movedate<=@movedate" & _
+    IIf(Status = SystemEnums.EnumStatus.ShowAll, "", " and p.status=" & CInt(Status)) & _
+    IIf(POS = 0, "", " and p.serial=@pos") & _
     IIf(_BranchFilter_POS = 0, "", " and p.branch=" & _BranchFilter_POS) & _
     " GROUP BY P.serial,P.name,P.client) as PB"
                     End If
                     With CmdDA.SelectCommand.Parameters
                         .AddWithValue("@movedate", _TillDate)
+                        .AddWithValue("@pos", POS)
                     End With
                     CmdDA.Fill(Dta)
                 End Using
@@ -146,7 +150,9 @@ IIf(BranchFilter_POS_ = 0, "", " and serial in (select inp.serial from pos inp w
                 Dim Dta As New DataTable("d")
                 Using CmdDA As New SqlClient.SqlDataAdapter("", Cn)
                     If SoftexSetupKeys.IfExists(SoftexSetupKeys.EnumSoftexKeyValue.Enable_PosMachine_Continous_Cross_Shifts_Balances) = True Then
-                        CmdDA.SelectCommand.CommandText = "select p.name,p.serial,isnull(sum(d.posunpaid),0) as balance from documents d inner join pos p on p.serial=d.pos where d.movedate<=@movedate and d.safemove=0 and d.pos<>0 and p.status=" & CInt(Status) & _
+                        CmdDA.SelectCommand.CommandText = "select p.name,p.serial,isnull(sum(d.posunpaid),0) as balance from documents d inner join pos p on p.serial=d.pos where d.movedate<=@movedate and d.safemove=0 and d.pos<>0" & _
+    IIf(Status = SystemEnums.EnumStatus.ShowAll, "", " and p.status=" & CInt(Status)) & _
+    IIf(POS = 0, "", " and p.serial=@pos") & _
     IIf(BranchFilter_POS_ = 0, "", " and p.branch=" & BranchFilter_POS_.ToString) & _
                         " group by p.serial,p.name"
                     Else
@@ -154,13 +160,15 @@ IIf(BranchFilter_POS_ = 0, "", " and serial in (select inp.serial from pos inp w
                         CmdDA.SelectCommand.CommandText = _
 "select name,serial,balance from (SELECT P.name,P.serial,P.client,ISNULL(SUM(d.PosUnPaid), 0) " & _
     "AS balance FROM clients C INNER JOIN documentsView D ON C.serial=D.sidecode INNER JOIN dbo.pos P ON D.pos=P.serial WHERE D.safemove=0 and D.posunpaid<>0" & _
-  " and D.movedate<=@movedate and p.status=" & _
-    CInt(Status) & _
+  " and D.movedate<=@movedate" & _
+    IIf(Status = SystemEnums.EnumStatus.ShowAll, "", " and p.status=" & CInt(Status)) & _
+    IIf(POS = 0, "", " and p.serial=@pos") & _
     IIf(BranchFilter_POS_ = 0, "", " and p.branch=" & BranchFilter_POS_.ToString) & _
 " GROUP BY P.serial,P.name,P.client) as PB"
                     End If
                     With CmdDA.SelectCommand.Parameters
                         .AddWithValue("@movedate", TillDate_)
+                        .AddWithValue("@pos", POS)
                     End With
                     CmdDA.Fill(Dta)
                 End Using
