@@ -6,9 +6,8 @@ Partial Public Class POS_DAO
     Implements IDisposable
 
     ''' <summary>
-    ''' Cache of one record, shared by LoadItem and every property. It is not keyed by Serial. Once
-    ''' it is set, each property getter returns its field from whatever record was cached last,
-    ''' whatever Serial is passed. Dispose clears it.
+    ''' Cache of one record, shared by LoadItem and every property. A property getter returns its
+    ''' field from it only when it holds the Serial passed. Dispose clears it.
     ''' </summary>
     Private DataObj As posInfo = Nothing
     Private disposedValue As Boolean = False
@@ -422,6 +421,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DBTrans) Then
                 DBTrans.Rollback()
             End If
+            Con.Dispose()
         End Try
         Return Res
     End Function
@@ -436,7 +436,11 @@ Partial Public Class POS_DAO
         Cols = New List(Of EnumColumns)
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
-        For Each Row As DataRow In GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans)
+        If Ds.Tables.Count = 0 Then
+            Return False
+        End If
+        For Each Row As DataRow In Ds.Tables(0).Rows
             Serials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
@@ -546,6 +550,7 @@ Partial Public Class POS_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(CountQuery).Append(" count(*) as RowsCount from tbl")
                 CountQuery = Nothing
             End If
@@ -664,7 +669,7 @@ Partial Public Class POS_DAO
                             ' The Current values of a deleted row cannot be read, so the key comes
                             ' from the Original version. Inside this transaction DeleteItem throws
                             ' on failure, and the Catch below receives it.
-                            DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
                 If Not IsTrans Then
@@ -683,6 +688,7 @@ Partial Public Class POS_DAO
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
                 End If
+                Con.Dispose()
             End Try
         End Using
         Return Res
@@ -797,9 +803,9 @@ Partial Public Class POS_DAO
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            ' The Serial argument is ignored whenever anything is cached. That includes another
-            ' terminal's record or a blank object created by a setter.
-            If Not IsNothing(DataObj) Then
+            ' The cache is used only when it holds this Serial. That includes a blank object a
+            ' setter created for this Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             End If
             ' A missing Serial yields a blank posInfo, so the getter returns "" instead of
@@ -839,12 +845,13 @@ Partial Public Class POS_DAO
                     Catch ex As Exception
                         ' Inside a caller's transaction the failure is thrown as a plain Exception
                         ' before anything is logged, and the caller must catch it and roll back.
-                        ' Outside a transaction it is logged and swallowed, so the setter gives no
-                        ' sign that the write failed.
+                        ' Outside a transaction it is logged and rethrown, so the caller sees that
+                        ' the write failed.
                         If IsTrans Then
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Name")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -852,12 +859,11 @@ Partial Public Class POS_DAO
                     End Try
                 End Using
             End If
-            ' This runs even after a failed write outside a transaction, so the cache can hold a
-            ' value the table does not. An empty cache gets a new posInfo with only this field set
-            ' and Serial 0.
+            ' This runs only after a successful write or when UpdateDB is False. An empty cache, or
+            ' one holding another Serial, gets a new posInfo with only this field and Serial set.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Name = value
             End If
@@ -865,12 +871,12 @@ Partial Public Class POS_DAO
     End Property
 
     ''' <summary>
-    ''' Status follows the Name pattern: the cache wins over Serial, and a failed write outside a
-    ''' transaction still reaches the cache.
+    ''' Status follows the Name pattern: the cache is used only for its own Serial, and a failed
+    ''' write outside a transaction is rethrown before it reaches the cache.
     ''' </summary>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             End If
             Return LoadItem(Serial, True).Status
@@ -908,6 +914,7 @@ Partial Public Class POS_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Status")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -916,8 +923,8 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = value
             End If
@@ -929,7 +936,7 @@ Partial Public Class POS_DAO
     ''' </summary>
     Public Property Store(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Store
             End If
             Return LoadItem(Serial, True).Store
@@ -967,6 +974,7 @@ Partial Public Class POS_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Store")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -975,8 +983,8 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Store = value
             End If
@@ -988,7 +996,7 @@ Partial Public Class POS_DAO
     ''' </summary>
     Public Property Passx(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Passx
             End If
             Return LoadItem(Serial, True).Passx
@@ -1026,6 +1034,7 @@ Partial Public Class POS_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Passx")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -1034,8 +1043,8 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Passx = value
             End If
@@ -1048,7 +1057,7 @@ Partial Public Class POS_DAO
     ''' </summary>
     Public Property Allowdelete(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Allowdelete
             End If
             Return LoadItem(Serial, True).Allowdelete
@@ -1086,6 +1095,7 @@ Partial Public Class POS_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Allowdelete")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -1094,8 +1104,8 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Allowdelete = value
             End If
@@ -1108,7 +1118,7 @@ Partial Public Class POS_DAO
     ''' </summary>
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             End If
             Return LoadItem(Serial, True).Client
@@ -1146,6 +1156,7 @@ Partial Public Class POS_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Client")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -1154,8 +1165,8 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Client = value
             End If
@@ -1167,7 +1178,7 @@ Partial Public Class POS_DAO
     ''' </summary>
     Public Property Maingroup(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maingroup
             End If
             Return LoadItem(Serial, True).Maingroup
@@ -1205,6 +1216,7 @@ Partial Public Class POS_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Maingroup")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -1213,8 +1225,8 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Maingroup = value
             End If
@@ -1227,7 +1239,7 @@ Partial Public Class POS_DAO
     ''' </summary>
     Public Property Pricepolicy(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pricepolicy
             End If
             Return LoadItem(Serial, True).Pricepolicy
@@ -1265,6 +1277,7 @@ Partial Public Class POS_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Pricepolicy")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -1273,8 +1286,8 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Pricepolicy = value
             End If
@@ -1286,7 +1299,7 @@ Partial Public Class POS_DAO
     ''' </summary>
     Public Property Branch(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             End If
             Return LoadItem(Serial, True).Branch
@@ -1324,6 +1337,7 @@ Partial Public Class POS_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Branch")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -1332,8 +1346,8 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Branch = value
             End If
@@ -1346,7 +1360,7 @@ Partial Public Class POS_DAO
     ''' </summary>
     Public Property Setupfields(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Setupfields
             End If
             Return LoadItem(Serial, True).Setupfields
@@ -1384,6 +1398,7 @@ Partial Public Class POS_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Setupfields")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -1392,8 +1407,8 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Setupfields = value
             End If
@@ -1406,7 +1421,7 @@ Partial Public Class POS_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
             Return LoadItem(Serial, True).Servernow
@@ -1444,6 +1459,7 @@ Partial Public Class POS_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Servernow")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -1452,8 +1468,8 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -1465,7 +1481,7 @@ Partial Public Class POS_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
             Return LoadItem(Serial, True).Scode
@@ -1503,6 +1519,7 @@ Partial Public Class POS_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Pos.Scode")
+                        Throw
                     Finally
                         If Not IsTrans Then
                             Con.Dispose()
@@ -1511,8 +1528,8 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New posInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New posInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -1592,7 +1609,8 @@ Partial Public Class POS_DAO
     ''' Turns the criteria into text placed after "Serial&lt;&gt;0". Each enabled criterion writes,
     ''' in order: its And/Or connector (none for Empty_), "(" for OpenBracket, the column, the
     ''' operation, the value, and ")" for CloseBracket. Text values become parameters named after
-    ''' their column, so a column can carry only one Txt criterion per query. Int, range and list
+    ''' their column and numbered by their place in PList, so a column can carry several Txt
+    ''' criteria per query. Int, range and list
     ''' values are written straight into the text.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
@@ -1649,11 +1667,11 @@ Partial Public Class POS_DAO
                                         ' For Contains, the search text goes through
                                         ' GetSearchQuery, so input with several words becomes one
                                         ' condition.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Crit.ColName), CObj(GetSearchQuery(Crit.KeyValue.ToString, Crit.ContainsType))))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Crit.ColName) & PList.Count, CObj(GetSearchQuery(Crit.KeyValue.ToString, Crit.ContainsType))))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Crit.ColName), CObj(Crit.KeyValue.ToString)))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Crit.ColName) & PList.Count, CObj(Crit.KeyValue.ToString)))
                                 End Select
-                                .Append("@").Append(GetColumnName(Crit.ColName))
+                                .Append("@").Append(GetColumnName(Crit.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Crit.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
@@ -1689,7 +1707,8 @@ Partial Public Class POS_DAO
 
     ''' <summary>
     ''' Joins space-separated words with " And " or " Or ", or with nothing for Empty_. Words
-    ''' between a word containing a quote and the next such word are joined with " near " instead.
+    ''' between a word with an odd number of quotes and the next such word are joined with " near "
+    ''' instead.
     ''' Example with And: red "hot dog" pan gives red And "hot near dog" And pan.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
@@ -1697,8 +1716,8 @@ Partial Public Class POS_DAO
         Dim InQuotes As Boolean
         Dim Words() As String
         Dim SearchQuery As New StringBuilder
-        ' Repeated spaces produce empty words, and each of them still gets a connector.
-        Words = Str.Split(" "c)
+        ' The empty words that repeated spaces would produce are dropped.
+        Words = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         i = 0
         InQuotes = False
         With SearchQuery
@@ -1719,10 +1738,9 @@ Partial Public Class POS_DAO
                         End Select
                     End If
                 End If
-                ' A word toggles quote mode once, however many quotes it holds. A one-word quote
-                ' such as "hot" therefore switches the mode on and leaves it on for the following
-                ' words.
-                If Words(i).Contains("""") Then
+                ' A word with an odd number of quotes toggles quote mode. A one-word quote such as
+                ' "hot" therefore leaves the mode as it was.
+                If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If InQuotes Then
                         InQuotes = False
                     Else
@@ -1742,7 +1760,7 @@ Partial Public Class POS_DAO
     ''' pan", and "25" stays because only single digits match.
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         ' Each match becomes a space so the neighbouring words stay apart; the next line merges
         ' the extra spaces.
         Dim Cleaned As String = System.Text.RegularExpressions.Regex.Replace(s, NoiseWords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
