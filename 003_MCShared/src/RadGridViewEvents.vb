@@ -9,6 +9,7 @@ Public Class RadGridViewEvents
     Implements IDisposable
 
     Private Grid As RadGridView = Nothing
+    Private AttachedGrids As New System.Collections.Generic.List(Of RadGridView)
     Private AddResizeOnRowsChanged As Boolean = False
     Private SelectRowOnAction As Boolean = False
     Private ShowDefaultContextMenu As Boolean = False
@@ -85,6 +86,7 @@ Public Class RadGridViewEvents
         SelectRowOnAction = AddSelectionOnRowsChanged
         ShowDefaultContextMenu = ShowDefaultContextMenu_
         MinfillColumnWidth = MinfillColumnWidth_
+        If Not AttachedGrids.Contains(Grid_) Then AttachedGrids.Add(Grid_)
         If AddResize Then AddHandler Grid_.Resize, AddressOf RadGridView_Resize
         If AddResizeOnGroupByChanged Then AddHandler Grid_.GroupByChanged, AddressOf RadGridView_GroupByChanged
         If AddResizeOnRowsChanged_ Or AddSelectionOnRowsChanged Then
@@ -177,10 +179,10 @@ Public Class RadGridViewEvents
 
     Private IsVisible As Integer
     ''' <summary>
-    ''' Shared, so all instances write the same value. For actions other than Add, Remove and
+    ''' Kept per instance. For actions other than Add, Remove and
     ''' ItemChanged, the previous index is reused.
     ''' </summary>
-    Private Shared NewIndex As Integer
+    Private NewIndex As Integer
     Private Sub RadGridView_RowsChanged(sender As Object, e As Telerik.WinControls.UI.GridViewCollectionChangedEventArgs)
         If SelectRowOnAction Then
             Select Case e.Action
@@ -219,6 +221,21 @@ Public Class RadGridViewEvents
     ' IDisposable
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
+            If disposing Then
+                For Each g As RadGridView In AttachedGrids
+                    RemoveHandler g.Resize, AddressOf RadGridView_Resize
+                    RemoveHandler g.GroupByChanged, AddressOf RadGridView_GroupByChanged
+                    RemoveHandler g.RowsChanged, AddressOf RadGridView_RowsChanged
+                    RemoveHandler g.ContextMenuOpening, AddressOf Data1_ContextMenuOpening
+                    RemoveHandler g.ColumnWidthChanged, AddressOf Data1_ColumnWidthChanged
+                    RemoveHandler g.CellEndEdit, AddressOf Data1_CellEndEdit
+                    For Each col As GridViewColumn In g.Columns
+                        RemoveHandler col.RadPropertyChanged, AddressOf Column_RadPropertyChanged
+                    Next
+                Next
+                AttachedGrids.Clear()
+                Grid = Nothing
+            End If
         End If
         Me.disposedValue = True
     End Sub
