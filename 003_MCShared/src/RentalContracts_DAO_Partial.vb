@@ -15,7 +15,7 @@ Partial Public Class RentalContracts_DAO
             Dim NewCode As Integer
             Using Cn As New SqlConnection(ConStr)
                 Try
-                    Using Cm As New SqlCommand("select isnull(MAX(CAST(code as integer)),0) from RentalContracts where ISNUMERIC(code)=1", Cn)
+                    Using Cm As New SqlCommand("select isnull(MAX(CAST(code as integer)),0) from RentalContracts where ISNUMERIC(code)=1 and LTRIM(RTRIM(code)) not like '%[^0-9]%'", Cn)
                         Cn.Open()
                         NewCode = Cm.ExecuteScalar + 1
                         Cn.Close()
