@@ -39,11 +39,9 @@ Partial Public Class ReportsDB
                 For Each _rw As DataRow In GetInventoryReport(FromDate_ - 1, Store_, 0, 0, 0, 0, 0, Decimal.MinValue, Decimal.MaxValue, 0, 0, False, Nothing, False, False, ShowC1C2Cols_, "", True, False).Rows
                     If ShowC1C2Cols_ Then
                         Dim _NuRw As DataRow = GetOrCreate_TableRow(rval, _rw("itemcode"), "itemcode", "and c1=" & _rw("c1") & " and c2=" & _rw("c2"))
-                        If Val(_rw("qty")) <> 0 Then
-                            _NuRw("startb") += _rw("qty")
-                            _NuRw("c1") = _rw("c1")
-                            _NuRw("c2") = _rw("c2")
-                        End If
+                        _NuRw("c1") = _rw("c1")
+                        _NuRw("c2") = _rw("c2")
+                        If Val(_rw("qty")) <> 0 Then _NuRw("startb") += _rw("qty")
                     Else
                         ' The row is created even when the opening quantity is zero, so items with
                         ' no opening balance still get a row.
