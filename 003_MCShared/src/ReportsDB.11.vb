@@ -99,6 +99,7 @@ Partial Public Class ReportsDB
                     Return ccTable
                 End Using
             Catch ex As Exception
+                LogError(ex.ToString & " :: @Reportsdb.GetCCTransDataTable")
                 Connerror("")
                 Return New DataTable("err")
             End Try
@@ -130,6 +131,7 @@ Partial Public Class ReportsDB
         ' Cost and income are both requested so each activity can get both columns. Rows come
         ' grouped by activity and profit, so an activity has at most one row per profit sign.
         Using tmpDs As DataTable = GetActivitiesTotalsRep(FromDate, toDate, ShowUnAllocatedRecords, True, True, _Branch)
+            If tmpDs Is Nothing Then Return Nothing
             Dim retTable As DataTable = GetUniqueTable(tmpDs, "activity")
             With retTable.Columns
                 .Add("qtyin", GetType(Decimal))
