@@ -261,10 +261,10 @@ Partial Public Class ReportsDB
         Dim TheDataTable As New DataTable("d")
         Using thesqlconn As New SqlConnection(GetConStr)
             Try
-                ' The currency filter applies even when ShowCoin is False. Without a bank, only
+                ' The currency filter applies only when ShowCoin is True. Without a bank, only
                 ' banks with status 1 are searched, and a user branch further limits banks to that
                 ' branch or -1.
-                Using thesqladapt As New SqlDataAdapter("select serial,bankname,person,manualno,paydate,amount,coin,coinrate" & IIf(_ShowLinkedBankAccount, ",bank", "") & " from [checks] where checktype=" & CheckType & " and coin=" & CoinCode & " and status=" & EnumCheckStatus.Under_Collection_in_Bank & IIf(Bank > 0, " and bank=" & Bank, " and bank in (select serial from banks where status=" & 1 & ")") & _
+                Using thesqladapt As New SqlDataAdapter("select serial,bankname,person,manualno,paydate,amount,coin,coinrate" & IIf(_ShowLinkedBankAccount, ",bank", "") & " from [checks] where checktype=" & CheckType & " and status=" & EnumCheckStatus.Under_Collection_in_Bank & IIf(Bank > 0, " and bank=" & Bank, " and bank in (select serial from banks where status=" & 1 & ")") & _
                                                         IIf(PayDateFilter.Enabled, " and paydate between " & PayDateFilter.FromDate & " and " & PayDateFilter.ToDate, "") & IIf(ShowCoin, " and coin=" & CoinCode, "") & IIf(Not UserBranchCode = 0, " and bank in (select serial from banks where branch in (-1," & UserBranchCode & "))", "") & " order by paydate", thesqlconn)
                     thesqladapt.Fill(TheDataTable)
                 End Using
