@@ -440,11 +440,13 @@ Partial Public Class ReportsDB
                     End With
 
                     ' The percentage is netprofit over netsales times 100, so 270 on 900 gives 30.
-                    ' Rows with zero netsales or zero salesvalue keep the default 0. This covers
+                    ' Rows with zero netsales or zero salesvalue are set to 0. This covers
                     ' every row from the second query and avoids division by zero.
                     For Each _R As DataRow In _Res.Rows
                         If _R("netsales") <> 0 AndAlso _R("salesvalue") <> 0 Then
                             _R("profitPrecentage") = _R("netprofit") / _R("netsales") * 100
+                        Else
+                            _R("profitPrecentage") = 0
                         End If
                     Next
                     ' Setting profitPrecentage marks rows as modified, so this resets them to
