@@ -287,7 +287,7 @@ Partial Public Class ReportsDB
                     ' A document stays in the list only when net minus all payments, discounts and
                     ' returns booked against it is above 0.05. Example: net 100 with 99.96 paid
                     ' leaves 0.04, so it is treated as paid and hidden.
-                    .Append(" and (select isnull(documents.amount+documents.salestaxes+documents.additions-documents.discount-sum(s.payments+s.discount+s.returned),0)" &
+                    .Append(" and (select documents.amount+documents.salestaxes+documents.additions-documents.discount-isnull(sum(s.payments+s.discount+s.returned),0)" &
                             " from suppmoves s where s.document=documents.serial) > 0.05") 'considered paid even if after invoicing some odd pennies adjustments appear
                 End If
 
