@@ -256,8 +256,8 @@ Partial Public Class ReportsDB
                         Next
 
                         '' Now we need to calculate start balance
-                        For Each RBatch As DataRow In GetInvnetoryBatchesReport(New OptionalInteger(True, FromDate_ - 1), 0, Store_, 0, BatchNo_, ItemSupplier_, MainGroup_, SubGroup_, 0, 0, TreeGroup_, New OptionalDecimal(False, 0D), New OptionalDecimal(False, 0D), False, True, StoresList_, _MainGroupsList, _SubGroupsList).Rows
-                            DT.DefaultView.RowFilter = "itemcode=" & RBatch("itemcode") & " and batchno='" & RBatch("batchno") & "'"
+                        For Each RBatch As DataRow In GetInvnetoryBatchesReport(New OptionalInteger(True, FromDate_ - 1), BranchCode_, Store_, 0, BatchNo_, ItemSupplier_, MainGroup_, SubGroup_, _ItemGroup3, ITemGroup4_, TreeGroup_, New OptionalDecimal(False, 0D), New OptionalDecimal(False, 0D), False, True, StoresList_, _MainGroupsList, _SubGroupsList).Rows
+                            DT.DefaultView.RowFilter = "itemcode=" & RBatch("itemcode") & " and batchno='" & RBatch("batchno").ToString.Replace("'", "''") & "'"
                             If DT.DefaultView.Count > 0 Then
                                 DT.DefaultView(0)("startb") = RBatch("qty")
                             Else '' we must add the row
@@ -265,8 +265,8 @@ Partial Public Class ReportsDB
                                 With newR
                                     .Item("itemcode") = RBatch("itemcode")
                                     .Item("batchno") = RBatch("batchno")
-                                    .Item("qtyin") = 0
-                                    .Item("qtyout") = 0
+                                    If ShowQtyinTotal_ Then .Item("qtyin") = 0
+                                    If ShowQtyOutTotal_ Then .Item("qtyout") = 0
                                     .Item("startb") = RBatch("qty")
                                 End With
                                 DT.Rows.Add(newR)
@@ -325,7 +325,7 @@ Partial Public Class ReportsDB
                     "select im.batchno,sum(im.qtyin-im.qtyout) as qty" & IIf(SoftexSetupCode.CheckKey("allowdualqty"), ",sum(im.qty2in-im.qty2out) as qty2", "") & IIf(GetSeperate_Inventory_Record_For_Each_ItemCode, ",im.itemcode", "") & IIf(GetSeperate_Inventory_Record_For_Each_Store, ",im.store", "") & _
                     " from itemmoves as im inner join items as i on i.serial=im.itemcode where i.status=1 and i.itemtype<>" & ItemType.Service & _
                                                       IIf(TillDate_.Enabled, " and im.movedate<=@tilldate", "") & IIf(StoreCode_ = 0, "", " and im.store=@store") & IIf(BatchNo.Trim.Length > 0, " and im.batchno=@batchno", "") & IIf(MainGroup = 0, "", " and i.maingroup=@maingroup") & IIf(SubGroup = 0, "", " and i.subgroup=@subgroup") & _
-                                                      IIf(Group3 = 0, "", " and i.group3=@group3") & IIf(Supplier = 0, "", " and i.supplier=@supplier") & IIf(BranchCode_ = 0, "", " and im.store in (select serial from stores where branch=@branch)") & IIf(TreeGroup <> 0, " and i.treegroup in (select serial from treegroups where treetext like @treetext +'%')", "") & extrafilters & _
+                                                      IIf(Group3 = 0, "", " and i.group3=@group3") & IIf(Group4 = 0, "", " and i.group4=@group4") & IIf(Supplier = 0, "", " and i.supplier=@supplier") & IIf(BranchCode_ = 0, "", " and im.store in (select serial from stores where branch=@branch)") & IIf(TreeGroup <> 0, " and i.treegroup in (select serial from treegroups where treetext like @treetext +'%')", "") & extrafilters & _
                                                       " group by im.batchno" & IIf(GetSeperate_Inventory_Record_For_Each_Store, ",im.store", "") & IIf(GetSeperate_Inventory_Record_For_Each_ItemCode, ",im.itemcode", "") & " having " & havingstr, Con)
                     With cmd.Parameters
                         If ItemCode_ <> 0 Then .AddWithValue("@itemcode", ItemCode_)
