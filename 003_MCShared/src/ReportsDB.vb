@@ -305,7 +305,7 @@ Partial Public Class ReportsDB
         Using ConX As New SqlClient.SqlConnection(GetConStr)
             Try
                 Dim DtTb As New DataTable("d")
-                Using CommandX As New SqlClient.SqlCommand("select sidecode,sum(price*qtyout) as total from itemtransview where movedate between @startx and @endx and doctype in (" & GetSqlStringFromListOfObjects(_DocTypes) & ")" & _
+                Using CommandX As New SqlClient.SqlCommand("select sidecode,sum(price*qtyout) as total from itemtransview where movedate between @startx and @endx" & IIf(_DocTypes.Count > 0, " and doctype in (" & GetSqlStringFromListOfObjects(_DocTypes) & ")", "") & _
                                                 IIf(_ShowAllSalesMenSubAccounts, " and salesman in (Select serial from salesmen where treecode like (select treecode from salesmen where serial=" & _SalesMan & ") + '%')", " and salesman=@salesman") & " group by sidecode", ConX)
                     With CommandX.Parameters
                         .AddWithValue("@startx", _FromDate)
