@@ -15,8 +15,7 @@ Public Class ResKitchenDisplayUnits_DAO
 
     ''' <summary>
     ''' This is one cached record per DAO instance, filled by LoadItem and by the property setters.
-    ''' It is not keyed by Serial: once set, every property getter returns it whatever Serial is
-    ''' asked for.
+    ''' A property getter returns it only when it holds the Serial asked for.
     ''' </summary>
     Dim DataObj As ResKitchenDisplayUnitInfo = Nothing
 
@@ -295,8 +294,8 @@ Public Class ResKitchenDisplayUnits_DAO
                 Conx.Open()
                 ' With no caller transaction, one connection and one transaction are opened here
                 ' and passed to each DeleteItem, so all deletes commit or roll back together.
-                ' DBTrans is ByRef, so a caller variable that held Nothing receives this
-                ' transaction, already committed or rolled back when the call returns.
+                ' DBTrans is ByRef, and it is set back to Nothing once this transaction is
+                ' committed or rolled back.
                 DBTrans = Conx.BeginTransaction
             End If
 
@@ -314,6 +313,7 @@ Public Class ResKitchenDisplayUnits_DAO
 
             If Not IsGlobalTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Conx.Close()
             End If
 
@@ -330,7 +330,9 @@ Public Class ResKitchenDisplayUnits_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
+                Conx.Dispose()
             End If
 
         End Try
@@ -352,7 +354,9 @@ Public Class ResKitchenDisplayUnits_DAO
         ' A Nothing or empty filter list selects every row whose Serial is nonzero, so every such
         ' unit is deleted. When DBTrans is given, the lookup runs inside it and sees the changes
         ' already made in that transaction.
-        For Each RowData In GetDataTable(Columns, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Columns, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each RowData In Ds.Tables(0).Rows
             SerialList.Add(CType(RowData(GetColumnName(EnumColumns.Serial)), Integer))
         Next
 
@@ -460,6 +464,7 @@ Public Class ResKitchenDisplayUnits_DAO
                 If ResultsCount > 0 Then .Append(" top ").Append(ResultsCount)
                 .Append(" * from tbl")
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
+                .Append(" order by RowNumber")
                 .Append(";").Append(sqlQuery).Append(" count(*) as RowsCount from tbl")
             End If
 
@@ -596,9 +601,12 @@ Public Class ResKitchenDisplayUnits_DAO
 
                         Case DataRowState.Deleted
                             ' A deleted row's current values cannot be read, so the key comes from
-                            ' its Original version. Under this transaction DeleteItem throws on
-                            ' failure, which aborts the whole update.
-                            DeleteItem(CInt(Row.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            ' its Original version. A failed delete throws, which aborts the whole
+                            ' update.
+                            cmd.CommandText = "DELETE FROM ResKitchenDisplayUnits WHERE [" & GetColumnName(PrimaryColumn) & "]=@" & GetColumnName(PrimaryColumn)
+                            cmd.Parameters.Clear()
+                            cmd.Parameters.AddWithValue("@" & GetColumnName(PrimaryColumn), Row.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original))
+                            cmd.ExecuteNonQuery()
 
                     End Select
 
@@ -622,6 +630,7 @@ Public Class ResKitchenDisplayUnits_DAO
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
                     End If
+                    Conx.Dispose()
                 End If
 
             End Try
@@ -731,10 +740,12 @@ Public Class ResKitchenDisplayUnits_DAO
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             ' Name is the Default property, so indexing the DAO with a serial reads it. A cached
-            ' DataObj is returned without checking its Serial. LoadItem runs only when nothing is
-            ' cached, and it then caches its own result.
-            If Not IsNothing(DataObj) Then Return DataObj.Name
-            Return LoadItem(Serial).Name
+            ' DataObj is returned only when it holds this Serial. Otherwise LoadItem runs, and it
+            ' then caches its own result.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
+            Dim Item As ResKitchenDisplayUnitInfo = LoadItem(Serial)
+            If IsNothing(Item) Then Item = New ResKitchenDisplayUnitInfo
+            Return Item.Name
         End Get
         Set(ByVal value As String)
 
@@ -762,12 +773,13 @@ Public Class ResKitchenDisplayUnits_DAO
                         If Not IsGlobalTrans Then Conx.Close()
                     Catch ex As Exception
                         ' Under a caller's transaction a failure throws a plain exception and the
-                        ' details go nowhere. Otherwise the failure is only logged, and the cache
-                        ' below is still updated.
+                        ' details go nowhere. Otherwise the failure is logged and rethrown, so the
+                        ' cache below is not updated.
                         If IsGlobalTrans Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Name")
+                            Throw New Exception(ex.ToString)
                         End If
                     Finally
                         If Not IsGlobalTrans Then Conx.Dispose()
@@ -777,10 +789,10 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                ' With no cached record, a new one is made holding only this field. From then on,
-                ' getters for the other fields return their defaults for any Serial.
-                If IsNothing(DataObj) Then
-                    DataObj = New ResKitchenDisplayUnitInfo
+                ' With no cached record for this Serial, a new one is made holding only this field.
+                ' From then on, getters for the other fields return their defaults for this Serial.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
                 End If
                 DataObj.Name = value
             End If
@@ -794,8 +806,10 @@ Public Class ResKitchenDisplayUnits_DAO
     ''' <remarks></remarks>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Status
-            Return LoadItem(Serial).Status
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
+            Dim Item As ResKitchenDisplayUnitInfo = LoadItem(Serial)
+            If IsNothing(Item) Then Item = New ResKitchenDisplayUnitInfo
+            Return Item.Status
         End Get
         Set(ByVal value As Integer)
 
@@ -822,6 +836,7 @@ Public Class ResKitchenDisplayUnits_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Status")
+                            Throw New Exception(ex.ToString)
                         End If
                     Finally
                         If Not IsGlobalTrans Then Conx.Dispose()
@@ -831,8 +846,8 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ResKitchenDisplayUnitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = value
             End If
@@ -846,8 +861,10 @@ Public Class ResKitchenDisplayUnits_DAO
     ''' <remarks></remarks>
     Public Property Branch(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Branch
-            Return LoadItem(Serial).Branch
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Branch
+            Dim Item As ResKitchenDisplayUnitInfo = LoadItem(Serial)
+            If IsNothing(Item) Then Item = New ResKitchenDisplayUnitInfo
+            Return Item.Branch
         End Get
         Set(ByVal value As Integer)
 
@@ -874,6 +891,7 @@ Public Class ResKitchenDisplayUnits_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Branch")
+                            Throw New Exception(ex.ToString)
                         End If
                     Finally
                         If Not IsGlobalTrans Then Conx.Dispose()
@@ -883,8 +901,8 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ResKitchenDisplayUnitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
                 End If
                 DataObj.Branch = value
             End If
@@ -898,8 +916,10 @@ Public Class ResKitchenDisplayUnits_DAO
     ''' <remarks></remarks>
     Public Property Pincode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Pincode
-            Return LoadItem(Serial).Pincode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Pincode
+            Dim Item As ResKitchenDisplayUnitInfo = LoadItem(Serial)
+            If IsNothing(Item) Then Item = New ResKitchenDisplayUnitInfo
+            Return Item.Pincode
         End Get
         Set(ByVal value As String)
 
@@ -926,6 +946,7 @@ Public Class ResKitchenDisplayUnits_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Pincode")
+                            Throw New Exception(ex.ToString)
                         End If
                     Finally
                         If Not IsGlobalTrans Then Conx.Dispose()
@@ -935,8 +956,8 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ResKitchenDisplayUnitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
                 End If
                 DataObj.Pincode = value
             End If
@@ -950,8 +971,10 @@ Public Class ResKitchenDisplayUnits_DAO
     ''' <remarks></remarks>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
-            Return LoadItem(Serial).Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
+            Dim Item As ResKitchenDisplayUnitInfo = LoadItem(Serial)
+            If IsNothing(Item) Then Item = New ResKitchenDisplayUnitInfo
+            Return Item.Servernow
         End Get
         Set(ByVal value As Date)
 
@@ -978,6 +1001,7 @@ Public Class ResKitchenDisplayUnits_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Servernow")
+                            Throw New Exception(ex.ToString)
                         End If
                     Finally
                         If Not IsGlobalTrans Then Conx.Dispose()
@@ -987,8 +1011,8 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ResKitchenDisplayUnitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -1002,8 +1026,10 @@ Public Class ResKitchenDisplayUnits_DAO
     ''' <remarks></remarks>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
+            Dim Item As ResKitchenDisplayUnitInfo = LoadItem(Serial)
+            If IsNothing(Item) Then Item = New ResKitchenDisplayUnitInfo
+            Return Item.Scode
         End Get
         Set(ByVal value As Integer)
 
@@ -1030,6 +1056,7 @@ Public Class ResKitchenDisplayUnits_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Scode")
+                            Throw New Exception(ex.ToString)
                         End If
                     Finally
                         If Not IsGlobalTrans Then Conx.Dispose()
@@ -1039,8 +1066,8 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ResKitchenDisplayUnitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -1054,8 +1081,10 @@ Public Class ResKitchenDisplayUnits_DAO
     ''' <remarks></remarks>
     Public Property DisplayType(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.DisplayType
-            Return LoadItem(Serial).DisplayType
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.DisplayType
+            Dim Item As ResKitchenDisplayUnitInfo = LoadItem(Serial)
+            If IsNothing(Item) Then Item = New ResKitchenDisplayUnitInfo
+            Return Item.DisplayType
         End Get
         Set(ByVal value As Integer)
 
@@ -1082,6 +1111,7 @@ Public Class ResKitchenDisplayUnits_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.DisplayType")
+                            Throw New Exception(ex.ToString)
                         End If
                     Finally
                         If Not IsGlobalTrans Then Conx.Dispose()
@@ -1091,8 +1121,8 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ResKitchenDisplayUnitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
                 End If
                 DataObj.DisplayType = value
             End If
@@ -1106,8 +1136,10 @@ Public Class ResKitchenDisplayUnits_DAO
     ''' <remarks></remarks>
     Public Property StartTimex(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.StartTimex
-            Return LoadItem(Serial).StartTimex
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.StartTimex
+            Dim Item As ResKitchenDisplayUnitInfo = LoadItem(Serial)
+            If IsNothing(Item) Then Item = New ResKitchenDisplayUnitInfo
+            Return Item.StartTimex
         End Get
         Set(ByVal value As Integer)
 
@@ -1134,6 +1166,7 @@ Public Class ResKitchenDisplayUnits_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.StartTimex")
+                            Throw New Exception(ex.ToString)
                         End If
                     Finally
                         If Not IsGlobalTrans Then Conx.Dispose()
@@ -1143,8 +1176,8 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ResKitchenDisplayUnitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
                 End If
                 DataObj.StartTimex = value
             End If
@@ -1250,8 +1283,9 @@ Public Class ResKitchenDisplayUnits_DAO
                 ' Each filter writes, in order: its connector, an optional "(", and for Contains
                 ' the GetOperation text plus "(". Then come the column, ", " or the GetOperation
                 ' text, the value, ")" for Contains, and an optional ")". A Txt Contains filter on
-                ' Name with value hot dog writes " and ", the Contains text and "(Name, @Name)",
-                ' and adds parameter @Name = "hot And dog". Brackets balance only if the caller
+                ' Name with value hot dog, as the first parameter, writes " and ", the Contains
+                ' text and "(Name, @Name0)", and adds parameter @Name0 = "hot And dog". Brackets
+                ' balance only if the caller
                 ' sets Position to match.
                 For Each Filter In Filters
 
@@ -1303,19 +1337,20 @@ Public Class ResKitchenDisplayUnits_DAO
 
                         Select Case Filter.DataType
                             Case EnumDataType.Txt
+                                Dim PName As String = "@" & GetColumnName(Filter.ColName) & PList.Count
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        PList.Add(New SqlParameter(PName, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(PName, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
                                 ' Int values and the default branch go into the SQL text itself.
                                 ' Only Txt values become parameters, each named "@" plus the
-                                ' column name.
+                                ' column name and the count of parameters before it.
                                 .Append(CType(Filter.KeyValue, Integer))
                             Case EnumDataType.RangeValues
                                 If ToBeContinued Then
@@ -1357,11 +1392,11 @@ Public Class ResKitchenDisplayUnits_DAO
 
         Dim RetQry As New StringBuilder
 
-        ' Words are split on single spaces. Outside quotes they are joined by " And " or " Or "
-        ' according to ContainsType. Inside a quoted phrase they are joined by " near ". For the
-        ' input "fried rice" noodle, the tokens are "fried, rice" and noodle, and the result is
-        ' "fried near rice" And noodle. Empty input gives an empty string.
-        Dim strArr As String() = Str.Split(" "c)
+        ' Words are split on spaces, dropping empty ones. Outside quotes they are joined by " And "
+        ' or " Or " according to ContainsType. Inside a quoted phrase they are joined by " near ".
+        ' For the input "fried rice" noodle, the tokens are "fried, rice" and noodle, and the
+        ' result is "fried near rice" And noodle. Empty input gives an empty string.
+        Dim strArr As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
         Dim I As Integer = 0
         Dim BeenApostrope As Boolean = False
@@ -1384,9 +1419,9 @@ Public Class ResKitchenDisplayUnits_DAO
                         End Select
                     End If
                 End If
-                ' The state toggles once per token that contains a quote. A single token with
-                ' quotes at both ends therefore counts as one quote.
-                If strArr(I).Contains("""") Then
+                ' The state toggles once per token with an odd number of quotes. A single token
+                ' with quotes at both ends therefore leaves it as it was.
+                If (strArr(I).Length - strArr(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If BeenApostrope Then
                         BeenApostrope = False
                     Else
@@ -1412,16 +1447,16 @@ Public Class ResKitchenDisplayUnits_DAO
         "|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more" & _
         "|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re" & _
         "|said|same|see|should|since|so|some|still|such|take|than|that|the|their" & _
-        "|them|then|there|these| they|this|those|through|to|too|under|up|use" & _
+        "|them|then|there|these|they|this|those|through|to|too|under|up|use" & _
         "|very|want|was|way|we|well|were|what|when|where|which|while|who" & _
-        "|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r" & _
+        "|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r" & _
         "|s|t|u|v|w|x|y|z" & _
         ")\b\s?"
 
         ' Each listed word is matched whole and without regard to case, together with one
         ' whitespace character on either side, and replaced by a space. Runs of whitespace then
         ' collapse to one space and the ends are trimmed. "The hot dog" becomes "hot dog". Single
-        ' digits, and single letters other than i, are removed as well.
+        ' digits and single letters are removed as well.
         Dim noiseRemoved As String = System.Text.RegularExpressions.Regex.Replace(s, noiseWords, " ", Text.RegularExpressions.RegexOptions.IgnoreCase)
         noiseRemoved = Text.RegularExpressions.Regex.Replace(noiseRemoved, "\s+", " ")
         Return noiseRemoved.Trim
