@@ -11,7 +11,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
 
     ''' <summary>
     ''' Single-row cache read by the field property getters and filled by LoadItem and the setters.
-    ''' It is not keyed by Serial.
+    ''' The getters use it only when its Serial matches the one asked for.
     ''' </summary>
     Private DataObj As Res_TableMoveInfo = Nothing
 
@@ -228,7 +228,8 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 Cn.Open()
                 ' With no transaction passed, this overload opens its own. DBTrans is ByRef, so a
                 ' variable the caller passed as Nothing receives this transaction object. By the
-                ' time the method returns, that transaction has been committed or rolled back.
+                ' time the method returns, that transaction has been committed or rolled back and
+                ' the variable is Nothing again.
                 DBTrans = Cn.BeginTransaction
             End If
             For Each Serial As Integer In Serials
@@ -241,6 +242,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             Next
             If Not UsingExistingTransaction Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Cn.Close()
             End If
             Result = True
@@ -254,6 +256,8 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 Throw New Exception()
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                Cn.Dispose()
             End If
         End Try
         Return Result
@@ -272,7 +276,9 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
         ' The serials are first read with the same filters and the same transaction, then deleted
         ' one at a time. An empty or Nothing filter list leaves only Serial<>0 in the WHERE
         ' clause, so every row with a nonzero Serial is deleted.
-        For Each Row As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             Serials.Add(CType(Row(GetColumnName(EnumColumns.Serial)), Integer))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
@@ -386,6 +392,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                     ' ToValue are converted with CInt and written into the SQL as numbers.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' Paged mode returns two result sets. Example with Cols = Serial, Qty and
                 ' RowNumber 11 to 20: "with tbl as (select Serial,Qty,Row_number() over ( order by
                 ' serial) as 'RowNumber' From ... )select * from tbl where RowNumber between 11
@@ -447,7 +454,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
 
     ''' <summary>
     ''' Writes every changed row of Tablex in one transaction. Columns lists the columns written in
-    ''' both INSERT and UPDATE, and PrimaryColumn is the key used in UPDATE and DELETE.
+    ''' both INSERT and UPDATE, and PrimaryColumn is the key used in UPDATE. DELETE goes by Serial.
     ''' </summary>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), ByVal PrimaryColumn As EnumColumns, Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
         Dim Result As Boolean
@@ -521,7 +528,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             ' the Original version. Inside this transaction DeleteItem throws on
                             ' failure, which lands in the Catch below and rolls back the whole
                             ' table.
-                            DeleteItem(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not UsingExistingTransaction Then
@@ -536,6 +543,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                     Throw New Exception()
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    Cn.Dispose()
                 End If
             End Try
         End Using
@@ -658,11 +666,10 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
 
     Default Public Property Restable(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' The getter returns the cached DataObj whenever one exists and ignores the Serial
-            ' argument. Serial is used only when nothing is cached. LoadItem then stores the
-            ' loaded row as the new cache. A failed load returns Nothing, so reading the field
-            ' throws.
-            If Not IsNothing(DataObj) Then
+            ' The getter returns the cached DataObj when it holds the requested Serial. Otherwise
+            ' LoadItem reads the row and stores it as the new cache. A failed load returns
+            ' Nothing, so reading the field throws.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Restable
             Else
                 Return LoadItem(Serial).Restable
@@ -696,24 +703,25 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         ' Inside a transaction the failure is thrown so the caller can roll back.
-                        ' Without one, the error is only logged and the setter returns normally.
+                        ' Without one, the error is logged and then rethrown.
                         If UsingExistingTransaction Then
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Restable")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
                     End Try
                 End Using
             End If
-            ' The cache is updated after the Try, so it takes the new value even when the database
-            ' write failed and was only logged.
+            ' The cache is updated after the Try, so a failed database write, which throws, never
+            ' reaches it.
             If UpdateInternalObj Then
-                ' A setter on an empty cache creates a blank object holding only this field. Later
-                ' getters on the same instance then return defaults for the other fields instead
-                ' of loading the row.
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                ' A setter on an empty cache, or one holding another Serial, creates a blank object
+                ' holding only this Serial and field. Later getters for that Serial then return
+                ' defaults for the other fields instead of loading the row.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Restable = value
             End If
         End Set
@@ -723,12 +731,12 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
 #Region ""
 
     ''' <summary>
-    ''' Same read and write rules as Restable: a cached object wins over Serial, and a blank cache
-    ''' is created on set.
+    ''' Same read and write rules as Restable: a cached object is used only for its own Serial, and
+    ''' a blank cache is created on set.
     ''' </summary>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
                 Return LoadItem(Serial).Status
@@ -763,6 +771,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Status")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
@@ -770,7 +779,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Status = value
             End If
         End Set
@@ -784,7 +793,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     ''' </summary>
     Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
                 Return LoadItem(Serial).Itemcode
@@ -819,6 +828,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Itemcode")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
@@ -826,7 +836,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Itemcode = value
             End If
         End Set
@@ -840,7 +850,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     ''' </summary>
     Public Property Qty(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty
             Else
                 Return LoadItem(Serial).Qty
@@ -875,6 +885,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Qty")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
@@ -882,7 +893,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Qty = value
             End If
         End Set
@@ -896,7 +907,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     ''' </summary>
     Public Property Price(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
                 Return LoadItem(Serial).Price
@@ -931,6 +942,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Price")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
@@ -938,7 +950,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Price = value
             End If
         End Set
@@ -952,7 +964,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     ''' </summary>
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Document
             Else
                 Return LoadItem(Serial).Document
@@ -987,6 +999,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Document")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
@@ -994,7 +1007,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Document = value
             End If
         End Set
@@ -1008,7 +1021,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     ''' </summary>
     Public Property Ordertime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ordertime
             Else
                 Return Me.LoadItem(Serial).Ordertime
@@ -1043,6 +1056,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Ordertime")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
@@ -1050,7 +1064,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Ordertime = value
             End If
         End Set
@@ -1064,7 +1078,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     ''' </summary>
     Public Property Closetime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Closetime
             Else
                 Return Me.LoadItem(Serial).Closetime
@@ -1099,6 +1113,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Closetime")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
@@ -1106,7 +1121,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Closetime = value
             End If
         End Set
@@ -1120,7 +1135,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     ''' </summary>
     Public Property Salesman(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Salesman
             Else
                 Return LoadItem(Serial).Salesman
@@ -1155,6 +1170,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Salesman")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
@@ -1162,7 +1178,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Salesman = value
             End If
         End Set
@@ -1176,7 +1192,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Return Me.LoadItem(Serial).Remarks
@@ -1211,6 +1227,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Remarks")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
@@ -1218,7 +1235,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -1232,7 +1249,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     ''' </summary>
     Public Property Pos(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pos
             Else
                 Return LoadItem(Serial).Pos
@@ -1267,6 +1284,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Pos")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
@@ -1274,7 +1292,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Pos = value
             End If
         End Set
@@ -1288,7 +1306,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     ''' </summary>
     Public Property Groupkey(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             Else
                 Return LoadItem(Serial).Groupkey
@@ -1323,6 +1341,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Throw New Exception()
                         Else
                             LogError(Ex, " ::Res_TableMoves.Groupkey")
+                            Throw
                         End If
                     Finally
                         If Not UsingExistingTransaction Then Cn.Dispose()
@@ -1330,7 +1349,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableMoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
                 DataObj.Groupkey = value
             End If
         End Set
@@ -1436,16 +1455,17 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         End Select
                         Select Case Filter.DataType
                             Case EnumDataType.Txt
+                                Dim ParamName As String = "@" & GetColumnName(Filter.ColName) & PList.Count
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
                                         ' A Txt value becomes a parameter named "@" plus the
-                                        ' column name. Two Txt filters on the same column in one
-                                        ' query would both carry that name.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString(), Filter.ContainsType)))
+                                        ' column name plus its position in PList, so two Txt
+                                        ' filters on the same column get distinct names.
+                                        PList.Add(New SqlParameter(ParamName, GetSearchQuery(Filter.KeyValue.ToString(), Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString()))
+                                        PList.Add(New SqlParameter(ParamName, Filter.KeyValue.ToString()))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append(ParamName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
@@ -1486,9 +1506,9 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
         Dim InQuotes As Boolean
         Dim Words() As String
         Dim Sb As New System.Text.StringBuilder()
-        ' The text is split on single spaces only, so two spaces in a row produce an empty word
-        ' that still gets a joiner.
-        Words = Str.Split(" "c)
+        ' The text is split on spaces, and the empty words two spaces in a row would produce
+        ' are dropped.
+        Words = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         i = 0
         InQuotes = False
         With Sb
@@ -1511,10 +1531,9 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         End Select
                     End If
                 End If
-                ' Any word containing a quote flips the in-quotes state. A word with quotes at
-                ' both ends flips it twice in effect, because it enters and leaves on the same
-                ' word.
-                If Words(i).Contains("""") Then
+                ' A word with an odd number of quotes flips the in-quotes state. A word with quotes
+                ' at both ends leaves it as it was, because it enters and leaves on the same word.
+                If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If InQuotes Then
                         InQuotes = False
                     Else
@@ -1532,7 +1551,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
         ' Each listed word, and each single letter or digit, is removed as a whole word regardless
         ' of case, along with at most one whitespace character on each side. Example: "the red
         ' wine" gives " red wine", then "red wine" after the trim.
-        Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim Cleaned As String = System.Text.RegularExpressions.Regex.Replace(s, NoiseWords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         ' Removals can leave several spaces in a row, so these are collapsed to one before
         ' trimming.
