@@ -38,7 +38,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             Catch ex As Exception
                 SoftexDAO.LogError(ex, " :: @Res_Tables_DAO.GetAllActiveTablesOperationStatus_NoExceptionHandling")
-                res = Nothing
+                Throw
             End Try
         End Using
         Return res
