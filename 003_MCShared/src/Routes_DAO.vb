@@ -289,6 +289,7 @@ Public Class Routes_DAO
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
                 End If
+                Con.Dispose()
             End If
         End Try
         Return retObj
@@ -303,7 +304,10 @@ Public Class Routes_DAO
         Dim ListCols As New List(Of EnumColumns)
         ListCols.Add(EnumColumns.Serial)
         Dim intlist As New List(Of Integer)
-        For Each dr As DataRow In GetDataTable(ListCols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(ListCols, Filters, , , , , , DBTrans)
+        ' Without a transaction a failed read gives a DataSet with no tables; nothing is deleted.
+        If Ds.Tables.Count = 0 Then Return False
+        For Each dr As DataRow In Ds.Tables(0).Rows
             intlist.Add(dr(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(intlist, DBTrans) Then
@@ -539,6 +543,7 @@ Public Class Routes_DAO
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
                     End If
+                    Con.Dispose()
                 End If
             End Try
         End Using
@@ -641,10 +646,11 @@ Public Class Routes_DAO
                         If Not Other_Con Then Con.Close()
                     Catch ex As Exception
                         ' Inside a caller's transaction a failure throws before the cache is
-                        ' touched. On a private connection the failure is only logged, and the
-                        ' cache below is still updated.
+                        ' touched. On a private connection the failure is logged and then thrown,
+                        ' so the cache below is not touched either.
                         If Other_Con Then Throw New Exception
                         LogError(ex, " ::Routes.Name")
+                        Throw New Exception
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
@@ -697,6 +703,7 @@ Public Class Routes_DAO
                     Catch ex As Exception
                         If Other_Con Then Throw New Exception
                         LogError(ex, " ::Routes.Scode")
+                        Throw New Exception
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
@@ -749,6 +756,7 @@ Public Class Routes_DAO
                     Catch ex As Exception
                         If Other_Con Then Throw New Exception
                         LogError(ex, " ::Routes.Servernow")
+                        Throw New Exception
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
@@ -801,6 +809,7 @@ Public Class Routes_DAO
                     Catch ex As Exception
                         If Other_Con Then Throw New Exception
                         LogError(ex, " ::Routes.Supervisor")
+                        Throw New Exception
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
@@ -853,6 +862,7 @@ Public Class Routes_DAO
                     Catch ex As Exception
                         If Other_Con Then Throw New Exception
                         LogError(ex, " ::Routes.Remarks")
+                        Throw New Exception
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
@@ -905,6 +915,7 @@ Public Class Routes_DAO
                     Catch ex As Exception
                         If Other_Con Then Throw New Exception
                         LogError(ex, " ::Routes.Status")
+                        Throw New Exception
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
@@ -957,6 +968,7 @@ Public Class Routes_DAO
                     Catch ex As Exception
                         If Other_Con Then Throw New Exception
                         LogError(ex, " ::Routes.Branch")
+                        Throw New Exception
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
@@ -1072,16 +1084,18 @@ Public Class Routes_DAO
                         End Select
                         Select Case flt.DataType
                             Case EnumDataType.Txt
+                                Dim TxtParamName As String = "@" & GetColumnName(flt.ColName) & PList.Count
                                 Select Case flt.Operation
                                     Case EnumOperation.Contains
-                                        ' Each Txt filter's parameter is named after its column,
-                                        ' for example @Name. The Contains text is first turned
-                                        ' into a full-text search string by GetSearchQuery.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(flt.ColName), GetSearchQuery(flt.KeyValue.ToString, flt.ContainsType)))
+                                        ' Each Txt filter's parameter is named after its column
+                                        ' and its place in the list, for example @Name0. The
+                                        ' Contains text is first turned into a full-text search
+                                        ' string by GetSearchQuery.
+                                        PList.Add(New SqlParameter(TxtParamName, GetSearchQuery(flt.KeyValue.ToString, flt.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(flt.ColName), flt.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(TxtParamName, flt.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(flt.ColName))
+                                .Append(TxtParamName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(flt.KeyValue))
                             Case EnumDataType.Int
