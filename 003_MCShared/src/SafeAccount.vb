@@ -463,7 +463,7 @@ Public Class SafeAccount
             If Name.Trim.Length > 0 Then
                 ' Single quotes are doubled to fit inside the DataView filter literal. The name is
                 ' matched anywhere in the safe's name.
-                DV.RowFilter &= " and name like '%" & Name.Replace("'", "''") & "%'"
+                DV.RowFilter &= " and name like '%" & EscapeLikeValue(Name).Replace("'", "''") & "%'"
             End If
             If DV.Count > 0 AndAlso Not IsNothing(RowNumber) AndAlso RowNumber.Enable Then
                 For i As Integer = DV.Count - 1 To 0 Step -1
@@ -475,6 +475,19 @@ Public Class SafeAccount
             End If
             Return DV.ToTable
         End Using
+    End Function
+    Private Shared Function EscapeLikeValue(ByVal Value As String) As String
+        ' Wraps the characters that LIKE treats specially in brackets so they match literally.
+        Dim sb As New StringBuilder(Value.Length)
+        For Each ch As Char In Value
+            Select Case ch
+                Case "*"c, "%"c, "["c, "]"c
+                    sb.Append("[").Append(ch).Append("]")
+                Case Else
+                    sb.Append(ch)
+            End Select
+        Next
+        Return sb.ToString
     End Function
     Private Function GetColumnName(ByVal Col As SafeAccount.EnumColumns) As String
         Select Case Col
