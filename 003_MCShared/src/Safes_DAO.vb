@@ -366,6 +366,8 @@ Public Class Safes_DAO
                 Throw New Exception
             End If
             If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+        Finally
+            If Not IsTrans Then Con.Dispose()
         End Try
         Return RetVal
     End Function
@@ -634,7 +636,8 @@ Public Class Safes_DAO
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
                 End If
-
+            Finally
+                If Not IsTrans Then Con.Dispose()
             End Try
         End Using
         Return RetBoolean
@@ -746,18 +749,19 @@ Public Class Safes_DAO
                     Catch ex As Exception
                         ' Inside a caller's transaction, a failure is rethrown so the caller rolls
                         ' back. The original exception is only logged. Without a transaction the
-                        ' error is swallowed.
+                        ' error is logged and rethrown.
                         If IsTrans Then
                             Throw New Exception
                         End If
                         LogError(ex, " ::Safes.Name")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
 
                 End Using
             End If
-            ' The cache is updated whether or not the database write worked. If no object was
+            ' The cache is updated only when the database write worked or was skipped. If no object was
             ' cached before, the new SafeInfo holds only this field. The other getters then return
             ' that object's defaults instead of reading the database.
             If UpdateInternalObj Then
@@ -807,6 +811,7 @@ Public Class Safes_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Safes.Remarks")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -860,6 +865,7 @@ Public Class Safes_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Safes.Status")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -913,6 +919,7 @@ Public Class Safes_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Safes.Branch")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -966,6 +973,7 @@ Public Class Safes_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Safes.Code")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1019,6 +1027,7 @@ Public Class Safes_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Safes.Allowcoin")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1072,6 +1081,7 @@ Public Class Safes_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Safes.Startcode")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1125,6 +1135,7 @@ Public Class Safes_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Safes.Endcode")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1268,7 +1279,7 @@ Public Class Safes_DAO
                         End Select
                         Select Case Co.Operation
                             Case EnumOperation.Contains
-                                ' Contains produces "contains(Column, @Column)". The search string
+                                ' Contains produces "contains(Column, @ColumnN)". The search string
                                 ' passed in the parameter is built by GetSearchQuery.
                                 .Append(GetOperation(Co.Operation)).Append("(")
                         End Select
@@ -1290,16 +1301,17 @@ Public Class Safes_DAO
                         End Select
                         Select Case Co.DataType
                             Case EnumDataType.Txt
+                                Dim ParamName As String = "@" & GetColumnName(Co.ColName) & PList.Count
                                 Select Case Co.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Co.ColName), GetSearchQuery(Co.KeyValue.ToString, Co.ContainsType)))
+                                        PList.Add(New SqlParameter(ParamName, GetSearchQuery(Co.KeyValue.ToString, Co.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Co.ColName), Co.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(ParamName, Co.KeyValue.ToString))
                                 End Select
-                                ' The parameter name comes from the column name alone. At most one
-                                ' Txt criterion per column can appear in one query, or the command
-                                ' gets two parameters with the same name.
-                                .Append("@").Append(GetColumnName(Co.ColName))
+                                ' The parameter name is the column name followed by the parameter's
+                                ' position in the list, so several Txt criteria on one column each
+                                ' get their own name.
+                                .Append(ParamName)
                             Case EnumDataType.ListOfInteger
                                 ' Integer lists are written into the SQL text. The leading -1
                                 ' keeps the list from ever being empty, so {3, 7} gives "(-1, 3,
@@ -1339,9 +1351,9 @@ Public Class Safes_DAO
 
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Sb As New StringBuilder
-        ' The text is split on single spaces only. Two spaces in a row leave an empty word between
-        ' them, and that empty word is still joined in.
-        Dim Words() As String = Str.Split(" "c)
+        ' The text is split on single spaces, and the empty words left by repeated, leading or
+        ' trailing spaces are dropped.
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim WasQuotationMark As Boolean = False
         With Sb
@@ -1385,8 +1397,8 @@ Public Class Safes_DAO
       "else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|" + _
       "like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|" + _
       "re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|" + _
-      " they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|" + _
-      "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" + _
+      "they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|" + _
+      "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" + _
       ")\b\s?"
         Dim noiseLess As String = System.Text.RegularExpressions.Regex.Replace(s, word, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         noiseLess = System.Text.RegularExpressions.Regex.Replace(noiseLess, "\s+", " ")
