@@ -459,6 +459,7 @@ Public Class Schedules_DAO
             Res = False
             If FuncCalledInline Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            Conn.Dispose()
         End Try
 
         Return Res
@@ -606,7 +607,7 @@ Public Class Schedules_DAO
                 ' second time for the count. Example with Cols = [Worker], no filters, no sort and
                 ' rows 11 to 20: "with tbl as (select Worker,Row_number() over ( order by serial)
                 ' as 'RowNumber' From [Schedules] where Serial<>0 )select  * from tbl where
-                ' RowNumber between 11 and 20;", followed by the same CTE and "select  count(*) as
+                ' RowNumber between 11 and 20 order by RowNumber;", followed by the same CTE and "select  count(*) as
                 ' RowsCount from tbl".
                 .Append(")select ")
                 ' QueryVar is captured before " top" is appended, so the count statement is never
@@ -620,6 +621,7 @@ Public Class Schedules_DAO
                     ' exception instead of an empty DataSet.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The second statement makes the DataSet hold two tables: d0 with the page rows
                 ' and d1 with a single RowsCount row. Both copies of the filter text use the same
                 ' parameter names, so one parameter list serves the whole batch.
@@ -745,6 +747,7 @@ Public Class Schedules_DAO
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
                     End If
+                    Conn.Dispose()
                 End If
                 Return False
             End Try
