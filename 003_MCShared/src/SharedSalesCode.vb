@@ -54,8 +54,8 @@ Public Module SharedSalesCode
         Return SQL_UnitPriceField
     End Function
     ''' <summary>
-    ''' This has no outer parentheses, so callers must add them. The tax here covers the whole
-    ''' quantity: 3 units at 200 with 15 tax adds 90.
+    ''' This has no outer parentheses, so callers must add them. The tax here covers one unit,
+    ''' as in GetSalesPriceField: price 200 with 15 tax adds 30.
     ''' </summary>
     Public Function GetSalesPriceFieldOnItemTransView(ByVal ShowNetPrice As Boolean, ByVal ApplyDiscount1 As Boolean, ByVal ApplyDiscount2 As Boolean, ByVal ApplyDiscount3 As Boolean, ByVal ApplyInlinediscount As Boolean, ByVal ApplyOtherDiscount As Boolean, ByVal AddSalesTaxes As Boolean) As String
         Dim SQL_UnitPriceField As String
@@ -96,7 +96,7 @@ Public Module SharedSalesCode
         End If
         'tax
         If AddSalesTaxes = True Then
-            SQL_UnitPriceField &= " + ((qtyin+qtyout)*itemtransview.price*itemtransview.salestaxes*0.01)"
+            SQL_UnitPriceField &= " + (itemtransview.price*itemtransview.salestaxes*0.01)"
         End If
 
 
