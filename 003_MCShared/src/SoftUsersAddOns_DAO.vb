@@ -310,6 +310,8 @@ Public Class SoftUsersAddOns_DAO
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
             End If
+        Finally
+            If Not IsTrans Then DConn.Dispose()
         End Try
 
 
@@ -596,6 +598,8 @@ Public Class SoftUsersAddOns_DAO
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
                 End If
+            Finally
+                If Not IsTrans Then DConn.Dispose()
             End Try
 
         End Using
@@ -1081,6 +1085,7 @@ Public Class SoftUsersAddOns_DAO
                 _saveresult = Nothing
                 ' commit transaction
                 _DBtrans.Commit()
+                _DBtrans = Nothing
                 _Con.Close()
                 ' The cache is refreshed only after the commit. It reads through a new connection
                 ' outside the transaction.
@@ -1138,7 +1143,7 @@ Public Class SoftUsersAddOns_DAO
                 .Add(New Criteria(EnumColumns.Keyname, EnumDataType.Txt, _KeyName, EnumOperation.Equal))
             End With
             ' Passing Nothing makes DeleteSomeItems open its own connection and transaction.
-            DeleteSomeItems(DeleteFilter, Nothing)
+            If Not DeleteSomeItems(DeleteFilter, Nothing) Then Return False
             If _RefreshInternalCache Then RefreshInternalCache_NoExceptionHandling(_Scode)
             Return True
         Catch ex As Exception
