@@ -100,6 +100,12 @@ Public Module SoftexSetupCode
           dbc.Open()
           sqlcmd.ExecuteNonQuery()
           dbc.Close()
+          If Not IsNothing(SoftexSetup) Then
+            For i As Integer = SoftexSetup.Rows.Count - 1 To 0 Step -1
+              If SoftexSetup.Rows(i)("keyname") = KeyName Then SoftexSetup.Rows.RemoveAt(i)
+            Next
+            SoftexSetup.AcceptChanges()
+          End If
           Return True
         Catch ex As Exception
           LogError(ex.ToString & "  : MCShared.SoftexSetupCode.DeleteSoftexSetup")
@@ -155,7 +161,9 @@ Public Module SoftexSetupCode
         End With
         sqlcmd.ExecuteNonQuery()
         TRX.Commit()
+        TRX = Nothing
         dbc.Close()
+        If IsNothing(SoftexSetup) Then Return
         ' The cache changes only after the commit succeeds.
         Dim Found As Boolean = False
         For Each R As DataRow In SoftexSetup.Rows
