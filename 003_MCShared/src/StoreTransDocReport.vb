@@ -113,7 +113,10 @@ Partial Public Class StoreTransDocReport
                     End Using
                 End If
                 Using ms As IO.MemoryStream = SoftexEngine.Softex_Library_Variables_and_Routines.GetMemStreamFromFile(strfileName)
-                    Dim IMG As New Bitmap(Image.FromStream(ms))
+                    Dim IMG As Bitmap
+                    Using srcImg As Image = Image.FromStream(ms)
+                        IMG = New Bitmap(srcImg)
+                    End Using
                     Dim PicHeight As Integer = IMG.Height
                     ' Picture height is capped at 200 pixels. The section loses the designer
                     ' height of the image and gains the new one, so the other header items keep
@@ -146,7 +149,10 @@ Partial Public Class StoreTransDocReport
                     End Using
                 End If
                 Using ms As IO.MemoryStream = SoftexEngine.Softex_Library_Variables_and_Routines.GetMemStreamFromFile(strfileName)
-                    Dim IMG As New Bitmap(Image.FromStream(ms))
+                    Dim IMG As Bitmap
+                    Using srcImg As Image = Image.FromStream(ms)
+                        IMG = New Bitmap(srcImg)
+                    End Using
                     Dim PicHeight As Integer = IMG.Height
                     If PicHeight > 200 Then PicHeight = 200
                     ReportFooterSection.Height = ReportFooterSection.Height.Subtract(ReportFooterImg.Height)
@@ -173,7 +179,10 @@ Partial Public Class StoreTransDocReport
                     End Using
                 End If
                 Using ms As IO.MemoryStream = SoftexEngine.Softex_Library_Variables_and_Routines.GetMemStreamFromFile(strfileName)
-                    Dim IMG As New Bitmap(Image.FromStream(ms))
+                    Dim IMG As Bitmap
+                    Using srcImg As Image = Image.FromStream(ms)
+                        IMG = New Bitmap(srcImg)
+                    End Using
                     Dim PicHeight As Integer = IMG.Height
                     If PicHeight > 200 Then PicHeight = 200
                     PageFooterSection.Height = PageFooterSection.Height.Subtract(PageFooterImage.Height)
