@@ -226,7 +226,7 @@ Public Class SupplierAccount
                 cn.Open()
                 DBTrans = cn.BeginTransaction
                 Dim DeductedBalanceSerial As Integer = AddSuppMoveInTrans(Me.Serial, MoveDate, FromDocument, 0, MoveText, invoices * -1, Payments * -1, Returned * -1, Discount * -1, EnumSuppMovesCodes.InternalBalanceShif_Same_Supplier, 0, 0, FromSourceDocument, 0, 0, _Coin, _CoinRate, cn, DBTrans, 0, 0, 0)
-                Dim CreditBalanceSerial As Integer = AddSuppMoveInTrans(Me.Serial, MoveDate, ToDocument, 0, MoveText, invoices, Payments, Returned, Discount, EnumSuppMovesCodes.InternalBalanceShif_Same_Supplier, 0, 0, IIf(Returned > 0, ToDocument, 0), 0, 0, _Coin, _CoinRate, cn, DBTrans, 0, 0, 0)
+                Dim CreditBalanceSerial As Integer = AddSuppMoveInTrans(Me.Serial, MoveDate, ToDocument, 0, MoveText, invoices, Payments, Returned, Discount, EnumSuppMovesCodes.InternalBalanceShif_Same_Supplier, 0, 0, ToSourceDocument, 0, 0, _Coin, _CoinRate, cn, DBTrans, 0, 0, 0)
                 ' Both rows get the deducted row's serial as group key, which links the pair. This
                 ' can only run after both inserts, because the serials come back from them.
                 UpdateGroupKeyBySerial(DeductedBalanceSerial, DeductedBalanceSerial, cn, DBTrans)
@@ -269,7 +269,7 @@ Public Class SupplierAccount
                     .AddWithValue("@mobile", Mobile_)
                     .AddWithValue("@address", Address_)
                     .AddWithValue("@person", Person_)
-                    .AddWithValue("@status", EnumStatus.Active)
+                    .AddWithValue("@status", Status)
                     .AddWithValue("@branch", Branch_)
                     .AddWithValue("@code", Code_)
                     .AddWithValue("@workingHours", WorkingHours_)
@@ -484,7 +484,7 @@ Public Class SupplierAccount
                             If DR("payments") <> 0 Then DR("payments") /= DR("coinrate")
                             If DR("discount") <> 0 Then DR("discount") /= DR("coinrate")
                         Next
-                        If PrevBalance <> 0 Then
+                        If PrevBalanceRate <> 0 Then
                             Dim NewRow As DataRow = DT.NewRow
                             With NewRow
                                 ' With a nonzero rate this gives back PrevBalanceCoined, e.g. 1600
