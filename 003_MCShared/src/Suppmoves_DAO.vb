@@ -306,6 +306,7 @@ Public Class Suppmoves_DAO
             If UseOpenTrans Then Throw New Exception()
             ' This rolls back only the transaction begun at the top of this method.
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            Dbcon.Dispose()
         End Try
 
         Return suc
@@ -323,7 +324,9 @@ Public Class Suppmoves_DAO
         Dim sers As New List(Of Integer)
         ' Only the Serial column is read. The page range, top, sort and grouping are left unset so
         ' that every matching row is included.
-        For Each d As DataRow In GetDataTable(sc, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim dsx As DataSet = GetDataTable(sc, Filters, , , , , , DBTrans)
+        If dsx.Tables.Count = 0 Then Return False
+        For Each d As DataRow In dsx.Tables(0).Rows
 
             sers.Add(CInt(d(GetColumnName(EnumColumns.Serial))))
         Next
@@ -575,6 +578,7 @@ Public Class Suppmoves_DAO
                     Throw New Exception()
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    Dbcon.Dispose()
                 End If
             End Try
         End Using
@@ -759,7 +763,7 @@ Public Class Suppmoves_DAO
                         ' Inside a caller's transaction the failure is raised so the caller can
                         ' roll back. Otherwise it is only logged.
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Movedate")
                         End If
@@ -821,7 +825,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Supplier")
                         End If
@@ -878,7 +882,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Document")
                         End If
@@ -935,7 +939,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Safemove")
                         End If
@@ -992,7 +996,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Movetext")
                         End If
@@ -1049,7 +1053,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Invoices")
                         End If
@@ -1106,7 +1110,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Payments")
                         End If
@@ -1163,7 +1167,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Returned")
                         End If
@@ -1220,7 +1224,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Discount")
                         End If
@@ -1277,7 +1281,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Movecode")
                         End If
@@ -1334,7 +1338,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Guard")
                         End If
@@ -1391,7 +1395,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Bankmove")
                         End If
@@ -1448,7 +1452,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Sourcedoc")
                         End If
@@ -1505,7 +1509,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Recno")
                         End If
@@ -1562,7 +1566,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Adjustment")
                         End If
@@ -1620,7 +1624,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Servernow")
                         End If
@@ -1677,7 +1681,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Groupkey")
                         End If
@@ -1734,7 +1738,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Coin")
                         End If
@@ -1791,7 +1795,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Coinrate")
                         End If
@@ -1848,7 +1852,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Cc")
                         End If
@@ -1905,7 +1909,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Activity")
                         End If
@@ -1962,7 +1966,7 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         If UseOpenTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Scode")
                         End If
@@ -2228,7 +2232,7 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim sb As New Text.StringBuilder
-        Dim ss() As String = Str.Split(" "c)
+        Dim ss() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim Quta As Boolean = False
 
@@ -2270,7 +2274,7 @@ Public Class Suppmoves_DAO
     ''' then collapses runs of white space and trims. For example, "The big box" becomes "big box".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Const removeStr As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Const removeStr As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         ' Each match is replaced with a space rather than nothing, so the words on either side do
         ' not run together.
         Dim s1 As String = System.Text.RegularExpressions.Regex.Replace(s, removeStr, " ", Text.RegularExpressions.RegexOptions.IgnoreCase)
