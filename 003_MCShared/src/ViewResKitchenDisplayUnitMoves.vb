@@ -463,15 +463,13 @@ Public Class ViewResKitchenDisplayUnitMoves
                             Case EnumDataType.Txt
                                 Select Case _fil.Operation
                                     Case EnumOperation.Contains
-                                        ' Text values are bound as a parameter named after the
-                                        ' column, for example @Remarks. With Contains, the value
+                                        ' Text values are bound as a numbered parameter, for
+                                        ' example @f0. With Contains, the value
                                         ' is first rewritten into search syntax.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(_fil.ColName), GetSearchQuery(_fil.KeyValue.ToString, _fil.ContainsType)))
+                                        .Append(AddFilterParameter(PList, GetSearchQuery(_fil.KeyValue.ToString, _fil.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(_fil.ColName), _fil.KeyValue.ToString))
+                                        .Append(AddFilterParameter(PList, _fil.KeyValue.ToString))
                                 End Select
-
-                                .Append("@").Append(GetColumnName(_fil.ColName))
                             Case EnumDataType.ListOfInteger
                                 ' Integer lists and integers are written into the SQL text itself
                                 ' rather than as parameters. CInt makes sure only a number is
@@ -518,14 +516,14 @@ Public Class ViewResKitchenDisplayUnitMoves
     End Function
 
     ''' <summary>
-    ''' This turns plain words into a full-text search condition. Words are split on single spaces
+    ''' This turns plain words into a full-text search condition. Words are split on spaces
     ''' and joined with And or Or according to ContainsType. Empty_ joins them with nothing. Words
     ''' inside a double-quoted phrase are joined with " near " instead. For example, hot "extra
     ''' cheese" becomes hot And "extra near cheese".
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim _Str As New StringBuilder
-        Dim SpArr() As String = Str.Split(" "c)
+        Dim SpArr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim InQuotes As Boolean = False
         With _Str
@@ -547,9 +545,9 @@ Public Class ViewResKitchenDisplayUnitMoves
                         End Select
                     End If
                 End If
-                ' Any token containing a quote mark toggles the phrase state, so an unmatched
-                ' quote keeps every later word in near mode.
-                If SpArr(i).Contains("""") Then
+                ' Any token containing an odd number of quote marks toggles the phrase state, so an
+                ' unmatched quote keeps every later word in near mode.
+                If (SpArr(i).Length - SpArr(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If InQuotes Then
                         InQuotes = False
                     Else
