@@ -626,7 +626,7 @@ Public Class View_IMLCsBasicData_DAO
     Private Function GetSearchQuery(ByVal Str As String,
                             Optional ByVal ContainsType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_) As String
         Dim sbQ As New Text.StringBuilder
-        Dim arr = Str.Split(New Char() {" "c})
+        Dim arr = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim IsContext As Boolean = False
         With sbQ
