@@ -195,9 +195,10 @@ Public Class View_ItemsPrices_DAO
                     'if no sort then order based  on serila column if exists else order according to first column passed  
                     Dim Arr As String() = [Enum].GetNames(GetType(EnumColumns))
                     ' EnumColumns has a Serial member, so this loop finds it, and row numbers
-                    ' follow serial whenever no sort columns are given.
+                    ' follow serial whenever no sort columns are given and serial is grouped or
+                    ' no group by is used.
                     For i = 0 To Arr.Length - 1
-                        If Arr(i).ToLower = "serial" Then
+                        If Arr(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrderByFlag = True
                             Exit For
@@ -589,13 +590,13 @@ Public Class View_ItemsPrices_DAO
         Return retname
     End Function
     ''' <summary>
-    ''' Builds the search text for a Contains filter. Words are split on single spaces and joined
-    ''' with And or Or per ContainsType; any other ContainsType adds no separator. Inside a quoted
+    ''' Builds the search text for a Contains filter. Words are split on spaces, empty entries dropped,
+    ''' and joined with And or Or per ContainsType; any other ContainsType adds no separator. Inside a quoted
     ''' phrase, words are joined with " near ". With And_, red "big box" lid becomes red And "big
     ''' near box" And lid.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
-        Dim Strarr As String() = Str.Split(" "c)
+        Dim Strarr As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim Quot As Boolean = False
         Dim sb As New StringBuilder
@@ -615,9 +616,9 @@ Public Class View_ItemsPrices_DAO
                         End Select
                     End If
                 End If
-                ' Any token containing a quote toggles the phrase state, whether the quote opens
-                ' or closes the phrase.
-                If Strarr(i).Contains("""") Then
+                ' Any token containing an odd number of quotes toggles the phrase state, whether
+                ' the quote opens or closes the phrase.
+                If (Strarr(i).Length - Strarr(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If Quot = True Then
                         Quot = False
                     Else
