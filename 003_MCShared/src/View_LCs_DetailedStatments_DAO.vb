@@ -599,7 +599,7 @@ Public Class View_LCs_DetailedStatments_DAO
                             "them|" & _
                             "then|" & _
                             "there|" & _
-                            "these| they|" & _
+                            "these|they|" & _
                             "this|" & _
                             "those|" & _
                             "through|" & _
