@@ -176,9 +176,9 @@ Public Class ZallevexInventoryAccounting_CalculationClass
                     End If
                 End If
                 Dim Strdates As String = ""
-                ' The date filter applies only when both bounds are given. With one bound alone,
-                ' all dates are returned.
-                If FromDatex_ <> Integer.MinValue AndAlso ToDatex_ <> Integer.MaxValue Then
+                ' The date filter applies when either bound is given. A missing bound keeps its
+                ' extreme value.
+                If FromDatex_ <> Integer.MinValue OrElse ToDatex_ <> Integer.MaxValue Then
                     Strdates = " and movedate between @fromdatex and @todatex"
                 End If
                 ' For doctype 6 rows, this picks the stored avgbprice of the outgoing row
@@ -308,6 +308,7 @@ Public Class ZallevexInventoryAccounting_CalculationClass
             ' MinValue and MaxValue load the full history with no opening row and no pending
             ' check, so the average is rebuilt from the first move.
             Dim DT As DataTable = Me.GetInventoryReport_SpecificItem_OverSpecificStore_DataTable(Itemcode_, Integer.MinValue, Integer.MaxValue, StoreID_)
+            If DT Is Nothing Then Return 0
             If (DT.Rows.Count > 0) Then
                 With DT.Columns
                     .Add("avgPrice_new", GetType(Decimal))
@@ -393,12 +394,12 @@ Public Class ZallevexInventoryAccounting_CalculationClass
                         ' when it reaches 0.
                         If Not IsDBNull(r("avgbprice")) AndAlso CType(r("avgbprice"), Decimal).ToString("0.00") = CType(r("avgPrice_new"), Decimal).ToString("0.00") Then Continue For
                         Try
-                            ' This is counted before the update runs, so a row whose update throws
-                            ' is still counted.
-                            Rows_Affected += 1
                             ' Each row is updated by its own statement on the shared open
                             ' connection. A later failure leaves earlier rows already updated.
                             UpdateRowItemAvgBPrice_NoExHandling(r("imserial"), r("avgPrice_new"), CN)
+                            ' This is counted after the update runs, so a row whose update throws
+                            ' is not counted.
+                            Rows_Affected += 1
                         Catch ex As Exception
                             LogError(ex.ToString & " :: @ZallevexInventoryAccounting_CalculationClass.Recalculate_and_UpdateItemAvgBPrice_OverStore")
                         End Try
@@ -435,7 +436,7 @@ Public Class ZallevexInventoryAccounting_CalculationClass
                         Affected_Rows = 0
                         For Each Store_Dr As DataRow In StoresCache_.Select("status=1")
                             Strremark = ""
-                            Affected_Rows = Me.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(R("itemcode"), CType(Store_Dr("Serial"), Integer), Strremark, False)
+                            Affected_Rows += Me.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(R("itemcode"), CType(Store_Dr("Serial"), Integer), Strremark, False)
                             If Strremark.Trim.Length > 0 Then LogError(Strremark)
                         Next
                     Loop While (Affected_Rows <> 0)
@@ -484,7 +485,7 @@ Public Class ZallevexInventoryAccounting_CalculationClass
                         Cls.Recalculate_and_UpdateItemAvgBPrice_OverDocument(DocumentID, TBLStoresCache)
                     End If
                 Catch ex As Exception
-
+                    LogError(ex.ToString & " :: @ZallevexInventoryAccounting_CalculationClass.BackGrounProcessor.ProcessUpdates_InSeperate_Process")
                 End Try
             End If
             If (StoreCode > 0 AndAlso ItemCode > 0) Then
@@ -496,11 +497,11 @@ Public Class ZallevexInventoryAccounting_CalculationClass
                             ' This is a forced recalculation, and the literal argument means
                             ' remarks are not kept. The pass repeats until it changes no stored
                             ' price.
-                            Affected_rows += Cls.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(ItemCode, StoreCode, "", True)
+                            Affected_rows += Cls.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(ItemCode, CType(Store_DR("Serial"), Integer), "", True)
                         Next
                     Loop While (Affected_rows <> 0)
                 Catch ex As Exception
-
+                    LogError(ex.ToString & " :: @ZallevexInventoryAccounting_CalculationClass.BackGrounProcessor.ProcessUpdates_InSeperate_Process")
                 End Try
             End If
         End Sub
