@@ -331,6 +331,7 @@ Public Class Guards_DAO
                 ' DBTrans is still Nothing if opening the connection failed, and then there is
                 ' nothing to roll back.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                Conn.Dispose()
             End If
         End Try
         Return Done
@@ -614,6 +615,7 @@ Public Class Guards_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    Conn.Dispose()
                 End If
             End Try
         End Using
