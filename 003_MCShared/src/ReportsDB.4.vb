@@ -77,7 +77,7 @@ Partial Public Class ReportsDB
                 ' Visacommission is treated as a percentage, so a visapayment of 200 at 2.5 gives
                 ' a comvalue of 5. Documents with visatype 0 are left out, and one row comes back
                 ' per visa type.
-                Using _Com As New System.Data.SqlClient.SqlCommand("select visatype,sum(visapayment) as amount,sum(visapayment*0.01*Visacommission) as comvalue from documents where visatype<>0 and doctype in (" & GetSqlStringFromListOfObjects(_DocTypes) & ") and movedate between @startx and @endx group by visatype", _Con)
+                Using _Com As New System.Data.SqlClient.SqlCommand("select visatype,sum(visapayment) as amount,sum(visapayment*0.01*Visacommission) as comvalue from documents where visatype<>0" & IIf(_DocTypes.Count > 0, " and doctype in (" & GetSqlStringFromListOfObjects(_DocTypes) & ")", "") & " and movedate between @startx and @endx group by visatype", _Con)
                     With _Com.Parameters
                         .AddWithValue("@startx", _FromDate)
                         .AddWithValue("@endx", _ToDate)
