@@ -91,7 +91,7 @@ Partial Public Class ReportsDB
                     & IIf(_ShowQtyOut, ",sum(qtyout) as qtyout", "") _
                     & IIf(_ShowinTotalValue, ",sum(qtyin*price) as totalin", "") _
                     & IIf(_ShowOutTotalValue, ",sum(qtyout*price) as totalout", "") _
-                    & " from itemtransview where itemcode=@itemcode and doctype in (" & GetSqlStringFromListOfObjects(_DocTypes) & ") and movedate between @startx and @endx" & _
+                    & " from itemtransview where itemcode=@itemcode" & IIf(_DocTypes.Count > 0, " and doctype in (" & GetSqlStringFromListOfObjects(_DocTypes) & ")", "") & " and movedate between @startx and @endx" & _
                     IIf(_ShowQtyInEqualQtyOutMoves, "", " and qtyin<>qtyout") & " group by sidecode", thesqlconn)
                     With thesqlcmd.Parameters
                         .AddWithValue("@itemcode", _ItemCode)
