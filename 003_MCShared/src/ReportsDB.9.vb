@@ -225,7 +225,7 @@ Partial Public Class ReportsDB
                     If BatchNo_.Trim.Length > 0 Then
                         .Append(" and im.batchno=@batchno")
                     End If
-                    If Not IsNothing(Doctypes_) Then .Append(" and d.doctype in (").Append(GetListOfIntegersForSQL(Doctypes_)).Append(")")
+                    If Not IsNothing(Doctypes_) AndAlso Doctypes_.Count > 0 Then .Append(" and d.doctype in (").Append(GetListOfIntegersForSQL(Doctypes_)).Append(")")
                     If SideCode_ <> 0 Then .Append(" and d.sidecode=").Append(SideCode_)
                     '' Grouping Now
                     .Append(" group by im.itemcode")
