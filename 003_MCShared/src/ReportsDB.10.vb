@@ -329,6 +329,7 @@ Partial Public Class ReportsDB
         ' ShowCost and ShowIncome are both passed as True so each cost center has income and cost
         ' rows to sum.
         Using _dt As DataTable = GetCostCentersTotalsRep(FromDate, toDate, ShowUnAllocatedRecords, True, True, _Branch)
+            If _dt.TableName = "err" Then Return Nothing
             Dim rdt As DataTable = GetUniqueTable(_dt, "cc")
             With rdt.Columns
                 .Add("qtyin", GetType(Decimal))
