@@ -396,10 +396,11 @@ Public Class IMLC_DataProcessor
 
                     TblPricinSheet.Columns.Add("unitcost", GetType(Decimal)).DefaultValue = 0
                     For Each _Data_Row_ As DataRow In TblPricinSheet.Rows
-                        ' A qty of 0 or less leaves unitcost at its default of 0 instead of
-                        ' dividing.
+                        ' A qty of 0 or less sets unitcost to 0 instead of dividing.
                         If _Data_Row_.Item("qty") > 0 Then
                             _Data_Row_.Item("unitcost") = _Data_Row_.Item("netcost") / _Data_Row_.Item("qty")
+                        Else
+                            _Data_Row_.Item("unitcost") = 0
                         End If
 
                     Next
