@@ -43,6 +43,11 @@ Public Class FiguresReportTests
 
         Assert.Equal(200D, CDec(FigRow(ReportsDB.GetSuppliersBalances(), "serial", Supplier)("balance")))
         Assert.Equal(300D, CDec(FigRow(ReportsDB.GetSuppliersBalances(TillDate:=D + 1), "serial", Supplier)("balance")))
+        ' An invoice with nothing paid on it yet is among the unpaid ones.
+        Dim Invoice As Integer = FigDoc(EnumDocTypes.Purchase_Invoice, D, Supplier, 0, 400D)
+        Dim Unpaid As DataTable = ReportsDB.GetDetailedPurchasesDocumentsDueDateSituationReport(New DataStructures.ObjRangeFilter, New DataStructures.ObjRangeFilter, Supplier, False,
+                                                                                              New List(Of Integer), False, False, New OptionalInteger(False, 0), False, True)
+        Assert.Equal(400D, CDec(FigRow(Unpaid, "serial", Invoice)("net")))
     End Sub
 
     <Fact>
@@ -62,6 +67,8 @@ Public Class FiguresReportTests
         Assert.Equal(500D, CDec(Row("itemsvalue")))
         Assert.Equal(500D, CDec(Row("netdocvalue")))
         Assert.Equal(1, CInt(Row("itemscount")))
+        ' The salesman's sales per client; no document type named means every type.
+        Assert.Equal(500D, CDec(FigRow(ReportsDB.GetSalesMan_TotalsSalesReport_PerClients(D, D, New List(Of Integer), 0, False), "sidecode", Buyer)("total")))
 
         ' Visit by visit, on an item: the sales documents that hold it.
         Row = FigRow(ReportsDB.GetDetailedRouteMovesVisitsReports(D, D, Route, 0, 0, 0, 0, 0, 0, 0, 0, Sold, True, True), "client", Buyer)
@@ -86,6 +93,9 @@ Public Class FiguresReportTests
         Assert.Equal(2, PerStore.Rows.Count)
         Assert.Equal(4D, CDec(FigRow(PerStore, "store", StoreA)("stock")))
         Assert.Equal(3D, CDec(FigRow(PerStore, "store", StoreB)("stock")))
+        ' Unmoved for two days after, with its last move the day's sale.
+        Dim Idle As DataTable = ReportsDB.GetNoMovementItemsReportDataTable(D + 2, D + 3, StoreA, Supplier, 0, 0, 0, CoreSession.CoreConStr())
+        Assert.Equal(D + 1, CInt(FigRow(Idle, "serial", Lacking)("lastdate")))
 
         Dim Shortage As DataTable = ReportsDB.GetShortageInventoryItemsReport(Supplier, 0, 0, 0, 0)
         Assert.Single(Shortage.Rows)
@@ -135,6 +145,11 @@ Public Class FiguresReportTests
         ' The cash summary shows the opening balance as one, not as a supplier's.
         Dim Summary As DataTable = ReportsDB.GetTransSummaryReport(New DataStructures.ObjRangeFilter(True, D, D + 6), True, False, False, False, 0, Safe, 0)
         Assert.Equal(1000D, CDec(FigRow(Summary, "subgroup", "'رصيد أول المدة'")("qtyin")))
+        ' A transfer from a safe whose name has an apostrophe.
+        Dim Other As Integer = FigPut("safes", "name", "Ali's safe " & CoreSession.CoreKey(), "status", 1, "branch", -1)
+        FigPut("safemoves", "safe", Safe, "movedate", D + 7, "qtyin", 70D, "qtyout", 0D, "code", CoreSession.CoreKey() Mod 1000, "coin", 1, "coinrate", 1D, "movecode", 54, "sidecode", Other)
+        Summary = ReportsDB.GetTransSummaryReport(New DataStructures.ObjRangeFilter(True, D + 7, D + 7), True, False, False, False, 0, Safe, 0)
+        Assert.Equal(70D, CDec(FigRow(Summary, "subgroup", "'تحويلات نقدية بين حسابات الصندوق'")("qtyin")))
     End Sub
 
     <Fact>
@@ -173,6 +188,14 @@ Public Class FiguresReportTests
         Assert.Equal(1000D, CDec(Row("balance")))
         Assert.Equal(800D, CDec(Row("undercollection")))
         Assert.Equal(200D, CDec(Row("rejected")))
+
+        ' Under collection in a bank: every currency, unless one is asked for.
+        Dim Bank As Integer = FigMaster("banks", "branch", -1)
+        For Each Coin As Integer In {1, 2}
+            FigPut("checks", "amount", 100D, "status", CInt(EnumCheckStatus.Under_Collection_in_Bank), "rejected", 0, "checktype", CInt(EnumCheckType.Recievable), "bank", Bank, "paydate", D + 30, "coin", Coin, "coinrate", 1D)
+        Next
+        Assert.Equal(2, ReportsDB.GetChecksRecUnderCollectionInBankDataTable(Bank, New DataStructures.ObjDateFilter, False, 1, EnumCheckType.Recievable).Rows.Count)
+        Assert.Equal(1, ReportsDB.GetChecksRecUnderCollectionInBankDataTable(Bank, New DataStructures.ObjDateFilter, True, 2, EnumCheckType.Recievable).Rows.Count)
     End Sub
 
     <Fact>
