@@ -80,6 +80,9 @@ Public Class FiguresCostingTests
         Assert.Equal({5D, 7D, 6D, 6D, 16D, 7.5D, 7.5D},
                      Moves.Select(Function(m) CDec(CoreSession.CoreSql("select avgbprice from itemmoves where serial=@s", "@s", m))).ToArray)
         Assert.Equal(0, Calc.Recalculate_and_UpdateItemAvgBPrice_OverStore_AndReturnRows_Affected(Goods, Store, Remarks, False))
+        ' From a day on with no last day: the opening 17, then the moves from that day, each once.
+        Assert.Equal({"17|0", "3|0", "0|4", "0|2"}, Calc.GetInventoryReport_SpecificItem_OverSpecificStore_DataTable(Goods, D + 4, Integer.MaxValue, Store).Rows.Cast(Of DataRow).
+                                                     Select(Function(r) CDec(r("qtyin")).ToString("0.##") & "|" & CDec(r("qtyout")).ToString("0.##")).ToArray)
 
         Dim Stock As ZallevexInventoryAccounting_CalculationClass.Obj_ItemStartBalanceQty_WithValue = Calc.GetItemEvalValue_AvgPriceOnDate_OnStore(Goods, Store, D + 5)
         Assert.Equal(16D, Stock.Qty)
@@ -129,6 +132,11 @@ Public Class FiguresCostingTests
         Dim Row As DataRow = FigRow(ReportsDB.GetInventoryBatchesEvalReportOnDate(Store, D + 3, EnumStockPricingPolicy.AVGPrice, 0, 0, 0, 0, Supplier, 0, 0), "batchno", "'" & Batch & "'")
         Assert.Equal(17D, CDec(Row("qty")))
         Assert.Equal(6D, CDec(Row("price")))
+        ' Totals by batch over days without moves: its opening stock, also with the out-total hidden;
+        ' none in a fourth group the item is not in.
+        Row = FigRow(ReportsDB.GetTotalItemTransReport(D + 4, D + 5, Store, 0, 0, Supplier, 0, True, True, ShowQtyOutTotal_:=False), "batchno", "'" & Batch & "'")
+        Assert.Equal({17D, 0D}, {CDec(Row("startb")), CDec(Row("qtyin"))})
+        Assert.Empty(ReportsDB.GetTotalItemTransReport(D + 4, D + 5, Store, 0, 0, Supplier, 0, True, True, ITemGroup4_:=1).Rows)
     End Sub
 
     <Fact>
@@ -141,6 +149,10 @@ Public Class FiguresCostingTests
         Dim Invoice As Integer = FigDoc(EnumDocTypes.Importing_SupplierPurchaseInvoice, D, Supplier, 0, 600D, "basedocument", LC, "hasmovement", 0, "coin", 2, "coinrate", 1D)
         FigPut("docs", "document", Invoice, "itemcode", Big, "qty", 10D, "price", 50D, "packsize", 1D, "packcode", 0)
         FigPut("docs", "document", Invoice, "itemcode", Small, "qty", 5D, "price", 20D, "packsize", 1D, "packcode", 0)
+        ' Pieces on two lines that give no pack size.
+        Dim Loose As Integer = FigItem()
+        FigPut("docs", "document", Invoice, "itemcode", Loose, "qty", 3D, "price", 10D, "packsize", 0D, "packcode", 0)
+        FigPut("docs", "document", Invoice, "itemcode", Loose, "qty", 2D, "price", 10D, "packsize", 0D, "packcode", 0)
         Dim Freight As Integer = FigPut("entities", "name", "Freight", "type", CInt(EnumEntityType.Import_Etypes))
         Dim Duty As Integer = FigPut("entities", "name", "Duty", "type", CInt(EnumEntityType.Import_Etypes))
         FigPut("IMExpMoves", "lc", LC, "movedate", D, "amount", 300D, "coin", 1, "coinrate", 1D, "imetype", Freight, "IMExpClassType", CInt(IMExpMoves_DAO.EnumIMExpMoves_Category.LC_Expenses))
@@ -159,6 +171,7 @@ Public Class FiguresCostingTests
         Assert.Equal(1350D, CDec(FigRow(Sheet, "itemcode", Big)("netcost")))
         Assert.Equal(135D, CDec(FigRow(Sheet, "itemcode", Big)("unitcost")))
         Assert.Equal(70D, CDec(FigRow(Sheet, "itemcode", Small)("unitcost")))
+        Assert.Equal(5D, CDec(FigRow(Sheet, "itemcode", Loose)("qty")))
     End Sub
 
 End Class
