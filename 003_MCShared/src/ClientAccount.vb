@@ -255,9 +255,8 @@ Public Class ClientAccount
                 ' amounts positive. Both go to the same client, so the client's balance does not
                 ' change. Amounts are written as given; _CoinRate is stored but not multiplied in.
                 Dim SerialA = AddCMoveInTrans(Serial, MoveDate, FromDocument, Nothing, MoveText, invoices * -1, Payments * -1, Returned * -1, Discount * -1, SystemEnums.EnumCmovesCodes.InternalBalanceShif_Same_Client, Nothing, Nothing, FromSourceDocument, Nothing, Nothing, _Coin, _CoinRate, CN, DBTrans, 0, 0, 0)
-                ' sourcedoc points at the target document only when something is returned;
-                ' otherwise it is 0.
-                Dim SerialB = AddCMoveInTrans(Serial, MoveDate, ToDocument, Nothing, MoveText, invoices, Payments, Returned, Discount, SystemEnums.EnumCmovesCodes.InternalBalanceShif_Same_Client, Nothing, Nothing, IIf(Returned > 0, ToDocument, 0), Nothing, Nothing, _Coin, _CoinRate, CN, DBTrans, 0, 0, 0)
+                ' The To side takes the target source document, as the From side takes its own.
+                Dim SerialB = AddCMoveInTrans(Serial, MoveDate, ToDocument, Nothing, MoveText, invoices, Payments, Returned, Discount, SystemEnums.EnumCmovesCodes.InternalBalanceShif_Same_Client, Nothing, Nothing, ToSourceDocument, Nothing, Nothing, _Coin, _CoinRate, CN, DBTrans, 0, 0, 0)
                 ' Both moves get the first move's serial as their group key. The first is grouped
                 ' to itself before the second, so the pair can be found together.
                 UpdateGroupKeyBySerial(SerialA, SerialA, CN, DBTrans)
@@ -513,8 +512,9 @@ Public Class ClientAccount
 
 
                     ' The opening-balance row is appended after the ordered rows, so it is the
-                    ' last row in the table. Its movedate and document stay empty.
-                    If PrevBalance <> 0 Then
+                    ' last row in the table. Its movedate and document stay empty. With no
+                    ' average rate (the coin total is 0) there is no opening balance in the coin.
+                    If CoinRate <> 0 Then
                         Dim NR As DataRow = dt.NewRow
                         With NR
                             ' The opening balance is shown in the coin by dividing back by the
