@@ -636,11 +636,12 @@ Public Class ItemAccount : Implements IDisposable
     Shared Function GetMaxBatchNo_forSpecificItem_or_All_Items_NoExHandling(Optional ByVal ItemCode_ As Integer = 0) As Integer
         Using CN As New SqlClient.SqlConnection(GetConStr)
             Try
-                ' Only batch numbers without letters that ISNUMERIC accepts are cast and compared.
+                ' Only batch numbers of digits alone are cast and compared; ISNUMERIC also takes
+                ' 1.5 or a lone sign, which do not cast to Int.
                 ' An ItemCode_ of 0 searches every item. The result is 0 both when no numeric
                 ' batch exists and on error.
                 Using CMD As New SqlClient.SqlCommand("SELECT isnull(MAX(CAST(batchno AS Int)),0) " & _
-                                                      "FROM itemmoves WHERE batchno NOT LIKE '%[a-z]%' AND ISNUMERIC(batchno)=1" & _
+                                                      "FROM itemmoves WHERE batchno NOT LIKE '%[a-z]%' AND ISNUMERIC(batchno)=1 AND LTRIM(RTRIM(batchno)) NOT LIKE '%[^0-9]%'" & _
                                                       IIf(ItemCode_ = 0, "", " and itemcode=@itemcode"), cn)
                     With CMD.Parameters
                         If ItemCode_ <> 0 Then .AddWithValue("@itemcode", ItemCode_)
