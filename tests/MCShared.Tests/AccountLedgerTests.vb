@@ -107,8 +107,15 @@ Public Class AccountLedgerTests
             Assert.Equal(2, St.Rows.Count)
             Assert.Equal(400D, CDec(St.Rows(0)("payments")))
             Assert.Equal(1000D, CDec(St.Rows(1)("invoices")))
+            ' A return shifted to another invoice counts against that invoice's source document.
+            Dim ToSource As Integer = NewKey()
+            Assert.True(Acc.AddInternalBalanceShift(80, "shift", 0D, 0D, 0D, 30D, 901, 0, 902, ToSource, 0, 1D))
+            Assert.Equal(30D, Amount("select dbo.getinvoicereturn(@d)", P("@d", ToSource)))
         End Using
         Assert.Equal(600D, Amount("select dbo.GetSupplierBalanceOn(@s, 70)", P("@s", Supplier)))
+        ' A supplier added as not active is kept so.
+        Dim Idle As Integer = SupplierAccount.AddSupplierAccount("Idle " & K, "", "", "", "", "", SystemEnums.EnumStatus.Not_Active, 0, K, 0, 0D).Value
+        Assert.Equal(0, CInt(Scalar("select status from suppliers where serial=@s", P("@s", Idle))))
         Assert.Equal(Supplier, SupplierAccount.GetSupplierID_ViaName("Supplier " & K, ConStr()))
     End Sub
 
@@ -240,6 +247,10 @@ Public Class AccountLedgerTests
                                                                        New List(Of ItypeAccount.Criteria) From {New ItypeAccount.Criteria(ItypeAccount.EnumColumns.itype, ItypeAccount.EnumDataType.Int, K, ItypeAccount.EnumOperation.Equal)},
                                                                        0, New List(Of ItypeAccount.SortColumn) From {New ItypeAccount.SortColumn(ItypeAccount.EnumColumns.movedate, True)})
             Assert.Equal({12, 10}, Rows.Rows.Cast(Of DataRow).Select(Function(R) CInt(R("movedate"))).ToArray)
+            ' A date filter: the moves kept before tomorrow.
+            Assert.Equal(2, Acc.GetIncomeTransactionsDataTable(New List(Of ItypeAccount.EnumColumns) From {ItypeAccount.EnumColumns.amount},
+                                                               New List(Of ItypeAccount.Criteria) From {New ItypeAccount.Criteria(ItypeAccount.EnumColumns.itype, ItypeAccount.EnumDataType.Int, K, ItypeAccount.EnumOperation.Equal),
+                                                                                                        New ItypeAccount.Criteria(ItypeAccount.EnumColumns.servernow, ItypeAccount.EnumDataType.Date_, Now.AddDays(1), ItypeAccount.EnumOperation.LessThan)}).Rows.Count)
             Assert.Equal(40D, CDec(Acc.GetAllIncomeSummaryReport(10, 11).Select("itype=" & K)(0)("b")))
             Dim Income As ItypeAccount.ObjIncomeRecord = Acc.GetIncomeRecordDataObj(CInt(Scalar("select serial from income where itype=@k and movedate=12", P("@k", K))))
             Assert.Equal({60.5D, 1.25D}, New Decimal() {Income.amount, Income.coinrate})

@@ -104,6 +104,20 @@ Public Class AccountStockTests
     End Sub
 
     <Fact>
+    Public Sub With_item_relations_the_stock_adds_the_fathers_packs_to_the_items_own()
+        Start("K" & CInt(SoftexSetupKeys.EnumSoftexKeyValue.ItemsRelations_Functionality), "1")
+        Dim Store As Integer = InsertRow("stores", "Name", "Store " & NewKey(), "Branch", 0)
+        Dim Pack As Integer = NewItem(NewKey()), Part As Integer = NewItem(NewKey())
+        Assert.True(ItemsRelationsAccount.AddNew(Pack, Part, 4D).Success)
+        ' 3 packs of 4 and 2 parts: 14 parts.
+        Move(Pack, 10, Store, 3D, 0D, 8D, NewDocument(SystemEnums.EnumDocTypes.Purchase_Invoice, 10, Store, 1, 24D))
+        Move(Part, 10, Store, 2D, 0D, 2D, NewDocument(SystemEnums.EnumDocTypes.Purchase_Invoice, 10, Store, 1, 4D))
+        Using Acc As New ItemAccount(Part)
+            Assert.Equal(14D, Acc.GetBalanceInStockOnDate(New SoftexEngine.OptionalParameters.OptionalInteger(True, 10), Store, False).Qty)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ItemsRelationsAccount_keeps_one_relation_per_pack_and_breaks_packs_for_negative_parts()
         Start()
         Dim Pack As Integer = NewKey(), Part As Integer = NewKey()

@@ -12,12 +12,12 @@ Imports Xunit
 Public Class AccountTransferTests
 
     ''' <summary>4 pieces at Price sent from FromStore to ToStore, posted as the transfer screen does (store is the receiving store, sidecode the sending one); its serial.</summary>
-    Private Shared Function Transfer(ByVal Item As Integer, ByVal FromStore As Integer, ByVal ToStore As Integer, ByVal Price As Decimal) As Integer
+    Private Shared Function Transfer(ByVal Item As Integer, ByVal FromStore As Integer, ByVal ToStore As Integer, ByVal Price As Decimal, Optional ByVal PackSize As Decimal = 1D) As Integer
         Return Posted(Function(Cn, Tr)
                           Dim Doc As Integer = DocumentAccount_Base.AddEditDocumentinTrans(0, 11, DocumentAccount_Base.GetNextCode(SystemEnums.EnumDocTypes.Inner_Transfer, ToStore, Tr), SystemEnums.EnumDocTypes.Inner_Transfer, ToStore, FromStore, 4D * Price, 0D, 0D, 0D, "", User, "transfer", 0, 0,
                                                                                            True, 0, 0, 0D, 0D, 0D, 0, 0, 0, 0, 0, 1D, Cn, Tr, 0, 0, "", "", 0D, 0, 0D, 0D)
                           ItemAccount.AddITemDocInTrans(Item, 4D, 0D, Price, Doc, 0D, "", 0D, 0D, "", Cn, Tr, 1D, 0, 0, 0, 0, "", "", "")
-                          ItemAccount.AddItemMoveInTrans(Item, 11, FromStore, 0D, 4D, Price, Doc, 0, SystemEnums.EnumDocTypes.Inner_Transfer, 0D, "", 0D, "", 0D, 0D, "", 0D, 0D, Cn, Tr, 0, 1D, 0, 0, 0, 0, 0, 0, 0, "", "", "")
+                          ItemAccount.AddItemMoveInTrans(Item, 11, FromStore, 0D, 4D, Price, Doc, 0, SystemEnums.EnumDocTypes.Inner_Transfer, 0D, "", 0D, "", 0D, 0D, "", 0D, 0D, Cn, Tr, 0, PackSize, 0, 0, 0, 0, 0, 0, 0, "", "", "")
                           Return Doc
                       End Function)
     End Function
@@ -61,6 +61,10 @@ Public Class AccountTransferTests
         Assert.True(DocumentAccount_Base.UpdateInventoryOutDocument_InTrans(Doc, SystemEnums.EnumPricingPolicy.AVG_Price_Policy))
         Assert.Equal(2D, Amount("select price from itemmoves where document=@d and qtyout<>0", P("@d", Doc)))
         Assert.Equal(8D, Amount("select amount from documents where serial=@d", P("@d", Doc)))
+        ' Sent in packs of 2, the pieces keep their cost of 2 a piece.
+        Dim Packs As Integer = Transfer(Item, FromStore, NewKey(), 5D, 2D)
+        Assert.True(DocumentAccount_Base.UpdateInventoryOutDocument_InTrans(Packs, SystemEnums.EnumPricingPolicy.AVG_Price_Policy))
+        Assert.Equal(8D, Amount("select amount from documents where serial=@d", P("@d", Packs)))
     End Sub
 
 End Class

@@ -99,6 +99,8 @@ Public Class AccountVoucherTests
         Dim K As Integer = NewKey(), Store As Integer = NewKey()
         Dim Client As Integer = NewClient("Client " & K)
         Dim Till As Integer = InsertRow("Pos", "Name", "Till " & K, "Status", 1, "Client", Client, "Branch", 0)
+        Dim Idle As Integer = InsertRow("Pos", "Name", "Idle " & K, "Status", 0, "Client", Client, "Branch", 0)
+        NewDocument(SystemEnums.EnumDocTypes.Inner_Sales, 10, Store, Client, 30D, True, Idle, 5D)
         For Each V As (Doc As Integer, Amount As Decimal) In {(NewDocument(SystemEnums.EnumDocTypes.Inner_Sales, 10, Store, Client, 100D, True, Till, 20D), 100D),
                                                               (NewDocument(SystemEnums.EnumDocTypes.Inner_Sales, 11, Store, Client, 50D, True, Till), 50D)}
             Posted(Function(Cn, Tr) ClientAccount.AddCMoveInTrans(Client, 10, V.Doc, 0, "till", V.Amount, 0D, 0D, 0D, SystemEnums.EnumCmovesCodes.SalesDocument, 0, 0, 0, 0, 0, 0, 1D, Cn, Tr, 0, 0, 0))
@@ -108,6 +110,8 @@ Public Class AccountVoucherTests
         Assert.Equal(130D, CDec(POS_Account.GetPOSCashBalancesDataTable(SystemEnums.EnumStatus.Active, Till, 11).Rows.Cast(Of DataRow).Single()("balance")))
         ' Within a shift, what is left on credit and what was paid by card on vouchers not yet taken to a safe (DocumentsView).
         Assert.Equal(20D, CDec(POS_Account.GetPOSUnPaid_ClientCredit_BalancesDataTable(SystemEnums.EnumStatus.Active, Till, 11).Select("serial=" & Till)(0)("balance")))
+        ' Tills of any status, but only the one asked for.
+        Assert.Equal(20D, CDec(POS_Account.GetPOSUnPaid_ClientCredit_BalancesDataTable(SystemEnums.EnumStatus.ShowAll, Till, 11).Rows.Cast(Of DataRow).Single()("balance")))
         Posted(Function(Cn, Tr) DocumentAccount_Base.AddEditDocumentinTrans(0, 12, DocumentAccount_Base.GetNextCode(SystemEnums.EnumDocTypes.Inner_Sales, Store, Tr), SystemEnums.EnumDocTypes.Inner_Sales, Store, Client, 40D, 0D, 0D, 0D, "", User, "", 0, 0,
                                                                           True, Till, 0, 0D, 0D, 0D, 0, 0, 0, 0, 0, 1D, Cn, Tr, 0, 1, "4111", "card holder", 0D, 0, 40D, 0D))
         Assert.Equal(40D, CDec(POS_Account.GetPOSVisaBalancesDataTable(SystemEnums.EnumStatus.Active, Till, 12).Select("serial=" & Till)(0)("balance")))
@@ -130,6 +134,9 @@ Public Class AccountVoucherTests
         Assert.Equal(113.5D, PriceOf(SharedSalesCode.GetSalesPriceField(False, False, False, False, False, False, True, "i")))
         Assert.Equal(100D, PriceOf(SharedSalesCode.GetSalesPriceField(True, False, False, False, False, False, False, "i")))
         Assert.Equal(81D, PriceOf(SharedSalesCode.GetSalesPriceField(True, False, False, False, True, True, False, "i")))
+        ' On ItemTransView too the tax is one piece's, however many are sold.
+        Dim Three As Integer = Posted(Function(Cn, Tr) ItemAccount.AddItemMoveInTrans(Item, 50, Store, 0D, 3D, 90D, Doc, 0, 0, 15D, "", 0D, "", 10D, 10D, "", 0D, 0D, Cn, Tr, 0, 1D, 0, 0, 0, 0, 0, 0, 0, "", "", ""))
+        Assert.Equal(113.5D, Amount("select " & SharedSalesCode.GetSalesPriceFieldOnItemTransView(False, False, False, False, False, False, True) & " from itemtransview where serial=@s", P("@s", Three)))
     End Sub
 
 End Class
