@@ -106,6 +106,25 @@ Public Class AttendanceJobsTests
     End Sub
 
     <Fact>
+    Public Sub ClearLog_KeepsTheLog_WhenItsBackupCannotBeWritten()
+        SeedMarch()
+        Dim Backups As String = IO.Path.Combine(ProgramRun.Folder, "Backups"), Aside As String = Backups & "-aside"
+        If IO.Directory.Exists(Backups) Then IO.Directory.Move(Backups, Aside)
+        ' A file where the backup folder goes, so no backup can be written in it.
+        IO.File.WriteAllText(Backups, "")
+        Try
+            Dim Run = ProgramRun.Run("cleartest", ProgramRun.NewHome(), Lines(ProgramRun.ConnectionLines(), Dates("2024-03-01", "2024-03-02"),
+                                     {"click btnConnectAndFilter", "answer Yes", "click btnClearLog", "close"}))
+
+            Assert.Equal(": Unexpected Error Occurd!", Run.Messages().Last)
+            Assert.Equal(5, CountRecords())
+        Finally
+            IO.File.Delete(Backups)
+            If IO.Directory.Exists(Aside) Then IO.Directory.Move(Aside, Backups)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Panels_CollapseAndExpandFromTheirLabels()
         Dim Run = ProgramRun.Run("paneltest", ProgramRun.NewHome(),
                                  "show PanelConnect.Height", "click lblConnection", "show PanelConnect.Height", "click lblConnection", "show PanelConnect.Height",
