@@ -36,6 +36,9 @@ Public Class CoreJobTests
         Assert.Equal(1, CInt(CoreSql("select count(*) from softexsetup where keyname=@k and keyvalue='two'", "@k", K)))
         Assert.True(SoftexSetupCode.DeleteSoftexSetup(K))
         Assert.False(SoftexSetupCode.CheckSoftexSetupKeyExistanceOnServer(K))
+        ' The loaded cache forgets the deleted key too, before any reload.
+        Assert.False(SoftexSetupCode.CheckKey(K))
+        Assert.Equal("", SoftexSetupCode.GetKeyValue(K))
         OfflineStorageModule.LoadSoftexSetupDataToMCShared("")
         Assert.False(SoftexSetupCode.CheckKey(K))
     End Sub
@@ -117,6 +120,27 @@ Public Class CoreJobTests
             Threading.Thread.Sleep(100)
         Next
         Assert.Equal("Price list printed", Found)
+    End Sub
+
+    <Fact>
+    Public Sub GenericEvents_AddedOneAfterAnotherAreEachWrittenOnce()
+        StartSession()
+        Dim Sides As Integer() = Enumerable.Range(0, 5).Select(Function(i) CoreKey()).ToArray()
+        Using E As New GenericEvents
+            For Each S As Integer In Sides
+                E.AddEvent(S, SystemEnums.EnumGenericEvents.General, "Event " & S)
+            Next
+        End Using
+        Dim Written As New List(Of String)
+        For i As Integer = 1 To 50
+            Written.Clear()
+            For Each S As Integer In Sides
+                Written.Add(CoreSql("select count(*) from GenericEvents where sidecode=@s and description=@d", "@s", S, "@d", "Event " & S).ToString)
+            Next
+            If Not Written.Contains("0") Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal({"1", "1", "1", "1", "1"}, Written)
     End Sub
 
     <Fact>
