@@ -115,8 +115,8 @@ Public Class Bankmoves_DAO
     End Enum
 
     ''' <summary>
-    ''' The single cached record behind the column properties. Once it is set, getters stop reading
-    ''' the database.
+    ''' The single cached record behind the column properties. Once it is set, getters for its
+    ''' Serial stop reading the database.
     ''' </summary>
     Private DataObj As bankmoveInfo = Nothing
 
@@ -596,7 +596,9 @@ Public Class Bankmoves_DAO
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
         Dim row As DataRow
-        For Each row In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row In Ds.Tables(0).Rows
             Serials.Add(row.Item(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) = True Then
@@ -710,6 +712,7 @@ Public Class Bankmoves_DAO
                     ' converted to Integer and written as numbers.
                     .Append(" where RowNumber between ").Append(CType(RowNumber.FromValue, Integer)).Append(" and ").Append(CType(RowNumber.ToValue, Integer))
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(g).Append(" count(*) as RowsCount from tbl")
                 g = Nothing
             End If
@@ -755,8 +758,9 @@ Public Class Bankmoves_DAO
     End Function
     ''' <summary>
     ''' Writes added, modified and deleted rows in one transaction and skips unchanged rows. Columns
-    ''' lists the columns written, and PrimaryColumn identifies rows for update and delete. Row
-    ''' states are not accepted afterwards, so the table still shows its changes.
+    ''' lists the columns written, PrimaryColumn identifies rows for update, and deleted rows are
+    ''' removed by their Serial. Row states are not accepted afterwards, so the table still shows
+    ''' its changes.
     ''' </summary>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), ByVal PrimaryColumn As EnumColumns, Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
 
@@ -821,10 +825,10 @@ Public Class Bankmoves_DAO
                             ' PrimaryColumn is, so a table with added rows needs a Serial column.
                             If row.RowState = DataRowState.Added Then row.Item(GetColumnName(EnumColumns.Serial)) = cmd.Parameters.Item("@newcode").Value
                         Case DataRowState.Deleted
-                            ' A deleted row only exposes its Original version, so the key is read
-                            ' from there. Inside the transaction DeleteItem throws on failure,
-                            ' which aborts the whole batch.
-                            DeleteItem(row.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' A deleted row only exposes its Original version, so its Serial is read
+                            ' from there, whatever PrimaryColumn is. Inside the transaction
+                            ' DeleteItem throws on failure, which aborts the whole batch.
+                            DeleteItem(row.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not IncludedInTrans Then
@@ -1139,17 +1143,17 @@ Public Class Bankmoves_DAO
 
                         Select Case Filter.DataType
                             Case SoftexDAO.EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Filter.ColName) & PList.Count
                                 Select Case Filter.Operation
                                     Case SoftexDAO.EnumOperation.Contains
-                                        ' A text value becomes a parameter named after its column.
-                                        ' SqlCommand parameter names must be unique, so only one
-                                        ' text filter per column fits in one query. Contains text
-                                        ' is first rewritten by GetSearchQuery.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        ' Contains text is first rewritten by GetSearchQuery.
+                                        PList.Add(New SqlParameter(PName, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(PName, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append(PName)
                             Case SoftexDAO.EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(DirectCast(Filter.KeyValue, List(Of Integer))))
                             Case SoftexDAO.EnumDataType.Int
@@ -1191,17 +1195,17 @@ Public Class Bankmoves_DAO
     ''' <summary>
     ''' Splits on single spaces and joins the words with " And " or " Or " according to
     ''' ContainsType. Inside a double-quoted phrase, words are joined with " near " instead.
-    ''' Example: "bank fee" rent gives "bank near fee" And rent. A token holding any number of
-    ''' quotes toggles the phrase state once. A token that is a lone quote gets no near on either
-    ''' side, so " bank fee " becomes "bank near fee". Two spaces in a row produce an empty word, so
-    ''' "a  b" becomes "a And  And b".
+    ''' Example: "bank fee" rent gives "bank near fee" And rent. A token holding an odd number of
+    ''' quotes toggles the phrase state, so a quoted single word leaves it as it was. A token that
+    ''' is a lone quote gets no near on either side, so " bank fee " becomes "bank near fee". Empty
+    ''' words from repeated spaces are dropped, so "a  b" becomes "a And b".
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim I As Integer
         Dim Openstr As Boolean
         Dim qstr As New StringBuilder
         With qstr
-            Dim instr() As String = Str.Split(" "c)
+            Dim instr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
             For I = 0 To (instr.Length - 1)
                 If I <> 0 Then
@@ -1218,7 +1222,7 @@ Public Class Bankmoves_DAO
                         End Select
                     End If
                 End If
-                If instr(I).Contains("""") Then
+                If (instr(I).Length - instr(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If Openstr = True Then
                         Openstr = False
                     Else
@@ -1233,7 +1237,7 @@ Public Class Bankmoves_DAO
     ' Remove Noise words and Multiple Spaces leaving one space only
     Public Function StripNoiseWords(ByVal s As String) As String
         Dim strippedX As String
-        Dim NoiseWordPattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim NoiseWordPattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         strippedX = Regex.Replace(s, NoiseWordPattern, " ", RegexOptions.IgnoreCase)
         ' Get rid of the multiple spaces, leaving one space
         strippedX = Regex.Replace(strippedX, "\s+", " ")
@@ -1258,17 +1262,16 @@ Public Class Bankmoves_DAO
 
 #Region "Properties"
     ''' <summary>
-    ''' Every column property follows this pattern. The getter returns the cached record whenever
-    ''' one exists and then ignores Serial, so one instance should serve one voucher. With no cache,
-    ''' the getter loads Serial and caches it. The setter writes one column by serial when UpdateDB
-    ''' is True, and updates the cache when UpdateInternalObj is True.
+    ''' Every column property follows this pattern. The getter returns the cached record when it
+    ''' holds Serial; otherwise it loads Serial and caches it. The setter writes one column by
+    ''' serial when UpdateDB is True, and updates the cache when UpdateInternalObj is True.
     ''' </summary>
     Public Property Movedate(ByVal Serial As Integer, _
                         Optional ByVal UpdateDB As Boolean = True, _
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
                 Return LoadItem(Serial).Movedate
@@ -1315,10 +1318,10 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                ' With no cached record, a new empty one is created. Later getters then return
-                ' defaults for the other fields instead of loading from the database.
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                ' With no cached record for this Serial, a new empty one is created. Later getters
+                ' then return defaults for the other fields instead of loading from the database.
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movedate = value
             End If
@@ -1329,7 +1332,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
                 Return LoadItem(Serial).Movetext
@@ -1364,14 +1367,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Movetext")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movetext = value
             End If
@@ -1382,7 +1386,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bank
             Else
                 Return LoadItem(Serial).Bank
@@ -1417,14 +1421,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Bank")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Bank = value
             End If
@@ -1438,7 +1443,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
                 Return LoadItem(Serial).Qtyin
@@ -1473,14 +1478,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Qtyin")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Qtyin = value
             End If
@@ -1491,7 +1497,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
                 Return LoadItem(Serial).Qtyout
@@ -1526,14 +1532,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Qtyout")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Qtyout = value
             End If
@@ -1544,7 +1551,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safemove
             Else
                 Return LoadItem(Serial).Safemove
@@ -1579,14 +1586,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Safemove")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Safemove = value
             End If
@@ -1597,7 +1605,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Guard
             Else
                 Return LoadItem(Serial).Guard
@@ -1632,14 +1640,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Guard")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Guard = value
             End If
@@ -1650,7 +1659,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 Return LoadItem(Serial).Scode
@@ -1685,14 +1694,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Scode")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -1706,7 +1716,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
                 Return LoadItem(Serial).Movecode
@@ -1741,14 +1751,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Movecode")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movecode = value
             End If
@@ -1763,7 +1774,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Check
             Else
                 Return LoadItem(Serial).Check
@@ -1798,14 +1809,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Check")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Check = value
             End If
@@ -1816,7 +1828,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
                 Return LoadItem(Serial).Sidecode
@@ -1851,14 +1863,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Sidecode")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Sidecode = value
             End If
@@ -1869,7 +1882,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidename
             Else
                 Return LoadItem(Serial).Sidename
@@ -1904,14 +1917,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Sidename")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Sidename = value
             End If
@@ -1922,7 +1936,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movename
             Else
                 Return LoadItem(Serial).Movename
@@ -1957,14 +1971,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Movename")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movename = value
             End If
@@ -1975,7 +1990,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Adjustment
             Else
                 Return LoadItem(Serial).Adjustment
@@ -2010,14 +2025,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Adjustment")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Adjustment = value
             End If
@@ -2031,7 +2047,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
                 Return LoadItem(Serial).Servernow
@@ -2066,14 +2082,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Servernow")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -2084,7 +2101,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             Else
                 Return LoadItem(Serial).Cc
@@ -2119,14 +2136,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Cc")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Cc = value
             End If
@@ -2140,7 +2158,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
                 Return LoadItem(Serial).Coin
@@ -2175,14 +2193,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Coin")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Coin = value
             End If
@@ -2193,7 +2212,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
                 Return LoadItem(Serial).Coinrate
@@ -2228,14 +2247,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Coinrate")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Coinrate = value
             End If
@@ -2250,7 +2270,7 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             Else
                 Return LoadItem(Serial).Groupkey
@@ -2285,14 +2305,15 @@ Public Class Bankmoves_DAO
                     Catch ex As Exception
                         If IncludedInTrans = True Then Throw New Exception
                         LogError(ex, " ::Bankmoves.Groupkey")
+                        Throw New Exception
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Groupkey = value
             End If
