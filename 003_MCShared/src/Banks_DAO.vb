@@ -480,6 +480,7 @@ Public Class Banks_DAO
             ' to 40, which is page 2 at 20 rows a page; a ResultsCount above 0 further caps this
             ' with top N.
             If RowNumber.Enable Then StrBuider.Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
+            StrBuider.Append(" order by RowNumber")
             StrBuider.Append(";").Append(CountQuery).Append(" count(*) as RowsCount from tbl")
             CountQuery = Nothing
         End If
@@ -625,11 +626,11 @@ Public Class Banks_DAO
                             If Row.RowState = DataRowState.Added Then Row.Item(GetColumnName(EnumColumns.Serial)) = Cmd.Parameters("@newcode").Value
 
                         Case DataRowState.Deleted
-                            ' Deleted rows have no current version, so the key is read from the
-                            ' original one. DeleteItem matches this value against Serial whatever
-                            ' PrimaryColumn is. Inside this transaction it throws on failure,
+                            ' Deleted rows have no current version, so the row's Serial is read
+                            ' from the original one, whatever PrimaryColumn is, since DeleteItem
+                            ' deletes by Serial. Inside this transaction it throws on failure,
                             ' which rolls back the whole batch.
-                            DeleteItem(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
 
                     End Select
 
@@ -1439,15 +1440,15 @@ Public Class Banks_DAO
         Return RetObj.ToString
     End Function
     ''' <summary>
-    ''' Joins the words of a Contains search into one expression. Words are split on single spaces
+    ''' Joins the words of a Contains search into one expression. Words are split on spaces
     ''' and joined with the ContainsType connector; words inside a quoted phrase are joined with
     ''' near. With And_, 'cash bank' gives 'cash And bank', and 'bank "main office"' gives 'bank And
     ''' "main near office"'.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim RetObj As New StringBuilder
-        ' Two spaces in a row give an empty word, which still receives its own connector.
-        Dim MyStrs() As String = Str.Split(New [Char]() {" "c})
+        ' Empty words from repeated spaces are dropped, so each word gets one connector.
+        Dim MyStrs() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim LastWasPhrase As Boolean = False
         With RetObj
@@ -1468,10 +1469,9 @@ Public Class Banks_DAO
                         End Select
                     End If
                 End If
-                ' Any quote in a word flips phrase mode once, however many quotes the word holds.
-                ' A single word quoted at both ends therefore turns phrase mode on for the words
-                ' after it.
-                If MyStrs(i).Contains("""") Then
+                ' A word with an odd number of quotes flips phrase mode. A single word quoted at
+                ' both ends therefore leaves phrase mode as it was.
+                If (MyStrs(i).Length - MyStrs(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If LastWasPhrase Then
                         LastWasPhrase = False
                     Else
@@ -1501,9 +1501,9 @@ Public Class Banks_DAO
         "many|me|might|more|most|much|must|my|never|no|now|of|on|" & _
         "only|or|other|our|out|over|re|said|same|see|should|since|" & _
         "so|some|still|such|take|than|that|the|their|them|then|" & _
-        "there|these| they|this|those|through|to|too|under|up|use|" & _
+        "there|these|they|this|those|through|to|too|under|up|use|" & _
         "very|want|was|way|we|well|were|what|when|where|which|while|" & _
-        "who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|" & _
+        "who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|" & _
         "p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
 
