@@ -93,7 +93,7 @@ Public Class Checks_DAO
     End Class
     ''' <summary>
     ''' This is a cache of the last loaded or edited row. Every property getter returns from it
-    ''' whenever it is set, whatever Serial is passed. Serial is used only when the cache is empty.
+    ''' when it holds the Serial passed, and loads that Serial otherwise.
     ''' </summary>
     Private DataObj As checkInfo = Nothing
     Public Sub New(ByVal _ConStr As String, ByVal _DBName As String)
@@ -458,6 +458,7 @@ Public Class Checks_DAO
                     ' 21 to 40.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The count runs over tbl without the RowNumber range, so RowsCount is the total
                 ' number of matching rows, not the page size. Example: Cols {Serial, Amount},
                 ' range 1 to 20 and no sort give "with tbl as (select Serial,Amount,Row_number()
@@ -581,10 +582,10 @@ Public Class Checks_DAO
                                 row(GetColumnName(EnumColumns.Serial)) = cmd.Parameters("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so the key comes from
-                            ' the Original version. DeleteItem throws inside a transaction, which
-                            ' sends a failure to the rollback below.
-                            DeleteItem(CInt(row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            ' A deleted row's current values cannot be read, so its Serial comes
+                            ' from the Original version, whatever PrimaryColumn is. DeleteItem throws
+                            ' inside a transaction, which sends a failure to the rollback below.
+                            DeleteItem(CInt(row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
                 If Not IsWithinTrans Then
@@ -754,7 +755,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Paydate
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -800,9 +801,9 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A blank cache is created when none exists. After this, getters for the other
-                ' fields return 0 or "" instead of loading the row from the database.
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                ' A blank cache for this Serial is created when none exists. After this, getters
+                ' for the other fields return 0 or "" instead of loading the row from the database.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Paydate = Value
             End If
         End Set
@@ -814,7 +815,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Amount
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -848,13 +849,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Amount")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Amount = Value
             End If
         End Set
@@ -866,7 +868,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Person
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -900,13 +902,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Person")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Person = Value
             End If
         End Set
@@ -918,7 +921,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bankname
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -952,13 +955,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Bankname")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Bankname = Value
             End If
         End Set
@@ -970,7 +974,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -1004,13 +1008,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Status")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Status = Value
             End If
         End Set
@@ -1022,7 +1027,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Rejected
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -1056,13 +1061,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Rejected")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Rejected = Value
             End If
         End Set
@@ -1074,7 +1080,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Checktype
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -1108,13 +1114,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Checktype")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Checktype = Value
             End If
         End Set
@@ -1126,7 +1133,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -1160,13 +1167,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Remarks")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Remarks = Value
             End If
         End Set
@@ -1178,7 +1186,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Manualno
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -1212,13 +1220,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Manualno")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Manualno = Value
             End If
         End Set
@@ -1230,7 +1239,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safe
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -1264,13 +1273,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Safe")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Safe = Value
             End If
         End Set
@@ -1282,7 +1292,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bank
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -1316,13 +1326,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Bank")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Bank = Value
             End If
         End Set
@@ -1334,7 +1345,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Closetext
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -1368,13 +1379,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Closetext")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Closetext = Value
             End If
         End Set
@@ -1386,7 +1398,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Closedate
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -1420,13 +1432,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Closedate")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Closedate = Value
             End If
         End Set
@@ -1438,7 +1451,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -1472,13 +1485,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Coin")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Coin = Value
             End If
         End Set
@@ -1490,7 +1504,7 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
                 Dim obj As checkInfo = LoadItem(Serial)
@@ -1524,13 +1538,14 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         If IsWithinTrans Then Throw New Exception
                         LogError(ex, " ::Checks.Coinrate")
+                        Throw New Exception
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Coinrate = Value
             End If
         End Set
@@ -1659,16 +1674,16 @@ Public Class Checks_DAO
                         End Select
                         Select Case Filter.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Filter.ColName) & PList.Count
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        ' A Txt parameter is named after its column. Two Txt
-                                        ' filters on the same column in one query would therefore
-                                        ' produce two parameters with the same name.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlClient.SqlParameter(PName, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
@@ -1712,12 +1727,13 @@ Public Class Checks_DAO
     ''' <summary>
     ''' This turns a search phrase into a full-text style condition. Words are split on single
     ''' spaces and joined with And or Or. Words inside double quotes are joined with near. Example:
-    ''' cash "blue ink" with And_ gives cash And "blue near ink". Consecutive spaces produce empty
-    ''' words. A ContainsType other than And_ or OR_ adds no separator, so the words run together.
+    ''' cash "blue ink" with And_ gives cash And "blue near ink". Empty words from consecutive
+    ''' spaces are dropped. A ContainsType other than And_ or OR_ adds no separator, so the words
+    ''' run together.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim strResult As New Text.StringBuilder
-        Dim lst() As String = Str.Split(" "c)
+        Dim lst() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim IsDoubleQuoteStart As Boolean = False
         With strResult
@@ -1738,9 +1754,9 @@ Public Class Checks_DAO
                         End Select
                     End If
                 End If
-                ' Presence of a quote flips the in-quote state once per token, however many quotes
-                ' the token holds.
-                If lst(i).Contains("""") Then
+                ' A token with an odd number of quotes flips the in-quote state; one quoted at
+                ' both ends leaves it as it was.
+                If (lst(i).Length - lst(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If IsDoubleQuoteStart Then
                         IsDoubleQuoteStart = False
                     Else
@@ -1757,7 +1773,7 @@ Public Class Checks_DAO
     ''' Example: "Pay the bank 5 times" becomes "Pay bank times".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim t As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim t As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim s1 As String = System.Text.RegularExpressions.Regex.Replace(s, t, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         s1 = System.Text.RegularExpressions.Regex.Replace(s1, "\s+", " ")
         Return s1.Trim
