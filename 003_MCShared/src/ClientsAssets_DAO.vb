@@ -96,8 +96,8 @@ Public Class ClientsAssets_DAO
 
 
     ''' <summary>
-    ''' Cache of one record, shared by all the Get/Set properties. It is not keyed by Serial: once
-    ''' it is set, every getter returns its field whatever Serial is passed.
+    ''' Cache of one record, shared by all the Get/Set properties. A getter returns its field only
+    ''' for the Serial it holds, and loads any other Serial.
     ''' </summary>
     Private DataObj As ClientsAssetInfo = Nothing
     Public Sub New(ByVal _ConStr As String, ByVal _DBName As String)
@@ -389,6 +389,7 @@ Public Class ClientsAssets_DAO
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
                 End If
+                Con.Dispose()
             End If
         End Try
         Return Ret
@@ -404,7 +405,9 @@ Public Class ClientsAssets_DAO
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
         Dim R As DataRow
-        For Each R In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each R In Ds.Tables(0).Rows
             Serials.Add(CType(R(GetColumnName(EnumColumns.Serial)), Integer))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
@@ -533,6 +536,7 @@ Public Class ClientsAssets_DAO
                     ' the first twenty rows.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The second statement counts the whole filtered set, not just the page. The
                 ' DataSet therefore holds table d0 with the page rows and table d1 with one
                 ' RowsCount row. Example: FromValue 21 and ToValue 40 over 95 matching rows gives
@@ -669,10 +673,10 @@ Public Class ClientsAssets_DAO
                             R(GetColumnName(EnumColumns.Serial)) = Cmd.Parameters("@newcode").Value
                         End If
                     ElseIf R.RowState = DataRowState.Deleted Then
-                        ' A deleted row's current values cannot be read, so the key comes from its
+                        ' A deleted row's current values cannot be read, so its Serial comes from its
                         ' Original version. Inside the transaction DeleteItem throws on failure,
                         ' which stops the loop and rolls back.
-                        DeleteItem(R(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                        DeleteItem(R(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End If
                 Next
 
@@ -692,6 +696,7 @@ Public Class ClientsAssets_DAO
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
                     End If
+                    Con.Dispose()
                 End If
             End Try
         End Using
@@ -823,14 +828,14 @@ Public Class ClientsAssets_DAO
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes Status. With UpdateDB, the column is
     ''' written for that Serial. With UpdateInternalObj, the cache is updated too, and an empty
-    ''' cache object is created if none exists. From then on, getters for the other fields return
+    ''' cache object is created if none exists for Serial. From then on, getters for the other fields return
     ''' defaults instead of loading the row.
     ''' </summary>
     Default Property [Status](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            ' A cached record is returned for any Serial. Only when there is no cache is the row
-            ' loaded, and that load then becomes the cache.
-            If Not IsNothing(DataObj) Then
+            ' A cached record is returned only for its own Serial. Otherwise the row is loaded,
+            ' and that load then becomes the cache.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
                 Return LoadItem(Serial, True).Status
@@ -868,12 +873,13 @@ Public Class ClientsAssets_DAO
                     Catch ex As Exception
                         ' Inside a caller's transaction the error is rethrown as a plain Exception
                         ' so the caller can roll back, and it is not logged here. Outside a
-                        ' transaction it is logged and swallowed, and the cache below is still
-                        ' updated.
+                        ' transaction it is logged and then thrown the same way, so the cache
+                        ' below is not updated.
                         If TransActionUsedFlag Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.Status")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -883,10 +889,10 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A newly created cache object has only this field set; the other fields keep
-                ' their defaults.
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                ' A newly created cache object has only this field and Serial set; the other
+                ' fields keep their defaults.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = Value
             End If
@@ -900,7 +906,7 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Name](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
                 Return LoadItem(Serial, True).Name
@@ -938,6 +944,7 @@ Public Class ClientsAssets_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.Name")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -947,8 +954,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Name = Value
             End If
@@ -961,7 +968,7 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Client](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             Else
                 Return LoadItem(Serial, True).Client
@@ -999,6 +1006,7 @@ Public Class ClientsAssets_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.Client")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1008,8 +1016,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Client = Value
             End If
@@ -1022,7 +1030,7 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [AssetType](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.AssetType
             Else
                 Return LoadItem(Serial, True).AssetType
@@ -1060,6 +1068,7 @@ Public Class ClientsAssets_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.AssetType")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1069,8 +1078,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.AssetType = Value
             End If
@@ -1083,7 +1092,7 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Remarks](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Return LoadItem(Serial, True).Remarks
@@ -1121,6 +1130,7 @@ Public Class ClientsAssets_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.Remarks")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1130,8 +1140,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Remarks = Value
             End If
@@ -1144,7 +1154,7 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Description](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Description
             Else
                 Return LoadItem(Serial, True).Description
@@ -1182,6 +1192,7 @@ Public Class ClientsAssets_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.Description")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1191,8 +1202,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Description = Value
             End If
@@ -1205,7 +1216,7 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Scode](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 Return LoadItem(Serial, True).Scode
@@ -1243,6 +1254,7 @@ Public Class ClientsAssets_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.Scode")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1252,8 +1264,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = Value
             End If
@@ -1266,7 +1278,7 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Owner](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Owner
             Else
                 Return LoadItem(Serial, True).Owner
@@ -1304,6 +1316,7 @@ Public Class ClientsAssets_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.Owner")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1313,8 +1326,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Owner = Value
             End If
@@ -1327,7 +1340,7 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Emailconnector](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Emailconnector
             Else
                 Return LoadItem(Serial, True).Emailconnector
@@ -1365,6 +1378,7 @@ Public Class ClientsAssets_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.Emailconnector")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1374,8 +1388,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Emailconnector = Value
             End If
@@ -1388,7 +1402,7 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Createdon](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Createdon
             Else
                 Return LoadItem(Serial, True).Createdon
@@ -1426,6 +1440,7 @@ Public Class ClientsAssets_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.Createdon")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1435,8 +1450,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Createdon = Value
             End If
@@ -1450,7 +1465,7 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Servernow](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
                 Return LoadItem(Serial, True).Servernow
@@ -1488,6 +1503,7 @@ Public Class ClientsAssets_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.Servernow")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1497,8 +1513,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = Value
             End If
@@ -1511,7 +1527,7 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Notifylist](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Notifylist
             Else
                 Return LoadItem(Serial, True).Notifylist
@@ -1549,6 +1565,7 @@ Public Class ClientsAssets_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ClientsAssets.Notifylist")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1558,8 +1575,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Notifylist = Value
             End If
@@ -1695,16 +1712,16 @@ Public Class ClientsAssets_DAO
 
                     Select Case C.DataType
                         Case EnumDataType.Txt
+                            ' Each text value gets its own parameter, named after the column and numbered by
+                            ' PList.Count, so two text criteria on one column can stand in one query.
+                            Dim PName As String = "@" & GetColumnName(C.ColName) & PList.Count
                             Select Case C.Operation
                                 Case EnumOperation.Contains
-                                    ' The parameter name is @ plus the column name. Two text
-                                    ' criteria on the same column in one filter list therefore add
-                                    ' the same name twice, and the query fails.
-                                    PList.Add(New SqlParameter("@" & GetColumnName(C.ColName), GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
+                                    PList.Add(New SqlParameter(PName, GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
                                 Case Else
-                                    PList.Add(New SqlParameter("@" & GetColumnName(C.ColName), C.KeyValue.ToString))
+                                    PList.Add(New SqlParameter(PName, C.KeyValue.ToString))
                             End Select
-                            .Append("@").Append(GetColumnName(C.ColName))
+                            .Append(PName)
                         Case EnumDataType.ListOfInteger
                             .Append(GetSerialsStrFromList(C.KeyValue))
                         Case EnumDataType.Int
@@ -1751,9 +1768,8 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Search As New StringBuilder
-        ' Splitting on single spaces means two adjacent spaces give an empty word, which still
-        ' gets a connector on each side.
-        Dim Words() As String = Str.Split(" "c)
+        ' Splitting on spaces drops the empty words that adjacent spaces would give.
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         With Search
             Dim OpenQuotes As Boolean = False
@@ -1777,9 +1793,9 @@ Public Class ClientsAssets_DAO
                 End If
 
 
-                ' A word containing a quote character toggles the phrase state once, however many
-                ' quotes it holds.
-                If Words(i).Contains(ControlChars.Quote) Then
+                ' A word with an odd number of quote characters toggles the phrase state; one
+                ' quoted at both ends leaves it as it was.
+                If (Words(i).Length - Words(i).Replace(ControlChars.Quote, "").Length) Mod 2 = 1 Then
                     If OpenQuotes Then
                         OpenQuotes = False
                     Else
@@ -1807,9 +1823,9 @@ Public Class ClientsAssets_DAO
                               "each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|" & _
                               "in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|" & _
                               "no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|" & _
-                              "still|such|take|than|that|the|their|them|then|there|these| they|this|those|" & _
+                              "still|such|take|than|that|the|their|them|then|there|these|they|this|those|" & _
                               "through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|" & _
-                              "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|" & _
+                              "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|" & _
                               "s|t|u|v|w|x|y|z)\b\s?"
         Dim sNoiseWordsRemoved As String
         sNoiseWordsRemoved = Text.RegularExpressions.Regex.Replace(s, noise, " ", Text.RegularExpressions.RegexOptions.IgnoreCase) 'replaces the words with spaces
