@@ -11,9 +11,9 @@ Public Class ClientsItemsLocks_DAO
 
 #Region "             --- Properties ---"
     ''' <summary>
-    ''' Cache of the last record loaded or set. Once it is not Nothing, every per-column property
-    ''' getter returns its field whatever Serial is passed. This lasts until LoadItem with
-    ''' UpdateInternalObj replaces it or Dispose clears it.
+    ''' Cache of the last record loaded or set. Every per-column property getter returns its field
+    ''' when it holds the Serial passed, and loads that Serial otherwise. This lasts until LoadItem
+    ''' with UpdateInternalObj replaces it or Dispose clears it.
     ''' </summary>
     Private DataObj As ClientsItemsLockinfo = Nothing
 
@@ -316,6 +316,7 @@ Public Class ClientsItemsLocks_DAO
             ' Inside a caller's transaction the error is rethrown for the caller to roll back.
             ' Otherwise this method's own transaction is rolled back, if it was started.
             If myTrans = True Then Throw (New Exception) Else If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+            Con.Dispose()
         End Try
 
         Return Res
@@ -332,7 +333,9 @@ Public Class ClientsItemsLocks_DAO
         Dim MyCols As New List(Of EnumColumns)
         MyCols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
-        For Each row As DataRow In GetDataTable(MyCols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(MyCols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row As DataRow In Ds.Tables(0).Rows
             Serials.Add(row(GetColumnName(EnumColumns.Serial)))
         Next
 
@@ -448,6 +451,7 @@ Public Class ClientsItemsLocks_DAO
                 ' Bounds are inclusive and ROW_NUMBER starts at 1, so page 2 of 10 rows is 11 to
                 ' 20. FromValue and ToValue must convert with CInt.
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
+                .Append(" order by RowNumber")
                 .Append(";").Append(tmp).Append(" count(*) as RowsCount from tbl")
                 tmp = Nothing
             End If
@@ -588,7 +592,7 @@ Public Class ClientsItemsLocks_DAO
                             ' version. Inside this transaction DeleteItem throws on failure. That
                             ' ends in the Catch below, which undoes the whole batch when the
                             ' transaction is this method's own.
-                            DeleteItem(row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
 
@@ -602,6 +606,7 @@ Public Class ClientsItemsLocks_DAO
                 LogError(ex, " ::ClientsItemsLocks.UpdateDataTbl")
                 stRes = False
                 If MyTrans = True Then Throw New Exception Else If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+                Con.Dispose()
             End Try
         End Using
 
@@ -766,15 +771,15 @@ Public Class ClientsItemsLocks_DAO
 
     ''' <summary>
     ''' All the per-column properties below follow this pattern. Get returns the cached value if
-    ''' there is one, otherwise calls LoadItem(Serial), which also fills the cache. If that load
-    ''' fails, LoadItem returns Nothing and the getter throws NullReferenceException. Set with
-    ''' UpdateDB updates only this column for Serial. Inside a caller's transaction a failure throws
-    ''' a new plain Exception; otherwise it is logged and swallowed. With UpdateInternalObj the
-    ''' cache takes the value even when the database write failed without throwing.
+    ''' the cache holds Serial, otherwise calls LoadItem(Serial), which also fills the cache. If
+    ''' that load fails, LoadItem returns Nothing and the getter throws NullReferenceException. Set
+    ''' with UpdateDB updates only this column for Serial. Inside a caller's transaction a failure
+    ''' throws a new plain Exception; otherwise it is logged and then thrown the same way. With
+    ''' UpdateInternalObj the cache takes the value once the database write succeeded.
     ''' </summary>
     Public Property ClientID(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.ClientID
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ClientID
             Return LoadItem(Serial).ClientID
         End Get
         Set(ByVal value As Integer)
@@ -806,14 +811,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ClientID")
+                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ClientID") : Throw New Exception
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.ClientID = value
             End If
         End Set
@@ -825,7 +830,7 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property ItemCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.ItemCode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ItemCode
             Return LoadItem(Serial).ItemCode
         End Get
         Set(ByVal value As Integer)
@@ -857,14 +862,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ItemCode")
+                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ItemCode") : Throw New Exception
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.ItemCode = value
             End If
         End Set
@@ -876,7 +881,7 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property Store(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Store
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Store
             Return LoadItem(Serial).Store
         End Get
         Set(ByVal value As Integer)
@@ -908,14 +913,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Store")
+                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Store") : Throw New Exception
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.Store = value
             End If
         End Set
@@ -927,7 +932,7 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property QTY(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.QTY
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.QTY
             Return LoadItem(Serial).QTY
         End Get
         Set(ByVal value As Decimal)
@@ -959,14 +964,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.QTY")
+                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.QTY") : Throw New Exception
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.QTY = value
             End If
         End Set
@@ -978,7 +983,7 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property PackSize(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.PackSize
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.PackSize
             Return LoadItem(Serial).PackSize
         End Get
         Set(ByVal value As Decimal)
@@ -1010,14 +1015,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.PackSize")
+                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.PackSize") : Throw New Exception
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.PackSize = value
             End If
         End Set
@@ -1029,7 +1034,7 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property PackCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.PackCode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.PackCode
             Return LoadItem(Serial).PackCode
         End Get
         Set(ByVal value As Integer)
@@ -1061,14 +1066,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.PackCode")
+                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.PackCode") : Throw New Exception
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.PackCode = value
             End If
         End Set
@@ -1080,7 +1085,7 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Scode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
             Return LoadItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
@@ -1112,14 +1117,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Scode")
+                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Scode") : Throw New Exception
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -1131,7 +1136,7 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property ServerNow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.ServerNow
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ServerNow
             Return LoadItem(Serial).ServerNow
         End Get
         Set(ByVal value As Date)
@@ -1163,14 +1168,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ServerNow")
+                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ServerNow") : Throw New Exception
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.ServerNow = value
             End If
         End Set
@@ -1186,7 +1191,7 @@ Public Class ClientsItemsLocks_DAO
     ''' </summary>
     Public Property LockStatus(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.LockStatus
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.LockStatus
             Return LoadItem(Serial).LockStatus
         End Get
         Set(ByVal value As Integer)
@@ -1218,14 +1223,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.LockStatus")
+                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.LockStatus") : Throw New Exception
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.LockStatus = value
             End If
         End Set
@@ -1237,7 +1242,7 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Remarks
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
             Return LoadItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
@@ -1269,14 +1274,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Remarks")
+                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Remarks") : Throw New Exception
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -1292,7 +1297,7 @@ Public Class ClientsItemsLocks_DAO
     ''' </summary>
     Public Property LockValidTill(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.LockValidTill
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.LockValidTill
             Return LoadItem(Serial).LockValidTill
         End Get
         Set(ByVal value As Integer)
@@ -1324,14 +1329,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.LockValidTill")
+                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.LockValidTill") : Throw New Exception
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.LockValidTill = value
             End If
         End Set
@@ -1541,17 +1546,17 @@ Public Class ClientsItemsLocks_DAO
     End Function
 
     ''' <summary>
-    ''' Turns a search string into a word query for a Contains criterion. Words are split on single
+    ''' Turns a search string into a word query for a Contains criterion. Words are split on
     ''' spaces and joined with " And " or " Or " by ContainsType, or with nothing for any other
     ''' value. Words inside a double-quoted phrase are joined with " near " instead. With And_, the
-    ''' input "ab cd" ef (quotes included) becomes "ab near cd" And ef. Repeated spaces give empty
-    ''' words, which are joined like any other.
+    ''' input "ab cd" ef (quotes included) becomes "ab near cd" And ef. Repeated spaces give no
+    ''' empty words.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim res As New StringBuilder
         Dim i As Integer
         Dim AddingPhases As Boolean = False 'add quoted string as single word
-        Dim Parts() As String = Str.Split(New Char() {" "c})
+        Dim Parts() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
         With res
             For i = 0 To Parts.Length - 1
@@ -1574,7 +1579,7 @@ Public Class ClientsItemsLocks_DAO
                     End If
                 End If
 
-                If Parts(i).Contains("""") Then
+                If (Parts(i).Length - Parts(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If AddingPhases Then
                         AddingPhases = False
                     Else
@@ -1595,7 +1600,7 @@ Public Class ClientsItemsLocks_DAO
     Function StripNoiseWords(ByVal s As String) As String
         Dim noiseWords As String
         Dim cleanString As String
-        noiseWords = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        noiseWords = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         cleanString = System.Text.RegularExpressions.Regex.Replace(s, noiseWords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         cleanString = System.Text.RegularExpressions.Regex.Replace(cleanString, "\s+", " ")
         Return cleanString.Trim
