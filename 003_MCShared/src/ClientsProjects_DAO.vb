@@ -344,7 +344,9 @@ Public Class ClientsProjects_DAO
       Dim ToBeDeletedSerials As New List(Of Int32)
       ' Only Serial is selected, and the matching rows are then deleted one by one in a single
       ' transaction. Filters set to Nothing match every row with a non-zero Serial.
-      For Each Row As DataRow In GetDataTable(FilterColumns, Filters, , , , , , DBTrans).Tables(0).Rows
+      Dim Ds As DataSet = GetDataTable(FilterColumns, Filters, , , , , , DBTrans)
+      If Ds.Tables.Count = 0 Then Return False
+      For Each Row As DataRow In Ds.Tables(0).Rows
          ToBeDeletedSerials.Add(Row(GetColumnName(EnumColumns.Serial)))
       Next
       If DeleteSomeItems(ToBeDeletedSerials, DBTrans) Then Result = True
@@ -1157,15 +1159,16 @@ Public Class ClientsProjects_DAO
                   End Select
                   Select Case cr.DataType
                      Case EnumDataType.Txt
+                        ' Each text value gets its own parameter, named after the column and numbered by
+                        ' PList.Count, so two text criteria on one column can stand in one query.
+                        Dim PName As String = "@" & GetColumnName(cr.ColName) & PList.Count
                         Select Case cr.Operation
                            Case EnumOperation.Contains
-                              ' Text filters are named after their column (for example @Name), so
-                              ' a query can carry only one text filter per column.
-                              PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(cr.ColName), GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
+                              PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
                            Case Else
-                              PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(cr.ColName), cr.KeyValue.ToString))
+                              PList.Add(New SqlClient.SqlParameter(PName, cr.KeyValue.ToString))
                         End Select
-                        .Append("@").Append(GetColumnName(cr.ColName))
+                        .Append(PName)
                      Case EnumDataType.ListOfInteger
                         ' The integer list is written into the SQL text rather than passed as a
                         ' parameter.
@@ -1307,9 +1310,9 @@ Public Class ClientsProjects_DAO
    ''' </summary>
    Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
       Dim StrAfterEdit As New StringBuilder
-      ' Splitting is on a single space only. An empty input yields one empty token and the result
-      ' is an empty string.
-      Dim StrArr() As String = Str.Split(" ")
+      ' Splitting is on spaces, and the empty tokens of repeated spaces are dropped. An empty
+      ' input yields no token and the result is an empty string.
+      Dim StrArr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
       Dim SerachIndex As Integer = 0
       Dim QuatesExist As Boolean = False
       With StrAfterEdit
@@ -1335,7 +1338,7 @@ Public Class ClientsProjects_DAO
                   End Select
                End If
             End If
-            If StrArr(SerachIndex).Contains("""") Then
+            If (StrArr(SerachIndex).Length - StrArr(SerachIndex).Replace("""", "").Length) Mod 2 = 1 Then
                If QuatesExist Then
                   QuatesExist = False
                Else
@@ -1354,7 +1357,7 @@ Public Class ClientsProjects_DAO
       ' Each match takes up to one space on each side and is replaced by one space. Example: "the
       ' red car" becomes " red car" and then "red car" after the collapse and trim. IgnoreCase
       ' makes "The" match as well.
-      Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+      Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
       Dim sNew As String = System.Text.RegularExpressions.Regex.Replace(s, NoiseWords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
       ' Removing adjacent noise words can leave runs of spaces. These are collapsed to one before
       ' trimming.
