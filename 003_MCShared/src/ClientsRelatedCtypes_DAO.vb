@@ -254,7 +254,9 @@ Public Class ClientsRelatedCtypes_DAO
         Dim SerialsList As New List(Of Integer)
         ' Empty or Nothing filters select every row with a nonzero serial, so all of them are
         ' deleted.
-        For Each r As DataRow In GetDataTable(gCols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(gCols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each r As DataRow In Ds.Tables(0).Rows
             SerialsList.Add(CType(r(GetColumnName(EnumColumns.Serial)), Integer))
         Next
         ' Deletion is by serial, one row at a time, in one transaction.
@@ -368,6 +370,7 @@ Public Class ClientsRelatedCtypes_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' With FromValue 11 and ToValue 20, the first statement returns rows numbered 11
                 ' to 20 and the second returns the total count of all matching rows, for example
                 ' 57. They come back as tables d0 and d1.
@@ -478,7 +481,7 @@ Public Class ClientsRelatedCtypes_DAO
                                 i(GetColumnName(EnumColumns.Serial)) = cmd.Parameters("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so the key comes from
+                            ' A deleted row's current values cannot be read, so its Serial comes from
                             ' the Original version. DBTrans is always set here, so DeleteItem
                             ' throws on failure and the whole batch rolls back.
                             DeleteItem(CType(i(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), Integer), DBTrans)
@@ -596,17 +599,17 @@ Public Class ClientsRelatedCtypes_DAO
                     End Try
                 End Using
             End If
-            ' This only overwrites the one field. A DataObj created here has zeros in every other
-            ' field, and later getters return those zeros for any Serial.
+            ' This only overwrites the one field. A DataObj created here for Serial has zeros in
+            ' every other field, and later getters return those zeros for that Serial.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsRelatedCtypeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
                 DataObj.Scode = Value
             End If
         End Set
     End Property
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             Else
                 Return LoadItem(Serial).Client
@@ -639,20 +642,21 @@ Public Class ClientsRelatedCtypes_DAO
                     Catch ex As Exception
                         If CnIsItParamter = True Then Throw New Exception
                         LogError(ex, " ::ClientsRelatedCtypes.Client")
+                        Throw New Exception
                     Finally
                         If CnIsItParamter = False Then Cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsRelatedCtypeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
                 DataObj.Client = Value
             End If
         End Set
     End Property
     Public Property Ctype_(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ctype_
             Else
                 Return LoadItem(Serial).Ctype_
@@ -685,13 +689,14 @@ Public Class ClientsRelatedCtypes_DAO
                     Catch ex As Exception
                         If CnIsItParamter = True Then Throw New Exception
                         LogError(ex, " ::ClientsRelatedCtypes.Ctype_")
+                        Throw New Exception
                     Finally
                         If CnIsItParamter = False Then Cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsRelatedCtypeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
                 DataObj.Ctype_ = Value
             End If
         End Set
@@ -785,18 +790,18 @@ Public Class ClientsRelatedCtypes_DAO
                         End Select
                         Select Case q.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(q.ColName) & PList.Count
                                 Select Case q.Operation
                                     Case EnumOperation.Contains
-                                        ' Text parameters are named after the column, so each
-                                        ' column can carry only one Txt criterion per query, or
-                                        ' the parameter name repeats.
-                                        PList.Add(New sqlclient.sqlparameter("@" & GetColumnName(q.ColName), GetSearchQuery(q.KeyValue.ToString, q.ContainsType)))
+                                        PList.Add(New sqlclient.sqlparameter(PName, GetSearchQuery(q.KeyValue.ToString, q.ContainsType)))
 
                                     Case Else
-                                        PList.Add(New sqlclient.sqlparameter("@" & GetColumnName(q.ColName), q.KeyValue.ToString))
+                                        PList.Add(New sqlclient.sqlparameter(PName, q.KeyValue.ToString))
                                 End Select
 
-                                .Append("@").Append(GetColumnName(q.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(q.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
@@ -838,7 +843,7 @@ Public Class ClientsRelatedCtypes_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim strSQL As New StringBuilder
-        Dim Tokens As String() = Str.Split(New Char() {" "c})
+        Dim Tokens As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim Index As Integer = 0
         Dim MustWriteNear As Boolean = False
         With strSQL
@@ -858,9 +863,9 @@ Public Class ClientsRelatedCtypes_DAO
                         End Select
                     End If
                 End If
-                ' Any token containing a quote toggles near mode, so quotes must come in pairs or
-                ' the rest of the text is joined with near.
-                If Tokens(Index).Contains("""") Then
+                ' A token with an odd number of quotes toggles near mode, so quotes must come in
+                ' pairs or the rest of the text is joined with near.
+                If (Tokens(Index).Length - Tokens(Index).Replace("""", "").Length) Mod 2 = 1 Then
                     If MustWriteNear Then
                         MustWriteNear = False
                     Else
@@ -885,9 +890,9 @@ Public Class ClientsRelatedCtypes_DAO
                "each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|" & _
                "into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|" & _
                "now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|" & _
-               "still|such|take|than|that|the|their|them|then|there|these| they|this|those|" & _
+               "still|such|take|than|that|the|their|them|then|there|these|they|this|those|" & _
                "through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|" & _
-               "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|" & _
+               "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|" & _
                "t|u|v|w|x|y|z" & _
                ")\b\s?"
 
