@@ -116,9 +116,8 @@ Public Class ClientsSubscriptions_DAO
         Public Status As Integer
     End Class
     ''' <summary>
-    ''' Cached record shared by every field property. Once it is set, each getter returns the cached
-    ''' value whatever Serial it is given, so reading a different record means calling LoadItem
-    ''' first.
+    ''' Cached record shared by every field property. Each getter returns the cached value when it
+    ''' holds the Serial given, and loads that Serial otherwise.
     ''' </summary>
     Private DataObj As ClientsSubscriptionInfo = Nothing
 
@@ -355,6 +354,7 @@ Public Class ClientsSubscriptions_DAO
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
                 End If
+                _Con.Dispose()
             End If
         End Try
         Return _Result
@@ -368,7 +368,9 @@ Public Class ClientsSubscriptions_DAO
         Dim Cols As New List(Of EnumColumns)
         Cols.Add(EnumColumns.Serial)
         Dim _List As New List(Of Integer)
-        For Each _dr As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each _dr As DataRow In Ds.Tables(0).Rows
             _List.Add(_dr(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(_List, DBTrans) Then
@@ -464,6 +466,7 @@ Public Class ClientsSubscriptions_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue)
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(Str).Append(" count(*) as RowsCount from tbl")
                 Str = Nothing
             End If
@@ -572,10 +575,10 @@ Public Class ClientsSubscriptions_DAO
                                 dr(GetColumnName(EnumColumns.Serial)) = cmd.Parameters("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' A deleted row only exposes its original values, so the key has to be
+                            ' A deleted row only exposes its original values, so its Serial has to be
                             ' read from the Original version. With the transaction set, DeleteItem
                             ' throws on failure, which leads to the rollback below.
-                            DeleteItem(dr(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(dr(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not _ExternalTrans Then
@@ -592,6 +595,7 @@ Public Class ClientsSubscriptions_DAO
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
                     End If
+                    _Con.Dispose()
                 End If
             End Try
         End Using
@@ -696,13 +700,14 @@ Public Class ClientsSubscriptions_DAO
 
     ''' <summary>
     ''' This is the default property, so dao(serial) = value sets Fromdate. The getter uses the
-    ''' cached record when there is one and otherwise loads and caches the record for Serial.
+    ''' cached record when it holds Serial and otherwise loads and caches the record for Serial.
     ''' UpdateDB writes this single column. UpdateInternalObj updates the cache, creating a blank
-    ''' record when none exists, so the other getters then return 0 or "" until LoadItem runs.
+    ''' record for Serial when none exists, so the other getters then return 0 or "" until
+    ''' LoadItem runs.
     ''' </summary>
     Default Public Property Fromdate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Fromdate
             End If
             Return LoadItem(Serial).Fromdate
@@ -734,20 +739,21 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         ' With a shared transaction, the failure is thrown to the caller instead
-                        ' of being logged. Without one, it is logged, and the cache below is still
-                        ' updated.
+                        ' of being logged. Without one, it is logged and then thrown, so the cache
+                        ' below is not updated.
                         If _ExternalTrans Then
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Fromdate")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Fromdate = value
             End If
@@ -760,7 +766,7 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Todate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Todate
             End If
             Return LoadItem(Serial).Todate
@@ -795,14 +801,15 @@ Public Class ClientsSubscriptions_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Todate")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Todate = value
             End If
@@ -815,7 +822,7 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             End If
             Return LoadItem(Serial).Itemcode
@@ -850,14 +857,15 @@ Public Class ClientsSubscriptions_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Itemcode")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Itemcode = value
             End If
@@ -870,7 +878,7 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             End If
             Return LoadItem(Serial).Movetext
@@ -905,14 +913,15 @@ Public Class ClientsSubscriptions_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Movetext")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Movetext = value
             End If
@@ -925,7 +934,7 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Price(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             End If
             Return LoadItem(Serial).Price
@@ -960,14 +969,15 @@ Public Class ClientsSubscriptions_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Price")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Price = value
             End If
@@ -980,7 +990,7 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             End If
             Return LoadItem(Serial).Coin
@@ -1015,14 +1025,15 @@ Public Class ClientsSubscriptions_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Coin")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Coin = value
             End If
@@ -1035,7 +1046,7 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             End If
             Return LoadItem(Serial).Coinrate
@@ -1070,14 +1081,15 @@ Public Class ClientsSubscriptions_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Coinrate")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Coinrate = value
             End If
@@ -1090,7 +1102,7 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             End If
             Return LoadItem(Serial).Client
@@ -1125,14 +1137,15 @@ Public Class ClientsSubscriptions_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Client")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Client = value
             End If
@@ -1145,7 +1158,7 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
             Return LoadItem(Serial).Remarks
@@ -1180,14 +1193,15 @@ Public Class ClientsSubscriptions_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Remarks")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Remarks = value
             End If
@@ -1201,7 +1215,7 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As DateTime
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
             Return LoadItem(Serial).Servernow
@@ -1236,14 +1250,15 @@ Public Class ClientsSubscriptions_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Servernow")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -1256,7 +1271,7 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
             Return LoadItem(Serial).Scode
@@ -1291,14 +1306,15 @@ Public Class ClientsSubscriptions_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Scode")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -1311,7 +1327,7 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             End If
             Return LoadItem(Serial).Status
@@ -1346,14 +1362,15 @@ Public Class ClientsSubscriptions_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Status")
+                        Throw New Exception
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = value
             End If
@@ -1480,15 +1497,16 @@ Public Class ClientsSubscriptions_DAO
                         End Select
                         Select Case Filter.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Filter.ColName) & PList.Count
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt values go in as a parameter named after the column,
-                                        ' so each column can carry only one Txt filter per query.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        PList.Add(New SqlParameter(PName, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(PName, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Filter.KeyValue))
                             Case EnumDataType.Int
@@ -1525,7 +1543,7 @@ Public Class ClientsSubscriptions_DAO
 
     ' Private Function used with Contains operation to return search condition including all words or any word
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
-        Dim Tokens() As String = Str.Split(New Char() {" "c})
+        Dim Tokens() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim Str2 As New StringBuilder
         Dim i As Integer = 0
         Dim _Exact As Boolean = False
@@ -1548,7 +1566,7 @@ Public Class ClientsSubscriptions_DAO
                         End Select
                     End If
                 End If
-                If Tokens(i).Contains("""") Then
+                If (Tokens(i).Length - Tokens(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If _Exact Then   ' FOUND ANOTHER "
                         _Exact = False
                     Else
@@ -1566,7 +1584,7 @@ Public Class ClientsSubscriptions_DAO
     ''' collapses the spaces and trims. For example, "The price of 5 cars" becomes "price cars".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim x As String = ("\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?")
+        Dim x As String = ("\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?")
 
         Dim y As String = Regex.Replace(s, x, " ", RegexOptions.IgnoreCase)
         y = System.Text.RegularExpressions.Regex.Replace(y, "\s+", " ")
