@@ -11,7 +11,7 @@ Public Class Clients_DAO
         Inherits SoftexDAO
         Implements IDisposable
         ''' <summary>
-        ''' The single client cached by the column properties. It is not tied to a serial: LoadItem
+        ''' The single client cached by the column properties, for the serial it holds: LoadItem
         ''' and any setter called with UpdateInternalObj replace it or change it.
         ''' </summary>
         Private DataObj As clientinfo = Nothing
@@ -375,6 +375,7 @@ Public Class Clients_DAO
                 Else
                     If Not IsNothing(DBTrans) Then _
                         DBTrans.Rollback()
+                    Cnn.Dispose()
                 End If
             End Try
             Return Sucss
@@ -393,7 +394,9 @@ Public Class Clients_DAO
             Dim Serials As List(Of Integer) = New List(Of Integer)
             ' The serial lookup runs in the same transaction when one is given, so it sees the
             ' caller's uncommitted rows. It uses no paging, no TOP, no sorting and no grouping.
-            For Each Row As DataRow In GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans).Tables(0).Rows
+            Dim Ds As DataSet = GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans)
+            If Ds.Tables.Count = 0 Then Return False
+            For Each Row As DataRow In Ds.Tables(0).Rows
                 Serials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
             Next
             If DeleteSomeItems(Serials, DBTrans) Then
@@ -509,6 +512,7 @@ Public Class Clients_DAO
                     If RowNumber.Enable Then
                         .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                     End If
+                    .Append(" order by RowNumber")
                     ' Adds a second statement that repeats the CTE and counts all its rows. The
                     ' DataSet then holds a page table d0 and a one-row table d1 with RowsCount.
                     ' For FromValue 11 and ToValue 20 over 57 matching clients, d0 holds rows 11
@@ -643,7 +647,7 @@ Public Class Clients_DAO
                                 ' A deleted row exposes only its Original version. Inside the
                                 ' transaction DeleteItem throws on failure, which rolls back the
                                 ' whole batch.
-                                DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                                DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                                 Exit Select
                         End Select
                     Next
@@ -663,6 +667,7 @@ Public Class Clients_DAO
                         If Not IsNothing(DBTrans) Then
                             DBTrans.Rollback()
                         End If
+                        Cnn.Dispose()
                     End If
                 End Try
             End Using
@@ -935,16 +940,15 @@ Public Class Clients_DAO
 #Region "   Name Getter & Setter   "
         ''' <summary>
         ''' Default property, so dao(serial) reads the client name. The getter returns the cached
-        ''' DataObj whenever one exists, without comparing Serial. Only when there is no cache does
-        ''' it load the client, and that load also becomes the cache. All the column properties
-        ''' below follow this same pattern.
+        ''' DataObj when it holds Serial. Otherwise it loads the client, and that load also becomes
+        ''' the cache. All the column properties below follow this same pattern.
         ''' </summary>
         Default Overloads Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                                 Optional ByVal UpdateInternalObj As Boolean = True, _
                                 Optional ByVal DBTrans As SqlTransaction = Nothing) As _
             String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Name
                 Else
                     ' LoadItem returns Nothing on a database error, and reading .Name then throws
@@ -985,11 +989,12 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             ' Inside a transaction the error is rethrown as an empty Exception
-                            ' without logging. Otherwise it is logged and swallowed.
+                            ' without logging. Otherwise it is logged and then rethrown the same way.
                             If Trans_Flag Then
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Name")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -998,11 +1003,11 @@ Public Class Clients_DAO
                         End Try
                     End Using
                 End If
-                ' The cache is updated even when a write without a transaction failed. If no cache
-                ' exists, a blank clientinfo is created. Later getters then return its defaults
-                ' for every other column instead of loading from the database.
+                ' The cache is updated only after the write succeeded or was skipped. If no cache
+                ' exists for Serial, a blank clientinfo is created. Later getters then return its
+                ' defaults for every other column instead of loading from the database.
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Name = value
                 End If
             End Set
@@ -1017,7 +1022,7 @@ Public Class Clients_DAO
                                  Optional ByVal UpdateInternalObj As Boolean = True, _
                                  Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Phone
                 Else
                     Return LoadItem(Serial).Phone
@@ -1054,6 +1059,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Phone")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1063,7 +1069,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Phone = value
                 End If
             End Set
@@ -1078,7 +1084,7 @@ Public Class Clients_DAO
                                Optional ByVal UpdateInternalObj As Boolean = True, _
                                Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Fax
                 Else
                     Return LoadItem(Serial).Fax
@@ -1115,6 +1121,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Fax")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1124,7 +1131,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Fax = value
                 End If
             End Set
@@ -1139,7 +1146,7 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Mobile
                 Else
                     Return LoadItem(Serial).Mobile
@@ -1176,6 +1183,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Mobile")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1185,7 +1193,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Mobile = value
                 End If
             End Set
@@ -1200,7 +1208,7 @@ Public Class Clients_DAO
                                    Optional ByVal UpdateInternalObj As Boolean = True, _
                                    Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Address
                 Else
                     Return LoadItem(Serial).Address
@@ -1237,6 +1245,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Address")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1246,7 +1255,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Address = value
                 End If
             End Set
@@ -1261,7 +1270,7 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Person
                 Else
                     Return LoadItem(Serial).Person
@@ -1298,6 +1307,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Person")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1307,7 +1317,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Person = value
                 End If
             End Set
@@ -1322,7 +1332,7 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Climit
                 Else
                     Return LoadItem(Serial).Climit
@@ -1359,6 +1369,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Climit")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1368,7 +1379,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Climit = value
                 End If
             End Set
@@ -1383,7 +1394,7 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Status
                 Else
                     Return LoadItem(Serial).Status
@@ -1420,6 +1431,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Status")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1429,7 +1441,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Status = value
                 End If
             End Set
@@ -1444,7 +1456,7 @@ Public Class Clients_DAO
                                 Optional ByVal UpdateInternalObj As Boolean = True, _
                                 Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.City
                 Else
                     Return LoadItem(Serial).City
@@ -1481,6 +1493,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.City")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1490,7 +1503,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.City = value
                 End If
             End Set
@@ -1505,7 +1518,7 @@ Public Class Clients_DAO
                                 Optional ByVal UpdateInternalObj As Boolean = True, _
                                 Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Area
                 Else
                     Return LoadItem(Serial).Area
@@ -1542,6 +1555,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Area")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1551,7 +1565,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Area = value
                 End If
             End Set
@@ -1567,7 +1581,7 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Ctype_
                 Else
                     Return LoadItem(Serial).Ctype_
@@ -1604,6 +1618,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Ctype")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1613,7 +1628,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Ctype_ = value
                 End If
             End Set
@@ -1628,7 +1643,7 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Branch
                 Else
                     Return LoadItem(Serial).Branch
@@ -1665,6 +1680,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Branch")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1674,7 +1690,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Branch = value
                 End If
             End Set
@@ -1689,7 +1705,7 @@ Public Class Clients_DAO
                                    Optional ByVal UpdateInternalObj As Boolean = True, _
                                    Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Taxesno
                 Else
                     Return LoadItem(Serial).Taxesno
@@ -1726,6 +1742,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Taxesno")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1735,7 +1752,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Taxesno = value
                 End If
             End Set
@@ -1750,7 +1767,7 @@ Public Class Clients_DAO
                                         Optional ByVal UpdateInternalObj As Boolean = True, _
                                         Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Commercialno
                 Else
                     Return LoadItem(Serial).Commercialno
@@ -1787,6 +1804,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Commercialno")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1796,7 +1814,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Commercialno = value
                 End If
             End Set
@@ -1811,7 +1829,7 @@ Public Class Clients_DAO
                                  Optional ByVal UpdateInternalObj As Boolean = True, _
                                  Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Email
                 Else
                     Return LoadItem(Serial).Email
@@ -1848,6 +1866,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Email")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1857,7 +1876,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Email = value
                 End If
             End Set
@@ -1872,7 +1891,7 @@ Public Class Clients_DAO
                                     Optional ByVal UpdateInternalObj As Boolean = True, _
                                     Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Freedays
                 Else
                     Return LoadItem(Serial).Freedays
@@ -1909,6 +1928,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Freedays")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1918,7 +1938,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Freedays = value
                 End If
             End Set
@@ -1933,7 +1953,7 @@ Public Class Clients_DAO
                                 Optional ByVal UpdateInternalObj As Boolean = True, _
                                 Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Code
                 Else
                     Return LoadItem(Serial).Code
@@ -1970,6 +1990,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Code")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1979,7 +2000,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Code = value
                 End If
             End Set
@@ -1994,7 +2015,7 @@ Public Class Clients_DAO
                                        Optional ByVal UpdateInternalObj As Boolean = True, _
                                        Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Paymenttype
                 Else
                     Return LoadItem(Serial).Paymenttype
@@ -2031,6 +2052,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Paymenttype")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2040,7 +2062,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Paymenttype = value
                 End If
             End Set
@@ -2055,7 +2077,7 @@ Public Class Clients_DAO
                                     Optional ByVal UpdateInternalObj As Boolean = True, _
                                     Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Salesman
                 Else
                     Return LoadItem(Serial).Salesman
@@ -2092,6 +2114,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Salesman")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2101,7 +2124,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Salesman = value
                 End If
             End Set
@@ -2117,7 +2140,7 @@ Public Class Clients_DAO
                                      Optional ByVal DBTrans As SqlTransaction = Nothing) _
             As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Allowcoin
                 Else
                     Return LoadItem(Serial).Allowcoin
@@ -2154,6 +2177,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Allowcoin")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2163,7 +2187,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Allowcoin = value
                 End If
             End Set
@@ -2179,7 +2203,7 @@ Public Class Clients_DAO
                                      Optional ByVal UpdateInternalObj As Boolean = True, _
                                      Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Servernow
                 Else
                     Return LoadItem(Serial).Servernow
@@ -2216,6 +2240,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Servernow")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2225,7 +2250,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Servernow = value
                 End If
             End Set
@@ -2240,7 +2265,7 @@ Public Class Clients_DAO
                                  Optional ByVal UpdateInternalObj As Boolean = True, _
                                  Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Scode
                 Else
                     Return LoadItem(Serial).Scode
@@ -2277,6 +2302,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.Scode")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2286,7 +2312,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Scode = value
                 End If
             End Set
@@ -2302,7 +2328,7 @@ Public Class Clients_DAO
                                          Optional ByVal DBTrans As SqlTransaction = Nothing) As _
             Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.DiffCacheTime
                 Else
                     Return LoadItem(Serial).DiffCacheTime
@@ -2339,6 +2365,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.DiffCacheTime")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2348,7 +2375,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.DiffCacheTime = value
                 End If
             End Set
@@ -2364,7 +2391,7 @@ Public Class Clients_DAO
                                        Optional ByVal DBTrans As SqlTransaction = Nothing) As _
             String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.ManualCode
                 Else
                     Return LoadItem(Serial).ManualCode
@@ -2401,6 +2428,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.ManualCode")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2410,7 +2438,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.ManualCode = value
                 End If
             End Set
@@ -2426,7 +2454,7 @@ Public Class Clients_DAO
                                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As _
             Decimal
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.MaxAllowedUnpaidChecks
                 Else
                     Return LoadItem(Serial).MaxAllowedUnpaidChecks
@@ -2463,6 +2491,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.MaxAllowedUnpaidChecks")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2472,7 +2501,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.MaxAllowedUnpaidChecks = value
                 End If
             End Set
@@ -2488,7 +2517,7 @@ Public Class Clients_DAO
                                                       Optional ByVal DBTrans As SqlTransaction = Nothing) As _
             Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.MaxAllowedChecksCreditDays
                 Else
                     Return LoadItem(Serial).MaxAllowedChecksCreditDays
@@ -2525,6 +2554,7 @@ Public Class Clients_DAO
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::Clients.MaxAllowedChecksCreditDays")
+                                Throw New Exception
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2534,7 +2564,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.MaxAllowedChecksCreditDays = value
                 End If
             End Set
@@ -2820,7 +2850,7 @@ Public Class Clients_DAO
 
 #Region "   Get Search Query   "
         ''' <summary>
-        ''' Splits on single spaces and rejoins the words for a word search. Outside double quotes,
+        ''' Splits on spaces and rejoins the words for a word search. Outside double quotes,
         ''' words are joined with " And " or " Or " according to ContainsType. Inside a quoted
         ''' phrase they are joined with " near ". With Empty_, words outside quotes are joined with
         ''' nothing, so red car becomes redcar.
@@ -2830,9 +2860,9 @@ Public Class Clients_DAO
             As _
             String
             Dim sb As New System.Text.StringBuilder()
-            ' Consecutive spaces yield empty words, and each empty word still gets a connector.
-            ' The input a  b (two spaces) becomes "a And  And b".
-            Dim Words() As String = Str.Split(" "c)
+            ' The empty words of consecutive spaces are dropped, so the input a  b (two spaces)
+            ' becomes "a And b".
+            Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
             Dim i As Integer = 0
             Dim Is_Between_Quat As Boolean = False
             With sb
@@ -2857,9 +2887,9 @@ Public Class Clients_DAO
                             End Select
                         End If
                     End If
-                    ' Any word containing a quote mark toggles the phrase state once. A single
-                    ' word with quotes at both ends therefore opens a phrase without closing it.
-                    If Words(i).Contains(CStr(Chr(34))) Then
+                    ' A word with an odd number of quote marks toggles the phrase state. A single
+                    ' word with quotes at both ends therefore leaves it as it was.
+                    If (Words(i).Length - Words(i).Replace(CStr(Chr(34)), "").Length) Mod 2 = 1 Then
                         Is_Between_Quat = IIf(Is_Between_Quat, False, True)
                     End If
                     sb.Append(Words(i))
@@ -2882,9 +2912,9 @@ Public Class Clients_DAO
                                        "himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|" &
                                        "most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|" &
                                        "same|see|should|since|so|some|still|such|take|than|that|the|their|them|" &
-                                       "then|there|these| they|this|those|through|to|too|under|up|use|very|want|" &
+                                       "then|there|these|they|this|those|through|to|too|under|up|use|very|want|" &
                                        "was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|" &
-                                       "your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+                                       "your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
             ' Each match is replaced by one space so neighbouring words do not run together. The
             ' next line then squeezes the repeated spaces.
