@@ -111,8 +111,8 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     End Sub
 
     ''' <summary>
-    ''' One cached row per instance, and it is not tied to any Serial. Property getters return its
-    ''' fields for whatever Serial they are given once it is set.
+    ''' One cached row per instance. Property getters return its fields for the Serial it holds,
+    ''' and load any other Serial.
     ''' </summary>
     Private DataObj As cmoveInfo = Nothing
     ''' <summary>
@@ -309,6 +309,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
             ' Inside the caller's transaction the error is thrown and rollback is left to the
             ' caller. A transaction started here is rolled back here.
             If IsInTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            Conn.Dispose()
         End Try
         Return Res
     End Function
@@ -325,7 +326,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
         Dim Serials As New List(Of Integer)
         ' DBTrans is passed so the select runs on the same connection and transaction as the
         ' deletes that follow.
-        For Each Row As DataRow In GetDataTable(ColsList, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(ColsList, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             Serials.Add(CType(Row.Item(GetColumnName(EnumColumns.Serial)), Integer))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then Res = True
@@ -421,6 +424,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     .Append(" where RowNumber between ").Append(CType(RowNumber.FromValue, Integer)).Append(" and ").Append(CType(RowNumber.ToValue, Integer))
                 End If
 
+                .Append(" order by RowNumber")
                 ' The second statement repeats the whole CTE text captured in TStr and counts its
                 ' rows, so the DataSet holds two tables: d0 with the requested page and d1 with
                 ' one RowsCount value for all matching rows. For example, From 21 and To 40 over
@@ -531,10 +535,10 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                             ' column.
                             If Row.RowState = DataRowState.Added Then Row.Item(GetColumnName(EnumColumns.Serial)) = Comm.Parameters("@newcode").Value
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so the key comes from
+                            ' A deleted row's current values cannot be read, so its Serial comes from
                             ' the original version. DeleteItem throws here because it runs inside
                             ' the transaction.
-                            DeleteItem(CType(Row.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), Integer), DBTrans)
+                            DeleteItem(CType(Row.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), Integer), DBTrans)
                     End Select
                 Next
                 ' Row states are not reset here. Calling again with the same table repeats the
@@ -547,6 +551,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 ' Inside the caller's transaction the error is thrown and rollback is left to the
                 ' caller. A transaction started here is rolled back here.
                 If IsInTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                Conn.Dispose()
             End Try
         End Using
         Return Res
@@ -667,10 +672,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            ' Once DataObj is set, the Serial argument is ignored and the cached value is
-            ' returned, even if it belongs to another row. A failed load returns Nothing, and
-            ' reading a field from it throws.
-            If Not IsNothing(DataObj) Then Return DataObj.Movedate Else Return LoadItem(Serial).Movedate
+            ' The cached value is returned only when DataObj holds Serial; otherwise the row is
+            ' loaded. A failed load returns Nothing, and reading a field from it throws.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate Else Return LoadItem(Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -693,20 +697,21 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
                         ' Inside a transaction the failure is thrown before LogError runs, so it
-                        ' is not logged here. Outside one, it is only logged.
+                        ' is not logged here. Outside one, it is logged and then thrown.
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Movedate")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
-            ' The cache is updated even when UpdateDB is False or the database write failed.
+            ' The cache is updated even when UpdateDB is False, but not after a failed write.
             ' UpdateDB False therefore changes only the cached value.
             If UpdateInternalObj Then
-                ' A newly created cache object holds defaults in every other field, and getters
-                ' then return those defaults instead of loading the row.
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                ' A newly created cache object holds Serial and defaults in every other field, and
+                ' getters then return those defaults instead of loading the row.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Movedate = value
             End If
         End Set
@@ -717,7 +722,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Client Else Return LoadItem(Serial).Client
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client Else Return LoadItem(Serial).Client
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -737,13 +742,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Client")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Client = value
             End If
         End Set
@@ -754,7 +760,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Document Else Return LoadItem(Serial).Document
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document Else Return LoadItem(Serial).Document
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -774,13 +780,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Document")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Document = value
             End If
         End Set
@@ -791,7 +798,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Safemove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Safemove Else Return LoadItem(Serial).Safemove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove Else Return LoadItem(Serial).Safemove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -811,13 +818,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Safemove")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Safemove = value
             End If
         End Set
@@ -829,7 +837,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Movetext Else Return LoadItem(Serial).Movetext
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext Else Return LoadItem(Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -849,13 +857,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Movetext")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Movetext = value
             End If
         End Set
@@ -866,7 +875,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Invoices(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Invoices Else Return LoadItem(Serial).Invoices
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Invoices Else Return LoadItem(Serial).Invoices
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -886,13 +895,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Invoices")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Invoices = value
             End If
         End Set
@@ -903,7 +913,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Payments(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Payments Else Return LoadItem(Serial).Payments
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Payments Else Return LoadItem(Serial).Payments
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -923,13 +933,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Payments")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Payments = value
             End If
         End Set
@@ -940,7 +951,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Discount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Discount Else Return LoadItem(Serial).Discount
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount Else Return LoadItem(Serial).Discount
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -960,13 +971,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Discount")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Discount = value
             End If
         End Set
@@ -977,7 +989,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Returned(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Returned Else Return LoadItem(Serial).Returned
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Returned Else Return LoadItem(Serial).Returned
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -997,13 +1009,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Returned")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Returned = value
             End If
         End Set
@@ -1014,7 +1027,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Movecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Movecode Else Return LoadItem(Serial).Movecode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movecode Else Return LoadItem(Serial).Movecode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1034,13 +1047,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Movecode")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Movecode = value
             End If
         End Set
@@ -1051,7 +1065,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Guard(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Guard Else Return LoadItem(Serial).Guard
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Guard Else Return LoadItem(Serial).Guard
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1071,13 +1085,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Guard")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Guard = value
             End If
         End Set
@@ -1088,7 +1103,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Bankmove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Bankmove Else Return LoadItem(Serial).Bankmove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Bankmove Else Return LoadItem(Serial).Bankmove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1108,13 +1123,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Bankmove")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Bankmove = value
             End If
         End Set
@@ -1125,7 +1141,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property SourceDoc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.SourceDoc Else Return LoadItem(Serial).SourceDoc
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.SourceDoc Else Return LoadItem(Serial).SourceDoc
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1145,13 +1161,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.SourceDoc")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.SourceDoc = value
             End If
         End Set
@@ -1162,7 +1179,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Recno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Recno Else Return LoadItem(Serial).Recno
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Recno Else Return LoadItem(Serial).Recno
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1182,13 +1199,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Recno")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Recno = value
             End If
         End Set
@@ -1199,7 +1217,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Adjustment(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Adjustment Else Return LoadItem(Serial).Adjustment
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Adjustment Else Return LoadItem(Serial).Adjustment
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1219,13 +1237,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Adjustment")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Adjustment = value
             End If
         End Set
@@ -1237,7 +1256,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow Else Return LoadItem(Serial).Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow Else Return LoadItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1257,13 +1276,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Servernow")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -1274,7 +1294,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Groupkey(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Groupkey Else Return LoadItem(Serial).Groupkey
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Groupkey Else Return LoadItem(Serial).Groupkey
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1294,13 +1314,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Groupkey")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Groupkey = value
             End If
         End Set
@@ -1311,7 +1332,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Coin Else Return LoadItem(Serial).Coin
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin Else Return LoadItem(Serial).Coin
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1331,13 +1352,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Coin")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Coin = value
             End If
         End Set
@@ -1348,7 +1370,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Coinrate Else Return LoadItem(Serial).Coinrate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate Else Return LoadItem(Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1368,13 +1390,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Coinrate")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Coinrate = value
             End If
         End Set
@@ -1385,7 +1408,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Cc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Cc Else Return LoadItem(Serial).Cc
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Cc Else Return LoadItem(Serial).Cc
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1405,13 +1428,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Cc")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Cc = value
             End If
         End Set
@@ -1422,7 +1446,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Activity(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Activity Else Return LoadItem(Serial).Activity
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Activity Else Return LoadItem(Serial).Activity
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1442,13 +1466,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Activity")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Activity = value
             End If
         End Set
@@ -1459,7 +1484,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode Else Return LoadItem(Serial).Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode Else Return LoadItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1479,13 +1504,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         If IsInTrans Then Throw New Exception
                         LogError(ex, " ::Cmoves.Scode")
+                        Throw New Exception
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New cmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -1590,15 +1616,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         End Select
                         Select Case Cr.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Cr.ColName) & PList.Count
                                 Select Case Cr.Operation
-                                    ' Text values are passed as a parameter named after the
-                                    ' column, such as @Client. Two text criteria on the same
-                                    ' column in one list would add the same parameter name twice,
-                                    ' so keep at most one per column.
-                                    Case EnumOperation.Contains : PList.Add(New SqlParameter("@" & GetColumnName(Cr.ColName), GetSearchQuery(Cr.KeyValue.ToString, Cr.ContainsType)))
-                                    Case Else : PList.Add(New SqlParameter("@" & GetColumnName(Cr.ColName), Cr.KeyValue.ToString))
+                                    Case EnumOperation.Contains : PList.Add(New SqlParameter(PName, GetSearchQuery(Cr.KeyValue.ToString, Cr.ContainsType)))
+                                    Case Else : PList.Add(New SqlParameter(PName, Cr.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Cr.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger : .Append(GetSerialsStrFromList(Cr.KeyValue))
                             ' Int values are written into the query as literals after conversion,
                             ' so KeyValue must convert to Integer or the conversion throws here.
@@ -1648,10 +1673,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Res As New StringBuilder
 
-        ' The text is split on single spaces only. Repeated spaces produce empty words that are
-        ' still joined, so "red  car" becomes "red And  And car". StripNoiseWords returns
-        ' single-spaced text.
-        Dim WordsArr() As String = Str.Split(" "c)
+        ' The text is split on spaces, dropping the empty words of repeated spaces, so "red  car"
+        ' becomes "red And car". StripNoiseWords returns single-spaced text.
+        Dim WordsArr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
         Dim i As Integer = 0
         Dim WithNear As Boolean = False
@@ -1673,10 +1697,10 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     End If
                 End If
 
-                ' Any word containing a double quote switches phrase mode on or off. For the input
+                ' A word with an odd number of double quotes switches phrase mode on or off. For the input
                 ' "red car" blue, written with the quotes, the result is "red near car" And blue,
                 ' keeping the quotes around red and car.
-                If WordsArr(i).Contains(Chr(34)) Then
+                If (WordsArr(i).Length - WordsArr(i).Replace(Chr(34), "").Length) Mod 2 = 1 Then
                     If WithNear Then WithNear = False Else WithNear = True '//Phrase
                 End If
                 Res.Append(WordsArr(i))
@@ -1703,10 +1727,10 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
             "|more|most|much|must|my|never|no|now|of|on|only|or" & _
             "|other|our|out|over|re|said|same|see|should|since|so" & _
             "|some|still|such|take|than|that|the|their|them|then" & _
-            "|there|these| they|this|those|through|to|too|under|up" & _
+            "|there|these|they|this|those|through|to|too|under|up" & _
             "|use|very|want|was|way|we|well|were|what|when|where" & _
             "|which|while|who|will|with|would|you|your" & _
-            "|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" & _
+            "|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" & _
             ")\b\s?"
 
         ' Example: "The price of a car" becomes " price  car" here, then "price car" after the
