@@ -5,8 +5,8 @@ Public Class Ctypes_DAO
     Inherits SoftexDAO
     Implements IDisposable
     ''' <summary>
-    ''' Holds the cached record that the indexed property getters read. Once it is set, the getters
-    ''' return its values whatever Serial they are given.
+    ''' Holds the cached record that the indexed property getters read. The getters return its
+    ''' values for the Serial it holds, and load any other Serial.
     ''' </summary>
     Private DataObj As ctypeInfo = Nothing
 
@@ -233,6 +233,7 @@ Public Class Ctypes_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                conn.Dispose()
             End If
 
         End Try
@@ -246,7 +247,9 @@ Public Class Ctypes_DAO
         Columns.Add(EnumColumns.Serial)
         Dim SerialsToDelete As New List(Of Integer)
         Dim dr As DataRow
-        For Each dr In GetDataTable(Columns, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Columns, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each dr In Ds.Tables(0).Rows
             SerialsToDelete.Add(CType(dr.Item(GetColumnName(EnumColumns.Serial)), Integer))
         Next
         If DeleteSomeItems(SerialsToDelete, DBTrans) Then Result = True
@@ -331,7 +334,7 @@ Public Class Ctypes_DAO
                 ' The second statement reruns the same CTE from the snapshot in tmp and returns
                 ' the total row count as a second table. For example, FromValue 11 and ToValue 20
                 ' return rows 11 to 20 in table d0, and the count of every matching row in d1.
-                If RowNumber.Enable Then .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue).Append(";").Append(tmp).Append(" count(*) as RowsCount from tbl")
+                If RowNumber.Enable Then .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue).Append(" order by RowNumber").Append(";").Append(tmp).Append(" count(*) as RowsCount from tbl")
             End If
 
         End With
@@ -449,10 +452,10 @@ Public Class Ctypes_DAO
 
                         Case DataRowState.Deleted
 
-                            ' A deleted row's current values can't be read, so the key comes from
+                            ' A deleted row's current values can't be read, so its Serial comes from
                             ' its Original version. DeleteItem runs inside this transaction and
                             ' throws on failure, which rolls back the whole table.
-                            DeleteItem(CType(dr.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), Integer), DBTrans)
+                            DeleteItem(CType(dr.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), Integer), DBTrans)
                     End Select
 
                 Next
@@ -469,6 +472,7 @@ Public Class Ctypes_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    conn.Dispose()
                 End If
 
             End Try
@@ -603,9 +607,9 @@ Public Class Ctypes_DAO
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
 
         Get
-            ' The Serial argument is used only when nothing is cached yet. LoadItem then caches
-            ' that record, so later reads of another serial still return this one.
-            If Not IsNothing(DataObj) Then
+            ' The cache is used only when it holds this Serial. Otherwise LoadItem reads and
+            ' caches that record.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
                 Return LoadItem(Serial).Name
@@ -615,9 +619,9 @@ Public Class Ctypes_DAO
         End Get
 
         Set(ByVal value As String)
-            ' The database is written before the cache. When a caller's transaction fails, the
-            ' throw leaves the cached value unchanged. Without a transaction, a failure is only
-            ' logged and the cache is still updated.
+            ' The database is written before the cache. When the write fails, the throw leaves
+            ' the cached value unchanged, with or without a caller's transaction; without one
+            ' the failure is logged first.
             If UpdateDB Then
                 Dim FieldName As String
                 Dim SQLstr As New StringBuilder("Update Ctypes set ")
@@ -644,6 +648,7 @@ Public Class Ctypes_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Ctypes.Name")
+                            Throw New Exception
                         End If
                     Finally
                         If Not ExternalTrans Then conn.Dispose()
@@ -651,7 +656,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ctypeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
 
@@ -662,7 +667,7 @@ Public Class Ctypes_DAO
     Public Property Treecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
 
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Treecode
             Else
                 Return LoadItem(Serial).Treecode
@@ -697,6 +702,7 @@ Public Class Ctypes_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Ctypes.Treecode")
+                            Throw New Exception
                         End If
                     Finally
                         If Not ExternalTrans Then conn.Dispose()
@@ -704,7 +710,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ctypeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
                 DataObj.Treecode = value
             End If
 
@@ -715,7 +721,7 @@ Public Class Ctypes_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 Return LoadItem(Serial).Scode
@@ -750,6 +756,7 @@ Public Class Ctypes_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Ctypes.Scode")
+                            Throw New Exception
                         End If
                     Finally
                         If Not ExternalTrans Then conn.Dispose()
@@ -757,7 +764,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ctypeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
 
@@ -768,7 +775,7 @@ Public Class Ctypes_DAO
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
 
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
                 Return LoadItem(Serial).Servernow
@@ -803,6 +810,7 @@ Public Class Ctypes_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Ctypes.Servernow")
+                            Throw New Exception
                         End If
                     Finally
                         If Not ExternalTrans Then conn.Dispose()
@@ -810,7 +818,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ctypeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
 
@@ -821,7 +829,7 @@ Public Class Ctypes_DAO
     Public Property Parent(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Parent
             Else
                 Return LoadItem(Serial).Parent
@@ -856,6 +864,7 @@ Public Class Ctypes_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Ctypes.Parent")
+                            Throw New Exception
                         End If
                     Finally
                         If Not ExternalTrans Then conn.Dispose()
@@ -863,7 +872,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ctypeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
                 DataObj.Parent = value
             End If
 
@@ -973,13 +982,16 @@ Public Class Ctypes_DAO
 
                         Select Case Crit.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Crit.ColName) & PList.Count
                                 Select Case Crit.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Crit.ColName), GetSearchQuery(Crit.KeyValue.ToString, Crit.ContainsType)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(Crit.KeyValue.ToString, Crit.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Crit.ColName), Crit.KeyValue.ToString))
+                                        PList.Add(New SqlClient.SqlParameter(PName, Crit.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Crit.ColName))
+                                .Append(PName)
 
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Crit.KeyValue))
@@ -1035,7 +1047,7 @@ Public Class Ctypes_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SearchQuery As New StringBuilder
-        Dim Strs() As String = Str.Split(" ")
+        Dim Strs() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim DoubleQoute As Boolean = False
         With SearchQuery
@@ -1057,9 +1069,9 @@ Public Class Ctypes_DAO
                     End If
                 End If
 
-                ' Any word containing a quote toggles phrase mode, so a quote opens a phrase and
-                ' the next quote closes it.
-                If Strs(i).Contains("""") Then
+                ' A word with an odd number of quotes toggles phrase mode, so a quote opens a
+                ' phrase and the next quote closes it.
+                If (Strs(i).Length - Strs(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If DoubleQoute Then
                         DoubleQoute = False
                     Else
@@ -1087,7 +1099,7 @@ Public Class Ctypes_DAO
                           "many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|" & _
                           "same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| " & _
                           "they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|" & _
-                          "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+                          "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim str As String = System.Text.RegularExpressions.Regex.Replace(s, p, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         str = System.Text.RegularExpressions.Regex.Replace(str, "\s+", " ")
         Return str.Trim
