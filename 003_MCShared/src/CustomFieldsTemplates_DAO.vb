@@ -428,6 +428,7 @@ Public Class CustomFieldsTemplates_DAO
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
 
+                .Append(" order by RowNumber")
                 ' The second statement repeats the whole CTE text captured in TempStr and counts
                 ' its rows. So table d1 holds the total number of filtered rows, before paging and
                 ' before top are applied. Example: with Cols = {Serial, Name}, rows 11 to 20 and
@@ -492,7 +493,8 @@ Public Class CustomFieldsTemplates_DAO
     ''' <summary>
     ''' Writes the pending changes of an edited DataTable back to the table. Added rows become
     ''' inserts of Columns, Modified rows become updates keyed by PrimaryColumn, and Deleted rows
-    ''' are removed. The DataTable must have a column for each listed column and for PrimaryColumn.
+    ''' are removed by their Serial. The DataTable must have a column for each listed column, for
+    ''' PrimaryColumn and for Serial.
     ''' </summary>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), ByVal PrimaryColumn As EnumColumns, Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
 
@@ -563,10 +565,10 @@ Public Class CustomFieldsTemplates_DAO
                             If (Row.RowState = DataRowState.Added) Then Row(GetColumnName(EnumColumns.Serial)) = SqlCmd.Parameters.Item("@newcode").Value
 
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so the key comes from
+                            ' A deleted row's current values cannot be read, so its Serial comes from
                             ' the Original version. Inside the transaction DeleteItem throws on
                             ' failure, which aborts the whole loop.
-                            DeleteItem(CType(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), Integer), DBTrans)
+                            DeleteItem(CType(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), Integer), DBTrans)
 
                     End Select
                 Next
@@ -654,10 +656,9 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Default Public Property Entitytype(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            ' While an object is cached, the Serial argument is not used. The cached value is
-            ' returned, whichever record it came from. Only when nothing is cached is the record
-            ' loaded, and LoadItem then caches it by default.
-            If Not IsNothing(DataObj) Then Return DataObj.Entitytype
+            ' The cached value is returned only when the cached object holds Serial. Otherwise
+            ' the record is loaded, and LoadItem then caches it by default.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Entitytype
             Return LoadCheckedItem(Serial).Entitytype
         End Get
         Set(ByVal Value As Int32)
@@ -703,10 +704,10 @@ Public Class CustomFieldsTemplates_DAO
             End If
             ' The cache is updated only when the database update above succeeded or was skipped.
             If UpdateInternalObj Then
-                ' If nothing was cached, a blank object is created that holds only this field.
-                ' Later getters then return its defaults for the other fields instead of loading
-                ' the record.
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                ' If nothing was cached for Serial, a blank object is created that holds only this
+                ' field. Later getters then return its defaults for the other fields instead of
+                ' loading the record.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Entitytype = Value
             End If
         End Set
@@ -716,7 +717,7 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Description(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Description
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Description
             Return LoadCheckedItem(Serial).Description
         End Get
         Set(ByVal Value As String)
@@ -759,7 +760,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Description = Value
             End If
         End Set
@@ -769,7 +770,7 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
             Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal Value As Int32)
@@ -812,7 +813,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Scode = Value
             End If
         End Set
@@ -822,7 +823,7 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
             Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal Value As Date)
@@ -865,7 +866,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Servernow = Value
             End If
         End Set
@@ -875,7 +876,7 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Name(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Name
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
             Return LoadCheckedItem(Serial).Name
         End Get
         Set(ByVal Value As String)
@@ -918,7 +919,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Name = Value
             End If
         End Set
@@ -928,7 +929,7 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Datatype(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Datatype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Datatype
             Return LoadCheckedItem(Serial).Datatype
         End Get
         Set(ByVal Value As Int32)
@@ -971,7 +972,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Datatype = Value
             End If
         End Set
@@ -981,7 +982,7 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Status
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
             Return LoadCheckedItem(Serial).Status
         End Get
         Set(ByVal Value As Int32)
@@ -1024,7 +1025,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Status = Value
             End If
         End Set
@@ -1034,7 +1035,7 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Category(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Category
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Category
             Return LoadCheckedItem(Serial).Category
         End Get
         Set(ByVal Value As Int32)
@@ -1077,7 +1078,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Category = Value
             End If
         End Set
@@ -1254,15 +1255,15 @@ Public Class CustomFieldsTemplates_DAO
     ''' <remarks></remarks>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SearchQry As New StringBuilder()
-        ' Splits on single spaces only. With Empty_ as ContainsType, the words are joined with
-        ' nothing between them.
-        Dim Searchkeys As String() = Str.Split(" "c)
+        ' Splits on spaces, dropping the empty words of repeated spaces. With Empty_ as
+        ' ContainsType, the words are joined with nothing between them.
+        Dim Searchkeys As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim WithNear As Boolean = False
         With SearchQry
             While i < Searchkeys.Length
                 If i <> 0 Then
-                    ' A token with a double quote toggles near mode. Until the closing quote,
+                    ' A token with an odd number of double quotes toggles near mode. Until the closing quote,
                     ' words are joined with " near " instead of And or Or. Example: "\"big red\"
                     ' car" gives "\"big near red\" And car".
                     If WithNear Then
@@ -1276,7 +1277,7 @@ Public Class CustomFieldsTemplates_DAO
                         End Select
                     End If
                 End If
-                If Searchkeys(i).Contains("""") Then
+                If (Searchkeys(i).Length - Searchkeys(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If WithNear Then
                         WithNear = False
                     Else
@@ -1299,7 +1300,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Function StripNoiseWords(ByVal s As String) As String
         ' Removes the listed words and single letters and digits, each with one optional space on
         ' either side, ignoring case, and puts a space in their place.
-        Dim sw As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim sw As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim tmp As String = Regex.Replace(s, sw, " ", RegexOptions.IgnoreCase)
         ' Collapses the spaces left by removal and trims. Example: "The price of a car" becomes
         ' "price car".
