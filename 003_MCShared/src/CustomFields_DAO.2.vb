@@ -278,7 +278,9 @@ Partial Public Class CustomFields_DAO
         RetCols.Add(EnumColumns.Serial)
         Dim tmpIDsList As New List(Of Integer)
 
-        For Each Row As DataRow In GetDataTable(RetCols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(RetCols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
 
             tmpIDsList.Add(Row(GetColumnName(EnumColumns.Serial)))
         Next
@@ -411,6 +413,7 @@ Partial Public Class CustomFields_DAO
             If RowNumber.Enable Then _
             tmp.Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue)
 
+            tmp.Append(" order by RowNumber")
             tmp.Append(";").Append(SQlNoPaging).Append(" count(*) as RowsCount from tbl")
 
             SQlNoPaging = Nothing
@@ -568,7 +571,7 @@ Partial Public Class CustomFields_DAO
                             ' A deleted row's values are readable only through the Original
                             ' version. DeleteItem throws inside this transaction, so a failure
                             ' stops the loop.
-                            DeleteItem(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
 
                     End Select
                 Next
@@ -810,13 +813,16 @@ Partial Public Class CustomFields_DAO
 
                         Select Case fil.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(fil.ColName) & PList.Count
                                 Select Case fil.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(fil.ColName), GetSearchQuery(fil.KeyValue.ToString, fil.ContainsType)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(fil.KeyValue.ToString, fil.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(fil.ColName), fil.KeyValue.ToString))
+                                        PList.Add(New SqlClient.SqlParameter(PName, fil.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(fil.ColName))
+                                .Append(PName)
 
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(fil.KeyValue))
@@ -856,12 +862,12 @@ Partial Public Class CustomFields_DAO
     ''' <summary>
     ''' Joins space-separated words with " And " or " Or ". Words inside double quotes are joined
     ''' with " near " instead. Example: "big red" car with And_ gives "big near red" And car.
-    ''' Consecutive spaces produce empty words that still get a joiner.
+    ''' The empty words of consecutive spaces are dropped.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_) As String
         Dim resStr As New Text.StringBuilder
 
-        Dim Words() As String = Str.Split(" ")
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim InQuotes As Boolean = False
 
@@ -892,7 +898,7 @@ Partial Public Class CustomFields_DAO
 
                 End If
 
-                If Words(i).Contains("""") Then
+                If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If InQuotes Then
                         InQuotes = False
                     Else
@@ -923,7 +929,7 @@ Partial Public Class CustomFields_DAO
         ' Removes the listed words, digits and single letters, case-insensitively, together with
         ' one adjacent space. Example: "the red car" becomes " red car" and then "red car" after
         ' Trim.
-        Dim RegEx As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim RegEx As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         Dim CleanStr As String = System.Text.RegularExpressions.Regex.Replace(s, RegEx, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
