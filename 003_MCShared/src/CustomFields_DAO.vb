@@ -19,8 +19,8 @@ Partial Public Class CustomFields_DAO
 
     End Class
     ''' <summary>
-    ''' Cached row shared by all the indexed properties. Once it is set, every getter returns its
-    ''' value whatever Serial is passed, until LoadItem or Dispose replaces it.
+    ''' Cached row shared by all the indexed properties. A getter returns its value only for the
+    ''' Serial it holds, and loads any other Serial, until LoadItem or Dispose replaces it.
     ''' </summary>
     Private DataObj As CustomFieldInfo = Nothing
 
@@ -97,14 +97,14 @@ Partial Public Class CustomFields_DAO
 #Region ":: Pulic Property"
 
     ''' <summary>
-    ''' Default indexed property. Get returns the cached row if any; otherwise it loads the row by
+    ''' Default indexed property. Get returns the cached row if it holds Serial; otherwise it loads the row by
     ''' Serial, which also caches it. If the load fails LoadItem returns Nothing, so this read
     ''' throws.
     ''' </summary>
     Default Public Property Entitytype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Entitytype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Entitytype
             Return LoadItem(Serial).Entitytype
         End Get
 
@@ -152,10 +152,11 @@ Partial Public Class CustomFields_DAO
                     Catch ex As Exception
                         ' Inside a caller's transaction the failure is rethrown as a bare
                         ' Exception so the caller can roll back; the original error is only
-                        ' logged. Without a transaction it is logged and the setter returns
-                        ' normally.
+                        ' logged. Without a transaction it is logged and thrown the same way, so
+                        ' the cache below is not updated.
                         If InternaConnection Then Throw New Exception()
                         LogError(ex, " ::CustomFields.Entitytype")
+                        Throw New Exception()
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -166,11 +167,11 @@ Partial Public Class CustomFields_DAO
 
             End If
 
-            ' The cache is updated even when UpdateDB is False or the database write failed, so
-            ' the cache can differ from the stored row.
+            ' The cache is updated even when UpdateDB is False, so the cache can differ from the
+            ' stored row. A cache that does not hold Serial is first loaded with that row.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then LoadItem(Serial)
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Entitytype = value
             End If
 
@@ -184,7 +185,7 @@ Partial Public Class CustomFields_DAO
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Sidecode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
             Return LoadItem(Serial).Sidecode
         End Get
 
@@ -226,6 +227,7 @@ Partial Public Class CustomFields_DAO
                     Catch ex As Exception
                         If InternaConnection Then Throw New Exception()
                         LogError(ex, " ::CustomFields.Sidecode")
+                        Throw New Exception()
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -237,8 +239,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then LoadItem(Serial)
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Sidecode = value
             End If
 
@@ -252,7 +254,7 @@ Partial Public Class CustomFields_DAO
     Public Property Fieldname(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fieldname
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fieldname
             Return LoadItem(Serial).Fieldname
         End Get
 
@@ -294,6 +296,7 @@ Partial Public Class CustomFields_DAO
                     Catch ex As Exception
                         If InternaConnection Then Throw New Exception()
                         LogError(ex, " ::CustomFields.Fieldname")
+                        Throw New Exception()
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -305,8 +308,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then LoadItem(Serial)
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Fieldname = value
             End If
 
@@ -321,7 +324,7 @@ Partial Public Class CustomFields_DAO
     Public Property Fieldvalue(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fieldvalue
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fieldvalue
             Return LoadItem(Serial).Fieldvalue
         End Get
 
@@ -363,6 +366,7 @@ Partial Public Class CustomFields_DAO
                     Catch ex As Exception
                         If InternaConnection Then Throw New Exception()
                         LogError(ex, " ::CustomFields.Fieldvalue")
+                        Throw New Exception()
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -374,8 +378,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then LoadItem(Serial)
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Fieldvalue = value
             End If
 
@@ -389,7 +393,7 @@ Partial Public Class CustomFields_DAO
     Public Property Datatype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Datatype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Datatype
             Return LoadItem(Serial).Datatype
         End Get
 
@@ -431,6 +435,7 @@ Partial Public Class CustomFields_DAO
                     Catch ex As Exception
                         If InternaConnection Then Throw New Exception()
                         LogError(ex, " ::CustomFields.Datatype")
+                        Throw New Exception()
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -442,8 +447,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then LoadItem(Serial)
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Datatype = value
             End If
 
@@ -457,7 +462,7 @@ Partial Public Class CustomFields_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
             Return LoadItem(Serial).Scode
         End Get
 
@@ -499,6 +504,7 @@ Partial Public Class CustomFields_DAO
                     Catch ex As Exception
                         If InternaConnection Then Throw New Exception()
                         LogError(ex, " ::CustomFields.Scode")
+                        Throw New Exception()
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -510,8 +516,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then LoadItem(Serial)
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
 
@@ -526,7 +532,7 @@ Partial Public Class CustomFields_DAO
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
             Return LoadItem(Serial).Servernow
         End Get
 
@@ -568,6 +574,7 @@ Partial Public Class CustomFields_DAO
                     Catch ex As Exception
                         If InternaConnection Then Throw New Exception()
                         LogError(ex, " ::CustomFields.Servernow")
+                        Throw New Exception()
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -579,8 +586,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then LoadItem(Serial)
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
 
@@ -595,7 +602,7 @@ Partial Public Class CustomFields_DAO
     Public Property Customfield(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Customfield
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Customfield
             Return LoadItem(Serial).Customfield
         End Get
 
@@ -637,6 +644,7 @@ Partial Public Class CustomFields_DAO
                     Catch ex As Exception
                         If InternaConnection Then Throw New Exception()
                         LogError(ex, " ::CustomFields.Customfield")
+                        Throw New Exception()
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -648,8 +656,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then LoadItem(Serial)
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Customfield = value
             End If
 
