@@ -166,6 +166,7 @@ Public Class DocClasses_DAO
             ' The caller owns this transaction, so rolling it back is left to the caller.
             If UseExistingTransaction Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            cn.Dispose()
         End Try
         Return IsDeleted
     End Function
@@ -177,7 +178,9 @@ Public Class DocClasses_DAO
         Dim Serials As New List(Of Integer)
         ' The serials are read through the same transaction, so rows changed earlier in it are
         ' seen. Rows with Serial 0 are never selected.
-        For Each r As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each r As DataRow In Ds.Tables(0).Rows
             Serials.Add(r(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then IsDeleted = True
@@ -256,6 +259,7 @@ Public Class DocClasses_DAO
                 ' BETWEEN includes both ends. For example, FromValue 11 and ToValue 20 give ten
                 ' rows, numbered from the ROW_NUMBER order.
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue)
+                .Append(" order by RowNumber")
                 .Append(";").Append(t).Append(" count(*) as RowsCount from tbl")
                 t = Nothing
             End If
@@ -346,10 +350,10 @@ Public Class DocClasses_DAO
                                 dr(GetColumnName(EnumColumns.Serial)) = cmd.Parameters("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' The current values of a deleted row cannot be read, so the key comes
+                            ' The current values of a deleted row cannot be read, so its Serial comes
                             ' from the Original version. With the transaction passed, a failed
                             ' delete raises and aborts the batch.
-                            DeleteItem(dr(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(dr(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not UseExistingTransaction Then
@@ -363,6 +367,7 @@ Public Class DocClasses_DAO
                 ' The caller owns this transaction and must roll it back.
                 If UseExistingTransaction Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                cn.Dispose()
             End Try
         End Using
         Return Ok
@@ -411,9 +416,9 @@ Public Class DocClasses_DAO
 
     Default Public Property [Name](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As String
         Get
-            ' Once DataObj is set, by LoadItem or a setter, the Serial argument is ignored and the
-            ' cached value is returned.
-            If Not IsNothing(DataObj) Then Return DataObj.Name
+            ' Once DataObj is set for this Serial, by LoadItem or a setter, the cached value is
+            ' returned.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
             Return LoadItem(Serial).Name
         End Get
         Set(ByVal value As String)
@@ -442,14 +447,15 @@ Public Class DocClasses_DAO
                         ' the caller can roll back.
                         If UseExistingTransaction Then Throw New Exception
                         LogError(ex, " ::DocClasses.Name")
+                        Throw New Exception
                     Finally
                         If Not UseExistingTransaction Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A cache object created here has Serial 0 and default values in its other fields.
-                If IsNothing(DataObj) Then DataObj = New DocClasseInfo
+                ' A cache object created here has this Serial and default values in its other fields.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New DocClasseInfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
         End Set
@@ -457,7 +463,7 @@ Public Class DocClasses_DAO
 
     Public Property Doctype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Doctype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Doctype
             Return LoadItem(Serial).Doctype
         End Get
         Set(ByVal value As Integer)
@@ -482,13 +488,14 @@ Public Class DocClasses_DAO
                     Catch ex As System.Exception
                         If UseExistingTransaction Then Throw New Exception
                         LogError(ex, " ::DocClasses.Doctype")
+                        Throw New Exception
                     Finally
                         If Not UseExistingTransaction Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New DocClasseInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New DocClasseInfo With {.Serial = Serial}
                 DataObj.Doctype = value
             End If
         End Set
@@ -581,13 +588,14 @@ Public Class DocClasses_DAO
                         End Select
                         Select Case f.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(f.ColName) & PList.Count
                                 Select Case f.Operation
-                                    ' The parameter is named after the column, so each text
-                                    ' criterion in one filter list needs a different column.
-                                    Case EnumOperation.Contains : PList.Add(New SqlParameter("@" & GetColumnName(f.ColName), GetSearchQuery(f.KeyValue.ToString, f.ContainsType)))
-                                    Case Else : PList.Add(New SqlParameter("@" & GetColumnName(f.ColName), f.KeyValue.ToString))
+                                    Case EnumOperation.Contains : PList.Add(New SqlParameter(PName, GetSearchQuery(f.KeyValue.ToString, f.ContainsType)))
+                                    Case Else : PList.Add(New SqlParameter(PName, f.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(f.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger : .Append(GetSerialsStrFromList(f.KeyValue))
                             ' Int values are written into the SQL as literals instead of
                             ' parameters.
@@ -618,14 +626,13 @@ Public Class DocClasses_DAO
     'Function to construct a SearchQuery from a search string of keywords
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SearchStr As New StringBuilder
-        ' Splitting on single spaces turns doubled spaces into empty tokens, and each one still
-        ' gets a connector. An empty input returns "".
-        Dim SomeWords() As String = Str.Split(" "c)
+        ' Splitting on spaces drops the empty tokens of doubled spaces. An empty input returns "".
+        Dim SomeWords() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim IsApproximate As Boolean = False
         With SearchStr
             ' Words inside a quoted phrase are joined with " near " instead of the ContainsType
-            ' connector. Any token containing a quote toggles phrase mode. For example, red "big
+            ' connector. A token with an odd number of quotes toggles phrase mode. For example, red "big
             ' box" car with And_ gives: red And "big near box" And car.
             While i < SomeWords.Length
                 If i <> 0 Then
@@ -641,7 +648,7 @@ Public Class DocClasses_DAO
                         End Select
                     End If
                 End If
-                If SomeWords(i).Contains("""") Then
+                If (SomeWords(i).Length - SomeWords(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If IsApproximate Then
                         IsApproximate = False
                     Else
@@ -662,8 +669,8 @@ Public Class DocClasses_DAO
         "for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|" &
         "just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|" &
         "our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|" &
-        "them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|" &
-        "we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|" &
+        "them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|" &
+        "we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|" &
         "j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         ' Each listed word is removed together with one adjacent whitespace character on each
         ' side. Whitespace is then collapsed and trimmed. For example, "the red box" gives "red
