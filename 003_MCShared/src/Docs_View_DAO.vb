@@ -875,16 +875,16 @@ Public Class Docs_View_DAO
 
                         Select Case c.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(c.ColName) & PList.Count
                                 Select Case c.Operation
                                     Case EnumOperation.Contains
-                                        ' Text values become a parameter named after the column,
-                                        ' so a query can hold at most one text criterion per
-                                        ' column. KeyValue must not be Nothing here. Contains
-                                        ' values are first rewritten by GetSearchQuery.
-                                        PList.Add(New SqlParameter("@" + GetColumnName(c.ColName), GetSearchQuery(c.KeyValue.ToString(), c.ContainsType)))
-                                    Case Else : PList.Add(New SqlParameter("@" + GetColumnName(c.ColName), c.KeyValue.ToString()))
+                                        ' KeyValue must not be Nothing here. Contains text is first rewritten by GetSearchQuery.
+                                        PList.Add(New SqlParameter(PName, GetSearchQuery(c.KeyValue.ToString(), c.ContainsType)))
+                                    Case Else : PList.Add(New SqlParameter(PName, c.KeyValue.ToString()))
                                 End Select
-                                .Append("@").Append(GetColumnName(c.ColName))
+                                .Append(PName)
                             ' Integer and integer-list values are written into the SQL text, not
                             ' passed as parameters.
                             Case EnumDataType.ListOfInteger : .Append(GetSerialsStrFromList(c.KeyValue))
@@ -927,14 +927,14 @@ Public Class Docs_View_DAO
         Return Name
     End Function
     ''' <summary>
-    ''' Splits on single spaces and joins the words with And, Or or nothing, according to
+    ''' Splits on spaces and joins the words with And, Or or nothing, according to
     ''' ContainsType. Inside a double-quoted phrase words are joined with " near " instead, unless
     ''' either neighbour is a lone quote. Example with And_: red "big car" blue gives red And "big
     ''' near car" And blue.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_) As String
         Dim StrBuild As New StringBuilder
-        Dim strArry() As String = Str.Split(" "c)
+        Dim strArry() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim Counter As Integer = 0
         Dim InFreeTExt As Boolean = False
         With StrBuild
@@ -956,10 +956,10 @@ Public Class Docs_View_DAO
                     End If
                 End If
 
-                ' A word containing a quote toggles phrase mode after its connector has been
-                ' chosen, so the opening word gets the outer connector and the closing word gets "
-                ' near ". A word holding two quotes toggles only once.
-                If strArry(Counter).Contains("""") Then
+                ' A word with an odd number of quotes toggles phrase mode after its connector has
+                ' been chosen, so the opening word gets the outer connector and the closing word
+                ' gets " near ". A word holding two quotes does not toggle it.
+                If (strArry(Counter).Length - strArry(Counter).Replace("""", "").Length) Mod 2 = 1 Then
                     If InFreeTExt Then
                         InFreeTExt = False
                     Else
@@ -984,7 +984,7 @@ Public Class Docs_View_DAO
             "|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here" & _
             "|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such" & _
             "|take|than|that|the|their|them|then|there|these|" & _
-            " they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+            " they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim ns As String = Regex.Replace(s, noise, " ", RegexOptions.IgnoreCase)
         ns = Regex.Replace(ns, "\s+", " ")
         Return ns.Trim()
