@@ -236,6 +236,7 @@ Public Class DocumentsView_DAO
 					' rows, numbered 11 to 20.
 					.Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
 				End If
+				.Append(" order by RowNumber")
 				.Append(";").Append(qrystr).Append(" count(*) as RowsCount from tbl")
 				qrystr = Nothing
 			End If
@@ -661,14 +662,14 @@ Public Class DocumentsView_DAO
 	End Function
 
 	''' <summary>
-	''' Splits on single spaces and joins the words with And or Or according to ContainsType.
+	''' Splits on spaces and joins the words with And or Or according to ContainsType.
 	''' Words inside a double-quoted phrase are joined with " near " instead. For example, red
 	''' "big car" with And_ gives: red And "big near car". No near is added next to a token that
 	''' is only a quote mark.
 	''' </summary>
 	Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
 		Dim sb As New StringBuilder
-		Dim StrArr() As String = Str.Split(CChar(" "))
+		Dim StrArr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 		Dim i As Integer = 0
 		Dim IsDoubleQutaExists As Boolean = False
 		With sb
@@ -711,7 +712,7 @@ Public Class DocumentsView_DAO
 	''' removed only as whole words, so "2023" is kept.
 	''' </summary>
 	Public Function StripNoiseWords(ByVal s As String) As String
-		Dim noisewords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+		Dim noisewords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 		Dim FilterStr As String = Regex.Replace(s, noisewords, " ", RegexOptions.IgnoreCase)
 		'replace double spaces with singles, in case words were removed from the middle
 		FilterStr = Regex.Replace(FilterStr, "\s+", " ")
