@@ -15,9 +15,9 @@ Public Class Documents_DAO
     Private disposedValue As Boolean = False
 
     ''' <summary>
-    ''' The one cached document behind every indexed property, filled by LoadItem. It is not
-    ''' keyed by Serial. Once set, every getter returns this object's field whatever Serial it
-    ''' is passed, until LoadItem, a setter with UpdateInternalObj or Dispose replaces or clears
+    ''' The one cached document behind every indexed property, filled by LoadItem. A getter
+    ''' returns this object's field only for the Serial it holds, and loads any other Serial. The
+    ''' cache lasts until LoadItem, a setter with UpdateInternalObj or Dispose replaces or clears
     ''' it.
     ''' </summary>
     Dim DataObj As documentInfo = Nothing
@@ -506,6 +506,7 @@ Public Class Documents_DAO
                 ' DBTrans is still Nothing if Open failed before BeginTransaction, hence the
                 ' check before rolling back.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                Conx.Dispose()
             End If
         End Try
 
@@ -528,7 +529,9 @@ Public Class Documents_DAO
 
         Dim Serials As New List(Of Integer)
         '2. Call Get Datatable 
-        For Each row As DataRow In GetDataTable(Columns, Filters, Nothing, , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Columns, Filters, Nothing, , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row As DataRow In Ds.Tables(0).Rows
             '3. Fetch the Serials
             Serials.Add(CInt(row.Item(GetColumnName(EnumColumns.Serial))))
         Next
@@ -661,6 +664,7 @@ Public Class Documents_DAO
                 End If
 
 
+                .Append(" order by RowNumber")
                 'Count
                 .Append(";").Append(CountSQL).Append(" count(*) as RowsCount from tbl")
 
@@ -806,7 +810,7 @@ Public Class Documents_DAO
                             ' current one throws. DeleteItem under this transaction throws on
                             ' failure, which lands in the Catch and rolls back every row
                             ' written so far.
-                            DeleteItem(CInt(dr.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            DeleteItem(CInt(dr.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
 
@@ -823,6 +827,7 @@ Public Class Documents_DAO
                 Else
                     ' Guards against Open failing before a transaction existed.
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    Conx.Dispose()
                     Return False
                 End If
             End Try
@@ -983,10 +988,9 @@ Public Class Documents_DAO
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            ' Once DataObj holds anything, this returns its Movedate without checking that it
-            ' belongs to Serial. The database is read only when the cache is empty. Every
-            ' other indexed property follows the same rule.
-            If Not IsNothing(DataObj) Then Return DataObj.Movedate
+            ' This returns the cached Movedate only when DataObj belongs to Serial. Otherwise
+            ' the database is read. Every other indexed property follows the same rule.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate
 
             Return LoadItem(Serial, True).Movedate
         End Get
@@ -1029,10 +1033,10 @@ Public Class Documents_DAO
                             ' caller learns only that the update failed and can roll back.
                             Throw New Exception
                         Else
-                            ' Outside a transaction a failed update is logged and swallowed,
-                            ' and the caller gets no signal. The cache below is still set to
-                            ' the new value.
+                            ' Outside a transaction a failed update is logged and then thrown
+                            ' the same way, so the cache below is not set to the new value.
                             LogError(ex, " ::Documents.Movedate")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1042,11 +1046,11 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' With an empty cache a setter creates a blank documentInfo that holds only
-                ' this field. From then on the getters for all other fields return that blank
-                ' object's defaults (0, "" or the default Date) and never read the row,
-                ' because getters load only when DataObj is Nothing.
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                ' With no cache for Serial a setter creates a blank documentInfo that holds
+                ' only Serial and this field. From then on the getters for all other fields of
+                ' that Serial return that blank object's defaults (0, "" or the default Date)
+                ' and never read the row.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Movedate = value
             End If
         End Set
@@ -1057,7 +1061,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Code
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
 
             Return LoadItem(Serial, True).Code
         End Get
@@ -1094,6 +1098,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Code")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1103,7 +1108,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Code = value
             End If
         End Set
@@ -1114,7 +1119,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Doctype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Doctype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Doctype
 
             Return LoadItem(Serial, True).Doctype
         End Get
@@ -1151,6 +1156,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Doctype")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1160,7 +1166,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Doctype = value
             End If
         End Set
@@ -1171,7 +1177,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Store(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Store
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Store
 
             Return LoadItem(Serial, True).Store
         End Get
@@ -1208,6 +1214,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Store")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1217,7 +1224,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Store = value
             End If
         End Set
@@ -1228,7 +1235,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Sidecode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
 
             Return LoadItem(Serial, True).Sidecode
         End Get
@@ -1265,6 +1272,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Sidecode")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1274,7 +1282,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Sidecode = value
             End If
         End Set
@@ -1286,7 +1294,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Amount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Amount
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
 
             Return LoadItem(Serial, True).Amount
         End Get
@@ -1323,6 +1331,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Amount")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1332,7 +1341,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Amount = value
             End If
         End Set
@@ -1343,7 +1352,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Salestaxes(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Salestaxes
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salestaxes
 
             Return LoadItem(Serial, True).Salestaxes
         End Get
@@ -1380,6 +1389,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Salestaxes")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1389,7 +1399,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Salestaxes = value
             End If
         End Set
@@ -1400,7 +1410,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Discount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Discount
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount
 
             Return LoadItem(Serial, True).Discount
         End Get
@@ -1437,6 +1447,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Discount")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1446,7 +1457,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Discount = value
             End If
         End Set
@@ -1457,7 +1468,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Additions(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Additions
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Additions
 
             Return LoadItem(Serial, True).Additions
         End Get
@@ -1494,6 +1505,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Additions")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1503,7 +1515,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Additions = value
             End If
         End Set
@@ -1515,7 +1527,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Remarks
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
 
             Return LoadItem(Serial, True).Remarks
         End Get
@@ -1552,6 +1564,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Remarks")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1561,7 +1574,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -1572,7 +1585,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
 
             Return LoadItem(Serial, True).Scode
         End Get
@@ -1609,6 +1622,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Scode")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1618,7 +1632,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -1630,7 +1644,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Movetext
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext
 
             Return LoadItem(Serial, True).Movetext
         End Get
@@ -1667,6 +1681,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Movetext")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1676,7 +1691,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Movetext = value
             End If
         End Set
@@ -1687,7 +1702,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Basedocument(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Basedocument
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Basedocument
 
             Return LoadItem(Serial, True).Basedocument
         End Get
@@ -1724,6 +1739,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Basedocument")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1733,7 +1749,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Basedocument = value
             End If
         End Set
@@ -1744,7 +1760,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Salesman(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Salesman
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salesman
 
             Return LoadItem(Serial, True).Salesman
         End Get
@@ -1781,6 +1797,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Salesman")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1790,7 +1807,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Salesman = value
             End If
         End Set
@@ -1801,7 +1818,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Hasmovement(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Hasmovement
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Hasmovement
 
             Return LoadItem(Serial, True).Hasmovement
         End Get
@@ -1838,6 +1855,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Hasmovement")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1847,7 +1865,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Hasmovement = value
             End If
         End Set
@@ -1858,7 +1876,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Pos(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Pos
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Pos
 
             Return LoadItem(Serial, True).Pos
         End Get
@@ -1895,6 +1913,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Pos")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1904,7 +1923,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Pos = value
             End If
         End Set
@@ -1916,7 +1935,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
 
             Return LoadItem(Serial, True).Servernow
         End Get
@@ -1953,6 +1972,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Servernow")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1962,7 +1982,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -1973,7 +1993,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Safemove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Safemove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove
 
             Return LoadItem(Serial, True).Safemove
         End Get
@@ -2010,6 +2030,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Safemove")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2019,7 +2040,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Safemove = value
             End If
         End Set
@@ -2030,7 +2051,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Discount1(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Discount1
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount1
 
             Return LoadItem(Serial, True).Discount1
         End Get
@@ -2067,6 +2088,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Discount1")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2076,7 +2098,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Discount1 = value
             End If
         End Set
@@ -2087,7 +2109,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Discount2(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Discount2
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount2
 
             Return LoadItem(Serial, True).Discount2
         End Get
@@ -2124,6 +2146,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Discount2")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2133,7 +2156,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Discount2 = value
             End If
         End Set
@@ -2144,7 +2167,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Duedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Duedate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Duedate
 
             Return LoadItem(Serial, True).Duedate
         End Get
@@ -2181,6 +2204,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Duedate")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2190,7 +2214,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Duedate = value
             End If
         End Set
@@ -2201,7 +2225,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Docclass(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Docclass
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Docclass
 
             Return LoadItem(Serial, True).Docclass
         End Get
@@ -2238,6 +2262,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Docclass")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2247,7 +2272,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Docclass = value
             End If
         End Set
@@ -2258,7 +2283,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Discount3(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Discount3
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount3
 
             Return LoadItem(Serial, True).Discount3
         End Get
@@ -2295,6 +2320,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Discount3")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2304,7 +2330,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Discount3 = value
             End If
         End Set
@@ -2315,7 +2341,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Shift(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Shift
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Shift
 
             Return LoadItem(Serial, True).Shift
         End Get
@@ -2352,6 +2378,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Shift")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2361,7 +2388,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Shift = value
             End If
         End Set
@@ -2372,7 +2399,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Cc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Cc
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Cc
 
             Return LoadItem(Serial, True).Cc
         End Get
@@ -2409,6 +2436,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Cc")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2418,7 +2446,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Cc = value
             End If
         End Set
@@ -2429,7 +2457,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Coin
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin
 
             Return LoadItem(Serial, True).Coin
         End Get
@@ -2466,6 +2494,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Coin")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2475,7 +2504,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Coin = value
             End If
         End Set
@@ -2486,7 +2515,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Coinrate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate
 
             Return LoadItem(Serial, True).Coinrate
         End Get
@@ -2523,6 +2552,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Coinrate")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2532,7 +2562,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Coinrate = value
             End If
         End Set
@@ -2543,7 +2573,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Activity(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Activity
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Activity
 
             Return LoadItem(Serial, True).Activity
         End Get
@@ -2580,6 +2610,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Activity")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2589,7 +2620,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Activity = value
             End If
         End Set
@@ -2600,7 +2631,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Visatype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Visatype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visatype
 
             Return LoadItem(Serial, True).Visatype
         End Get
@@ -2637,6 +2668,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Visatype")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2646,7 +2678,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Visatype = value
             End If
         End Set
@@ -2658,7 +2690,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Visano(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Visano
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visano
 
             Return LoadItem(Serial, True).Visano
         End Get
@@ -2695,6 +2727,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Visano")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2704,7 +2737,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Visano = value
             End If
         End Set
@@ -2716,7 +2749,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Visacustomername(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Visacustomername
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visacustomername
 
             Return LoadItem(Serial, True).Visacustomername
         End Get
@@ -2753,6 +2786,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Visacustomername")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2762,7 +2796,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Visacustomername = value
             End If
         End Set
@@ -2773,7 +2807,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Visacommission(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Visacommission
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visacommission
 
             Return LoadItem(Serial, True).Visacommission
         End Get
@@ -2810,6 +2844,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Visacommission")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2819,7 +2854,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Visacommission = value
             End If
         End Set
@@ -2830,7 +2865,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property InventorySideCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.InventorySideCode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.InventorySideCode
 
             Return LoadItem(Serial, True).InventorySideCode
         End Get
@@ -2867,6 +2902,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.InventorySideCode")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2876,7 +2912,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.InventorySideCode = value
             End If
         End Set
@@ -2887,7 +2923,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Vehicle(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Vehicle
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Vehicle
 
             Return LoadItem(Serial, True).Vehicle
         End Get
@@ -2924,6 +2960,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.Vehicle")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2933,7 +2970,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Vehicle = value
             End If
         End Set
@@ -2944,7 +2981,7 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property VisaPayment(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.VisaPayment
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.VisaPayment
 
             Return LoadItem(Serial, True).VisaPayment
         End Get
@@ -2981,6 +3018,7 @@ Public Class Documents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Documents.VisaPayment")
+                            Throw New Exception
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2990,7 +3028,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.VisaPayment = value
             End If
         End Set
@@ -3183,16 +3221,15 @@ Public Class Documents_DAO
                         'Value
                         Select Case Crit.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Crit.ColName) & PList.Count
                                 If Crit.Operation = EnumOperation.Contains Then
-                                    ' Text parameters are named after the column, e.g.
-                                    ' @Remarks. A filter list may therefore hold at most one
-                                    ' Txt criterion per column, because two would declare the
-                                    ' same name twice and SQL Server rejects the batch. For
-                                    ' Contains the words are first joined by GetSearchQuery.
-                                    PList.Add(New SqlParameter("@" & GetColumnName(Crit.ColName), GetSearchQuery(Crit.KeyValue.ToString(), Crit.ContainsType)))
-                                Else : PList.Add(New SqlParameter("@" & GetColumnName(Crit.ColName), Crit.KeyValue.ToString()))
+                                    ' Contains text is first rewritten by GetSearchQuery.
+                                    PList.Add(New SqlParameter(PName, GetSearchQuery(Crit.KeyValue.ToString(), Crit.ContainsType)))
+                                Else : PList.Add(New SqlParameter(PName, Crit.KeyValue.ToString()))
                                 End If
-                                .Append("@").Append(GetColumnName(Crit.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 ' The list is written into the SQL text by
                                 ' GetSerialsStrFromList, not sent as a parameter.
@@ -3255,16 +3292,15 @@ Public Class Documents_DAO
         Dim ss As New StringBuilder
         Dim x As Integer
         Dim NeverCheck As Boolean
-        ' Splits on single spaces only, so repeated spaces give empty words: "a  b" becomes "a
-        ' And  And b".
-        Dim arr() As String = Str.Split(" "c)
+        ' Splits on spaces and drops the empty words of repeated spaces: "a  b" becomes "a And
+        ' b".
+        Dim arr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         For x = 0 To arr.Length - 1
             If x <> 0 Then 'Don;t write the (AND/OR) in the First Time 
                 If NeverCheck = True Then 'To Know we are Searching for exact words not Seperated one
-                    ' Each token that contains a quote flips the in-phrase state. A token
-                    ' holding both quotes, like "box", flips it only once, so the words after
-                    ' it are joined with near. When either neighbour is a lone quote token,
-                    ' nothing at all is written between them.
+                    ' Each token with an odd number of quotes flips the in-phrase state. A
+                    ' token holding both quotes, like "box", leaves it as it was. When either
+                    ' neighbour is a lone quote token, nothing at all is written between them.
                     If Not arr(x - 1) = ControlChars.Quote And Not arr(x) = ControlChars.Quote Then ss.Append(" near ")
                 Else
                     Select Case ContainsType
@@ -3275,7 +3311,7 @@ Public Class Documents_DAO
                     End Select
                 End If
             End If
-            If arr(x).Contains(ControlChars.Quote) Then
+            If (arr(x).Length - arr(x).Replace(ControlChars.Quote, "").Length) Mod 2 = 1 Then
                 If NeverCheck = True Then
                     NeverCheck = False
                 Else : NeverCheck = True
@@ -3293,7 +3329,7 @@ Public Class Documents_DAO
     ''' and 30" gives "red car 30"; 30 stays because only whole single digits match.
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String 'Remove the Word  " is"
-        Const noise As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Const noise As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim cleaned As String = Text.RegularExpressions.Regex.Replace(s, noise, " ", Text.RegularExpressions.RegexOptions.IgnoreCase)
         ' Each removed word leaves a space behind, so runs of spaces are folded to one.
         cleaned = Text.RegularExpressions.Regex.Replace(cleaned, "\s+", " ")
