@@ -243,6 +243,7 @@ Public Class GeneralEvents_DAO
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
                 End If
+                cn.Dispose()
             End If
 
         End Try
@@ -261,7 +262,9 @@ Public Class GeneralEvents_DAO
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
 
-        For Each DR As DataRow In GetDataTable(Cols, Filters, , , , False, , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , False, , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each DR As DataRow In Ds.Tables(0).Rows
             Serials.Add(DR.Item(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
@@ -386,6 +389,7 @@ Public Class GeneralEvents_DAO
                     .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue)
                 End If
 
+                .Append(" order by RowNumber")
                 .Append(";")
                 ' A CTE only exists for one statement, so the whole "with tbl as (...)select"
                 ' prefix is repeated to run the count. Example: "with tbl as (...)select top
@@ -519,11 +523,11 @@ Public Class GeneralEvents_DAO
                             End If
 
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so the key comes
+                            ' A deleted row's current values cannot be read, so its Serial comes
                             ' from its Original version. Inside this transaction, DeleteItem
                             ' throws on failure, so one failed delete rolls back the whole
                             ' batch.
-                            DeleteItem(DR.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(DR.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
 
                     End Select
                 Next
@@ -543,6 +547,7 @@ Public Class GeneralEvents_DAO
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
                     End If
+                    cn.Dispose()
                 End If
             End Try
         End Using
@@ -694,7 +699,7 @@ Public Class GeneralEvents_DAO
 
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes EntityType. The getter returns the
-    ''' cached item's value when one exists and loads the row only when nothing is cached. The
+    ''' cached item's value when it holds Serial and loads the row otherwise. The
     ''' setter writes one column with a parameterized UPDATE keyed by Serial, then copies the
     ''' value into the cached item. UpdateDB False changes only the cache; UpdateInternalObj
     ''' False changes only the database.
@@ -702,7 +707,7 @@ Public Class GeneralEvents_DAO
     Default Public Property EntityType(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EntityType
             End If
             Return LoadItem(Serial).EntityType
@@ -738,11 +743,13 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         ' Inside a caller's transaction, the failure is rethrown without
-                        ' logging so the caller can roll back. Otherwise it is only logged.
+                        ' logging so the caller can roll back. Otherwise it is logged and then
+                        ' rethrown the same way.
                         If TransactionIsUsed Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.EntityType")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -752,8 +759,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.EntityType = value
             End If
@@ -767,7 +774,7 @@ Public Class GeneralEvents_DAO
     Public Property EntityCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EntityCode
             End If
             Return LoadItem(Serial).EntityCode
@@ -804,6 +811,7 @@ Public Class GeneralEvents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.EntityCode")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -813,8 +821,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.EntityCode = value
             End If
@@ -827,7 +835,7 @@ Public Class GeneralEvents_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
             Return LoadItem(Serial).Scode
@@ -864,6 +872,7 @@ Public Class GeneralEvents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Scode")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -873,8 +882,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -888,7 +897,7 @@ Public Class GeneralEvents_DAO
     Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             End If
             Return LoadItem(Serial).Name
@@ -925,6 +934,7 @@ Public Class GeneralEvents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Name")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -934,8 +944,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Name = value
             End If
@@ -948,7 +958,7 @@ Public Class GeneralEvents_DAO
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
             Return LoadItem(Serial).Remarks
@@ -985,6 +995,7 @@ Public Class GeneralEvents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Remarks")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -994,8 +1005,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Remarks = value
             End If
@@ -1008,7 +1019,7 @@ Public Class GeneralEvents_DAO
     Public Property Isactive(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Isactive
             End If
             Return LoadItem(Serial).Isactive
@@ -1045,6 +1056,7 @@ Public Class GeneralEvents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Isactive")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1054,8 +1066,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Isactive = value
             End If
@@ -1069,7 +1081,7 @@ Public Class GeneralEvents_DAO
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As DateTime
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
             Return LoadItem(Serial).Servernow
@@ -1106,6 +1118,7 @@ Public Class GeneralEvents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Servernow")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1115,8 +1128,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -1129,7 +1142,7 @@ Public Class GeneralEvents_DAO
     Public Property EventDate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EventDate
             End If
             Return LoadItem(Serial).EventDate
@@ -1166,6 +1179,7 @@ Public Class GeneralEvents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.EventDate")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1175,8 +1189,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.EventDate = value
             End If
@@ -1189,7 +1203,7 @@ Public Class GeneralEvents_DAO
     Public Property Remindtype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remindtype
             End If
             Return LoadItem(Serial).Remindtype
@@ -1226,6 +1240,7 @@ Public Class GeneralEvents_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Remindtype")
+                            Throw New Exception
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1235,8 +1250,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Remindtype = value
             End If
@@ -1365,18 +1380,17 @@ Public Class GeneralEvents_DAO
                         End Select
                         Select Case Fil.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Fil.ColName) & PList.Count
                                 Select Case Fil.Operation
                                     Case EnumOperation.Contains
-                                        ' The parameter is named after the column, so only one
-                                        ' Txt criterion per column fits in one filter list; a
-                                        ' second would add a parameter with the same name.
-                                        ' Contains text is first turned into a search
-                                        ' condition by GetSearchQuery.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fil.ColName), GetSearchQuery(Fil.KeyValue.ToString, Fil.ContainsType)))
+                                        ' Contains text is first rewritten by GetSearchQuery.
+                                        PList.Add(New SqlParameter(PName, GetSearchQuery(Fil.KeyValue.ToString, Fil.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fil.ColName), Fil.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(PName, Fil.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Fil.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Fil.KeyValue))
                             Case EnumDataType.Int
@@ -1421,9 +1435,8 @@ Public Class GeneralEvents_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim ret As New StringBuilder
-        ' Splitting on single spaces means two spaces in a row give an empty word, which is
-        ' joined like any other.
-        Dim AA() As String = Str.Split(" ")
+        ' Splitting on spaces drops the empty words that two spaces in a row would give.
+        Dim AA() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim QuoteIsActive As Boolean = False
 
@@ -1446,7 +1459,7 @@ Public Class GeneralEvents_DAO
                         End Select
                     End If
                 End If
-                If AA(i).Contains("""") Then
+                If (AA(i).Length - AA(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If QuoteIsActive Then
                         QuoteIsActive = False
                     Else
@@ -1467,7 +1480,7 @@ Public Class GeneralEvents_DAO
     ''' then collapses runs of whitespace and trims. Example: "The red car" gives "red car".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim Exp As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim Exp As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim Res As String = System.Text.RegularExpressions.Regex.Replace(s, Exp, " ", _
             System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Res = System.Text.RegularExpressions.Regex.Replace(Res, "\s+", " ")
