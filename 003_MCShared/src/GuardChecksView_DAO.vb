@@ -91,6 +91,7 @@ Public Class GuardChecksView_DAO
                     ' twenty rows.
                     .Append(" where RowNumber between ").Append(CType(RowNumber.FromValue, Integer)).Append(" and ").Append(CType(RowNumber.ToValue, Integer))
                 End If
+                .Append(" order by RowNumber")
                 ' The second statement counts every filtered row, ignoring the page range and top,
                 ' so the caller gets a table d1 with one RowsCount value for paging.
                 .Append(";").Append(s) : .Append(" count(*) as RowsCount from tbl") : s = Nothing
@@ -303,13 +304,14 @@ Public Class GuardChecksView_DAO
                         End Select
                         Select Case C.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(C.ColName) & PList.Count
                                 Select Case C.Operation
-                                    ' Txt values always go in a parameter named after the column,
-                                    ' so a query may hold only one Txt filter per column.
-                                    Case EnumOperation.Contains : PList.Add(New SqlParameter("@" & GetColumnName(C.ColName), GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
-                                    Case Else : PList.Add(New SqlParameter("@" & GetColumnName(C.ColName), C.KeyValue.ToString))
+                                    Case EnumOperation.Contains : PList.Add(New SqlParameter(PName, GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
+                                    Case Else : PList.Add(New SqlParameter(PName, C.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(C.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger : .Append(GetSerialsStrFromList(CType(C.KeyValue, List(Of Integer))))
                             ' Int values are converted to Integer before going into the text, so
                             ' only a number reaches the SQL.
@@ -347,7 +349,7 @@ Public Class GuardChecksView_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim strCmd As New System.Text.StringBuilder
-        Dim _Strs() As String = Str.Split(New Char() {" "c})
+        Dim _Strs() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim index As Integer = 0
         Dim _flagIsPhrase As Boolean = False
         With strCmd
@@ -384,7 +386,7 @@ Public Class GuardChecksView_DAO
     ''' because of the word boundaries.
     ''' </summary>
     Function StripNoiseWords(ByVal s As String) As String
-        Dim noiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim noiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         Dim t As String = System.Text.RegularExpressions.Regex.Replace(s, noiseWords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         t = System.Text.RegularExpressions.Regex.Replace(t, "\s+", " ")
