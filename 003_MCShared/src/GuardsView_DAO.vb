@@ -206,6 +206,7 @@ Partial Public Class GuardsView_DAO
                     ' the 20 rows numbered 21 to 40.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' A second statement returns the total row count before paging. It arrives as
                 ' table d1, beside the page of rows in d0.
                 .Append(";").Append(firstSelectAtEnd).Append(" count(*) as RowsCount from tbl")
@@ -457,16 +458,16 @@ Partial Public Class GuardsView_DAO
                         End Select
                         Select Case CR.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(CR.ColName) & PList.Count
                                 Select Case CR.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after the column, so a query
-                                        ' can hold only one Txt criterion per column. A second one
-                                        ' would repeat the parameter name.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(CR.ColName), GetSearchQuery(CR.KeyValue.ToString, CR.ContainsType)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(CR.KeyValue.ToString, CR.ContainsType)))
                                     Case Else
-                                        PList.Add((New SqlClient.SqlParameter("@" & GetColumnName(CR.ColName), CR.KeyValue.ToString)))
+                                        PList.Add((New SqlClient.SqlParameter(PName, CR.KeyValue.ToString)))
                                 End Select
-                                .Append("@").Append(GetColumnName(CR.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CR.KeyValue))
                             Case EnumDataType.Int
@@ -506,14 +507,14 @@ Partial Public Class GuardsView_DAO
         Return p.ParameterName
     End Function
     ''' <summary>
-    ''' Turns a search string into the second argument of a Contains call. Words are split on single
+    ''' Turns a search string into the second argument of a Contains call. Words are split on
     ''' spaces and joined by And or Or according to ContainsType. Words inside a double-quoted
     ''' phrase are joined by near. For example, "red car" blue with And gives "red near car" And
     ''' blue. Any other ContainsType joins words with nothing between them.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Query As New StringBuilder
-        Dim Words As String() = Str.Split(" ")
+        Dim Words As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim indx As Integer = 0
         Dim isOpen As Boolean = False
         With Query
@@ -539,7 +540,7 @@ Partial Public Class GuardsView_DAO
                 ' isOpen changes only after the joiner is chosen. So the word that opens a quote
                 ' is still joined to the one before by And/Or, and the word that closes it is
                 ' joined by near.
-                If Words(indx).Contains("""") Then
+                If (Words(indx).Length - Words(indx).Replace("""", "").Length) Mod 2 = 1 Then
                     If isOpen Then
                         isOpen = False
                     Else
@@ -558,7 +559,7 @@ Partial Public Class GuardsView_DAO
     ''' then collapses whitespace runs and trims. For example, "the red car" gives "red car".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim pattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim pattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         Dim result As String
 
