@@ -59,6 +59,8 @@ Public Class DaoRuleTests
             Assert.Equal("A,C", Found(D, K, New C.Criteria(C.EnumColumns.Person, SoftexDAO.EnumDataType.Txt, "ali%", SoftexDAO.EnumOperation.Like_)))
             Assert.Equal("C", Found(D, K, New C.Criteria(C.EnumColumns.Person, SoftexDAO.EnumDataType.Txt, "ali omar", SoftexDAO.EnumOperation.Contains, ContainsSearchType:=SoftexDAO.EnumCondition_And_Or.And_)))
             Assert.Equal("A,B,C", Found(D, K, New C.Criteria(C.EnumColumns.Person, SoftexDAO.EnumDataType.Txt, "ali omar", SoftexDAO.EnumOperation.Contains, ContainsSearchType:=SoftexDAO.EnumCondition_And_Or.OR_)))
+            ' Two spaces between the words search as one.
+            Assert.Equal("C", Found(D, K, New C.Criteria(C.EnumColumns.Person, SoftexDAO.EnumDataType.Txt, "ali  omar", SoftexDAO.EnumOperation.Contains, ContainsSearchType:=SoftexDAO.EnumCondition_And_Or.And_)))
             ' Bank = K and (Status = 1 or Status = 3)
             Assert.Equal("A,C", Found(D, K, New C.Criteria(C.EnumColumns.Status, SoftexDAO.EnumDataType.Int, 1, SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.OpenBracket),
                                       New C.Criteria(C.EnumColumns.Status, SoftexDAO.EnumDataType.Int, 3, SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.OR_, SoftexDAO.EnumConditionPosition.CloseBracket)))
@@ -76,6 +78,9 @@ Public Class DaoRuleTests
             Assert.Equal("acc2,acc3", Accnos(D, K, New B.Criteria(B.EnumColumns.Status, SoftexDAO.EnumDataType.RangeValues, New SoftexDAO.RangeInfo(True, 2, 3), SoftexDAO.EnumOperation.Between)))
             Assert.Equal("acc1,acc3", Accnos(D, K, New B.Criteria(B.EnumColumns.Status, SoftexDAO.EnumDataType.ListOfInteger, New List(Of Integer) From {1, 3}, SoftexDAO.EnumOperation.EqualList)))
             Assert.Equal("acc2", Accnos(D, K, New B.Criteria(B.EnumColumns.Accno, SoftexDAO.EnumDataType.Txt, "acc2", SoftexDAO.EnumOperation.Equal)))
+            ' Two text criteria on one column: Accno = acc1 or Accno = acc3.
+            Assert.Equal("acc1,acc3", Accnos(D, K, New B.Criteria(B.EnumColumns.Accno, SoftexDAO.EnumDataType.Txt, "acc1", SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.OpenBracket),
+                                            New B.Criteria(B.EnumColumns.Accno, SoftexDAO.EnumDataType.Txt, "acc3", SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.OR_, SoftexDAO.EnumConditionPosition.CloseBracket)))
             Assert.Equal("acc1,acc2", Accnos(D, K, New B.Criteria(B.EnumColumns.Status, SoftexDAO.EnumDataType.Int, 3, SoftexDAO.EnumOperation.LessThan)))
         End Using
     End Sub
@@ -183,6 +188,13 @@ Public Class DaoRuleTests
             Dim Now_ As DataTable = D.GetDataTable(Cols, Filters, SortColumns:=New List(Of B.SortColumn) From {New B.SortColumn(B.EnumColumns.Serial)}).Tables("d0")
             Assert.Equal({"b", "c"}, Now_.Rows.Cast(Of DataRow)().Select(Function(R) CStr(R("Accno"))).ToArray())
             Assert.Equal(CInt(NewRow("Serial")), CInt(Now_.Rows(1)("Serial")))
+            ' Keyed by Code, a deleted row is still the one removed.
+            Dim Coded As Integer = Added(D.SaveData(0, "coded " & K, "", "a", "", "", "", "", 1, K, K))
+            Dim ByCode As DataTable = D.GetDataTable(New List(Of B.EnumColumns) From {B.EnumColumns.Serial, B.EnumColumns.Code},
+                                                     New List(Of B.Criteria) From {New B.Criteria(B.EnumColumns.Serial, SoftexDAO.EnumDataType.Int, Coded, SoftexDAO.EnumOperation.Equal)}).Tables("d0")
+            ByCode.Rows(0).Delete()
+            Assert.True(D.UpdateDataTable(ByCode, New List(Of B.EnumColumns) From {B.EnumColumns.Name}, B.EnumColumns.Code))
+            Assert.Equal(0, D.LoadItem(Coded).Serial)
         End Using
     End Sub
 
@@ -207,6 +219,9 @@ Public Class DaoRuleTests
             Assert.Equal("acc", D.Accno(S))
             D.Accno(S) = "acc2"
             Assert.Equal("acc2", D.Accno(S))
+            ' Another bank read through the same instance gives its own value.
+            Dim S2 As Integer = Added(D.SaveData(0, "bank2 " & K, "", "other", "", "", "", "", 1, 1, 1))
+            Assert.Equal("other", D.Accno(S2))
             Using Fresh As New B(ConStr, DBName)
                 Assert.Equal("acc2", Fresh.LoadItem(S).Accno)
                 Assert.Equal("bank " & K, Fresh.LoadItem(S).Name)
