@@ -267,6 +267,20 @@ Public Class DaoJobTests
             Assert.Single(Found)
             Assert.Equal(10D, Found(0).Amount)
         End Using
+        ' A bank whose numbers are 9 and 10 goes on with 11.
+        For Each No As String In {"9", "10"}
+            Dim Guard As Integer, Check As Integer
+            Using G As New Guards_DAO(ConStr, DBName)
+                Guard = Added(G.SaveData(0, 45000, SystemEnums.EnumGuardTypes.Pay_GuardOut, K, "", 1, 1, 7, "supplier", "payment", "", 0, 0, 0, 0, 1D))
+            End Using
+            Using C As New Checks_DAO(ConStr, DBName)
+                Check = Added(C.SaveData(0, 45100, 10D, "", "", 0, 0, SystemEnums.EnumCheckType.Payable, "", No, 0, Bank + 1, "", 0, 0, 1D))
+            End Using
+            InsertRow("guardchecks", "guard", Guard, "check", Check)
+        Next
+        Using V As New GuardChecksView_DAO(ConStr, DBName)
+            Assert.Equal(11, V.GetNextPayableCheckManualNoForBank(Bank + 1))
+        End Using
     End Sub
 
     <Fact>
