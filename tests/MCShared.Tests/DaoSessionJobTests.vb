@@ -111,6 +111,8 @@ Public Class DaoSessionJobTests
                 CustomFields_DAO.SaveCustomFields_InTrans_NoExHandling(K, Entity, Grid, ConStr, DBName, Tr, Cache, 1, True)
                 Tr.Commit()
             End Using
+            ' Saved again with no transaction: the fields are written back, not lost.
+            CustomFields_DAO.SaveCustomFields_InTrans_NoExHandling(K, Entity, Grid, ConStr, DBName, Nothing, Cache, 1, True)
             ' The date template is not on the entity yet: adding the templates puts it in the grid's store, once.
             CustomFields_DAO.AddCustomFieldsToRadPropertyGrid(Grid, Entity, Cache)
             CustomFields_DAO.AddCustomFieldsToRadPropertyGrid(Grid, Entity, Cache)
