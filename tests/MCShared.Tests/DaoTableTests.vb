@@ -15,6 +15,8 @@ Public Class DaoTableTests
             Dim S As Integer = Added(D.SaveData(0, K, "Movetext" & T, K, 2.5D, 2.5D, K, K, K, K, K, K, "Sidename" & T, "Movename" & T, K, K, K, 2.5D, K))
             Assert.Equal("Movetext" & T, D.LoadItem(S).Movetext)
             ListsAndPages(D, S)
+            ' Filtered by its cheque (the column named Check).
+            Assert.Equal(1, Listed(D, "Check", K).Tables("d0").Rows.Count)
             Saved(D.SaveData(S, K, "Movetext2" & T, K, 2.5D, 2.5D, K, K, K, K, K, K, "Sidename" & T, "Movename" & T, K, K, K, 2.5D, K))
             Assert.Equal("Movetext2" & T, D.LoadItem(S).Movetext)
             Deletes(D, S)
@@ -160,6 +162,11 @@ Public Class DaoTableTests
             ListsAndPages(D, S)
             Saved(D.SaveData(S, K, K, "Fieldname2" & T, "Fieldvalue" & T, K, K, K))
             Assert.Equal("Fieldname2" & T, D.LoadItem(S).Fieldname)
+            ' Set one field before any load, then read another.
+            Using Fresh As New CustomFields_DAO(ConStr, DBName)
+                Fresh.Fieldvalue(S) = "Fieldvalue2" & T
+                Assert.Equal("Fieldname2" & T, Fresh.Fieldname(S))
+            End Using
             Deletes(D, S)
         End Using
     End Sub
