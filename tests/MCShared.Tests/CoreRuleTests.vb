@@ -68,6 +68,44 @@ Public Class CoreRuleTests
     End Sub
 
     <Fact>
+    Public Sub InventoryPacks_PassOverAnUnknownItemANullQuantityAndADeletedRow()
+        StartSession()
+        Dim PacksKey As String = SoftexSetupKeys.GetKeyName(SoftexSetupKeys.EnumSoftexKeyValue.Allow_Inventory_ItemsPacks_Calculation)
+        Dim AskKey As String = SoftexSetupKeys.GetKeyName(SoftexSetupKeys.EnumSoftexKeyValue.Allow_Generating_Inventory_Reports_With_Pack_or_Unit)
+        ' Item 1 comes in packs of 12 and has no unit name; item 99 is not in the cache.
+        Dim Items As New DataTable
+        Items.Columns.Add("serial", GetType(Integer)) : Items.Columns.Add("name") : Items.Columns.Add("code") : Items.Columns.Add("partno")
+        Items.Columns.Add("unit") : Items.Columns.Add("packsize", GetType(Integer)) : Items.Columns.Add("ename")
+        Items.Rows.Add(1, "Rice", "R1", "", Nothing, 12)
+        Dim Stock = Function()
+                        Dim T As New DataTable
+                        T.Columns.Add("item", GetType(Integer)) : T.Columns.Add("name") : T.Columns.Add("qty", GetType(Decimal))
+                        T.Rows.Add(1, "Rice", 24D) : T.Rows.Add(99, "Loose", 5D) : T.Rows.Add(1, "Rice", 12D)
+                        T.AcceptChanges()
+                        T.Rows(2).Delete()
+                        Return T
+                    End Function
+        Try
+            SetSetupKey(PacksKey, "1")
+            Dim Packs As DataTable = Stock()
+            FastCache.ShapeInventoryDataTable_BasedOn_SystemSettings(Packs, Items, Nothing, Nothing, "item", "qty", False, AppendUnitOnItemNameCol_:=New OptionalParameters.OptionalString(True, "name"))
+            Assert.Equal({2D, 5D}, {CDec(Packs.Rows(0)("qty")), CDec(Packs.Rows(1)("qty"))})
+            Assert.Equal("Rice    |", Packs.Rows(0)("name"))
+            Assert.Equal(DataRowState.Deleted, Packs.Rows(2).RowState)
+            DropSetupKey(PacksKey)
+            SetSetupKey(AskKey, "1")
+            Dim Chosen As DataTable = Stock()
+            Chosen.Rows(1)("qty") = DBNull.Value
+            FastCache.ShapeInventoryDataTable_BasedOn_SystemSettings(Chosen, Items, Nothing, Nothing, "item", "qty", Pack_Or_Unit_Default_Value_:=New OptionalParameters.OptionalBoolean(True, True))
+            Assert.Equal(2D, CDec(Chosen.Rows(0)("qty")))
+            Assert.True(IsDBNull(Chosen.Rows(1)("qty")))
+        Finally
+            DropSetupKey(PacksKey)
+            DropSetupKey(AskKey)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LocalCoin_TakesItsNameFromSetupBeforeTheAssignedOne()
         StartSession()
         Try
