@@ -204,6 +204,18 @@ Public Class ScreenJobTests
     End Sub
 
     <Fact>
+    Public Sub FilterComboItems_SaysSoAndClosesForAComboWithoutItems()
+        StartSession()
+        Using Combo As New ComboX2, Boxes As New CoreDialogs
+            Using F As New FrmFilterComboItems(Combo, "City")
+                F.ShowDialog()
+                Assert.False(F.Visible)
+            End Using
+            Assert.Single(Boxes.Messages)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TextPadViewer_ShowsTheTextReadOnly()
         Using F As New FrmTextPadViewer("Error details", "line one" & vbCrLf & "line two", "Viewer")
             Open(F)
