@@ -80,6 +80,25 @@ Public Class ScreenRuleTests
     End Sub
 
     <Fact>
+    Public Sub PickDoc_PicksAVoucherWithoutSalesmanOrParty()
+        StartSession()
+        GrantedPermissions.Add(415)
+        Dim K As String = CoreKey().ToString
+        Dim Store As Integer = InsertRow("stores", "Name", "Store " & K, "Status", 1, "Branch", -1)
+        Touch("stores")
+        Dim Doc As Integer = InsertRow("Documents", "Code", 601, "Doctype", 4, "Store", Store, "Movedate", getdatex(Today))
+        Using F As New FrmPickDoc(SystemEnums.EnumDocTypes.Sales_Invoice), Boxes As New CoreDialogs, Range As New WhenOpen("FrmGet2Values", Sub(D) CType(D.Controls("BtnOK"), Button).PerformClick())
+            Open(F)
+            Ctl(Of ComboX2)(F, "txtstore").LockOnKey(Store)
+            Press(F, "BtnFilterByDate")
+            ClickCell(Ctl(Of DataGridView)(F, "Grd"), "btnselect", 0)
+            Assert.False(F.Visible)
+            Assert.Equal(Doc, F.SelectedDocSerial)
+            Assert.Equal(0, F.SelectedSalesManCode)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FindItem_FiltersByTheGroupPickedInTheTree()
         StartSession()
         Dim K As String = CoreKey().ToString
@@ -121,6 +140,20 @@ Public Class ScreenRuleTests
             F.AllowSelectionOfNodeWithChildren = True
             Press(F, "BtnSave")
             Assert.Equal(1, Startx)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TreeQuickSearch_GivesBackNoNodeWhenNothingMatches()
+        StartSession()
+        Using F As New FrmTreeQuickSearch(Tree())
+            Open(F)
+            Ctl(Of TextBox)(F, "txtname").Text = "Stock"
+            Press(F, "BtnFind")
+            Startx = 0
+            Press(F, "BtnSave")
+            Assert.Equal(0, Startx)
+            Assert.True(F.Visible)
         End Using
     End Sub
 
