@@ -438,6 +438,7 @@ Public Class IMLCs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                con.Dispose()
             End If
         End Try
         Return done
@@ -711,6 +712,7 @@ Public Class IMLCs_DAO
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
                     End If
+                    Con.Dispose()
                 End If
 
             End Try
