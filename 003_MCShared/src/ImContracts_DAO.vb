@@ -251,6 +251,7 @@ Public Class ImContracts_DAO
 			LogError(ex, " ::ImContracts.DeleteSomeItems")
 			res = False
 			If IsTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+			Con.Dispose()
 		End Try
 		Return res
 
@@ -534,6 +535,7 @@ Public Class ImContracts_DAO
 				' Inside a caller's transaction the error is rethrown and rollback is left to the
 				' caller. Otherwise the transaction started here is rolled back.
 				If IsTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+				Con.Dispose()
 			End Try
 		End Using
 		Return IsProccess
