@@ -240,6 +240,7 @@ Partial Public Class ImItems_DAO
                 ' DBTrans is Nothing only when Open or BeginTransaction failed before a
                 ' transaction existed.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                myCn.Dispose()
             End If
         End Try
 
@@ -552,6 +553,7 @@ Partial Public Class ImItems_DAO
                 ' Only the method's own transaction is rolled back here.
                 If TransFlag Then Throw New Exception       'if I am using transaction THROW Exception  to make the user do rollback
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback() ' in case of my transaction isolated 
+                myCn.Dispose()
             End Try
         End Using ' cmdx
         Return Res
