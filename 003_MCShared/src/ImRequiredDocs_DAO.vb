@@ -311,6 +311,7 @@ Public Class ImRequiredDocs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                cn.Dispose()
             End If
         End Try
         Return Result_
@@ -568,6 +569,7 @@ Public Class ImRequiredDocs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                cn.Dispose()
             End If
         Finally
             If Not cmd Is Nothing Then DirectCast(cmd, IDisposable).Dispose()
