@@ -298,6 +298,7 @@ Public Class Income_DAO
                 ' Rolls back only the transaction this method began. A failure before
                 ' BeginTransaction leaves DBTrans as Nothing.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                cn.Dispose()
             End If
         End Try
         Return Result
@@ -575,6 +576,7 @@ Public Class Income_DAO
                     ' Rolls back only a transaction begun here. With a caller's transaction the
                     ' error is rethrown for the caller to roll back.
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    cn.Dispose()
 
                 End If
             End Try
