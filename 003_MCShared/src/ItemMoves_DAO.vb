@@ -419,6 +419,7 @@ Public Class ItemMoves_DAO
                 If IsNothing(DBTrans) = False Then
                     DBTrans.Rollback()
                 End If
+                SqlConn.Dispose()
             End If
         End Try
         Return Out_
@@ -731,6 +732,7 @@ Public Class ItemMoves_DAO
                     If IsNothing(DBTrans) = False Then
                         DBTrans.Rollback()
                     End If
+                    SqlConn.Dispose()
                 End If
             End Try
         End Using
