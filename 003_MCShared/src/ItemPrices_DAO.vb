@@ -325,6 +325,7 @@ Public Class ItemPrices_DAO
                 If IsNothing(DBTrans) = False Then
                     DBTrans.Rollback()
                 End If
+                Con.Dispose()
             End If
         End Try
         Return result
@@ -591,6 +592,7 @@ Public Class ItemPrices_DAO
                     If IsNothing(DBTrans) = False Then
                         DBTrans.Rollback()
                     End If
+                    Con.Dispose()
                 End If
             End Try
         End Using
