@@ -215,6 +215,7 @@ Public Class ItemsAddOns_DAO
             ' Rollback is done only for a transaction this method opened. A caller's transaction
             ' gets an exception instead.
             If IsInTrans Then Throw New Exception Else If Not (IsNothing(DBTrans)) Then DBTrans.Rollback()
+            Conn.Dispose()
         End Try
         Return ReturnValue
     End Function
@@ -417,6 +418,7 @@ Public Class ItemsAddOns_DAO
             Catch ex As Exception
                 LogError(ex, " ::ItemsAddOns.UpdateDataTable")
                 If IsinTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                Conn.Dispose()
                 Return False
             End Try
         End Using
