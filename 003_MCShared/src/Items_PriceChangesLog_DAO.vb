@@ -295,6 +295,7 @@ Public Class Items_PriceChangesLog_DAO
                 Throw New Exception
             End If
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBCon.Dispose()
         End Try
         Return DeleteDone
     End Function
@@ -551,6 +552,7 @@ Public Class Items_PriceChangesLog_DAO
                     Throw New Exception
                 End If
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBCon.Dispose()
             End Try
         End Using
         Return result
