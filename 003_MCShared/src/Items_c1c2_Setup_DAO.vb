@@ -323,6 +323,7 @@ Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRe
 			Throw New Exception
 		End If
 		If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+		DBCon.Dispose()
 	End Try
 	Return Res
 End Function
@@ -552,6 +553,7 @@ Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List
 				Throw New Exception
 			End If
 			If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+			DBCon.Dispose()
 		End Try
 	End Using
 	Return Res
