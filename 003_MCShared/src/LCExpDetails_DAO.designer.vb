@@ -315,6 +315,7 @@ Public Class LCExpDetails_DAO
                 DBTrans.Rollback()
 
             End If
+            Con.Dispose()
         Finally
 
         End Try
@@ -590,6 +591,7 @@ Public Class LCExpDetails_DAO
                     DBTrans.Rollback()
 
                 End If
+                Con.Dispose()
             Finally
             End Try
 
