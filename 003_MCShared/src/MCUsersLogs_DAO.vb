@@ -454,6 +454,7 @@ Public Class MCUsersLogs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                ConObj.Dispose()
             End If
         End Try
 
@@ -734,6 +735,7 @@ Public Class MCUsersLogs_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    ConObj.Dispose()
                 End If
                 Return False
             End Try
