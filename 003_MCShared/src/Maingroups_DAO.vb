@@ -302,6 +302,7 @@ Public Class Maingroups_DAO
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
                 End If
+                Con.Dispose()
             End If
         End Try
 
@@ -645,6 +646,7 @@ Public Class Maingroups_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    Con.Dispose()
                 End If
             End Try
         End Using
