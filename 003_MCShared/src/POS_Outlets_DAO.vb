@@ -244,6 +244,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
                 End If
+                DBCon.Dispose()
             End If
         End Try
         Return Res
@@ -535,6 +536,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
                     End If
+                    DBCon.Dispose()
                 End If
             End Try
         End Using
