@@ -262,6 +262,7 @@ Public Class Pics_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                Sqlcon.Dispose()
             End If
         End Try
         Return RetVal
@@ -491,6 +492,7 @@ Public Class Pics_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    Sqlcon.Dispose()
                 End If
             End Try
         End Using
