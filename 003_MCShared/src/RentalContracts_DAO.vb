@@ -406,6 +406,7 @@ Partial Public Class RentalContracts_DAO
             ' DBTrans is still Nothing when Open itself failed, and then there is nothing to roll
             ' back.
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            Cn.Dispose()
         End Try
         Return ResultValue
     End Function
@@ -688,6 +689,7 @@ Partial Public Class RentalContracts_DAO
                 ResultValue = False
                 If UseTrans Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                Cn.Dispose()
             End Try
         End Using
         Return ResultValue
