@@ -171,6 +171,7 @@ Partial Public Class Res_Tables_DAO
             ' the rollback to the caller.
             If UseInputDBTrans = True Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            cn.Dispose()
         End Try
         Return Res
     End Function
@@ -392,6 +393,7 @@ Partial Public Class Res_Tables_DAO
                 ' returned.
                 If UseInputDBTrans = True Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                cn.Dispose()
             End Try
         End Using
         Return res
