@@ -455,7 +455,9 @@ Public Class IMLCs_DAO
         Cols.Add(EnumColumns.Serial)
 
         Dim Serials As New List(Of Integer)
-        For Each Row As DataRow In GetDataTable(Cols, Filters, DBTrans:=DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, DBTrans:=DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             Serials.Add(Row(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
