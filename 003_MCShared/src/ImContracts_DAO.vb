@@ -267,7 +267,9 @@ Public Class ImContracts_DAO
 		Dim Cols As New List(Of EnumColumns)
 		Cols.Add(EnumColumns.Serial)
 		Dim SerialsList As New List(Of Integer)
-		For Each Row As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+		Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+		If Ds.Tables.Count = 0 Then Return False
+		For Each Row As DataRow In Ds.Tables(0).Rows
 			SerialsList.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
 		Next
 		If DeleteSomeItems(SerialsList, DBTrans) Then _
