@@ -259,7 +259,9 @@ Partial Public Class ImItems_DAO
         Dim Serials As New List(Of Integer)
         ' Reads Tables(0) directly. If the select fails without a transaction, the DataSet has no
         ' tables and this line throws.
-        For Each rw As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each rw As DataRow In Ds.Tables(0).Rows
             Serials.Add(rw(GetColumnName(EnumColumns.Serial)))
         Next
 
