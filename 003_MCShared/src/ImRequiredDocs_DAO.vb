@@ -325,7 +325,9 @@ Public Class ImRequiredDocs_DAO
         Dim Cols As New List(Of EnumColumns)
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
-        For Each r As DataRow In Me.GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows 'Second parameter for filters
+        Dim Ds As DataSet = Me.GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each r As DataRow In Ds.Tables(0).Rows 'Second parameter for filters
             Serials.Add(r(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then Result_ = True
