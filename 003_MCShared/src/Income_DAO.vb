@@ -315,7 +315,9 @@ Public Class Income_DAO
         ColList.Add(EnumColumns.Serial)
 
         Dim SerialList As New List(Of Integer)
-        For Each SerialRow As DataRow In GetDataTable(ColList, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(ColList, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each SerialRow As DataRow In Ds.Tables(0).Rows
             SerialList.Add(SerialRow.Item(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(SerialList, DBTrans) Then
