@@ -437,7 +437,9 @@ Public Class ItemMoves_DAO
         Dim Serials As New List(Of Integer)
         ' Only the Serial column is fetched, and it runs on the caller's transaction when there is
         ' one, so the select and the deletes see the same data.
-        For Each Dr As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Dr As DataRow In Ds.Tables(0).Rows
             Serials.Add(Dr(GetColumnName(EnumColumns.Serial)))
         Next
 
