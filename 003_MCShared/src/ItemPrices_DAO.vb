@@ -342,7 +342,9 @@ Public Class ItemPrices_DAO
 
         Dim DelSerials As New List(Of Integer)
         ' With a shared transaction a failed select throws here, so no delete is attempted.
-        For Each row As DataRow In GetDataTable(cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row As DataRow In Ds.Tables(0).Rows
             DelSerials.Add(row(GetColumnName(ItemPrices_DAO.EnumColumns.Serial)))
         Next
         If DeleteSomeItems(DelSerials, DBTrans) = True Then
