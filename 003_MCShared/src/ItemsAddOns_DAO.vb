@@ -226,7 +226,9 @@ Public Class ItemsAddOns_DAO
         Dim Itemcodes As New List(Of Integer)
         ' The matching serials are read first and then deleted one by one. Without DBTrans the
         ' read and the deletes do not share a transaction.
-        For Each row As DataRow In Me.GetDataTable(Columns, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = Me.GetDataTable(Columns, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row As DataRow In Ds.Tables(0).Rows
             Itemcodes.Add(CType(row(GetColumnName(EnumColumns.Serial)), Integer))
         Next
         If DeleteSomeItems(Itemcodes, DBTrans) Then ReturnValue = True
