@@ -312,7 +312,9 @@ Public Class Items_PriceChangesLog_DAO
         Dim Cols As New List(Of EnumColumns)
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Int32)
-        For Each Row As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             Serials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
