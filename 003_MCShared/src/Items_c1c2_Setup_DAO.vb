@@ -336,7 +336,9 @@ Public Function DeleteSomeItems(ByVal Filters As List(Of Criteria), Optional ByR
 	Dim Cols As New List(Of EnumColumns)
 	Cols.Add(EnumColumns.Serial)
 	Dim Serials As New List(Of Integer)
-	For Each Row As DataRow In GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans).Tables(0).Rows
+	Dim Ds As DataSet = GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans)
+	If Ds.Tables.Count = 0 Then Return False
+	For Each Row As DataRow In Ds.Tables(0).Rows
 		Serials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
 	Next
 	If DeleteSomeItems(Serials, DBTrans) Then
