@@ -330,7 +330,9 @@ Public Class LCExpDetails_DAO
 
 
         Dim ListLCExpDetails As New List(Of Int32)
-        For Each LCExpDetail As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each LCExpDetail As DataRow In Ds.Tables(0).Rows
             ListLCExpDetails.Add(LCExpDetail.Item(GetColumnName(EnumColumns.Serial)))
         Next
 
