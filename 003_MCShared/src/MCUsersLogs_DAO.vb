@@ -475,7 +475,9 @@ Public Class MCUsersLogs_DAO
         Dim SerialList As New List(Of Integer)
         ' Without DBTrans this search runs before DeleteSomeItems opens its transaction. Rows that
         ' start matching in between are not deleted.
-        For Each DR As DataRow In GetDataTable(SearchCols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(SearchCols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each DR As DataRow In Ds.Tables(0).Rows
             SerialList.Add(DR.Item(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(SerialList, DBTrans) Then Rslt = True
