@@ -323,7 +323,9 @@ Public Class Maingroups_DAO
         ' The serials are selected first, inside the caller's transaction if one is given, and
         ' then deleted one at a time. With Filters Nothing or empty, every group whose serial is
         ' not 0 is selected and deleted.
-        For Each rows In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each rows In Ds.Tables(0).Rows
             Serials.Add(rows(Me.GetColumnName(EnumColumns.Serial)))
         Next
 
