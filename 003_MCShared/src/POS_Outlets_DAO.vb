@@ -259,7 +259,9 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
         Dim Cols As New List(Of EnumColumns)
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
-        For Each DataRow As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each DataRow As DataRow In Ds.Tables(0).Rows
             Serials.Add(CInt(DataRow.Item(GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(Serials, DBTrans) = True Then
