@@ -275,7 +275,9 @@ Public Class Pics_DAO
         Dim L As New List(Of Integer)
         ' A Nothing or empty Filters list selects every row with Serial<>0, so everything found is
         ' deleted.
-        For Each Row As DataRow In GetDataTable(Columns, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Columns, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             L.Add(Row.Item(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(L, DBTrans) Then RetVal = True
