@@ -424,7 +424,9 @@ Partial Public Class RentalContracts_DAO
         Dim Results As New List(Of Integer)
         ' Without paging GetDataTable returns a single table, so Tables(0) holds every matching
         ' row.
-        For Each Row As DataRow In GetDataTable(ColsList, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(ColsList, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             ' The cell value is converted implicitly to Integer.
             Results.Add(Row(GetColumnName(EnumColumns.Serial)))
         Next
