@@ -187,7 +187,9 @@ Partial Public Class Res_Tables_DAO
         Dim Serials As New List(Of Integer)
         ' The transaction is passed on so the selection sees uncommitted changes made earlier in
         ' the same transaction.
-        For Each row As DataRow In GetDataTable(PrimaryColumnsList, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(PrimaryColumnsList, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row As DataRow In Ds.Tables(0).Rows
             Serials.Add(CType(row(GetColumnName(EnumColumns.Serial)), Integer))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then Res = True
