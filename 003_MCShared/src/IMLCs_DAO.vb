@@ -865,10 +865,9 @@ Public Class IMLCs_DAO
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            ' The cache holds a single record and is not keyed by Serial. Once DataObj is set, by
-            ' LoadItem or by any setter, the Serial argument is ignored and the cached value is
-            ' returned.
-            If Not IsNothing(DataObj) Then
+            ' The cache holds a single record. When DataObj holds this Serial, set by LoadItem or by
+            ' any setter, the cached value is returned.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
                 Return LoadItem(Serial).Name
@@ -920,7 +919,7 @@ Public Class IMLCs_DAO
             If UpdateInternalObj Then
                 ' When nothing is cached yet, the setter creates a blank record. Later getters
                 ' then return defaults for every other field instead of loading the row.
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
         End Set
@@ -930,7 +929,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Supplierinvoiceno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplierinvoiceno
             Else
                 Return LoadItem(Serial).Supplierinvoiceno
@@ -975,7 +974,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Supplierinvoiceno = value
             End If
         End Set
@@ -985,7 +984,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Supplierproformano(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplierproformano
             Else
                 Return LoadItem(Serial).Supplierproformano
@@ -1030,7 +1029,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Supplierproformano = value
             End If
         End Set
@@ -1040,7 +1039,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Return LoadItem(Serial).Remarks
@@ -1085,7 +1084,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -1095,7 +1094,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Bank(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bank
             Else
                 Return LoadItem(Serial).Bank
@@ -1140,7 +1139,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Bank = value
             End If
         End Set
@@ -1150,7 +1149,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Estfreightdate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Estfreightdate
             Else
                 Return LoadItem(Serial).Estfreightdate
@@ -1195,7 +1194,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Estfreightdate = value
             End If
         End Set
@@ -1205,7 +1204,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Actualfreightdate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actualfreightdate
             Else
                 Return LoadItem(Serial).Actualfreightdate
@@ -1250,7 +1249,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Actualfreightdate = value
             End If
         End Set
@@ -1260,7 +1259,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Blno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Blno
             Else
                 Return LoadItem(Serial).Blno
@@ -1305,7 +1304,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Blno = value
             End If
         End Set
@@ -1315,7 +1314,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Ffname(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ffname
             Else
                 Return LoadItem(Serial).Ffname
@@ -1360,7 +1359,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Ffname = value
             End If
         End Set
@@ -1370,7 +1369,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Sealinename(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sealinename
             Else
                 Return LoadItem(Serial).Sealinename
@@ -1415,7 +1414,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Sealinename = value
             End If
         End Set
@@ -1425,7 +1424,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Loadingport(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Loadingport
             Else
                 Return LoadItem(Serial).Loadingport
@@ -1470,7 +1469,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Loadingport = value
             End If
         End Set
@@ -1480,7 +1479,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Arrivalport(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Arrivalport
             Else
                 Return LoadItem(Serial).Arrivalport
@@ -1525,7 +1524,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Arrivalport = value
             End If
         End Set
@@ -1535,7 +1534,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
                 Return LoadItem(Serial).Coinrate
@@ -1580,7 +1579,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Coinrate = value
             End If
         End Set
@@ -1590,7 +1589,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Customsbroker(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Customsbroker
             Else
                 Return LoadItem(Serial).Customsbroker
@@ -1635,7 +1634,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Customsbroker = value
             End If
         End Set
@@ -1645,7 +1644,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Country(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Country
             Else
                 Return LoadItem(Serial).Country
@@ -1690,7 +1689,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Country = value
             End If
         End Set
@@ -1700,7 +1699,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Customsdocno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Customsdocno
             Else
                 Return LoadItem(Serial).Customsdocno
@@ -1745,7 +1744,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Customsdocno = value
             End If
         End Set
@@ -1755,7 +1754,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Estdeliverydate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Estdeliverydate
             Else
                 Return LoadItem(Serial).Estdeliverydate
@@ -1800,7 +1799,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Estdeliverydate = value
             End If
         End Set
@@ -1810,7 +1809,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Actualdeliverydate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actualdeliverydate
             Else
                 Return LoadItem(Serial).Actualdeliverydate
@@ -1855,7 +1854,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Actualdeliverydate = value
             End If
         End Set
@@ -1865,7 +1864,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Imcontract(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Imcontract
             Else
                 Return LoadItem(Serial).Imcontract
@@ -1910,7 +1909,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Imcontract = value
             End If
         End Set
@@ -1920,7 +1919,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 Return LoadItem(Serial).Scode
@@ -1965,7 +1964,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -1976,7 +1975,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
                 Return LoadItem(Serial).Servernow
@@ -2021,7 +2020,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -2031,7 +2030,7 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
                 Return LoadItem(Serial).Status
@@ -2076,7 +2075,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Status = value
             End If
         End Set
