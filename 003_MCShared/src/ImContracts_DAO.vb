@@ -649,9 +649,8 @@ Public Class ImContracts_DAO
 #Region "Public Properites"
 #Region "Scode"
 	''' <summary>
-	''' Scode is the default property. The getter returns the cached DataObj field whenever any
-	''' contract is cached, ignoring Serial. Only when nothing is cached does it load the row for
-	''' Serial, which also caches it.
+	''' Scode is the default property. The getter returns the cached DataObj field when the cached
+	''' contract is this Serial. Otherwise it loads the row for Serial, which also caches it.
 	''' </summary>
 	Default Public Property Scode(Serial As Integer, _
 					   Optional UpdateDB As Boolean = True, _
@@ -659,7 +658,7 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 Dim Info As ImContractInfo = LoadItem(Serial)
@@ -710,10 +709,10 @@ Public Class ImContracts_DAO
             End If
 
             ' The cache is updated even when the database write failed and was swallowed. If
-            ' nothing was cached, a new object holds only this field, with Serial 0 and defaults
-            ' elsewhere.
+            ' nothing was cached for this Serial, a new object holds only this field and Serial, with
+            ' defaults elsewhere.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Scode = Value
             End If
 
@@ -734,7 +733,7 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
                 Dim Info As ImContractInfo = LoadItem(Serial)
@@ -781,7 +780,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Movedate = Value
             End If
 
@@ -798,7 +797,7 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
                 Dim Info As ImContractInfo = LoadItem(Serial)
@@ -845,7 +844,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Coin = Value
             End If
 
@@ -862,7 +861,7 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
                 Dim Info As ImContractInfo = LoadItem(Serial)
@@ -909,7 +908,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Coinrate = Value
             End If
 
@@ -926,7 +925,7 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Dim Info As ImContractInfo = LoadItem(Serial)
@@ -973,7 +972,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Remarks = Value
             End If
 
@@ -990,7 +989,7 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
                 Dim Info As ImContractInfo = LoadItem(Serial)
@@ -1037,7 +1036,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Name = Value
             End If
 
@@ -1054,7 +1053,7 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
                 Dim Info As ImContractInfo = LoadItem(Serial)
@@ -1101,7 +1100,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Code = Value
             End If
 
@@ -1118,7 +1117,7 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
                 Dim Info As ImContractInfo = LoadItem(Serial)
@@ -1165,7 +1164,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Status = Value
             End If
 
@@ -1182,7 +1181,7 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
                 Dim Info As ImContractInfo = LoadItem(Serial)
@@ -1229,7 +1228,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Servernow = Value
             End If
 
@@ -1246,7 +1245,7 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplier
             Else
                 Dim Info As ImContractInfo = LoadItem(Serial)
@@ -1293,7 +1292,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Supplier = Value
             End If
 
