@@ -711,11 +711,11 @@ Partial Public Class ImItems_DAO
     ''' </summary>
     Default Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' The getter ignores Serial whenever DataObj is set and returns the cached value,
-            ' whichever row it came from. With no cache it loads the row, and that LoadItem call
-            ' also fills the cache, so later reads for any Serial return this row. If LoadItem
-            ' returns Nothing, reading the field from it throws.
-            If Not IsNothing(DataObj) Then
+            ' The getter returns the cached value when DataObj holds this Serial. Otherwise it
+            ' loads the row, and that LoadItem call also fills the cache, so later reads for this
+            ' Serial return this row. If LoadItem returns Nothing, reading the field from it
+            ' throws.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
                 Return LoadItem(Serial).Itemcode
@@ -767,7 +767,7 @@ Partial Public Class ImItems_DAO
             If UpdateInternalObj Then
                 ' A new cache object carries only this field. Its other fields, Serial included,
                 ' stay at their defaults, and later getters return those defaults.
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Itemcode = Value
             End If
         End Set
@@ -778,8 +778,8 @@ Partial Public Class ImItems_DAO
     ''' </summary>
     Public Property Price(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
                 Return LoadItem(Serial).Price
@@ -823,7 +823,7 @@ Partial Public Class ImItems_DAO
 
             ' Updated even when the write failed outside a transaction.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Price = Value
             End If
         End Set
@@ -834,8 +834,8 @@ Partial Public Class ImItems_DAO
     ''' </summary>
     Public Property Qty(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty
             Else
                 Return LoadItem(Serial).Qty
@@ -879,7 +879,7 @@ Partial Public Class ImItems_DAO
 
             ' Updated even when the write failed outside a transaction.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Qty = Value
             End If
         End Set
@@ -890,8 +890,8 @@ Partial Public Class ImItems_DAO
     ''' </summary>
     Public Property Qty2(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2
             Else
                 Return LoadItem(Serial).Qty2
@@ -935,7 +935,7 @@ Partial Public Class ImItems_DAO
 
             ' Updated even when the write failed outside a transaction.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Qty2 = Value
             End If
         End Set
@@ -947,7 +947,7 @@ Partial Public Class ImItems_DAO
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
             ' Same caching rule as Itemcode. A missing row yields "" here, not Nothing.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Return LoadItem(Serial).Remarks
@@ -991,7 +991,7 @@ Partial Public Class ImItems_DAO
 
             ' Updated even when the write failed outside a transaction.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Remarks = Value
             End If
         End Set
@@ -1002,8 +1002,8 @@ Partial Public Class ImItems_DAO
     ''' </summary>
     Public Property Sidetype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidetype
             Else
                 Return LoadItem(Serial).Sidetype
@@ -1047,7 +1047,7 @@ Partial Public Class ImItems_DAO
 
             ' Updated even when the write failed outside a transaction.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Sidetype = Value
             End If
         End Set
@@ -1058,8 +1058,8 @@ Partial Public Class ImItems_DAO
     ''' </summary>
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
                 Return LoadItem(Serial).Sidecode
@@ -1103,7 +1103,7 @@ Partial Public Class ImItems_DAO
 
             ' Updated even when the write failed outside a transaction.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Sidecode = Value
             End If
         End Set
@@ -1114,8 +1114,8 @@ Partial Public Class ImItems_DAO
     ''' </summary>
     Public Property Packsize(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
                 Return LoadItem(Serial).Packsize
@@ -1159,7 +1159,7 @@ Partial Public Class ImItems_DAO
 
             ' Updated even when the write failed outside a transaction.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Packsize = Value
             End If
         End Set
@@ -1170,8 +1170,8 @@ Partial Public Class ImItems_DAO
     ''' </summary>
     Public Property Packcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packcode
             Else
                 Return LoadItem(Serial).Packcode
@@ -1215,7 +1215,7 @@ Partial Public Class ImItems_DAO
 
             ' Updated even when the write failed outside a transaction.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Packcode = Value
             End If
         End Set
