@@ -6,7 +6,7 @@ Public Class ImRequiredDocs_DAO
     Implements IDisposable
     ''' <summary>
     ''' Cached copy of the last row loaded or written through the column properties. All those
-    ''' properties share it, and it is not keyed by Serial.
+    ''' properties share it, and use it only for its own Serial.
     ''' </summary>
     Private DataObj As ImRequiredDocInfo = Nothing
 #Region "Constructor"
@@ -642,14 +642,13 @@ Public Class ImRequiredDocs_DAO
 
 #Region " Get and Set Depending on Internal Obj "
     ''' <summary>
-    ''' Default property, so dao(serial) = value works. Get returns the cached Contract whenever a
-    ''' cache exists, even one loaded for another Serial. Serial only matters when the cache is
-    ''' empty, and LoadItem then fills the cache. If LoadItem hits a database error it returns
+    ''' Default property, so dao(serial) = value works. Get returns the cached Contract when the
+    ''' cache holds this Serial. Otherwise LoadItem loads Serial and fills the cache. If LoadItem hits a database error it returns
     ''' Nothing and this read throws.
     ''' </summary>
     Default Public Property Contract(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Contract
             Else : Return LoadItem(Serial).Contract
             End If
@@ -695,7 +694,7 @@ Public Class ImRequiredDocs_DAO
             ' The cache is updated even when the database write failed. A cache created here has
             ' every other field at its default.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Contract = value
             End If
         End Set
@@ -705,7 +704,7 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else : Return LoadItem(Serial).Remarks
             End If
@@ -745,7 +744,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -755,7 +754,7 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else : Return LoadItem(Serial).Scode
             End If
@@ -795,7 +794,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -806,7 +805,7 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else : Return LoadItem(Serial).Servernow
             End If
@@ -846,7 +845,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -856,7 +855,7 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property LC(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LC
             Else : Return LoadItem(Serial).LC
             End If
@@ -896,7 +895,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.LC = value
             End If
         End Set
@@ -906,7 +905,7 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Duedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Duedate
             Else : Return LoadItem(Serial).Duedate
             End If
@@ -946,7 +945,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Duedate = value
             End If
         End Set
@@ -956,7 +955,7 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else : Return LoadItem(Serial).Movedate
             End If
@@ -996,7 +995,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Movedate = value
             End If
         End Set
@@ -1006,7 +1005,7 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else : Return LoadItem(Serial).Status
             End If
@@ -1046,7 +1045,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Status = value
             End If
         End Set
@@ -1056,7 +1055,7 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Opremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Opremarks
             Else : Return LoadItem(Serial).Opremarks
             End If
@@ -1096,7 +1095,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Opremarks = value
             End If
         End Set
@@ -1106,7 +1105,7 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property DocName(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.DocName
             Else : Return LoadItem(Serial).DocName
             End If
@@ -1146,7 +1145,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.DocName = value
             End If
         End Set
