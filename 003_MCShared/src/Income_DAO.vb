@@ -669,14 +669,14 @@ Public Class Income_DAO
 
     ''' <summary>
     ''' As the Default property, dao(serial) reads or writes Movedate. The getter returns the cached
-    ''' DataObj whenever one exists, whatever Serial is passed. Only with an empty cache does it
-    ''' load Serial, which also caches that record. The setter writes one column when UpdateDB is
+    ''' DataObj when it holds this Serial. Otherwise it loads Serial, which also caches that
+    ''' record. The setter writes one column when UpdateDB is
     ''' True, then updates the cache when UpdateInternalObj is True. The other column properties
     ''' below follow the same rules.
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Movedate
             Else
                 Return (LoadItem(Serial).Movedate)
@@ -730,14 +730,14 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Movedate = Value
                 Else
 
-                    ' A cache created here holds only this field, with Serial 0. Later getters
-                    ' return its defaults for every other field instead of loading from the
+                    ' A cache created here holds only this field and Serial. Later getters for this
+                    ' Serial return its defaults for every other field instead of loading from the
                     ' database.
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Movedate = Value
                 End If
             End If
@@ -745,7 +745,7 @@ Public Class Income_DAO
     End Property
     Public Property Itype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Itype
             Else
                 Return (LoadItem(Serial).Itype)
@@ -795,11 +795,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Itype = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Itype = Value
                 End If
             End If
@@ -811,7 +811,7 @@ Public Class Income_DAO
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Movetext
             Else
                 Return (LoadItem(Serial).Movetext)
@@ -861,11 +861,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Movetext = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Movetext = Value
                 End If
             End If
@@ -873,7 +873,7 @@ Public Class Income_DAO
     End Property
     Public Property Safemove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Safemove
             Else
                 Return (LoadItem(Serial).Safemove)
@@ -923,11 +923,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Safemove = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Safemove = Value
                 End If
             End If
@@ -935,7 +935,7 @@ Public Class Income_DAO
     End Property
     Public Property Guard(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Guard
             Else
                 Return (LoadItem(Serial).Guard)
@@ -985,11 +985,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Guard = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Guard = Value
                 End If
             End If
@@ -997,7 +997,7 @@ Public Class Income_DAO
     End Property
     Public Property Bankmove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Bankmove
             Else
                 Return (LoadItem(Serial).Bankmove)
@@ -1047,11 +1047,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Bankmove = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Bankmove = Value
                 End If
             End If
@@ -1059,7 +1059,7 @@ Public Class Income_DAO
     End Property
     Public Property Amount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Amount
             Else
                 Return (LoadItem(Serial).Amount)
@@ -1109,11 +1109,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Amount = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Amount = Value
                 End If
             End If
@@ -1121,7 +1121,7 @@ Public Class Income_DAO
     End Property
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Coin
             Else
                 Return (LoadItem(Serial).Coin)
@@ -1171,11 +1171,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Coin = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Coin = Value
                 End If
             End If
@@ -1183,7 +1183,7 @@ Public Class Income_DAO
     End Property
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Coinrate
             Else
                 Return (LoadItem(Serial).Coinrate)
@@ -1233,11 +1233,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Coinrate = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Coinrate = Value
                 End If
             End If
@@ -1245,7 +1245,7 @@ Public Class Income_DAO
     End Property
     Public Property Cc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Cc
             Else
                 Return (LoadItem(Serial).Cc)
@@ -1295,11 +1295,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Cc = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Cc = Value
                 End If
             End If
@@ -1307,7 +1307,7 @@ Public Class Income_DAO
     End Property
     Public Property Activity(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Activity
             Else
                 Return (LoadItem(Serial).Activity)
@@ -1357,11 +1357,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Activity = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Activity = Value
                 End If
             End If
@@ -1374,7 +1374,7 @@ Public Class Income_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As DateTime
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             Else
                 Return (LoadItem(Serial).Servernow)
@@ -1424,11 +1424,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Servernow = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Servernow = Value
                 End If
             End If
@@ -1436,7 +1436,7 @@ Public Class Income_DAO
     End Property
     Public Property Adjustment(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Adjustment
             Else
                 Return (LoadItem(Serial).Adjustment)
@@ -1481,11 +1481,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Adjustment = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Adjustment = Value
                 End If
             End If
@@ -1493,7 +1493,7 @@ Public Class Income_DAO
     End Property
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Document
             Else
                 Return (LoadItem(Serial).Document)
@@ -1543,11 +1543,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Document = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Document = Value
                 End If
             End If
