@@ -10,9 +10,8 @@ Public Class ItemMoves_DAO
     Implements IDisposable
 
     ''' <summary>
-    ''' The single cached row behind every column property. It is not keyed by serial. Whatever row
-    ''' LoadItem last stored, or whatever fields a setter last wrote, is what every getter returns,
-    ''' no matter which Serial the getter is given.
+    ''' The single cached row behind every column property: the row LoadItem last stored, or the
+    ''' fields a setter last wrote. A getter returns from it only for its own Serial.
     ''' </summary>
     Private DataObj As itemmoveInfo = Nothing
 
@@ -914,11 +913,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            ' Once anything is cached, the getter returns the cached value and ignores the Serial
-            ' argument. The row is loaded only when the cache is empty. LoadItem also fills the
-            ' cache, so the first serial read stays in effect until the cache is replaced or the
-            ' object is disposed. All the column properties below follow this same rule.
-            If IsNothing(DataObj) = False Then
+            ' When the cache holds this Serial, the getter returns the cached value. Otherwise the
+            ' row is loaded, and LoadItem also fills the cache with it. All the column properties
+            ' below follow this same rule.
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
                 ' If LoadItem fails it returns Nothing, and reading the member here throws
@@ -980,7 +978,7 @@ Public Class ItemMoves_DAO
                 ' field. After that, getters for the other columns return the defaults (0, "" or
                 ' the default Date) rather than loading the row, because the cache is no longer
                 ' empty.
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Movedate = value
             End If
         End Set
@@ -995,7 +993,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Store
             Else
                 Return LoadItem(Serial).Store
@@ -1037,7 +1035,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Store = value
             End If
         End Set
@@ -1052,7 +1050,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
                 Return LoadItem(Serial).Itemcode
@@ -1094,7 +1092,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Itemcode = value
             End If
         End Set
@@ -1109,7 +1107,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
                 Return LoadItem(Serial).Qtyin
@@ -1151,7 +1149,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Qtyin = value
             End If
         End Set
@@ -1166,7 +1164,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
                 Return LoadItem(Serial).Qtyout
@@ -1208,7 +1206,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Qtyout = value
             End If
         End Set
@@ -1223,7 +1221,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
                 Return LoadItem(Serial).Price
@@ -1265,7 +1263,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Price = value
             End If
         End Set
@@ -1280,7 +1278,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Document
             Else
                 Return LoadItem(Serial).Document
@@ -1322,7 +1320,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Document = value
             End If
         End Set
@@ -1337,7 +1335,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Posdoc
             Else
                 Return LoadItem(Serial).Posdoc
@@ -1379,7 +1377,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Posdoc = value
             End If
         End Set
@@ -1394,7 +1392,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
                 Return LoadItem(Serial).Movecode
@@ -1436,7 +1434,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Movecode = value
             End If
         End Set
@@ -1451,7 +1449,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Salestaxes
             Else
                 Return LoadItem(Serial).Salestaxes
@@ -1493,7 +1491,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Salestaxes = value
             End If
         End Set
@@ -1509,7 +1507,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
                 Return LoadItem(Serial).Movetext
@@ -1551,7 +1549,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Movetext = value
             End If
         End Set
@@ -1566,7 +1564,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Addvalue
             Else
                 Return LoadItem(Serial).Addvalue
@@ -1608,7 +1606,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Addvalue = value
             End If
         End Set
@@ -1624,7 +1622,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Batchno
             Else
                 Return LoadItem(Serial).Batchno
@@ -1666,7 +1664,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Batchno = value
             End If
         End Set
@@ -1681,7 +1679,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discount
             Else
                 Return LoadItem(Serial).Discount
@@ -1723,7 +1721,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Discount = value
             End If
         End Set
@@ -1739,7 +1737,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discountprecentage
             Else
                 Return LoadItem(Serial).Discountprecentage
@@ -1781,7 +1779,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Discountprecentage = value
             End If
         End Set
@@ -1797,7 +1795,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Return LoadItem(Serial).Remarks
@@ -1839,7 +1837,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -1854,7 +1852,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2in
             Else
                 Return LoadItem(Serial).Qty2in
@@ -1896,7 +1894,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Qty2in = value
             End If
         End Set
@@ -1911,7 +1909,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2out
             Else
                 Return LoadItem(Serial).Qty2out
@@ -1953,7 +1951,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Qty2out = value
             End If
         End Set
@@ -1968,7 +1966,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Relateditem
             Else
                 Return LoadItem(Serial).Relateditem
@@ -2010,7 +2008,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Relateditem = value
             End If
         End Set
@@ -2025,7 +2023,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
                 Return LoadItem(Serial).Packsize
@@ -2067,7 +2065,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Packsize = value
             End If
         End Set
@@ -2082,7 +2080,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packcode
             Else
                 Return LoadItem(Serial).Packcode
@@ -2124,7 +2122,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Packcode = value
             End If
         End Set
@@ -2139,7 +2137,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Worker
             Else
                 Return LoadItem(Serial).Worker
@@ -2181,7 +2179,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Worker = value
             End If
         End Set
@@ -2196,7 +2194,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Avgbprice
             Else
                 Return LoadItem(Serial).Avgbprice
@@ -2238,7 +2236,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Avgbprice = value
             End If
         End Set
@@ -2254,7 +2252,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
                 Return LoadItem(Serial).Servernow
@@ -2296,7 +2294,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -2311,7 +2309,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Rentalcontract
             Else
                 Return LoadItem(Serial).Rentalcontract
@@ -2353,7 +2351,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Rentalcontract = value
             End If
         End Set
@@ -2368,7 +2366,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LinkedTransType
             Else
                 Return LoadItem(Serial).LinkedTransType
@@ -2410,7 +2408,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.LinkedTransType = value
             End If
         End Set
@@ -2425,7 +2423,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LinkedTransID
             Else
                 Return LoadItem(Serial).LinkedTransID
@@ -2467,7 +2465,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.LinkedTransID = value
             End If
         End Set
@@ -2482,7 +2480,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C1
             Else
                 Return LoadItem(Serial).C1
@@ -2524,7 +2522,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.C1 = value
             End If
         End Set
@@ -2539,7 +2537,7 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C2
             Else
                 Return LoadItem(Serial).C2
@@ -2581,7 +2579,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.C2 = value
             End If
         End Set
