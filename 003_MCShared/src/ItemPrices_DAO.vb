@@ -788,11 +788,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Default Public Property Startdatetime(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            ' The cache is not keyed by Serial. Once DataObj is set, every get returns the cached
-            ' row's value and the Serial argument is ignored. The row is loaded only when the
-            ' cache is empty, and that load also fills the cache. If no row has that Serial, the
+            ' When DataObj holds this Serial, the get returns the cached row's value. Otherwise the
+            ' row is loaded, and that load also fills the cache. If no row has that Serial, the
             ' loaded object holds defaults and the get returns 0.
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Startdatetime
             Else
                 Return Me.LoadItem(Serial).Startdatetime
@@ -848,8 +847,8 @@ Public Class ItemPrices_DAO
             ' there was no cache, a new ItemPriceInfo is created with only this field set. Later
             ' gets of the other fields then return their defaults instead of loading the row.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Startdatetime = value
             End If
@@ -861,7 +860,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Enddatetime(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Enddatetime
             Else
                 Return Me.LoadItem(Serial).Enddatetime
@@ -909,8 +908,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Enddatetime = value
             End If
@@ -922,7 +921,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Itemcode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
                 Return Me.LoadItem(Serial).Itemcode
@@ -970,8 +969,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Itemcode = value
             End If
@@ -983,7 +982,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
                 Return Me.LoadItem(Serial).Status
@@ -1031,8 +1030,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = value
             End If
@@ -1044,7 +1043,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Price(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
                 Return Me.LoadItem(Serial).Price
@@ -1092,8 +1091,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Price = value
             End If
@@ -1105,7 +1104,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Fromqty(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Fromqty
             Else
                 Return Me.LoadItem(Serial).Fromqty
@@ -1153,8 +1152,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Fromqty = value
             End If
@@ -1166,7 +1165,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Toqty(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Toqty
             Else
                 Return Me.LoadItem(Serial).Toqty
@@ -1214,8 +1213,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Toqty = value
             End If
@@ -1227,7 +1226,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Packname(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packname
             Else
                 Return Me.LoadItem(Serial).Packname
@@ -1275,8 +1274,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Packname = value
             End If
@@ -1288,7 +1287,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Discount(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discount
             Else
                 Return Me.LoadItem(Serial).Discount
@@ -1336,8 +1335,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Discount = value
             End If
@@ -1349,7 +1348,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Offertype(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Offertype
             Else
                 Return Me.LoadItem(Serial).Offertype
@@ -1397,8 +1396,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Offertype = value
             End If
@@ -1409,7 +1408,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property C1(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C1
             Else
                 Return Me.LoadItem(Serial).C1
@@ -1457,8 +1456,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.C1 = value
             End If
@@ -1469,7 +1468,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property C2(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C2
             Else
                 Return Me.LoadItem(Serial).C2
@@ -1517,8 +1516,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.C2 = value
             End If
