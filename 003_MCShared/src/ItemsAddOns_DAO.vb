@@ -9,8 +9,8 @@ Public Class ItemsAddOns_DAO
     Inherits SoftexDAO
     Implements IDisposable
     ''' <summary>
-    ''' One cached record for the whole instance, not keyed by Serial. It is shared by Itemcode,
-    ''' Status and Name.
+    ''' One cached record for the whole instance, used only for its own Serial. It is shared by
+    ''' Itemcode, Status and Name.
     ''' </summary>
     Private DataObj As ItemsAddOnInfo = Nothing
     Public Enum EnumColumns
@@ -464,9 +464,9 @@ Public Class ItemsAddOns_DAO
 
     Default Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            ' The cached record is returned whatever Serial is passed. A load happens only when
-            ' nothing is cached, and LoadItem then caches the loaded record.
-            If Not IsNothing(DataObj) Then Return DataObj.Itemcode
+            ' The cached record is returned when it holds this Serial. Otherwise a load happens,
+            ' and LoadItem then caches the loaded record.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Itemcode
             Return LoadItem(Serial).Itemcode
         End Get
         Set(ByVal value As Integer)
@@ -499,14 +499,14 @@ Public Class ItemsAddOns_DAO
             ' The cache is updated after the database write and also when UpdateDB is False, so it
             ' can differ from the stored row.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ItemsAddOnInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ItemsAddOnInfo With {.Serial = Serial}
                 DataObj.Itemcode = value
             End If
         End Set
     End Property
     Public Property [Status](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Status
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
             Return LoadItem(Serial).Status
         End Get
         Set(ByVal value As Integer)
@@ -534,14 +534,14 @@ Public Class ItemsAddOns_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ItemsAddOnInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ItemsAddOnInfo With {.Serial = Serial}
                 DataObj.Status = value
             End If
         End Set
     End Property
     Public Property [Name](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Name
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
             Return LoadItem(Serial).Name
         End Get
         Set(ByVal value As String)
@@ -569,7 +569,7 @@ Public Class ItemsAddOns_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ItemsAddOnInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ItemsAddOnInfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
         End Set
