@@ -650,13 +650,13 @@ Public Class Items_PriceChangesLog_DAO
 #Region "Get Properties From Table"
     ''' <summary>
     ''' This is the default property, so dao(serial) reads or writes Itemcode. The getter returns
-    ''' the cached object's value whenever any object is cached, whatever Serial is passed. Serial
-    ''' only matters when nothing is cached, and then LoadItem also caches that row. If that load
+    ''' the cached object's value when the cached object holds this Serial. Otherwise LoadItem
+    ''' loads Serial and also caches that row. If that load
     ''' fails, LoadItem returns Nothing and the read throws.
     ''' </summary>
     Default Public Overloads Property Itemcode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Itemcode
             End If
             Return LoadItem(Serial).Itemcode
@@ -704,8 +704,8 @@ Public Class Items_PriceChangesLog_DAO
             If UpdateInternalObj Then
                 ' With no cached object a new one is created holding only this field. Later reads
                 ' of the other fields then return its zero defaults instead of loading the row.
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Itemcode = value
             End If
@@ -716,7 +716,7 @@ Public Class Items_PriceChangesLog_DAO
     ''' </summary>
     Public Overloads Property FieldType(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.FieldType
             End If
             Return LoadItem(Serial).FieldType
@@ -756,8 +756,8 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.FieldType = value
             End If
@@ -765,7 +765,7 @@ Public Class Items_PriceChangesLog_DAO
     End Property
     Public Overloads Property Servernowx(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernowx
             End If
             Return LoadItem(Serial).Servernowx
@@ -805,8 +805,8 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Servernowx = value
             End If
@@ -814,7 +814,7 @@ Public Class Items_PriceChangesLog_DAO
     End Property
     Public Overloads Property Originalfieldvalue(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Originalfieldvalue
             End If
             Return LoadItem(Serial).Originalfieldvalue
@@ -854,8 +854,8 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Originalfieldvalue = value
             End If
@@ -863,7 +863,7 @@ Public Class Items_PriceChangesLog_DAO
     End Property
     Public Overloads Property Newfieldvalue(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Newfieldvalue
             End If
             Return LoadItem(Serial).Newfieldvalue
@@ -903,8 +903,8 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Newfieldvalue = value
             End If
@@ -912,7 +912,7 @@ Public Class Items_PriceChangesLog_DAO
     End Property
     Public Overloads Property Scode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Scode
             End If
             Return LoadItem(Serial).Scode
@@ -952,8 +952,8 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Scode = value
             End If
@@ -961,7 +961,7 @@ Public Class Items_PriceChangesLog_DAO
     End Property
     Public Overloads Property Servernow(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As DateTime
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             End If
             Return LoadItem(Serial).Servernow
@@ -1001,8 +1001,8 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Servernow = value
             End If
