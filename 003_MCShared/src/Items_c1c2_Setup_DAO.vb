@@ -12,7 +12,7 @@ Imports System.Text.RegularExpressions
 Public Class Items_c1c2_Setup_DAO : Inherits SoftexDAO  : Implements IDisposable
 ''' <summary>
 ''' Cache of the last record loaded through LoadItem or written through a property setter. The
-''' property getters return from it whenever it is set, whatever Serial they are given.
+''' property getters return from it only when it holds the Serial they are given.
 ''' </summary>
 Private DataObj As Items_c1c2_SetupInfo = Nothing
 Private disposedValue As Boolean = False        ' To detect redundant calls
@@ -650,13 +650,13 @@ End Function
 #Region "ItemCode Property"
 ''' <summary>
 ''' Default property, so dao(serial) reads or writes Itemcode, and each field property below follows
-''' the same pattern. The getter returns the cached DataObj value when one exists, even for a
-''' different Serial; otherwise it loads the row and caches it. The setter writes the column when
+''' the same pattern. The getter returns the cached DataObj value when it holds this Serial;
+''' otherwise it loads the row and caches it. The setter writes the column when
 ''' UpdateDB is True, then updates the cache when UpdateInternalObj is True.
 ''' </summary>
 Default Public Property [Itemcode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Itemcode
 		Else
 			Return LoadItem(Serial, True).Itemcode
@@ -702,7 +702,7 @@ Default Public Property [Itemcode] (ByVal Serial As Integer, Optional ByVal Upda
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Itemcode = Value
 		End If
 	End Set
@@ -711,7 +711,7 @@ End Property
 #Region "SideType Property"
 Public Property [SideType] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.SideType
 		Else
 			Return LoadItem(Serial, True).SideType
@@ -753,7 +753,7 @@ Public Property [SideType] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.SideType = Value
 		End If
 	End Set
@@ -762,7 +762,7 @@ End Property
 #Region "Sidecode Property"
 Public Property [Sidecode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Sidecode
 		Else
 			Return LoadItem(Serial, True).Sidecode
@@ -804,7 +804,7 @@ Public Property [Sidecode] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Sidecode = Value
 		End If
 	End Set
@@ -813,7 +813,7 @@ End Property
 #Region "BuyPriceModifier Property"
 Public Property [BuyPriceModifier] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.BuyPriceModifier
 		Else
 			Return LoadItem(Serial, True).BuyPriceModifier
@@ -855,7 +855,7 @@ Public Property [BuyPriceModifier] (ByVal Serial As Integer, Optional ByVal Upda
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.BuyPriceModifier = Value
 		End If
 	End Set
@@ -864,7 +864,7 @@ End Property
 #Region "SellPrice1Modifier Property"
 Public Property [SellPrice1Modifier] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.SellPrice1Modifier
 		Else
 			Return LoadItem(Serial, True).SellPrice1Modifier
@@ -906,7 +906,7 @@ Public Property [SellPrice1Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.SellPrice1Modifier = Value
 		End If
 	End Set
@@ -915,7 +915,7 @@ End Property
 #Region "SellPrice2Modifier Property"
 Public Property [SellPrice2Modifier] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.SellPrice2Modifier
 		Else
 			Return LoadItem(Serial, True).SellPrice2Modifier
@@ -957,7 +957,7 @@ Public Property [SellPrice2Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.SellPrice2Modifier = Value
 		End If
 	End Set
@@ -966,7 +966,7 @@ End Property
 #Region "Sellprice3Modifier Property"
 Public Property [Sellprice3Modifier] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Sellprice3Modifier
 		Else
 			Return LoadItem(Serial, True).Sellprice3Modifier
@@ -1008,7 +1008,7 @@ Public Property [Sellprice3Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Sellprice3Modifier = Value
 		End If
 	End Set
@@ -1017,7 +1017,7 @@ End Property
 #Region "Sellprice4modifier Property"
 Public Property [Sellprice4modifier] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Sellprice4modifier
 		Else
 			Return LoadItem(Serial, True).Sellprice4modifier
@@ -1059,7 +1059,7 @@ Public Property [Sellprice4modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Sellprice4modifier = Value
 		End If
 	End Set
@@ -1068,7 +1068,7 @@ End Property
 #Region "Scode Property"
 Public Property [Scode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Scode
 		Else
 			Return LoadItem(Serial, True).Scode
@@ -1110,7 +1110,7 @@ Public Property [Scode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boo
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Scode = Value
 		End If
 	End Set
@@ -1119,7 +1119,7 @@ End Property
 #Region "Displayorder Property"
 Public Property [Displayorder] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Displayorder
 		Else
 			Return LoadItem(Serial, True).Displayorder
@@ -1161,7 +1161,7 @@ Public Property [Displayorder] (ByVal Serial As Integer, Optional ByVal UpdateDB
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Displayorder = Value
 		End If
 	End Set
