@@ -695,7 +695,7 @@ Packcode As Int32) As LCExpDetailInfo
     Default Property Lc(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Lc
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Lc
             Return LoadItem(Serial).Lc
         End Get
 
@@ -747,7 +747,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Lc = value
             End If
 
@@ -759,7 +759,7 @@ Packcode As Int32) As LCExpDetailInfo
     Property Imetype(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Imetype
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Imetype
             Return LoadItem(Serial).Imetype
         End Get
 
@@ -811,7 +811,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Imetype = value
             End If
 
@@ -823,7 +823,7 @@ Packcode As Int32) As LCExpDetailInfo
     Property Imexpcategory(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Imexpcategory
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Imexpcategory
             Return LoadItem(Serial).Imexpcategory
         End Get
 
@@ -875,7 +875,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Imexpcategory = value
             End If
 
@@ -887,7 +887,7 @@ Packcode As Int32) As LCExpDetailInfo
     Property Amount(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Amount
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
             Return LoadItem(Serial).Amount
         End Get
 
@@ -939,7 +939,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Amount = value
             End If
 
@@ -951,7 +951,7 @@ Packcode As Int32) As LCExpDetailInfo
     Property Estamount(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Estamount
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Estamount
             Return LoadItem(Serial).Estamount
         End Get
 
@@ -1003,7 +1003,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Estamount = value
             End If
 
@@ -1015,7 +1015,7 @@ Packcode As Int32) As LCExpDetailInfo
     Property Servernow(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As DateTime
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Servernow
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
             Return LoadItem(Serial).Servernow
         End Get
 
@@ -1067,7 +1067,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
 
@@ -1079,7 +1079,7 @@ Packcode As Int32) As LCExpDetailInfo
     Property Scode(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Scode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
             Return LoadItem(Serial).Scode
         End Get
 
@@ -1131,7 +1131,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
 
@@ -1143,7 +1143,7 @@ Packcode As Int32) As LCExpDetailInfo
     Property Precentage(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Precentage
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Precentage
             Return LoadItem(Serial).Precentage
         End Get
 
@@ -1195,7 +1195,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Precentage = value
             End If
 
@@ -1207,7 +1207,7 @@ Packcode As Int32) As LCExpDetailInfo
     Property Qty(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Qty
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Qty
             Return LoadItem(Serial).Qty
         End Get
 
@@ -1259,7 +1259,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Qty = value
             End If
 
@@ -1271,7 +1271,7 @@ Packcode As Int32) As LCExpDetailInfo
     Property Itemcode(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Itemcode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Itemcode
             Return LoadItem(Serial).Itemcode
         End Get
 
@@ -1323,7 +1323,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Itemcode = value
             End If
 
@@ -1335,7 +1335,7 @@ Packcode As Int32) As LCExpDetailInfo
     Property Packsize(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Packsize
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Packsize
             Return LoadItem(Serial).Packsize
         End Get
 
@@ -1387,7 +1387,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Packsize = value
             End If
 
@@ -1399,7 +1399,7 @@ Packcode As Int32) As LCExpDetailInfo
     Property Packcode(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Packcode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Packcode
             Return LoadItem(Serial).Packcode
         End Get
 
@@ -1451,7 +1451,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Packcode = value
             End If
 
