@@ -829,10 +829,9 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Default Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            ' Once DataObj holds a row, this getter returns that cached value whatever Serial is
-            ' passed. Only an empty cache triggers LoadItem, which then caches the loaded row for
-            ' every later getter on this instance.
-            If Not IsNothing(DataObj) Then
+            ' When DataObj holds this Serial, this getter returns that cached value. Otherwise
+            ' LoadItem runs, and then caches the loaded row for later getters on this instance.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
             Return LoadItem(Serial, True).Scode
@@ -880,7 +879,7 @@ Public Class MCUsersLogs_DAO
             If UpdateInternalObj Then
                 ' If the cache is empty, a blank object is created and only this field is set.
                 ' Later getters for other fields then return 0 or "" instead of loading the row.
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -892,7 +891,7 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
             Return LoadItem(Serial, True).Servernow
@@ -932,7 +931,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -943,7 +942,7 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Entitytype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Entitytype
             End If
             Return LoadItem(Serial, True).Entitytype
@@ -983,7 +982,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Entitytype = value
             End If
         End Set
@@ -994,7 +993,7 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             End If
             Return LoadItem(Serial, True).Sidecode
@@ -1034,7 +1033,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Sidecode = value
             End If
         End Set
@@ -1045,7 +1044,7 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Details(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Details
             End If
             Return LoadItem(Serial, True).Details
@@ -1085,7 +1084,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Details = value
             End If
         End Set
@@ -1096,7 +1095,7 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Actioncategory(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actioncategory
             End If
             Return LoadItem(Serial, True).Actioncategory
@@ -1136,7 +1135,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Actioncategory = value
             End If
         End Set
@@ -1147,7 +1146,7 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Actiontype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actiontype
             End If
             Return LoadItem(Serial, True).Actiontype
@@ -1187,7 +1186,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Actiontype = value
             End If
         End Set
@@ -1198,7 +1197,7 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Userremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Userremarks
             End If
             Return LoadItem(Serial, True).Userremarks
@@ -1238,7 +1237,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Userremarks = value
             End If
         End Set
