@@ -846,9 +846,9 @@ Public Class Maingroups_DAO
 
     Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            ' Once DataObj is set, by LoadItem or by any setter, every getter returns the cached
-            ' value and ignores the Serial passed in. Serial is only used when nothing is cached.
-            If Not IsNothing(DataObj) Then Return DataObj.Name
+            ' When DataObj holds the Serial passed in, set by LoadItem or by any setter, every
+            ' getter returns the cached value. Otherwise the row of that Serial is loaded.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
             Return LoadItem(Serial).Name
         End Get
         Set(ByVal value As String)
@@ -903,7 +903,7 @@ Public Class Maingroups_DAO
             If UpdateInternalObj Then
                 ' A new cache object starts with Name "" and zero codes. After one property is set
                 ' this way, the other getters return those defaults instead of loading the row.
-                If IsNothing(DataObj) Then DataObj = New maingroupinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
         End Set
@@ -911,7 +911,7 @@ Public Class Maingroups_DAO
 
     Public Property SalesAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.SalesAccountingCode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.SalesAccountingCode
             Return LoadItem(Serial).SalesAccountingCode
         End Get
         Set(ByVal value As Integer)
@@ -957,7 +957,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New maingroupinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
                 DataObj.SalesAccountingCode = value
             End If
         End Set
@@ -965,7 +965,7 @@ Public Class Maingroups_DAO
 
     Public Property PurchasesAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.PurchasesAccountingCode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.PurchasesAccountingCode
             Return LoadItem(Serial).PurchasesAccountingCode
         End Get
         Set(ByVal value As Integer)
@@ -1011,7 +1011,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New maingroupinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
                 DataObj.PurchasesAccountingCode = value
             End If
         End Set
@@ -1019,7 +1019,7 @@ Public Class Maingroups_DAO
 
     Public Property SalesReturnsAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.SalesReturnsAccountingCode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.SalesReturnsAccountingCode
             Return LoadItem(Serial).SalesReturnsAccountingCode
         End Get
         Set(ByVal value As Integer)
@@ -1065,7 +1065,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New maingroupinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
                 DataObj.SalesReturnsAccountingCode = value
             End If
         End Set
@@ -1073,7 +1073,7 @@ Public Class Maingroups_DAO
 
     Public Property PurchaseReturnsAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.PurchaseReturnsAccountingCode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.PurchaseReturnsAccountingCode
             Return LoadItem(Serial).PurchaseReturnsAccountingCode
         End Get
         Set(ByVal value As Integer)
@@ -1119,7 +1119,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New maingroupinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
                 DataObj.PurchaseReturnsAccountingCode = value
             End If
         End Set
