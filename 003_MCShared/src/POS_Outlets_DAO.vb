@@ -610,13 +610,13 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
 
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes Pos. The getter returns the cached object
-    ''' whenever one exists, whatever Serial is passed. Only with nothing cached does it load by
-    ''' Serial, and it throws if LoadItem returns Nothing.
+    ''' when it holds this Serial. Otherwise it loads by Serial, and it throws if LoadItem returns
+    ''' Nothing.
     ''' </summary>
     Default Public Property Pos(ByVal Serial As Integer, _
  Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Pos
             Else
                 Return LoadItem(Serial).Pos
@@ -676,8 +676,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             ' With UpdateDB False only the cached object changes. An empty cache gets a new object
             ' whose other fields are defaults.
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New POS_OutletInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Pos = value
             End If
@@ -691,7 +691,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
     Public Property Outlet(ByVal Serial As Integer, _
  Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Outlet
             Else
                 Return LoadItem(Serial).Outlet
@@ -745,8 +745,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             End If
 
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New POS_OutletInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Outlet = value
             End If
@@ -760,7 +760,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
     Public Property Scode(ByVal Serial As Integer, _
  Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Scode
             Else
                 Return LoadItem(Serial).Scode
@@ -814,8 +814,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             End If
 
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New POS_OutletInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Scode = value
             End If
@@ -829,7 +829,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
     Public Property Servernow(ByVal Serial As Integer, _
  Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             Else
                 Return LoadItem(Serial).Servernow
@@ -883,8 +883,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             End If
 
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New POS_OutletInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Servernow = value
             End If
