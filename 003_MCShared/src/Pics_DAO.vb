@@ -553,13 +553,12 @@ Public Class Pics_DAO
     ' start Propert For Picx 
 #Region "Properties"
     ''' <summary>
-    ''' The getters return the cached DataObj whenever one exists and ignore the Serial argument, so
-    ''' after any load or set they keep returning that one record. Only when nothing is cached do
-    ''' they call LoadItem(Serial), which also caches that record.
+    ''' The getters return the cached DataObj when it holds the Serial argument. Otherwise they
+    ''' call LoadItem(Serial), which also caches that record.
     ''' </summary>
     Default Public Property Picx(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Byte()
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Picx
             Else
                 Return LoadItem(Serial).Picx
@@ -608,7 +607,7 @@ Public Class Pics_DAO
             If UpdateInternalObj Then
                 ' A setter that creates the cache fills only its own field, so later getters
                 ' return defaults for the other fields.
-                If IsNothing(DataObj) Then DataObj = New PicInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
                 DataObj.Picx = Value
             End If
         End Set
@@ -616,7 +615,7 @@ Public Class Pics_DAO
 
     Public Property Category(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Category
             Else
                 Return LoadItem(Serial).Category
@@ -659,7 +658,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New PicInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
                 DataObj.Category = Value
             End If
         End Set
@@ -667,7 +666,7 @@ Public Class Pics_DAO
 
     Public Property Keycode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Keycode
             Else
                 Return LoadItem(Serial).Keycode
@@ -710,7 +709,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New PicInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
                 DataObj.Keycode = Value
             End If
         End Set
@@ -718,7 +717,7 @@ Public Class Pics_DAO
 
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
                 Return LoadItem(Serial).Status
@@ -761,7 +760,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New PicInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
                 DataObj.Status = Value
             End If
         End Set
@@ -769,7 +768,7 @@ Public Class Pics_DAO
 
     Public Property Smallpic(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Byte()
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Smallpic
             Else
                 Return LoadItem(Serial).Smallpic
@@ -812,7 +811,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New PicInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
                 DataObj.Smallpic = Value
             End If
         End Set
