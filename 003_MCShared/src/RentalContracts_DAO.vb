@@ -5,9 +5,9 @@ Partial Public Class RentalContracts_DAO
     Inherits SoftexDAO
     Implements IDisposable
     ''' <summary>
-    ''' Cache shared by all per-field properties. While it is not Nothing, every property getter
-    ''' returns its field from here and ignores the Serial it is given, so one instance serves one
-    ''' contract at a time. LoadItem and the property setters replace or fill it.
+    ''' Cache shared by all per-field properties. While it holds the Serial a property getter is
+    ''' given, the getter returns its field from here, so one instance caches one contract at a
+    ''' time. LoadItem and the property setters replace or fill it.
     ''' </summary>
     Private DataObj As RentalContractInfo = Nothing
 
@@ -850,15 +850,15 @@ Partial Public Class RentalContracts_DAO
 
     ''' <summary>
     ''' Per-field access; every property below follows this pattern and differs only in column and
-    ''' type. Get returns the cached field whenever the cache is set, whatever Serial is passed;
-    ''' otherwise it loads Serial and caches the whole record. Set with UpdateDB writes this one
+    ''' type. Get returns the cached field when the cache holds this Serial; otherwise it loads
+    ''' Serial and caches the whole record. Set with UpdateDB writes this one
     ''' column for Serial. With UpdateInternalObj it stores the value in the cache, creating a blank
-    ''' object first if needed. The cache is updated even when the write failed. Without DBTrans a
+    ''' object for Serial first if needed. The cache is updated even when the write failed. Without DBTrans a
     ''' failed write is only logged; with DBTrans it is rethrown as a bare Exception.
     ''' </summary>
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Code
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
             Return LoadItem(Serial).Code
         End Get
         Set(ByVal value As String)
@@ -900,7 +900,7 @@ Partial Public Class RentalContracts_DAO
             If UpdateInternalObj Then
                 ' A blank object made here then answers every other getter with defaults, since
                 ' the getters only check whether the cache exists.
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Code = value
             End If
         End Set
@@ -908,7 +908,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Fromdate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fromdate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromdate
             Return LoadItem(Serial).Fromdate
         End Get
         Set(ByVal value As Integer)
@@ -942,7 +942,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Fromdate = value
             End If
         End Set
@@ -950,7 +950,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Fromtime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fromtime
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromtime
             Return LoadItem(Serial).Fromtime
         End Get
         Set(ByVal value As Integer)
@@ -984,7 +984,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Fromtime = value
             End If
         End Set
@@ -992,7 +992,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Todate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Todate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Todate
             Return LoadItem(Serial).Todate
         End Get
         Set(ByVal value As Integer)
@@ -1026,7 +1026,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Todate = value
             End If
         End Set
@@ -1034,7 +1034,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Totime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Totime
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Totime
             Return LoadItem(Serial).Totime
         End Get
         Set(ByVal value As Integer)
@@ -1068,7 +1068,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Totime = value
             End If
         End Set
@@ -1076,7 +1076,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Client
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client
             Return LoadItem(Serial).Client
         End Get
         Set(ByVal value As Integer)
@@ -1110,7 +1110,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Client = value
             End If
         End Set
@@ -1118,7 +1118,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Maxhours(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Maxhours
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Maxhours
             Return LoadItem(Serial).Maxhours
         End Get
         Set(ByVal value As Integer)
@@ -1152,7 +1152,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Maxhours = value
             End If
         End Set
@@ -1160,7 +1160,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Maxkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Maxkm
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Maxkm
             Return LoadItem(Serial).Maxkm
         End Get
         Set(ByVal value As Integer)
@@ -1194,7 +1194,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Maxkm = value
             End If
         End Set
@@ -1202,7 +1202,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Sidetype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Sidetype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidetype
             Return LoadItem(Serial).Sidetype
         End Get
         Set(ByVal value As Integer)
@@ -1236,7 +1236,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Sidetype = value
             End If
         End Set
@@ -1244,7 +1244,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Sidecode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
             Return LoadItem(Serial).Sidecode
         End Get
         Set(ByVal value As Integer)
@@ -1278,7 +1278,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Sidecode = value
             End If
         End Set
@@ -1286,7 +1286,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
             Return LoadItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
@@ -1320,7 +1320,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -1332,7 +1332,7 @@ Partial Public Class RentalContracts_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
             Return LoadItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
@@ -1366,7 +1366,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -1378,7 +1378,7 @@ Partial Public Class RentalContracts_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Remarks
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
             Return LoadItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
@@ -1412,7 +1412,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -1420,7 +1420,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Startlocation(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Startlocation
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Startlocation
             Return LoadItem(Serial).Startlocation
         End Get
         Set(ByVal value As String)
@@ -1454,7 +1454,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Startlocation = value
             End If
         End Set
@@ -1462,7 +1462,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Endlocation(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Endlocation
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Endlocation
             Return LoadItem(Serial).Endlocation
         End Get
         Set(ByVal value As String)
@@ -1496,7 +1496,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Endlocation = value
             End If
         End Set
@@ -1504,7 +1504,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Fromworker(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fromworker
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromworker
             Return LoadItem(Serial).Fromworker
         End Get
         Set(ByVal value As Integer)
@@ -1538,7 +1538,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Fromworker = value
             End If
         End Set
@@ -1546,7 +1546,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Toworker(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Toworker
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Toworker
             Return LoadItem(Serial).Toworker
         End Get
         Set(ByVal value As Integer)
@@ -1580,7 +1580,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Toworker = value
             End If
         End Set
@@ -1588,7 +1588,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Startkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Startkm
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Startkm
             Return LoadItem(Serial).Startkm
         End Get
         Set(ByVal value As Integer)
@@ -1622,7 +1622,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Startkm = value
             End If
         End Set
@@ -1630,7 +1630,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Endkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Endkm
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Endkm
             Return LoadItem(Serial).Endkm
         End Get
         Set(ByVal value As Integer)
@@ -1664,7 +1664,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Endkm = value
             End If
         End Set
@@ -1672,7 +1672,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property ContractStatus(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.ContractStatus
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.ContractStatus
             Return LoadItem(Serial).ContractStatus
         End Get
         Set(ByVal value As Integer)
@@ -1706,7 +1706,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.ContractStatus = value
             End If
         End Set
@@ -1718,7 +1718,7 @@ Partial Public Class RentalContracts_DAO
     ''' </summary>
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Document
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document
             Return LoadItem(Serial).Document
         End Get
         Set(ByVal value As Integer)
@@ -1752,7 +1752,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Document = value
             End If
         End Set
@@ -1760,7 +1760,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Itemcode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Itemcode
             Return LoadItem(Serial).Itemcode
         End Get
         Set(ByVal value As Integer)
@@ -1794,7 +1794,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Itemcode = value
             End If
         End Set
@@ -1805,7 +1805,7 @@ Partial Public Class RentalContracts_DAO
     ''' </summary>
     Public Property Amount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Amount
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
             Return LoadItem(Serial).Amount
         End Get
         Set(ByVal value As Decimal)
@@ -1839,7 +1839,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Amount = value
             End If
         End Set
@@ -1847,7 +1847,7 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Coin
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin
             Return LoadItem(Serial).Coin
         End Get
         Set(ByVal value As Integer)
@@ -1881,7 +1881,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Coin = value
             End If
         End Set
