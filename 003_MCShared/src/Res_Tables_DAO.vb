@@ -509,9 +509,9 @@ Partial Public Class Res_Tables_DAO
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            ' Once DataObj is set, the getter returns the cached value whatever Serial is passed.
-            ' LoadItem runs only when nothing is cached.
-            If Not IsNothing(DataObj) Then
+            ' When DataObj holds this Serial, the getter returns the cached value. Otherwise
+            ' LoadItem runs.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
                 Return LoadItem(Serial).Name
@@ -558,7 +558,7 @@ Partial Public Class Res_Tables_DAO
             ' cached, a new one is created holding only this field, and the getters then return
             ' defaults for every other field.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
 
@@ -566,7 +566,7 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 Return LoadItem(Serial).Scode
@@ -606,7 +606,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
 
@@ -614,7 +614,7 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
                 Return LoadItem(Serial).Status
@@ -654,7 +654,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Status = value
             End If
 
@@ -662,7 +662,7 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Outlet(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Outlet
             Else
                 Return LoadItem(Serial).Outlet
@@ -702,7 +702,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Outlet = value
             End If
 
@@ -710,7 +710,7 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Section(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Section
             Else
                 Return LoadItem(Serial).Section
@@ -750,7 +750,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Section = value
             End If
 
@@ -758,7 +758,7 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Pax(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pax
             Else
                 Return LoadItem(Serial).Pax
@@ -798,7 +798,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Pax = value
             End If
 
@@ -806,7 +806,7 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Return LoadItem(Serial).Remarks
@@ -846,7 +846,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
 
@@ -854,7 +854,7 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Mincharge(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Mincharge
             Else
                 Return LoadItem(Serial).Mincharge
@@ -894,7 +894,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Mincharge = value
             End If
 
@@ -902,7 +902,7 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As System.DateTime
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
                 Return LoadItem(Serial).Servernow
@@ -942,7 +942,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
 
