@@ -905,11 +905,12 @@ Public Class IMLCs_DAO
                     Catch ex As Exception
                         ' Inside a caller's transaction the failure is thrown again without
                         ' logging, so the caller can roll back. Outside one it is logged and
-                        ' swallowed, and the cache below is still updated.
+                        ' rethrown, so the cache below is not updated.
                         If UsingTrans Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Name")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -967,6 +968,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Supplierinvoiceno")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1022,6 +1024,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Supplierproformano")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1077,6 +1080,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Remarks")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1132,6 +1136,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Bank")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1187,6 +1192,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Estfreightdate")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1242,6 +1248,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Actualfreightdate")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1297,6 +1304,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Blno")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1352,6 +1360,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Ffname")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1407,6 +1416,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Sealinename")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1462,6 +1472,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Loadingport")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1517,6 +1528,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Arrivalport")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1572,6 +1584,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Coinrate")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1627,6 +1640,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Customsbroker")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1682,6 +1696,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Country")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1737,6 +1752,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Customsdocno")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1792,6 +1808,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Estdeliverydate")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1847,6 +1864,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Actualdeliverydate")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1902,6 +1920,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Imcontract")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1957,6 +1976,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Scode")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -2013,6 +2033,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Servernow")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -2068,6 +2089,7 @@ Public Class IMLCs_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::IMLCs.Status")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
