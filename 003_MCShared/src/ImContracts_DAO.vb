@@ -699,18 +699,19 @@ Public Class ImContracts_DAO
                                     Con.Close()
                     Catch ex As Exception
                         ' Inside a caller's transaction the error is rethrown before logging.
-                        ' Otherwise it is logged and swallowed.
+                        ' Otherwise it is logged and rethrown.
                         If IsTrans Then Throw New Exception
                         LogError(ex, " ::ImContracts.Scode")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
 
-            ' The cache is updated even when the database write failed and was swallowed. If
-            ' nothing was cached for this Serial, a new object holds only this field and Serial, with
-            ' defaults elsewhere.
+            ' The cache is updated only after a successful write or when UpdateDB is False. If
+            ' nothing was cached for this Serial, a new object holds only this field and Serial,
+            ' with defaults elsewhere.
             If UpdateInternalObj Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Scode = Value
@@ -773,6 +774,7 @@ Public Class ImContracts_DAO
                     Catch ex As Exception
                         If IsTrans Then Throw New Exception
                         LogError(ex, " ::ImContracts.Movedate")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -837,6 +839,7 @@ Public Class ImContracts_DAO
                     Catch ex As Exception
                         If IsTrans Then Throw New Exception
                         LogError(ex, " ::ImContracts.Coin")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -901,6 +904,7 @@ Public Class ImContracts_DAO
                     Catch ex As Exception
                         If IsTrans Then Throw New Exception
                         LogError(ex, " ::ImContracts.Coinrate")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -965,6 +969,7 @@ Public Class ImContracts_DAO
                     Catch ex As Exception
                         If IsTrans Then Throw New Exception
                         LogError(ex, " ::ImContracts.Remarks")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1029,6 +1034,7 @@ Public Class ImContracts_DAO
                     Catch ex As Exception
                         If IsTrans Then Throw New Exception
                         LogError(ex, " ::ImContracts.Name")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1093,6 +1099,7 @@ Public Class ImContracts_DAO
                     Catch ex As Exception
                         If IsTrans Then Throw New Exception
                         LogError(ex, " ::ImContracts.Code")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1157,6 +1164,7 @@ Public Class ImContracts_DAO
                     Catch ex As Exception
                         If IsTrans Then Throw New Exception
                         LogError(ex, " ::ImContracts.Status")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1221,6 +1229,7 @@ Public Class ImContracts_DAO
                     Catch ex As Exception
                         If IsTrans Then Throw New Exception
                         LogError(ex, " ::ImContracts.Servernow")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1285,6 +1294,7 @@ Public Class ImContracts_DAO
                     Catch ex As Exception
                         If IsTrans Then Throw New Exception
                         LogError(ex, " ::ImContracts.Supplier")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
