@@ -753,20 +753,20 @@ Partial Public Class ImItems_DAO
                     Catch ex As Exception
                         ' Under a transaction the error is rethrown as a bare Exception before
                         ' LogError runs, so it is not logged. Without a transaction it is logged
-                        ' and swallowed.
+                        ' and rethrown.
                         If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Itemcode") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' The cache is updated even when UpdateDB is False, or when the database write failed
-            ' without a transaction.
+            ' The cache is updated after a successful write, and also when UpdateDB is False.
             If UpdateInternalObj Then
-                ' A new cache object carries only this field. Its other fields, Serial included,
-                ' stay at their defaults, and later getters return those defaults.
+                ' A new cache object carries only this field and Serial. Its other fields stay at
+                ' their defaults, and later getters return those defaults.
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Itemcode = Value
             End If
@@ -815,13 +815,14 @@ Partial Public Class ImItems_DAO
                     Catch ex As Exception
                         If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Price") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Price = Value
@@ -871,13 +872,14 @@ Partial Public Class ImItems_DAO
                     Catch ex As Exception
                         If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Qty") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Qty = Value
@@ -927,13 +929,14 @@ Partial Public Class ImItems_DAO
                     Catch ex As Exception
                         If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Qty2") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Qty2 = Value
@@ -983,13 +986,14 @@ Partial Public Class ImItems_DAO
                     Catch ex As Exception
                         If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Remarks") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Remarks = Value
@@ -1039,13 +1043,14 @@ Partial Public Class ImItems_DAO
                     Catch ex As Exception
                         If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Sidetype") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Sidetype = Value
@@ -1095,13 +1100,14 @@ Partial Public Class ImItems_DAO
                     Catch ex As Exception
                         If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Sidecode") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Sidecode = Value
@@ -1151,13 +1157,14 @@ Partial Public Class ImItems_DAO
                     Catch ex As Exception
                         If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Packsize") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Packsize = Value
@@ -1207,13 +1214,14 @@ Partial Public Class ImItems_DAO
                     Catch ex As Exception
                         If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Packcode") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Packcode = Value
