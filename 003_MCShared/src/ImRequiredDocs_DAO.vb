@@ -681,18 +681,19 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         ' With a caller's transaction the error is thrown before logging so the
-                        ' caller can roll back. Without one it is logged and swallowed.
+                        ' caller can roll back. Without one it is logged and rethrown.
                         If UseExistsTrans Then
                             Throw New Exception
                         End If
                         LogError(exp, " ::ImRequiredDocs.Contract")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
-            ' The cache is updated even when the database write failed. A cache created here has
-            ' every other field at its default.
+            ' A failed database write throws above, so the cache is not updated then. A cache
+            ' created here has every other field at its default.
             If UpdateInternalObj Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Contract = value
@@ -738,6 +739,7 @@ Public Class ImRequiredDocs_DAO
                             Throw New Exception
                         End If
                         LogError(exp, " ::ImRequiredDocs.Remarks")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
@@ -788,6 +790,7 @@ Public Class ImRequiredDocs_DAO
                             Throw New Exception
                         End If
                         LogError(exp, " ::ImRequiredDocs.Scode")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
@@ -839,6 +842,7 @@ Public Class ImRequiredDocs_DAO
                             Throw New Exception
                         End If
                         LogError(exp, " ::ImRequiredDocs.Servernow")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
@@ -889,6 +893,7 @@ Public Class ImRequiredDocs_DAO
                             Throw New Exception
                         End If
                         LogError(exp, " ::ImRequiredDocs.LC")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
@@ -939,6 +944,7 @@ Public Class ImRequiredDocs_DAO
                             Throw New Exception
                         End If
                         LogError(exp, " ::ImRequiredDocs.Duedate")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
@@ -989,6 +995,7 @@ Public Class ImRequiredDocs_DAO
                             Throw New Exception
                         End If
                         LogError(exp, " ::ImRequiredDocs.Movedate")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
@@ -1039,6 +1046,7 @@ Public Class ImRequiredDocs_DAO
                             Throw New Exception
                         End If
                         LogError(exp, " ::ImRequiredDocs.Status")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
@@ -1089,6 +1097,7 @@ Public Class ImRequiredDocs_DAO
                             Throw New Exception
                         End If
                         LogError(exp, " ::ImRequiredDocs.Opremarks")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
@@ -1139,6 +1148,7 @@ Public Class ImRequiredDocs_DAO
                             Throw New Exception
                         End If
                         LogError(exp, " ::ImRequiredDocs.DocName")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
