@@ -715,11 +715,12 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         ' Inside a caller's transaction the error is rethrown without logging.
-                        ' Outside one it is only logged, and the cache below is still updated.
+                        ' Outside one it is logged and rethrown, so the cache below is not updated.
                         If HasNoTrans Then
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Movedate")
+                            Throw
 
 
                         End If
@@ -785,6 +786,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Itype")
+                            Throw
 
 
                         End If
@@ -851,6 +853,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Movetext")
+                            Throw
 
 
                         End If
@@ -913,6 +916,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Safemove")
+                            Throw
 
 
                         End If
@@ -975,6 +979,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Guard")
+                            Throw
 
 
                         End If
@@ -1037,6 +1042,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Bankmove")
+                            Throw
 
 
                         End If
@@ -1099,6 +1105,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Amount")
+                            Throw
 
 
                         End If
@@ -1161,6 +1168,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Coin")
+                            Throw
 
 
                         End If
@@ -1223,6 +1231,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Coinrate")
+                            Throw
 
 
                         End If
@@ -1285,6 +1294,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Cc")
+                            Throw
 
 
                         End If
@@ -1347,6 +1357,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Activity")
+                            Throw
 
 
                         End If
@@ -1414,6 +1425,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Servernow")
+                            Throw
 
 
                         End If
@@ -1474,6 +1486,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Adjustment")
+                            Throw
                         End If
                     Finally
                         If HasNoTrans = False Then cn.Dispose()
@@ -1533,6 +1546,7 @@ Public Class Income_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Income.Document")
+                            Throw
 
 
                         End If
