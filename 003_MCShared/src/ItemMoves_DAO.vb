@@ -959,20 +959,20 @@ Public Class ItemMoves_DAO
                         ' before LogError runs. Nothing is logged here, and the original message
                         ' and SqlException number do not travel with the new exception. The
                         ' caller's transaction is left for the caller to roll back. Without a
-                        ' transaction, the error is logged and the setter returns normally.
+                        ' transaction, the error is logged and rethrown.
                         If ExternalTrans Then
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Movedate")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
                 End Using
             End If
 
-            ' The cache is updated after the write whether or not the write succeeded. Without a
-            ' caller's transaction a failed write is logged and swallowed above, so the cache can
-            ' then hold a value the table does not.
+            ' The cache is updated only after a successful write, or when UpdateDB is False; a
+            ' failed write throws above.
             If UpdateInternalObj Then
                 ' With an empty cache, a setter creates a blank object that holds only this one
                 ' field. After that, getters for the other columns return the defaults (0, "" or
@@ -1028,6 +1028,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Store")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1085,6 +1086,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Itemcode")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1142,6 +1144,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Qtyin")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1199,6 +1202,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Qtyout")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1256,6 +1260,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Price")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1313,6 +1318,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Document")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1370,6 +1376,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Posdoc")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1427,6 +1434,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Movecode")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1484,6 +1492,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Salestaxes")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1542,6 +1551,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Movetext")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1599,6 +1609,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Addvalue")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1657,6 +1668,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Batchno")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1714,6 +1726,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Discount")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1772,6 +1785,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Discountprecentage")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1830,6 +1844,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Remarks")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1887,6 +1902,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Qty2in")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1944,6 +1960,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Qty2out")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2001,6 +2018,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Relateditem")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2058,6 +2076,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Packsize")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2115,6 +2134,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Packcode")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2172,6 +2192,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Worker")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2229,6 +2250,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Avgbprice")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2287,6 +2309,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Servernow")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2344,6 +2367,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.Rentalcontract")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2401,6 +2425,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.LinkedTransType")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2458,6 +2483,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.LinkedTransID")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2515,6 +2541,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.C1")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2572,6 +2599,7 @@ Public Class ItemMoves_DAO
                             Throw New Exception()
                         End If
                         LogError(Ex, " ::Itemmoves.C2")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
