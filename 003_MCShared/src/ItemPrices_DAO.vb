@@ -829,11 +829,12 @@ Public Class ItemPrices_DAO
                     Catch ex As Exception
                         ' Inside a shared transaction the error is rethrown as a bare exception so
                         ' the owner rolls back, and it is not logged on this path. With an own
-                        ' connection it is only logged, and the setter returns normally.
+                        ' connection it is logged and rethrown.
                         If ExistingConAndTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.Startdatetime")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -843,9 +844,10 @@ Public Class ItemPrices_DAO
                 End Using
 
             End If
-            ' The cache is updated even when the database write failed and was only logged. When
-            ' there was no cache, a new ItemPriceInfo is created with only this field set. Later
-            ' gets of the other fields then return their defaults instead of loading the row.
+            ' The cache is updated only after a successful write or when UpdateDB is False. When
+            ' there was no cache for this Serial, a new ItemPriceInfo is created with only this
+            ' field set. Later gets of the other fields then return their defaults instead of
+            ' loading the row.
             If UpdateInternalObj = True Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
                     DataObj = New ItemPriceInfo With {.Serial = Serial}
@@ -898,6 +900,7 @@ Public Class ItemPrices_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.Enddatetime")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -959,6 +962,7 @@ Public Class ItemPrices_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.Itemcode")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1020,6 +1024,7 @@ Public Class ItemPrices_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.Status")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1081,6 +1086,7 @@ Public Class ItemPrices_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.Price")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1142,6 +1148,7 @@ Public Class ItemPrices_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.Fromqty")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1203,6 +1210,7 @@ Public Class ItemPrices_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.Toqty")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1264,6 +1272,7 @@ Public Class ItemPrices_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.Packname")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1325,6 +1334,7 @@ Public Class ItemPrices_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.Discount")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1386,6 +1396,7 @@ Public Class ItemPrices_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.Offertype")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1446,6 +1457,7 @@ Public Class ItemPrices_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.C1")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1506,6 +1518,7 @@ Public Class ItemPrices_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::ItemPrices.C2")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
