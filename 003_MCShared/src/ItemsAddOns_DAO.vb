@@ -488,16 +488,17 @@ Public Class ItemsAddOns_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then Conn.Close()
                     Catch ex As Exception
-                        ' Outside a transaction a failed update is only logged. The cached value
-                        ' below is still changed.
+                        ' Outside a transaction a failed update is logged and rethrown, so the
+                        ' cached value below is not changed.
                         If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Itemcode")
+                        Throw
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
                     End Try
                 End Using
             End If
-            ' The cache is updated after the database write and also when UpdateDB is False, so it
-            ' can differ from the stored row.
+            ' The cache is updated after a successful database write, and also when UpdateDB is
+            ' False, so then it can differ from the stored row.
             If UpdateInternalObj Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ItemsAddOnInfo With {.Serial = Serial}
                 DataObj.Itemcode = value
@@ -528,6 +529,7 @@ Public Class ItemsAddOns_DAO
                         If Not InTrans Then Conn.Close()
                     Catch ex As Exception
                         If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Status")
+                        Throw
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
                     End Try
@@ -563,6 +565,7 @@ Public Class ItemsAddOns_DAO
                         If Not InTrans Then Conn.Close()
                     Catch ex As Exception
                         If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Name")
+                        Throw
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
                     End Try
