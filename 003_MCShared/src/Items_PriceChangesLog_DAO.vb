@@ -691,11 +691,12 @@ Public Class Items_PriceChangesLog_DAO
                         ' Inside a caller's transaction the error is rethrown as a plain Exception
                         ' before logging and with no details, so the caller aborts and the cache
                         ' below is left untouched. With its own connection the error is logged and
-                        ' swallowed, and the cache is still updated with the unsaved value.
+                        ' rethrown, so the cache is left untouched too.
                         If IsInnerConnection Then
                             Throw New Exception
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Itemcode")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
@@ -750,6 +751,7 @@ Public Class Items_PriceChangesLog_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.FieldType")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
@@ -799,6 +801,7 @@ Public Class Items_PriceChangesLog_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Servernowx")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
@@ -848,6 +851,7 @@ Public Class Items_PriceChangesLog_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Originalfieldvalue")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
@@ -897,6 +901,7 @@ Public Class Items_PriceChangesLog_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Newfieldvalue")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
@@ -946,6 +951,7 @@ Public Class Items_PriceChangesLog_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Scode")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
@@ -995,6 +1001,7 @@ Public Class Items_PriceChangesLog_DAO
                             Throw New Exception
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Servernow")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
