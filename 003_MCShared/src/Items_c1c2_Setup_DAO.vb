@@ -689,12 +689,13 @@ Default Public Property [Itemcode] (ByVal Serial As Integer, Optional ByVal Upda
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					' Inside a caller's transaction the failure is thrown as a bare Exception and
-					' not logged here. Without one it is logged, and the cache below is still
-					' updated.
+					' not logged here. Without one it is logged and rethrown, so the cache below
+					' is not updated.
 					If ExtCon Then
 						Throw New Exception
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Itemcode")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -746,6 +747,7 @@ Public Property [SideType] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 						Throw New Exception
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.SideType")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -797,6 +799,7 @@ Public Property [Sidecode] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 						Throw New Exception
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Sidecode")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -848,6 +851,7 @@ Public Property [BuyPriceModifier] (ByVal Serial As Integer, Optional ByVal Upda
 						Throw New Exception
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.BuyPriceModifier")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -899,6 +903,7 @@ Public Property [SellPrice1Modifier] (ByVal Serial As Integer, Optional ByVal Up
 						Throw New Exception
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.SellPrice1Modifier")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -950,6 +955,7 @@ Public Property [SellPrice2Modifier] (ByVal Serial As Integer, Optional ByVal Up
 						Throw New Exception
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.SellPrice2Modifier")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -1001,6 +1007,7 @@ Public Property [Sellprice3Modifier] (ByVal Serial As Integer, Optional ByVal Up
 						Throw New Exception
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Sellprice3Modifier")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -1052,6 +1059,7 @@ Public Property [Sellprice4modifier] (ByVal Serial As Integer, Optional ByVal Up
 						Throw New Exception
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Sellprice4modifier")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -1103,6 +1111,7 @@ Public Property [Scode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boo
 						Throw New Exception
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Scode")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -1154,6 +1163,7 @@ Public Property [Displayorder] (ByVal Serial As Integer, Optional ByVal UpdateDB
 						Throw New Exception
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Displayorder")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
