@@ -736,6 +736,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Lc")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -800,6 +801,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Imetype")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -864,6 +866,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Imexpcategory")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -928,6 +931,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Amount")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -992,6 +996,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Estamount")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1056,6 +1061,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Servernow")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1120,6 +1126,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Scode")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1184,6 +1191,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Precentage")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1248,6 +1256,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Qty")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1312,6 +1321,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Itemcode")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1376,6 +1386,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Packsize")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1440,6 +1451,7 @@ Packcode As Int32) As LCExpDetailInfo
                                 Throw New Exception
                             Else
                                 LogError(ex, " ::LCExpDetails.Packcode")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
