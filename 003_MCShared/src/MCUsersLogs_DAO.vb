@@ -867,6 +867,7 @@ Public Class MCUsersLogs_DAO
                         ' logged here.
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::MCUsersLogs.Scode")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -874,8 +875,8 @@ Public Class MCUsersLogs_DAO
                     End Try
                 End Using
             End If
-            ' The cached value is updated even when the database update above failed outside a
-            ' transaction, because that failure is only logged.
+            ' A failed database update above throws, so the cached value is updated only after a
+            ' successful one or when UpdateDB is False.
             If UpdateInternalObj Then
                 ' If the cache is empty, a blank object is created and only this field is set.
                 ' Later getters for other fields then return 0 or "" instead of loading the row.
@@ -923,6 +924,7 @@ Public Class MCUsersLogs_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::MCUsersLogs.Servernow")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -974,6 +976,7 @@ Public Class MCUsersLogs_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::MCUsersLogs.Entitytype")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -1025,6 +1028,7 @@ Public Class MCUsersLogs_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::MCUsersLogs.Sidecode")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -1076,6 +1080,7 @@ Public Class MCUsersLogs_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::MCUsersLogs.Details")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -1127,6 +1132,7 @@ Public Class MCUsersLogs_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::MCUsersLogs.Actioncategory")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -1178,6 +1184,7 @@ Public Class MCUsersLogs_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::MCUsersLogs.Actiontype")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -1229,6 +1236,7 @@ Public Class MCUsersLogs_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New Exception
                         LogError(ex, " ::MCUsersLogs.Userremarks")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
