@@ -884,12 +884,12 @@ Public Class Maingroups_DAO
 
                     Catch ex As Exception
                         ' Inside a caller's transaction the error is rethrown as a bare Exception,
-                        ' neither logged nor passed on. Outside one, the setter shows failure only
-                        ' in the log.
+                        ' neither logged nor passed on. Outside one, it is logged and rethrown.
                         If IsTrans Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Maingroups.Name")
+                            Throw
                         End If
 
                     Finally
@@ -898,8 +898,8 @@ Public Class Maingroups_DAO
                 End Using
             End If
 
-            ' The cached value changes even when the database write above failed outside a
-            ' transaction, because that failure is only logged.
+            ' A failed database write above throws, so the cached value changes only after a
+            ' successful one or when UpdateDB is False.
             If UpdateInternalObj Then
                 ' A new cache object starts with Name "" and zero codes. After one property is set
                 ' this way, the other getters return those defaults instead of loading the row.
@@ -948,6 +948,7 @@ Public Class Maingroups_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Maingroups.SalesAccountingCode")
+                            Throw
                         End If
 
                     Finally
@@ -1002,6 +1003,7 @@ Public Class Maingroups_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Maingroups.PurchasesAccountingCode")
+                            Throw
                         End If
 
                     Finally
@@ -1056,6 +1058,7 @@ Public Class Maingroups_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Maingroups.SalesReturnsAccountingCode")
+                            Throw
                         End If
 
                     Finally
@@ -1110,6 +1113,7 @@ Public Class Maingroups_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Maingroups.PurchaseReturnsAccountingCode")
+                            Throw
                         End If
 
                     Finally
