@@ -657,13 +657,14 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                             DBCon.Close()
                         End If
                     Catch ex As Exception
-                        ' Outside a transaction the error is only logged, and the cached value
-                        ' below is still set although the database did not change.
+                        ' Outside a transaction the error is logged and rethrown, so the cached
+                        ' value below is not set.
                         If TransFlag Then
                             'Throw an exception to be catched by Calling Function and rolledback there
                             Throw New Exception
                         End If
                         LogError(ex, " ::POS_Outlets.Pos")
+                        Throw
                     Finally
                         If TransFlag = False Then
                             DBCon.Dispose()
@@ -685,8 +686,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
     End Property
 
     ''' <summary>
-    ''' Same rules as Pos: a cached object wins over Serial, and a failed write outside a
-    ''' transaction is only logged.
+    ''' Same rules as Pos: a cached object is used only for its own Serial, and a failed write
+    ''' outside a transaction is logged and rethrown.
     ''' </summary>
     Public Property Outlet(ByVal Serial As Integer, _
  Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
@@ -735,6 +736,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                             Throw New Exception
                         End If
                         LogError(ex, " ::POS_Outlets.Outlet")
+                        Throw
                     Finally
                         If TransFlag = False Then
                             DBCon.Dispose()
@@ -754,8 +756,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
     End Property
 
     ''' <summary>
-    ''' Same rules as Pos: a cached object wins over Serial, and a failed write outside a
-    ''' transaction is only logged.
+    ''' Same rules as Pos: a cached object is used only for its own Serial, and a failed write
+    ''' outside a transaction is logged and rethrown.
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, _
  Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
@@ -804,6 +806,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                             Throw New Exception
                         End If
                         LogError(ex, " ::POS_Outlets.Scode")
+                        Throw
                     Finally
                         If TransFlag = False Then
                             DBCon.Dispose()
@@ -823,8 +826,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
     End Property
 
     ''' <summary>
-    ''' Same rules as Pos: a cached object wins over Serial, and a failed write outside a
-    ''' transaction is only logged.
+    ''' Same rules as Pos: a cached object is used only for its own Serial, and a failed write
+    ''' outside a transaction is logged and rethrown.
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, _
  Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
@@ -873,6 +876,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                             Throw New Exception
                         End If
                         LogError(ex, " ::POS_Outlets.Servernow")
+                        Throw
                     Finally
                         If TransFlag = False Then
                             DBCon.Dispose()
