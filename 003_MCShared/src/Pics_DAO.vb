@@ -592,12 +592,13 @@ Public Class Pics_DAO
                         If Not DBTransEnable Then Sqlcon.Close()
                     Catch ex As Exception
                         ' With a transaction, a failed write throws a plain Exception for the
-                        ' caller to roll back. Without one, it is only logged, and the cache below
-                        ' is still updated.
+                        ' caller to roll back. Without one, it is logged and rethrown, so the cache
+                        ' below is not updated.
                         If DBTransEnable Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Pics.Picx")
+                            Throw
                         End If
                     Finally
                         If Not DBTransEnable Then Sqlcon.Dispose()
@@ -651,6 +652,7 @@ Public Class Pics_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Pics.Category")
+                            Throw
                         End If
                     Finally
                         If Not DBTransEnable Then Sqlcon.Dispose()
@@ -702,6 +704,7 @@ Public Class Pics_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Pics.Keycode")
+                            Throw
                         End If
                     Finally
                         If Not DBTransEnable Then Sqlcon.Dispose()
@@ -753,6 +756,7 @@ Public Class Pics_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Pics.Status")
+                            Throw
                         End If
                     Finally
                         If Not DBTransEnable Then Sqlcon.Dispose()
@@ -804,6 +808,7 @@ Public Class Pics_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::Pics.Smallpic")
+                            Throw
                         End If
                     Finally
                         If Not DBTransEnable Then Sqlcon.Dispose()
