@@ -851,10 +851,11 @@ Partial Public Class RentalContracts_DAO
     ''' <summary>
     ''' Per-field access; every property below follows this pattern and differs only in column and
     ''' type. Get returns the cached field when the cache holds this Serial; otherwise it loads
-    ''' Serial and caches the whole record. Set with UpdateDB writes this one
-    ''' column for Serial. With UpdateInternalObj it stores the value in the cache, creating a blank
-    ''' object for Serial first if needed. The cache is updated even when the write failed. Without DBTrans a
-    ''' failed write is only logged; with DBTrans it is rethrown as a bare Exception.
+    ''' Serial and caches the whole record. Set with UpdateDB writes this one column for Serial.
+    ''' With UpdateInternalObj it stores the value in the cache, creating a blank object for
+    ''' Serial first if needed. The cache is not updated when the write failed: without
+    ''' DBTrans a failed write is logged and rethrown; with DBTrans it is rethrown as a bare
+    ''' Exception.
     ''' </summary>
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
@@ -891,6 +892,7 @@ Partial Public Class RentalContracts_DAO
                         ' not logged here.
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Code")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -935,6 +937,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Fromdate")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -977,6 +980,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Fromtime")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1019,6 +1023,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Todate")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1061,6 +1066,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Totime")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1103,6 +1109,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Client")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1145,6 +1152,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Maxhours")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1187,6 +1195,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Maxkm")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1229,6 +1238,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Sidetype")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1271,6 +1281,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Sidecode")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1313,6 +1324,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Scode")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1359,6 +1371,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Servernow")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1405,6 +1418,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Remarks")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1447,6 +1461,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Startlocation")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1489,6 +1504,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Endlocation")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1531,6 +1547,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Fromworker")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1573,6 +1590,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Toworker")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1615,6 +1633,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Startkm")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1657,6 +1676,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Endkm")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1699,6 +1719,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.ContractStatus")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1745,6 +1766,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Document")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1787,6 +1809,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Itemcode")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1832,6 +1855,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Amount")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1874,6 +1898,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         If UseTrans Then Throw New Exception
                         LogError(ex, " ::RentalContracts.Coin")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
