@@ -546,17 +546,19 @@ Partial Public Class Res_Tables_DAO
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
                         ' Inside a caller's transaction a bare exception is rethrown. Otherwise
-                        ' the error is logged and swallowed.
+                        ' the error is logged and rethrown.
                         If UseInputDBTrans = True Then Throw New Exception
                         LogError(ex, " ::Res_Tables.Name")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
                 End Using
             End If
-            ' The cache is updated whether or not the database write succeeded. If no object was
-            ' cached, a new one is created holding only this field, and the getters then return
-            ' defaults for every other field.
+            ' A failed database write throws above, so the cache is updated only after a successful
+            ' one or when UpdateDB is False. If no object was cached for this Serial, a new one is
+            ' created holding only this field, and the getters then return defaults for every
+            ' other field.
             If UpdateInternalObj = True Then
                 If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Name = value
@@ -600,6 +602,7 @@ Partial Public Class Res_Tables_DAO
                     Catch ex As Exception
                         If UseInputDBTrans = True Then Throw New Exception
                         LogError(ex, " ::Res_Tables.Scode")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
@@ -648,6 +651,7 @@ Partial Public Class Res_Tables_DAO
                     Catch ex As Exception
                         If UseInputDBTrans = True Then Throw New Exception
                         LogError(ex, " ::Res_Tables.Status")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
@@ -696,6 +700,7 @@ Partial Public Class Res_Tables_DAO
                     Catch ex As Exception
                         If UseInputDBTrans = True Then Throw New Exception
                         LogError(ex, " ::Res_Tables.Outlet")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
@@ -744,6 +749,7 @@ Partial Public Class Res_Tables_DAO
                     Catch ex As Exception
                         If UseInputDBTrans = True Then Throw New Exception
                         LogError(ex, " ::Res_Tables.Section")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
@@ -792,6 +798,7 @@ Partial Public Class Res_Tables_DAO
                     Catch ex As Exception
                         If UseInputDBTrans = True Then Throw New Exception
                         LogError(ex, " ::Res_Tables.Pax")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
@@ -840,6 +847,7 @@ Partial Public Class Res_Tables_DAO
                     Catch ex As Exception
                         If UseInputDBTrans = True Then Throw New Exception
                         LogError(ex, " ::Res_Tables.Remarks")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
@@ -888,6 +896,7 @@ Partial Public Class Res_Tables_DAO
                     Catch ex As Exception
                         If UseInputDBTrans = True Then Throw New Exception
                         LogError(ex, " ::Res_Tables.Mincharge")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
@@ -936,6 +945,7 @@ Partial Public Class Res_Tables_DAO
                     Catch ex As Exception
                         If UseInputDBTrans = True Then Throw New Exception
                         LogError(ex, " ::Res_Tables.Servernow")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
