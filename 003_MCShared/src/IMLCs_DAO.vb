@@ -2194,16 +2194,15 @@ Public Class IMLCs_DAO
                             Case EnumDataType.Txt
                                 Select Case Crt.Operation
                                     Case EnumOperation.Contains
-                                        ' The parameter is named after the column. One query can
-                                        ' therefore carry only one text criterion per column,
-                                        ' because a second would add a parameter with the same
-                                        ' name.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Crt.ColName), GetSearchQuery(Crt.KeyValue.ToString, Crt.ContainsType)))
+                                        ' The parameter is named after the column and numbered by
+                                        ' its place in PList, so one query can carry several text
+                                        ' criteria per column.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Crt.ColName) & PList.Count, GetSearchQuery(Crt.KeyValue.ToString, Crt.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Crt.ColName), Crt.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Crt.ColName) & PList.Count, Crt.KeyValue.ToString))
                                 End Select
 
-                                .Append("@").Append(GetColumnName(Crt.ColName))
+                                .Append("@").Append(GetColumnName(Crt.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Crt.KeyValue))
                             Case EnumDataType.Int
