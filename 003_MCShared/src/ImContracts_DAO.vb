@@ -1427,13 +1427,14 @@ Public Class ImContracts_DAO
 						Select Case Filter.DataType
 							Case EnumDataType.Txt
 								If Filter.Operation = EnumOperation.Contains Then
-									' The parameter is named after the column, so one query can
-									' hold only one Txt filter per column.
-									PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString(), Filter.ContainsType)))
+									' The parameter is named after the column and numbered by its
+									' place in PList, so one query can hold several Txt filters
+									' per column.
+									PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, GetSearchQuery(Filter.KeyValue.ToString(), Filter.ContainsType)))
 								Else
-									PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString()))
+									PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue.ToString()))
 								End If
-								.Append("@").Append(GetColumnName(Filter.ColName))
+								.Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
 							Case EnumDataType.ListOfInteger
 								.Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Integer))))
 							Case EnumDataType.Int
