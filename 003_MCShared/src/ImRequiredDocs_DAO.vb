@@ -1291,14 +1291,14 @@ Public Class ImRequiredDocs_DAO
                             Case EnumDataType.Txt
                                 Select Case c.Operation
                                     Case EnumOperation.Contains
-                                        ' Parameters are named after the column. Two Txt criteria
-                                        ' on the same column would give two parameters with one
-                                        ' name, so keep to one per column.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(c.ColName), GetSearchQuery(c.KeyValue.ToString, c.ContainsType)))
+                                        ' Parameters are named after the column and numbered by
+                                        ' their place in PList, so two Txt criteria on the same
+                                        ' column get distinct names.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(c.ColName) & PList.Count, GetSearchQuery(c.KeyValue.ToString, c.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(c.ColName), c.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(c.ColName) & PList.Count, c.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(c.ColName))
+                                .Append("@").Append(GetColumnName(c.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(c.KeyValue))
                             Case EnumDataType.Int
