@@ -1699,14 +1699,14 @@ Public Class Income_DAO
                             Case EnumDataType.Txt
                                 Select Case Item.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt values are named after their column, so at most one
-                                        ' Txt criterion per column fits into one query. A Nothing
-                                        ' KeyValue raises here.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Item.ColName), GetSearchQuery(Item.KeyValue.ToString, Item.ContainsType)))
+                                        ' Txt values are named after their column and numbered by
+                                        ' their place in PList, so several Txt criteria per column
+                                        ' fit into one query. A Nothing KeyValue raises here.
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Item.ColName) & PList.Count, GetSearchQuery(Item.KeyValue.ToString, Item.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Item.ColName), Item.KeyValue.ToString))
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Item.ColName) & PList.Count, Item.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Item.ColName))
+                                .Append("@").Append(GetColumnName(Item.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Item.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
