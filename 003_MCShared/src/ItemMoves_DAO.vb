@@ -2862,14 +2862,15 @@ Public Class ItemMoves_DAO
                             Case EnumDataType.Txt
                                 Select Case Fillter.Operation
                                     Case EnumOperation.Contains
-                                        ' A Txt parameter is named after its column, so only one
-                                        ' Txt criterion per column can appear in a query. Contains
-                                        ' values are first rebuilt by GetSearchQuery.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fillter.ColName), GetSearchQuery(Fillter.KeyValue.ToString, Fillter.ContainsType)))
+                                        ' A Txt parameter is named after its column and numbered
+                                        ' by its place in PList, so several Txt criteria per column
+                                        ' can appear in a query. Contains values are first rebuilt
+                                        ' by GetSearchQuery.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Fillter.ColName) & PList.Count, GetSearchQuery(Fillter.KeyValue.ToString, Fillter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fillter.ColName), Fillter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Fillter.ColName) & PList.Count, Fillter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Fillter.ColName))
+                                .Append("@").Append(GetColumnName(Fillter.ColName)).Append(PList.Count - 1)
                                 Exit Select
                             Case EnumDataType.ListOfInteger
                                 ' The list text returned here is put straight into the SQL without
