@@ -663,12 +663,12 @@ Public Class ItemsAddOns_DAO
                             Case EnumDataType.Txt
                                 Select Case C.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlParameter("@" & GetColumnName(C.ColName), GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
 
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(C.ColName), C.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, C.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(C.ColName))
+                                .Append("@").Append(GetColumnName(C.ColName)).Append(PList.Count - 1)
                             ' ListOfInteger is written through GetSerialsStrFromList instead of a
                             ' parameter.
                             Case EnumDataType.ListOfInteger : .Append(Me.GetSerialsStrFromList(C.KeyValue))
