@@ -1187,14 +1187,15 @@ Public Class Items_PriceChangesLog_DAO
                             Case EnumDataType.Txt
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after their column, for example
-                                        ' @Itemcode, and KeyValue must not be Nothing here since
+                                        ' Txt parameters are named after their column and numbered
+                                        ' by their place in PList, for example @Itemcode0, and
+                                        ' KeyValue must not be Nothing here since
                                         ' ToString is called on it.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Int32))))
                             Case EnumDataType.Int
