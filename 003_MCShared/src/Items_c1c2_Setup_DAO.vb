@@ -1283,13 +1283,14 @@ Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As L
 						Case SoftexDAO.EnumDataType.Txt
 							Select Case FItm.Operation
 								Case EnumOperation.Contains
-									' The parameter is named after the column, so one call can
-									' hold only one text filter per column.
-									PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName), GetSearchQuery(FItm.KeyValue.ToString, FItm.ContainsType)))
+									' The parameter is named after the column and numbered by its
+									' place in PList, so one call can hold several text filters
+									' per column.
+									PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, GetSearchQuery(FItm.KeyValue.ToString, FItm.ContainsType)))
 								Case Else
-									PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName), FItm.KeyValue.ToString))
+									PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, FItm.KeyValue.ToString))
 							End Select
-							.Append("@").Append(GetColumnName(FItm.ColName))
+							.Append("@").Append(GetColumnName(FItm.ColName)).Append(PList.Count - 1)
 						' List, Int, range and other values go into the SQL text as written, not
 						' as parameters. For a range, FromValue 5 and ToValue 9 give "5 And 9"
 						' after the operator.
