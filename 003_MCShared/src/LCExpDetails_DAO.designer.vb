@@ -1599,11 +1599,11 @@ Packcode As Int32) As LCExpDetailInfo
                             Case EnumDataType.Txt
                                 Select Case Col.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName), GetSearchQuery(Col.KeyValue.ToString, Col.ContainsType)))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName) & PList.Count, GetSearchQuery(Col.KeyValue.ToString, Col.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName), Col.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName) & PList.Count, Col.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Col.ColName))
+                                .Append("@").Append(GetColumnName(Col.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Col.KeyValue))
                             Case EnumDataType.Int
