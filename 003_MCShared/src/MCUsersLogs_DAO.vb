@@ -1378,14 +1378,14 @@ Public Class MCUsersLogs_DAO
                             Case EnumDataType.Txt
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains 'Free Text Search
-                                        ' Txt parameters are named after the column, so two Txt
-                                        ' filters on the same column would add two parameters with
-                                        ' one name. Use one per column.
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        ' Txt parameters are named after the column and numbered
+                                        ' by their place in PList, so two Txt filters on the same
+                                        ' column get distinct names.
+                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName) & PList.Count, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Filter.KeyValue))
                             Case EnumDataType.Int
