@@ -1061,15 +1061,16 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                             Case EnumDataType.Txt
                                 Select Case Criteria.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after their column, so one
-                                        ' filter list can hold only one Txt criterion per column.
-                                        ' Other values use the numbered @FilterValue names.
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Criteria.ColName), GetSearchQuery(Criteria.KeyValue.ToString, Criteria.ContainsType)))
+                                        ' Txt parameters are named after their column and numbered
+                                        ' by their place in PList, so one filter list can hold
+                                        ' several Txt criteria per column. Other values use the
+                                        ' numbered @FilterValue names.
+                                        PList.Add(New SqlParameter("@" + GetColumnName(Criteria.ColName) & PList.Count, GetSearchQuery(Criteria.KeyValue.ToString, Criteria.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Criteria.ColName), Criteria.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" + GetColumnName(Criteria.ColName) & PList.Count, Criteria.KeyValue.ToString))
                                 End Select
 
-                                .Append("@").Append(GetColumnName(Criteria.ColName))
+                                .Append("@").Append(GetColumnName(Criteria.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Criteria.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
