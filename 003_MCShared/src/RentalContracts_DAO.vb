@@ -2041,7 +2041,7 @@ Partial Public Class RentalContracts_DAO
     ''' <summary>
     ''' Builds the filter text that follows "Serial&lt;&gt;0 ". Each condition is written as joiner,
     ''' optional "(", column, operator from GetOperation, value, optional ")". Txt values become a
-    ''' parameter named after the column. RangeValues add two numbered parameters. Int values are
+    ''' parameter named after the column and numbered by its place in PList. RangeValues add two numbered parameters. Int values are
     ''' written into the text as digits.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
@@ -2096,16 +2096,15 @@ Partial Public Class RentalContracts_DAO
                                     Case EnumOperation.Contains
                                         ' Contains text is first reshaped by GetSearchQuery into
                                         ' words joined by ContainsType.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Condition.ColName), GetSearchQuery(Condition.KeyValue.ToString, Condition.ContainsType)))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Condition.ColName) & PList.Count, GetSearchQuery(Condition.KeyValue.ToString, Condition.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Condition.ColName), Condition.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Condition.ColName) & PList.Count, Condition.KeyValue.ToString))
                                 End Select
 
-                                ' The parameter name is "@" plus the column name. A second Txt
-                                ' condition on the same column would declare it twice and the
-                                ' query would fail, so one query holds at most one Txt condition
-                                ' per column.
-                                .Append("@").Append(GetColumnName(Condition.ColName))
+                                ' The parameter name is "@" plus the column name plus its place
+                                ' in PList, so a second Txt condition on the same column gets its
+                                ' own name.
+                                .Append("@").Append(GetColumnName(Condition.ColName)).Append(PList.Count - 1)
 
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Condition.KeyValue))
