@@ -1063,12 +1063,13 @@ Partial Public Class Res_Tables_DAO
                         Select Case fil.DataType
                             Case EnumDataType.Txt
                                 Select Case fil.Operation
-                                    ' Text parameters are named after their column, so each column
-                                    ' can carry only one Txt filter per query.
-                                    Case EnumOperation.Contains : PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName), GetSearchQuery(fil.KeyValue.ToString, fil.ContainsType)))
-                                    Case Else : PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName), fil.KeyValue.ToString))
+                                    ' Text parameters are named after their column and numbered by
+                                    ' their place in PList, so a column can carry several Txt
+                                    ' filters per query.
+                                    Case EnumOperation.Contains : PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, GetSearchQuery(fil.KeyValue.ToString, fil.ContainsType)))
+                                    Case Else : PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, fil.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(fil.ColName))
+                                .Append("@").Append(GetColumnName(fil.ColName)).Append(PList.Count - 1)
                             ' List, integer and range values are written into the SQL text rather
                             ' than passed as parameters. For example, a range of 5 to 10 emits "5
                             ' And 10" after the operation.
