@@ -569,6 +569,7 @@ Public Class IMLCs_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The count statement reuses the text captured before TOP and the RowNumber range
                 ' were added, so RowsCount is the total number of matching rows, not the page
                 ' size. Example: Cols Serial and Name, rows 11 to 20, no sort, gives "with tbl as
