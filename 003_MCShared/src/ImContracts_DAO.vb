@@ -382,6 +382,7 @@ Public Class ImContracts_DAO
 				If RowNumber.Enable Then _
 					.Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
 
+				.Append(" order by RowNumber")
 				' The second statement repeats the CTE text captured before TOP and the page range
 				' were added, so result set d1 holds the total row count for the filters, not the
 				' page size. Example: 57 matching rows with range 21 to 40 give 20 rows in d0 and
