@@ -361,8 +361,7 @@ Partial Public Class ImItems_DAO
             End If
 
             ' Without paging the order by goes at the end. Under paging the order lives inside
-            ' over(...), and the final select from tbl has no order by, so the server does not
-            ' promise any row order on the page.
+            ' over(...), and the final select from tbl orders the page by RowNumber.
             If Not IsPaging Then 'in case of not paging (whether ALL OR Top) add order by here (if not (random))
                 .Append(GetSortQuery(SortColumns, RandomResults))   'GetSortquery Does not Work in case of Random Query Under Paging
             Else
@@ -383,6 +382,7 @@ Partial Public Class ImItems_DAO
                     ' text as number literals.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The two statements come back as two result sets. Tables(0) is the page and
                 ' Tables(1) holds the single RowsCount value. Both statements use the same
                 ' parameter names, which is why one parameter list serves both.
