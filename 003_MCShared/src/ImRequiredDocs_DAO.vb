@@ -425,6 +425,7 @@ Public Class ImRequiredDocs_DAO
                 ' ten rows at most. WithRow is only set when Enable is true, so this test always
                 ' passes here.
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue)
+                .Append(" order by RowNumber")
                 ' The second statement reuses the text saved in s1, which is the whole CTE up to
                 ' ")select ". It therefore reads "with tbl as (...)select count(*) as RowsCount
                 ' from tbl". The DataSet then holds the page in d0 and the total count of filtered
