@@ -438,6 +438,7 @@ Public Class Income_DAO
                     ' CInt into the text, so they must convert to Integer.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(temp).Append(" count(*) as RowsCount from tbl")
             End If
 
