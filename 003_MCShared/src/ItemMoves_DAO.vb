@@ -561,6 +561,7 @@ Public Class ItemMoves_DAO
                     ' converted with CInt and written as literals.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' In paged mode the command holds two statements that share the same CTE text. For
                 ' example, with FromValue 11 and ToValue 20 it runs "with tbl as (select ...)
                 ' select * from tbl where RowNumber between 11 and 20;with tbl as (select
