@@ -144,6 +144,7 @@ Public Class ItemMoves_View_DAO
                     ' before being written into the text.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' Adds a second statement that counts every row of tbl, ignoring the page range
                 ' and any top. A paged call therefore fills two tables: d0 holds the page rows and
                 ' d1 holds one row with RowsCount.
