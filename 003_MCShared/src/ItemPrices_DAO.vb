@@ -452,6 +452,7 @@ Public Class ItemPrices_DAO
                     ' return the first 20 rows in sort order.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The snapshot x holds the whole CTE text ending in "select ", so this appends a
                 ' second statement that rebuilds tbl and counts all of its rows. Paging rows 11 to
                 ' 20 over 57 matching rows gives table d0 with rows 11 to 20 and table d1 with a
