@@ -324,6 +324,7 @@ Public Class ItemsAddOns_DAO
                     ' the text.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 'Count(*)
                 .Append(";").Append(Str).Append(" count(*) as RowsCount from tbl")
                 Str = Nothing
