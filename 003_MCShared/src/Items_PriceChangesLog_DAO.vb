@@ -415,6 +415,7 @@ Public Class Items_PriceChangesLog_DAO
                         ' bounds are converted with CInt.
                         .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                     End If
+                    .Append(" order by RowNumber")
                     .Append(";").Append(sss).Append(" count(*) as RowsCount from tbl")
                     sss = Nothing
                 End If
