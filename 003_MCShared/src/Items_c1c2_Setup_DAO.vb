@@ -428,6 +428,7 @@ Public Function GetDataTable(ByVal Cols As List(Of EnumColumns), ByVal Filters A
 			If RowNumber.Enable Then
 				.Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
 			End If
+			.Append(" order by RowNumber")
 			.Append(";").Append(FirstPart).Append(" count(*) as RowsCount from tbl")
 			FirstPart = Nothing
 		End If
