@@ -443,6 +443,7 @@ Public Class LCExpDetails_DAO
                     .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue)
                 End If
 
+                .Append(" order by RowNumber")
                 .Append(";").Append(CTE)
                 .Append(" count(*) as RowsCount from tbl")
             End If
