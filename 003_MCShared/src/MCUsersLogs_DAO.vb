@@ -586,6 +586,7 @@ Public Class MCUsersLogs_DAO
                 ' The bounds are inclusive and cast with CInt. For example, 11 to 20 returns rows
                 ' 11 through 20.
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
+                .Append(" order by RowNumber")
                 .Append(";").Append(TmpStr).Append(" count(*) as RowsCount from tbl")
                 TmpStr = Nothing
             End If
