@@ -469,6 +469,7 @@ Public Class Maingroups_DAO
                     ' 20 return rows 11 to 20, which is the second page of ten.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(SqlText).Append(" count(*) as RowsCount from tbl")
                 SqlText = Nothing
             End If
