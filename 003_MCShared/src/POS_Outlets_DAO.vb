@@ -380,6 +380,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
 
+                .Append(" order by RowNumber")
                 .Append(";").Append(st).Append(" count(*) as RowsCount from tbl")
                 st = Nothing
             End If
