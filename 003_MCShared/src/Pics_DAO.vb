@@ -368,6 +368,7 @@ Public Class Pics_DAO
                     ' rows is FromValue 21 and ToValue 40.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' RowsCount counts every row matching the filters, not just the requested page,
                 ' and ignores ResultsCount. It comes back as the second table, d1.
                 .Append(";").Append(FilterQuery).Append(" count(*) as RowsCount from tbl")
