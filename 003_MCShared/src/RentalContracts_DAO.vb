@@ -541,6 +541,7 @@ Partial Public Class RentalContracts_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The count ignores TOP and the page bounds, giving the total number of matching
                 ' rows.
                 .Append(";").Append(SubQ).Append(" count(*) as RowsCount").Append(" from tbl")
