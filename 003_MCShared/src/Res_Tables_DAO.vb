@@ -273,6 +273,7 @@ Partial Public Class Res_Tables_DAO
                 If ResultsCount > 0 Then .Append(" top " & ResultsCount)
                 .Append(" * from tbl")
                 If RowNumber.Enable = True Then .Append(" where RowNumber between " & RowNumber.FromValue & " and " & RowNumber.ToValue)
+                .Append(" order by RowNumber")
                 ' The batch returns two tables: d0 holds the requested page and d1 holds a single
                 ' RowsCount. For example, range 1 to 20 over 57 matching rows gives at most 20
                 ' rows plus 57.
