@@ -2239,14 +2239,14 @@ Public Class IMLCs_DAO
         Return str.ToString
     End Function
     ''' <summary>
-    ''' Joins the search words for a Contains filter. Words split on single spaces are joined by "
+    ''' Joins the search words for a Contains filter. Words split on spaces are joined by "
     ''' And " or " Or " according to ContainsType, and words inside a quoted phrase are joined by "
     ''' near " instead. Example with And_: red car gives "red And car", and "red car" blue, with the
     ''' first two words quoted, gives "red near car" And blue, keeping the quotes.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim s As New StringBuilder
-        Dim ss() As String = Str.Split(" ")
+        Dim ss() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim AddQuots As Boolean = False
         With s
@@ -2270,10 +2270,11 @@ Public Class IMLCs_DAO
                         End Select
                     End If
                 End If
-                ' A word containing a quote toggles the phrase state only after its connector is
+                ' A word with an odd number of quotes toggles the phrase state only after its
+                ' connector is
                 ' written. The opening word of a phrase is therefore joined with And or Or, and
                 ' the closing word with near.
-                If ss(i).Contains("""") Then
+                If (ss(i).Length - ss(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If AddQuots Then
                         AddQuots = False
                     Else
