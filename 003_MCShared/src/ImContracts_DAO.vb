@@ -1474,9 +1474,8 @@ Public Class ImContracts_DAO
 		Dim IsQuoted As Boolean
 		Dim Words() As String
 		Dim SearchQuery As New StringBuilder
-		' Splitting on single spaces keeps empty entries, so repeated spaces yield empty terms
-		' between connectors.
-		Words = Str.Split(" "c)
+		' Splitting on spaces drops empty entries, so repeated spaces yield no empty terms.
+		Words = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 		i = 0
 		IsQuoted = False
 		With SearchQuery
@@ -1496,9 +1495,10 @@ Public Class ImContracts_DAO
 					End If
 				End If
 
-				' Any word holding a quote toggles the quoted state, so the opening and closing
-				' words both count. An odd number of quotes leaves the rest of the string quoted.
-				If Words(i).Contains("""") Then
+				' A word holding an odd number of quotes toggles the quoted state, so the opening
+				' and closing words both count. An odd number of such words leaves the rest of the
+				' string quoted.
+				If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then
 					If IsQuoted Then
 						IsQuoted = False
 					Else
