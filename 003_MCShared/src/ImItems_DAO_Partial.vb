@@ -707,7 +707,8 @@ Partial Public Class ImItems_DAO
     End Enum ' End Of Enum Columns
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Default Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
@@ -774,7 +775,8 @@ Partial Public Class ImItems_DAO
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Price(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
@@ -831,7 +833,8 @@ Partial Public Class ImItems_DAO
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Qty(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
@@ -888,7 +891,8 @@ Partial Public Class ImItems_DAO
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Qty2(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
@@ -945,7 +949,8 @@ Partial Public Class ImItems_DAO
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
@@ -1002,7 +1007,8 @@ Partial Public Class ImItems_DAO
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Sidetype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
@@ -1059,7 +1065,8 @@ Partial Public Class ImItems_DAO
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
@@ -1116,7 +1123,8 @@ Partial Public Class ImItems_DAO
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Packsize(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
@@ -1173,7 +1181,8 @@ Partial Public Class ImItems_DAO
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Packcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
@@ -1416,9 +1425,8 @@ Partial Public Class ImItems_DAO
         ' are joined with " near " instead. Example: big "red apple" box with And_ gives big And
         ' "red near apple" And box.
         Dim strReturn As New Text.StringBuilder
-        ' Splits on single spaces only, so two spaces in a row give an empty word between
-        ' connectors.
-        Dim tArrStr() As String = Str.Split(New Char() {" "}) 'here i break string to words by space cuz default separator = space
+        ' Splits on spaces, dropping the empty word that two spaces in a row would give.
+        Dim tArrStr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries) 'here i break string to words by space cuz default separator = space
         Dim tCO As Integer = 0
         Dim FoundNearPattern As Boolean = False
         With strReturn
@@ -1438,9 +1446,9 @@ Partial Public Class ImItems_DAO
                         End Select
                     End If
                 End If
-                If tArrStr(tCO).Contains("""") Then
-                    ' Every word containing a quote toggles the quoted state, so a word with
-                    ' quotes on both sides opens a quoted run instead of closing one.
+                If (tArrStr(tCO).Length - tArrStr(tCO).Replace("""", "").Length) Mod 2 = 1 Then
+                    ' A word with an odd number of quotes toggles the quoted state, so a word with
+                    ' quotes on both sides neither opens nor closes a quoted run.
                     If FoundNearPattern Then FoundNearPattern = False Else FoundNearPattern = True
                 End If
                 strReturn.Append(tArrStr(tCO))
