@@ -644,8 +644,8 @@ Public Class ImRequiredDocs_DAO
 #Region " Get and Set Depending on Internal Obj "
     ''' <summary>
     ''' Default property, so dao(serial) = value works. Get returns the cached Contract when the
-    ''' cache holds this Serial. Otherwise LoadItem loads Serial and fills the cache. If LoadItem hits a database error it returns
-    ''' Nothing and this read throws.
+    ''' cache holds this Serial. Otherwise LoadItem loads Serial and fills the cache. If LoadItem
+    ''' hits a database error it returns Nothing and this read throws.
     ''' </summary>
     Default Public Property Contract(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
@@ -1341,9 +1341,8 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SQL As New StringBuilder
-        ' Splitting on single spaces means that consecutive spaces give empty tokens, and each one
-        ' is still joined with the connector.
-        Dim s1 As String() = Str.Split(" "c)
+        ' Splitting on spaces drops the empty tokens that consecutive spaces would give.
+        Dim s1 As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
 
         Dim NearCondition As Boolean = False
@@ -1362,9 +1361,9 @@ Public Class ImRequiredDocs_DAO
                         End Select
                     End If
                 End If
-                ' Any token containing a quote mark toggles phrase mode, whether it opens or
-                ' closes the phrase.
-                If s1(i).Contains("""") Then
+                ' A token with an odd number of quote marks toggles phrase mode, whether it opens
+                ' or closes the phrase.
+                If (s1(i).Length - s1(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If NearCondition Then
                         NearCondition = False
                     Else
