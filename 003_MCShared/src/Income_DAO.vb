@@ -1762,9 +1762,8 @@ Public Class Income_DAO
         Dim SplitString As String = Str
         Dim SplitArr As Char() = New Char(0) {}
         SplitArr(0) = " "
-        ' Splitting on single spaces keeps an empty word for each repeated space, and each empty
-        ' word still gets a joining word.
-        lst = SplitString.Split(SplitArr)
+        ' Splitting on single spaces drops the empty word each repeated space would give.
+        lst = SplitString.Split(SplitArr, StringSplitOptions.RemoveEmptyEntries)
 
         With Result
             While I < lst.Length
@@ -1785,9 +1784,9 @@ Public Class Income_DAO
                         End Select
                     End If
                 End If
-                ' A word toggles quoted mode just by containing a quote, however many it has. So a
-                ' fully quoted word such as "cash" followed by bank yields "cash" near bank.
-                If lst(I).Contains("""") Then
+                ' A word toggles quoted mode when it holds an odd number of quotes. So a fully
+                ' quoted word such as "cash" followed by bank yields "cash" And bank.
+                If (lst(I).Length - lst(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If YesSeconedPart Then
                         YesSeconedPart = False
                     Else
