@@ -2935,9 +2935,9 @@ Public Class ItemMoves_DAO
     ''' </summary>
     Private Function GetSearchQuery(Str As String, Optional ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Out_ As New StringBuilder()
-        ' Splitting on single spaces means a double space yields an empty word. For example, "a
-        ' b" becomes "a And  And b".
-        Dim Words() As String = Str.Split(" ")
+        ' Splitting on spaces drops the empty word a double space would give, so "a  b" becomes
+        ' "a And b".
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim IsBetweenQouts As Boolean = False
         With Out_
@@ -2962,9 +2962,9 @@ Public Class ItemMoves_DAO
 
                 End If
 
-                ' Any word that contains a quote toggles the phrase state once, even if it holds
-                ' two quotes, as "abc" does.
-                If Words(i).Contains("""") Then
+                ' A word with an odd number of quotes toggles the phrase state, so one holding two
+                ' quotes, as "abc" does, leaves it as it was.
+                If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If IsBetweenQouts = True Then
                         IsBetweenQouts = False
                     Else
