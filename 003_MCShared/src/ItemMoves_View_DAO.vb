@@ -911,9 +911,9 @@ Public Class ItemMoves_View_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim sb As New StringBuilder
-        ' The input splits on single spaces, so two spaces in a row give an empty word, which
-        ' still gets a connector. An empty input returns an empty string.
-        Dim Subs As String() = Str.Split(" ")
+        ' The input splits on spaces, dropping the empty word two spaces in a row would give. An
+        ' empty input returns an empty string.
+        Dim Subs As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim I As Integer = 0
         Dim CloseQuotes As Boolean = False
         With sb
@@ -934,10 +934,9 @@ Public Class ItemMoves_View_DAO
                     End If
                 End If
 
-                ' The phrase state flips once per token that contains any quote. A single token
-                ' such as "word" therefore opens a phrase, and the words after it are joined with
-                ' near.
-                If Subs(I).Contains("""") Then
+                ' The phrase state flips once per token with an odd number of quotes. A single
+                ' token such as "word" therefore opens no phrase.
+                If (Subs(I).Length - Subs(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If CloseQuotes Then
                         CloseQuotes = False
                     Else
