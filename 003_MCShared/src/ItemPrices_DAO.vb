@@ -1757,7 +1757,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Output As New StringBuilder
-        Dim x() As String = Str.Split(" ")
+        Dim x() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim I As Int32 = 0
         Dim ExactStr As Boolean = False
         With Output
@@ -1776,9 +1776,9 @@ Public Class ItemPrices_DAO
                         End Select
                     End If
                 End If
-                ' Any word holding a quote toggles phrase mode, whether it opens or closes the
-                ' phrase.
-                If x(I).Contains("""") = True Then
+                ' A word holding an odd number of quotes toggles phrase mode, whether it opens or
+                ' closes the phrase.
+                If (x(I).Length - x(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If ExactStr = True Then
                         ExactStr = False
                     Else
