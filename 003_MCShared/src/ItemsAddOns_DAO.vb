@@ -700,13 +700,13 @@ Public Class ItemsAddOns_DAO
     End Function
     ''' <summary>
     ''' Builds a full-text term from space-separated words. "red car" with And_ gives "red And car".
-    ''' A word containing a double quote toggles phrase mode, where words are joined by " near ":
-    ''' "big red" in quotes gives "big near red" in quotes. No separator is written next to a lone
-    ''' quote.
+    ''' A word with an odd number of double quotes toggles phrase mode, where words are joined by "
+    ''' near ": "big red" in quotes gives "big near red" in quotes. No separator is written next to
+    ''' a lone quote.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim ReturnStr As New StringBuilder
-        Dim W() As String = Str.Split(" "c)
+        Dim W() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim I As Integer = 0
         Dim _near As Boolean = False
         With ReturnStr
@@ -723,7 +723,7 @@ Public Class ItemsAddOns_DAO
                     End If
 
                 End If
-                If W(I).Contains(Chr(34)) Then
+                If (W(I).Length - W(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If _near Then _near = False Else _near = True
                 End If
                 ReturnStr.Append(W(I))
