@@ -1242,14 +1242,14 @@ Public Class Items_PriceChangesLog_DAO
 
 #Region "IN Filter string"
     ''' <summary>
-    ''' Words split on single spaces are joined by " And " or " Or " according to ContainsType.
+    ''' Words split on spaces are joined by " And " or " Or " according to ContainsType.
     ''' Words inside a double-quoted phrase are joined by " near " instead. With And_, the input red
     ''' "big box" car gives red And "big near box" And car. A quote standing alone as a word gets no
     ''' " near " beside it, so a phrase with spaced quotes around big and box gives "big near box".
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim sb As New StringBuilder
-        Dim Strings As String() = Str.Split(" "c)
+        Dim Strings As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim I As Integer = 0
         Dim IsSentence As Boolean = False
         With sb
@@ -1268,9 +1268,9 @@ Public Class Items_PriceChangesLog_DAO
                         End Select
                     End If
                 End If
-                ' Any word containing a quote toggles phrase mode once, so quotes are expected on
+                ' A word with an odd number of quotes toggles phrase mode, so quotes are expected on
                 ' the outer words of a phrase.
-                If Strings(I).Contains("""") Then
+                If (Strings(I).Length - Strings(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If IsSentence Then
                         IsSentence = False
                     Else
