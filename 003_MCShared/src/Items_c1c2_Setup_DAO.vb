@@ -1325,14 +1325,14 @@ Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As L
 End Function
 ''' <summary>
 ''' Turns a phrase into a search condition for Contains. Words are joined by " And " or " Or "
-''' according to ContainsType. A word holding a quote toggles phrase mode, in which words are joined
-''' by " near " instead. Example: red blue with And_ gives "red And blue"; the same two words in
-''' quotes give "red near blue" with the quotes kept.
+''' according to ContainsType. A word holding an odd number of quotes toggles phrase mode, in which
+''' words are joined by " near " instead. Example: red blue with And_ gives "red And blue"; the same
+''' two words in quotes give "red near blue" with the quotes kept.
 ''' </summary>
 Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
 	Dim SBuild As New StringBuilder
 	With SBuild
-		Dim SArr As String() = Str.Split(" ")
+		Dim SArr As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 		Dim ctr As Integer = 0
 		Dim Near As Boolean = False
         For ctr = 0 To SArr.Length - 1
@@ -1351,7 +1351,7 @@ Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType
                         .Append(" Or ")
                 End Select
             End If
-            If SArr(ctr).Contains("""") Then
+            If (SArr(ctr).Length - SArr(ctr).Replace("""", "").Length) Mod 2 = 1 Then
 				If Near = True Then
 					Near = False
 				Else
