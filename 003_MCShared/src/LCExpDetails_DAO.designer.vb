@@ -1649,7 +1649,7 @@ Packcode As Int32) As LCExpDetailInfo
 
     Private Function GetSearchQuery(Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SQL As New StringBuilder
-        Dim Words() As String = Str.Split(" ")
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim WordIndex As Int32 = 0
         Dim ExactMatch As Boolean = False
         With SQL
@@ -1669,7 +1669,7 @@ Packcode As Int32) As LCExpDetailInfo
                     End If
 
                 End If
-                If Words(WordIndex).Contains(Chr(34)) Then 'DoubleQuotes
+                If (Words(WordIndex).Length - Words(WordIndex).Replace("""", "").Length) Mod 2 = 1 Then 'DoubleQuotes
                     If ExactMatch Then
                         ExactMatch = False
                     Else
