@@ -1444,9 +1444,9 @@ Public Class MCUsersLogs_DAO
     ''' <param name="Str">Search String</param>
     ''' <param name="ContainsType">AND / OR</param>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
-        ' Words are split on single spaces, so repeated spaces give empty words. For example, "a
-        ' b" with And_ gives "a And  And b". StripNoiseWords collapses spaces first.
-        Dim Texts As String() = Str.Split(" ")
+        ' Words are split on spaces, dropping the empty words repeated spaces would give, so "a
+        ' b" with two spaces and And_ gives "a And b".
+        Dim Texts As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim I As Integer = 0
         Dim SinqCotsFound As Boolean = False
         Dim ResStr As New StringBuilder
@@ -1471,7 +1471,7 @@ Public Class MCUsersLogs_DAO
                         End Select
                     End If
                 End If
-                If Texts(I).Contains(ChrW(34)) Then
+                If (Texts(I).Length - Texts(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If SinqCotsFound Then
                         SinqCotsFound = False
                     Else
