@@ -1315,11 +1315,12 @@ Public Class Maingroups_DAO
     End Function
 
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
-        ' Splits on single spaces and joins the words with And or Or, by ContainsType. A word
-        ' holding a double quote switches near mode on or off, so the words of a quoted phrase are
-        ' joined with near. With And_, red "big box" car gives red And "big near box" And car.
+        ' Splits on spaces, dropping empty words, and joins the words with And or Or, by
+        ' ContainsType. A word holding an odd number of double quotes switches near mode on or
+        ' off, so the words of a quoted phrase are joined with near. With And_, red "big box" car
+        ' gives red And "big near box" And car.
         Dim SearchQuery As New StringBuilder
-        Dim ary() As String = Str.Split(" ")
+        Dim ary() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim UseNear As Boolean = False
         With SearchQuery
@@ -1342,7 +1343,7 @@ Public Class Maingroups_DAO
                 ' The toggle comes after this word's connector was written. So the word that opens
                 ' a quote is still joined with And or Or, and the word that closes it is joined
                 ' with near.
-                If ary(i).Contains("""") Then
+                If (ary(i).Length - ary(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If UseNear = True Then
                         UseNear = False
                     Else
