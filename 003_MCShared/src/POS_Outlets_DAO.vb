@@ -1129,9 +1129,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
 
         Dim QueryBuilder As StringBuilder = New StringBuilder()
-        ' Splitting on single spaces keeps empty entries, so two spaces in a row give an empty
-        ' word with a connector on each side.
-        Dim AllWords() As String = Str.Split(New Char() {" "c})
+        ' Splitting on spaces drops empty entries, so two spaces in a row give no empty word.
+        Dim AllWords() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
 
         Dim concatToNextWord As Boolean = False
@@ -1156,9 +1155,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                     End If
                 End If
 
-                ' Phrase mode flips once for each word that holds any quote, however many quotes
-                ' that word holds.
-                If AllWords(i).Contains("""") Then
+                ' Phrase mode flips once for each word that holds an odd number of quotes.
+                If (AllWords(i).Length - AllWords(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If concatToNextWord Then
                         concatToNextWord = False
                     Else
