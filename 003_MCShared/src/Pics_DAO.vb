@@ -962,14 +962,15 @@ Public Class Pics_DAO
     End Function
 
     ''' <summary>
-    ''' Splits on single spaces and joins the words with And or Or. Inside double quotes the words
-    ''' are joined with near instead. Example: red "big car" with And_ gives red And "big near car".
+    ''' Splits on spaces, dropping empty words, and joins the words with And or Or. Inside double
+    ''' quotes the words are joined with near instead. Example: red "big car" with And_ gives red
+    ''' And "big near car".
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         '##### Start Search
         Dim nSearchQuery As New StringBuilder
 
-        Dim words() As String = Str.Split(" ")
+        Dim words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim WordCount As Integer = 0
         Dim ReachedDoubleQuote As Boolean = False
 
@@ -994,7 +995,7 @@ Public Class Pics_DAO
                         End Select
                     End If
                 End If
-                If words(WordCount).Contains("""") Then
+                If (words(WordCount).Length - words(WordCount).Replace("""", "").Length) Mod 2 = 1 Then
                     If ReachedDoubleQuote = True Then
                         ReachedDoubleQuote = False
                     Else
