@@ -2042,8 +2042,8 @@ Partial Public Class RentalContracts_DAO
     ''' <summary>
     ''' Builds the filter text that follows "Serial&lt;&gt;0 ". Each condition is written as joiner,
     ''' optional "(", column, operator from GetOperation, value, optional ")". Txt values become a
-    ''' parameter named after the column and numbered by its place in PList. RangeValues add two numbered parameters. Int values are
-    ''' written into the text as digits.
+    ''' parameter named after the column and numbered by its place in PList. RangeValues add two
+    ''' numbered parameters. Int values are written into the text as digits.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
         Dim WhereSTR As New StringBuilder
@@ -2163,7 +2163,7 @@ Partial Public Class RentalContracts_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SearchString As String
-        Dim PartsS() As String = Str.Split(CChar(" "))
+        Dim PartsS() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim iCount As Integer = 0
         Dim StartS As New System.Text.StringBuilder
         Dim DoubleQuotes As Boolean = False
@@ -2185,9 +2185,9 @@ Partial Public Class RentalContracts_DAO
                     End If
                 End If
 
-                ' Any quote mark in a part toggles phrase mode, whether it opens or closes the
-                ' phrase.
-                If PartsS(iCount).Contains("""") Then
+                ' An odd number of quote marks in a part toggles phrase mode, whether it opens or
+                ' closes the phrase.
+                If (PartsS(iCount).Length - PartsS(iCount).Replace("""", "").Length) Mod 2 = 1 Then
                     If DoubleQuotes Then
                         DoubleQuotes = False
                     Else
