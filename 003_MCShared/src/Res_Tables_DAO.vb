@@ -1099,13 +1099,13 @@ Partial Public Class Res_Tables_DAO
         Return sb.ToString
     End Function
     ''' <summary>
-    ''' The text is split on single spaces and words are joined with And or Or. Words inside double
-    ''' quotes are joined with " near ". For example, red "big table" with And becomes red And "big
-    ''' near table".
+    ''' The text is split on spaces, dropping empty words, and words are joined with And or Or.
+    ''' Words inside double quotes are joined with " near ". For example, red "big table" with And
+    ''' becomes red And "big near table".
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim sb As New Text.StringBuilder
-        Dim SplittedValue() As String = Str.Split(" ")
+        Dim SplittedValue() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim InsideQoutes = False
         With sb
@@ -1123,7 +1123,7 @@ Partial Public Class Res_Tables_DAO
                         End Select
                     End If
                 End If
-                If SplittedValue(i).Contains("""") Then
+                If (SplittedValue(i).Length - SplittedValue(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If InsideQoutes = True Then InsideQoutes = False Else InsideQoutes = True
                 End If
                 sb.Append(SplittedValue(i))
