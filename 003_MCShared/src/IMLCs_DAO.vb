@@ -2296,8 +2296,8 @@ Public Class IMLCs_DAO
         exp &= "being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|"
         exp &= "him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|"
         exp &= "only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|"
-        exp &= "there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|"
-        exp &= "while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        exp &= "there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|"
+        exp &= "while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         ' Each match, together with one space on either side, becomes a single space so the
         ' neighbouring words stay apart. The next line collapses any runs of spaces this leaves.
         Dim str1 As String = System.Text.RegularExpressions.Regex.Replace(s, exp, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
