@@ -962,8 +962,8 @@ Public Class ItemMoves_View_DAO
          & "for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|" _
          & "make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|" _
          & "re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|" _
-         & " they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|" _
-         & "while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+         & "they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|" _
+         & "while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         ' Remove common noise words.
         Dim result As String = System.Text.RegularExpressions.Regex.Replace( _
