@@ -742,9 +742,9 @@ Public Class ItemsAddOns_DAO
            "has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|" + _
            "make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|" + _
            "our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|" + _
-           "the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|" + _
+           "the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|" + _
            "very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|" + _
-           "you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+           "you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim Result As String = Text.RegularExpressions.Regex.Replace(s, Pattern, " ", Text.RegularExpressions.RegexOptions.IgnoreCase)
         Result = Text.RegularExpressions.Regex.Replace(Result, "\s+", " ")
         Return Result.Trim()
