@@ -1690,8 +1690,8 @@ Packcode As Int32) As LCExpDetailInfo
        & "|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now" _
        & "|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such" _
        & "|take|than|that|the|their|them|then|there|these|" _
-       & " they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when" _
-       & "|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s" _
+       & "they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when" _
+       & "|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s" _
        & "|t|u|v|w|x|y|z)\b\s?"
         Dim result As String = Regex.Replace(s, NoiseWords, " ", RegexOptions.IgnoreCase)
         result = Regex.Replace(result, "\s+", " ") ' replace multiple spaces with just one space
