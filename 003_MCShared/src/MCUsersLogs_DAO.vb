@@ -1499,9 +1499,9 @@ Public Class MCUsersLogs_DAO
                 "might|more|most|" & _
                 "much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|" & _
                 "still|such|" & _
-                "take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|" & _
+                "take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|" & _
                 "want|was|way|we|well|were|" & _
-                "what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|" & _
+                "what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|" & _
                 "v|w|x|y|z)" & _
                 "\b\s?"
 
