@@ -1183,10 +1183,10 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             "before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|" & _
             "has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|" & _
             "might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|" & _
-            "see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|" & _
+            "see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|" & _
             "this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|" & _
             "while|who|will|with|would|you|your" & _
-            "|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" & _
+            "|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" & _
             ")\b\s?"
         Dim strNoise As String = Regex.Replace(s, noiseWords, " ", RegexOptions.IgnoreCase)
 
