@@ -1135,8 +1135,8 @@ Partial Public Class Res_Tables_DAO
     Public Function StripNoiseWords(ByVal s As String) As String
         Dim ListOfIgnoredWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|" & _
             "come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|" & _
-            "my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|" & _
-            "through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+            "my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|" & _
+            "through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         ' Listed words, single letters and digits are removed as whole words, ignoring case, and
         ' the whitespace is then collapsed. For example, "The big table" becomes "big table".
         Dim noise_free_text As String = Text.RegularExpressions.Regex.Replace(s, ListOfIgnoredWords, " ", Text.RegularExpressions.RegexOptions.IgnoreCase)
