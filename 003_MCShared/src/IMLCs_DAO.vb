@@ -695,7 +695,7 @@ Public Class IMLCs_DAO
                             End If
                         Case DataRowState.Deleted
                             ' A deleted row can only be read through its Original version.
-                            DeleteItem(rw.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(rw.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
 
