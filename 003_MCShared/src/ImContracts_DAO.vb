@@ -521,7 +521,7 @@ Public Class ImContracts_DAO
 							' A deleted row's current values cannot be read, so its key is taken
 							' from the original version. DeleteItem throws on failure here, which
 							' rolls back the batch.
-							DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+							DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
 					End Select
 
 				Next
