@@ -535,7 +535,7 @@ Partial Public Class ImItems_DAO
                             ' Deleted rows only expose their original values. DeleteItem throws
                             ' under this transaction on failure, which sends everything to the
                             ' rollback.
-                            DeleteItem(tRw(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(tRw(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
 
                         Case Else 'No thing To Do
 
