@@ -481,7 +481,7 @@ Public Class ImRequiredDocs_DAO
     ''' <summary>
     ''' Writes every Added, Modified and Deleted row of Tablex in one transaction; Unchanged and
     ''' Detached rows are skipped. Columns lists the columns written, and each must exist in Tablex.
-    ''' PrimaryColumn picks the row to update or delete. Row states are not reset here, so Added
+    ''' PrimaryColumn picks the row to update; a deleted row goes by its Serial. Row states are not reset here, so Added
     ''' rows stay Added after a successful call.
     ''' </summary>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), ByVal PrimaryColumn As EnumColumns, Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
@@ -557,7 +557,7 @@ Public Class ImRequiredDocs_DAO
                         ' The current values of a Deleted row can't be read, so the key comes from
                         ' the Original version. Inside the transaction a failed delete throws and
                         ' lands in the catch.
-                        DeleteItem(r(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                        DeleteItem(r(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                 End Select
             Next
             If Not UseExistsTrans Then
