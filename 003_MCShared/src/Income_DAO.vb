@@ -561,7 +561,7 @@ Public Class Income_DAO
                             ' A deleted row's values can only be read through the Original
                             ' version. DeleteItem runs in the transaction and throws on failure,
                             ' which leads to the rollback below.
-                            Me.DeleteItem(Row.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            Me.DeleteItem(Row.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If NoNewEditing = False Then
