@@ -712,7 +712,7 @@ Public Class ItemMoves_DAO
                             ' A Deleted row's current values cannot be read, so the key comes from
                             ' the Original version. Running under the transaction, DeleteItem
                             ' throws on failure, and the whole batch then rolls back.
-                            DeleteItem(dr(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(dr(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                             Exit Select
                         Case Else
                             'Do nothing
