@@ -576,7 +576,7 @@ Public Class ItemPrices_DAO
                             ' A deleted row's fields can only be read from its Original version;
                             ' reading the current version throws. Inside the transaction
                             ' DeleteItem throws on failure, which rolls back the whole batch.
-                            DeleteItem(row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If ExistingConAndTrans = False Then
