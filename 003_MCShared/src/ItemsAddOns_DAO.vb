@@ -365,7 +365,7 @@ Public Class ItemsAddOns_DAO
     End Function
     ''' <summary>
     ''' Writes Added and Modified rows as INSERT or UPDATE over the listed Columns, and deletes
-    ''' Deleted rows by PrimaryColumn. Unchanged and Detached rows are skipped. All of it runs in
+    ''' Deleted rows by Serial. Unchanged and Detached rows are skipped. All of it runs in
     ''' one transaction, and RowState is not reset afterwards.
     ''' </summary>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), ByVal PrimaryColumn As EnumColumns, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As Boolean
@@ -413,7 +413,7 @@ Public Class ItemsAddOns_DAO
                             ' A deleted row's current values cannot be read, so the key comes from
                             ' the Original version. DeleteItem throws inside the transaction,
                             ' which leads to the rollback below.
-                            DeleteItem(CType(row(GetColumnName(PrimaryColumn), DataRowVersion.Original), Integer), DBTrans)
+                            DeleteItem(CType(row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), Integer), DBTrans)
                     End Select
                 Next
                 If Not IsinTrans Then DBTrans.Commit() : Conn.Close()
