@@ -537,7 +537,7 @@ Public Class Items_PriceChangesLog_DAO
                             ' current value throws. The return of DeleteItem is not checked
                             ' because inside a transaction it throws on failure. That exception
                             ' reaches the catch below, which rolls everything back.
-                            DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
                 If Not IsInnerConnection Then
