@@ -539,7 +539,7 @@ Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List
 					Case DataRowState.Deleted
 						' A deleted row's current values cannot be read, so the key comes from its
 						' Original version.
-						DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+						DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
 				End Select
 			Next
 			If Not ExtCon Then
