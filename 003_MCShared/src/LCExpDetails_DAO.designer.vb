@@ -574,7 +574,7 @@ Public Class LCExpDetails_DAO
                             If Dr.RowState = DataRowState.Added Then Dr.Item(GetColumnName(EnumColumns.Serial)) = com.Parameters.Item("@newcode").Value
 
                         Case DataRowState.Deleted
-                            DeleteItem(Dr.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(Dr.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
 
