@@ -643,7 +643,7 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     ''' <param name="Tablex">DataTable To Be Updated</param>
     ''' <param name="Columns">Selected Columns That Have Values ,Each Row Has Row-State (Added , Deleted , Modified)</param>
-    ''' <param name="PrimaryColumn">Identifer Column Used For Deleting Items</param>
+    ''' <param name="PrimaryColumn">Identifer Column Used For Updating Items (Deleted Items Go By Serial)</param>
     ''' <param name="DBTrans">If Transaction Obj Not Null This Call Is Nested In Other Transaction Context</param>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), ByVal PrimaryColumn As EnumColumns, Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
         Dim InsertCmdStr As New StringBuilder("Insert Into MCUsersLogs (")
@@ -721,7 +721,7 @@ Public Class MCUsersLogs_DAO
                             ' A deleted row's current values cannot be read, so the key comes from
                             ' the Original version. DeleteItem runs in the transaction and throws
                             ' on failure, which sends control to the rollback below.
-                            DeleteItem(ROW.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(ROW.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not InTrans Then
