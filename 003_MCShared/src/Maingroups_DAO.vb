@@ -625,9 +625,8 @@ Public Class Maingroups_DAO
                         Case DataRowState.Deleted
 
                             ' A deleted row's current values can no longer be read, so the
-                            ' original value of PrimaryColumn is used. DeleteItem matches that
-                            ' value against Serial.
-                            Me.DeleteItem(row.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' original value of Serial is used, which DeleteItem matches.
+                            Me.DeleteItem(row.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
 
                     End Select
                 Next
