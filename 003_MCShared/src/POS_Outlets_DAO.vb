@@ -519,7 +519,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                             ' A deleted row exposes its values only through the Original version;
                             ' reading the current version throws. DeleteItem rethrows inside the
                             ' transaction, so one failed delete rolls back the whole batch.
-                            DeleteItem(CInt(DataRow.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            DeleteItem(CInt(DataRow.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
 
