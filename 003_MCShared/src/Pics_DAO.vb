@@ -480,7 +480,7 @@ Public Class Pics_DAO
                         Case DataRowState.Deleted
                             ' A deleted row's current values cannot be read, so the key comes from
                             ' the Original version.
-                            DeleteItem(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not DBTransEnable Then
