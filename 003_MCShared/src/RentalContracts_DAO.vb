@@ -678,7 +678,7 @@ Partial Public Class RentalContracts_DAO
                             ' A Deleted row exposes only its Original version; reading it without
                             ' DataRowVersion.Original throws. Given a transaction, DeleteItem
                             ' throws on failure and stops the loop.
-                            DeleteItem(CInt(j(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            DeleteItem(CInt(j(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
 
                     End Select
                 Next
