@@ -381,7 +381,7 @@ Partial Public Class Res_Tables_DAO
                             ' A deleted row's current values cannot be read, so the key comes from
                             ' the Original version. DeleteItem runs under DBTrans, so a failure
                             ' throws into the catch below.
-                            DeleteItem(drow(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(drow(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If UseInputDBTrans = False Then
