@@ -440,6 +440,9 @@ Public Class DaoTableTests
             ListsAndPages(D, S)
             Saved(D.SaveData(S, "Name2" & T, K, "Remarks" & T, K, K, K))
             Assert.Equal("Name2" & T, D.LoadItem(S).Name)
+            ' An update keeps a changed Scode too.
+            Saved(D.SaveData(S, "Name2" & T, K, "Remarks" & T, K, K, K + 1))
+            Assert.Equal(K + 1, D.LoadItem(S).Scode)
             Deletes(D, S)
         End Using
     End Sub
@@ -492,6 +495,8 @@ Public Class DaoTableTests
             ListsAndPages(D, S)
             Saved(D.SaveData(S, "Name2" & T, K, K, "Passx" & T, K, K, K, K, K, "Setupfields" & T, K))
             Assert.Equal("Name2" & T, D.LoadItem(S).Name)
+            ' Noise words are stripped at the start of the text too, and i is one of them.
+            Assert.Equal("sell cars", D.StripNoiseWords("They sell i cars"))
             Deletes(D, S)
         End Using
     End Sub
