@@ -213,6 +213,7 @@ Public Class RouteClients_DAO
             ' decision to the caller.
             If InTrans Then Throw New System.Exception()
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            _Connection.Dispose()
         End Try
         Return ReturnResult
     End Function
@@ -445,6 +446,7 @@ Public Class RouteClients_DAO
                 ReturnResult = False
                 If InTrans Then Throw New System.Exception()
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                _Connection.Dispose()
             End Try
         End Using
         Return ReturnResult
