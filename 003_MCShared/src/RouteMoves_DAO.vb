@@ -307,7 +307,7 @@ Public Class RouteMoves_DAO
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
                 End If
-
+                Conn.Dispose()
             End If
 
         End Try
@@ -904,7 +904,7 @@ Public Class RouteMoves_DAO
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
                     End If
-
+                    Conn.Dispose()
                 End If
             End Try
         End Using
