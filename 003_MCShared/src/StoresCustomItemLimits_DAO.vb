@@ -269,7 +269,7 @@ Public Class StoresCustomItemLimits_DAO
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
                 End If
-
+                Con.Dispose()
             End If
         End Try
         Return Res_
@@ -568,6 +568,7 @@ Public Class StoresCustomItemLimits_DAO
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
                     End If
+                    Con.Dispose()
                 End If
             End Try
         End Using
