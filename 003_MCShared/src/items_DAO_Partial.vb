@@ -325,6 +325,7 @@ Partial Public Class items_DAO
             Else
                 ' Rolls back only the transaction started above.
                 If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+                Moduleconnection.Dispose()
             End If
         End Try
         Return blnSuccess
@@ -589,6 +590,7 @@ Partial Public Class items_DAO
                     Throw New Exception
                 Else
                     If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+                    _connection.Dispose()
                 End If
             End Try
         End Using
