@@ -225,7 +225,9 @@ Public Class RouteClients_DAO
         Dim Serials As New List(Of Integer)
         ' Reading through DBTrans lets the lookup see the caller's uncommitted changes. With
         ' Filters empty or Nothing, every row whose serial is not 0 is deleted.
-        For Each DataRow As DataRow In Me.GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = Me.GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each DataRow As DataRow In Ds.Tables(0).Rows
             Serials.Add(DataRow(GetColumnName(EnumColumns.Serial)))
         Next
         If Me.DeleteSomeItems(Serials, DBTrans) Then _
