@@ -365,7 +365,9 @@ Public Class RouteMoves_DAO
 
         ' Reads only the Serial column, on the same transaction, so the selection sees the
         ' caller's uncommitted changes.
-        For Each Row As DataRow In GetDataTable(tmpCols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(tmpCols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             tmpSerials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(tmpSerials, DBTrans) Then
