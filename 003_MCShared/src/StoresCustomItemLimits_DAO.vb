@@ -286,7 +286,9 @@ Public Class StoresCustomItemLimits_DAO
         Cols_.Add(EnumColumns.Serial)
         Dim Serials_ As New List(Of Int32)
         Dim Dr As DataRow
-        For Each Dr In GetDataTable(Cols_, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds_ As DataSet = GetDataTable(Cols_, Filters, , , , , , DBTrans)
+        If Ds_.Tables.Count = 0 Then Return False
+        For Each Dr In Ds_.Tables(0).Rows
             Serials_.Add(Dr(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials_, DBTrans) Then Res_ = True
