@@ -341,7 +341,9 @@ Partial Public Class items_DAO
         Dim Serials As New List(Of Int32)
         ' Only Serial is selected. Rows with serial 0 never appear, because GetDataTable always
         ' excludes them.
-        For Each dr As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each dr As DataRow In Ds.Tables(0).Rows
             Serials.Add(dr(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
