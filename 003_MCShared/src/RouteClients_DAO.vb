@@ -545,10 +545,11 @@ Public Class RouteClients_DAO
                         _Command.ExecuteNonQuery()
                         If Not InTrans Then _Connection.Close()
                     Catch ex As Exception
-                        ' Outside a transaction a failed write is only logged, and the cached
-                        ' field below is still set to Value.
+                        ' Outside a transaction a failed write is logged and then thrown, so the
+                        ' cached field below is not set either.
                         If InTrans Then Throw New System.Exception()
                         LogError(ex, " ::RouteClients.Client")
+                        Throw New System.Exception()
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
@@ -601,6 +602,7 @@ Public Class RouteClients_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New System.Exception()
                         LogError(ex, " ::RouteClients.Scode")
+                        Throw New System.Exception()
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
@@ -651,6 +653,7 @@ Public Class RouteClients_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New System.Exception()
                         LogError(ex, " ::RouteClients.Remarks")
+                        Throw New System.Exception()
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
@@ -701,6 +704,7 @@ Public Class RouteClients_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New System.Exception()
                         LogError(ex, " ::RouteClients.Route")
+                        Throw New System.Exception()
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
@@ -751,6 +755,7 @@ Public Class RouteClients_DAO
                     Catch ex As Exception
                         If InTrans Then Throw New System.Exception()
                         LogError(ex, " ::RouteClients.Servernow")
+                        Throw New System.Exception()
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
