@@ -989,11 +989,12 @@ Public Class RouteMoves_DAO
                     Catch ex As Exception
                         ' Inside a transaction the failure is rethrown without logging and without
                         ' the cause, so the caller can roll back. On its own connection it is
-                        ' logged and swallowed.
+                        ' logged and then thrown, so the cache below is not touched.
                         If Trans_Outside Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Movedate")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1002,7 +1003,7 @@ Public Class RouteMoves_DAO
                     End Try
                 End Using
             End If
-            ' The cache is updated even after a failed database write. A cache created here holds
+            ' The cache is updated only after a database write that worked or was skipped. A cache created here holds
             ' only this one field, and the others stay at their defaults, which later getters
             ' return without reloading.
             If UpdateInternalObj Then
@@ -1055,6 +1056,7 @@ Public Class RouteMoves_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Client")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1113,6 +1115,7 @@ Public Class RouteMoves_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Route")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1171,6 +1174,7 @@ Public Class RouteMoves_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Supervisor")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1229,6 +1233,7 @@ Public Class RouteMoves_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Salesman")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1287,6 +1292,7 @@ Public Class RouteMoves_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Vehicle")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1345,6 +1351,7 @@ Public Class RouteMoves_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Driver")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1403,6 +1410,7 @@ Public Class RouteMoves_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Scode")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1461,6 +1469,7 @@ Public Class RouteMoves_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Servernow")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1519,6 +1528,7 @@ Public Class RouteMoves_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Routeremarks")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1577,6 +1587,7 @@ Public Class RouteMoves_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Opremarks")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1635,6 +1646,7 @@ Public Class RouteMoves_DAO
                             Throw New Exception
                         Else
                             LogError(ex, " ::RouteMoves.Status")
+                            Throw New Exception
                         End If
                     Finally
                         If Not Trans_Outside Then
