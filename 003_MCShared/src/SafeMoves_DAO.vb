@@ -784,12 +784,13 @@ Public Class SafeMoves_DAO
                     Catch ex As Exception
                         ' Inside a transaction a failure is rethrown as a plain Exception so the
                         ' caller can roll back. On that path nothing is logged, and the cache
-                        ' update below is skipped. Outside a transaction the failure is only
-                        ' logged and execution carries on.
+                        ' update below is skipped. Outside a transaction the failure is logged
+                        ' and then thrown, so the cache update is skipped there too.
                         If IsTrans Then
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Movedate")
+                            Throw New Exception()
                         End If
                     Finally
                         ' Only a connection created in this setter is disposed.
@@ -799,8 +800,7 @@ Public Class SafeMoves_DAO
                     End Try
                 End Using
             End If
-            ' This step also runs after a write that failed and was only logged, so the cached
-            ' object can then hold a value the database does not have. A cache created here starts
+            ' This step runs only after a write that worked or was skipped. A cache created here starts
             ' out empty. From then on the getters return its defaults for every other field and no
             ' longer load the record.
             If UpdateInternalObj Then
@@ -852,6 +852,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Safe")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -911,6 +912,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Qtyin")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -968,6 +970,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Qtyout")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1025,6 +1028,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Scode")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1085,6 +1089,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Movetext")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1142,6 +1147,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Flag")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1199,6 +1205,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Movecode")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1256,6 +1263,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Sidecode")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1313,6 +1321,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Code")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1370,6 +1379,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Check")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1427,6 +1437,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Bankmove")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1484,6 +1495,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Sidename")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1541,6 +1553,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Pos")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1598,6 +1611,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Adjustment")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1657,6 +1671,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Servernow")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1714,6 +1729,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Cc")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1773,6 +1789,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Coin")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1830,6 +1847,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Groupkey")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1887,6 +1905,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Coinrate")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1944,6 +1963,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.Collector")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2001,6 +2021,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.PaidToPersonName")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2058,6 +2079,7 @@ Public Class SafeMoves_DAO
                             Throw New Exception()
                         Else
                             LogError(ex, " ::Safemoves.PaidToIDNo")
+                            Throw New Exception()
                         End If
                     Finally
                         If Not IsTrans Then
