@@ -651,7 +651,8 @@ Public Class StoresCustomItemLimits_DAO
     ''' is cached. The setter writes the column of the given Serial unless UpdateDB is False, then
     ''' updates the cache unless UpdateInternalObj is False. A cache created by a setter has only
     ''' this field set and the others at 0. Inside a caller's transaction a failed write is thrown
-    ''' on as a new Exception before logging; without one it is logged and swallowed.
+    ''' on as a new Exception before logging; without one it is logged and then thrown, and the
+    ''' cache is left as it was.
     ''' </summary>
     Public Property Itemcode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Int32
         Get
@@ -692,6 +693,7 @@ Public Class StoresCustomItemLimits_DAO
                     Catch ex As Exception
                         If CommitTrans_ Then Throw New Exception
                         LogError(ex, " ::StoresCustomItemLimits.Itemcode")
+                        Throw New Exception
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -749,6 +751,7 @@ Public Class StoresCustomItemLimits_DAO
                     Catch ex As Exception
                         If CommitTrans_ Then Throw New Exception
                         LogError(ex, " ::StoresCustomItemLimits.Store")
+                        Throw New Exception
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -807,6 +810,7 @@ Public Class StoresCustomItemLimits_DAO
                     Catch ex As Exception
                         If CommitTrans_ Then Throw New Exception
                         LogError(ex, " ::StoresCustomItemLimits.Minqty")
+                        Throw New Exception
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -865,6 +869,7 @@ Public Class StoresCustomItemLimits_DAO
                     Catch ex As Exception
                         If CommitTrans_ Then Throw New Exception
                         LogError(ex, " ::StoresCustomItemLimits.Maxqty")
+                        Throw New Exception
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -923,6 +928,7 @@ Public Class StoresCustomItemLimits_DAO
                     Catch ex As Exception
                         If CommitTrans_ Then Throw New Exception
                         LogError(ex, " ::StoresCustomItemLimits.Reorderlimit")
+                        Throw New Exception
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -981,6 +987,7 @@ Public Class StoresCustomItemLimits_DAO
                     Catch ex As Exception
                         If CommitTrans_ Then Throw New Exception
                         LogError(ex, " ::StoresCustomItemLimits.Scode")
+                        Throw New Exception
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
