@@ -767,12 +767,13 @@ Partial Public Class items_DAO
                         End If
                     Catch ex As Exception
                         ' Inside a caller's transaction the failure is raised so the caller can
-                        ' roll back. Outside one it is only logged, and the setter returns
-                        ' normally.
+                        ' roll back. Outside one it is logged and then raised too, so the cache
+                        ' below is left as it was.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Name")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -781,7 +782,7 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' This runs after the database step whatever its outcome. With no cached item, a blank
+            ' This runs after a database step that worked or was skipped. With no cached item, a blank
             ' itemInfo is created that holds only this field and has Serial 0.
             If UpdateInternalObj = True Then
                 If IsNothing(DataObj) Then DataObj = New itemInfo()
@@ -834,11 +835,12 @@ Partial Public Class items_DAO
                         End If
                     Catch ex As Exception
                         ' A caller's transaction receives the error; without one the failure is
-                        ' only logged.
+                        ' logged and then raised.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Code")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -897,11 +899,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Supplier")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -960,11 +963,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Maingroup")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -973,7 +977,7 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' The cached value is set after the database step whatever its outcome.
+            ' The cached value is set after a database step that worked or was skipped.
             If UpdateInternalObj = True Then
                 If IsNothing(DataObj) Then DataObj = New itemInfo()
                 DataObj.Maingroup = Value
@@ -1022,11 +1026,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Subgroup")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1085,11 +1090,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Remarks")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1148,11 +1154,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Buyprice")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1210,11 +1217,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Sellprice")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1272,11 +1280,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Minstock")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1334,11 +1343,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Maxstock")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1397,11 +1407,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Status")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1460,11 +1471,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Salestaxes")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1522,11 +1534,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Packsize")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1584,11 +1597,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Orderqty")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1648,11 +1662,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Lastupdate")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1712,11 +1727,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Partno")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1774,11 +1790,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Weight")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1836,11 +1853,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Volume")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1898,11 +1916,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Branch")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1960,11 +1979,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Treegroup")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2022,11 +2042,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Group3")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2084,11 +2105,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Isproduct")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2146,11 +2168,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Israw")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2208,11 +2231,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Showonline")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2271,11 +2295,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Sellprice2")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2333,11 +2358,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Sellprice3")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2395,11 +2421,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Sellprice4")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2458,11 +2485,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Minsellprice")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2520,11 +2548,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Internetprice")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2582,11 +2611,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Group4")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2647,11 +2677,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Hasbatchno")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2710,11 +2741,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Ename")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2772,11 +2804,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Itemtype")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2834,11 +2867,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Costcoin")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2896,11 +2930,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Exwork")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2958,11 +2993,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.DiffCacheTime")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -3021,11 +3057,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
                             Throw New Exception
                         Else
                             LogError(ex, " ::Items.Unit")
+                            Throw New Exception
                         End If
                     Finally
                         If InsideTrans = False Then
