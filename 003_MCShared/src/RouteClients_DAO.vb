@@ -10,8 +10,8 @@ Public Class RouteClients_DAO
     Implements IDisposable
 
     ''' <summary>
-    ''' Cache read by the column properties. It holds one record, is not keyed by serial, and
-    ''' answers for whatever serial is asked.
+    ''' Cache read by the column properties. It holds one record, and answers only for the
+    ''' serial it holds.
     ''' </summary>
     Private DataObj As RouteClientInfo = Nothing
 
@@ -506,12 +506,12 @@ Public Class RouteClients_DAO
 
     ''' <summary>
     ''' Default property. Like the other column properties, the getter returns the cached
-    ''' DataObj once one exists, whatever Serial is passed. Only when there is no cache does it
-    ''' load Serial, and that load fills the cache.
+    ''' DataObj when it holds the Serial passed. Otherwise it loads Serial, and that load fills
+    ''' the cache.
     ''' </summary>
     Default Public Property [Client](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             Else
                 ' A serial with no row loads an object with default values, so this returns 0.
@@ -556,9 +556,9 @@ Public Class RouteClients_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A cache created here holds only this field, so the getters return defaults
-                ' for all the others.
-                If IsNothing(DataObj) Then DataObj = New RouteClientInfo
+                ' A cache created here holds only this field and Serial, so the getters return
+                ' defaults for all the others.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
                 DataObj.Client = Value
             End If
         End Set
@@ -569,7 +569,7 @@ Public Class RouteClients_DAO
     ''' </summary>
     Public Property [Scode](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 Return LoadItem(Serial).Scode
@@ -609,7 +609,7 @@ Public Class RouteClients_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RouteClientInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
                 DataObj.Scode = Value
             End If
         End Set
@@ -620,7 +620,7 @@ Public Class RouteClients_DAO
     ''' </summary>
     Public Property [Remarks](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Return LoadItem(Serial).Remarks
@@ -660,7 +660,7 @@ Public Class RouteClients_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RouteClientInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
                 DataObj.Remarks = Value
             End If
         End Set
@@ -671,7 +671,7 @@ Public Class RouteClients_DAO
     ''' </summary>
     Public Property [Route](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Route
             Else
                 Return LoadItem(Serial).Route
@@ -711,7 +711,7 @@ Public Class RouteClients_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RouteClientInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
                 DataObj.Route = Value
             End If
         End Set
@@ -722,7 +722,7 @@ Public Class RouteClients_DAO
     ''' </summary>
     Public Property [Servernow](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
                 Return LoadItem(Serial).Servernow
@@ -762,7 +762,7 @@ Public Class RouteClients_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RouteClientInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
                 DataObj.Servernow = Value
             End If
         End Set
