@@ -5,7 +5,7 @@ Imports Telerik.WinControls.UI
 
 ''' <summary>
 ''' Data access for the [RouteMoves] table. One RouteMoveInfo is cached in DataObj and shared by
-''' every indexed property, whatever Serial they are given. Methods that accept DBTrans run on that
+''' every indexed property, and answers only for the Serial it holds. Methods that accept DBTrans run on that
 ''' transaction's connection and leave opening, committing and closing to the caller. Without
 ''' DBTrans they open and close their own connection.
 ''' </summary>
@@ -943,10 +943,10 @@ Public Class RouteMoves_DAO
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' The getter returns the cached record's value whatever Serial is passed. Serial is
-            ' used only when nothing is cached, and that load then becomes the cache. If the load
+            ' The getter returns the cached record's value when it holds the Serial passed.
+            ' Otherwise Serial is loaded, and that load then becomes the cache. If the load
             ' fails, LoadItem returns Nothing and this line throws.
-            If Not IsNothing(DataObj) Then Return DataObj.Movedate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate
             Return LoadItem(Serial).Movedate
         End Get
         Set(ByVal value As Integer)
@@ -1004,11 +1004,11 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             ' The cache is updated only after a database write that worked or was skipped. A cache created here holds
-            ' only this one field, and the others stay at their defaults, which later getters
+            ' only this one field and Serial, and the others stay at their defaults, which later getters
             ' return without reloading.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movedate = value
             End If
@@ -1017,7 +1017,7 @@ Public Class RouteMoves_DAO
 
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Client
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client
             Return LoadItem(Serial).Client
         End Get
         Set(ByVal value As Integer)
@@ -1066,8 +1066,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Client = value
             End If
@@ -1076,7 +1076,7 @@ Public Class RouteMoves_DAO
 
     Public Property Route(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Route
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Route
             Return LoadItem(Serial).Route
         End Get
         Set(ByVal value As Integer)
@@ -1125,8 +1125,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Route = value
             End If
@@ -1135,7 +1135,7 @@ Public Class RouteMoves_DAO
 
     Public Property Supervisor(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Supervisor
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Supervisor
             Return LoadItem(Serial).Supervisor
         End Get
         Set(ByVal value As Integer)
@@ -1184,8 +1184,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Supervisor = value
             End If
@@ -1194,7 +1194,7 @@ Public Class RouteMoves_DAO
 
     Public Property Salesman(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Salesman
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salesman
             Return LoadItem(Serial).Salesman
         End Get
         Set(ByVal value As Integer)
@@ -1243,8 +1243,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Salesman = value
             End If
@@ -1253,7 +1253,7 @@ Public Class RouteMoves_DAO
 
     Public Property Vehicle(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Vehicle
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Vehicle
             Return LoadItem(Serial).Vehicle
         End Get
         Set(ByVal value As Integer)
@@ -1302,8 +1302,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Vehicle = value
             End If
@@ -1312,7 +1312,7 @@ Public Class RouteMoves_DAO
 
     Public Property Driver(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Driver
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Driver
             Return LoadItem(Serial).Driver
         End Get
         Set(ByVal value As Integer)
@@ -1361,8 +1361,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Driver = value
             End If
@@ -1371,7 +1371,7 @@ Public Class RouteMoves_DAO
 
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
             Return LoadItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
@@ -1420,8 +1420,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -1430,7 +1430,7 @@ Public Class RouteMoves_DAO
 
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
             Return LoadItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
@@ -1479,8 +1479,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -1489,7 +1489,7 @@ Public Class RouteMoves_DAO
 
     Public Property Routeremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Routeremarks
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Routeremarks
             Return LoadItem(Serial).Routeremarks
         End Get
         Set(ByVal value As String)
@@ -1538,8 +1538,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Routeremarks = value
             End If
@@ -1548,7 +1548,7 @@ Public Class RouteMoves_DAO
 
     Public Property Opremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Opremarks
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Opremarks
             Return LoadItem(Serial).Opremarks
         End Get
         Set(ByVal value As String)
@@ -1597,8 +1597,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Opremarks = value
             End If
@@ -1607,7 +1607,7 @@ Public Class RouteMoves_DAO
 
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Status
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
             Return LoadItem(Serial).Status
         End Get
         Set(ByVal value As Integer)
@@ -1656,8 +1656,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = value
             End If
