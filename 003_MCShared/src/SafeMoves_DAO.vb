@@ -737,10 +737,10 @@ Public Class SafeMoves_DAO
 
     Public Property Movedate(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            ' When an object is cached, the getter returns it and ignores Serial, even if that
-            ' object belongs to another record. Otherwise it loads the record and caches it. If
+            ' When the cached object holds this Serial, the getter returns it. Otherwise it loads
+            ' the record and caches it. If
             ' that load fails, LoadItem returns Nothing and reading the field throws.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
                 Return LoadItem(Serial).Movedate
@@ -800,12 +800,12 @@ Public Class SafeMoves_DAO
                     End Try
                 End Using
             End If
-            ' This step runs only after a write that worked or was skipped. A cache created here starts
-            ' out empty. From then on the getters return its defaults for every other field and no
+            ' This step runs only after a write that worked or was skipped. A cache created here, or
+            ' in place of one holding another Serial, starts out empty but for Serial. From then on the getters return its defaults for every other field and no
             ' longer load the record.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movedate = value
             End If
@@ -814,7 +814,7 @@ Public Class SafeMoves_DAO
 
     Public Property Safe(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safe
             Else
                 Return LoadItem(Serial).Safe
@@ -862,8 +862,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Safe = value
             End If
@@ -872,7 +872,7 @@ Public Class SafeMoves_DAO
 
     Public Property Qtyin(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
                 Return LoadItem(Serial).Qtyin
@@ -922,8 +922,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Qtyin = value
             End If
@@ -932,7 +932,7 @@ Public Class SafeMoves_DAO
 
     Public Property Qtyout(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
                 Return LoadItem(Serial).Qtyout
@@ -980,8 +980,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Qtyout = value
             End If
@@ -990,7 +990,7 @@ Public Class SafeMoves_DAO
 
     Public Property Scode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 Return LoadItem(Serial).Scode
@@ -1038,8 +1038,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -1048,7 +1048,7 @@ Public Class SafeMoves_DAO
 
     Public Property Movetext(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
                 Return LoadItem(Serial).Movetext
@@ -1099,8 +1099,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movetext = value
             End If
@@ -1109,7 +1109,7 @@ Public Class SafeMoves_DAO
 
     Public Property Flag(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Flag
             Else
                 Return LoadItem(Serial).Flag
@@ -1157,8 +1157,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Flag = value
             End If
@@ -1167,7 +1167,7 @@ Public Class SafeMoves_DAO
 
     Public Property Movecode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
                 Return LoadItem(Serial).Movecode
@@ -1215,8 +1215,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movecode = value
             End If
@@ -1225,7 +1225,7 @@ Public Class SafeMoves_DAO
 
     Public Property Sidecode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
                 Return LoadItem(Serial).Sidecode
@@ -1273,8 +1273,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Sidecode = value
             End If
@@ -1283,7 +1283,7 @@ Public Class SafeMoves_DAO
 
     Public Property Code(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
                 Return LoadItem(Serial).Code
@@ -1331,8 +1331,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Code = value
             End If
@@ -1341,7 +1341,7 @@ Public Class SafeMoves_DAO
 
     Public Property Check(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Check
             Else
                 Return LoadItem(Serial).Check
@@ -1389,8 +1389,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Check = value
             End If
@@ -1399,7 +1399,7 @@ Public Class SafeMoves_DAO
 
     Public Property Bankmove(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bankmove
             Else
                 Return LoadItem(Serial).Bankmove
@@ -1447,8 +1447,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Bankmove = value
             End If
@@ -1457,7 +1457,7 @@ Public Class SafeMoves_DAO
 
     Public Property Sidename(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidename
             Else
                 Return LoadItem(Serial).Sidename
@@ -1505,8 +1505,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Sidename = value
             End If
@@ -1515,7 +1515,7 @@ Public Class SafeMoves_DAO
 
     Public Property Pos(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pos
             Else
                 Return LoadItem(Serial).Pos
@@ -1563,8 +1563,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Pos = value
             End If
@@ -1573,7 +1573,7 @@ Public Class SafeMoves_DAO
 
     Public Property Adjustment(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Adjustment
             Else
                 Return LoadItem(Serial).Adjustment
@@ -1621,8 +1621,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Adjustment = value
             End If
@@ -1631,7 +1631,7 @@ Public Class SafeMoves_DAO
 
     Public Property Servernow(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
                 Return LoadItem(Serial).Servernow
@@ -1681,8 +1681,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -1691,7 +1691,7 @@ Public Class SafeMoves_DAO
 
     Public Property Cc(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             Else
                 Return LoadItem(Serial).Cc
@@ -1739,8 +1739,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Cc = value
             End If
@@ -1749,7 +1749,7 @@ Public Class SafeMoves_DAO
 
     Public Property Coin(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
                 Return LoadItem(Serial).Coin
@@ -1799,8 +1799,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Coin = value
             End If
@@ -1809,7 +1809,7 @@ Public Class SafeMoves_DAO
 
     Public Property Groupkey(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             Else
                 Return LoadItem(Serial).Groupkey
@@ -1857,8 +1857,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Groupkey = value
             End If
@@ -1867,7 +1867,7 @@ Public Class SafeMoves_DAO
 
     Public Property Coinrate(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
                 Return LoadItem(Serial).Coinrate
@@ -1915,8 +1915,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Coinrate = value
             End If
@@ -1925,7 +1925,7 @@ Public Class SafeMoves_DAO
 
     Public Property Collector(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Collector
             Else
                 Return LoadItem(Serial).Collector
@@ -1973,8 +1973,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Collector = value
             End If
@@ -1983,7 +1983,7 @@ Public Class SafeMoves_DAO
 
     Public Property PaidToPersonName(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.PaidToPersonName
             Else
                 Return LoadItem(Serial).PaidToPersonName
@@ -2031,8 +2031,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.PaidToPersonName = value
             End If
@@ -2041,7 +2041,7 @@ Public Class SafeMoves_DAO
 
     Public Property PaidToIDNo(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.PaidToIDNo
             Else
                 Return LoadItem(Serial).PaidToIDNo
@@ -2089,8 +2089,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.PaidToIDNo = value
             End If
@@ -2415,8 +2415,8 @@ Public Class SafeMoves_DAO
 #Region " IDisposable Support "
 
     ''' <summary>
-    ''' Holds one record per DAO instance. It is shared by every property getter and setter,
-    ''' whatever Serial they are given.
+    ''' Holds one record per DAO instance. It is shared by every property getter and setter, and
+    ''' answers only for the Serial it holds.
     ''' </summary>
     Private DataObj As safemoveInfo = Nothing
     Private disposedValue As Boolean = False        ' To detect redundant calls
