@@ -647,16 +647,16 @@ Public Class StoresCustomItemLimits_DAO
 #Region "Public properties"
 
     ''' <summary>
-    ''' While DataObj holds an object, the getter answers from it; Serial is used only when nothing
-    ''' is cached. The setter writes the column of the given Serial unless UpdateDB is False, then
+    ''' While DataObj holds the object of this Serial, the getter answers from it; otherwise Serial
+    ''' is loaded. The setter writes the column of the given Serial unless UpdateDB is False, then
     ''' updates the cache unless UpdateInternalObj is False. A cache created by a setter has only
-    ''' this field set and the others at 0. Inside a caller's transaction a failed write is thrown
+    ''' this field and Serial set and the others at 0. Inside a caller's transaction a failed write is thrown
     ''' on as a new Exception before logging; without one it is logged and then thrown, and the
     ''' cache is left as it was.
     ''' </summary>
     Public Property Itemcode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
                 Return Me.LoadItem(Serial).Itemcode
@@ -702,7 +702,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Itemcode = Value
             End If
 
@@ -714,7 +714,7 @@ Public Class StoresCustomItemLimits_DAO
     ''' </summary>
     Public Property Store(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Store
             Else
                 Return Me.LoadItem(Serial).Store
@@ -760,7 +760,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Store = Value
             End If
 
@@ -773,7 +773,7 @@ Public Class StoresCustomItemLimits_DAO
     ''' </summary>
     Public Property Minqty(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minqty
             Else
                 Return Me.LoadItem(Serial).Minqty
@@ -819,7 +819,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Minqty = Value
             End If
 
@@ -832,7 +832,7 @@ Public Class StoresCustomItemLimits_DAO
     ''' </summary>
     Public Property Maxqty(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maxqty
             Else
                 Return Me.LoadItem(Serial).Maxqty
@@ -878,7 +878,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Maxqty = Value
             End If
 
@@ -891,7 +891,7 @@ Public Class StoresCustomItemLimits_DAO
     ''' </summary>
     Public Property Reorderlimit(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Reorderlimit
             Else
                 Return Me.LoadItem(Serial).Reorderlimit
@@ -937,7 +937,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Reorderlimit = Value
             End If
 
@@ -950,7 +950,7 @@ Public Class StoresCustomItemLimits_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 Return Me.LoadItem(Serial).Scode
@@ -996,7 +996,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Scode = Value
             End If
 
