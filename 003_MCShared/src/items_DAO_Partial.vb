@@ -717,13 +717,13 @@ Partial Public Class items_DAO
 
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes the item name. A read returns the cached
-    ''' item's value when one is held, and otherwise loads the row, which then becomes the cached
+    ''' item's value when it holds this serial, and otherwise loads the row, which then becomes the cached
     ''' item. A write updates the column, the cached item or both, as UpdateDB and UpdateInternalObj
     ''' say.
     ''' </summary>
     Default Public Property Name(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
                 ' LoadItem runs with its default, so the loaded item is cached for later reads.
@@ -782,10 +782,10 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' This runs after a database step that worked or was skipped. With no cached item, a blank
-            ' itemInfo is created that holds only this field and has Serial 0.
+            ' This runs after a database step that worked or was skipped. With no cached item, or one
+            ' of another serial, a blank itemInfo is created that holds only this field and Serial.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Name = Value
             End If
         End Set
@@ -797,7 +797,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Code(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
                 Return LoadItem(Serial).Code
@@ -851,7 +851,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one is made that holds only the code.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Code = Value
             End If
         End Set
@@ -863,7 +863,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Supplier(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplier
             Else
                 Return LoadItem(Serial).Supplier
@@ -915,7 +915,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the supplier.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Supplier = Value
             End If
         End Set
@@ -927,7 +927,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Maingroup(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maingroup
             Else
                 Return LoadItem(Serial).Maingroup
@@ -979,7 +979,7 @@ Partial Public Class items_DAO
             End If
             ' The cached value is set after a database step that worked or was skipped.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Maingroup = Value
             End If
         End Set
@@ -990,7 +990,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Subgroup(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Subgroup
             Else
                 Return LoadItem(Serial).Subgroup
@@ -1042,7 +1042,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the subgroup.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Subgroup = Value
             End If
         End Set
@@ -1053,7 +1053,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
                 Return LoadItem(Serial).Remarks
@@ -1106,7 +1106,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the remarks.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Remarks = Value
             End If
         End Set
@@ -1117,7 +1117,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Buyprice(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Buyprice
             Else
                 Return LoadItem(Serial).Buyprice
@@ -1170,7 +1170,7 @@ Partial Public Class items_DAO
             End If
             ' The cached value is set even when UpdateDB is False.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Buyprice = Value
             End If
         End Set
@@ -1181,7 +1181,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Sellprice(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice
             Else
                 Return LoadItem(Serial).Sellprice
@@ -1233,7 +1233,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Sellprice = Value
             End If
         End Set
@@ -1244,7 +1244,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Minstock(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minstock
             Else
                 Return LoadItem(Serial).Minstock
@@ -1296,7 +1296,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Minstock = Value
             End If
         End Set
@@ -1307,7 +1307,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Maxstock(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maxstock
             Else
                 Return LoadItem(Serial).Maxstock
@@ -1359,7 +1359,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Maxstock = Value
             End If
         End Set
@@ -1371,7 +1371,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
                 Return LoadItem(Serial).Status
@@ -1423,7 +1423,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the status.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Status = Value
             End If
         End Set
@@ -1435,7 +1435,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Salestaxes(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Salestaxes
             Else
                 Return LoadItem(Serial).Salestaxes
@@ -1487,7 +1487,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Salestaxes = Value
             End If
         End Set
@@ -1498,7 +1498,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Packsize(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
                 Return LoadItem(Serial).Packsize
@@ -1550,7 +1550,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the pack size.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Packsize = Value
             End If
         End Set
@@ -1561,7 +1561,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Orderqty(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Orderqty
             Else
                 Return LoadItem(Serial).Orderqty
@@ -1613,7 +1613,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Orderqty = Value
             End If
         End Set
@@ -1625,7 +1625,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Lastupdate(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As DateTime
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Lastupdate
             Else
                 Return LoadItem(Serial).Lastupdate
@@ -1678,7 +1678,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this time.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Lastupdate = Value
             End If
         End Set
@@ -1690,7 +1690,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Partno(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Partno
             Else
                 Return LoadItem(Serial).Partno
@@ -1743,7 +1743,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the part number.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Partno = Value
             End If
         End Set
@@ -1754,7 +1754,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Weight(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Weight
             Else
                 Return LoadItem(Serial).Weight
@@ -1806,7 +1806,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the weight.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Weight = Value
             End If
         End Set
@@ -1817,7 +1817,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Volume(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Volume
             Else
                 Return LoadItem(Serial).Volume
@@ -1869,7 +1869,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the volume.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Volume = Value
             End If
         End Set
@@ -1880,7 +1880,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Branch(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             Else
                 Return LoadItem(Serial).Branch
@@ -1932,7 +1932,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Branch = Value
             End If
         End Set
@@ -1943,7 +1943,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Treegroup(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Treegroup
             Else
                 Return LoadItem(Serial).Treegroup
@@ -1995,7 +1995,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Treegroup = Value
             End If
         End Set
@@ -2006,7 +2006,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Group3(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Group3
             Else
                 Return LoadItem(Serial).Group3
@@ -2058,7 +2058,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Group3 = Value
             End If
         End Set
@@ -2069,7 +2069,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Isproduct(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Isproduct
             Else
                 Return LoadItem(Serial).Isproduct
@@ -2121,7 +2121,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Isproduct = Value
             End If
         End Set
@@ -2132,7 +2132,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Israw(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Israw
             Else
                 Return LoadItem(Serial).Israw
@@ -2184,7 +2184,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Israw = Value
             End If
         End Set
@@ -2195,7 +2195,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Showonline(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Showonline
             Else
                 Return LoadItem(Serial).Showonline
@@ -2247,7 +2247,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Showonline = Value
             End If
         End Set
@@ -2259,7 +2259,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Sellprice2(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice2
             Else
                 Return LoadItem(Serial).Sellprice2
@@ -2311,7 +2311,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Sellprice2 = Value
             End If
         End Set
@@ -2322,7 +2322,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Sellprice3(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice3
             Else
                 Return LoadItem(Serial).Sellprice3
@@ -2374,7 +2374,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Sellprice3 = Value
             End If
         End Set
@@ -2385,7 +2385,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Sellprice4(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice4
             Else
                 Return LoadItem(Serial).Sellprice4
@@ -2437,7 +2437,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Sellprice4 = Value
             End If
         End Set
@@ -2449,7 +2449,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Minsellprice(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minsellprice
             Else
                 Return LoadItem(Serial).Minsellprice
@@ -2501,7 +2501,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Minsellprice = Value
             End If
         End Set
@@ -2512,7 +2512,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Internetprice(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Internetprice
             Else
                 Return LoadItem(Serial).Internetprice
@@ -2564,7 +2564,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Internetprice = Value
             End If
         End Set
@@ -2575,7 +2575,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Group4(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Group4
             Else
                 Return LoadItem(Serial).Group4
@@ -2627,7 +2627,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Group4 = Value
             End If
         End Set
@@ -2693,7 +2693,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Hasbatchno = Value
             End If
         End Set
@@ -2704,7 +2704,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Ename(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ename
             Else
                 Return LoadItem(Serial).Ename
@@ -2757,7 +2757,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Ename = Value
             End If
         End Set
@@ -2768,7 +2768,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Itemtype(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemtype
             Else
                 Return LoadItem(Serial).Itemtype
@@ -2820,7 +2820,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Itemtype = Value
             End If
         End Set
@@ -2831,7 +2831,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Costcoin(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Costcoin
             Else
                 Return LoadItem(Serial).Costcoin
@@ -2883,7 +2883,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Costcoin = Value
             End If
         End Set
@@ -2894,7 +2894,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Exwork(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Exwork
             Else
                 Return LoadItem(Serial).Exwork
@@ -2946,7 +2946,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Exwork = Value
             End If
         End Set
@@ -2957,7 +2957,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property DiffCacheTime(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.DiffCacheTime
             Else
                 Return LoadItem(Serial).DiffCacheTime
@@ -3009,7 +3009,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.DiffCacheTime = Value
             End If
         End Set
@@ -3020,7 +3020,7 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Unit(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Unit
             Else
                 Return LoadItem(Serial).Unit
@@ -3073,7 +3073,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the unit.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Unit = Value
             End If
         End Set
