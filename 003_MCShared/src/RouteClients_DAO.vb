@@ -880,14 +880,13 @@ Public Class RouteClients_DAO
                             Case EnumDataType.Txt
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after the column, so a
-                                        ' query can hold only one Txt filter per column. A
-                                        ' second one would add a duplicate name.
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString(), Filter.ContainsType)))
+                                        ' Txt parameters get numbered names, like the other
+                                        ' values, so two Txt filters on one column do not
+                                        ' add a duplicate name.
+                                        .Append(AddFilterParameter(GetSearchQuery(Filter.KeyValue.ToString(), Filter.ContainsType), PList))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName), Filter.KeyValue.ToString()))
+                                        .Append(AddFilterParameter(Filter.KeyValue.ToString(), PList))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
