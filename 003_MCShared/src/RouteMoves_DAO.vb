@@ -656,19 +656,21 @@ Public Class RouteMoves_DAO
 
                         Select Case item.DataType
                             Case SoftexDAO.EnumDataType.Txt
+                                Dim TxtParamName As String = "@" & GetColumnName(item.ColName) & PList.Count
                                 Select Case item.Operation
                                     Case SoftexDAO.EnumOperation.Contains
 
                                         ' The search text is first turned into the full-text form
                                         ' built by GetSearchQuery, using ContainsType.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(item.ColName), GetSearchQuery(item.KeyValue.ToString, item.ContainsType)))
+                                        PList.Add(New SqlParameter(TxtParamName, GetSearchQuery(item.KeyValue.ToString, item.ContainsType)))
                                     Case Else
 
-                                        PList.Add(New SqlParameter("@" & GetColumnName(item.ColName), item.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(TxtParamName, item.KeyValue.ToString))
                                 End Select
-                                ' The placeholder is "@" plus the column name, the same name as
-                                ' the parameter added above.
-                                .Append("@").Append(GetColumnName(item.ColName))
+                                ' The placeholder is "@" plus the column name and the parameter's
+                                ' place in the list, the same name as the parameter added above, so
+                                ' two Txt filters on one column get two names.
+                                .Append(TxtParamName)
                             Case SoftexDAO.EnumDataType.ListOfInteger
 
                                 .Append(GetSerialsStrFromList(CType(item.KeyValue, List(Of Integer))))
