@@ -2283,12 +2283,12 @@ Public Class SafeMoves_DAO
                                 If filterInfo.Operation = EnumOperation.Contains Then
                                     ' A Contains search string is first rewritten by
                                     ' GetSearchQuery, which joins its words.
-                                    PList.Add(New SqlParameter("@" & GetColumnName(filterInfo.ColName), GetSearchQuery(filterInfo.KeyValue.ToString, filterInfo.ContainsType)))
+                                    .Append(AddFilterParameter(GetSearchQuery(filterInfo.KeyValue.ToString, filterInfo.ContainsType), PList))
                                 Else
-                                    PList.Add(New SqlParameter("@" & GetColumnName(filterInfo.ColName), filterInfo.KeyValue.ToString))
+                                    .Append(AddFilterParameter(filterInfo.KeyValue.ToString, PList))
                                 End If
-                                ' The parameter name is "@" followed by the column name.
-                                .Append("@").Append(GetColumnName(filterInfo.ColName))
+                                ' The parameter gets a numbered name, so two Txt filters on one
+                                ' column do not repeat a name.
 
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(filterInfo.KeyValue, List(Of Integer))))
