@@ -1199,16 +1199,19 @@ Public Class StoresCustomItemLimits_DAO
 
                         Select Case Fl.DataType
                             Case EnumDataType.Txt
+                                ' The name is the column's followed by the parameter's place in
+                                ' the list, so two Txt filters on one column get two names.
+                                Dim TxtParamName As String = "@" & GetColumnName(Fl.ColName) & PList.Count
                                 Select Case Fl.Operation
                                     Case EnumOperation.Contains
                                         ' For Contains, the parameter holds the full-text search
                                         ' string built by GetSearchQuery, not the raw value.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fl.ColName), GetSearchQuery(Fl.KeyValue.ToString, Fl.ContainsType)))
+                                        PList.Add(New SqlParameter(TxtParamName, GetSearchQuery(Fl.KeyValue.ToString, Fl.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fl.ColName), Fl.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(TxtParamName, Fl.KeyValue.ToString))
                                 End Select
 
-                                .Append("@").Append(GetColumnName(Fl.ColName))
+                                .Append(TxtParamName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Fl.KeyValue))
                             Case EnumDataType.Int
