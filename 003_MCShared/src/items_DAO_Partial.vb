@@ -3291,13 +3291,12 @@ Partial Public Class items_DAO
                         Select Case Filtr.DataType
                             Case EnumDataType.Txt
                                 If Filtr.Operation = EnumOperation.Contains Then
-                                    ' Text parameters are named after the column, so two Txt
-                                    ' filters on one column in the same list add one name twice.
-                                    PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Filtr.ColName), GetSearchQuery(Filtr.KeyValue.ToString, Filtr.ContainsType)))
+                                    ' Text parameters get numbered names like the other values,
+                                    ' so two Txt filters on one column have two names.
+                                    .Append(AddFilterParameter(PList, GetSearchQuery(Filtr.KeyValue.ToString, Filtr.ContainsType)))
                                 Else
-                                    PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Filtr.ColName), Filtr.KeyValue.ToString))
+                                    .Append(AddFilterParameter(PList, Filtr.KeyValue.ToString))
                                 End If
-                                .Append("@").Append(GetColumnName(Filtr.ColName))
                             ' ListOfInteger and Int values are written into the SQL text rather
                             ' than as parameters. Int goes through CInt, which throws on
                             ' non-numeric values and rounds fractions.
