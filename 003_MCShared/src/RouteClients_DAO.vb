@@ -318,6 +318,7 @@ Public Class RouteClients_DAO
                     ' returns the first ten rows of the ordering.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The second statement counts every row of tbl, not just the page, so the
                 ' result set has two tables: d0 holds the page and d1 holds one row with
                 ' RowsCount. Example: FromValue 21 and ToValue 40 with 95 matching rows gives
