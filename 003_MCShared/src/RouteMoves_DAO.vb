@@ -502,6 +502,7 @@ Public Class RouteMoves_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' Second statement: the same CTE followed by "count(*) as RowsCount from tbl". It
                 ' is the total across all pages and ignores the between range and the top limit.
                 .Append(";").Append(tmpstr).Append(" count(*) as RowsCount from tbl")
