@@ -470,11 +470,12 @@ Public Class SafeMoves_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
 
                 ' With paging this is the text actually sent for columns Serial and Qtyin, no sort
                 ' and range 1 to 10: "with tbl as (select Serial,Qtyin,Row_number() over ( order
                 ' by serial) as 'RowNumber' From [safemoves] where Serial<>0 )select  * from tbl
-                ' where RowNumber between 1 and 10;with tbl as (select ... )select  count(*) as
+                ' where RowNumber between 1 and 10 order by RowNumber;with tbl as (select ... )select  count(*) as
                 ' RowsCount from tbl". The count is taken before paging and before TOP.
                 .Append(";").Append(strUpperQuery).Append(" count(*) as RowsCount from tbl")
                 strUpperQuery = Nothing
