@@ -403,6 +403,7 @@ Public Class StoresCustomItemLimits_DAO
                 ' Enable is always True on this path. Both bounds are inclusive and are cast to
                 ' Integer before being written into the text.
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
+                .Append(" order by RowNumber")
 
                 .Append(";").Append(x).Append(" count(*) as RowsCount from tbl")
                 x = Nothing
