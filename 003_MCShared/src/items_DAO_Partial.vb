@@ -445,6 +445,7 @@ Partial Public Class items_DAO
                     ' rounds fractional bounds.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The second statement repeats the CTE and counts all filtered rows, for example
                 ' "...;with tbl as (...)select  count(*) as RowsCount from tbl". Both statements
                 ' share one parameter set.
