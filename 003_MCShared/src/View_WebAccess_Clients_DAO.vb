@@ -98,7 +98,7 @@ Public Class View_WebAccess_Clients_DAO
             Else
                 .Append(")select ")
                 ' The batch repeats the CTE text captured here, so it becomes "with tbl as
-                ' (...)select top N * from tbl where RowNumber between a and b;with tbl as
+                ' (...)select top N * from tbl where RowNumber between a and b order by RowNumber;with tbl as
                 ' (...)select count(*) as RowsCount from tbl". Both statements share the same
                 ' parameters, and the count covers every row of tbl, ignoring top and the page
                 ' range.
@@ -113,6 +113,7 @@ Public Class View_WebAccess_Clients_DAO
                     ' page 2 at ten rows per page.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' This second statement yields the total row count as its own result set, which
                 ' Fill stores as table d1 after table d0 holds the page.
                 .Append(";").Append(tempstr).Append(" count(*) as RowsCount from tbl")
