@@ -209,7 +209,7 @@ Public Class View_WebAccess_Suppliers_DAO
                 ' The paged query runs as two statements over the same CTE: the page, then a
                 ' count. For rows 11 to 20 it reads "with tbl as (select ..., Row_number() over (
                 ' order by [Name]) as 'RowNumber' From ... )select * from tbl where RowNumber
-                ' between 11 and 20;with tbl as (...)select count(*) as RowsCount from tbl".
+                ' between 11 and 20 order by RowNumber;with tbl as (...)select count(*) as RowsCount from tbl".
                 .Append(")select ")
                 ' Captured before top and the page filter are added, so the count covers every
                 ' matching row, not just the page.
@@ -220,6 +220,7 @@ Public Class View_WebAccess_Suppliers_DAO
                 ' Page bounds are inlined as integers and are inclusive at both ends, so 11 to 20
                 ' returns ten rows.
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue)) 'Rowcount
+                .Append(" order by RowNumber")
                 .Append(";").Append(QueryUntilNow).Append(" count(*) as RowsCount from tbl")
                 QueryUntilNow = Nothing
             End If
