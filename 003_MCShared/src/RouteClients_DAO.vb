@@ -944,9 +944,9 @@ Public Class RouteClients_DAO
     Private Function GetSearchQuery(Str As String, Optional ContainsType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_) As String
         Dim I As Integer
         Dim ReturnValue As New StringBuilder()
-        ' Split is on single spaces, so two spaces in a row yield an empty word that still
-        ' gets a joiner.
-        Dim StrArr() As String = Str.Split(" ")
+        ' Split is on spaces, and the empty words that repeated, leading or trailing spaces
+        ' would leave are dropped.
+        Dim StrArr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         I = 0
         Dim PhraseSearch As Boolean = False
         With ReturnValue
@@ -971,9 +971,9 @@ Public Class RouteClients_DAO
                         End Select
                     End If
                 End If
-                ' Any word holding a double quote toggles phrase mode, opening or closing a
-                ' phrase.
-                If StrArr(I).Contains("""") Then
+                ' A word holding an odd number of double quotes toggles phrase mode, opening or
+                ' closing a phrase.
+                If (StrArr(I).Length - StrArr(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If PhraseSearch Then
                         PhraseSearch = False
                     Else
