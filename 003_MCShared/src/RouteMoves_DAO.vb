@@ -744,8 +744,8 @@ Public Class RouteMoves_DAO
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_) As String
         Dim tmpsb As New StringBuilder
         Dim tmpStrArr() As String
-        ' Splits on single spaces only, so two spaces in a row yield an empty token.
-        tmpStrArr = Str.Split(" ")
+        ' Splits on spaces, dropping the empty tokens left by repeated, leading or trailing spaces.
+        tmpStrArr = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim index As Integer = 0
         Dim LastQ As Boolean = False
         With tmpsb
@@ -765,10 +765,10 @@ Public Class RouteMoves_DAO
                         End Select
                     End If
                 End If
-                ' Any token containing a quote opens or closes a phrase. The check runs after the
+                ' A token holding an odd number of quotes opens or closes a phrase. The check runs after the
                 ' separator is written, so the token that opens the phrase is still joined by
                 ' And/Or.
-                If tmpStrArr(index).Contains("""") Then
+                If (tmpStrArr(index).Length - tmpStrArr(index).Replace("""", "").Length) Mod 2 = 1 Then
                     If LastQ Then
                         LastQ = False
                     Else
