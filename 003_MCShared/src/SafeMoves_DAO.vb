@@ -2350,11 +2350,11 @@ Public Class SafeMoves_DAO
     End Function
 
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
-        ' Words are split on single spaces and joined by And or Or as ContainsType says. Words
+        ' Words are split on spaces, empty ones dropped, and joined by And or Or as ContainsType says. Words
         ' inside a quoted phrase are joined by near instead. Example: a "b c" d becomes a And "b
         ' near c" And d.
         Dim Ret As New StringBuilder
-        Dim WordsArray() As String = Str.Split(New Char() {" "})
+        Dim WordsArray() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim connecterFound As Boolean = False
 
@@ -2377,9 +2377,9 @@ Public Class SafeMoves_DAO
                     End If
                 End If
 
-                ' Each word containing a quote toggles whether the following words are inside a
-                ' phrase.
-                If WordsArray(i).Contains(Chr(34)) Then
+                ' Each word containing an odd number of quotes toggles whether the following words
+                ' are inside a phrase.
+                If (WordsArray(i).Length - WordsArray(i).Replace(Chr(34), "").Length) Mod 2 = 1 Then
                     If connecterFound Then
                         connecterFound = False
                     Else
