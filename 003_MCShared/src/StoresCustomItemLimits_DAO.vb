@@ -1246,14 +1246,14 @@ Public Class StoresCustomItemLimits_DAO
     ''' <summary>
     ''' Joins the space-separated words with And or Or according to ContainsType. Words inside a
     ''' double-quoted phrase are joined with " near " instead. Example: red "big box" blue with And_
-    ''' gives red And "big near box" And blue. Any word containing a quote toggles the phrase state,
-    ''' and a word that is only a quote gets no near on either side. Empty_ joins words with nothing
-    ''' between them, and consecutive spaces produce empty words.
+    ''' gives red And "big near box" And blue. Any word containing an odd number of quotes toggles the
+    ''' phrase state, and a word that is only a quote gets no near on either side. Empty_ joins words
+    ''' with nothing between them, and the empty words of consecutive spaces are dropped.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim i, c As Integer
         Dim sb As New StringBuilder
-        Dim Words() As String = Str.Split(" ")
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
         i = 0
         c = 0
@@ -1281,7 +1281,7 @@ Public Class StoresCustomItemLimits_DAO
                 End If
 
 
-                If Words(i).Contains("""") Then
+                If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If c > 0 Then
                         c = 0
                     Else
