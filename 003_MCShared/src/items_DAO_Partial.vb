@@ -3354,9 +3354,9 @@ Partial Public Class items_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim sb As New System.Text.StringBuilder
-        ' This splits on single spaces, so a double space yields an empty word that is still
-        ' joined.
-        Dim strs() As String = Str.Split(" ")
+        ' This splits on spaces, and drops the empty words that a double, leading or trailing
+        ' space would leave.
+        Dim strs() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Int32 = 0
         Dim blnExactPhase As Boolean = False
         With sb
@@ -3374,9 +3374,9 @@ Partial Public Class items_DAO
                         End Select
                     End If
                 End If
-                ' A quote anywhere in a word toggles phrase mode, so a word with two quotes leaves
-                ' the mode unchanged.
-                If strs(i).Contains("""") Then
+                ' An odd number of quotes in a word toggles phrase mode, so a word with two quotes
+                ' leaves the mode unchanged.
+                If (strs(i).Length - strs(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If blnExactPhase = True Then
                         blnExactPhase = False
                     Else
