@@ -604,13 +604,13 @@ Public Class View_WebAccess_Clients_DAO
     End Function
 
     ''' <summary>
-    ''' Splits on single spaces and joins the words with And or Or according to ContainsType.
-    ''' Between a word holding a quote and the next word holding a quote, the words are joined with
+    ''' Splits on spaces, dropping empty words, and joins the words with And or Or according to
+    ''' ContainsType. Between a word holding an odd number of quotes and the next such word, the words are joined with
     ''' " near " instead. For example, red "big car" with And_ becomes red And "big near car".
     ''' </summary>
     Private Function GetSearchQuery(Str As String, Optional ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim strBuilder As New System.Text.StringBuilder
-        Dim x() As String = (Str.Split(" "c))
+        Dim x() As String = (Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries))
         Dim i As Integer = 0
         Dim b As Boolean = False
 
@@ -631,7 +631,7 @@ Public Class View_WebAccess_Clients_DAO
                         End Select
                     End If
                 End If
-                If x(i).Contains("""") Then
+                If (x(i).Length - x(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If b Then
                         b = False
                     Else
