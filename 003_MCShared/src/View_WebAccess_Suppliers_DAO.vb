@@ -579,13 +579,13 @@ Public Class View_WebAccess_Suppliers_DAO
     End Function
 
     ''' <summary>
-    ''' Splits on single spaces and joins words with And or Or. Words from an opening quote to a
+    ''' Splits on spaces, dropping empty words, and joins words with And or Or. Words from an opening quote to a
     ''' closing quote are joined with near, so `"big red" car` with And_ becomes `"big near red" And
     ''' car`.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Q As New StringBuilder()
-        Dim words As String() = Str.Split(" "c)
+        Dim words As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim InsidePhrase As Boolean = False
         With Q
@@ -603,7 +603,8 @@ Public Class View_WebAccess_Suppliers_DAO
                         End Select
                     End If
                 End If
-                If words(i).Contains("""") Then
+                ' A word with two quotes ("red") opens and closes its own phrase.
+                If (words(i).Length - words(i).Replace("""", "").Length) Mod 2 = 1 Then
                     InsidePhrase = Not InsidePhrase
                 End If
 
