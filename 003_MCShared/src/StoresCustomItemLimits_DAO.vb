@@ -1295,7 +1295,7 @@ Public Class StoresCustomItemLimits_DAO
         Return sb.ToString
     End Function
     ''' <summary>
-    ''' Removes the listed words, including most single letters and the digits 0 to 9,
+    ''' Removes the listed words, including the single letters and the digits 0 to 9,
     ''' case-insensitively and as whole words, then collapses whitespace. Example: "The box of 5
     ''' bolts" becomes "box bolts".
     ''' </summary>
@@ -1305,9 +1305,9 @@ Public Class StoresCustomItemLimits_DAO
                                      "do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|" + _
                                      "how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|" + _
                                      "never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|" + _
-                                     "so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|" + _
+                                     "so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|" + _
                                      "those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|" + _
-                                     "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|" + _
+                                     "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|" + _
                                      "s|t|u|v|w|x|y|z)\b\s?"
 
         Dim tmp As String = Regex.Replace(s, noiseWords, " ", RegexOptions.IgnoreCase) 'remove all noise words 
