@@ -656,9 +656,9 @@ Public Class View_WebAccess_Clients_DAO
                                "else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|" & _
                                "its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|" & _
                                "our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|" & _
-                               "them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|" & _
+                               "them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|" & _
                                "we|well|were|what|when|where|which|while|who|will|with|would|you|your|" & _
-                               "a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+                               "a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         s = System.Text.RegularExpressions.Regex.Replace(s, _
                                                          noiseWords, _
                                                          " ", _
