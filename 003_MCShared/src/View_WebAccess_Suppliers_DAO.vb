@@ -617,7 +617,7 @@ Public Class View_WebAccess_Suppliers_DAO
     End Function
 
     ''' <summary>
-    ''' Removes the listed words, every single digit and single letters other than i as whole words,
+    ''' Removes the listed words, every single digit and single letter as whole words,
     ''' ignoring case, then collapses whitespace: "the red car" becomes "red car".
     ''' </summary>
     Function StripNoiseWords(ByVal s As String) As String
@@ -632,10 +632,10 @@ Public Class View_WebAccess_Suppliers_DAO
        "only|or|other|our|out|over|re|said|same|see|should|" +
        "since|so|some|still|such|take|than|that|the|their|" +
        "them|then|there|these|" +
-       " they|this|those|through|to|too|under|up|use|very|" +
+       "they|this|those|through|to|too|under|up|use|very|" +
        "want|was|way|we|well|were|what|when|where|which|" +
        "while|who|will|with|would|you|your|" +
-        "a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" +
+        "a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" +
     ")\b\s?"
         Dim t1 As String = System.Text.RegularExpressions.Regex.Replace(s, noiseWordsPattern, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim t2 As String = System.Text.RegularExpressions.Regex.Replace(t1, "\s+", " ")
