@@ -434,9 +434,10 @@ Public Class RouteClients_DAO
                             If Row.RowState = DataRowState.Added Then Row(GetColumnName(EnumColumns.Serial)) = _Command.Parameters("@newcode").Value
                         Case DataRowState.Deleted
                             ' A deleted row only has its Original version readable. DeleteItem
-                            ' throws inside the transaction on failure, which rolls back the
-                            ' whole batch.
-                            Me.DeleteItem(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' takes a serial, so the row's own Serial is passed, whatever
+                            ' PrimaryColumn is. It throws inside the transaction on failure, which
+                            ' rolls back the whole batch.
+                            Me.DeleteItem(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not InTrans Then
