@@ -885,9 +885,10 @@ Public Class RouteMoves_DAO
                             End If
                         Case DataRowState.Deleted
                             ' A deleted row's current values cannot be read, so the key comes from
-                            ' its original version. Passing DBTrans makes DeleteItem throw on
-                            ' failure, which aborts the whole batch.
-                            DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), Data.DataRowVersion.Original)), DBTrans)
+                            ' its original version. DeleteItem takes a serial, so the row's own
+                            ' Serial is passed, whatever PrimaryColumn is. Passing DBTrans makes
+                            ' DeleteItem throw on failure, which aborts the whole batch.
+                            DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), Data.DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
 
