@@ -549,10 +549,11 @@ Public Class StoresCustomItemLimits_DAO
                                 Dr(GetColumnName(EnumColumns.Serial)) = cmd.Parameters.Item("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so its key comes from
-                            ' the Original version. DeleteItem throws here on failure, which rolls
+                            ' A deleted row's current values cannot be read, so its Serial comes
+                            ' from the Original version; DeleteItem takes a serial whatever
+                            ' PrimaryColumn is. DeleteItem throws here on failure, which rolls
                             ' the whole table back.
-                            Me.DeleteItem(Dr(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            Me.DeleteItem(Dr(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not CommitTrans Then
