@@ -576,9 +576,10 @@ Partial Public Class items_DAO
                             ' PrimaryColumn is, so the table needs a Serial column.
                             If Row.RowState = DataRowState.Added Then Row.Item(GetColumnName(EnumColumns.Serial)) = cmd.Parameters("@newcode").Value
                         Case DataRowState.Deleted
-                            ' A Deleted row exposes only its Original version, so the key is read
-                            ' from that. Inside this transaction DeleteItem throws on failure.
-                            DeleteItem(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' A Deleted row exposes only its Original version, so its Serial is
+                            ' read from that; DeleteItem takes a serial whatever PrimaryColumn is.
+                            ' Inside this transaction DeleteItem throws on failure.
+                            DeleteItem(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If InsideTrans = False Then
