@@ -191,8 +191,8 @@ Public Class RouteClients_DAO
         Try
             If Not InTrans Then
                 _Connection.Open()
-                ' DBTrans is ByRef, so a caller that passed a variable holding Nothing gets
-                ' back the transaction created here, already committed or rolled back.
+                ' DBTrans is ByRef and holds the transaction created here during the call. It is
+                ' set back to Nothing once committed or rolled back.
                 DBTrans = _Connection.BeginTransaction()
             End If
             ' All deletes share one transaction. The first failure stops the loop and none of
@@ -203,6 +203,7 @@ Public Class RouteClients_DAO
             Next
             If Not InTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 _Connection.Close()
             End If
             ReturnResult = True
@@ -213,6 +214,7 @@ Public Class RouteClients_DAO
             ' decision to the caller.
             If InTrans Then Throw New System.Exception()
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             _Connection.Dispose()
         End Try
         Return ReturnResult
@@ -442,6 +444,7 @@ Public Class RouteClients_DAO
                 Next
                 If Not InTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     _Connection.Close()
                 End If
                 ReturnResult = True
@@ -450,6 +453,7 @@ Public Class RouteClients_DAO
                 ReturnResult = False
                 If InTrans Then Throw New System.Exception()
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 _Connection.Dispose()
             End Try
         End Using
