@@ -278,8 +278,8 @@ Public Class RouteMoves_DAO
         Try
             If Not Trans_Outside Then
                 Conn.Open()
-                ' DBTrans is ByRef, so a variable the caller passed in as Nothing now holds this
-                ' internal transaction.
+                ' DBTrans is ByRef, so a variable the caller passed in as Nothing holds this
+                ' internal transaction during the call. It is set back to Nothing when finished.
                 DBTrans = Conn.BeginTransaction
             End If
             For Each item In Serials
@@ -291,6 +291,7 @@ Public Class RouteMoves_DAO
             Next
             If Not Trans_Outside Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Conn.Close()
             End If
             result = True
@@ -306,6 +307,7 @@ Public Class RouteMoves_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 Conn.Dispose()
             End If
@@ -894,6 +896,7 @@ Public Class RouteMoves_DAO
 
                 If Not Trans_Outside Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Conn.Close()
                 End If
                 Result = True
@@ -909,6 +912,7 @@ Public Class RouteMoves_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     Conn.Dispose()
                 End If
