@@ -229,8 +229,8 @@ Public Class StoresCustomItemLimits_DAO
     ''' <summary>
     ''' Deletes every listed Serial as one unit: all succeed or none do. An empty list commits
     ''' nothing and returns True. When no transaction is passed, one is begun here and stored in the
-    ''' ByRef DBTrans, so afterwards the caller's variable holds this committed or rolled-back
-    ''' transaction.
+    ''' ByRef DBTrans for the call, and the caller's variable is set back to Nothing once it is
+    ''' committed or rolled back.
     ''' </summary>
     Public Function DeleteSomeItems(ByVal Serials As List(Of Int32), Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As Boolean
         Dim Res_ As Boolean = False
@@ -255,6 +255,7 @@ Public Class StoresCustomItemLimits_DAO
             Next
             If Not CommitTrans_ Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
             Res_ = True
@@ -268,6 +269,7 @@ Public Class StoresCustomItemLimits_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 Con.Dispose()
             End If
@@ -460,8 +462,8 @@ Public Class StoresCustomItemLimits_DAO
     ''' Writes back the changed rows of Tablex in one transaction: Added rows are inserted, Modified
     ''' rows are updated by PrimaryColumn, Deleted rows go through DeleteItem, and other rows are
     ''' skipped. Every entry in Columns must exist in Tablex. Row states are not accepted here, so
-    ''' rows keep their Added or Modified state after success. A transaction begun here is handed
-    ''' back through ByRef DBTrans.
+    ''' rows keep their Added or Modified state after success. A transaction begun here is held in
+    ''' ByRef DBTrans during the call and set back to Nothing once finished.
     ''' </summary>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), _
                                     ByVal PrimaryColumn As EnumColumns, _
@@ -558,6 +560,7 @@ Public Class StoresCustomItemLimits_DAO
                 Next
                 If Not CommitTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
                 Res = True
@@ -571,6 +574,7 @@ Public Class StoresCustomItemLimits_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     Con.Dispose()
                 End If
