@@ -303,8 +303,8 @@ Partial Public Class items_DAO
         Try
             If InsideTrans = False Then
                 Moduleconnection.Open()
-                ' DBTrans is ByRef, so a caller who passed Nothing gets back this transaction,
-                ' already committed or rolled back.
+                ' DBTrans is ByRef, so a caller who passed Nothing holds this transaction during
+                ' the call; it is set back to Nothing once committed or rolled back.
                 DBTrans = Moduleconnection.BeginTransaction
             End If
             For Each serial In Serials
@@ -314,6 +314,7 @@ Partial Public Class items_DAO
             Next
             If InsideTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Moduleconnection.Close()
             End If
             blnSuccess = True
@@ -325,6 +326,7 @@ Partial Public Class items_DAO
             Else
                 ' Rolls back only the transaction started above.
                 If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+                DBTrans = Nothing
                 Moduleconnection.Dispose()
             End If
         End Try
@@ -539,8 +541,8 @@ Partial Public Class items_DAO
             Try
                 If InsideTrans = False Then
                     _connection.Open()
-                    ' DBTrans is ByRef, so a caller who passed Nothing gets back this transaction,
-                    ' already finished.
+                    ' DBTrans is ByRef, so a caller who passed Nothing holds this transaction during
+                    ' the call; it is set back to Nothing once finished.
                     DBTrans = _connection.BeginTransaction
                 End If
                 ' One enlisted command is reused for every row, with new text and parameters each
@@ -584,6 +586,7 @@ Partial Public Class items_DAO
                 Next
                 If InsideTrans = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     _connection.Close()
                 End If
                 blnSuccess = True
@@ -594,6 +597,7 @@ Partial Public Class items_DAO
                     Throw New Exception
                 Else
                     If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     _connection.Dispose()
                 End If
             End Try
