@@ -271,11 +271,11 @@ Public Class RouteClients_DAO
                 End If
                 ' Row_number needs an ORDER BY. With no sort columns the numbering falls back
                 ' to serial, which EnumColumns contains, so the Cols(0) fallback is reached
-                ' only if that enum has no Serial member.
+                ' only when a group by leaves serial out.
                 If Not SortColDone Then
                     Dim AllLinesNames() As String = [Enum].GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To AllLinesNames.Length - 1
-                        If AllLinesNames(I).ToLower = "serial" Then
+                        If AllLinesNames(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortColDone = True
                             Exit For
