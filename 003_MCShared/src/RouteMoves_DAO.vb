@@ -443,12 +443,12 @@ Public Class RouteMoves_DAO
                     OrderByisSet = False
                 End If
 
-                ' With no sort columns, rows are numbered by serial. EnumColumns always contains
-                ' Serial, so this loop always finds it.
+                ' With no sort columns, rows are numbered by serial, unless a group by leaves serial
+                ' out; then the first column, which is grouped, numbers them.
                 If Not OrderByisSet Then
                     Dim colnames() = [Enum].GetNames(GetType(EnumColumns))
                     For x = 0 To colnames.Length - 1
-                        If colnames(x).ToLower = "serial" Then
+                        If colnames(x).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrderByisSet = True
                             Exit For
