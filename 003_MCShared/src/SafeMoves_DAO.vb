@@ -409,12 +409,12 @@ Public Class SafeMoves_DAO
                 End If
 
                 ' With no sort columns the numbering falls back to the serial column. EnumColumns
-                ' has a Serial member, so this search always finds it. Cols(0) is reached only if
-                ' that member is renamed, and in that case Cols must not be empty.
+                ' has a Serial member, so this search always finds it. Cols(0) is reached only when
+                ' a group by leaves serial out, and in that case Cols must not be empty.
                 If Not IsFound Then
                     Dim Names() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To Names.Length - 1
-                        If Names(i).ToLower = "serial" Then
+                        If Names(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsFound = True
                             Exit For
