@@ -348,12 +348,12 @@ Public Class StoresCustomItemLimits_DAO
                     OrderFound = False
                 End If
                 ' Without sort columns the row number is ordered by serial. EnumColumns has a
-                ' member named Serial, so the loop finds it; Cols(0) is used only if that member
-                ' is renamed or removed.
+                ' member named Serial, so the loop finds it; Cols(0) is used only when a group by
+                ' leaves serial out.
                 If OrderFound = False Then
                     Dim OrderColumnName_arr() = [Enum].GetNames(GetType(EnumColumns))
                     For k As Integer = 0 To OrderColumnName_arr.Length - 1
-                        If OrderColumnName_arr(k).ToLower = "serial" Then
+                        If OrderColumnName_arr(k).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrderFound = True
                             Exit For
