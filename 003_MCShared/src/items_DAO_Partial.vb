@@ -399,11 +399,11 @@ Partial Public Class items_DAO
                     sortColFound = False
                 End If
                 ' With no sort list, row numbers follow Serial, which the scan of EnumColumns
-                ' names finds.
+                ' names finds, unless a group by leaves serial out.
                 If sortColFound = False Then
                     Dim lst As String() = System.Enum.GetNames(GetType(EnumColumns))
                     For i = 0 To lst.Length - 1
-                        If lst(i).ToLower = "serial" Then .Append("serial") : sortColFound = True : Exit For
+                        If lst(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then .Append("serial") : sortColFound = True : Exit For
                     Next
                     If sortColFound = False Then .Append(GetColumnName(Cols(0)))
                 End If
