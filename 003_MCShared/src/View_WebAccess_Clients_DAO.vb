@@ -58,11 +58,11 @@ Public Class View_WebAccess_Clients_DAO
                 End If
                 If Not IsOrder Then
                     ' EnumColumns contains Serial, so row numbering without sort columns orders by
-                    ' serial.
+                    ' serial, unless a group by leaves serial out.
                     Dim strings() As String = System.Enum.GetNames(GetType(EnumColumns))
                     Dim f As Integer
                     For f = 0 To strings.Length - 1
-                        If strings(f).ToLower = "serial" Then
+                        If strings(f).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsOrder = True
                             Exit For
