@@ -169,11 +169,11 @@ Public Class View_WebAccess_Suppliers_DAO
                 End If
 
                 ' EnumColumns has a Serial member, so with no sort columns the row numbering
-                ' orders by serial.
+                ' orders by serial, unless a group by leaves serial out.
                 If Not SortExist Then
                     Dim ColsNames() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To ColsNames.Length - 1
-                        If ColsNames(i).ToLower = "serial" Then
+                        If ColsNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortExist = True
                             Exit For
