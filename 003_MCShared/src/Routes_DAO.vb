@@ -87,8 +87,8 @@ Public Class Routes_DAO
         End Sub
     End Class
     ''' <summary>
-    ''' This is the one cached route shared by all field properties. Once it is set, the getters
-    ''' return its values whatever Serial they are given.
+    ''' This is the one cached route shared by all field properties. The getters use it only for
+    ''' the Serial it holds.
     ''' </summary>
     Dim DataObj As RouteInfo = Nothing
     Public Sub New(ByVal _ConStr As String, ByVal _DBName As String)
@@ -146,6 +146,13 @@ Public Class Routes_DAO
             DataObj = retObj
         End If
         Return retObj
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As RouteInfo
+        Dim Obj As RouteInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Routes.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
     End Function
 
     Public Function SaveData(ByVal Serial As Integer, ByVal Name As String, ByVal Scode As Integer, ByVal Supervisor As Integer, ByVal Remarks As String, ByVal Status As Integer, ByVal Branch As Integer, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
@@ -264,8 +271,8 @@ Public Class Routes_DAO
         Try
             If Not Other_Con Then
                 Con.Open()
-                ' DBTrans is ByRef, so the caller's variable receives this transaction, which is
-                ' committed or rolled back by the time the call returns.
+                ' DBTrans is ByRef, so the caller's variable holds this transaction during the
+                ' call. It is set back to Nothing once committed or rolled back.
                 DBTrans = Con.BeginTransaction
             End If
             For Each itm In Serials
@@ -277,6 +284,7 @@ Public Class Routes_DAO
             Next
             If Not Other_Con Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
             retObj = True
@@ -288,6 +296,7 @@ Public Class Routes_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 Con.Dispose()
             End If
@@ -330,8 +339,8 @@ Public Class Routes_DAO
                 ' In paging mode the query becomes a CTE. Example for rows 11 to 20 of Name and
                 ' Serial with no sort: "with tbl as (select Name,Serial,Row_number() over ( order
                 ' by serial) as 'RowNumber' From [Routes] where Serial<>0 ...)select * from tbl
-                ' where RowNumber between 11 and 20;" followed by the same CTE ending in "select
-                ' count(*) as RowsCount from tbl".
+                ' where RowNumber between 11 and 20 order by RowNumber;" followed by the same CTE
+                ' ending in "select count(*) as RowsCount from tbl".
                 .Append("with tbl as (select ")
             Else
                 .Append("select ")
@@ -358,12 +367,12 @@ Public Class Routes_DAO
                 Else
                     IsAdded = False
                 End If
-                ' With no sort columns the numbering always orders by serial. EnumColumns contains
-                ' Serial, so this loop finds it.
+                ' With no sort columns the numbering orders by serial, unless a group by leaves
+                ' serial out; then the first column, which is grouped, orders it.
                 If Not IsAdded Then
                     Dim ColNames() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i = 0 To ColNames.Length - 1
-                        If ColNames(i).ToLower = "serial" Then
+                        If ColNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsAdded = True
                             Exit For
@@ -414,6 +423,7 @@ Public Class Routes_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(tempTxt).Append(" count(*) as RowsCount from tbl")
                 tempTxt = Nothing
             End If
@@ -523,14 +533,15 @@ Public Class Routes_DAO
                                 rw(GetColumnName(EnumColumns.Serial)) = cmd.Parameters("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' A deleted row has no current values, so its key is read from the
-                            ' Original version. DeleteItem throws here on failure, which rolls
-                            ' back every row.
-                            DeleteItem(rw(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' A deleted row has no current values, so its Serial is read from the
+                            ' Original version, whatever PrimaryColumn is, since DeleteItem deletes
+                            ' by Serial. It throws here on failure, which rolls back every row.
+                            DeleteItem(rw(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not Other_Con Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
                 retObj = True
@@ -542,6 +553,7 @@ Public Class Routes_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     Con.Dispose()
                 End If
@@ -607,14 +619,14 @@ Public Class Routes_DAO
 
     ''' <summary>
     ''' This is the default property, so routes(serial) reads or writes the route name. The getter
-    ''' loads by Serial only when nothing is cached yet; that load also fills the cache.
+    ''' loads Serial when the cache holds no route or another one; that load also fills the cache.
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadItem(Serial).Name
+                Return LoadCheckedItem(Serial).Name
             End If
         End Get
         Set(value As String)
@@ -647,18 +659,18 @@ Public Class Routes_DAO
                     Catch ex As Exception
                         ' Inside a caller's transaction a failure throws before the cache is
                         ' touched. On a private connection the failure is logged and then thrown,
-                        ' so the cache below is not touched either.
-                        If Other_Con Then Throw New Exception
+                        ' so the cache below is not touched either. Both carry the cause.
+                        If Other_Con Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Routes.Name")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteInfo With {.Serial = Serial}
                 End If
                 DataObj.Name = value
             End If
@@ -669,10 +681,10 @@ Public Class Routes_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(value As Integer)
@@ -701,17 +713,17 @@ Public Class Routes_DAO
                         cmd.ExecuteNonQuery()
                         If Not Other_Con Then Con.Close()
                     Catch ex As Exception
-                        If Other_Con Then Throw New Exception
+                        If Other_Con Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Routes.Scode")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -722,10 +734,10 @@ Public Class Routes_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(value As Date)
@@ -754,17 +766,17 @@ Public Class Routes_DAO
                         cmd.ExecuteNonQuery()
                         If Not Other_Con Then Con.Close()
                     Catch ex As Exception
-                        If Other_Con Then Throw New Exception
+                        If Other_Con Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Routes.Servernow")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -775,10 +787,10 @@ Public Class Routes_DAO
     ''' </summary>
     Public Property Supervisor(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supervisor
             Else
-                Return LoadItem(Serial).Supervisor
+                Return LoadCheckedItem(Serial).Supervisor
             End If
         End Get
         Set(value As Integer)
@@ -807,17 +819,17 @@ Public Class Routes_DAO
                         cmd.ExecuteNonQuery()
                         If Not Other_Con Then Con.Close()
                     Catch ex As Exception
-                        If Other_Con Then Throw New Exception
+                        If Other_Con Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Routes.Supervisor")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteInfo With {.Serial = Serial}
                 End If
                 DataObj.Supervisor = value
             End If
@@ -828,10 +840,10 @@ Public Class Routes_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(value As String)
@@ -860,17 +872,17 @@ Public Class Routes_DAO
                         cmd.ExecuteNonQuery()
                         If Not Other_Con Then Con.Close()
                     Catch ex As Exception
-                        If Other_Con Then Throw New Exception
+                        If Other_Con Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Routes.Remarks")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteInfo With {.Serial = Serial}
                 End If
                 DataObj.Remarks = value
             End If
@@ -881,10 +893,10 @@ Public Class Routes_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(value As Integer)
@@ -913,17 +925,17 @@ Public Class Routes_DAO
                         cmd.ExecuteNonQuery()
                         If Not Other_Con Then Con.Close()
                     Catch ex As Exception
-                        If Other_Con Then Throw New Exception
+                        If Other_Con Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Routes.Status")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = value
             End If
@@ -934,10 +946,10 @@ Public Class Routes_DAO
     ''' </summary>
     Public Property Branch(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             Else
-                Return LoadItem(Serial).Branch
+                Return LoadCheckedItem(Serial).Branch
             End If
         End Get
         Set(value As Integer)
@@ -966,17 +978,17 @@ Public Class Routes_DAO
                         cmd.ExecuteNonQuery()
                         If Not Other_Con Then Con.Close()
                     Catch ex As Exception
-                        If Other_Con Then Throw New Exception
+                        If Other_Con Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Routes.Branch")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not Other_Con Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteInfo With {.Serial = Serial}
                 End If
                 DataObj.Branch = value
             End If
@@ -1139,13 +1151,14 @@ Public Class Routes_DAO
     End Function
 
     ''' <summary>
-    ''' Words are split on single spaces and joined with " And " or " Or ", as ContainsType says. A
-    ''' word that contains a double quote opens or closes a phrase, and words inside a phrase are
-    ''' joined with " near ". Example with And_: red "big car" becomes red And "big near car".
+    ''' Words are split on spaces, empty ones dropped, and joined with " And " or " Or ", as
+    ''' ContainsType says. A word with an odd number of double quotes opens or closes a phrase, and
+    ''' words inside a phrase are joined with " near ". Example with And_: red "big car" becomes
+    ''' red And "big near car".
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim retStr As New StringBuilder
-        Dim splitList() As String = Str.Split(" ")
+        Dim splitList() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         With retStr
             Dim IsNear As Boolean = False
@@ -1166,7 +1179,7 @@ Public Class Routes_DAO
                         End Select
                     End If
                 End If
-                If splitList(i).Contains("""") Then
+                If (splitList(i).Length - splitList(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If IsNear Then
                         IsNear = False
                     Else
@@ -1207,10 +1220,10 @@ Public Class Routes_DAO
         & "never|no|now|of|on|only|or|other|our|out|over|" _
         & "re|said|same|see|should|since|so|some|still|such|" _
         & "take|than|that|the|their|them|then|there|these|" _
-        & " they|this|those|through|to|too|" _
+        & "they|this|those|through|to|too|" _
         & "under|up|use|very|want|was|way|we|well|were|what|when|" _
         & "where|which|while|who|will|with|would|you|your|" _
-        & "a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" _
+        & "a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" _
         & ")\b\s?"
         Dim strOut As String = _
             System.Text.RegularExpressions.Regex.Replace(s, strBadWords, " ", _
