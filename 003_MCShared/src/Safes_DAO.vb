@@ -183,6 +183,13 @@ Public Class Safes_DAO
         End If
         Return Info
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As SafeInfo
+        Dim Info As SafeInfo = GetObj(Serial)
+        If IsNothing(Info) Then Throw New Exception("Safes.GetObj failed for Serial " & Serial.ToString())
+        Return Info
+    End Function
 #End Region
 #Region "Save , Delete Item"
     ''' <summary>
@@ -342,8 +349,8 @@ Public Class Safes_DAO
             If Not IsTrans Then
                 Con.Open()
                 ' When no transaction is given, one is opened here, and all the deletes commit or
-                ' roll back together. DBTrans is ByRef, so a caller that passed Nothing gets back
-                ' this finished transaction.
+                ' roll back together. DBTrans is ByRef, so a caller that passed Nothing holds this
+                ' transaction during the call; it is set back to Nothing when finished.
                 DBTrans = Con.BeginTransaction()
             End If
             Dim Serial As Integer
@@ -367,7 +374,10 @@ Public Class Safes_DAO
             End If
             If IsNothing(DBTrans) = False Then DBTrans.Rollback()
         Finally
-            If Not IsTrans Then Con.Dispose()
+            If Not IsTrans Then
+                DBTrans = Nothing
+                Con.Dispose()
+            End If
         End Try
         Return RetVal
     End Function
@@ -467,12 +477,12 @@ Public Class Safes_DAO
                 End If
                 ' With no sort columns the numbering falls back to serial order. The lookup checks
                 ' the EnumColumns names without regard to case, so with the current enum it always
-                ' finds Serial. Cols(0) is used only when no name matches, and Cols must then be
-                ' non-empty.
+                ' finds Serial. Cols(0) is used only when a group by leaves serial out, and Cols
+                ' must then be non-empty.
                 If Not HasOrder Then
                     Dim Names() As String = [Enum].GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To Names.Length - 1
-                        If Names(I).ToLower() = "serial" Then
+                        If Names(I).ToLower() = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             HasOrder = True
                             Exit For
@@ -521,6 +531,7 @@ Public Class Safes_DAO
                 ' SelectStr, because a CTE is visible only to the one statement that follows it.
                 ' The batch therefore returns two result sets: the page, and a single row with
                 ' RowsCount for all rows that match the filters.
+                .Append(" order by RowNumber")
                 .Append(";").Append(SelectStr).Append(" count(*) as RowsCount from tbl")
                 SelectStr = Nothing
 
@@ -616,10 +627,11 @@ Public Class Safes_DAO
                                 R(GetColumnName(EnumColumns.Serial)) = Cmd.Parameters("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so the key comes from
-                            ' the Original version. DeleteItem receives the transaction, so a
-                            ' refused delete throws and rolls back the whole table.
-                            DeleteItem(R(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' A deleted row's current values cannot be read, so its Serial comes
+                            ' from the Original version, whatever PrimaryColumn is. DeleteItem
+                            ' receives the transaction, so a refused delete throws and rolls back
+                            ' the whole table.
+                            DeleteItem(R(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not IsTrans Then
@@ -637,7 +649,10 @@ Public Class Safes_DAO
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
                 End If
             Finally
-                If Not IsTrans Then Con.Dispose()
+                If Not IsTrans Then
+                    DBTrans = Nothing
+                    Con.Dispose()
+                End If
             End Try
         End Using
         Return RetBoolean
@@ -712,12 +727,12 @@ Public Class Safes_DAO
     End Class
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            ' The cached object is returned whatever Serial is passed. Serial is only read when
-            ' nothing is cached yet, and GetObj then caches that record as well.
-            If Not IsNothing(DataObj) Then Return DataObj.Name
+            ' The cached object is returned only when it holds the Serial passed. Otherwise
+            ' GetObj loads Serial and caches that record as well.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
             ' When no row exists, GetObj returns an empty SafeInfo, so this gives "". When GetObj
-            ' fails it returns Nothing, and reading .Name then throws.
-            Return GetObj(Serial).Name
+            ' fails, LoadCheckedItem throws.
+            Return LoadCheckedItem(Serial).Name
 
         End Get
         Set(ByVal value As String)
@@ -747,14 +762,14 @@ Public Class Safes_DAO
                         Cmd.ExecuteNonQuery()
                         If Not IsTrans Then Con.Close()
                     Catch ex As Exception
-                        ' Inside a caller's transaction, a failure is rethrown so the caller rolls
-                        ' back. The original exception is only logged. Without a transaction the
-                        ' error is logged and rethrown.
+                        ' Inside a caller's transaction, a failure is thrown on with its cause so
+                        ' the caller rolls back. Without a transaction the error is logged and
+                        ' thrown on the same way.
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Safes.Name")
-                        Throw
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -765,8 +780,8 @@ Public Class Safes_DAO
             ' cached before, the new SafeInfo holds only this field. The other getters then return
             ' that object's defaults instead of reading the database.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New SafeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New SafeInfo With {.Serial = Serial}
                 End If
                 DataObj.Name = value
             End If
@@ -778,8 +793,8 @@ Public Class Safes_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Remarks
-            Return GetObj(Serial).Remarks
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
+            Return LoadCheckedItem(Serial).Remarks
 
         End Get
         Set(ByVal value As String)
@@ -808,10 +823,10 @@ Public Class Safes_DAO
                         If Not IsTrans Then Con.Close()
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Safes.Remarks")
-                        Throw
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -819,8 +834,8 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New SafeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New SafeInfo With {.Serial = Serial}
                 End If
                 DataObj.Remarks = value
             End If
@@ -832,8 +847,8 @@ Public Class Safes_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Status
-            Return GetObj(Serial).Status
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
+            Return LoadCheckedItem(Serial).Status
 
         End Get
         Set(ByVal value As Integer)
@@ -862,10 +877,10 @@ Public Class Safes_DAO
                         If Not IsTrans Then Con.Close()
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Safes.Status")
-                        Throw
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -873,8 +888,8 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New SafeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New SafeInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = value
             End If
@@ -886,8 +901,8 @@ Public Class Safes_DAO
     ''' </summary>
     Public Property Branch(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Branch
-            Return GetObj(Serial).Branch
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Branch
+            Return LoadCheckedItem(Serial).Branch
 
         End Get
         Set(ByVal value As Integer)
@@ -916,10 +931,10 @@ Public Class Safes_DAO
                         If Not IsTrans Then Con.Close()
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Safes.Branch")
-                        Throw
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -927,8 +942,8 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New SafeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New SafeInfo With {.Serial = Serial}
                 End If
                 DataObj.Branch = value
             End If
@@ -940,8 +955,8 @@ Public Class Safes_DAO
     ''' </summary>
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Code
-            Return GetObj(Serial).Code
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
+            Return LoadCheckedItem(Serial).Code
 
         End Get
         Set(ByVal value As Integer)
@@ -970,10 +985,10 @@ Public Class Safes_DAO
                         If Not IsTrans Then Con.Close()
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Safes.Code")
-                        Throw
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -981,8 +996,8 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New SafeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New SafeInfo With {.Serial = Serial}
                 End If
                 DataObj.Code = value
             End If
@@ -994,8 +1009,8 @@ Public Class Safes_DAO
     ''' </summary>
     Public Property Allowcoin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Allowcoin
-            Return GetObj(Serial).Allowcoin
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Allowcoin
+            Return LoadCheckedItem(Serial).Allowcoin
 
         End Get
         Set(ByVal value As Integer)
@@ -1024,10 +1039,10 @@ Public Class Safes_DAO
                         If Not IsTrans Then Con.Close()
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Safes.Allowcoin")
-                        Throw
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1035,8 +1050,8 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New SafeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New SafeInfo With {.Serial = Serial}
                 End If
                 DataObj.Allowcoin = value
             End If
@@ -1048,8 +1063,8 @@ Public Class Safes_DAO
     ''' </summary>
     Public Property Startcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Startcode
-            Return GetObj(Serial).Startcode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Startcode
+            Return LoadCheckedItem(Serial).Startcode
 
         End Get
         Set(ByVal value As Integer)
@@ -1078,10 +1093,10 @@ Public Class Safes_DAO
                         If Not IsTrans Then Con.Close()
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Safes.Startcode")
-                        Throw
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1089,8 +1104,8 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New SafeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New SafeInfo With {.Serial = Serial}
                 End If
                 DataObj.Startcode = value
             End If
@@ -1102,8 +1117,8 @@ Public Class Safes_DAO
     ''' </summary>
     Public Property Endcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Endcode
-            Return GetObj(Serial).Endcode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Endcode
+            Return LoadCheckedItem(Serial).Endcode
 
         End Get
         Set(ByVal value As Integer)
@@ -1132,10 +1147,10 @@ Public Class Safes_DAO
                         If Not IsTrans Then Con.Close()
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Safes.Endcode")
-                        Throw
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1143,8 +1158,8 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New SafeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New SafeInfo With {.Serial = Serial}
                 End If
                 DataObj.Endcode = value
             End If
@@ -1374,11 +1389,11 @@ Public Class Safes_DAO
                         End Select
                     End If
                 End If
-                ' A word that contains a double quote switches phrase mode on or off. Inside a
+                ' A word with an odd number of double quotes switches phrase mode on or off. Inside a
                 ' phrase, words are joined with " near " instead of the and/or joiner. For
                 ' example, "red box" in quotes gives "red near box", while red box without quotes
                 ' and with And_ gives "red And box".
-                If Words(i).Contains("""") Then If WasQuotationMark Then WasQuotationMark = False Else WasQuotationMark = True
+                If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then If WasQuotationMark Then WasQuotationMark = False Else WasQuotationMark = True
                 Sb.Append(Words(i))
                 i += 1
             End While
