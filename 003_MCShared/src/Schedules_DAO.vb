@@ -289,6 +289,13 @@ Public Class Schedules_DAO
         Return Obj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As Scheduleinfo
+        Dim Obj As Scheduleinfo = Me.GetObj(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Schedules.GetObj failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Only the cached object is released. Each method opens and disposes its own connection or
     ''' uses the caller's.
@@ -440,8 +447,9 @@ Public Class Schedules_DAO
         Try
             If Not FuncCalledInline Then
                 Conn.Open()
-                ' DBTrans is ByRef, so a caller's variable passed as Nothing comes back holding
-                ' this transaction, already committed or rolled back.
+                ' DBTrans is ByRef, so a caller's variable passed as Nothing holds this
+                ' transaction during the call. It is set back to Nothing once committed or rolled
+                ' back.
                 DBTrans = Conn.BeginTransaction
             End If
             For Each Serial As Integer In Serials
@@ -451,6 +459,7 @@ Public Class Schedules_DAO
             Next
             If Not FuncCalledInline Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Conn.Close()
             End If
             Res = True
@@ -459,6 +468,7 @@ Public Class Schedules_DAO
             Res = False
             If FuncCalledInline Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             Conn.Dispose()
         End Try
 
@@ -566,12 +576,12 @@ Public Class Schedules_DAO
                     Sec_ = False
                 End If
                 ' With no sort columns, the row numbers follow serial when EnumColumns has a
-                ' member of that name, and the first requested column otherwise. Either way
-                ' Row_number gets an ORDER BY.
+                ' member of that name and no group by leaves it out, and the first requested
+                ' column otherwise. Either way Row_number gets an ORDER BY.
                 If Not Sec_ Then
                     Dim c_ As String() = System.Enum.GetNames(GetType(EnumColumns))
                     For a As Integer = 0 To c_.Length - 1
-                        If c_(a).ToLower = "serial" Then
+                        If c_(a).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             Sec_ = True
                             Exit For
@@ -697,8 +707,8 @@ Public Class Schedules_DAO
             Try
                 If Not DeleteInline Then
                     Conn.Open()
-                    ' DBTrans is ByRef, so the caller's variable receives the transaction started
-                    ' here.
+                    ' DBTrans is ByRef, so the caller's variable holds the transaction started here
+                    ' until it is committed or rolled back, and then Nothing again.
                     DBTrans = Conn.BeginTransaction
                 End If
                 Comm.Transaction = DBTrans
@@ -726,14 +736,15 @@ Public Class Schedules_DAO
                             ' PrimaryColumn is. The row stays in the Added state.
                             If r.RowState = DataRowState.Added Then r.Item(GetColumnName(EnumColumns.Serial)) = Comm.Parameters.Item("@newcode").Value
                         Case DataRowState.Deleted
-                            ' A Deleted row's current values cannot be read, so the key comes from
-                            ' the Original version. Inside the transaction a failed delete throws,
-                            ' which rolls back the whole batch.
-                            Me.DeleteItem(r.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' A Deleted row's current values cannot be read, so its Serial comes
+                            ' from the Original version, whatever PrimaryColumn is. Inside the
+                            ' transaction a failed delete throws, which rolls back the whole batch.
+                            Me.DeleteItem(r.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not DeleteInline Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Conn.Close()
                 End If
                 Return True
@@ -746,6 +757,7 @@ Public Class Schedules_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     Conn.Dispose()
                 End If
@@ -890,15 +902,15 @@ Public Class Schedules_DAO
 
     ''' <summary>
     ''' This is the default property, so dao(serial) reads or writes the Worker column. The getter
-    ''' returns the cached object's value whenever one is cached, whatever Serial is passed. Serial
-    ''' is used only to load the row when nothing is cached, and that load also fills the cache.
+    ''' returns the cached object's value when the cached object holds the Serial passed, and
+    ''' otherwise loads that row, which also fills the cache.
     ''' </summary>
     Default Public Property Worker(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Worker
             Else
-                Return Me.GetObj(Serial).Worker
+                Return Me.LoadCheckedItem(Serial).Worker
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -929,11 +941,12 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        ' Inside a transaction the error is rethrown without its details so the
-                        ' caller can roll back. Standalone it is only logged, and the setter
-                        ' carries on.
-                        If UpdateInline Then Throw New Exception
+                        ' Inside a transaction the error is thrown on with its cause so the caller
+                        ' can roll back. Standalone it is logged and thrown on the same way, so the
+                        ' cache below is not touched.
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Worker")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -941,11 +954,11 @@ Public Class Schedules_DAO
                 End Using
 
             End If
-            ' The cache is updated even when the database write failed. A cache created here holds
-            ' defaults in every other field, and later getters return those defaults instead of
-            ' loading the row.
+            ' The cache is updated only when the database write worked or was skipped. A cache
+            ' created here holds this Serial and defaults in every other field, and later getters
+            ' return those defaults instead of loading the row.
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Worker = Value
             End If
         End Set
@@ -957,10 +970,10 @@ Public Class Schedules_DAO
     ''' </summary>
     Public Property Fromtime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Fromtime
             Else
-                Return Me.GetObj(Serial).Fromtime
+                Return Me.LoadCheckedItem(Serial).Fromtime
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -989,8 +1002,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Fromtime")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -999,7 +1013,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Fromtime = Value
             End If
         End Set
@@ -1011,10 +1025,10 @@ Public Class Schedules_DAO
     ''' </summary>
     Public Property Totime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Totime
             Else
-                Return Me.GetObj(Serial).Totime
+                Return Me.LoadCheckedItem(Serial).Totime
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1043,8 +1057,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Totime")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1053,7 +1068,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Totime = Value
             End If
         End Set
@@ -1066,10 +1081,10 @@ Public Class Schedules_DAO
     ''' </summary>
     Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Movedate
             Else
-                Return Me.GetObj(Serial).Movedate
+                Return Me.LoadCheckedItem(Serial).Movedate
             End If
         End Get
         Set(ByVal Value As String)
@@ -1098,8 +1113,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Movedate")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1108,7 +1124,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Movedate = Value
             End If
         End Set
@@ -1117,10 +1133,10 @@ Public Class Schedules_DAO
 
     Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Itemcode
             Else
-                Return Me.GetObj(Serial).Itemcode
+                Return Me.LoadCheckedItem(Serial).Itemcode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1149,8 +1165,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Itemcode")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1159,7 +1176,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Itemcode = Value
             End If
         End Set
@@ -1168,10 +1185,10 @@ Public Class Schedules_DAO
 
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Movetext
             Else
-                Return Me.GetObj(Serial).Movetext
+                Return Me.LoadCheckedItem(Serial).Movetext
             End If
         End Get
         Set(ByVal Value As String)
@@ -1200,8 +1217,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Movetext")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1210,7 +1228,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Movetext = Value
             End If
         End Set
@@ -1219,10 +1237,10 @@ Public Class Schedules_DAO
 
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Scode
             Else
-                Return Me.GetObj(Serial).Scode
+                Return Me.LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1251,8 +1269,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Scode")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1261,7 +1280,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Scode = Value
             End If
         End Set
@@ -1274,10 +1293,10 @@ Public Class Schedules_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As DateTime
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             Else
-                Return Me.GetObj(Serial).Servernow
+                Return Me.LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal Value As DateTime)
@@ -1306,8 +1325,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Servernow")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1316,7 +1336,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Servernow = Value
             End If
         End Set
@@ -1325,10 +1345,10 @@ Public Class Schedules_DAO
 
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Client
             Else
-                Return Me.GetObj(Serial).Client
+                Return Me.LoadCheckedItem(Serial).Client
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1357,8 +1377,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Client")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1367,7 +1388,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Client = Value
             End If
         End Set
@@ -1376,10 +1397,10 @@ Public Class Schedules_DAO
 
     Public Property ScheduleType(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.ScheduleType
             Else
-                Return Me.GetObj(Serial).ScheduleType
+                Return Me.LoadCheckedItem(Serial).ScheduleType
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1408,8 +1429,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.ScheduleType")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1418,7 +1440,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.ScheduleType = Value
             End If
         End Set
@@ -1427,10 +1449,10 @@ Public Class Schedules_DAO
 
     Public Property SalesMan(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.SalesMan
             Else
-                Return Me.GetObj(Serial).SalesMan
+                Return Me.LoadCheckedItem(Serial).SalesMan
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1459,8 +1481,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.SalesMan")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1469,7 +1492,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.SalesMan = Value
             End If
         End Set
@@ -1478,10 +1501,10 @@ Public Class Schedules_DAO
 
     Public Property Branch(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Branch
             Else
-                Return Me.GetObj(Serial).Branch
+                Return Me.LoadCheckedItem(Serial).Branch
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1510,8 +1533,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Branch")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1520,7 +1544,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Branch = Value
             End If
         End Set
@@ -1529,10 +1553,10 @@ Public Class Schedules_DAO
 
     Public Property Resource(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Resource
             Else
-                Return Me.GetObj(Serial).Resource
+                Return Me.LoadCheckedItem(Serial).Resource
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1561,8 +1585,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Resource")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1571,7 +1596,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Resource = Value
             End If
         End Set
@@ -1580,10 +1605,10 @@ Public Class Schedules_DAO
 
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Status
             Else
-                Return Me.GetObj(Serial).Status
+                Return Me.LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1612,8 +1637,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.Status")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1622,7 +1648,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.Status = Value
             End If
         End Set
@@ -1631,10 +1657,10 @@ Public Class Schedules_DAO
 
     Public Property OperationRemarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.OperationRemarks
             Else
-                Return Me.GetObj(Serial).OperationRemarks
+                Return Me.LoadCheckedItem(Serial).OperationRemarks
             End If
         End Get
         Set(ByVal Value As String)
@@ -1663,8 +1689,9 @@ Public Class Schedules_DAO
                         If Not UpdateInline Then Conn.Close()
 
                     Catch ex As Exception
-                        If UpdateInline Then Throw New Exception
+                        If UpdateInline Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Schedules.OperationRemarks")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UpdateInline Then Conn.Dispose()
                     End Try
@@ -1673,7 +1700,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then Me.DataObj = New Scheduleinfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
                 Me.DataObj.OperationRemarks = Value
             End If
         End Set
@@ -1872,15 +1899,14 @@ Public Class Schedules_DAO
                         Select Case cr.DataType
                             Case EnumDataType.Txt
                                 If cr.Operation = EnumOperation.Contains Then
-                                    ' The parameter is named "@" plus the column name. Only one
-                                    ' Txt criterion per column can therefore appear in one query,
-                                    ' because a second one would add a parameter with the same
-                                    ' name.
-                                    PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName), GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
+                                    ' The parameter is named "@" plus the column name and its
+                                    ' place in PList, so several Txt criteria on one column each
+                                    ' get their own name.
+                                    PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName) & PList.Count, GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
                                 Else
-                                    PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName), cr.KeyValue.ToString))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName) & PList.Count, cr.KeyValue.ToString))
                                 End If
-                                .Append("@").Append(GetColumnName(cr.ColName))
+                                .Append("@").Append(GetColumnName(cr.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 ' KeyValue must be a List(Of Integer). Its values are written into
                                 ' the SQL as an IN list, e.g. [3, 7] gives "(-1, 3, 7)".
@@ -1935,14 +1961,14 @@ Public Class Schedules_DAO
     ''' <summary>
     ''' Builds the search text for a full-text CONTAINS predicate from space-separated words. Words
     ''' outside quotes are joined with " And " or " Or " according to ContainsType; Empty_ joins
-    ''' them with nothing. A word containing a double quote toggles phrase mode, and words inside a
-    ''' phrase are joined with " near ". Example: the input "red car" blue with And_ becomes "red
-    ''' near car" And blue, with the quotes kept.
+    ''' them with nothing. A word with an odd number of double quotes toggles phrase mode, and words
+    ''' inside a phrase are joined with " near ". Example: the input "red car" blue with And_
+    ''' becomes "red near car" And blue, with the quotes kept.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
-        ' The split is on a single space. Two spaces in a row produce an empty token, which is
-        ' still joined with the operator.
-        Dim SplitList As String() = Str.Split(" ")
+        ' The split is on spaces, and the empty tokens that repeated spaces would give are
+        ' dropped, so each word gets one operator.
+        Dim SplitList As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim StartSearchVal As Integer = 0
         Dim ReadyForLastWords As Boolean = False
         Dim qry As New StringBuilder
@@ -1965,10 +1991,10 @@ Public Class Schedules_DAO
                     End If
                 End If
 
-                ' Any token containing a quote flips the mode, so the first and last words of a
-                ' phrase each flip it once. An unclosed quote leaves every remaining word joined
-                ' by " near ".
-                If SplitList(StartSearchVal).Contains("""") Then
+                ' A token with an odd number of quotes flips the mode, so the first and last words
+                ' of a phrase each flip it once, and a single word quoted at both ends does not. An
+                ' unclosed quote leaves every remaining word joined by " near ".
+                If (SplitList(StartSearchVal).Length - SplitList(StartSearchVal).Replace("""", "").Length) Mod 2 = 1 Then
                     If ReadyForLastWords Then
                         ReadyForLastWords = False
                     Else
@@ -1991,8 +2017,8 @@ Public Class Schedules_DAO
     Public Function StripNoiseWords(ByVal s As String) As String
         Dim qry As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|"
         qry &= "for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|"
-        qry &= "re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|"
-        qry &= "who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        qry &= "re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|"
+        qry &= "who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim res As String = Regex.Replace(s, qry, " ", RegexOptions.IgnoreCase)
         ' Every removal leaves a space behind, so runs of whitespace are collapsed to one.
         res = Regex.Replace(res, "\s+", " ")
