@@ -146,6 +146,13 @@ Public Class SoftUsersAddOns_DAO
         Return DObj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As SoftUsersAddOnInfo
+        Dim DObj As SoftUsersAddOnInfo = LoadItem(Serial)
+        If IsNothing(DObj) Then Throw New Exception("SoftUsersAddOns.LoadItem failed for Serial " & Serial.ToString())
+        Return DObj
+    End Function
+
 
     ''' <summary>
     ''' Serial 0 inserts a new row and returns its identity in the result; any other Serial updates
@@ -266,7 +273,8 @@ Public Class SoftUsersAddOns_DAO
     ''' <summary>
     ''' With no transaction passed, this opens a connection and starts its own transaction, so all
     ''' deletes commit together or roll back together. DBTrans is ByRef, so the caller's variable
-    ''' receives that transaction. An empty list commits nothing and returns True.
+    ''' holds that transaction during the call and Nothing again after it. An empty list commits
+    ''' nothing and returns True.
     ''' </summary>
     Public Function DeleteSomeItems(ByVal Serials As List(Of Int32), Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
 
@@ -311,7 +319,10 @@ Public Class SoftUsersAddOns_DAO
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
             End If
         Finally
-            If Not IsTrans Then DConn.Dispose()
+            If Not IsTrans Then
+                DBTrans = Nothing
+                DConn.Dispose()
+            End If
         End Try
 
 
@@ -329,9 +340,11 @@ Public Class SoftUsersAddOns_DAO
         Dim Cols As New List(Of EnumColumns)
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Int32)
-        ' Outside a transaction a failed query leaves the DataSet with no tables, so Tables(0)
-        ' throws here. Inside a transaction GetDataTable rethrows.
-        For Each DRow As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        ' Outside a transaction a failed query leaves the DataSet with no tables, and nothing is
+        ' deleted. Inside a transaction GetDataTable rethrows.
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each DRow As DataRow In Ds.Tables(0).Rows
             Serials.Add(DRow(GetColumnName(EnumColumns.Serial)))
         Next
 
@@ -396,10 +409,10 @@ Public Class SoftUsersAddOns_DAO
                 End If
                 If Not SortOk Then
                     ' EnumColumns has a Serial member, so unsorted paging orders by serial. The
-                    ' Cols(0) fallback applies only if that member is removed.
+                    ' Cols(0) fallback applies only when a group by leaves serial out.
                     Dim ColNames As String() = System.Enum.GetNames(GetType(EnumColumns))
                     For i As Int32 = 0 To ColNames.Length - 1
-                        If ColNames(i).ToLower = "serial" Then
+                        If ColNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortOk = True
                             Exit For
@@ -432,9 +445,9 @@ Public Class SoftUsersAddOns_DAO
                 ' For Cols {Keyname}, no sort and range 11..20 the text becomes "with tbl as
                 ' (select Keyname,Row_number() over ( order by serial) as 'RowNumber' From
                 ' [SoftUsersAddOns] where Serial<>0 )select  * from tbl where RowNumber between 11
-                ' and 20;". The same CTE then follows, ending in "count(*) as RowsCount from tbl".
-                ' The CTE is repeated because a CTE is visible only to the statement right after
-                ' it.
+                ' and 20 order by RowNumber;". The same CTE then follows, ending in "count(*) as
+                ' RowsCount from tbl". The CTE is repeated because a CTE is visible only to the
+                ' statement right after it.
                 Dim TempX As String = QryTxt.ToString
                 If ResultsCount > 0 Then
                     .Append(" top ").Append(ResultsCount)
@@ -443,6 +456,7 @@ Public Class SoftUsersAddOns_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(TempX).Append(" count(*) as RowsCount from tbl")
                 TempX = Nothing
             End If
@@ -576,10 +590,11 @@ Public Class SoftUsersAddOns_DAO
                             End If
 
                         Case DataRowState.Deleted
-                            ' A deleted row exposes only its Original version. Inside the
-                            ' transaction DeleteItem throws on failure, which triggers the
-                            ' rollback below or reaches the caller.
-                            DeleteItem(DRow(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' A deleted row exposes only its Original version, which gives its
+                            ' Serial, whatever PrimaryColumn is. Inside the transaction DeleteItem
+                            ' throws on failure, which triggers the rollback below or reaches the
+                            ' caller.
+                            DeleteItem(DRow(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                         Case Else
 
                     End Select
@@ -599,7 +614,10 @@ Public Class SoftUsersAddOns_DAO
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
                 End If
             Finally
-                If Not IsTrans Then DConn.Dispose()
+                If Not IsTrans Then
+                    DBTrans = Nothing
+                    DConn.Dispose()
+                End If
             End Try
 
         End Using
@@ -664,20 +682,19 @@ Public Class SoftUsersAddOns_DAO
 
     Public Property Scode(Serial As Int32, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            ' Once DataObj is set, this returns its value whatever Serial is passed. Only an empty
-            ' cache triggers LoadItem, which also caches the loaded row.
-            If Not IsNothing(DataObj) Then
+            ' DataObj answers only when it holds the Serial passed. Otherwise LoadItem runs, which
+            ' also caches the loaded row.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                ' LoadItem returns Nothing when the query fails, so this line throws instead of
-                ' returning a default.
-                Return LoadItem(Serial).Scode
+                ' LoadItem returns Nothing when the query fails, and LoadCheckedItem then throws
+                ' instead of returning a default.
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Int32)
-            ' Outside a transaction a failed update is only logged, and the cached object below is
-            ' still changed. Inside a transaction the error is rethrown as a bare exception and
-            ' the cache is not touched.
+            ' A failed update is thrown on with its cause, after logging when outside a
+            ' transaction, and the cache is not touched.
             If UpdateDB Then
                 Dim ColName_ As String = GetColumnName(EnumColumns.Scode)
                 Dim CmdTxt As New StringBuilder("Update SoftUsersAddOns set ")
@@ -707,9 +724,10 @@ Public Class SoftUsersAddOns_DAO
                         If Not IsTrans Then DConn.Close()
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::SoftUsersAddOns.Scode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then DConn.Dispose()
@@ -718,7 +736,7 @@ Public Class SoftUsersAddOns_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New SoftUsersAddOnInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New SoftUsersAddOnInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -727,11 +745,11 @@ Public Class SoftUsersAddOns_DAO
 
     Public Property Keyname(Serial As Int32, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional DBTrans As SqlTransaction = Nothing) As String
         Get
-            ' Same caching rule as Scode: a set DataObj answers for any Serial.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Scode: DataObj answers only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Keyname
             Else
-                Return LoadItem(Serial).Keyname
+                Return LoadCheckedItem(Serial).Keyname
             End If
         End Get
         Set(ByVal value As String)
@@ -763,9 +781,10 @@ Public Class SoftUsersAddOns_DAO
                         If Not IsTrans Then DConn.Close()
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::SoftUsersAddOns.Keyname")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then DConn.Dispose()
@@ -774,7 +793,7 @@ Public Class SoftUsersAddOns_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New SoftUsersAddOnInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New SoftUsersAddOnInfo With {.Serial = Serial}
                 DataObj.Keyname = value
             End If
         End Set
@@ -783,11 +802,11 @@ Public Class SoftUsersAddOns_DAO
 
     Public Property Keyvalue(Serial As Int32, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional DBTrans As SqlTransaction = Nothing) As String
         Get
-            ' Same caching rule as Scode: a set DataObj answers for any Serial.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Scode: DataObj answers only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Keyvalue
             Else
-                Return LoadItem(Serial).Keyvalue
+                Return LoadCheckedItem(Serial).Keyvalue
             End If
         End Get
         Set(ByVal value As String)
@@ -819,9 +838,10 @@ Public Class SoftUsersAddOns_DAO
                         If Not IsTrans Then DConn.Close()
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::SoftUsersAddOns.Keyvalue")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then DConn.Dispose()
@@ -830,7 +850,7 @@ Public Class SoftUsersAddOns_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New SoftUsersAddOnInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New SoftUsersAddOnInfo With {.Serial = Serial}
                 DataObj.Keyvalue = value
             End If
         End Set
@@ -948,11 +968,13 @@ Public Class SoftUsersAddOns_DAO
                         Select Case ItemFilter.DataType
                             Case EnumDataType.Txt
                                 If ItemFilter.Operation = EnumOperation.Contains Then
-                                    PList.Add(New SqlParameter("@" & GetColumnName(ItemFilter.ColName), GetSearchQuery(ItemFilter.KeyValue.ToString, ItemFilter.ContainsType)))
+                                    ' The name is the column followed by its place in PList, so two
+                                    ' Txt criteria on one column get two names.
+                                    PList.Add(New SqlParameter("@" & GetColumnName(ItemFilter.ColName) & PList.Count, GetSearchQuery(ItemFilter.KeyValue.ToString, ItemFilter.ContainsType)))
                                 Else
-                                    PList.Add(New SqlParameter("@" & GetColumnName(ItemFilter.ColName), ItemFilter.KeyValue.ToString))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(ItemFilter.ColName) & PList.Count, ItemFilter.KeyValue.ToString))
                                 End If
-                                .Append("@").Append(GetColumnName(ItemFilter.ColName))
+                                .Append("@").Append(GetColumnName(ItemFilter.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(ItemFilter.KeyValue))
                             Case EnumDataType.Int
@@ -983,13 +1005,14 @@ Public Class SoftUsersAddOns_DAO
     End Function
 
     ''' <summary>
-    ''' Words are split on single spaces. Inside a quoted phrase, adjacent words are joined by near;
+    ''' Words are split on spaces, empty ones dropped. A word with an odd number of quotes opens or
+    ''' closes a phrase. Inside a quoted phrase, adjacent words are joined by near;
     ''' elsewhere they are joined by the ContainsType connector, and any other type joins them with
     ''' nothing. With And_, red "big car" blue becomes red And "big near car" And blue.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim ReturnValue As New System.Text.StringBuilder
-        Dim Words() As String = Str.Split(" "c)
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
         Dim Phrase As Boolean = False
         With ReturnValue
@@ -1011,7 +1034,7 @@ Public Class SoftUsersAddOns_DAO
                         End Select
                     End If
                 End If
-                If Words(i).Contains("""") Then
+                If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If Phrase Then
                         Phrase = False
                     Else
@@ -1029,7 +1052,7 @@ Public Class SoftUsersAddOns_DAO
     ''' collapsed and trimmed, so "the red car" gives "red car".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim retVal As String = System.Text.RegularExpressions.Regex.Replace(s, NoiseWords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase) ' Remove all noise words 
         retVal = System.Text.RegularExpressions.Regex.Replace(retVal, "\s+", " ") ' collapse duplicate whitespaces. 
         Return retVal.Trim
