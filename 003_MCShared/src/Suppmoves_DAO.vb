@@ -17,7 +17,7 @@ Public Class Suppmoves_DAO
 
 	''' <summary>
 	''' This is a single cached row shared by all the column properties. Their getters read it
-	''' whatever Serial they are given, and their setters update it.
+	''' only for the Serial it holds, and their setters update it.
 	''' </summary>
 	Private DataObj As suppmoveInfo = Nothing
 	Private disposedValue As Boolean = False
@@ -125,10 +125,17 @@ Public Class Suppmoves_DAO
         End Using
 
         ' The cache is replaced even when the load failed or found nothing. The property getters
-        ' then return values from this object for any Serial.
+        ' then return values from this object only for the Serial it holds.
         If UpdateInternalObj Then DataObj = item
         Return item
 
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As suppmoveInfo
+        Dim item As suppmoveInfo = LoadItem(Serial, True)
+        If IsNothing(item) Then Throw New Exception("Suppmoves.LoadItem failed for Serial " & Serial.ToString())
+        Return item
     End Function
 
     ''' <summary>
@@ -283,7 +290,8 @@ Public Class Suppmoves_DAO
             If Not UseOpenTrans Then
                 Dbcon.Open()
                 ' DBTrans is ByRef, so the transaction begun here is written back to the caller's
-                ' variable. It is committed or rolled back before returning.
+                ' variable. It is committed or rolled back, and the variable set back to Nothing,
+                ' before returning.
                 DBTrans = Dbcon.BeginTransaction()
             End If
             For Each sr As Integer In Serials
@@ -294,6 +302,7 @@ Public Class Suppmoves_DAO
             Next
             If Not UseOpenTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Dbcon.Close()
 
             End If
@@ -306,6 +315,7 @@ Public Class Suppmoves_DAO
             If UseOpenTrans Then Throw New Exception()
             ' This rolls back only the transaction begun at the top of this method.
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             Dbcon.Dispose()
         End Try
 
@@ -351,7 +361,7 @@ Public Class Suppmoves_DAO
                 ' with no sort and rows 1 to 20 gives "with tbl as (select
                 ' Serial,Invoices,Row_number() over ( order by serial) as 'RowNumber' From
                 ' [suppmoves] where Serial<>0 )select  * from tbl where RowNumber between 1 and
-                ' 20;" followed by the count query.
+                ' 20 order by RowNumber;" followed by the count query.
                 .Append("with tbl as (select ")
             Else
                 .Append("select ")
@@ -377,11 +387,12 @@ Public Class Suppmoves_DAO
                     sorted = False
                 End If
                 ' With no sort columns the row numbering still needs an order. EnumColumns has a
-                ' member named Serial, so this loop finds it and pages in serial order.
+                ' member named Serial, so this loop finds it and pages in serial order, unless a
+                ' group by leaves serial out; then the first column gives the order.
                 If Not sorted Then
                     Dim cn() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To cn.Length - 1
-                        If cn(i).ToLower = "serial" Then
+                        If cn(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             sorted = True
                             Exit For
@@ -432,6 +443,7 @@ Public Class Suppmoves_DAO
                 ' The second statement repeats the saved "with tbl as (...)select " prefix because
                 ' a common table expression lasts for one statement only. It returns the total row
                 ' count of the filtered set, ignoring the page range, as a second table.
+                .Append(" order by RowNumber")
                 .Append(";").Append(tblstr).Append(" count(*) as RowsCount from tbl")
 
                 tblstr = Nothing
@@ -520,7 +532,8 @@ Public Class Suppmoves_DAO
 
                 If Not UseOpenTrans Then
                     Dbcon.Open()
-                    ' DBTrans is ByRef, so a transaction begun here is also seen by the caller.
+                    ' DBTrans is ByRef, so a transaction begun here is also seen by the caller
+                    ' until it is committed or rolled back; then it is set back to Nothing.
                     DBTrans = Dbcon.BeginTransaction()
                 End If
 
@@ -558,14 +571,16 @@ Public Class Suppmoves_DAO
                                 dr(GetColumnName(EnumColumns.Serial)) = DbCmd.Parameters("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' The current values of a Deleted row cannot be read, so the key comes
-                            ' from its Original version. DBTrans is always set by this point, so
-                            ' DeleteItem throws on failure and the whole table rolls back.
-                            DeleteItem(CInt(dr(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            ' The current values of a Deleted row cannot be read, so its Serial
+                            ' comes from its Original version, whatever PrimaryColumn is. DBTrans
+                            ' is always set by this point, so DeleteItem throws on failure and the
+                            ' whole table rolls back.
+                            DeleteItem(CInt(dr(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
                 If Not UseOpenTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Dbcon.Close()
                 End If
                 Suc = True
@@ -578,6 +593,7 @@ Public Class Suppmoves_DAO
                     Throw New Exception()
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     Dbcon.Dispose()
                 End If
             End Try
@@ -719,16 +735,16 @@ Public Class Suppmoves_DAO
 
     ''' <summary>
     ''' The default property, so an instance indexed by a serial reads or writes Movedate. The
-    ''' getter returns the cached value when one exists, and uses Serial only to load when nothing
-    ''' is cached. The setter writes this one column of the row with that Serial and, optionally,
+    ''' getter returns the cached value when the cache holds this Serial, and loads Serial
+    ''' otherwise. The setter writes this one column of the row with that Serial and, optionally,
     ''' updates the cache.
     ''' </summary>
     Default Public Property Movedate(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             End If
-            Return LoadItem(Serial,True).Movedate
+            Return LoadCheckedItem(Serial).Movedate
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -761,11 +777,12 @@ Public Class Suppmoves_DAO
 						End If
                     Catch ex As Exception
                         ' Inside a caller's transaction the failure is raised so the caller can
-                        ' roll back. Otherwise it is only logged.
+                        ' roll back. Otherwise it is logged and raised the same way.
                         If UseOpenTrans Then
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Movedate")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -773,27 +790,27 @@ Public Class Suppmoves_DAO
                     End Try
                 End Using
             End If
-            ' This runs after the database step whatever its outcome, so the cache takes the new
-            ' value even when the logged write failed.
+            ' This runs only when the database step worked or was skipped, so the cache never
+            ' takes a value that the write failed to store.
             If UpdateInternalObj Then
-                ' A new cache object keeps defaults for every other field. A later getter then
-                ' returns those defaults, not the database values.
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                ' A new cache object holds this Serial and keeps defaults for every other field. A
+                ' later getter then returns those defaults, not the database values.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Movedate = value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Same pattern as Movedate, on the Supplier column. The getter ignores Serial while a row is
-    ''' cached.
+    ''' Same pattern as Movedate, on the Supplier column. The getter reads the cache only for the
+    ''' Serial it holds.
     ''' </summary>
     Public Property Supplier(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplier
             End If
-            Return LoadItem(Serial,True).Supplier
+            Return LoadCheckedItem(Serial).Supplier
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -828,6 +845,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Supplier")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -836,7 +854,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Supplier = value
             End If
         End Set
@@ -847,10 +865,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Document(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Document
             End If
-            Return LoadItem(Serial,True).Document
+            Return LoadCheckedItem(Serial).Document
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -885,6 +903,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Document")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -893,7 +912,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Document = value
             End If
         End Set
@@ -904,10 +923,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Safemove(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safemove
             End If
-            Return LoadItem(Serial,True).Safemove
+            Return LoadCheckedItem(Serial).Safemove
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -942,6 +961,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Safemove")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -950,7 +970,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Safemove = value
             End If
         End Set
@@ -961,10 +981,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Movetext(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             End If
-            Return LoadItem(Serial,True).Movetext
+            Return LoadCheckedItem(Serial).Movetext
         End Get
         Set(value As String)
             If UpdateDB Then
@@ -999,6 +1019,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Movetext")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1007,7 +1028,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Movetext = value
             End If
         End Set
@@ -1018,10 +1039,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Invoices(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Invoices
             End If
-            Return LoadItem(Serial,True).Invoices
+            Return LoadCheckedItem(Serial).Invoices
         End Get
         Set(value As Decimal)
             If UpdateDB Then
@@ -1056,6 +1077,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Invoices")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1064,7 +1086,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Invoices = value
             End If
         End Set
@@ -1075,10 +1097,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Payments(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Payments
             End If
-            Return LoadItem(Serial,True).Payments
+            Return LoadCheckedItem(Serial).Payments
         End Get
         Set(value As Decimal)
             If UpdateDB Then
@@ -1113,6 +1135,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Payments")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1121,7 +1144,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Payments = value
             End If
         End Set
@@ -1132,10 +1155,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Returned(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Returned
             End If
-            Return LoadItem(Serial,True).Returned
+            Return LoadCheckedItem(Serial).Returned
         End Get
         Set(value As Decimal)
             If UpdateDB Then
@@ -1170,6 +1193,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Returned")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1178,7 +1202,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Returned = value
             End If
         End Set
@@ -1189,10 +1213,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Discount(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discount
             End If
-            Return LoadItem(Serial,True).Discount
+            Return LoadCheckedItem(Serial).Discount
         End Get
         Set(value As Decimal)
             If UpdateDB Then
@@ -1227,6 +1251,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Discount")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1235,7 +1260,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Discount = value
             End If
         End Set
@@ -1246,10 +1271,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Movecode(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             End If
-            Return LoadItem(Serial,True).Movecode
+            Return LoadCheckedItem(Serial).Movecode
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1284,6 +1309,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Movecode")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1292,7 +1318,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Movecode = value
             End If
         End Set
@@ -1303,10 +1329,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Guard(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Guard
             End If
-            Return LoadItem(Serial,True).Guard
+            Return LoadCheckedItem(Serial).Guard
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1341,6 +1367,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Guard")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1349,7 +1376,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Guard = value
             End If
         End Set
@@ -1360,10 +1387,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Bankmove(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bankmove
             End If
-            Return LoadItem(Serial,True).Bankmove
+            Return LoadCheckedItem(Serial).Bankmove
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1398,6 +1425,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Bankmove")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1406,7 +1434,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Bankmove = value
             End If
         End Set
@@ -1417,10 +1445,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Sourcedoc(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sourcedoc
             End If
-            Return LoadItem(Serial,True).Sourcedoc
+            Return LoadCheckedItem(Serial).Sourcedoc
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1455,6 +1483,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Sourcedoc")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1463,7 +1492,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Sourcedoc = value
             End If
         End Set
@@ -1474,10 +1503,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Recno(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Recno
             End If
-            Return LoadItem(Serial,True).Recno
+            Return LoadCheckedItem(Serial).Recno
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1512,6 +1541,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Recno")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1520,7 +1550,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Recno = value
             End If
         End Set
@@ -1531,10 +1561,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Adjustment(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Adjustment
             End If
-            Return LoadItem(Serial,True).Adjustment
+            Return LoadCheckedItem(Serial).Adjustment
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1569,6 +1599,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Adjustment")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1577,7 +1608,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Adjustment = value
             End If
         End Set
@@ -1589,10 +1620,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadItem(Serial,True).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(value As Date)
             If UpdateDB Then
@@ -1627,6 +1658,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Servernow")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1635,7 +1667,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -1646,10 +1678,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Groupkey(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             End If
-            Return LoadItem(Serial,True).Groupkey
+            Return LoadCheckedItem(Serial).Groupkey
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1684,6 +1716,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Groupkey")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1692,7 +1725,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Groupkey = value
             End If
         End Set
@@ -1703,10 +1736,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Coin(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             End If
-            Return LoadItem(Serial,True).Coin
+            Return LoadCheckedItem(Serial).Coin
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1741,6 +1774,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Coin")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1749,7 +1783,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Coin = value
             End If
         End Set
@@ -1760,10 +1794,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Coinrate(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             End If
-            Return LoadItem(Serial,True).Coinrate
+            Return LoadCheckedItem(Serial).Coinrate
         End Get
         Set(value As Decimal)
             If UpdateDB Then
@@ -1798,6 +1832,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Coinrate")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1806,7 +1841,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Coinrate = value
             End If
         End Set
@@ -1817,10 +1852,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Cc(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             End If
-            Return LoadItem(Serial,True).Cc
+            Return LoadCheckedItem(Serial).Cc
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1855,6 +1890,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Cc")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1863,7 +1899,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Cc = value
             End If
         End Set
@@ -1874,10 +1910,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Activity(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Activity
             End If
-            Return LoadItem(Serial,True).Activity
+            Return LoadCheckedItem(Serial).Activity
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1912,6 +1948,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Activity")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1920,7 +1957,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Activity = value
             End If
         End Set
@@ -1931,10 +1968,10 @@ Public Class Suppmoves_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial as Integer,Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadItem(Serial,True).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1969,6 +2006,7 @@ Public Class Suppmoves_DAO
                             Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Suppmoves.Scode")
+                            Throw New Exception(ex.Message, ex)
                         End If
 
                     Finally
@@ -1977,7 +2015,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New suppmoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -2174,16 +2212,17 @@ Public Class Suppmoves_DAO
                             Case EnumDataType.Txt
                                 Select Case dt.Operation
                                     Case EnumOperation.Contains
-                                        ' The parameter is named after the column alone, so each
-                                        ' column can carry at most one Txt criterion in one query.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(dt.ColName), GetSearchQuery(dt.KeyValue.ToString, dt.ContainsType)))
+                                        ' The parameter is named after the column and numbered by
+                                        ' its place in PList, so a column can carry several Txt
+                                        ' criteria in one query.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(dt.ColName) & PList.Count, GetSearchQuery(dt.KeyValue.ToString, dt.ContainsType)))
 
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(dt.ColName), dt.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(dt.ColName) & PList.Count, dt.KeyValue.ToString))
 
                                 End Select
 
-                                .Append("@").Append(GetColumnName(dt.ColName))
+                                .Append("@").Append(GetColumnName(dt.ColName)).Append(PList.Count - 1)
 
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(dt.KeyValue, List(Of Integer))))
@@ -2255,9 +2294,9 @@ Public Class Suppmoves_DAO
                     End If
 
                 End If
-                ' A token containing a double quote toggles between quoted and unquoted mode. The
-                ' opening and closing tokens themselves are still appended unchanged.
-                If ss(i).Contains("""") Then
+                ' A token with an odd number of double quotes toggles between quoted and unquoted
+                ' mode. The opening and closing tokens themselves are still appended unchanged.
+                If (ss(i).Length - ss(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If Quta Then Quta = False Else Quta = True
                 End If
 
