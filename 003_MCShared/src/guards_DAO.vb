@@ -8,7 +8,7 @@ Public Class Guards_DAO
 
     ''' <summary>
     ''' One cached record shared by every property getter and setter. LoadItem and the setters fill
-    ''' it, and it is not keyed by serial.
+    ''' it, and the getters use it only for the serial it holds.
     ''' </summary>
     Private DataObj As guardInfo = Nothing
 
@@ -143,6 +143,13 @@ Public Class Guards_DAO
             End Using
         End Using
         If UpdateInternalObj Then DataObj = objReturn
+        Return objReturn
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As guardInfo
+        Dim objReturn As guardInfo = LoadItem(Serial, True)
+        If IsNothing(objReturn) Then Throw New Exception("Guards.LoadItem failed for Serial " & Serial.ToString())
         Return objReturn
     End Function
 
@@ -308,8 +315,8 @@ Public Class Guards_DAO
         Try
             If Not IsInTrans Then
                 Conn.Open()
-                ' Because DBTrans is ByRef, the caller's variable receives this transaction and
-                ' keeps holding it after commit or rollback.
+                ' Because DBTrans is ByRef, the caller's variable holds this transaction during the
+                ' call. It is set back to Nothing after commit or rollback.
                 DBTrans = Conn.BeginTransaction
             End If
             For Each Serial As Integer In Serials
@@ -319,6 +326,7 @@ Public Class Guards_DAO
             Next
             If Not IsInTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Conn.Close()
             End If
             Done = True
@@ -331,6 +339,7 @@ Public Class Guards_DAO
                 ' DBTrans is still Nothing if opening the connection failed, and then there is
                 ' nothing to roll back.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 Conn.Dispose()
             End If
         End Try
@@ -348,7 +357,10 @@ Public Class Guards_DAO
         ColsToSelect.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
         Dim dr As DataRow
-        For Each dr In GetDataTable(ColsToSelect, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(ColsToSelect, Filters, , , , , , DBTrans)
+        ' Without a transaction a failed read gives a DataSet with no tables; nothing is deleted.
+        If Ds.Tables.Count = 0 Then Return False
+        For Each dr In Ds.Tables(0).Rows
             Serials.Add(CInt(dr(GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then Done = True
@@ -399,12 +411,12 @@ Public Class Guards_DAO
                 Else
                     HasSortCols = False
                 End If
-                ' With no sort columns the row number follows serial order. If EnumColumns had no
-                ' member named Serial, the first selected column would set the order instead.
+                ' With no sort columns the row number follows serial order. If a group by leaves
+                ' serial out, the first selected column sets the order instead.
                 If Not HasSortCols Then
                     Dim Names() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To Names.Length - 1
-                        If Names(i).ToLower = "serial" Then
+                        If Names(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             HasSortCols = True
                             Exit For
@@ -441,8 +453,8 @@ Public Class Guards_DAO
                 End If
             End If
 
-            ' The unpaged query sorts in its own ORDER BY. In the paged form the order lives only
-            ' inside Row_number, and the outer select has no ORDER BY.
+            ' The unpaged query sorts in its own ORDER BY. In the paged form the order lives
+            ' inside Row_number, and the outer select orders the page by RowNumber.
             If Not GetRows Then
                 .Append(GetSortQuery(SortColumns, RandomResults))
             Else
@@ -465,6 +477,7 @@ Public Class Guards_DAO
                 End If
                 ' The semicolon starts a second statement that counts all rows of tbl. It ignores
                 ' both the range and TOP, so the caller gets the pager total alongside the page.
+                .Append(" order by RowNumber")
                 .Append(";").Append(SqlSelect).Append(" count(*) as RowsCount from tbl")
                 SqlSelect = Nothing
             End If
@@ -552,8 +565,8 @@ Public Class Guards_DAO
                 If Not IsInTrans Then
                     Conn.Open()
                     ' With no transaction passed, one is opened here. Since DBTrans is ByRef, the
-                    ' caller's variable is left holding this transaction after it has been
-                    ' committed or rolled back.
+                    ' caller's variable holds this transaction until it has been committed or
+                    ' rolled back, and is then set back to Nothing.
                     DBTrans = Conn.BeginTransaction
                 End If
                 Comm.Transaction = DBTrans
@@ -594,15 +607,17 @@ Public Class Guards_DAO
                             End If
 
                         Case DataRowState.Deleted
-                            ' Reading a deleted row's current values throws, so the key comes from
-                            ' the Original version. Inside the transaction DeleteItem throws on
-                            ' failure, which rolls back the whole batch.
-                            DeleteItem(CInt(dr(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            ' Reading a deleted row's current values throws, so its Serial comes
+                            ' from the Original version, whatever PrimaryColumn is. Inside the
+                            ' transaction DeleteItem throws on failure, which rolls back the whole
+                            ' batch.
+                            DeleteItem(CInt(dr(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
 
                 If Not IsInTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Conn.Close()
                 End If
                 Done = True
@@ -615,6 +630,7 @@ Public Class Guards_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     Conn.Dispose()
                 End If
             End Try
@@ -748,20 +764,19 @@ Public Class Guards_DAO
 
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes Movedate. All the column properties follow
-    ''' the same pattern. Get returns the cached record if there is one and otherwise loads by
-    ''' serial. Set writes one column for that serial, then updates the cache.
+    ''' the same pattern. Get returns the cached record if it holds this serial and otherwise loads
+    ''' by serial. Set writes one column for that serial, then updates the cache.
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            ' Once anything is cached, the Serial argument is ignored: reading Movedate(7) after
-            ' LoadItem(5) returns record 5's value. Call LoadItem for the wanted serial first when
-            ' switching records.
-            If Not IsNothing(DataObj) Then
+            ' The cache answers only for the serial it holds: reading Movedate(7) after LoadItem(5)
+            ' loads record 7.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             End If
-            ' A failed LoadItem returns Nothing, so the member access here throws. A serial that
+            ' A failed LoadItem returns Nothing, and LoadCheckedItem then throws. A serial that
             ' matches no row returns zeros and empty strings instead, and caches them.
-            Return LoadItem(Serial, True).Movedate
+            Return LoadCheckedItem(Serial).Movedate
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -792,38 +807,39 @@ Public Class Guards_DAO
                             Conn.Close()
                         End If
                     Catch ex As Exception
-                        ' Inside a transaction the error is rethrown before the cache is touched,
-                        ' so the caller can roll back. Outside one it is only logged, and the
-                        ' cache below is still updated, leaving the cache different from the
-                        ' database.
+                        ' Inside a transaction the error is rethrown with its cause before the
+                        ' cache is touched, so the caller can roll back. Outside one it is logged
+                        ' and rethrown the same way, so the cache below is not updated either.
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Movedate")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                ' If nothing was cached, the new record holds only this field. Later getters
-                ' return defaults for the other fields instead of loading from the database.
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                ' If nothing or another serial was cached, the new record holds only this serial
+                ' and field. Later getters return defaults for the other fields instead of loading
+                ' from the database.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Movedate = value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Follows the Movedate pattern: the cached record answers whatever Serial is passed, and the
+    ''' Follows the Movedate pattern: the cached record answers only for its own Serial, and the
     ''' setter writes only the Gtype column.
     ''' </summary>
     Public Property Gtype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Gtype
             End If
-            Return LoadItem(Serial, True).Gtype
+            Return LoadCheckedItem(Serial).Gtype
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -853,31 +869,32 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Gtype")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Gtype = value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Follows the Movedate pattern: the cached record answers whatever Serial is passed, and the
+    ''' Follows the Movedate pattern: the cached record answers only for its own Serial, and the
     ''' setter writes only the Code column.
     ''' </summary>
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             End If
-            Return LoadItem(Serial, True).Code
+            Return LoadCheckedItem(Serial).Code
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -907,16 +924,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Code")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Code = value
             End If
         End Set
@@ -927,10 +945,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
-            Return LoadItem(Serial, True).Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -960,16 +978,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Remarks")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -980,10 +999,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadItem(Serial, True).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1013,16 +1032,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Scode")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -1034,10 +1054,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Movecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             End If
-            Return LoadItem(Serial, True).Movecode
+            Return LoadCheckedItem(Serial).Movecode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1067,16 +1087,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Movecode")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Movecode = value
             End If
         End Set
@@ -1088,10 +1109,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             End If
-            Return LoadItem(Serial, True).Sidecode
+            Return LoadCheckedItem(Serial).Sidecode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1121,16 +1142,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Sidecode")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Sidecode = value
             End If
         End Set
@@ -1142,10 +1164,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Sidename(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidename
             End If
-            Return LoadItem(Serial, True).Sidename
+            Return LoadCheckedItem(Serial).Sidename
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1175,16 +1197,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Sidename")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Sidename = value
             End If
         End Set
@@ -1196,10 +1219,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Movename(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movename
             End If
-            Return LoadItem(Serial, True).Movename
+            Return LoadCheckedItem(Serial).Movename
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1229,16 +1252,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Movename")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Movename = value
             End If
         End Set
@@ -1250,10 +1274,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             End If
-            Return LoadItem(Serial, True).Movetext
+            Return LoadCheckedItem(Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1283,16 +1307,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Movetext")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Movetext = value
             End If
         End Set
@@ -1303,10 +1328,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Safe(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safe
             End If
-            Return LoadItem(Serial, True).Safe
+            Return LoadCheckedItem(Serial).Safe
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1336,16 +1361,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Safe")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Safe = value
             End If
         End Set
@@ -1356,10 +1382,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Cc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             End If
-            Return LoadItem(Serial, True).Cc
+            Return LoadCheckedItem(Serial).Cc
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1389,16 +1415,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Cc")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Cc = value
             End If
         End Set
@@ -1410,10 +1437,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Activity(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Activity
             End If
-            Return LoadItem(Serial, True).Activity
+            Return LoadCheckedItem(Serial).Activity
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1443,16 +1470,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Activity")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Activity = value
             End If
         End Set
@@ -1464,10 +1492,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadItem(Serial, True).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1499,16 +1527,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Servernow")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -1519,10 +1548,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             End If
-            Return LoadItem(Serial, True).Coin
+            Return LoadCheckedItem(Serial).Coin
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1552,16 +1581,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Coin")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Coin = value
             End If
         End Set
@@ -1573,10 +1603,10 @@ Public Class Guards_DAO
     ''' </summary>
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             End If
-            Return LoadItem(Serial, True).Coinrate
+            Return LoadCheckedItem(Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1606,16 +1636,17 @@ Public Class Guards_DAO
                         End If
                     Catch ex As Exception
                         If IsInTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::" & "Guards" & ".Coinrate")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New guardInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
                 DataObj.Coinrate = value
             End If
         End Set
@@ -1782,14 +1813,14 @@ Public Class Guards_DAO
                             Case EnumDataType.Txt
                                 Select Case Crit.Operation
                                     Case EnumOperation.Contains
-                                        ' Text parameters are named after their column. Two Txt
-                                        ' criteria on the same column in one filter list would
-                                        ' produce the same parameter name twice.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Crit.ColName), GetSearchQuery(Crit.KeyValue.ToString, Crit.ContainsType)))
+                                        ' Text parameters are named after their column and numbered
+                                        ' by their place in PList, so two Txt criteria on the same
+                                        ' column get two names.
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Crit.ColName) & PList.Count, GetSearchQuery(Crit.KeyValue.ToString, Crit.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Crit.ColName), Crit.KeyValue.ToString))
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Crit.ColName) & PList.Count, Crit.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Crit.ColName))
+                                .Append("@").Append(GetColumnName(Crit.ColName)).Append(PList.Count - 1)
 
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Crit.KeyValue, List(Of Integer))))
@@ -1850,9 +1881,9 @@ Public Class Guards_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim strSearchQuery As New System.Text.StringBuilder
-        ' The split is on single spaces, so repeated spaces produce empty words, each still
-        ' preceded by a connector.
-        Dim strArr() As String = Str.Split(" "c)
+        ' The split is on spaces, and the empty words that repeated spaces would give are
+        ' dropped, so each word gets one connector.
+        Dim strArr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim JoinNears As Boolean = False
         With strSearchQuery
@@ -1873,10 +1904,10 @@ Public Class Guards_DAO
                         End Select
                     End If
                 End If
-                ' Any token containing a quote toggles phrase mode, so "big and car" open and
-                ' close a phrase. A single word quoted at both ends toggles only once, which
-                ' leaves phrase mode on for the words after it.
-                If strArr(i).Contains("""") Then
+                ' A token with an odd number of quotes toggles phrase mode, so "big and car" open
+                ' and close a phrase. A single word quoted at both ends leaves phrase mode as it
+                ' was.
+                If (strArr(i).Length - strArr(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If JoinNears Then
                         JoinNears = False
                     Else
@@ -1896,7 +1927,7 @@ Public Class Guards_DAO
     ''' 12", because the word boundaries match only a whole one-digit token.
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim MyString As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim MyString As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim Str As String
         ' Each match, with one optional space on each side, becomes a single space so neighbouring
         ' words stay apart. The next line then merges runs of spaces.
