@@ -163,6 +163,7 @@ Public Class SalesInvoicesTotalView_DAO
                     ' return rows 41 through 60, which is page 3 at 20 rows per page.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(str_Select_Cols).Append(" count(*) as RowsCount from tbl")
                 str_Select_Cols = Nothing
             End If
@@ -575,7 +576,7 @@ Public Class SalesInvoicesTotalView_DAO
     End Function
 
     ''' <summary>
-    ''' Words are split on single spaces and joined with " And " or " Or " according to
+    ''' Words are split on spaces, empty ones dropped, and joined with " And " or " Or " according to
     ''' ContainsType; Empty_ joins them with nothing. Inside a quoted phrase they are joined with "
     ''' near " instead.
     ''' </summary>
@@ -584,8 +585,8 @@ Public Class SalesInvoicesTotalView_DAO
         Dim InQuotes As Boolean
         Dim Words() As String
         Dim SB As New StringBuilder
-        ' Consecutive spaces yield empty words, and each of those still receives a connector.
-        Words = Str.Split(" "c)
+        ' The empty words that consecutive spaces would yield are dropped.
+        Words = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Index = 0
         InQuotes = False
         With SB
@@ -605,9 +606,9 @@ Public Class SalesInvoicesTotalView_DAO
                         End Select
                     End If
                 End If
-                ' A word containing any quote mark toggles phrase mode. For example, with And_,
-                ' red "big car" blue becomes red And "big near car" And blue.
-                If Words(Index).Contains("""") Then
+                ' A word with an odd number of quote marks toggles phrase mode. For example, with
+                ' And_, red "big car" blue becomes red And "big near car" And blue.
+                If (Words(Index).Length - Words(Index).Replace("""", "").Length) Mod 2 = 1 Then
                     If InQuotes Then
                         InQuotes = False
                     Else
@@ -629,7 +630,7 @@ Public Class SalesInvoicesTotalView_DAO
     Public Function StripNoiseWords(ByVal s As String) As String
         ' The list includes single digits and single letters, so standalone letters and digits in
         ' the input are removed too.
-        Dim NoiseWordsPattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim NoiseWordsPattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim Result As String = Regex.Replace(s, NoiseWordsPattern, " ", RegexOptions.IgnoreCase)
         Result = Regex.Replace(Result, "\s+", " ")
         Return Result.Trim
