@@ -94,8 +94,9 @@ Public Class View_IMLCsBasicData_DAO
                 .Remove(.Length - 1, 1)
             End If
 
-            ' Without paging, the ORDER BY goes on the outer query. With paging, order comes only
-            ' from ROW_NUMBER, since SQL Server rejects ORDER BY inside a CTE without TOP.
+            ' Without paging, the ORDER BY goes on the outer query. With paging, the CTE is ordered
+            ' only by ROW_NUMBER, since SQL Server rejects ORDER BY inside a CTE without TOP, and
+            ' the outer select orders the page by RowNumber.
             If Not RowNum Then .Append(GetSortQuery(SortColumns, RandomResults))
             If RowNum Then
                 .Append(")")
@@ -115,6 +116,7 @@ Public Class View_IMLCsBasicData_DAO
                 ' "select ", and counts every filtered row regardless of the page range. With 57
                 ' matches and a range of 1 to 20, table d0 holds 20 rows and d1 holds one row with
                 ' RowsCount = 57.
+                .Append(" order by RowNumber")
                 .Append(";").Append(tmpQuery).Append(" count(*) as RowsCount from tbl")
                 tmpQuery = Nothing
             End If
@@ -559,15 +561,14 @@ Public Class View_IMLCsBasicData_DAO
                             Case SoftexDAO.EnumDataType.Txt
                                 Select Case C.Operation
                                     Case SoftexDAO.EnumOperation.Contains
-                                        ' Txt parameters are named after the column alone, so a
-                                        ' query may carry only one Txt criterion per column. A
-                                        ' second one would declare the same name twice in the
-                                        ' batch.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(C.ColName), GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
+                                        ' Txt parameters are named after the column and numbered
+                                        ' by their place in PList, so a query may carry several
+                                        ' Txt criteria on one column.
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(C.ColName), C.KeyValue.ToString))
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, C.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(C.ColName))
+                                .Append("@").Append(GetColumnName(C.ColName)).Append(PList.Count - 1)
                             Case SoftexDAO.EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(C.KeyValue))
                             Case SoftexDAO.EnumDataType.Int
@@ -606,8 +607,8 @@ Public Class View_IMLCsBasicData_DAO
     Private Function AddFilterParameter(ByVal Value As Object,
                                         ByRef PList As List(Of SqlClient.SqlParameter)) As String
         ' Names run @f0, @f1 and so on from the list size, so each call yields a new name as long
-        ' as parameters are only appended. They cannot match a Txt name, which is a column name
-        ' with no digits.
+        ' as parameters are only appended. They cannot match a Txt name, which starts with a
+        ' column name.
         Dim Name As String = "@f" & PList.Count
         Dim P As New SqlClient.SqlParameter(Name, SqlDbType.Variant)
         P.Value = If(Value, DBNull.Value)
@@ -649,10 +650,11 @@ Public Class View_IMLCsBasicData_DAO
                     End If
                 End If
 
-                ' A word holding a quote toggles phrase mode after its joiner has been written.
+                ' A word holding an odd number of quotes toggles phrase mode after its joiner has
+                ' been written.
                 ' The word that opens a phrase is joined with And/Or, and the words after it with
                 ' near. Example: red "big car" with And gives red And "big near car".
-                If arr(i).Contains("""") Then
+                If (arr(i).Length - arr(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If IsContext Then
                         IsContext = False
                     Else
@@ -672,9 +674,9 @@ Public Class View_IMLCsBasicData_DAO
                 "here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|" & _
                 "might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|" & _
                 "over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|" & _
-                "their|them|then|there|these| they|this|those|through|to|too|under|up|use|" & _
+                "their|them|then|there|these|they|this|those|through|to|too|under|up|use|" & _
                 "very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|" & _
-                "would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+                "would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         ' Each match, together with a space on either side, becomes one space. The next line
         ' collapses runs of spaces and Trim removes the edges. Example: "the red car of mine"
