@@ -245,6 +245,7 @@ Public Class View_ItemsPrices_DAO
                 End If
                 '--------------------------------------------------------- 
                 'to return total results count 
+                .Append(" order by RowNumber")
                 .Append(";").Append(Innersql).Append(" count(*) as RowsCount from tbl")
                 Innersql = Nothing
                 '--------------------------------------------------------- 
@@ -641,9 +642,9 @@ Public Class View_ItemsPrices_DAO
         Dim noise As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|" & _
           "being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|" & _
           "his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|" & _
-          "our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|" & _
+          "our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|" & _
           "those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|" & _
-          "your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+          "your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         Dim clean_s As String = Regex.Replace(s, noise, " ", RegexOptions.IgnoreCase)
 
