@@ -159,6 +159,7 @@ Public Class View_LCs_DetailedStatments_DAO
                 ' the same parameters, so it counts every row the filters match, ignoring top and
                 ' the RowNumber range. With GroupBy it counts groups. The DataSet then holds d0
                 ' with the page and d1 with RowsCount.
+                .Append(" order by RowNumber")
                 .Append(";").Append(mainQuery).Append(" count(*) as RowsCount from tbl")
                 mainQuery = Nothing
             End If
@@ -397,14 +398,14 @@ Public Class View_LCs_DetailedStatments_DAO
                             Case EnumDataType.Txt
                                 Select Case cr.Operation
                                     Case EnumOperation.Contains
-                                        ' The parameter is named after the column, so a query can
-                                        ' hold only one Txt criterion per column. A second one
-                                        ' would repeat the name.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName), GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
+                                        ' The parameter is named after the column and numbered by
+                                        ' its place in PList, so a query can hold several Txt
+                                        ' criteria on one column.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName) & PList.Count, GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName), cr.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName) & PList.Count, cr.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(cr.ColName))
+                                .Append("@").Append(GetColumnName(cr.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 ' List and integer values are written into the SQL text, not
                                 ' passed as parameters. CInt limits the Int case to a number.
@@ -464,9 +465,9 @@ Public Class View_LCs_DetailedStatments_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Result As New StringBuilder
-        ' Consecutive spaces give empty tokens that still get a connector. StripNoiseWords output
-        ' has single spaces only.
-        Dim SplitedText() As String = Str.Split(" ")
+        ' The empty tokens that consecutive spaces would give are dropped, so each word gets one
+        ' connector.
+        Dim SplitedText() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim Counter As Integer = 0
         Dim IsPhrase As Boolean = False
         With Result
@@ -487,9 +488,9 @@ Public Class View_LCs_DetailedStatments_DAO
                         End Select
                     End If
                 End If
-                ' A token flips the phrase state once however many quotes it holds, so a single
-                ' word wrapped in quotes opens a phrase.
-                If SplitedText(Counter).Contains("""") Then
+                ' A token with an odd number of quotes flips the phrase state, so a single word
+                ' wrapped in quotes leaves it as it was.
+                If (SplitedText(Counter).Length - SplitedText(Counter).Replace("""", "").Length) Mod 2 = 1 Then
                     If IsPhrase Then
                         IsPhrase = False
                     Else
@@ -505,7 +506,7 @@ Public Class View_LCs_DetailedStatments_DAO
 
 
     ''' <summary>
-    ''' Removes the listed words, single digits, and single letters other than i, matched as whole
+    ''' Removes the listed words, single digits, and single letters, matched as whole
     ''' words without regard to case, then collapses spaces. Example: "The price of gold" gives
     ''' "price gold"; "form" stays because only whole words match.
     ''' </summary>
@@ -634,6 +635,7 @@ Public Class View_LCs_DetailedStatments_DAO
                             "f|" & _
                             "g|" & _
                             "h|" & _
+                            "i|" & _
                             "j|" & _
                             "k|" & _
                             "l|" & _
