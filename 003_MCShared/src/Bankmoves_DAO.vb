@@ -656,11 +656,11 @@ Public Class Bankmoves_DAO
                     SortQestionNeeded = False
                 End If
                 ' Without sort columns the numbering follows serial, since the enum names include
-                ' Serial.
+                ' Serial, unless a group by leaves serial out.
                 If SortQestionNeeded = False Then
                     Dim TableColumns() As String = [Enum].GetNames(GetType(EnumColumns))
                     For countcols = 0 To TableColumns.Length - 1
-                        If TableColumns(countcols).ToLower = "serial" Then
+                        If TableColumns(countcols).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortQestionNeeded = True
                             Exit For
