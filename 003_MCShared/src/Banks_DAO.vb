@@ -415,10 +415,10 @@ Public Class Banks_DAO
             ' through GetSortQuery.
             If Not OrderByAdded Then
                 Dim collections As String() = [Enum].GetNames(GetType(EnumColumns))
-                ' EnumColumns has a Serial member, so this search always succeeds and the Cols(0)
-                ' line below is not reached.
+                ' EnumColumns has a Serial member, so this search succeeds unless a group by leaves
+                ' serial out; only then is the Cols(0) line below reached.
                 For i As Integer = 0 To collections.Length - 1
-                    If collections(i).ToLower = "serial" Then
+                    If collections(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                         StrBuider.Append("serial")
                         OrderByAdded = True
                         Exit For
