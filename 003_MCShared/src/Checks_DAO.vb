@@ -412,11 +412,11 @@ Public Class Checks_DAO
                 Else : SortColusmnFound = False
                 End If
                 ' EnumColumns contains Serial, so the paged numbering falls back to serial order.
-                ' Cols(0) is used only if that member is removed.
+                ' Cols(0) is used only when a group by leaves serial out.
                 If SortColusmnFound = False Then
                     Dim ColsNameArr() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To ColsNameArr.Length - 1
-                        If ColsNameArr(I).ToLower = "serial" Then
+                        If ColsNameArr(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial") : SortColusmnFound = True : Exit For
                         End If
                     Next
