@@ -477,11 +477,12 @@ Public Class ClientsAssets_DAO
                 If Not IsSortColumn Then
 
 
-                    ' EnumColumns contains Serial, so this loop always finds it. Rows are numbered
-                    ' by serial whenever no sort columns are given.
+                    ' EnumColumns contains Serial, so this loop finds it unless a group by leaves
+                    ' serial out. Rows are numbered by serial whenever no sort columns are given and
+                    ' serial is grouped or no group by is used.
                     Dim Colsx() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To Colsx.Length - 1
-                        If Colsx(i).ToLower = "serial" Then
+                        If Colsx(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsSortColumn = True
                             Exit For
