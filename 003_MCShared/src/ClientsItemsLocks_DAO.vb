@@ -404,15 +404,15 @@ Public Class ClientsItemsLocks_DAO
                 If OrderOK = False Then  'set serial as default for sorting
                     Dim Names() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For i1 As Integer = 0 To Names.Length - 1
-                        If Names(i1).ToLower = "serial" Then
+                        If Names(i1).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrderOK = True
                             Exit For
                         End If
                     Next
 
-                    ' EnumColumns contains Serial, so the loop above always succeeds. This
-                    ' fallback runs only if that member is removed.
+                    ' EnumColumns contains Serial, so the loop above succeeds unless a group by
+                    ' leaves serial out. This fallback runs only then.
                     If OrderOK = False Then .Append(GetColumnName(Cols(0)))
                 End If
                 .Append(") as 'RowNumber'")
