@@ -397,12 +397,13 @@ Public Class ClientsProjects_DAO
             Else
                Found = False
             End If
-            ' With no sort columns, ROW_NUMBER is ordered by serial. EnumColumns contains Serial,
-            ' so this search finds it and the Cols(0) fallback is not reached.
+            ' With no sort columns, ROW_NUMBER is ordered by serial. EnumColumns contains Serial, so
+            ' this search finds it and the Cols(0) fallback is reached only when a group by leaves
+            ' serial out.
             If Not Found Then
                Dim Names() As String = System.Enum.GetNames(GetType(EnumColumns))
                For i As Int32 = 0 To Names.Length - 1
-                  If Names(i).ToLower = "serial" Then
+                  If Names(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                      .Append("serial") : Found = True : Exit For
                   End If
                Next
