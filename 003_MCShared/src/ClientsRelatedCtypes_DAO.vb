@@ -312,7 +312,7 @@ Public Class ClientsRelatedCtypes_DAO
                     '''''''add sort column
                     Dim ColumnsList As String() = System.Enum.GetNames(GetType(EnumColumns))
                     For n As Integer = 0 To ColumnsList.Length - 1
-                        If ColumnsList(n).ToLower = "serial" Then
+                        If ColumnsList(n).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsAdd = True
                             Exit For
