@@ -423,7 +423,7 @@ Public Class ClientsSubscriptions_DAO
                 If Not _Found Then
                     Dim Names() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To Names.Length - 1
-                        If Names(i).ToLower = "serial" Then
+                        If Names(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             _Found = True
                             Exit For
