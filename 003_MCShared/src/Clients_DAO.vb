@@ -456,14 +456,13 @@ Public Class Clients_DAO
                         Sort_Flag = False
                     End If
                     ' ROW_NUMBER needs an ORDER BY, so an order is picked when no sort columns are
-                    ' given. EnumColumns has a member named Serial, so this scan always finds it
-                    ' and orders by serial. Cols(0) is used only if that member is renamed or
-                    ' removed.
+                    ' given. EnumColumns has a member named Serial, so this scan finds it and orders
+                    ' by serial. Cols(0) is used only when a group by leaves serial out.
                     If Not Sort_Flag Then
                         'In case the sort columns are not defined.
                         Dim arr = [Enum].GetNames(GetType(EnumColumns))
                         For i As Integer = 0 To arr.Length - 1
-                            If arr(i).ToLower = "serial" Then
+                            If arr(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                                 .Append("serial")
                                 Sort_Flag = True
                                 Exit For
