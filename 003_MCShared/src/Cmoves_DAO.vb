@@ -370,10 +370,11 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 If Not OrderSerial Then
                     ' With no sort columns, the row number falls back to ordering by the serial
                     ' column when EnumColumns has a member named Serial, in any letter case. It
-                    ' falls back to the first requested column only when no such member exists.
+                    ' falls back to the first requested column only when no such member exists or a
+                    ' group by leaves serial out.
                     Dim Arr() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To Arr.Length - 1
-                        If Arr(i).ToLower = "serial" Then
+                        If Arr(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrderSerial = True
                             Exit For
