@@ -289,13 +289,13 @@ Public Class Ctypes_DAO
                 End If
                 If HasOrder = False Then
                     ' This searches the enum names for Serial rather than the requested columns.
-                    ' EnumColumns contains Serial, so the fallback always orders by serial, even
-                    ' when Serial isn't in Cols. The Cols(0) branch isn't reached with the current
-                    ' enum.
+                    ' EnumColumns contains Serial, so the fallback orders by serial, even when
+                    ' Serial isn't in Cols. The Cols(0) branch is reached only when a group by
+                    ' leaves serial out.
                     Dim Names() As String = System.Enum.GetNames(GetType(EnumColumns))
                     Dim i As Integer
                     For i = 0 To Names.Length - 1
-                        If Names(i).ToLower = "serial" Then
+                        If Names(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             HasOrder = True
                             Exit For
