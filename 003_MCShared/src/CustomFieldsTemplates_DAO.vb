@@ -375,11 +375,11 @@ Public Class CustomFieldsTemplates_DAO
                 End If
 
                 ' Without sort columns the row number falls back to serial. The enum always has a
-                ' Serial member, so this loop finds it.
+                ' Serial member, so this loop finds it unless a group by leaves serial out.
                 If Not Temp Then
                     Dim ColsNames As String() = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To ColsNames.Length - 1
-                        If ColsNames(i).ToLower = "serial" Then
+                        If ColsNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             Temp = True
                             Exit For
