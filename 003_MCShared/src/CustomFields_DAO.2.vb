@@ -349,13 +349,13 @@ Partial Public Class CustomFields_DAO
             End If
 
             If Not IsSortColBuilt Then
-                ' EnumColumns contains Serial, so this loop always finds it, and the Cols(0)
-                ' fallback below is not reached with the current enum.
+                ' EnumColumns contains Serial, so this loop finds it, and the Cols(0) fallback below
+                ' is reached only when a group by leaves serial out.
                 Dim tmpArray() As String = System.Enum.GetNames(GetType(EnumColumns))
 
                 For i As Integer = 0 To tmpArray.Length - 1
 
-                    If tmpArray(i).ToLower = "serial" Then
+                    If tmpArray(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                         tmp.Append("serial")
                         IsSortColBuilt = True
                         Exit For
