@@ -214,11 +214,11 @@ Public Class DocClasses_DAO
                     IsSortInserted = False
                 End If
                 If Not IsSortInserted Then
-                    ' EnumColumns contains Serial, so this scan always matches and paging falls
-                    ' back to ordering by serial.
+                    ' EnumColumns contains Serial, so this scan matches and paging falls back to
+                    ' ordering by serial, unless a group by leaves serial out.
                     Dim SomeStr() As String = [Enum].GetNames(GetType(EnumColumns))
                     For indx As Integer = 0 To SomeStr.Length - 1
-                        If SomeStr(indx).ToLower = "serial" Then .Append("serial") : IsSortInserted = True : Exit For
+                        If SomeStr(indx).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then .Append("serial") : IsSortInserted = True : Exit For
                     Next
                     If Not IsSortInserted Then .Append(GetColumnName(Cols(0)))
                 End If
