@@ -137,7 +137,7 @@ Public Class Docs_View_DAO
                     'look for serial column
                     Dim colsname As String() = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To colsname.Length - 1
-                        If colsname(i).ToLower() = "serial" Then
+                        If colsname(i).ToLower() = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             HasOrder = True
                             Exit For
