@@ -180,14 +180,14 @@ Public Class DocumentsView_DAO
 				Else
 					IsSerialExists = False
 				End If
-				' With no sort columns, row numbers are ordered by serial. EnumColumns
-				' contains Serial, so this loop finds it and the Cols(0) fallback is not
-				' reached.
+				' With no sort columns, row numbers are ordered by serial. EnumColumns contains
+				' Serial, so this loop finds it and the Cols(0) fallback is reached only when a
+				' group by leaves serial out.
 				If Not IsSerialExists Then
 					.Append(" order by ")
 					Dim EnumStr() As String = System.Enum.GetNames(GetType(EnumColumns))
 					For i As Integer = 0 To EnumStr.Length - 1
-						If (EnumStr(i).ToLower = "serial") Then
+						If (EnumStr(i).ToLower = "serial") AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
 							.Append("serial")
 							IsSerialExists = True
 							Exit For
