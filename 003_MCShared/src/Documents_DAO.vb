@@ -595,13 +595,13 @@ Public Class Documents_DAO
                     End If
                 Else : haveOrderBy = False
                 End If
-                ' With no sort columns the rows are numbered by serial, found by name among
-                ' the EnumColumns members.
+                ' With no sort columns the rows are numbered by serial, found by name among the
+                ' EnumColumns members, unless a group by leaves serial out.
                 If haveOrderBy = False Then
                     Dim KeysList() As String = System.Enum.GetNames(GetType(EnumColumns))
                     Dim x As Integer
                     For x = 0 To KeysList.Length - 1
-                        If KeysList(x).ToLower = "serial" Then
+                        If KeysList(x).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             haveOrderBy = True
                             Exit For
