@@ -326,13 +326,13 @@ Public Class GeneralEvents_DAO
                     SortByExistsInCols = False
                 End If
 
-                ' With no sort columns, rows are numbered by serial. EnumColumns contains
-                ' Serial, so this loop always finds it and the first-column fallback is not
-                ' reached.
+                ' With no sort columns, rows are numbered by serial. EnumColumns contains Serial, so
+                ' this loop finds it and the first-column fallback is reached only when a group by
+                ' leaves serial out.
                 If Not SortByExistsInCols Then
                     Dim s() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To s.Length - 1
-                        If s(i).ToLower = "serial" Then
+                        If s(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortByExistsInCols = True
                             Exit For
