@@ -152,15 +152,14 @@ Partial Public Class GuardsView_DAO
                     RowNumOK = False
                 End If
                 ' Without sort columns the row number is ordered by serial. EnumColumns contains
-                ' Serial, so this by-name, case-insensitive lookup always finds it. The
-                ' first-column fallback below is reached only if that member is renamed or
-                ' removed.
+                ' Serial, so this by-name, case-insensitive lookup finds it. The first-column
+                ' fallback below is reached only when a group by leaves serial out.
                 If RowNumOK = False Then
 
                     Dim indx As Integer
                     Dim EnumColNames As String() = System.Enum.GetNames(GetType(EnumColumns))
                     For indx = 0 To EnumColNames.Length - 1
-                        If EnumColNames(indx).ToLower = "serial" Then
+                        If EnumColNames(indx).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             RowNumOK = True
                             Exit For
