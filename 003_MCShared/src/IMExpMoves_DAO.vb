@@ -382,13 +382,12 @@ Public Class IMExpMoves_DAO
                 Else
                     SortFound = False
                 End If
-                ' With no sort columns the numbering falls back to serial. EnumColumns has a
-                ' Serial member, so this lookup always succeeds and Cols(0) is never reached for
-                ' this enum.
+                ' With no sort columns the numbering falls back to serial. EnumColumns has a Serial
+                ' member, so Cols(0) is reached only when a group by leaves serial out.
                 If Not SortFound Then
                     Dim ColNames() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To ColNames.Length - 1
-                        If ColNames(i).ToLower = "serial" Then
+                        If ColNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortFound = True
                             Exit For
