@@ -518,12 +518,12 @@ Public Class IMLCs_DAO
                 Else
                     Colfound = False
                 End If
-                ' Without sort columns the row numbers follow serial, which the loop finds among
-                ' the EnumColumns names.
+                ' Without sort columns the row numbers follow serial, which the loop finds among the
+                ' EnumColumns names, unless a group by leaves serial out.
                 If Not Colfound Then 'Order By serial or first column
                     Dim colNames() = System.Enum.GetNames(GetType(EnumColumns))
                     For i = 0 To colNames.Length - 1
-                        If colNames(i).ToLower = "serial" Then
+                        If colNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             Colfound = True
                             Exit For
