@@ -442,11 +442,11 @@ Public Class ImConItems_DAO
                     OrdByAdded = False
                 End If
                 ' With no sort columns the numbering falls back to ordering by serial. EnumColumns
-                ' contains Serial, so this loop always finds it.
+                ' contains Serial, so this loop finds it unless a group by leaves serial out.
                 If Not OrdByAdded Then
                     Dim CurNm() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To CurNm.Length - 1
-                        If CurNm(i).ToLower() = "serial" Then
+                        If CurNm(i).ToLower() = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrdByAdded = True
                             Exit For
