@@ -421,11 +421,11 @@ Public Class ImContainers_DAO
                 End If
                 ' With no sort columns, numbering falls back to serial. EnumColumns has a Serial
                 ' member, so this loop finds it. The first selected column is used only if no enum
-                ' name equals "serial".
+                ' name equals "serial" or a group by leaves serial out.
                 If AddSortColumns = False Then ' add primary key Column to be in ascending order
                     Dim ColumnNames() As String = [Enum].GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To ColumnNames.Length - 1
-                        If ColumnNames(I).ToLower = "serial" Then
+                        If ColumnNames(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             AddSortColumns = True
 
