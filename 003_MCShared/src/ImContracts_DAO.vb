@@ -324,12 +324,13 @@ Public Class ImContracts_DAO
 				End If
 
 				' EnumColumns has a Serial member, so with no sort columns rows are numbered by
-				' serial. Random ordering is not applied in that case.
+				' serial, unless a group by leaves serial out. Random ordering is not applied in
+				' that case.
 				If IsOrderByFound = False Then
 					Dim ColNames() As String = [Enum].GetNames(GetType(EnumColumns))
 
 					For i As Integer = 0 To ColNames.Length - 1
-						If ColNames(i).ToLower() = "serial" Then
+						If ColNames(i).ToLower() = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
 							.Append("serial")
 							IsOrderByFound = True
 							Exit For
