@@ -327,13 +327,12 @@ Partial Public Class ImItems_DAO
                 ' Reached when no sort columns are given, including when only RandomResults is
                 ' set, so random order is not applied under paging in that case.
                 If Not abc Then                         'Key cols just in case of Not User defined sort
-                    ' EnumColumns contains a member named Serial, so this loop always finds it and
-                    ' the Cols(0) fallback below does not run with the current enum. If that
-                    ' member is renamed, the fallback takes Cols(0), which throws when Cols is
-                    ' empty.
+                    ' EnumColumns contains a member named Serial, so this loop finds it unless a
+                    ' group by leaves serial out. The fallback then takes Cols(0), which throws when
+                    ' Cols is empty.
                     Dim ColNames As String() = [Enum].GetNames(GetType(EnumColumns)) 'to get All Columns in this table
                     For tCO = 0 To ColNames.Length - 1
-                        If ColNames(tCO).ToLower = "serial" Then .Append("serial") : abc = True : Exit For  'if serial is one of column names then sort by serial
+                        If ColNames(tCO).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then .Append("serial") : abc = True : Exit For  'if serial is one of column names then sort by serial
                     Next
                     If Not abc Then .Append(GetColumnName(Cols(0)))  'just to make sure that not nothing is in sort by cols 
                 End If
