@@ -377,14 +377,14 @@ Public Class ImRequiredDocs_DAO
                         t_ = False
                     End If
                 End If
-                ' With no sort columns the window is ordered by serial. EnumColumns contains
-                ' Serial, so the search always finds it and the fallback to the first requested
-                ' column is never reached with this enum.
+                ' With no sort columns the window is ordered by serial. EnumColumns contains Serial,
+                ' so the search finds it, and the fallback to the first requested column is reached
+                ' only when a group by leaves serial out.
                 If t_ = False Then
                     Dim i_ As Integer
                     Dim arr() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i_ = 0 To arr.Length - 1
-                        If arr(i_).ToLower = "serial" Then
+                        If arr(i_).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             t_ = True
                             Exit For
