@@ -372,12 +372,12 @@ Public Class Income_DAO
                 Else
                     HasSort = False
                 End If
-                ' ROW_NUMBER requires an ORDER BY, so without sort columns the rows are numbered
-                ' by serial, found by its name in EnumColumns.
+                ' ROW_NUMBER requires an ORDER BY, so without sort columns the rows are numbered by
+                ' serial, found by its name in EnumColumns, unless a group by leaves serial out.
                 If Not HasSort Then
                     Dim Cols1 As String() = [Enum].GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To Cols1.Length - 1
-                        If Cols1(I).ToLower = "serial" Then
+                        If Cols1(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             HasSort = True
                             Exit For
