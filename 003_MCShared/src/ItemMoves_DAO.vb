@@ -508,7 +508,7 @@ Public Class ItemMoves_DAO
                     'Get the Primary Column
                     Dim ColNames() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For cId = 0 To ColNames.Length - 1
-                        If ColNames(cId).ToLower = "serial" Then
+                        If ColNames(cId).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             priCol = True
                             Exit For
