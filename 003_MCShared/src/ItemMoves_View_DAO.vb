@@ -83,12 +83,12 @@ Public Class ItemMoves_View_DAO
                 End If
 
                 If SortAdded = False Then
-                    ' EnumColumns has a Serial member, so this loop always finds it and unsorted
-                    ' pages are numbered in serial order. The Cols(0) fallback below is reached
-                    ' only if that member is renamed or removed.
+                    ' EnumColumns has a Serial member, so this loop finds it and unsorted pages are
+                    ' numbered in serial order. The Cols(0) fallback below is reached only when a
+                    ' group by leaves serial out.
                     Dim ColNames() As String = [Enum].GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To ColNames.Length - 1
-                        If ColNames(I).ToLower = "serial" Then
+                        If ColNames(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortAdded = True
                             Exit For
