@@ -402,12 +402,12 @@ Public Class ItemPrices_DAO
                     Sorted = False
                 End If
                 ' ROW_NUMBER() needs an ORDER BY, so without sort columns the rows are numbered by
-                ' serial. EnumColumns contains Serial, so this loop always finds it and the
-                ' Cols(0) fallback is not reached.
+                ' serial. EnumColumns contains Serial, so this loop finds it and the Cols(0)
+                ' fallback is reached only when a group by leaves serial out.
                 If Sorted = False Then
                     Dim x As String() = System.Enum.GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To x.Length - 1
-                        If x(i).ToLower = "serial" Then
+                        If x(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             Sorted = True
                             Exit For
