@@ -274,12 +274,12 @@ Public Class ItemsAddOns_DAO
                     gotOrderBy = False
                 End If
                 If gotOrderBy = False Then
-                    ' EnumColumns contains Serial, so this loop always finds it and orders the row
-                    ' numbers by serial. The Cols(0) fallback below is reached only if that member
-                    ' is renamed.
+                    ' EnumColumns contains Serial, so this loop finds it and orders the row numbers
+                    ' by serial. The Cols(0) fallback below is reached only when a group by leaves
+                    ' serial out.
                     Dim sz() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To sz.Length - 1
-                        If sz(i).ToLower = "serial" Then
+                        If sz(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             gotOrderBy = True
                             Exit For
