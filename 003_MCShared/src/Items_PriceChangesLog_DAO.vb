@@ -363,11 +363,12 @@ Public Class Items_PriceChangesLog_DAO
                     Else
                         IsSort = False
                     End If
-                    ' With no sort columns the row numbers follow serial.
+                    ' With no sort columns the row numbers follow serial, unless a group by leaves
+                    ' serial out.
                     If Not IsSort Then
                         Dim ColNames = System.Enum.GetNames(GetType(EnumColumns))
                         For i As Integer = 0 To ColNames.Length - 1
-                            If ColNames(i).ToLower = "serial" Then
+                            If ColNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                                 .Append("serial")
                                 IsSort = True
                                 Exit For
