@@ -385,11 +385,12 @@ Public Function GetDataTable(ByVal Cols As List(Of EnumColumns), ByVal Filters A
 			Else
 				SortFound = False
 			End If
-			' Without sort columns, numbering falls back to serial, which EnumColumns contains.
+			' Without sort columns, numbering falls back to serial, which EnumColumns contains,
+			' unless a group by leaves serial out.
 			If Not SortFound Then
 				Dim ColNames As String() = [Enum].GetNames(GetType(EnumColumns))
 				For Ctr As Integer = 0 To ColNames.Length - 1
-					If ColNames(Ctr).ToLower = "serial" Then
+					If ColNames(Ctr).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
 						.Append("serial")
 						SortFound = True
 						Exit For
