@@ -395,7 +395,7 @@ Public Class LCExpDetails_DAO
                     'sort by  serial
                     Dim Names As String() = [Enum].GetNames(GetType(EnumColumns))
                     For i As Int32 = 0 To Names.Length - 1
-                        If Names(i).ToLower = "serial" Then
+                        If Names(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             NoSortColumn = True
                             Exit For
