@@ -348,7 +348,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                     Dim cols_a() As String = System.Enum.GetNames(GetType(EnumColumns))
                     Dim _i As Integer
                     For _i = 0 To cols_a.Length - 1
-                        If cols_a(_i).ToLower = "serial" Then
+                        If cols_a(_i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial") : IsSortSpecified = True : Exit For
                         End If
                     Next
