@@ -343,11 +343,11 @@ Implements IDisposable
 
                 If Not Blnhaveorder Then
                     ' EnumColumns always contains Serial, so without sort columns the rows are
-                    ' numbered by serial. The Cols(0) fallback is reached only if that member is
-                    ' gone.
+                    ' numbered by serial. The Cols(0) fallback is reached only when a group by
+                    ' leaves serial out.
                     Dim ColsNames() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Int32 = 0 To ColsNames.Length - 1
-                        If ColsNames(i).ToLower = "serial" Then
+                        If ColsNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             Blnhaveorder = True
                             Exit For
