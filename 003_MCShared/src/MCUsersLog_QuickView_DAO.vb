@@ -81,13 +81,14 @@ Public Class MCUsersLog_QuickView_DAO
                 End If
 
                 ' With no sort columns, rows are numbered by serial if the enum has a member with
-                ' that name (case-insensitive), else by the first requested column.
+                ' that name (case-insensitive) and a group by does not leave serial out, else by the
+                ' first requested column.
                 If Not SortExists Then
                     'get serial if it's a member and use it as the default order else use the first col as default
                     Dim cols_arr() As String = [Enum].GetNames(GetType(EnumColumns))
                     'get serial if it's member
                     For i As Integer = 0 To cols_arr.Length - 1
-                        If cols_arr(i).ToLower() = "serial" Then
+                        If cols_arr(i).ToLower() = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortExists = True
                             Exit For
