@@ -535,12 +535,12 @@ Public Class MCUsersLogs_DAO
                     IsOrdered = False
                 End If
 
-                ' With no sort columns the row number orders by serial. EnumColumns contains
-                ' Serial, so the fallback to Cols(0) is reached only if that member is removed.
+                ' With no sort columns the row number orders by serial. EnumColumns contains Serial,
+                ' so the fallback to Cols(0) is reached only when a group by leaves serial out.
                 If Not IsOrdered Then
                     Dim CLNames As String() = System.Enum.GetNames(GetType(EnumColumns))
                     For K As Integer = 0 To CLNames.Length - 1
-                        If CLNames(K).ToLower = "serial" Then
+                        If CLNames(K).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsOrdered = True
                             Exit For
