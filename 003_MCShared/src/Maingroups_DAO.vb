@@ -415,7 +415,7 @@ Public Class Maingroups_DAO
                     Dim aryAllCols() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To aryAllCols.Length - 1
                         'if serial column is exist in table add it  to row_number order by
-                        If aryAllCols(i).ToLower = "serial" Then
+                        If aryAllCols(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrderByAdded = True
                             Exit For
