@@ -499,11 +499,12 @@ Partial Public Class POS_DAO
                     HasOrder = False
                 End If
                 If Not HasOrder Then
-                    ' EnumColumns contains Serial, so without sort columns the numbering always
-                    ' orders by serial, and the Cols(0) branch is not reached with this enum.
+                    ' EnumColumns contains Serial, so without sort columns the numbering orders by
+                    ' serial, and the Cols(0) branch is reached only when a group by leaves serial
+                    ' out.
                     ColNames = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To ColNames.Length - 1
-                        If ColNames(i).ToLower = "serial" Then
+                        If ColNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             HasOrder = True
                             Exit For
