@@ -322,12 +322,13 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                     CheckC = False
                 End If
                 ' With no sort columns, numbering falls back to the member of EnumColumns named
-                ' serial. Cols(0) is used only if no member has that name.
+                ' serial. Cols(0) is used only if no member has that name or a group by leaves
+                ' serial out.
                 If CheckC = False Then
                     Dim X = [Enum].GetNames((GetType(EnumColumns)))
                     Dim J As Integer
                     For J = 0 To X.Length - 1
-                        If X(J).ToLower = "serial" Then
+                        If X(J).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             CheckC = True
                             Exit For
