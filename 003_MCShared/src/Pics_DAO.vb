@@ -317,11 +317,11 @@ Public Class Pics_DAO
                     SortColMatch = False
                 End If
                 If Not SortColMatch Then
-                    ' With no sort columns, rows are numbered by serial so that paging has a
-                    ' stable order.
+                    ' With no sort columns, rows are numbered by serial so that paging has a stable
+                    ' order, unless a group by leaves serial out.
                     Dim ColumnNames() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To ColumnNames.Length - 1
-                        If ColumnNames(I).ToLower = "serial" Then
+                        If ColumnNames(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortColMatch = True
                             Exit For
