@@ -487,11 +487,12 @@ Partial Public Class RentalContracts_DAO
                     SortType = False
                 End If
                 ' Without sort columns the rows are numbered by serial. EnumColumns has a Serial
-                ' member, so this loop always finds it and the Cols(0) branch is not reached.
+                ' member, so this loop finds it and the Cols(0) branch is reached only when a group
+                ' by leaves serial out.
                 If Not SortType Then
                     Dim _EnumArr As String() = [Enum].GetNames(GetType(EnumColumns))
                     For iCount As Integer = 0 To _EnumArr.Length - 1
-                        If _EnumArr(iCount).ToLower = "serial" Then
+                        If _EnumArr(iCount).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortType = True
                             Exit For
