@@ -414,10 +414,10 @@ Public Class ResKitchenDisplayUnits_DAO
                 End If
                 If Not IsOrderByCreated Then
                     ' EnumColumns has a Serial member, so with no sort columns the row numbers
-                    ' follow serial. Cols(0) is used only if that member is missing.
+                    ' follow serial. Cols(0) is used only when a group by leaves serial out.
                     Dim ColsStr As String() = [Enum].GetNames(GetType(EnumColumns)), I As Integer
                     For I = 0 To ColsStr.Length - 1
-                        If ColsStr(I).ToLower = "serial" Then
+                        If ColsStr(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsOrderByCreated = True
                             Exit For
