@@ -340,10 +340,10 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 'command in sql server
                 If Not IsOrderSet Then
                     ' Because EnumColumns contains Serial, this search succeeds and the row number
-                    ' is ordered by serial.
+                    ' is ordered by serial, unless a group by leaves serial out.
                     Dim Names() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For m As Integer = 0 To Names.Length - 1
-                        If Names(m).ToLower() = "serial" Then
+                        If Names(m).ToLower() = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsOrderSet = True
                             Exit For
