@@ -226,12 +226,12 @@ Partial Public Class Res_Tables_DAO
                     HasSortOrDistinct = False
                 End If
                 ' Without sort columns, Row_number falls back to ordering by serial. "Serial" is
-                ' always among the enum names, so the Cols(0) fallback is not reached for this
-                ' enum.
+                ' always among the enum names, so the Cols(0) fallback is reached only when a group
+                ' by leaves serial out.
                 If HasSortOrDistinct = False Then
                     Dim ColList() As String = [Enum].GetNames(GetType(EnumColumns))
                     For iCol As Integer = 0 To ColList.Length - 1
-                        If ColList(iCol).ToLower = "serial" Then
+                        If ColList(iCol).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             HasSortOrDistinct = True : Exit For
                         End If
