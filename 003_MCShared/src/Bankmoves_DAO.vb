@@ -1306,12 +1306,12 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        ' Inside a caller's transaction, a failed write raises a new, empty
-                        ' exception. Outside one, it is logged and then raised the same way, so the
-                        ' cache below is not updated.
-                        If IncludedInTrans = True Then Throw New Exception
+                        ' Inside a caller's transaction, a failed write raises a new exception that
+                        ' carries the original. Outside one, it is logged and then raised the same
+                        ' way, so the cache below is not updated.
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Movedate")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1365,9 +1365,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Movetext")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1419,9 +1419,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Bank")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1476,9 +1476,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Qtyin")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1530,9 +1530,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Qtyout")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1584,9 +1584,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Safemove")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1638,9 +1638,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Guard")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1692,9 +1692,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Scode")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1749,9 +1749,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Movecode")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1807,9 +1807,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Check")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1861,9 +1861,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Sidecode")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1915,9 +1915,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Sidename")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -1969,9 +1969,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Movename")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -2023,9 +2023,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Adjustment")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -2080,9 +2080,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Servernow")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -2134,9 +2134,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Cc")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -2191,9 +2191,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Coin")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -2245,9 +2245,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Coinrate")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
@@ -2303,9 +2303,9 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Groupkey")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
