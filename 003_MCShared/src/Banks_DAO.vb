@@ -784,12 +784,12 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        ' Inside a transaction the failure is thrown on, without its details, so
-                        ' the caller can roll back. Otherwise it is logged and then thrown on, so
-                        ' the cache below is not updated.
-                        If IsPartOfTransaction Then Throw New Exception()
+                        ' Inside a transaction the failure is thrown on, with its details, so the
+                        ' caller can roll back. Otherwise it is logged and then thrown on, so the
+                        ' cache below is not updated.
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Name")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -839,9 +839,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Remarks")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -889,9 +889,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Accno")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -939,9 +939,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Phone")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -989,9 +989,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Fax")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1039,9 +1039,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Swiftdata")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1089,9 +1089,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Person")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1139,9 +1139,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Status")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1189,9 +1189,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Branch")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1239,9 +1239,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Code")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
