@@ -792,9 +792,9 @@ Public Class Checks_DAO
                         ' Inside a caller's transaction the error is rethrown before it is logged,
                         ' and before the cache update below runs. Outside a transaction the error
                         ' is logged and then rethrown, so the cache is not updated.
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Paydate")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -847,9 +847,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Amount")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -900,9 +900,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Person")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -953,9 +953,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Bankname")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -1006,9 +1006,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Status")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -1059,9 +1059,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Rejected")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -1112,9 +1112,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Checktype")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -1165,9 +1165,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Remarks")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -1218,9 +1218,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Manualno")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -1271,9 +1271,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Safe")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -1324,9 +1324,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Bank")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -1377,9 +1377,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Closetext")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -1430,9 +1430,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Closedate")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -1483,9 +1483,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Coin")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
@@ -1536,9 +1536,9 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Coinrate")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
