@@ -872,15 +872,15 @@ Public Class ClientsAssets_DAO
                             Con.Close()
                         End If
                     Catch ex As Exception
-                        ' Inside a caller's transaction the error is rethrown as a plain Exception
-                        ' so the caller can roll back, and it is not logged here. Outside a
-                        ' transaction it is logged and then thrown the same way, so the cache
-                        ' below is not updated.
+                        ' Inside a caller's transaction the error is rethrown in a new Exception
+                        ' that carries it, so the caller can roll back, and it is not logged here.
+                        ' Outside a transaction it is logged and then thrown the same way, so the
+                        ' cache below is not updated.
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Status")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -942,10 +942,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Name")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1004,10 +1004,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Client")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1066,10 +1066,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.AssetType")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1128,10 +1128,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Remarks")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1190,10 +1190,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Description")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1252,10 +1252,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Scode")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1314,10 +1314,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Owner")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1376,10 +1376,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Emailconnector")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1438,10 +1438,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Createdon")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1501,10 +1501,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Servernow")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1563,10 +1563,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Notifylist")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
