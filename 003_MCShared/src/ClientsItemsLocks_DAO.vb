@@ -774,8 +774,8 @@ Public Class ClientsItemsLocks_DAO
     ''' the cache holds Serial, otherwise calls LoadItem(Serial), which also fills the cache. If
     ''' that load fails, LoadItem returns Nothing and the getter throws NullReferenceException. Set
     ''' with UpdateDB updates only this column for Serial. Inside a caller's transaction a failure
-    ''' throws a new plain Exception; otherwise it is logged and then thrown the same way. With
-    ''' UpdateInternalObj the cache takes the value once the database write succeeded.
+    ''' throws a new Exception that carries it; otherwise it is logged and then thrown the same
+    ''' way. With UpdateInternalObj the cache takes the value once the database write succeeded.
     ''' </summary>
     Public Property ClientID(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
@@ -811,7 +811,7 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ClientID") : Throw New Exception
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.ClientID") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
@@ -862,7 +862,7 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ItemCode") : Throw New Exception
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.ItemCode") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
@@ -913,7 +913,7 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Store") : Throw New Exception
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.Store") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
@@ -964,7 +964,7 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.QTY") : Throw New Exception
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.QTY") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
@@ -1015,7 +1015,7 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.PackSize") : Throw New Exception
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.PackSize") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
@@ -1066,7 +1066,7 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.PackCode") : Throw New Exception
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.PackCode") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
@@ -1117,7 +1117,7 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Scode") : Throw New Exception
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.Scode") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
@@ -1168,7 +1168,7 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ServerNow") : Throw New Exception
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.ServerNow") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
@@ -1223,7 +1223,7 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.LockStatus") : Throw New Exception
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.LockStatus") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
@@ -1274,7 +1274,7 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Remarks") : Throw New Exception
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.Remarks") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
@@ -1329,7 +1329,7 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.LockValidTill") : Throw New Exception
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.LockValidTill") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
