@@ -695,7 +695,7 @@ Public Class ClientsProjects_DAO
                Catch ex As Exception
                   ' Inside a caller's transaction the error is thrown again so the caller can roll
                   ' back. Without one it is logged and then thrown, so the cached copy is not changed.
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Name") : Throw New Exception(ex.ToString)
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Name") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -731,7 +731,7 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Scode") : Throw New Exception(ex.ToString)
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Scode") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -765,7 +765,7 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Clientasset") : Throw New Exception(ex.ToString)
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Clientasset") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -799,7 +799,7 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Status") : Throw New Exception(ex.ToString)
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Status") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -833,7 +833,7 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Emailconnector") : Throw New Exception(ex.ToString)
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Emailconnector") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -867,7 +867,7 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Worker") : Throw New Exception(ex.ToString)
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Worker") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -901,7 +901,7 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Plannedstart") : Throw New Exception(ex.ToString)
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Plannedstart") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -935,7 +935,7 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Plannedend") : Throw New Exception(ex.ToString)
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Plannedend") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -969,7 +969,7 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Remarks") : Throw New Exception(ex.ToString)
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Remarks") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -1003,7 +1003,7 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Notifylist") : Throw New Exception(ex.ToString)
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Notifylist") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -1037,7 +1037,7 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Servernow") : Throw New Exception(ex.ToString)
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Servernow") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
