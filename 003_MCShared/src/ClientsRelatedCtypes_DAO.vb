@@ -588,10 +588,10 @@ Public Class ClientsRelatedCtypes_DAO
                         cmd.ExecuteNonQuery()
                         If CnIsItParamter = False Then Cn.Close()
                     Catch ex As Exception
-                        ' Inside a caller's transaction the failure is rethrown and the original
-                        ' exception is lost. Without one it is logged and rethrown, so DataObj is
-                        ' not updated below.
-                        If CnIsItParamter = True Then Throw New Exception
+                        ' Inside a caller's transaction the failure is rethrown with the original
+                        ' exception inside. Without one it is logged and rethrown, so DataObj is not
+                        ' updated below.
+                        If CnIsItParamter = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ClientsRelatedCtypes.Scode")
                         Throw
                     Finally
@@ -640,9 +640,9 @@ Public Class ClientsRelatedCtypes_DAO
                         cmd.ExecuteNonQuery()
                         If CnIsItParamter = False Then Cn.Close()
                     Catch ex As Exception
-                        If CnIsItParamter = True Then Throw New Exception
+                        If CnIsItParamter = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ClientsRelatedCtypes.Client")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If CnIsItParamter = False Then Cn.Dispose()
                     End Try
@@ -687,9 +687,9 @@ Public Class ClientsRelatedCtypes_DAO
                         cmd.ExecuteNonQuery()
                         If CnIsItParamter = False Then Cn.Close()
                     Catch ex As Exception
-                        If CnIsItParamter = True Then Throw New Exception
+                        If CnIsItParamter = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ClientsRelatedCtypes.Ctype_")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If CnIsItParamter = False Then Cn.Dispose()
                     End Try
