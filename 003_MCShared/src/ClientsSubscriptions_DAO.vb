@@ -742,10 +742,10 @@ Public Class ClientsSubscriptions_DAO
                         ' of being logged. Without one, it is logged and then thrown, so the cache
                         ' below is not updated.
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Fromdate")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
@@ -798,10 +798,10 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Todate")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
@@ -854,10 +854,10 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Itemcode")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
@@ -910,10 +910,10 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Movetext")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
@@ -966,10 +966,10 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Price")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
@@ -1022,10 +1022,10 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Coin")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
@@ -1078,10 +1078,10 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Coinrate")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
@@ -1134,10 +1134,10 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Client")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
@@ -1190,10 +1190,10 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Remarks")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
@@ -1247,10 +1247,10 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Servernow")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
@@ -1303,10 +1303,10 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Scode")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
@@ -1359,10 +1359,10 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Status")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
