@@ -987,13 +987,14 @@ Public Class Clients_DAO
                                 Cnn.Close()
                             End If
                         Catch ex As Exception
-                            ' Inside a transaction the error is rethrown as an empty Exception
-                            ' without logging. Otherwise it is logged and then rethrown the same way.
+                            ' Inside a transaction the error is rethrown in a new Exception that
+                            ' carries it, without logging. Otherwise it is logged and then rethrown
+                            ' the same way.
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Name")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1055,10 +1056,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Phone")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1117,10 +1118,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Fax")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1179,10 +1180,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Mobile")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1241,10 +1242,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Address")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1303,10 +1304,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Person")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1365,10 +1366,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Climit")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1427,10 +1428,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Status")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1489,10 +1490,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.City")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1551,10 +1552,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Area")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1614,10 +1615,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Ctype")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1676,10 +1677,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Branch")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1738,10 +1739,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Taxesno")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1800,10 +1801,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Commercialno")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1862,10 +1863,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Email")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1924,10 +1925,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Freedays")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1986,10 +1987,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Code")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2048,10 +2049,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Paymenttype")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2110,10 +2111,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Salesman")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2173,10 +2174,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Allowcoin")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2236,10 +2237,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Servernow")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2298,10 +2299,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Scode")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2361,10 +2362,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.DiffCacheTime")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2424,10 +2425,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.ManualCode")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2487,10 +2488,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.MaxAllowedUnpaidChecks")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2550,10 +2551,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.MaxAllowedChecksCreditDays")
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
