@@ -699,9 +699,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                     Catch ex As Exception
                         ' Inside a transaction the failure is thrown before LogError runs, so it
                         ' is not logged here. Outside one, it is logged and then thrown.
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Movedate")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -741,9 +741,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Client")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -779,9 +779,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Document")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -817,9 +817,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Safemove")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -856,9 +856,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Movetext")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -894,9 +894,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Invoices")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -932,9 +932,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Payments")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -970,9 +970,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Discount")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1008,9 +1008,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Returned")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1046,9 +1046,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Movecode")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1084,9 +1084,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Guard")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1122,9 +1122,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Bankmove")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1160,9 +1160,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.SourceDoc")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1198,9 +1198,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Recno")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1236,9 +1236,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Adjustment")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1275,9 +1275,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Servernow")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1313,9 +1313,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Groupkey")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1351,9 +1351,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Coin")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1389,9 +1389,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Coinrate")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1427,9 +1427,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Cc")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1465,9 +1465,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Activity")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
@@ -1503,9 +1503,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         Comm.ExecuteNonQuery()
                         If Not IsInTrans Then Conn.Close()
                     Catch ex As Exception
-                        If IsInTrans Then Throw New Exception
+                        If IsInTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Cmoves.Scode")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsInTrans Then Conn.Dispose()
                     End Try
