@@ -645,10 +645,10 @@ Public Class Ctypes_DAO
                         If Not ExternalTrans Then conn.Close()
                     Catch ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Ctypes.Name")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not ExternalTrans Then conn.Dispose()
@@ -699,10 +699,10 @@ Public Class Ctypes_DAO
                         If Not ExternalTrans Then conn.Close()
                     Catch ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Ctypes.Treecode")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not ExternalTrans Then conn.Dispose()
@@ -753,10 +753,10 @@ Public Class Ctypes_DAO
                         If Not ExternalTrans Then conn.Close()
                     Catch ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Ctypes.Scode")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not ExternalTrans Then conn.Dispose()
@@ -807,10 +807,10 @@ Public Class Ctypes_DAO
                         If Not ExternalTrans Then conn.Close()
                     Catch ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Ctypes.Servernow")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not ExternalTrans Then conn.Dispose()
@@ -861,10 +861,10 @@ Public Class Ctypes_DAO
                         If Not ExternalTrans Then conn.Close()
                     Catch ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Ctypes.Parent")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not ExternalTrans Then conn.Dispose()
