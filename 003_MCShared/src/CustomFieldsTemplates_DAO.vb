@@ -692,7 +692,7 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Entitytype")
                             Throw New Exception(ex.Message, ex)
@@ -749,7 +749,7 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Description")
                             Throw New Exception(ex.Message, ex)
@@ -802,7 +802,7 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Scode")
                             Throw New Exception(ex.Message, ex)
@@ -855,7 +855,7 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Servernow")
                             Throw New Exception(ex.Message, ex)
@@ -908,7 +908,7 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Name")
                             Throw New Exception(ex.Message, ex)
@@ -961,7 +961,7 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Datatype")
                             Throw New Exception(ex.Message, ex)
@@ -1014,7 +1014,7 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Status")
                             Throw New Exception(ex.Message, ex)
@@ -1067,7 +1067,7 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Category")
                             Throw New Exception(ex.Message, ex)
