@@ -150,13 +150,12 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        ' Inside a caller's transaction the failure is rethrown as a bare
-                        ' Exception so the caller can roll back; the original error is only
-                        ' logged. Without a transaction it is logged and thrown the same way, so
-                        ' the cache below is not updated.
-                        If InternaConnection Then Throw New Exception()
+                        ' Inside a caller's transaction the failure is rethrown in a new Exception
+                        ' that carries it, so the caller can roll back. Without a transaction it is
+                        ' logged and thrown the same way, so the cache below is not updated.
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Entitytype")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -225,9 +224,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Sidecode")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -294,9 +293,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Fieldname")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -364,9 +363,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Fieldvalue")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -433,9 +432,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Datatype")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -502,9 +501,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Scode")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -572,9 +571,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Servernow")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -642,9 +641,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Customfield")
-                        Throw New Exception()
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
