@@ -445,9 +445,9 @@ Public Class DocClasses_DAO
                     Catch ex As System.Exception
                         ' Inside a caller's transaction the failure is raised before logging, so
                         ' the caller can roll back.
-                        If UseExistingTransaction Then Throw New Exception
+                        If UseExistingTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::DocClasses.Name")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UseExistingTransaction Then cn.Dispose()
                     End Try
@@ -486,9 +486,9 @@ Public Class DocClasses_DAO
                         cmd.ExecuteNonQuery()
                         If Not UseExistingTransaction Then cn.Close()
                     Catch ex As System.Exception
-                        If UseExistingTransaction Then Throw New Exception
+                        If UseExistingTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::DocClasses.Doctype")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not UseExistingTransaction Then cn.Dispose()
                     End Try
