@@ -1028,15 +1028,15 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            ' Inside the caller's transaction the failure is rethrown as a
-                            ' plain Exception with no message and is not logged here. The
-                            ' caller learns only that the update failed and can roll back.
-                            Throw New Exception
+                            ' Inside the caller's transaction the failure is rethrown in a
+                            ' new Exception that carries it, and is not logged here. The
+                            ' caller can roll back.
+                            Throw New Exception(ex.Message, ex)
                         Else
                             ' Outside a transaction a failed update is logged and then thrown
                             ' the same way, so the cache below is not set to the new value.
                             LogError(ex, " ::Documents.Movedate")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1095,10 +1095,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Code")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1153,10 +1153,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Doctype")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1211,10 +1211,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Store")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1269,10 +1269,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Sidecode")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1328,10 +1328,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Amount")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1386,10 +1386,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Salestaxes")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1444,10 +1444,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Discount")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1502,10 +1502,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Additions")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1561,10 +1561,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Remarks")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1619,10 +1619,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Scode")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1678,10 +1678,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Movetext")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1736,10 +1736,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Basedocument")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1794,10 +1794,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Salesman")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1852,10 +1852,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Hasmovement")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1910,10 +1910,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Pos")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1969,10 +1969,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Servernow")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2027,10 +2027,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Safemove")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2085,10 +2085,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Discount1")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2143,10 +2143,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Discount2")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2201,10 +2201,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Duedate")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2259,10 +2259,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Docclass")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2317,10 +2317,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Discount3")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2375,10 +2375,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Shift")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2433,10 +2433,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Cc")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2491,10 +2491,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Coin")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2549,10 +2549,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Coinrate")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2607,10 +2607,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Activity")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2665,10 +2665,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Visatype")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2724,10 +2724,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Visano")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2783,10 +2783,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Visacustomername")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2841,10 +2841,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Visacommission")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2899,10 +2899,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.InventorySideCode")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2957,10 +2957,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Vehicle")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -3015,10 +3015,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.VisaPayment")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
