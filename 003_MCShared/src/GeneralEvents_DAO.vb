@@ -746,10 +746,10 @@ Public Class GeneralEvents_DAO
                         ' logging so the caller can roll back. Otherwise it is logged and then
                         ' rethrown the same way.
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.EntityType")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -808,10 +808,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.EntityCode")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -869,10 +869,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Scode")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -931,10 +931,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Name")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -992,10 +992,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Remarks")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1053,10 +1053,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Isactive")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1115,10 +1115,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Servernow")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1176,10 +1176,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.EventDate")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1237,10 +1237,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Remindtype")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
