@@ -831,7 +831,7 @@ Public Class IMExpMoves_DAO
                         ' Inside a caller's transaction the failure is rethrown before the cache
                         ' is touched. On its own connection it is logged and rethrown, so the
                         ' cache below is not updated either.
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Movedate")
                         Throw
                     Finally
@@ -883,7 +883,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Lc")
                         Throw
                     Finally
@@ -933,7 +933,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Movetext")
                         Throw
                     Finally
@@ -983,7 +983,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Amount")
                         Throw
                     Finally
@@ -1033,7 +1033,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Coin")
                         Throw
                     Finally
@@ -1083,7 +1083,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Coinrate")
                         Throw
                     Finally
@@ -1133,7 +1133,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Scode")
                         Throw
                     Finally
@@ -1183,7 +1183,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Servernow")
                         Throw
                     Finally
@@ -1233,7 +1233,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Imetype")
                         Throw
                     Finally
@@ -1283,7 +1283,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Safemove")
                         Throw
                     Finally
@@ -1333,7 +1333,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Bankmove")
                         Throw
                     Finally
@@ -1383,7 +1383,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Guard")
                         Throw
                     Finally
@@ -1433,7 +1433,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Adjustment")
                         Throw
                     Finally
@@ -1483,7 +1483,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.IMExpClassType")
                         Throw
                     Finally
@@ -1533,7 +1533,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.AdjMoveID")
                         Throw
                     Finally
@@ -1583,7 +1583,7 @@ Public Class IMExpMoves_DAO
                         Cmd.ExecuteNonQuery()
                         If Not InTrans Then Con.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::IMExpMoves.Document")
                         Throw
                     Finally
