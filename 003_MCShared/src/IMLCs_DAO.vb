@@ -908,7 +908,7 @@ Public Class IMLCs_DAO
                         ' logging, so the caller can roll back. Outside one it is logged and
                         ' rethrown, so the cache below is not updated.
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Name")
                             Throw
@@ -966,7 +966,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Supplierinvoiceno")
                             Throw
@@ -1022,7 +1022,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Supplierproformano")
                             Throw
@@ -1078,7 +1078,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Remarks")
                             Throw
@@ -1134,7 +1134,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Bank")
                             Throw
@@ -1190,7 +1190,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Estfreightdate")
                             Throw
@@ -1246,7 +1246,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Actualfreightdate")
                             Throw
@@ -1302,7 +1302,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Blno")
                             Throw
@@ -1358,7 +1358,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Ffname")
                             Throw
@@ -1414,7 +1414,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Sealinename")
                             Throw
@@ -1470,7 +1470,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Loadingport")
                             Throw
@@ -1526,7 +1526,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Arrivalport")
                             Throw
@@ -1582,7 +1582,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Coinrate")
                             Throw
@@ -1638,7 +1638,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Customsbroker")
                             Throw
@@ -1694,7 +1694,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Country")
                             Throw
@@ -1750,7 +1750,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Customsdocno")
                             Throw
@@ -1806,7 +1806,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Estdeliverydate")
                             Throw
@@ -1862,7 +1862,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Actualdeliverydate")
                             Throw
@@ -1918,7 +1918,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Imcontract")
                             Throw
@@ -1974,7 +1974,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Scode")
                             Throw
@@ -2031,7 +2031,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Servernow")
                             Throw
@@ -2087,7 +2087,7 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Status")
                             Throw
