@@ -804,11 +804,11 @@ Public Class ImConItems_DAO
                         If Not WithTrans Then Con.Close()
 
                     Catch ex As Exception
-                        ' Inside a transaction an empty exception is thrown so the caller can roll
-                        ' back, and the original is not logged on this path. Without a transaction
-                        ' the failure is logged and rethrown.
+                        ' Inside a transaction a new exception carrying the original is thrown so
+                        ' the caller can roll back, and the original is not logged on this path.
+                        ' Without a transaction the failure is logged and rethrown.
                         If WithTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImConItems.Itemcode")
                         Throw
@@ -869,10 +869,11 @@ Public Class ImConItems_DAO
                         If Not WithTrans Then Con.Close()
 
                     Catch ex As Exception
-                        ' The transaction path throws a bare exception. Otherwise the error is
-                        ' logged and rethrown, so the cache below is not updated.
+                        ' The transaction path throws a new exception carrying the original.
+                        ' Otherwise the error is logged and rethrown, so the cache below is not
+                        ' updated.
                         If WithTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImConItems.Qty")
                         Throw
@@ -930,7 +931,7 @@ Public Class ImConItems_DAO
 
                     Catch ex As Exception
                         If WithTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImConItems.Packsize")
                         Throw
@@ -988,7 +989,7 @@ Public Class ImConItems_DAO
 
                     Catch ex As Exception
                         If WithTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImConItems.Packcode")
                         Throw
@@ -1046,7 +1047,7 @@ Public Class ImConItems_DAO
 
                     Catch ex As Exception
                         If WithTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImConItems.Weight")
                         Throw
@@ -1104,7 +1105,7 @@ Public Class ImConItems_DAO
 
                     Catch ex As Exception
                         If WithTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImConItems.Volume")
                         Throw
@@ -1162,7 +1163,7 @@ Public Class ImConItems_DAO
 
                     Catch ex As Exception
                         If WithTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImConItems.Remarks")
                         Throw
@@ -1222,7 +1223,7 @@ Public Class ImConItems_DAO
 
                     Catch ex As Exception
                         If WithTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImConItems.Servernow")
                         Throw
@@ -1280,7 +1281,7 @@ Public Class ImConItems_DAO
 
                     Catch ex As Exception
                         If WithTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImConItems.Scode")
                         Throw
@@ -1338,7 +1339,7 @@ Public Class ImConItems_DAO
 
                     Catch ex As Exception
                         If WithTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImConItems.Lc")
                         Throw
@@ -1396,7 +1397,7 @@ Public Class ImConItems_DAO
 
                     Catch ex As Exception
                         If WithTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImConItems.Container")
                         Throw
