@@ -790,7 +790,7 @@ Public Class ImContainers_DAO
                         End If
                     Catch ex As Exception
                         If IsExistTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImContainers.Containerno")
                         Throw
@@ -856,7 +856,7 @@ Public Class ImContainers_DAO
                         End If
                     Catch ex As Exception
                         If IsExistTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImContainers.Lc")
                         Throw
@@ -920,7 +920,7 @@ Public Class ImContainers_DAO
                         End If
                     Catch ex As Exception
                         If IsExistTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImContainers.Scode")
                         Throw
@@ -984,7 +984,7 @@ Public Class ImContainers_DAO
                         End If
                     Catch ex As Exception
                         If IsExistTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImContainers.Servernow")
                         Throw
@@ -1048,7 +1048,7 @@ Public Class ImContainers_DAO
                         End If
                     Catch ex As Exception
                         If IsExistTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImContainers.Packinglistno")
                         Throw
@@ -1112,7 +1112,7 @@ Public Class ImContainers_DAO
                         End If
                     Catch ex As Exception
                         If IsExistTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImContainers.Markings")
                         Throw
@@ -1176,7 +1176,7 @@ Public Class ImContainers_DAO
                         End If
                     Catch ex As Exception
                         If IsExistTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ImContainers.Remarks")
                         Throw
