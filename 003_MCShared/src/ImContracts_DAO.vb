@@ -702,7 +702,7 @@ Public Class ImContracts_DAO
                     Catch ex As Exception
                         ' Inside a caller's transaction the error is rethrown before logging.
                         ' Otherwise it is logged and rethrown.
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Scode")
                         Throw
                     Finally
@@ -774,7 +774,7 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Movedate")
                         Throw
                     Finally
@@ -839,7 +839,7 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Coin")
                         Throw
                     Finally
@@ -904,7 +904,7 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Coinrate")
                         Throw
                     Finally
@@ -969,7 +969,7 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Remarks")
                         Throw
                     Finally
@@ -1034,7 +1034,7 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Name")
                         Throw
                     Finally
@@ -1099,7 +1099,7 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Code")
                         Throw
                     Finally
@@ -1164,7 +1164,7 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Status")
                         Throw
                     Finally
@@ -1229,7 +1229,7 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Servernow")
                         Throw
                     Finally
@@ -1294,7 +1294,7 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Supplier")
                         Throw
                     Finally
