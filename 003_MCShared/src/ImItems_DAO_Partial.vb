@@ -751,10 +751,10 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        ' Under a transaction the error is rethrown as a bare Exception before
-                        ' LogError runs, so it is not logged. Without a transaction it is logged
-                        ' and rethrown.
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        ' Under a transaction the error is rethrown, carried by a new Exception,
+                        ' before LogError runs, so it is not logged. Without a transaction it is
+                        ' logged and rethrown.
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Itemcode") 'to send this error in the mail
                         Throw
                     Finally
@@ -814,7 +814,7 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Price") 'to send this error in the mail
                         Throw
                     Finally
@@ -872,7 +872,7 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Qty") 'to send this error in the mail
                         Throw
                     Finally
@@ -930,7 +930,7 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Qty2") 'to send this error in the mail
                         Throw
                     Finally
@@ -988,7 +988,7 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Remarks") 'to send this error in the mail
                         Throw
                     Finally
@@ -1046,7 +1046,7 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Sidetype") 'to send this error in the mail
                         Throw
                     Finally
@@ -1104,7 +1104,7 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Sidecode") 'to send this error in the mail
                         Throw
                     Finally
@@ -1162,7 +1162,7 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Packsize") 'to send this error in the mail
                         Throw
                     Finally
@@ -1220,7 +1220,7 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Packcode") 'to send this error in the mail
                         Throw
                     Finally
