@@ -684,7 +684,7 @@ Public Class ImRequiredDocs_DAO
                         ' With a caller's transaction the error is thrown before logging so the
                         ' caller can roll back. Without one it is logged and rethrown.
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Contract")
                         Throw
@@ -737,7 +737,7 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Remarks")
                         Throw
@@ -788,7 +788,7 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Scode")
                         Throw
@@ -840,7 +840,7 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Servernow")
                         Throw
@@ -891,7 +891,7 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.LC")
                         Throw
@@ -942,7 +942,7 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Duedate")
                         Throw
@@ -993,7 +993,7 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Movedate")
                         Throw
@@ -1044,7 +1044,7 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Status")
                         Throw
@@ -1095,7 +1095,7 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Opremarks")
                         Throw
@@ -1146,7 +1146,7 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.DocName")
                         Throw
