@@ -718,7 +718,7 @@ Public Class Income_DAO
                         ' Inside a caller's transaction the error is rethrown without logging.
                         ' Outside one it is logged and rethrown, so the cache below is not updated.
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Movedate")
                             Throw
@@ -784,7 +784,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Itype")
                             Throw
@@ -851,7 +851,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Movetext")
                             Throw
@@ -914,7 +914,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Safemove")
                             Throw
@@ -977,7 +977,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Guard")
                             Throw
@@ -1040,7 +1040,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Bankmove")
                             Throw
@@ -1103,7 +1103,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Amount")
                             Throw
@@ -1166,7 +1166,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Coin")
                             Throw
@@ -1229,7 +1229,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Coinrate")
                             Throw
@@ -1292,7 +1292,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Cc")
                             Throw
@@ -1355,7 +1355,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Activity")
                             Throw
@@ -1423,7 +1423,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Servernow")
                             Throw
@@ -1484,7 +1484,7 @@ Public Class Income_DAO
                         If HasNoTrans = False Then cn.Close()
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Adjustment")
                             Throw
@@ -1544,7 +1544,7 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Document")
                             Throw
