@@ -956,13 +956,12 @@ Public Class ItemMoves_DAO
                         Command.ExecuteNonQuery()
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
-                        ' With a caller's transaction, the failure is rethrown as a bare Exception
-                        ' before LogError runs. Nothing is logged here, and the original message
-                        ' and SqlException number do not travel with the new exception. The
-                        ' caller's transaction is left for the caller to roll back. Without a
-                        ' transaction, the error is logged and rethrown.
+                        ' With a caller's transaction, the failure is rethrown before LogError runs,
+                        ' with the original as the new exception's inner exception. Nothing is
+                        ' logged here. The caller's transaction is left for the caller to roll back.
+                        ' Without a transaction, the error is logged and rethrown.
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Movedate")
                         Throw
@@ -1026,7 +1025,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Store")
                         Throw
@@ -1084,7 +1083,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Itemcode")
                         Throw
@@ -1142,7 +1141,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Qtyin")
                         Throw
@@ -1200,7 +1199,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Qtyout")
                         Throw
@@ -1258,7 +1257,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Price")
                         Throw
@@ -1316,7 +1315,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Document")
                         Throw
@@ -1374,7 +1373,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Posdoc")
                         Throw
@@ -1432,7 +1431,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Movecode")
                         Throw
@@ -1490,7 +1489,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Salestaxes")
                         Throw
@@ -1549,7 +1548,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Movetext")
                         Throw
@@ -1607,7 +1606,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Addvalue")
                         Throw
@@ -1666,7 +1665,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Batchno")
                         Throw
@@ -1724,7 +1723,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Discount")
                         Throw
@@ -1783,7 +1782,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Discountprecentage")
                         Throw
@@ -1842,7 +1841,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Remarks")
                         Throw
@@ -1900,7 +1899,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Qty2in")
                         Throw
@@ -1958,7 +1957,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Qty2out")
                         Throw
@@ -2016,7 +2015,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Relateditem")
                         Throw
@@ -2074,7 +2073,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Packsize")
                         Throw
@@ -2132,7 +2131,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Packcode")
                         Throw
@@ -2190,7 +2189,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Worker")
                         Throw
@@ -2248,7 +2247,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Avgbprice")
                         Throw
@@ -2307,7 +2306,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Servernow")
                         Throw
@@ -2365,7 +2364,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Rentalcontract")
                         Throw
@@ -2423,7 +2422,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.LinkedTransType")
                         Throw
@@ -2481,7 +2480,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.LinkedTransID")
                         Throw
@@ -2539,7 +2538,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.C1")
                         Throw
@@ -2597,7 +2596,7 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.C2")
                         Throw
