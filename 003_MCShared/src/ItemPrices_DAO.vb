@@ -828,11 +828,11 @@ Public Class ItemPrices_DAO
                             DBCon.Close()
                         End If
                     Catch ex As Exception
-                        ' Inside a shared transaction the error is rethrown as a bare exception so
-                        ' the owner rolls back, and it is not logged on this path. With an own
-                        ' connection it is logged and rethrown.
+                        ' Inside a shared transaction the error is rethrown, carried by a new
+                        ' exception, so the owner rolls back, and it is not logged on this path.
+                        ' With an own connection it is logged and rethrown.
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Startdatetime")
                             Throw
@@ -898,7 +898,7 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Enddatetime")
                             Throw
@@ -960,7 +960,7 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Itemcode")
                             Throw
@@ -1022,7 +1022,7 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Status")
                             Throw
@@ -1084,7 +1084,7 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Price")
                             Throw
@@ -1146,7 +1146,7 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Fromqty")
                             Throw
@@ -1208,7 +1208,7 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Toqty")
                             Throw
@@ -1270,7 +1270,7 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Packname")
                             Throw
@@ -1332,7 +1332,7 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Discount")
                             Throw
@@ -1394,7 +1394,7 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Offertype")
                             Throw
@@ -1455,7 +1455,7 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.C1")
                             Throw
@@ -1516,7 +1516,7 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.C2")
                             Throw
