@@ -491,7 +491,7 @@ Public Class ItemsAddOns_DAO
                     Catch ex As Exception
                         ' Outside a transaction a failed update is logged and rethrown, so the
                         ' cached value below is not changed.
-                        If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Itemcode")
+                        If InTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ItemsAddOns.Itemcode")
                         Throw
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
@@ -529,7 +529,7 @@ Public Class ItemsAddOns_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then Conn.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Status")
+                        If InTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ItemsAddOns.Status")
                         Throw
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
@@ -565,7 +565,7 @@ Public Class ItemsAddOns_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then Conn.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Name")
+                        If InTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ItemsAddOns.Name")
                         Throw
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
