@@ -690,12 +690,12 @@ Public Class Items_PriceChangesLog_DAO
                         DBCmd.ExecuteNonQuery()
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
-                        ' Inside a caller's transaction the error is rethrown as a plain Exception
-                        ' before logging and with no details, so the caller aborts and the cache
-                        ' below is left untouched. With its own connection the error is logged and
-                        ' rethrown, so the cache is left untouched too.
+                        ' Inside a caller's transaction the error is rethrown before logging,
+                        ' carried by a new Exception, so the caller aborts and the cache below is
+                        ' left untouched. With its own connection the error is logged and rethrown,
+                        ' so the cache is left untouched too.
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Itemcode")
                         Throw
@@ -750,7 +750,7 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.FieldType")
                         Throw
@@ -800,7 +800,7 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Servernowx")
                         Throw
@@ -850,7 +850,7 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Originalfieldvalue")
                         Throw
@@ -900,7 +900,7 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Newfieldvalue")
                         Throw
@@ -950,7 +950,7 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Scode")
                         Throw
@@ -1000,7 +1000,7 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Servernow")
                         Throw
