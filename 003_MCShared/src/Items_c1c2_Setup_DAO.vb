@@ -690,11 +690,11 @@ Default Public Property [Itemcode] (ByVal Serial As Integer, Optional ByVal Upda
 					DBComm.ExecuteNonQuery()
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
-					' Inside a caller's transaction the failure is thrown as a bare Exception and
-					' not logged here. Without one it is logged and rethrown, so the cache below
-					' is not updated.
+					' Inside a caller's transaction the failure is thrown, carried by a new
+					' Exception, and not logged here. Without one it is logged and rethrown, so the
+					' cache below is not updated.
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Itemcode")
 						Throw
@@ -746,7 +746,7 @@ Public Property [SideType] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.SideType")
 						Throw
@@ -798,7 +798,7 @@ Public Property [Sidecode] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Sidecode")
 						Throw
@@ -850,7 +850,7 @@ Public Property [BuyPriceModifier] (ByVal Serial As Integer, Optional ByVal Upda
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.BuyPriceModifier")
 						Throw
@@ -902,7 +902,7 @@ Public Property [SellPrice1Modifier] (ByVal Serial As Integer, Optional ByVal Up
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.SellPrice1Modifier")
 						Throw
@@ -954,7 +954,7 @@ Public Property [SellPrice2Modifier] (ByVal Serial As Integer, Optional ByVal Up
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.SellPrice2Modifier")
 						Throw
@@ -1006,7 +1006,7 @@ Public Property [Sellprice3Modifier] (ByVal Serial As Integer, Optional ByVal Up
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Sellprice3Modifier")
 						Throw
@@ -1058,7 +1058,7 @@ Public Property [Sellprice4modifier] (ByVal Serial As Integer, Optional ByVal Up
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Sellprice4modifier")
 						Throw
@@ -1110,7 +1110,7 @@ Public Property [Scode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boo
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Scode")
 						Throw
@@ -1162,7 +1162,7 @@ Public Property [Displayorder] (ByVal Serial As Integer, Optional ByVal UpdateDB
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Displayorder")
 						Throw
