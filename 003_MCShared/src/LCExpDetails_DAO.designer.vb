@@ -734,7 +734,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Lc")
                                 Throw
@@ -799,7 +799,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Imetype")
                                 Throw
@@ -864,7 +864,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Imexpcategory")
                                 Throw
@@ -929,7 +929,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Amount")
                                 Throw
@@ -994,7 +994,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Estamount")
                                 Throw
@@ -1059,7 +1059,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Servernow")
                                 Throw
@@ -1124,7 +1124,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Scode")
                                 Throw
@@ -1189,7 +1189,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Precentage")
                                 Throw
@@ -1254,7 +1254,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Qty")
                                 Throw
@@ -1319,7 +1319,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Itemcode")
                                 Throw
@@ -1384,7 +1384,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Packsize")
                                 Throw
@@ -1449,7 +1449,7 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Packcode")
                                 Throw
