@@ -660,7 +660,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         ' Inside a caller's transaction the error is thrown. Otherwise it is
                         ' logged and rethrown, so the cache below never holds a value the
                         ' database did not store.
-                        If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Movedate")
+                        If CurrentTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::LoanMoves.Movedate")
                         Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
@@ -705,7 +705,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         _Comm.ExecuteNonQuery()
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
-                        If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Movetext")
+                        If CurrentTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::LoanMoves.Movetext")
                         Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
@@ -744,7 +744,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         _Comm.ExecuteNonQuery()
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
-                        If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Safemove")
+                        If CurrentTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::LoanMoves.Safemove")
                         Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
@@ -783,7 +783,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         _Comm.ExecuteNonQuery()
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
-                        If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Loan")
+                        If CurrentTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::LoanMoves.Loan")
                         Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
@@ -822,7 +822,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         _Comm.ExecuteNonQuery()
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
-                        If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Payment")
+                        If CurrentTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::LoanMoves.Payment")
                         Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
@@ -861,7 +861,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         _Comm.ExecuteNonQuery()
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
-                        If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Loancode")
+                        If CurrentTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::LoanMoves.Loancode")
                         Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
@@ -900,7 +900,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         _Comm.ExecuteNonQuery()
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
-                        If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Movecode")
+                        If CurrentTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::LoanMoves.Movecode")
                         Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
@@ -939,7 +939,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                         _Comm.ExecuteNonQuery()
                         If Not CurrentTrans Then Con.Close()
                     Catch ex As Exception
-                        If CurrentTrans Then Throw New Exception Else LogError(ex, " ::LoanMoves.Adjustment")
+                        If CurrentTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::LoanMoves.Adjustment")
                         Throw
                     Finally
                         If Not CurrentTrans Then Con.Dispose()
