@@ -632,10 +632,10 @@ Implements IDisposable
                         cmd.ExecuteNonQuery()
                         If Not BlnkeeptransOpen Then conn.Close()
                     Catch ex As Exception
-                        ' Inside a caller's transaction the failure is raised as a bare Exception
-                        ' so the caller can roll back, and nothing is logged on that path. Outside
-                        ' a transaction the error is logged and rethrown.
-                        If BlnkeeptransOpen Then Throw New Exception
+                        ' Inside a caller's transaction the failure is raised, carried by a new
+                        ' Exception, so the caller can roll back, and nothing is logged on that
+                        ' path. Outside a transaction the error is logged and rethrown.
+                        If BlnkeeptransOpen Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Loans.Name")
                         Throw
                     Finally
@@ -687,7 +687,7 @@ Implements IDisposable
                         cmd.ExecuteNonQuery()
                         If Not BlnkeeptransOpen Then conn.Close()
                     Catch ex As Exception
-                        If BlnkeeptransOpen Then Throw New Exception
+                        If BlnkeeptransOpen Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Loans.Status")
                         Throw
                     Finally
@@ -732,7 +732,7 @@ Implements IDisposable
                         cmd.ExecuteNonQuery()
                         If Not BlnkeeptransOpen Then conn.Close()
                     Catch ex As Exception
-                        If BlnkeeptransOpen Then Throw New Exception
+                        If BlnkeeptransOpen Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Loans.Remarks")
                         Throw
                     Finally
@@ -777,7 +777,7 @@ Implements IDisposable
                         cmd.ExecuteNonQuery()
                         If Not BlnkeeptransOpen Then conn.Close()
                     Catch ex As Exception
-                        If BlnkeeptransOpen Then Throw New Exception
+                        If BlnkeeptransOpen Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Loans.Code")
                         Throw
                     Finally
@@ -822,7 +822,7 @@ Implements IDisposable
                         cmd.ExecuteNonQuery()
                         If Not BlnkeeptransOpen Then conn.Close()
                     Catch ex As Exception
-                        If BlnkeeptransOpen Then Throw New Exception
+                        If BlnkeeptransOpen Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Loans.Branch")
                         Throw
                     Finally
@@ -867,7 +867,7 @@ Implements IDisposable
                         cmd.ExecuteNonQuery()
                         If Not BlnkeeptransOpen Then conn.Close()
                     Catch ex As Exception
-                        If BlnkeeptransOpen Then Throw New Exception
+                        If BlnkeeptransOpen Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Loans.Scode")
                         Throw
                     Finally
@@ -912,7 +912,7 @@ Implements IDisposable
                         cmd.ExecuteNonQuery()
                         If Not BlnkeeptransOpen Then conn.Close()
                     Catch ex As Exception
-                        If BlnkeeptransOpen Then Throw New Exception
+                        If BlnkeeptransOpen Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Loans.Servernow")
                         Throw
                     Finally
