@@ -866,7 +866,7 @@ Public Class MCUsersLogs_DAO
                     Catch ex As Exception
                         ' In a transaction the error is rethrown before logging, so it is not
                         ' logged here.
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Scode")
                         Throw
                     Finally
@@ -923,7 +923,7 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Servernow")
                         Throw
                     Finally
@@ -975,7 +975,7 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Entitytype")
                         Throw
                     Finally
@@ -1027,7 +1027,7 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Sidecode")
                         Throw
                     Finally
@@ -1079,7 +1079,7 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Details")
                         Throw
                     Finally
@@ -1131,7 +1131,7 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Actioncategory")
                         Throw
                     Finally
@@ -1183,7 +1183,7 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Actiontype")
                         Throw
                     Finally
@@ -1235,7 +1235,7 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Userremarks")
                         Throw
                     Finally
