@@ -883,10 +883,10 @@ Public Class Maingroups_DAO
                         If IsTrans = False Then Con.Close()
 
                     Catch ex As Exception
-                        ' Inside a caller's transaction the error is rethrown as a bare Exception,
-                        ' neither logged nor passed on. Outside one, it is logged and rethrown.
+                        ' Inside a caller's transaction the error is rethrown inside a new
+                        ' Exception, not logged. Outside one, it is logged and rethrown.
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Maingroups.Name")
                             Throw
@@ -945,7 +945,7 @@ Public Class Maingroups_DAO
 
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Maingroups.SalesAccountingCode")
                             Throw
@@ -1000,7 +1000,7 @@ Public Class Maingroups_DAO
 
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Maingroups.PurchasesAccountingCode")
                             Throw
@@ -1055,7 +1055,7 @@ Public Class Maingroups_DAO
 
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Maingroups.SalesReturnsAccountingCode")
                             Throw
@@ -1110,7 +1110,7 @@ Public Class Maingroups_DAO
 
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Maingroups.PurchaseReturnsAccountingCode")
                             Throw
