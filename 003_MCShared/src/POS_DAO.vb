@@ -844,12 +844,12 @@ Partial Public Class POS_DAO
                             Con.Close()
                         End If
                     Catch ex As Exception
-                        ' Inside a caller's transaction the failure is thrown as a plain Exception
-                        ' before anything is logged, and the caller must catch it and roll back.
-                        ' Outside a transaction it is logged and rethrown, so the caller sees that
-                        ' the write failed.
+                        ' Inside a caller's transaction the failure is thrown, carried by a new
+                        ' Exception, before anything is logged, and the caller must catch it and
+                        ' roll back. Outside a transaction it is logged and rethrown, so the caller
+                        ' sees that the write failed.
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Name")
                         Throw
@@ -912,7 +912,7 @@ Partial Public Class POS_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Status")
                         Throw
@@ -972,7 +972,7 @@ Partial Public Class POS_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Store")
                         Throw
@@ -1032,7 +1032,7 @@ Partial Public Class POS_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Passx")
                         Throw
@@ -1093,7 +1093,7 @@ Partial Public Class POS_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Allowdelete")
                         Throw
@@ -1154,7 +1154,7 @@ Partial Public Class POS_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Client")
                         Throw
@@ -1214,7 +1214,7 @@ Partial Public Class POS_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Maingroup")
                         Throw
@@ -1275,7 +1275,7 @@ Partial Public Class POS_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Pricepolicy")
                         Throw
@@ -1335,7 +1335,7 @@ Partial Public Class POS_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Branch")
                         Throw
@@ -1396,7 +1396,7 @@ Partial Public Class POS_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Setupfields")
                         Throw
@@ -1457,7 +1457,7 @@ Partial Public Class POS_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Servernow")
                         Throw
@@ -1517,7 +1517,7 @@ Partial Public Class POS_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Pos.Scode")
                         Throw
