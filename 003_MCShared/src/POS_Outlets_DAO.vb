@@ -663,7 +663,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                         ' value below is not set.
                         If TransFlag Then
                             'Throw an exception to be catched by Calling Function and rolledback there
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::POS_Outlets.Pos")
                         Throw
@@ -735,7 +735,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                     Catch ex As Exception
                         If TransFlag Then
                             'Throw an exception to be catched by Calling Function and rolledback there
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::POS_Outlets.Outlet")
                         Throw
@@ -805,7 +805,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                     Catch ex As Exception
                         If TransFlag Then
                             'Throw an exception to be catched by Calling Function and rolledback there
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::POS_Outlets.Scode")
                         Throw
@@ -875,7 +875,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                     Catch ex As Exception
                         If TransFlag Then
                             'Throw an exception to be catched by Calling Function and rolledback there
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::POS_Outlets.Servernow")
                         Throw
