@@ -592,11 +592,11 @@ Public Class Pics_DAO
                         SqlCmdObj.ExecuteNonQuery()
                         If Not DBTransEnable Then Sqlcon.Close()
                     Catch ex As Exception
-                        ' With a transaction, a failed write throws a plain Exception for the
-                        ' caller to roll back. Without one, it is logged and rethrown, so the cache
-                        ' below is not updated.
+                        ' With a transaction, a failed write throws an Exception carrying the error
+                        ' for the caller to roll back. Without one, it is logged and rethrown, so
+                        ' the cache below is not updated.
                         If DBTransEnable Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Pics.Picx")
                             Throw
@@ -650,7 +650,7 @@ Public Class Pics_DAO
                         If Not DBTransEnable Then Sqlcon.Close()
                     Catch ex As Exception
                         If DBTransEnable Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Pics.Category")
                             Throw
@@ -702,7 +702,7 @@ Public Class Pics_DAO
                         If Not DBTransEnable Then Sqlcon.Close()
                     Catch ex As Exception
                         If DBTransEnable Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Pics.Keycode")
                             Throw
@@ -754,7 +754,7 @@ Public Class Pics_DAO
                         If Not DBTransEnable Then Sqlcon.Close()
                     Catch ex As Exception
                         If DBTransEnable Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Pics.Status")
                             Throw
@@ -806,7 +806,7 @@ Public Class Pics_DAO
                         If Not DBTransEnable Then Sqlcon.Close()
                     Catch ex As Exception
                         If DBTransEnable Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Pics.Smallpic")
                             Throw
