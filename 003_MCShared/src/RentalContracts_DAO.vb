@@ -856,8 +856,8 @@ Partial Public Class RentalContracts_DAO
     ''' Serial and caches the whole record. Set with UpdateDB writes this one column for Serial.
     ''' With UpdateInternalObj it stores the value in the cache, creating a blank object for
     ''' Serial first if needed. The cache is not updated when the write failed: without
-    ''' DBTrans a failed write is logged and rethrown; with DBTrans it is rethrown as a bare
-    ''' Exception.
+    ''' DBTrans a failed write is logged and rethrown; with DBTrans it is rethrown in a new
+    ''' Exception that carries it.
     ''' </summary>
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
@@ -892,7 +892,7 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         ' The throw comes before LogError, so inside a transaction the failure is
                         ' not logged here.
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Code")
                         Throw
                     Finally
@@ -937,7 +937,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Fromdate")
                         Throw
                     Finally
@@ -980,7 +980,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Fromtime")
                         Throw
                     Finally
@@ -1023,7 +1023,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Todate")
                         Throw
                     Finally
@@ -1066,7 +1066,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Totime")
                         Throw
                     Finally
@@ -1109,7 +1109,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Client")
                         Throw
                     Finally
@@ -1152,7 +1152,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Maxhours")
                         Throw
                     Finally
@@ -1195,7 +1195,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Maxkm")
                         Throw
                     Finally
@@ -1238,7 +1238,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Sidetype")
                         Throw
                     Finally
@@ -1281,7 +1281,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Sidecode")
                         Throw
                     Finally
@@ -1324,7 +1324,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Scode")
                         Throw
                     Finally
@@ -1371,7 +1371,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Servernow")
                         Throw
                     Finally
@@ -1418,7 +1418,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Remarks")
                         Throw
                     Finally
@@ -1461,7 +1461,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Startlocation")
                         Throw
                     Finally
@@ -1504,7 +1504,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Endlocation")
                         Throw
                     Finally
@@ -1547,7 +1547,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Fromworker")
                         Throw
                     Finally
@@ -1590,7 +1590,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Toworker")
                         Throw
                     Finally
@@ -1633,7 +1633,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Startkm")
                         Throw
                     Finally
@@ -1676,7 +1676,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Endkm")
                         Throw
                     Finally
@@ -1719,7 +1719,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.ContractStatus")
                         Throw
                     Finally
@@ -1766,7 +1766,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Document")
                         Throw
                     Finally
@@ -1809,7 +1809,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Itemcode")
                         Throw
                     Finally
@@ -1855,7 +1855,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Amount")
                         Throw
                     Finally
@@ -1898,7 +1898,7 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Coin")
                         Throw
                     Finally
