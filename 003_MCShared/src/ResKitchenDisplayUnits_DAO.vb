@@ -772,11 +772,11 @@ Public Class ResKitchenDisplayUnits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not IsGlobalTrans Then Conx.Close()
                     Catch ex As Exception
-                        ' Under a caller's transaction a failure throws a plain exception and the
-                        ' details go nowhere. Otherwise the failure is logged and rethrown, so the
-                        ' cache below is not updated.
+                        ' Under a caller's transaction a failure throws an exception that carries
+                        ' the original. Otherwise the failure is logged and rethrown, so the cache
+                        ' below is not updated.
                         If IsGlobalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Name")
                             Throw New Exception(ex.ToString)
@@ -833,7 +833,7 @@ Public Class ResKitchenDisplayUnits_DAO
                         If Not IsGlobalTrans Then Conx.Close()
                     Catch ex As Exception
                         If IsGlobalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Status")
                             Throw New Exception(ex.ToString)
@@ -888,7 +888,7 @@ Public Class ResKitchenDisplayUnits_DAO
                         If Not IsGlobalTrans Then Conx.Close()
                     Catch ex As Exception
                         If IsGlobalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Branch")
                             Throw New Exception(ex.ToString)
@@ -943,7 +943,7 @@ Public Class ResKitchenDisplayUnits_DAO
                         If Not IsGlobalTrans Then Conx.Close()
                     Catch ex As Exception
                         If IsGlobalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Pincode")
                             Throw New Exception(ex.ToString)
@@ -998,7 +998,7 @@ Public Class ResKitchenDisplayUnits_DAO
                         If Not IsGlobalTrans Then Conx.Close()
                     Catch ex As Exception
                         If IsGlobalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Servernow")
                             Throw New Exception(ex.ToString)
@@ -1053,7 +1053,7 @@ Public Class ResKitchenDisplayUnits_DAO
                         If Not IsGlobalTrans Then Conx.Close()
                     Catch ex As Exception
                         If IsGlobalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.Scode")
                             Throw New Exception(ex.ToString)
@@ -1108,7 +1108,7 @@ Public Class ResKitchenDisplayUnits_DAO
                         If Not IsGlobalTrans Then Conx.Close()
                     Catch ex As Exception
                         If IsGlobalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.DisplayType")
                             Throw New Exception(ex.ToString)
@@ -1163,7 +1163,7 @@ Public Class ResKitchenDisplayUnits_DAO
                         If Not IsGlobalTrans Then Conx.Close()
                     Catch ex As Exception
                         If IsGlobalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ResKitchenDisplayUnits.StartTimex")
                             Throw New Exception(ex.ToString)
