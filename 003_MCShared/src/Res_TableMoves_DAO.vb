@@ -705,7 +705,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         ' Inside a transaction the failure is thrown so the caller can roll back.
                         ' Without one, the error is logged and then rethrown.
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Restable")
                             Throw
@@ -768,7 +768,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Status")
                             Throw
@@ -825,7 +825,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Itemcode")
                             Throw
@@ -882,7 +882,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Qty")
                             Throw
@@ -939,7 +939,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Price")
                             Throw
@@ -996,7 +996,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Document")
                             Throw
@@ -1053,7 +1053,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Ordertime")
                             Throw
@@ -1110,7 +1110,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Closetime")
                             Throw
@@ -1167,7 +1167,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Salesman")
                             Throw
@@ -1224,7 +1224,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Remarks")
                             Throw
@@ -1281,7 +1281,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Pos")
                             Throw
@@ -1338,7 +1338,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         If Not UsingExistingTransaction Then Cn.Close()
                     Catch Ex As Exception
                         If UsingExistingTransaction Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         Else
                             LogError(Ex, " ::Res_TableMoves.Groupkey")
                             Throw
