@@ -546,9 +546,9 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        ' Inside a caller's transaction a bare exception is rethrown. Otherwise
-                        ' the error is logged and rethrown.
-                        If UseInputDBTrans = True Then Throw New Exception
+                        ' Inside a caller's transaction a new exception carrying the original is
+                        ' rethrown. Otherwise the error is logged and rethrown.
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Name")
                         Throw
                     Finally
@@ -601,7 +601,7 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Scode")
                         Throw
                     Finally
@@ -650,7 +650,7 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Status")
                         Throw
                     Finally
@@ -699,7 +699,7 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Outlet")
                         Throw
                     Finally
@@ -748,7 +748,7 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Section")
                         Throw
                     Finally
@@ -797,7 +797,7 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Pax")
                         Throw
                     Finally
@@ -846,7 +846,7 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Remarks")
                         Throw
                     Finally
@@ -895,7 +895,7 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Mincharge")
                         Throw
                     Finally
@@ -944,7 +944,7 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Servernow")
                         Throw
                     Finally
