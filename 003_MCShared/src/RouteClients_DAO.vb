@@ -553,9 +553,9 @@ Public Class RouteClients_DAO
                     Catch ex As Exception
                         ' Outside a transaction a failed write is logged and then thrown, so the
                         ' cached field below is not set either.
-                        If InTrans Then Throw New System.Exception()
+                        If InTrans Then Throw New System.Exception(ex.Message, ex)
                         LogError(ex, " ::RouteClients.Client")
-                        Throw New System.Exception()
+                        Throw New System.Exception(ex.Message, ex)
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
@@ -606,9 +606,9 @@ Public Class RouteClients_DAO
                         _Command.ExecuteNonQuery()
                         If Not InTrans Then _Connection.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New System.Exception()
+                        If InTrans Then Throw New System.Exception(ex.Message, ex)
                         LogError(ex, " ::RouteClients.Scode")
-                        Throw New System.Exception()
+                        Throw New System.Exception(ex.Message, ex)
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
@@ -657,9 +657,9 @@ Public Class RouteClients_DAO
                         _Command.ExecuteNonQuery()
                         If Not InTrans Then _Connection.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New System.Exception()
+                        If InTrans Then Throw New System.Exception(ex.Message, ex)
                         LogError(ex, " ::RouteClients.Remarks")
-                        Throw New System.Exception()
+                        Throw New System.Exception(ex.Message, ex)
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
@@ -708,9 +708,9 @@ Public Class RouteClients_DAO
                         _Command.ExecuteNonQuery()
                         If Not InTrans Then _Connection.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New System.Exception()
+                        If InTrans Then Throw New System.Exception(ex.Message, ex)
                         LogError(ex, " ::RouteClients.Route")
-                        Throw New System.Exception()
+                        Throw New System.Exception(ex.Message, ex)
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
@@ -759,9 +759,9 @@ Public Class RouteClients_DAO
                         _Command.ExecuteNonQuery()
                         If Not InTrans Then _Connection.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New System.Exception()
+                        If InTrans Then Throw New System.Exception(ex.Message, ex)
                         LogError(ex, " ::RouteClients.Servernow")
-                        Throw New System.Exception()
+                        Throw New System.Exception(ex.Message, ex)
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
