@@ -995,14 +995,14 @@ Public Class RouteMoves_DAO
                         End If
 
                     Catch ex As Exception
-                        ' Inside a transaction the failure is rethrown without logging and without
-                        ' the cause, so the caller can roll back. On its own connection it is
-                        ' logged and then thrown, so the cache below is not touched.
+                        ' Inside a transaction the failure is rethrown without logging, carrying the
+                        ' cause, so the caller can roll back. On its own connection it is logged and
+                        ' then thrown, so the cache below is not touched.
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Movedate")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1061,10 +1061,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Client")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1120,10 +1120,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Route")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1179,10 +1179,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Supervisor")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1238,10 +1238,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Salesman")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1297,10 +1297,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Vehicle")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1356,10 +1356,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Driver")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1415,10 +1415,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Scode")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1474,10 +1474,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Servernow")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1533,10 +1533,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Routeremarks")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1592,10 +1592,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Opremarks")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1651,10 +1651,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Status")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
