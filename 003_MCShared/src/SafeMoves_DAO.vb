@@ -783,15 +783,15 @@ Public Class SafeMoves_DAO
                             Con.Close()
                         End If
                     Catch ex As Exception
-                        ' Inside a transaction a failure is rethrown as a plain Exception so the
-                        ' caller can roll back. On that path nothing is logged, and the cache
-                        ' update below is skipped. Outside a transaction the failure is logged
-                        ' and then thrown, so the cache update is skipped there too.
+                        ' Inside a transaction a failure is rethrown, carried by a new Exception, so
+                        ' the caller can roll back. On that path nothing is logged, and the cache
+                        ' update below is skipped. Outside a transaction the failure is logged and
+                        ' then thrown, so the cache update is skipped there too.
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Movedate")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         ' Only a connection created in this setter is disposed.
@@ -850,10 +850,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Safe")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -910,10 +910,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Qtyin")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -968,10 +968,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Qtyout")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1026,10 +1026,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Scode")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1087,10 +1087,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Movetext")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1145,10 +1145,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Flag")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1203,10 +1203,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Movecode")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1261,10 +1261,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Sidecode")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1319,10 +1319,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Code")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1377,10 +1377,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Check")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1435,10 +1435,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Bankmove")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1493,10 +1493,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Sidename")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1551,10 +1551,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Pos")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1609,10 +1609,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Adjustment")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1669,10 +1669,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Servernow")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1727,10 +1727,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Cc")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1787,10 +1787,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Coin")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1845,10 +1845,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Groupkey")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1903,10 +1903,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Coinrate")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1961,10 +1961,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Collector")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2019,10 +2019,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.PaidToPersonName")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2077,10 +2077,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.PaidToIDNo")
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
