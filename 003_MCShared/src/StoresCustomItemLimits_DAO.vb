@@ -697,9 +697,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Itemcode")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -755,9 +755,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Store")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -814,9 +814,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Minqty")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -873,9 +873,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Maxqty")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -932,9 +932,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Reorderlimit")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -991,9 +991,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Scode")
-                        Throw New Exception
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
