@@ -776,10 +776,10 @@ Partial Public Class items_DAO
                         ' roll back. Outside one it is logged and then raised too, so the cache
                         ' below is left as it was.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Name")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -843,10 +843,10 @@ Partial Public Class items_DAO
                         ' A caller's transaction receives the error; without one the failure is
                         ' logged and then raised.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Code")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -907,10 +907,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Supplier")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -971,10 +971,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Maingroup")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1034,10 +1034,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Subgroup")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1098,10 +1098,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Remarks")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1162,10 +1162,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Buyprice")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1225,10 +1225,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Sellprice")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1288,10 +1288,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Minstock")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1351,10 +1351,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Maxstock")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1415,10 +1415,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Status")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1479,10 +1479,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Salestaxes")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1542,10 +1542,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Packsize")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1605,10 +1605,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Orderqty")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1670,10 +1670,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Lastupdate")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1735,10 +1735,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Partno")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1798,10 +1798,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Weight")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1861,10 +1861,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Volume")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1924,10 +1924,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Branch")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1987,10 +1987,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Treegroup")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2050,10 +2050,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Group3")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2113,10 +2113,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Isproduct")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2176,10 +2176,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Israw")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2239,10 +2239,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Showonline")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2303,10 +2303,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Sellprice2")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2366,10 +2366,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Sellprice3")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2429,10 +2429,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Sellprice4")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2493,10 +2493,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Minsellprice")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2556,10 +2556,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Internetprice")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2619,10 +2619,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Group4")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2685,10 +2685,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Hasbatchno")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2749,10 +2749,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Ename")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2812,10 +2812,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Itemtype")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2875,10 +2875,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Costcoin")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2938,10 +2938,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Exwork")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -3001,10 +3001,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.DiffCacheTime")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -3065,10 +3065,10 @@ Partial Public Class items_DAO
                     Catch ex As Exception
                         ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Unit")
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
