@@ -559,8 +559,9 @@ Public Class Bankmoves_DAO
         Try
             If Not IncludedInTrans Then
                 concnx.Open()
-                ' DBTrans is ByRef, so when the caller passed none, the caller's variable ends up
-                ' holding the transaction opened here.
+                ' DBTrans is ByRef, so when the caller passed none, the caller's variable holds the
+                ' transaction opened here during the call. It is set back to Nothing once committed
+                ' or rolled back.
                 DBTrans = concnx.BeginTransaction
             End If
             Dim SerialItem As Integer
@@ -571,6 +572,7 @@ Public Class Bankmoves_DAO
             Next
             If Not IncludedInTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 concnx.Close()
             End If
             RetObj = True
@@ -581,6 +583,7 @@ Public Class Bankmoves_DAO
             ' leaves the rollback to the caller.
             If IncludedInTrans Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             concnx.Dispose()
         End Try
         Return RetObj
@@ -833,6 +836,7 @@ Public Class Bankmoves_DAO
                 Next
                 If Not IncludedInTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     concnx.Close()
                 End If
                 RetObj = True
@@ -841,6 +845,7 @@ Public Class Bankmoves_DAO
                 RetObj = False
                 If IncludedInTrans Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 concnx.Dispose()
             End Try
         End Using
