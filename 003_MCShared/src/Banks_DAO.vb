@@ -304,8 +304,8 @@ Public Class Banks_DAO
         Try
             If Not IsPartOfTransaction Then
                 Cn.Open()
-                ' DBTrans is ByRef, so a caller that passed Nothing ends up holding this
-                ' transaction, already committed or rolled back.
+                ' DBTrans is ByRef, so a caller that passed Nothing holds this transaction during
+                ' the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = Cn.BeginTransaction
             End If
 
@@ -316,6 +316,7 @@ Public Class Banks_DAO
 
             If Not IsPartOfTransaction Then
                 DBTrans.Commit() 'Commit
+                DBTrans = Nothing
                 Cn.Close()
             End If
             RetObj = True
@@ -326,6 +327,7 @@ Public Class Banks_DAO
             If IsPartOfTransaction Then Throw New Exception()
             ' DBTrans is still Nothing here if opening the connection failed.
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             Cn.Dispose()
         End Try
         Return RetObj
@@ -586,8 +588,8 @@ Public Class Banks_DAO
             Try
                 If Not IsPartOfTransaction Then
                     Cn.Open()
-                    ' DBTrans is ByRef, so a caller that passed Nothing ends up holding this
-                    ' transaction, already committed or rolled back.
+                    ' DBTrans is ByRef, so a caller that passed Nothing holds this transaction
+                    ' during the call. It is set back to Nothing once committed or rolled back.
                     DBTrans = Cn.BeginTransaction
                 End If
 
@@ -638,6 +640,7 @@ Public Class Banks_DAO
 
                 If Not IsPartOfTransaction Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Cn.Close()
                 End If
                 RetObj = True
@@ -651,6 +654,7 @@ Public Class Banks_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     Cn.Dispose()
                 End If
 
