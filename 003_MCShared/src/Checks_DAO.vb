@@ -297,9 +297,9 @@ Public Class Checks_DAO
     End Function
     ''' <summary>
     ''' This deletes the listed serials all-or-nothing. Without DBTrans it opens a connection and
-    ''' its own transaction. Because DBTrans is ByRef, a caller that passed Nothing gets back that
-    ''' transaction, already committed or rolled back. An empty list commits nothing and returns
-    ''' True.
+    ''' its own transaction. Because DBTrans is ByRef, a caller that passed Nothing holds that
+    ''' transaction during the call; it is set back to Nothing once committed or rolled back. An
+    ''' empty list commits nothing and returns True.
     ''' </summary>
     Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As Boolean
         Dim Result As Boolean = False
@@ -325,6 +325,7 @@ Public Class Checks_DAO
             Next
             If Not IsWithinTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 cn.Close()
             End If
             Result = True
@@ -337,6 +338,7 @@ Public Class Checks_DAO
                 ' DBTrans is still Nothing when Open failed before BeginTransaction, so there is
                 ' nothing to roll back.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 cn.Dispose()
             End If
         End Try
@@ -590,6 +592,7 @@ Public Class Checks_DAO
                 Next
                 If Not IsWithinTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     cn.Close()
                 End If
                 Retval = True
@@ -600,6 +603,7 @@ Public Class Checks_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     cn.Dispose()
                 End If
             End Try
