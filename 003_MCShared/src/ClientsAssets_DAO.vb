@@ -363,8 +363,8 @@ Public Class ClientsAssets_DAO
         Try
             If Not TransActionUsedFlag Then
                 Con.Open()
-                ' DBTrans is ByRef, so a caller variable passed in as Nothing receives this
-                ' transaction.
+                ' DBTrans is ByRef, so a caller variable passed in as Nothing holds this transaction
+                ' during the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = Con.BeginTransaction()
             End If
 
@@ -376,6 +376,7 @@ Public Class ClientsAssets_DAO
             Next
             If Not TransActionUsedFlag Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
             Ret = True
@@ -388,6 +389,7 @@ Public Class ClientsAssets_DAO
                 ' DBTrans is still Nothing if opening the connection failed.
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 Con.Dispose()
             End If
@@ -641,8 +643,9 @@ Public Class ClientsAssets_DAO
             Try
                 If Not TransActionUsedFlag Then
                     Con.Open()
-                    ' DBTrans is ByRef, so a caller variable passed in as Nothing receives this
-                    ' transaction.
+                    ' DBTrans is ByRef, so a caller variable passed in as Nothing holds this
+                    ' transaction during the call. It is set back to Nothing once committed or
+                    ' rolled back.
                     DBTrans = Con.BeginTransaction
                 End If
                 Cmd.Transaction = DBTrans
@@ -683,6 +686,7 @@ Public Class ClientsAssets_DAO
 
                 If Not TransActionUsedFlag Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
                 UpdateDataTable = True
@@ -696,6 +700,7 @@ Public Class ClientsAssets_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     Con.Dispose()
                 End If
