@@ -294,9 +294,8 @@ Public Class ClientsItemsLocks_DAO
         Try
             If myTrans = False Then
                 Con.Open()
-                ' DBTrans is ByRef, so the transaction started here is written back to the
-                ' caller's variable. After the call the caller holds a finished transaction
-                ' object, not Nothing.
+                ' DBTrans is ByRef, so the transaction started here is written back to the caller's
+                ' variable during the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = Con.BeginTransaction
             End If
 
@@ -306,6 +305,7 @@ Public Class ClientsItemsLocks_DAO
 
             If myTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
 
@@ -316,6 +316,7 @@ Public Class ClientsItemsLocks_DAO
             ' Inside a caller's transaction the error is rethrown for the caller to roll back.
             ' Otherwise this method's own transaction is rolled back, if it was started.
             If myTrans = True Then Throw (New Exception) Else If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+            DBTrans = Nothing
             Con.Dispose()
         End Try
 
@@ -553,7 +554,7 @@ Public Class ClientsItemsLocks_DAO
                 If MyTrans = False Then
                     Con.Open()
                     ' As in DeleteSomeItems, a transaction started here is written back to the
-                    ' caller's variable.
+                    ' caller's variable and set back to Nothing once finished.
                     DBTrans = Con.BeginTransaction
                 End If
                 cmd.Transaction = DBTrans
@@ -598,6 +599,7 @@ Public Class ClientsItemsLocks_DAO
 
                 If MyTrans = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
 
@@ -606,6 +608,7 @@ Public Class ClientsItemsLocks_DAO
                 LogError(ex, " ::ClientsItemsLocks.UpdateDataTbl")
                 stRes = False
                 If MyTrans = True Then Throw New Exception Else If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+                DBTrans = Nothing
                 Con.Dispose()
             End Try
         End Using
