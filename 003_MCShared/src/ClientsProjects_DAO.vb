@@ -578,7 +578,7 @@ Public Class ClientsProjects_DAO
                If Not IsNothing(DBTrans) Then DBTrans.Rollback()
             End If
          Finally
-            If Not InsideTrans Then Conn.Dispose()
+            If Not InsideTrans Then DBTrans = Nothing : Conn.Dispose()
          End Try
       End Using
       Return Result
