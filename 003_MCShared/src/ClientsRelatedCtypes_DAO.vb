@@ -217,8 +217,8 @@ Public Class ClientsRelatedCtypes_DAO
         Try
             If CnIsItParamter = False Then
                 Cn.Open()
-                ' DBTrans is ByRef, so the caller's variable receives this transaction, which is
-                ' committed or rolled back here.
+                ' DBTrans is ByRef, so the caller's variable holds this transaction during the call.
+                ' It is committed or rolled back here and then set back to Nothing.
                 DBTrans = Cn.BeginTransaction()
             End If
             ' All deletions succeed together or are rolled back together. An empty list commits
@@ -230,6 +230,7 @@ Public Class ClientsRelatedCtypes_DAO
             Next
             If CnIsItParamter = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Cn.Close()
             End If
             result = True
@@ -242,6 +243,7 @@ Public Class ClientsRelatedCtypes_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 Cn.Dispose()
             End If
         End Try
@@ -450,8 +452,8 @@ Public Class ClientsRelatedCtypes_DAO
             Try
                 If CnIsItParamter = False Then
                     Cn.Open()
-                    ' DBTrans is ByRef, so the caller's variable receives the transaction opened
-                    ' here.
+                    ' DBTrans is ByRef, so the caller's variable holds the transaction opened here
+                    ' until it is committed or rolled back and set back to Nothing.
                     DBTrans = Cn.BeginTransaction()
                 End If
                 cmd.Transaction = DBTrans
@@ -489,6 +491,7 @@ Public Class ClientsRelatedCtypes_DAO
                 Next
                 If CnIsItParamter = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Cn.Close()
                 End If
                 result = True
@@ -499,6 +502,7 @@ Public Class ClientsRelatedCtypes_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     Cn.Dispose()
                 End If
             End Try
