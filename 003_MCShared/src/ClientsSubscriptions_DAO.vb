@@ -326,9 +326,9 @@ Public Class ClientsSubscriptions_DAO
         Try
             If Not _ExternalTrans Then
                 _Con.Open()
-                ' DBTrans is ByRef, so a caller that passed Nothing gets back this transaction
-                ' after it has been committed or rolled back. An empty list commits an empty
-                ' transaction and returns True.
+                ' DBTrans is ByRef, so a caller that passed Nothing holds this transaction during
+                ' the call; it is set back to Nothing once committed or rolled back. An empty list
+                ' commits an empty transaction and returns True.
                 DBTrans = _Con.BeginTransaction
             End If
             For Each _Serial As Integer In Serials
@@ -340,6 +340,7 @@ Public Class ClientsSubscriptions_DAO
             Next
             If _ExternalTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 _Con.Close()
             End If
             _Result = True
@@ -353,6 +354,7 @@ Public Class ClientsSubscriptions_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 _Con.Dispose()
             End If
@@ -543,8 +545,8 @@ Public Class ClientsSubscriptions_DAO
             Try
                 If Not _ExternalTrans Then
                     _Con.Open()
-                    ' DBTrans is ByRef. A caller that passed Nothing gets back the transaction
-                    ' started here, already committed or rolled back.
+                    ' DBTrans is ByRef. A caller that passed Nothing holds the transaction started
+                    ' here during the call; it is set back to Nothing once committed or rolled back.
                     DBTrans = _Con.BeginTransaction
                 End If
                 cmd.Transaction = DBTrans
@@ -583,6 +585,7 @@ Public Class ClientsSubscriptions_DAO
                 Next
                 If Not _ExternalTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     _Con.Close()
                 End If
                 _Result = True
@@ -594,6 +597,7 @@ Public Class ClientsSubscriptions_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     _Con.Dispose()
                 End If
