@@ -351,8 +351,9 @@ Public Class Clients_DAO
             Try
                 If Not Trans_Flag Then
                     Cnn.Open()
-                    ' DBTrans is ByRef, so a caller that passed a variable holding Nothing gets
-                    ' this method's transaction back in that variable.
+                    ' DBTrans is ByRef, so a caller that passed a variable holding Nothing holds
+                    ' this method's transaction during the call. It is set back to Nothing once
+                    ' committed or rolled back.
                     DBTrans = Cnn.BeginTransaction()
                 End If
                 For Each Serial As Integer In Serials
@@ -364,6 +365,7 @@ Public Class Clients_DAO
                 Next
                 If Not Trans_Flag Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Cnn.Close()
                 End If
                 Sucss = True
@@ -375,6 +377,7 @@ Public Class Clients_DAO
                 Else
                     If Not IsNothing(DBTrans) Then _
                         DBTrans.Rollback()
+                    DBTrans = Nothing
                     Cnn.Dispose()
                 End If
             End Try
@@ -609,8 +612,8 @@ Public Class Clients_DAO
                 Try
                     If Not Trans_Flag Then
                         Cnn.Open()
-                        ' As in DeleteSomeItems, the ByRef DBTrans hands this method's transaction
-                        ' back to a caller that passed Nothing.
+                        ' As in DeleteSomeItems, the ByRef DBTrans holds this method's transaction
+                        ' during the call and is set back to Nothing once it is finished.
                         DBTrans = Cnn.BeginTransaction
                     End If
                     Command.Transaction = DBTrans
@@ -652,6 +655,7 @@ Public Class Clients_DAO
                     Next
                     If Not Trans_Flag Then
                         DBTrans.Commit()
+                        DBTrans = Nothing
                         Cnn.Close()
                     End If
                     Success = True
@@ -665,6 +669,7 @@ Public Class Clients_DAO
                     Else
                         If Not IsNothing(DBTrans) Then
                             DBTrans.Rollback()
+                            DBTrans = Nothing
                         End If
                         Cnn.Dispose()
                     End If
