@@ -295,13 +295,14 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
         Dim IsInTrans As Boolean = False
         If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else Conn = DBTrans.Connection : IsInTrans = True
         Try
-            ' Both statements after Then run only when no transaction was passed. Because DBTrans
-            ' is ByRef, a caller that passed Nothing gets back the transaction started here.
+            ' Both statements after Then run only when no transaction was passed. Because DBTrans is
+            ' ByRef, a caller that passed Nothing holds the transaction started here during the
+            ' call; it is set back to Nothing once committed or rolled back.
             If Not IsInTrans Then Conn.Open() : DBTrans = Conn.BeginTransaction
             For Each Serial As Integer In Serials
                 If DeleteItem(Serial, DBTrans) <> EnumDeleteCmove.Success Then Throw New Exception
             Next
-            If Not IsInTrans Then DBTrans.Commit() : Conn.Close()
+            If Not IsInTrans Then DBTrans.Commit() : DBTrans = Nothing : Conn.Close()
             Res = True
         Catch ex As Exception
             LogError(ex, " ::Cmoves.DeleteSomeItems")
@@ -309,6 +310,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
             ' Inside the caller's transaction the error is thrown and rollback is left to the
             ' caller. A transaction started here is rolled back here.
             If IsInTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             Conn.Dispose()
         End Try
         Return Res
@@ -544,7 +546,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 Next
                 ' Row states are not reset here. Calling again with the same table repeats the
                 ' inserts, updates and deletes unless the caller accepts the changes first.
-                If Not IsInTrans Then DBTrans.Commit() : Conn.Close()
+                If Not IsInTrans Then DBTrans.Commit() : DBTrans = Nothing : Conn.Close()
                 Res = True
             Catch ex As Exception
                 LogError(ex, " ::Cmoves.UpdateDataTable")
@@ -552,6 +554,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 ' Inside the caller's transaction the error is thrown and rollback is left to the
                 ' caller. A transaction started here is rolled back here.
                 If IsInTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 Conn.Dispose()
             End Try
         End Using
