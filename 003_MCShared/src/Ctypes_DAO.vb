@@ -209,9 +209,9 @@ Public Class Ctypes_DAO
         Try
             If Not ExternalTrans Then
                 conn.Open()
-                ' DBTrans is ByRef, so a caller that passed a variable holding Nothing gets back
-                ' this transaction, which is already committed or rolled back by the time the
-                ' method returns.
+                ' DBTrans is ByRef, so a caller that passed a variable holding Nothing holds this
+                ' transaction during the call. It is set back to Nothing once committed or rolled
+                ' back.
                 DBTrans = conn.BeginTransaction
             End If
 
@@ -223,6 +223,7 @@ Public Class Ctypes_DAO
             Next
             If Not ExternalTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 conn.Close()
             End If
             Result = True
@@ -233,6 +234,7 @@ Public Class Ctypes_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 conn.Dispose()
             End If
 
@@ -461,6 +463,7 @@ Public Class Ctypes_DAO
                 Next
                 If Not ExternalTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     conn.Close()
                 End If
 
@@ -472,6 +475,7 @@ Public Class Ctypes_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     conn.Dispose()
                 End If
 
