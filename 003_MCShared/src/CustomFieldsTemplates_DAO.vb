@@ -276,7 +276,8 @@ Public Class CustomFieldsTemplates_DAO
             If (Not UseTrans) Then
                 SqlCon.Open()
                 ' When no transaction is given, one is opened here so the whole list is deleted or
-                ' none of it is. The ByRef DBTrans then holds this transaction after the call.
+                ' none of it is. The ByRef DBTrans holds this transaction during the call and is set
+                ' back to Nothing afterwards.
                 DBTrans = SqlCon.BeginTransaction()
             End If
             ' An empty list deletes nothing and still commits and returns True.
@@ -301,7 +302,7 @@ Public Class CustomFieldsTemplates_DAO
                 If (Not IsNothing(DBTrans)) Then DBTrans.Rollback()
             End If
         Finally
-            If Not UseTrans Then SqlCon.Dispose()
+            If Not UseTrans Then DBTrans = Nothing : SqlCon.Dispose()
         End Try
         Return Res
     End Function
@@ -534,8 +535,8 @@ Public Class CustomFieldsTemplates_DAO
         Using SqlCmd As New SqlCommand("", SqlCon)
             Try
                 ' Without a caller transaction, all row changes go into one local transaction, so
-                ' either the whole table is written or nothing is. The ByRef DBTrans then holds
-                ' that transaction after the call.
+                ' either the whole table is written or nothing is. The ByRef DBTrans holds that
+                ' transaction during the call and is set back to Nothing afterwards.
                 If Not UseTrans Then
                     SqlCon.Open()
                     DBTrans = SqlCon.BeginTransaction()
@@ -588,7 +589,7 @@ Public Class CustomFieldsTemplates_DAO
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
                 End If
             Finally
-                If Not UseTrans Then SqlCon.Dispose()
+                If Not UseTrans Then DBTrans = Nothing : SqlCon.Dispose()
             End Try
         End Using
         UpdateDataTable = ResuFlag
