@@ -211,8 +211,8 @@ Partial Public Class CustomFields_DAO
 
     ''' <summary>
     ''' Deletes all the Serials atomically. Without a caller's transaction it opens its own, and
-    ''' because DBTrans is ByRef the caller's variable receives it. An empty list commits nothing
-    ''' and returns True.
+    ''' because DBTrans is ByRef the caller's variable holds it during the call; it is set back to
+    ''' Nothing once finished. An empty list commits nothing and returns True.
     ''' </summary>
     Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As Boolean
 
@@ -245,6 +245,7 @@ Partial Public Class CustomFields_DAO
 
             If Not InternalTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
 
@@ -257,6 +258,7 @@ Partial Public Class CustomFields_DAO
             ' opened here is rolled back.
             If InternalTrans Then Throw New Exception()
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             Con.Dispose()
 
         End Try
@@ -578,6 +580,7 @@ Partial Public Class CustomFields_DAO
 
                 If Not InternaConnection Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     DBcon.Close()
                 End If
 
@@ -589,6 +592,7 @@ Partial Public Class CustomFields_DAO
                 ' is rolled back.
                 If InternaConnection Then Throw New Exception()
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 DBcon.Dispose()
 
                 Return False
