@@ -145,8 +145,8 @@ Public Class DocClasses_DAO
         Try
             If Not UseExistingTransaction Then
                 cn.Open()
-                ' DBTrans is ByRef, so the caller's variable is left holding this transaction
-                ' after return.
+                ' DBTrans is ByRef, so the caller's variable holds this transaction during the call.
+                ' It is set back to Nothing once committed or rolled back.
                 DBTrans = cn.BeginTransaction
             End If
             Dim a As Integer
@@ -157,6 +157,7 @@ Public Class DocClasses_DAO
             Next
             If Not UseExistingTransaction Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 cn.Close()
             End If
             IsDeleted = True
@@ -166,6 +167,7 @@ Public Class DocClasses_DAO
             ' The caller owns this transaction, so rolling it back is left to the caller.
             If UseExistingTransaction Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             cn.Dispose()
         End Try
         Return IsDeleted
@@ -358,6 +360,7 @@ Public Class DocClasses_DAO
                 Next
                 If Not UseExistingTransaction Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     cn.Close()
                 End If
                 Ok = True
@@ -367,6 +370,7 @@ Public Class DocClasses_DAO
                 ' The caller owns this transaction and must roll it back.
                 If UseExistingTransaction Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 cn.Dispose()
             End Try
         End Using
