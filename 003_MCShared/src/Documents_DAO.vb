@@ -475,9 +475,9 @@ Public Class Documents_DAO
         Try
             If Not IsTrans Then
                 Conx.Open()
-                ' DBTrans is ByRef, so a caller who passed a variable holding Nothing gets
-                ' this new transaction back in it. After the commit below that variable refers
-                ' to a finished transaction.
+                ' DBTrans is ByRef, so a caller who passed a variable holding Nothing holds this new
+                ' transaction during the call. It is set back to Nothing once committed or rolled
+                ' back.
                 DBTrans = Conx.BeginTransaction
             End If
 
@@ -491,6 +491,7 @@ Public Class Documents_DAO
                 ' Commits only a transaction created here. A caller's transaction is committed
                 ' by the caller.
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Conx.Close()
             End If
 
@@ -506,6 +507,7 @@ Public Class Documents_DAO
                 ' DBTrans is still Nothing if Open failed before BeginTransaction, hence the
                 ' check before rolling back.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 Conx.Dispose()
             End If
         End Try
@@ -766,8 +768,8 @@ Public Class Documents_DAO
             Try
                 If Not IsTrans Then
                     Conx.Open()
-                    ' As in DeleteSomeItems, the transaction created here is written back
-                    ' through the ByRef DBTrans.
+                    ' As in DeleteSomeItems, the transaction created here is held in the ByRef
+                    ' DBTrans during the call and set back to Nothing once finished.
                     DBTrans = Conx.BeginTransaction
                 End If
                 cmd.Transaction = DBTrans
@@ -816,6 +818,7 @@ Public Class Documents_DAO
 
                 If Not IsTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Conx.Close()
                 End If
                 ' Returning from here still disposes the command through Using.
@@ -827,6 +830,7 @@ Public Class Documents_DAO
                 Else
                     ' Guards against Open failing before a transaction existed.
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     Conx.Dispose()
                     Return False
                 End If
