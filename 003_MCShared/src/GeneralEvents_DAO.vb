@@ -217,8 +217,8 @@ Public Class GeneralEvents_DAO
         Try
             If Not TransactionIsUsed Then
                 cn.Open()
-                ' DBTrans is ByRef, so a caller that passed Nothing gets this transaction back
-                ' after the call, already committed or rolled back.
+                ' DBTrans is ByRef, so a caller that passed Nothing holds this transaction during
+                ' the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = cn.BeginTransaction()
             End If
 
@@ -231,6 +231,7 @@ Public Class GeneralEvents_DAO
             Next
             If Not TransactionIsUsed Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 cn.Close()
             End If
             ret = True
@@ -242,6 +243,7 @@ Public Class GeneralEvents_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 cn.Dispose()
             End If
@@ -533,6 +535,7 @@ Public Class GeneralEvents_DAO
                 Next
                 If Not TransactionIsUsed Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     cn.Close()
                 End If
                 SaveSuccess = True
@@ -546,6 +549,7 @@ Public Class GeneralEvents_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     cn.Dispose()
                 End If
