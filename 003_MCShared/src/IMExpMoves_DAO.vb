@@ -290,8 +290,8 @@ Public Class IMExpMoves_DAO
         Try
             If Not InTrans Then
                 Con.Open()
-                ' DBTrans is ByRef, so after the call the caller's variable holds the transaction
-                ' started here.
+                ' DBTrans is ByRef, so during the call the caller's variable holds the transaction
+                ' started here. It is set back to Nothing before returning.
                 DBTrans = Con.BeginTransaction
             End If
             For Each Serial As Integer In Serials
@@ -312,7 +312,7 @@ Public Class IMExpMoves_DAO
             If InTrans Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
         Finally
-            If Not InTrans Then Con.Dispose()
+            If Not InTrans Then DBTrans = Nothing : Con.Dispose()
         End Try
         Return Done
     End Function
@@ -525,8 +525,8 @@ Public Class IMExpMoves_DAO
             Try
                 If Not InTrans Then
                     Con.Open()
-                    ' DBTrans is ByRef, so the caller's variable ends up holding the transaction
-                    ' started here.
+                    ' DBTrans is ByRef, so during the call the caller's variable holds the
+                    ' transaction started here. It is set back to Nothing before returning.
                     DBTrans = Con.BeginTransaction
                 End If
                 Cmd.Transaction = DBTrans
@@ -576,7 +576,7 @@ Public Class IMExpMoves_DAO
                 If InTrans Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
             Finally
-                If Not InTrans Then Con.Dispose()
+                If Not InTrans Then DBTrans = Nothing : Con.Dispose()
             End Try
         End Using
         Return Done
