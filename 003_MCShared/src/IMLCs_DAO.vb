@@ -415,8 +415,8 @@ Public Class IMLCs_DAO
         Try
             If Not UsingTrans Then
                 con.Open()
-                ' DBTrans is ByRef, so the caller's variable is left holding this transaction
-                ' after the call.
+                ' DBTrans is ByRef, so the caller's variable holds this transaction during the call.
+                ' It is set back to Nothing once committed or rolled back.
                 DBTrans = con.BeginTransaction
             End If
             For Each Serial In Serials
@@ -428,6 +428,7 @@ Public Class IMLCs_DAO
             Next
             If Not UsingTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 con.Close()
             End If
             done = True
@@ -438,6 +439,7 @@ Public Class IMLCs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 con.Dispose()
             End If
         End Try
@@ -701,6 +703,7 @@ Public Class IMLCs_DAO
 
                 If Not UsingTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
                 Res = True
@@ -714,6 +717,7 @@ Public Class IMLCs_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     Con.Dispose()
                 End If
