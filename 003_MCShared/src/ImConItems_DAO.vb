@@ -596,8 +596,9 @@ Public Class ImConItems_DAO
             Try
                 If Not WithTrans Then
                     Con.Open()
-                    ' With no transaction given, one is begun and written back through the ByRef
-                    ' DBTrans, so all rows are saved or none are.
+                    ' With no transaction given, one is begun and held in the ByRef DBTrans during
+                    ' the call, so all rows are saved or none are. It is set back to Nothing once
+                    ' committed or rolled back.
                     DBTrans = Con.BeginTransaction()
                 End If
                 Cmd.Transaction = DBTrans
@@ -642,6 +643,7 @@ Public Class ImConItems_DAO
                 Next
                 If Not WithTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
                 IsCommit = True
@@ -657,6 +659,7 @@ Public Class ImConItems_DAO
                 ' case threw above.
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
             Finally
                 If Not WithTrans Then Con.Dispose()
