@@ -310,8 +310,9 @@ Public Class ImContainers_DAO
         Try
             If IsExistTrans = False Then
                 Connection.Open()
-                ' When no transaction is given, this method opens its own. Because DBTrans is
-                ' ByRef, the caller's variable then ends up holding this transaction.
+                ' When no transaction is given, this method opens its own. Because DBTrans is ByRef,
+                ' the caller's variable holds this transaction during the call; it is set back to
+                ' Nothing once committed or rolled back.
                 DBTrans = Connection.BeginTransaction()
 
             End If
@@ -323,6 +324,7 @@ Public Class ImContainers_DAO
 
             If IsExistTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Connection.Close()
 
             End If
@@ -335,6 +337,7 @@ Public Class ImContainers_DAO
             End If
             If Not IsNothing(DBTrans) Then
                 DBTrans.Rollback()
+                DBTrans = Nothing
             End If
             Connection.Dispose()
         End Try
@@ -641,6 +644,7 @@ Public Class ImContainers_DAO
 
                 If Not IsExistTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Connection.Close()
                 End If
 
@@ -655,6 +659,7 @@ Public Class ImContainers_DAO
                 ' caller's transaction the error was rethrown above.
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 Connection.Dispose()
             End Try
