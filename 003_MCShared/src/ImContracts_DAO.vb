@@ -230,8 +230,8 @@ Public Class ImContracts_DAO
 		Try
 			If Not IsTrans Then
 				Con.Open()
-				' DBTrans is ByRef, so the transaction started here is also written back to the
-				' caller's variable.
+				' DBTrans is ByRef, so the transaction started here is also held in the caller's
+				' variable during the call. It is set back to Nothing once committed or rolled back.
 				DBTrans = Con.BeginTransaction
 			End If
 
@@ -243,6 +243,7 @@ Public Class ImContracts_DAO
 
 			If Not IsTrans Then
 				DBTrans.Commit()
+				DBTrans = Nothing
 				Con.Close()
 			End If
 			res = True
@@ -251,6 +252,7 @@ Public Class ImContracts_DAO
 			LogError(ex, " ::ImContracts.DeleteSomeItems")
 			res = False
 			If IsTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+			DBTrans = Nothing
 			Con.Dispose()
 		End Try
 		Return res
@@ -528,6 +530,7 @@ Public Class ImContracts_DAO
 				Next
 				If Not IsTrans Then
 					DBTrans.Commit()
+					DBTrans = Nothing
 					Con.Close()
 				End If
 				' Row states are not accepted here, so the same rows are sent again on a later
@@ -539,6 +542,7 @@ Public Class ImContracts_DAO
 				' Inside a caller's transaction the error is rethrown and rollback is left to the
 				' caller. Otherwise the transaction started here is rolled back.
 				If IsTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+				DBTrans = Nothing
 				Con.Dispose()
 			End Try
 		End Using
