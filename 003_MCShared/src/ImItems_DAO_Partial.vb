@@ -215,8 +215,8 @@ Partial Public Class ImItems_DAO
         Try
             If Not TransFlag Then
                 myCn.Open()                                 'if i am using isolated connection open it
-                ' DBTrans is ByRef, so after the call the caller's variable refers to this
-                ' transaction.
+                ' DBTrans is ByRef, so during the call the caller's variable refers to this
+                ' transaction. It is set back to Nothing once committed or rolled back.
                 DBTrans = myCn.BeginTransaction
             End If
             For Each tSerial As Integer In Serials
@@ -226,6 +226,7 @@ Partial Public Class ImItems_DAO
             Next
             If Not TransFlag Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 myCn.Close() 'if i am using isolated connection i only and except closing
             End If
             Res = True
@@ -240,6 +241,7 @@ Partial Public Class ImItems_DAO
                 ' DBTrans is Nothing only when Open or BeginTransaction failed before a
                 ' transaction existed.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 myCn.Dispose()
             End If
         End Try
@@ -497,8 +499,8 @@ Partial Public Class ImItems_DAO
             Try
                 If Not TransFlag Then
                     myCn.Open()                                 'if i am using isolated connection open it
-                    ' The own transaction is stored in the ByRef DBTrans, so the caller's variable
-                    ' refers to it afterwards.
+                    ' The own transaction is stored in the ByRef DBTrans during the call and set
+                    ' back to Nothing once committed or rolled back.
                     DBTrans = myCn.BeginTransaction
                 End If
                 cmdx.Transaction = DBTrans                      'signing cmdx On Tran
@@ -543,6 +545,7 @@ Partial Public Class ImItems_DAO
 
                 If Not TransFlag Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     myCn.Close()                            'if i am using isolated connection i only and except closing
                 End If
 
@@ -554,6 +557,7 @@ Partial Public Class ImItems_DAO
                 ' Only the method's own transaction is rolled back here.
                 If TransFlag Then Throw New Exception       'if I am using transaction THROW Exception  to make the user do rollback
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback() ' in case of my transaction isolated 
+                DBTrans = Nothing
                 myCn.Dispose()
             End Try
         End Using ' cmdx
