@@ -288,8 +288,9 @@ Public Class ImRequiredDocs_DAO
         Try
             If Not UseExistsTrans Then
                 cn.Open()
-                ' DBTrans is ByRef, so a variable that the caller passed as Nothing comes back
-                ' holding this transaction, already committed or rolled back.
+                ' DBTrans is ByRef, so a variable that the caller passed as Nothing holds this
+                ' transaction during the call. It is set back to Nothing once committed or rolled
+                ' back.
                 DBTrans = cn.BeginTransaction
             End If
             For Each i As Integer In Serials
@@ -299,6 +300,7 @@ Public Class ImRequiredDocs_DAO
             Next
             If Not UseExistsTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 cn.Close()
             End If
             Result_ = True
@@ -311,6 +313,7 @@ Public Class ImRequiredDocs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 cn.Dispose()
             End If
         End Try
@@ -562,6 +565,7 @@ Public Class ImRequiredDocs_DAO
             Next
             If Not UseExistsTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 cn.Close()
             End If
             Result = True
@@ -572,6 +576,7 @@ Public Class ImRequiredDocs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 cn.Dispose()
             End If
         Finally
