@@ -268,9 +268,9 @@ Public Class Income_DAO
         Try
             If HasNoTrans = False Then
                 cn.Open()
-                ' DBTrans is ByRef, so a caller that passed a variable holding Nothing gets this
-                ' transaction back in it. It also makes every DeleteItem call below run in the
-                ' transaction.
+                ' DBTrans is ByRef, so a caller that passed a variable holding Nothing holds this
+                ' transaction during the call; it is set back to Nothing once committed or rolled
+                ' back. It also makes every DeleteItem call below run in the transaction.
                 DBTrans = cn.BeginTransaction()
 
             End If
@@ -285,6 +285,7 @@ Public Class Income_DAO
 
             If HasNoTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 cn.Close()
             End If
 
@@ -298,6 +299,7 @@ Public Class Income_DAO
                 ' Rolls back only the transaction this method began. A failure before
                 ' BeginTransaction leaves DBTrans as Nothing.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 cn.Dispose()
             End If
         End Try
@@ -522,8 +524,8 @@ Public Class Income_DAO
             Try
                 If NoNewEditing = False Then
                     cn.Open()
-                    ' As in DeleteSomeItems, the ByRef DBTrans is replaced with this transaction,
-                    ' and the caller's variable sees it.
+                    ' As in DeleteSomeItems, the ByRef DBTrans holds this transaction during the
+                    ' call and is set back to Nothing once it is finished.
                     DBTrans = cn.BeginTransaction()
                 End If
                 cmd.Transaction = DBTrans
@@ -566,6 +568,7 @@ Public Class Income_DAO
                 Next
                 If NoNewEditing = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     cn.Close()
                 End If
                 Result = True
@@ -579,6 +582,7 @@ Public Class Income_DAO
                     ' Rolls back only a transaction begun here. With a caller's transaction the
                     ' error is rethrown for the caller to roll back.
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     cn.Dispose()
 
                 End If
