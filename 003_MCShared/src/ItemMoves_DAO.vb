@@ -389,9 +389,9 @@ Public Class ItemMoves_DAO
         Try
             If ExternalTrans = False Then
                 SqlConn.Open()
-                ' DBTrans is ByRef, so a caller who passed a variable holding Nothing gets back
-                ' this method's transaction, already committed or rolled back by the time the call
-                ' returns.
+                ' DBTrans is ByRef, so a caller who passed a variable holding Nothing holds this
+                ' method's transaction during the call. It is set back to Nothing once committed or
+                ' rolled back.
                 DBTrans = SqlConn.BeginTransaction
             End If
 
@@ -404,6 +404,7 @@ Public Class ItemMoves_DAO
 
             If ExternalTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 SqlConn.Close()
             End If
             Out_ = True
@@ -417,6 +418,7 @@ Public Class ItemMoves_DAO
             Else
                 If IsNothing(DBTrans) = False Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 SqlConn.Dispose()
             End If
@@ -662,8 +664,9 @@ Public Class ItemMoves_DAO
         Using Command As New SqlCommand("", SqlConn)
             Try
                 ' Without a caller's transaction, this method opens the connection and begins a
-                ' transaction on it. DBTrans is ByRef, so the caller's variable receives that
-                ' transaction.
+                ' transaction on it. DBTrans is ByRef, so the caller's variable holds that
+                ' transaction during the call; it is set back to Nothing once committed or rolled
+                ' back.
                 If ExternalTrans = False Then
                     SqlConn.Open()
                     DBTrans = SqlConn.BeginTransaction
@@ -720,6 +723,7 @@ Public Class ItemMoves_DAO
                 Next
                 If ExternalTrans = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     SqlConn.Close()
                 End If
                 Out_ = True
@@ -733,6 +737,7 @@ Public Class ItemMoves_DAO
                 Else
                     If IsNothing(DBTrans) = False Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     SqlConn.Dispose()
                 End If
