@@ -297,8 +297,8 @@ Public Class ItemPrices_DAO
         Try
             If ExistingConAndTrans = False Then
                 Con.Open()
-                ' DBTrans is ByRef, so the transaction created here is written back to the
-                ' caller's variable.
+                ' DBTrans is ByRef, so the transaction created here is held in the caller's variable
+                ' during the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = Con.BeginTransaction
             End If
             For Each itemserial In Serials
@@ -311,6 +311,7 @@ Public Class ItemPrices_DAO
             Next
             If ExistingConAndTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
             result = True
@@ -324,6 +325,7 @@ Public Class ItemPrices_DAO
                 ' to roll back.
                 If IsNothing(DBTrans) = False Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 Con.Dispose()
             End If
@@ -540,8 +542,8 @@ Public Class ItemPrices_DAO
             Try
                 If ExistingConAndTrans = False Then
                     Con.Open()
-                    ' DBTrans is ByRef, so the caller's variable receives the transaction created
-                    ' here.
+                    ' DBTrans is ByRef, so the caller's variable holds the transaction created here
+                    ' during the call. It is set back to Nothing once committed or rolled back.
                     DBTrans = Con.BeginTransaction()
                 End If
                 Comand.Transaction = DBTrans
@@ -581,6 +583,7 @@ Public Class ItemPrices_DAO
                 Next
                 If ExistingConAndTrans = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
                 Sucess = True
@@ -594,6 +597,7 @@ Public Class ItemPrices_DAO
                 Else
                     If IsNothing(DBTrans) = False Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     Con.Dispose()
                 End If
