@@ -199,15 +199,15 @@ Public Class ItemsAddOns_DAO
         If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else Conn = DBTrans.Connection : IsInTrans = True
         Try
             ' Both Conn.Open and BeginTransaction run only when no transaction was passed in.
-            ' Because DBTrans is ByRef, a caller variable passed as Nothing ends up holding the
-            ' transaction created here.
+            ' Because DBTrans is ByRef, a caller variable passed as Nothing holds the transaction
+            ' created here during the call; it is set back to Nothing once committed or rolled back.
             If Not IsInTrans Then Conn.Open() : DBTrans = Conn.BeginTransaction
             For Each srl In Serials
                 If Me.DeleteItem(srl, DBTrans) <> EnumDeleteItemsAddOn.Success Then Throw New Exception
             Next
             ' Commit and Close happen only for a transaction this method opened. An empty Serials
             ' list commits an empty transaction and returns True.
-            If Not IsInTrans Then DBTrans.Commit() : Conn.Close()
+            If Not IsInTrans Then DBTrans.Commit() : DBTrans = Nothing : Conn.Close()
             ReturnValue = True
         Catch ex As Exception
             LogError(ex, " ::ItemsAddOns.DeleteSomeItems")
@@ -215,6 +215,7 @@ Public Class ItemsAddOns_DAO
             ' Rollback is done only for a transaction this method opened. A caller's transaction
             ' gets an exception instead.
             If IsInTrans Then Throw New Exception Else If Not (IsNothing(DBTrans)) Then DBTrans.Rollback()
+            DBTrans = Nothing
             Conn.Dispose()
         End Try
         Return ReturnValue
@@ -416,11 +417,12 @@ Public Class ItemsAddOns_DAO
                             DeleteItem(CType(row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), Integer), DBTrans)
                     End Select
                 Next
-                If Not IsinTrans Then DBTrans.Commit() : Conn.Close()
+                If Not IsinTrans Then DBTrans.Commit() : DBTrans = Nothing : Conn.Close()
                 Return True
             Catch ex As Exception
                 LogError(ex, " ::ItemsAddOns.UpdateDataTable")
                 If IsinTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 Conn.Dispose()
                 Return False
             End Try
