@@ -283,6 +283,7 @@ Public Class Items_PriceChangesLog_DAO
             Next
             If Not IsInnerConnection Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 DBCon.Close()
             End If
             DeleteDone = True
@@ -295,6 +296,7 @@ Public Class Items_PriceChangesLog_DAO
                 Throw New Exception
             End If
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             DBCon.Dispose()
         End Try
         Return DeleteDone
@@ -499,9 +501,9 @@ Public Class Items_PriceChangesLog_DAO
             Try
                 If Not IsInnerConnection Then
                     DBCon.Open()
-                    ' DBTrans is ByRef, so a caller that passed a variable holding Nothing gets
-                    ' this transaction back. By the time the method returns, it is already
-                    ' committed or rolled back.
+                    ' DBTrans is ByRef, so a caller that passed a variable holding Nothing holds
+                    ' this transaction during the call. It is set back to Nothing once committed or
+                    ' rolled back.
                     DBTrans = DBCon.BeginTransaction
                 End If
                 DBCmd.Transaction = DBTrans
@@ -543,6 +545,7 @@ Public Class Items_PriceChangesLog_DAO
                 Next
                 If Not IsInnerConnection Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     DBCon.Close()
                 End If
                 result = True
@@ -556,6 +559,7 @@ Public Class Items_PriceChangesLog_DAO
                     Throw New Exception
                 End If
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 DBCon.Dispose()
             End Try
         End Using
