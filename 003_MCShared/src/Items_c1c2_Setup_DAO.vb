@@ -298,8 +298,8 @@ Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRe
 	Try
 		If Not ExtCon Then
 			DBCon.Open()
-			' DBTrans is ByRef, so a caller who passed a variable holding Nothing gets this
-			' transaction back in it.
+			' DBTrans is ByRef, so a caller who passed a variable holding Nothing holds this
+			' transaction during the call. It is set back to Nothing once committed or rolled back.
 			DBTrans = DBCon.BeginTransaction()
 		End If
 		For Each Serial As Integer In Serials
@@ -311,6 +311,7 @@ Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRe
 		Next
 		If Not ExtCon Then
 			DBTrans.Commit()
+			DBTrans = Nothing
 			DBCon.Close()
 		End If
 		Res = True
@@ -323,6 +324,7 @@ Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRe
 			Throw New Exception
 		End If
 		If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+		DBTrans = Nothing
 		DBCon.Dispose()
 	End Try
 	Return Res
@@ -545,6 +547,7 @@ Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List
 			Next
 			If Not ExtCon Then
 				DBTrans.Commit()
+				DBTrans = Nothing
 				DBCon.Close()
 			End If
 			Res = True
@@ -557,6 +560,7 @@ Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List
 				Throw New Exception
 			End If
 			If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+			DBTrans = Nothing
 			DBCon.Dispose()
 		End Try
 	End Using
