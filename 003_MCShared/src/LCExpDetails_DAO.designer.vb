@@ -301,6 +301,7 @@ Public Class LCExpDetails_DAO
 
             If ISExternalCon = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
 
@@ -313,6 +314,7 @@ Public Class LCExpDetails_DAO
                 Throw New Exception
             ElseIf IsNothing(DBTrans) = False Then
                 DBTrans.Rollback()
+                DBTrans = Nothing
 
             End If
             Con.Dispose()
@@ -580,6 +582,7 @@ Public Class LCExpDetails_DAO
 
                 If ExternalCon = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
 
@@ -592,6 +595,7 @@ Public Class LCExpDetails_DAO
                     Throw New Exception
                 ElseIf IsNothing(DBTrans) = False Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
 
                 End If
                 Con.Dispose()
