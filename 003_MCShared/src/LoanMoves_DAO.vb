@@ -266,7 +266,10 @@ Public Class LoanMoves_DAO
             ' nothing is rolled back here.
             If CurrentTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
         Finally
-            If Not CurrentTrans Then Con.Dispose()
+            If Not CurrentTrans Then
+                DBTrans = Nothing
+                Con.Dispose()
+            End If
         End Try
         Return Result
     End Function
