@@ -237,8 +237,8 @@ Implements IDisposable
 
     ''' <summary>
     ''' Deletes every listed serial or none. Without DBTrans a transaction is begun here, and
-    ''' because DBTrans is ByRef it is also written back to the caller's variable. An empty list
-    ''' commits nothing and returns True.
+    ''' because DBTrans is ByRef it is also held in the caller's variable during the call and set
+    ''' back to Nothing once finished. An empty list commits nothing and returns True.
     ''' </summary>
     Public Function DeleteSomeItems(Serials As List(Of Int32), Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
         Dim Result As Boolean = False
@@ -266,6 +266,7 @@ Implements IDisposable
 
             If Not Blnkeeptransopen Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 conn.Close()
             End If
             Result = True
@@ -277,6 +278,7 @@ Implements IDisposable
             ' signals that it is needed.
             If Blnkeeptransopen Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             conn.Dispose()
         End Try
 
@@ -526,6 +528,7 @@ Implements IDisposable
                 Next
                 If Not Blnkeeptransopen Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     conn.Close()
                 End If
                 Return True
@@ -534,6 +537,7 @@ Implements IDisposable
                 Result_ = False
                 If Blnkeeptransopen Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 conn.Dispose()
             End Try
         End Using
