@@ -430,8 +430,8 @@ Public Class MCUsersLogs_DAO
         Try
             If Not InTrans Then
                 ConObj.Open()
-                ' DBTrans is ByRef, so a caller variable passed in as Nothing ends up holding this
-                ' transaction after it has been committed or rolled back.
+                ' DBTrans is ByRef, so a caller variable passed in as Nothing holds this transaction
+                ' during the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = ConObj.BeginTransaction
             End If
             For Each Serial As Integer In Serials
@@ -441,6 +441,7 @@ Public Class MCUsersLogs_DAO
             Next
             If Not InTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 ConObj.Close()
             End If
             Rslt = True
@@ -454,6 +455,7 @@ Public Class MCUsersLogs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 ConObj.Dispose()
             End If
         End Try
@@ -726,6 +728,7 @@ Public Class MCUsersLogs_DAO
                 Next
                 If Not InTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     ConObj.Close()
                 End If
                 Return True
@@ -738,6 +741,7 @@ Public Class MCUsersLogs_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     ConObj.Dispose()
                 End If
                 Return False
