@@ -271,8 +271,9 @@ Public Class Maingroups_DAO
         Try
             If IsTrans = False Then
                 Con.Open()
-                ' DBTrans is ByRef, so a caller variable passed in as Nothing comes back holding
-                ' this method's own transaction, already committed or rolled back.
+                ' DBTrans is ByRef, so a caller variable passed in as Nothing holds this method's
+                ' own transaction during the call. It is set back to Nothing once committed or
+                ' rolled back.
                 DBTrans = Con.BeginTransaction()
             End If
             Dim val As Integer
@@ -287,6 +288,7 @@ Public Class Maingroups_DAO
             ' Reached with an empty list too, which commits an empty transaction and returns True.
             If IsTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
             Result = True
@@ -301,6 +303,7 @@ Public Class Maingroups_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 Con.Dispose()
             End If
@@ -633,6 +636,7 @@ Public Class Maingroups_DAO
 
                 If IsTrans = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
 
@@ -648,6 +652,7 @@ Public Class Maingroups_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     Con.Dispose()
                 End If
             End Try
