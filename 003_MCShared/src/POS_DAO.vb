@@ -379,8 +379,8 @@ Partial Public Class POS_DAO
 
     ''' <summary>
     ''' Deletes all the Serials atomically. Without a caller's transaction it begins its own, and
-    ''' since DBTrans is ByRef, the caller's variable receives that transaction. An empty list
-    ''' deletes nothing and returns True.
+    ''' since DBTrans is ByRef, the caller's variable holds that transaction during the call; it is
+    ''' set back to Nothing once finished. An empty list deletes nothing and returns True.
     ''' </summary>
     Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
         Dim Con As SqlConnection
@@ -407,6 +407,7 @@ Partial Public Class POS_DAO
             Next
             If Not IsTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
             Res = True
@@ -420,6 +421,7 @@ Partial Public Class POS_DAO
             End If
             If Not IsNothing(DBTrans) Then
                 DBTrans.Rollback()
+                DBTrans = Nothing
             End If
             Con.Dispose()
         End Try
@@ -675,6 +677,7 @@ Partial Public Class POS_DAO
                 Next
                 If Not IsTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
                 Res = True
@@ -688,6 +691,7 @@ Partial Public Class POS_DAO
                 End If
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 Con.Dispose()
             End Try
