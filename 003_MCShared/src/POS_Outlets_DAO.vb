@@ -199,9 +199,9 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
 
     ''' <summary>
     ''' Deletes all listed serials as one unit. Without a caller's transaction it opens and commits
-    ''' its own, and DBTrans, being ByRef, is left holding it. An empty list commits nothing and
-    ''' returns True. A failure rolls back and returns False, or rethrows when the transaction came
-    ''' from the caller.
+    ''' its own, and DBTrans, being ByRef, holds it during the call and is set back to Nothing
+    ''' afterwards. An empty list commits nothing and returns True. A failure rolls back and returns
+    ''' False, or rethrows when the transaction came from the caller.
     ''' </summary>
     Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As Boolean
         Dim Res As Boolean = False
@@ -232,6 +232,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
             Next
             If TransFlag = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 DBCon.Close()
             End If
             Res = True
@@ -243,6 +244,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
                 DBCon.Dispose()
             End If
@@ -482,7 +484,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                 If TransFlag = False Then
                     DBCon.Open()
                     ' DBTrans is ByRef, so when no transaction is passed, the caller's variable
-                    ' receives the one opened here.
+                    ' holds the one opened here during the call. It is set back to Nothing once
+                    ' committed or rolled back.
                     DBTrans = DBCon.BeginTransaction()
                 End If
                 DbComm.Transaction = DBTrans
@@ -527,6 +530,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                 ' Row states are left as they were; AcceptChanges is not called here.
                 If TransFlag = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     DBCon.Close()
                 End If
                 Res = True
@@ -539,6 +543,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     DBCon.Dispose()
                 End If
