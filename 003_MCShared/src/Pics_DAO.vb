@@ -239,9 +239,8 @@ Public Class Pics_DAO
         Try
             If Not DBTransEnable Then
                 Sqlcon.Open()
-                ' With no caller transaction, this method starts its own and stores it in the
-                ' ByRef DBTrans, so the caller's variable ends up holding a transaction that is
-                ' already committed or rolled back.
+                ' With no caller transaction, this method starts its own and stores it in the ByRef
+                ' DBTrans during the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = Sqlcon.BeginTransaction
             End If
             ' An empty list commits an empty transaction and returns True.
@@ -252,6 +251,7 @@ Public Class Pics_DAO
             Next
             If Not DBTransEnable Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Sqlcon.Close()
             End If
             RetVal = True
@@ -262,6 +262,7 @@ Public Class Pics_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 Sqlcon.Dispose()
             End If
         End Try
@@ -485,6 +486,7 @@ Public Class Pics_DAO
                 Next
                 If Not DBTransEnable Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Sqlcon.Close()
                 End If
                 RetVal = True
@@ -495,6 +497,7 @@ Public Class Pics_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     Sqlcon.Dispose()
                 End If
             End Try
