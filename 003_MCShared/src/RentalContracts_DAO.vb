@@ -382,9 +382,9 @@ Partial Public Class RentalContracts_DAO
         Try
             If Not UseTrans Then
                 Cn.Open()
-                ' DBTrans is ByRef, so a variable the caller passed in as Nothing now holds this
-                ' transaction. That transaction is already committed or rolled back when the call
-                ' returns.
+                ' DBTrans is ByRef, so a variable the caller passed in as Nothing holds this
+                ' transaction during the call. It is set back to Nothing once committed or rolled
+                ' back.
                 DBTrans = Cn.BeginTransaction()
             End If
             For Each ID As Integer In Serials
@@ -394,6 +394,7 @@ Partial Public Class RentalContracts_DAO
             Next
             If Not UseTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Cn.Close()
             End If
             ResultValue = True
@@ -406,6 +407,7 @@ Partial Public Class RentalContracts_DAO
             ' DBTrans is still Nothing when Open itself failed, and then there is nothing to roll
             ' back.
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             Cn.Dispose()
         End Try
         Return ResultValue
@@ -644,7 +646,8 @@ Partial Public Class RentalContracts_DAO
             Try
                 If Not UseTrans Then
                     Cn.Open()
-                    ' ByRef again: the caller's variable receives the transaction opened here.
+                    ' ByRef again: the caller's variable holds the transaction opened here until it
+                    ' is finished and set back to Nothing.
                     DBTrans = Cn.BeginTransaction()
                 End If
                 ' One command serves every row; only its text and parameters change.
@@ -685,6 +688,7 @@ Partial Public Class RentalContracts_DAO
                 Next
                 If Not UseTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Cn.Close()
                 End If
                 ResultValue = True
@@ -693,6 +697,7 @@ Partial Public Class RentalContracts_DAO
                 ResultValue = False
                 If UseTrans Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 Cn.Dispose()
             End Try
         End Using
