@@ -614,6 +614,7 @@ Public Class ResKitchenDisplayUnits_DAO
 
                 If Not IsGlobalTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Conx.Close()
                 End If
 
@@ -629,6 +630,7 @@ Public Class ResKitchenDisplayUnits_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
                     Conx.Dispose()
                 End If
