@@ -533,6 +533,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 Next
                 If Not UsingExistingTransaction Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Cn.Close()
                 End If
                 Result = True
@@ -543,6 +544,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                     Throw New Exception()
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
                     Cn.Dispose()
                 End If
             End Try
