@@ -161,7 +161,7 @@ Partial Public Class Res_Tables_DAO
                 If Not DeleteItem(SerialNo, DBTrans) = EnumDeleteRes_Table.Success Then Throw New Exception
             Next
             If UseInputDBTrans = False Then
-                DBTrans.Commit() : cn.Close()
+                DBTrans.Commit() : DBTrans = Nothing : cn.Close()
             End If
             Res = True
         Catch ex As Exception
@@ -171,6 +171,7 @@ Partial Public Class Res_Tables_DAO
             ' the rollback to the caller.
             If UseInputDBTrans = True Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
             cn.Dispose()
         End Try
         Return Res
@@ -385,7 +386,7 @@ Partial Public Class Res_Tables_DAO
                     End Select
                 Next
                 If UseInputDBTrans = False Then
-                    DBTrans.Commit() : cn.Close()
+                    DBTrans.Commit() : DBTrans = Nothing : cn.Close()
                 End If
                 res = True
             Catch ex As Exception
@@ -396,6 +397,7 @@ Partial Public Class Res_Tables_DAO
                 ' returned.
                 If UseInputDBTrans = True Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
                 cn.Dispose()
             End Try
         End Using
