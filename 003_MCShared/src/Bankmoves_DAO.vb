@@ -396,6 +396,13 @@ Public Class Bankmoves_DAO
         If UpdateInternalObj Then DataObj = RetObj
         Return RetObj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As bankmoveInfo
+        Dim Obj As bankmoveInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Bankmoves.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
     ''' <summary>
     ''' Serial 0 inserts a new row and returns its identity in the result; any other serial updates
     ''' that row. Servernow appears in neither statement, so this method never writes it. The
@@ -1279,7 +1286,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
-                Return LoadItem(Serial).Movedate
+                Return LoadCheckedItem(Serial).Movedate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1340,7 +1347,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
-                Return LoadItem(Serial).Movetext
+                Return LoadCheckedItem(Serial).Movetext
             End If
         End Get
         Set(ByVal value As String)
@@ -1394,7 +1401,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bank
             Else
-                Return LoadItem(Serial).Bank
+                Return LoadCheckedItem(Serial).Bank
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1451,7 +1458,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
-                Return LoadItem(Serial).Qtyin
+                Return LoadCheckedItem(Serial).Qtyin
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1505,7 +1512,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
-                Return LoadItem(Serial).Qtyout
+                Return LoadCheckedItem(Serial).Qtyout
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1559,7 +1566,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safemove
             Else
-                Return LoadItem(Serial).Safemove
+                Return LoadCheckedItem(Serial).Safemove
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1613,7 +1620,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Guard
             Else
-                Return LoadItem(Serial).Guard
+                Return LoadCheckedItem(Serial).Guard
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1667,7 +1674,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1724,7 +1731,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
-                Return LoadItem(Serial).Movecode
+                Return LoadCheckedItem(Serial).Movecode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1782,7 +1789,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Check
             Else
-                Return LoadItem(Serial).Check
+                Return LoadCheckedItem(Serial).Check
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1836,7 +1843,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
-                Return LoadItem(Serial).Sidecode
+                Return LoadCheckedItem(Serial).Sidecode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1890,7 +1897,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidename
             Else
-                Return LoadItem(Serial).Sidename
+                Return LoadCheckedItem(Serial).Sidename
             End If
         End Get
         Set(ByVal value As String)
@@ -1944,7 +1951,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movename
             Else
-                Return LoadItem(Serial).Movename
+                Return LoadCheckedItem(Serial).Movename
             End If
         End Get
         Set(ByVal value As String)
@@ -1998,7 +2005,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Adjustment
             Else
-                Return LoadItem(Serial).Adjustment
+                Return LoadCheckedItem(Serial).Adjustment
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2055,7 +2062,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -2109,7 +2116,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             Else
-                Return LoadItem(Serial).Cc
+                Return LoadCheckedItem(Serial).Cc
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2166,7 +2173,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
-                Return LoadItem(Serial).Coin
+                Return LoadCheckedItem(Serial).Coin
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2220,7 +2227,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Return LoadItem(Serial).Coinrate
+                Return LoadCheckedItem(Serial).Coinrate
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -2278,7 +2285,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             Else
-                Return LoadItem(Serial).Groupkey
+                Return LoadCheckedItem(Serial).Groupkey
             End If
         End Get
         Set(ByVal value As Integer)
