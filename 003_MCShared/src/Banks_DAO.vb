@@ -151,6 +151,13 @@ Public Class Banks_DAO
         If UpdateInternalObj Then DataObj = RetObj
         Return RetObj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As bankInfo
+        Dim Obj As bankInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Banks.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
 #End Region
 
 #Region "Insert & Update Row"
@@ -756,8 +763,8 @@ Public Class Banks_DAO
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
-            ' LoadItem returns Nothing when the load fails, and reading .Name from it then throws.
-            Return LoadItem(Serial, True).Name
+            ' LoadItem returns Nothing when the load fails, and LoadCheckedItem then throws.
+            Return LoadCheckedItem(Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -812,7 +819,7 @@ Public Class Banks_DAO
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
-            Return LoadItem(Serial, True).Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -862,7 +869,7 @@ Public Class Banks_DAO
     Public Property Accno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Accno
-            Return LoadItem(Serial, True).Accno
+            Return LoadCheckedItem(Serial).Accno
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -912,7 +919,7 @@ Public Class Banks_DAO
     Public Property Phone(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Phone
-            Return LoadItem(Serial, True).Phone
+            Return LoadCheckedItem(Serial).Phone
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -962,7 +969,7 @@ Public Class Banks_DAO
     Public Property Fax(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fax
-            Return LoadItem(Serial, True).Fax
+            Return LoadCheckedItem(Serial).Fax
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1012,7 +1019,7 @@ Public Class Banks_DAO
     Public Property Swiftdata(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Swiftdata
-            Return LoadItem(Serial, True).Swiftdata
+            Return LoadCheckedItem(Serial).Swiftdata
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1062,7 +1069,7 @@ Public Class Banks_DAO
     Public Property Person(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Person
-            Return LoadItem(Serial, True).Person
+            Return LoadCheckedItem(Serial).Person
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1112,7 +1119,7 @@ Public Class Banks_DAO
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
-            Return LoadItem(Serial, True).Status
+            Return LoadCheckedItem(Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1162,7 +1169,7 @@ Public Class Banks_DAO
     Public Property Branch(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Branch
-            Return LoadItem(Serial, True).Branch
+            Return LoadCheckedItem(Serial).Branch
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1212,7 +1219,7 @@ Public Class Banks_DAO
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
-            Return LoadItem(Serial, True).Code
+            Return LoadCheckedItem(Serial).Code
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
