@@ -174,6 +174,13 @@ Public Class ClientsAssets_DAO
         End If
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsAssetInfo
+        Dim Obj As ClientsAssetInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ClientsAssets.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
 #End Region
 
     ''' <summary>
@@ -844,7 +851,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial, True).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -915,7 +922,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadItem(Serial, True).Name
+                Return LoadCheckedItem(Serial).Name
             End If
         End Get
         Set(ByVal Value As String)
@@ -977,7 +984,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             Else
-                Return LoadItem(Serial, True).Client
+                Return LoadCheckedItem(Serial).Client
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1039,7 +1046,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.AssetType
             Else
-                Return LoadItem(Serial, True).AssetType
+                Return LoadCheckedItem(Serial).AssetType
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1101,7 +1108,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial, True).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal Value As String)
@@ -1163,7 +1170,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Description
             Else
-                Return LoadItem(Serial, True).Description
+                Return LoadCheckedItem(Serial).Description
             End If
         End Get
         Set(ByVal Value As String)
@@ -1225,7 +1232,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial, True).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1287,7 +1294,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Owner
             Else
-                Return LoadItem(Serial, True).Owner
+                Return LoadCheckedItem(Serial).Owner
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1349,7 +1356,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Emailconnector
             Else
-                Return LoadItem(Serial, True).Emailconnector
+                Return LoadCheckedItem(Serial).Emailconnector
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1411,7 +1418,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Createdon
             Else
-                Return LoadItem(Serial, True).Createdon
+                Return LoadCheckedItem(Serial).Createdon
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1474,7 +1481,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial, True).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal Value As Date)
@@ -1536,7 +1543,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Notifylist
             Else
-                Return LoadItem(Serial, True).Notifylist
+                Return LoadCheckedItem(Serial).Notifylist
             End If
         End Get
         Set(ByVal Value As String)
