@@ -141,6 +141,13 @@ Public Class ClientsItemsLocks_DAO
         Return ClientsItemsLock
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsItemsLockinfo
+        Dim Obj As ClientsItemsLockinfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ClientsItemsLocks.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
 #End Region
 
 #Region "         -------  Save Data  ----------"
@@ -775,7 +782,7 @@ Public Class ClientsItemsLocks_DAO
     ''' <summary>
     ''' All the per-column properties below follow this pattern. Get returns the cached value if
     ''' the cache holds Serial, otherwise calls LoadItem(Serial), which also fills the cache. If
-    ''' that load fails, LoadItem returns Nothing and the getter throws NullReferenceException. Set
+    ''' that load fails, LoadItem returns Nothing and the getter throws an exception naming it. Set
     ''' with UpdateDB updates only this column for Serial. Inside a caller's transaction a failure
     ''' throws a new Exception that carries it; otherwise it is logged and then thrown the same
     ''' way. With UpdateInternalObj the cache takes the value once the database write succeeded.
@@ -783,7 +790,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property ClientID(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ClientID
-            Return LoadItem(Serial).ClientID
+            Return LoadCheckedItem(Serial).ClientID
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -834,7 +841,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property ItemCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ItemCode
-            Return LoadItem(Serial).ItemCode
+            Return LoadCheckedItem(Serial).ItemCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -885,7 +892,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property Store(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Store
-            Return LoadItem(Serial).Store
+            Return LoadCheckedItem(Serial).Store
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -936,7 +943,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property QTY(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.QTY
-            Return LoadItem(Serial).QTY
+            Return LoadCheckedItem(Serial).QTY
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -987,7 +994,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property PackSize(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.PackSize
-            Return LoadItem(Serial).PackSize
+            Return LoadCheckedItem(Serial).PackSize
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1038,7 +1045,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property PackCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.PackCode
-            Return LoadItem(Serial).PackCode
+            Return LoadCheckedItem(Serial).PackCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1089,7 +1096,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1140,7 +1147,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property ServerNow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ServerNow
-            Return LoadItem(Serial).ServerNow
+            Return LoadCheckedItem(Serial).ServerNow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1195,7 +1202,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property LockStatus(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.LockStatus
-            Return LoadItem(Serial).LockStatus
+            Return LoadCheckedItem(Serial).LockStatus
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1246,7 +1253,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
-            Return LoadItem(Serial).Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1301,7 +1308,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property LockValidTill(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.LockValidTill
-            Return LoadItem(Serial).LockValidTill
+            Return LoadCheckedItem(Serial).LockValidTill
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
