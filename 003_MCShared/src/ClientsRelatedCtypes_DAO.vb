@@ -100,6 +100,13 @@ Public Class ClientsRelatedCtypes_DAO
         Return DataObjTMP
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsRelatedCtypeInfo
+        Dim Obj As ClientsRelatedCtypeInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ClientsRelatedCtypes.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     'Save
     Public Function SaveData(ByVal Serial As Integer, ByVal Scode As Integer, ByVal Client As Integer, ByVal Ctype_ As Integer, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
         ' Errors are never rethrown here, even inside a caller's transaction, so callers must
@@ -564,7 +571,7 @@ Public Class ClientsRelatedCtypes_DAO
             Else
                 ' LoadItem returns Nothing on a database error, and then this read throws. A
                 ' missing row gives 0.
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -616,7 +623,7 @@ Public Class ClientsRelatedCtypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             Else
-                Return LoadItem(Serial).Client
+                Return LoadCheckedItem(Serial).Client
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -663,7 +670,7 @@ Public Class ClientsRelatedCtypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ctype_
             Else
-                Return LoadItem(Serial).Ctype_
+                Return LoadCheckedItem(Serial).Ctype_
             End If
         End Get
         Set(ByVal Value As Integer)
