@@ -196,6 +196,13 @@ Public Class ClientsSubscriptions_DAO
         Return Tmp
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsSubscriptionInfo
+        Dim Obj As ClientsSubscriptionInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ClientsSubscriptions.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ' insert/update data
     Public Function SaveData(ByVal Serial As Integer, ByVal Fromdate As Integer, ByVal Todate As Integer, ByVal Itemcode As Integer, ByVal Movetext As String, ByVal Price As Decimal, ByVal Coin As Integer, ByVal Coinrate As Decimal, ByVal Client As Integer, ByVal Remarks As String, ByVal Scode As Integer, ByVal Status As Integer, Optional ByRef DBTrans As SqlTransaction = Nothing) As SaveResult
         ' Serial 0 inserts a row. Any other value updates every column except Serial and
@@ -714,7 +721,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Fromdate
             End If
-            Return LoadItem(Serial).Fromdate
+            Return LoadCheckedItem(Serial).Fromdate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -773,7 +780,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Todate
             End If
-            Return LoadItem(Serial).Todate
+            Return LoadCheckedItem(Serial).Todate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -829,7 +836,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             End If
-            Return LoadItem(Serial).Itemcode
+            Return LoadCheckedItem(Serial).Itemcode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -885,7 +892,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             End If
-            Return LoadItem(Serial).Movetext
+            Return LoadCheckedItem(Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -941,7 +948,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             End If
-            Return LoadItem(Serial).Price
+            Return LoadCheckedItem(Serial).Price
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -997,7 +1004,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             End If
-            Return LoadItem(Serial).Coin
+            Return LoadCheckedItem(Serial).Coin
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1053,7 +1060,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             End If
-            Return LoadItem(Serial).Coinrate
+            Return LoadCheckedItem(Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1109,7 +1116,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             End If
-            Return LoadItem(Serial).Client
+            Return LoadCheckedItem(Serial).Client
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1165,7 +1172,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
-            Return LoadItem(Serial).Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1222,7 +1229,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As DateTime)
             If UpdateDB Then
@@ -1278,7 +1285,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1334,7 +1341,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             End If
-            Return LoadItem(Serial).Status
+            Return LoadCheckedItem(Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
