@@ -136,6 +136,13 @@ Public Class Clients_DAO
             End If
             Return ObjClient
         End Function
+
+        ' Loads the record for a property getter and throws when the load fails.
+        Private Function LoadCheckedItem(ByVal Serial As Integer) As clientinfo
+            Dim Obj As clientinfo = LoadItem(Serial)
+            If IsNothing(Obj) Then Throw New Exception("Clients.LoadItem failed for Serial " & Serial.ToString())
+            Return Obj
+        End Function
 #End Region
 
 #Region "   Save   "
@@ -955,10 +962,9 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Name
                 Else
-                    ' LoadItem returns Nothing on a database error, and reading .Name then throws
-                    ' NullReferenceException. For a serial with no row it returns an empty object,
-                    ' so this gives "".
-                    Return LoadItem(Serial).Name
+                    ' LoadItem returns Nothing on a database error, and LoadCheckedItem then
+                    ' throws. For a serial with no row it returns an empty object, so this gives "".
+                    Return LoadCheckedItem(Serial).Name
                 End If
             End Get
             Set(ByVal value As String)
@@ -1030,7 +1036,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Phone
                 Else
-                    Return LoadItem(Serial).Phone
+                    Return LoadCheckedItem(Serial).Phone
                 End If
             End Get
             Set(ByVal value As String)
@@ -1092,7 +1098,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Fax
                 Else
-                    Return LoadItem(Serial).Fax
+                    Return LoadCheckedItem(Serial).Fax
                 End If
             End Get
             Set(ByVal value As String)
@@ -1154,7 +1160,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Mobile
                 Else
-                    Return LoadItem(Serial).Mobile
+                    Return LoadCheckedItem(Serial).Mobile
                 End If
             End Get
             Set(ByVal value As String)
@@ -1216,7 +1222,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Address
                 Else
-                    Return LoadItem(Serial).Address
+                    Return LoadCheckedItem(Serial).Address
                 End If
             End Get
             Set(ByVal value As String)
@@ -1278,7 +1284,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Person
                 Else
-                    Return LoadItem(Serial).Person
+                    Return LoadCheckedItem(Serial).Person
                 End If
             End Get
             Set(ByVal value As String)
@@ -1340,7 +1346,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Climit
                 Else
-                    Return LoadItem(Serial).Climit
+                    Return LoadCheckedItem(Serial).Climit
                 End If
             End Get
             Set(ByVal value As Decimal)
@@ -1402,7 +1408,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Status
                 Else
-                    Return LoadItem(Serial).Status
+                    Return LoadCheckedItem(Serial).Status
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1464,7 +1470,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.City
                 Else
-                    Return LoadItem(Serial).City
+                    Return LoadCheckedItem(Serial).City
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1526,7 +1532,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Area
                 Else
-                    Return LoadItem(Serial).Area
+                    Return LoadCheckedItem(Serial).Area
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1589,7 +1595,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Ctype_
                 Else
-                    Return LoadItem(Serial).Ctype_
+                    Return LoadCheckedItem(Serial).Ctype_
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1651,7 +1657,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Branch
                 Else
-                    Return LoadItem(Serial).Branch
+                    Return LoadCheckedItem(Serial).Branch
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1713,7 +1719,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Taxesno
                 Else
-                    Return LoadItem(Serial).Taxesno
+                    Return LoadCheckedItem(Serial).Taxesno
                 End If
             End Get
             Set(ByVal value As String)
@@ -1775,7 +1781,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Commercialno
                 Else
-                    Return LoadItem(Serial).Commercialno
+                    Return LoadCheckedItem(Serial).Commercialno
                 End If
             End Get
             Set(ByVal value As String)
@@ -1837,7 +1843,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Email
                 Else
-                    Return LoadItem(Serial).Email
+                    Return LoadCheckedItem(Serial).Email
                 End If
             End Get
             Set(ByVal value As String)
@@ -1899,7 +1905,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Freedays
                 Else
-                    Return LoadItem(Serial).Freedays
+                    Return LoadCheckedItem(Serial).Freedays
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1961,7 +1967,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Code
                 Else
-                    Return LoadItem(Serial).Code
+                    Return LoadCheckedItem(Serial).Code
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2023,7 +2029,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Paymenttype
                 Else
-                    Return LoadItem(Serial).Paymenttype
+                    Return LoadCheckedItem(Serial).Paymenttype
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2085,7 +2091,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Salesman
                 Else
-                    Return LoadItem(Serial).Salesman
+                    Return LoadCheckedItem(Serial).Salesman
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2148,7 +2154,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Allowcoin
                 Else
-                    Return LoadItem(Serial).Allowcoin
+                    Return LoadCheckedItem(Serial).Allowcoin
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2211,7 +2217,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Servernow
                 Else
-                    Return LoadItem(Serial).Servernow
+                    Return LoadCheckedItem(Serial).Servernow
                 End If
             End Get
             Set(ByVal value As Date)
@@ -2273,7 +2279,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Scode
                 Else
-                    Return LoadItem(Serial).Scode
+                    Return LoadCheckedItem(Serial).Scode
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2336,7 +2342,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.DiffCacheTime
                 Else
-                    Return LoadItem(Serial).DiffCacheTime
+                    Return LoadCheckedItem(Serial).DiffCacheTime
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2399,7 +2405,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.ManualCode
                 Else
-                    Return LoadItem(Serial).ManualCode
+                    Return LoadCheckedItem(Serial).ManualCode
                 End If
             End Get
             Set(ByVal value As String)
@@ -2462,7 +2468,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.MaxAllowedUnpaidChecks
                 Else
-                    Return LoadItem(Serial).MaxAllowedUnpaidChecks
+                    Return LoadCheckedItem(Serial).MaxAllowedUnpaidChecks
                 End If
             End Get
             Set(ByVal value As Decimal)
@@ -2525,7 +2531,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.MaxAllowedChecksCreditDays
                 Else
-                    Return LoadItem(Serial).MaxAllowedChecksCreditDays
+                    Return LoadCheckedItem(Serial).MaxAllowedChecksCreditDays
                 End If
             End Get
             Set(ByVal value As Integer)
