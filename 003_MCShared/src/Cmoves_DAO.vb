@@ -172,6 +172,13 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
         Return Obj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As cmoveInfo
+        Dim Obj As cmoveInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Cmoves.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Saves a full row: inserts when Serial is 0, otherwise overwrites every column of that row.
     ''' Returns the row's Serial through SaveResult.
@@ -677,8 +684,8 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             ' The cached value is returned only when DataObj holds Serial; otherwise the row is
-            ' loaded. A failed load returns Nothing, and reading a field from it throws.
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate Else Return LoadItem(Serial).Movedate
+            ' loaded. A failed load returns Nothing, and LoadCheckedItem then throws.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate Else Return LoadCheckedItem(Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -726,7 +733,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client Else Return LoadItem(Serial).Client
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client Else Return LoadCheckedItem(Serial).Client
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -764,7 +771,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document Else Return LoadItem(Serial).Document
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document Else Return LoadCheckedItem(Serial).Document
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -802,7 +809,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Safemove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove Else Return LoadItem(Serial).Safemove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove Else Return LoadCheckedItem(Serial).Safemove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -841,7 +848,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext Else Return LoadItem(Serial).Movetext
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext Else Return LoadCheckedItem(Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -879,7 +886,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Invoices(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Invoices Else Return LoadItem(Serial).Invoices
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Invoices Else Return LoadCheckedItem(Serial).Invoices
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -917,7 +924,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Payments(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Payments Else Return LoadItem(Serial).Payments
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Payments Else Return LoadCheckedItem(Serial).Payments
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -955,7 +962,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Discount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount Else Return LoadItem(Serial).Discount
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount Else Return LoadCheckedItem(Serial).Discount
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -993,7 +1000,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Returned(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Returned Else Return LoadItem(Serial).Returned
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Returned Else Return LoadCheckedItem(Serial).Returned
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1031,7 +1038,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Movecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movecode Else Return LoadItem(Serial).Movecode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movecode Else Return LoadCheckedItem(Serial).Movecode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1069,7 +1076,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Guard(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Guard Else Return LoadItem(Serial).Guard
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Guard Else Return LoadCheckedItem(Serial).Guard
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1107,7 +1114,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Bankmove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Bankmove Else Return LoadItem(Serial).Bankmove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Bankmove Else Return LoadCheckedItem(Serial).Bankmove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1145,7 +1152,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property SourceDoc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.SourceDoc Else Return LoadItem(Serial).SourceDoc
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.SourceDoc Else Return LoadCheckedItem(Serial).SourceDoc
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1183,7 +1190,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Recno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Recno Else Return LoadItem(Serial).Recno
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Recno Else Return LoadCheckedItem(Serial).Recno
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1221,7 +1228,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Adjustment(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Adjustment Else Return LoadItem(Serial).Adjustment
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Adjustment Else Return LoadCheckedItem(Serial).Adjustment
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1260,7 +1267,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow Else Return LoadItem(Serial).Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow Else Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1298,7 +1305,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Groupkey(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Groupkey Else Return LoadItem(Serial).Groupkey
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Groupkey Else Return LoadCheckedItem(Serial).Groupkey
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1336,7 +1343,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin Else Return LoadItem(Serial).Coin
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin Else Return LoadCheckedItem(Serial).Coin
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1374,7 +1381,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate Else Return LoadItem(Serial).Coinrate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate Else Return LoadCheckedItem(Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1412,7 +1419,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Cc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Cc Else Return LoadItem(Serial).Cc
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Cc Else Return LoadCheckedItem(Serial).Cc
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1450,7 +1457,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Activity(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Activity Else Return LoadItem(Serial).Activity
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Activity Else Return LoadCheckedItem(Serial).Activity
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1488,7 +1495,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode Else Return LoadItem(Serial).Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode Else Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
