@@ -81,6 +81,13 @@ Public Class Ctypes_DAO
         Return Obj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ctypeInfo
+        Dim Obj As ctypeInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Ctypes.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
 
     Public Function SaveData(ByVal Serial As Integer, ByVal Name As String, ByVal Treecode As String, ByVal Scode As Integer, ByVal Parent As Integer, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
         Dim Res As New SaveResult
@@ -616,7 +623,7 @@ Public Class Ctypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadItem(Serial).Name
+                Return LoadCheckedItem(Serial).Name
             End If
 
 
@@ -674,7 +681,7 @@ Public Class Ctypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Treecode
             Else
-                Return LoadItem(Serial).Treecode
+                Return LoadCheckedItem(Serial).Treecode
             End If
 
 
@@ -728,7 +735,7 @@ Public Class Ctypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
 
 
@@ -782,7 +789,7 @@ Public Class Ctypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
 
 
@@ -836,7 +843,7 @@ Public Class Ctypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Parent
             Else
-                Return LoadItem(Serial).Parent
+                Return LoadCheckedItem(Serial).Parent
             End If
 
 
