@@ -105,7 +105,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Entitytype
-            Return LoadItem(Serial).Entitytype
+            Return LoadCheckedItem(Serial).Entitytype
         End Get
 
         Set(ByVal value As Integer)
@@ -185,7 +185,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
-            Return LoadItem(Serial).Sidecode
+            Return LoadCheckedItem(Serial).Sidecode
         End Get
 
         Set(ByVal value As Integer)
@@ -254,7 +254,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fieldname
-            Return LoadItem(Serial).Fieldname
+            Return LoadCheckedItem(Serial).Fieldname
         End Get
 
         Set(ByVal value As String)
@@ -324,7 +324,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fieldvalue
-            Return LoadItem(Serial).Fieldvalue
+            Return LoadCheckedItem(Serial).Fieldvalue
         End Get
 
         Set(ByVal value As String)
@@ -393,7 +393,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Datatype
-            Return LoadItem(Serial).Datatype
+            Return LoadCheckedItem(Serial).Datatype
         End Get
 
         Set(ByVal value As Integer)
@@ -462,7 +462,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
 
         Set(ByVal value As Integer)
@@ -532,7 +532,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
 
         Set(ByVal value As Date)
@@ -602,7 +602,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Customfield
-            Return LoadItem(Serial).Customfield
+            Return LoadCheckedItem(Serial).Customfield
         End Get
 
         Set(ByVal value As Integer)
