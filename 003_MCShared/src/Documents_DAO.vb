@@ -267,6 +267,13 @@ Public Class Documents_DAO
         Return ItemObj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As documentInfo
+        Dim Obj As documentInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Documents.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Inserts when Serial is 0; otherwise updates every column of the row with that Serial.
     ''' Serial comes first here, but GetObject takes Movedate first; both are Integers, so
@@ -996,7 +1003,7 @@ Public Class Documents_DAO
             ' the database is read. Every other indexed property follows the same rule.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate
 
-            Return LoadItem(Serial, True).Movedate
+            Return LoadCheckedItem(Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             ' With UpdateDB False only the cache changes. The row keeps its old value until
@@ -1067,7 +1074,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
 
-            Return LoadItem(Serial, True).Code
+            Return LoadCheckedItem(Serial).Code
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1125,7 +1132,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Doctype
 
-            Return LoadItem(Serial, True).Doctype
+            Return LoadCheckedItem(Serial).Doctype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1183,7 +1190,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Store
 
-            Return LoadItem(Serial, True).Store
+            Return LoadCheckedItem(Serial).Store
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1241,7 +1248,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
 
-            Return LoadItem(Serial, True).Sidecode
+            Return LoadCheckedItem(Serial).Sidecode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1300,7 +1307,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
 
-            Return LoadItem(Serial, True).Amount
+            Return LoadCheckedItem(Serial).Amount
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1358,7 +1365,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salestaxes
 
-            Return LoadItem(Serial, True).Salestaxes
+            Return LoadCheckedItem(Serial).Salestaxes
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1416,7 +1423,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount
 
-            Return LoadItem(Serial, True).Discount
+            Return LoadCheckedItem(Serial).Discount
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1474,7 +1481,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Additions
 
-            Return LoadItem(Serial, True).Additions
+            Return LoadCheckedItem(Serial).Additions
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1533,7 +1540,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
 
-            Return LoadItem(Serial, True).Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1591,7 +1598,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
 
-            Return LoadItem(Serial, True).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1650,7 +1657,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext
 
-            Return LoadItem(Serial, True).Movetext
+            Return LoadCheckedItem(Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1708,7 +1715,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Basedocument
 
-            Return LoadItem(Serial, True).Basedocument
+            Return LoadCheckedItem(Serial).Basedocument
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1766,7 +1773,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salesman
 
-            Return LoadItem(Serial, True).Salesman
+            Return LoadCheckedItem(Serial).Salesman
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1824,7 +1831,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Hasmovement
 
-            Return LoadItem(Serial, True).Hasmovement
+            Return LoadCheckedItem(Serial).Hasmovement
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1882,7 +1889,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Pos
 
-            Return LoadItem(Serial, True).Pos
+            Return LoadCheckedItem(Serial).Pos
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1941,7 +1948,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
 
-            Return LoadItem(Serial, True).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1999,7 +2006,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove
 
-            Return LoadItem(Serial, True).Safemove
+            Return LoadCheckedItem(Serial).Safemove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2057,7 +2064,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount1
 
-            Return LoadItem(Serial, True).Discount1
+            Return LoadCheckedItem(Serial).Discount1
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2115,7 +2122,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount2
 
-            Return LoadItem(Serial, True).Discount2
+            Return LoadCheckedItem(Serial).Discount2
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2173,7 +2180,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Duedate
 
-            Return LoadItem(Serial, True).Duedate
+            Return LoadCheckedItem(Serial).Duedate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2231,7 +2238,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Docclass
 
-            Return LoadItem(Serial, True).Docclass
+            Return LoadCheckedItem(Serial).Docclass
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2289,7 +2296,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount3
 
-            Return LoadItem(Serial, True).Discount3
+            Return LoadCheckedItem(Serial).Discount3
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2347,7 +2354,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Shift
 
-            Return LoadItem(Serial, True).Shift
+            Return LoadCheckedItem(Serial).Shift
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2405,7 +2412,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Cc
 
-            Return LoadItem(Serial, True).Cc
+            Return LoadCheckedItem(Serial).Cc
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2463,7 +2470,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin
 
-            Return LoadItem(Serial, True).Coin
+            Return LoadCheckedItem(Serial).Coin
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2521,7 +2528,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate
 
-            Return LoadItem(Serial, True).Coinrate
+            Return LoadCheckedItem(Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2579,7 +2586,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Activity
 
-            Return LoadItem(Serial, True).Activity
+            Return LoadCheckedItem(Serial).Activity
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2637,7 +2644,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visatype
 
-            Return LoadItem(Serial, True).Visatype
+            Return LoadCheckedItem(Serial).Visatype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2696,7 +2703,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visano
 
-            Return LoadItem(Serial, True).Visano
+            Return LoadCheckedItem(Serial).Visano
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -2755,7 +2762,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visacustomername
 
-            Return LoadItem(Serial, True).Visacustomername
+            Return LoadCheckedItem(Serial).Visacustomername
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -2813,7 +2820,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visacommission
 
-            Return LoadItem(Serial, True).Visacommission
+            Return LoadCheckedItem(Serial).Visacommission
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2871,7 +2878,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.InventorySideCode
 
-            Return LoadItem(Serial, True).InventorySideCode
+            Return LoadCheckedItem(Serial).InventorySideCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2929,7 +2936,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Vehicle
 
-            Return LoadItem(Serial, True).Vehicle
+            Return LoadCheckedItem(Serial).Vehicle
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2987,7 +2994,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.VisaPayment
 
-            Return LoadItem(Serial, True).VisaPayment
+            Return LoadCheckedItem(Serial).VisaPayment
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
