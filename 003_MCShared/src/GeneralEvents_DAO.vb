@@ -73,6 +73,13 @@ Public Class GeneralEvents_DAO
         Return ret
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As GeneralEventInfo
+        Dim Obj As GeneralEventInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("GeneralEvents_DAO.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     Public Function SaveData(ByVal Serial As Integer, ByVal EntityType As Integer, ByVal EntityCode As Integer, _
                              ByVal Scode As Integer, ByVal Name As String, ByVal Remarks As String, _
                              ByVal Isactive As Integer, ByVal EventDate As Integer, _
@@ -714,7 +721,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EntityType
             End If
-            Return LoadItem(Serial).EntityType
+            Return LoadCheckedItem(Serial).EntityType
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -781,7 +788,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EntityCode
             End If
-            Return LoadItem(Serial).EntityCode
+            Return LoadCheckedItem(Serial).EntityCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -842,7 +849,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -904,7 +911,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             End If
-            Return LoadItem(Serial).Name
+            Return LoadCheckedItem(Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -965,7 +972,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
-            Return LoadItem(Serial).Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1026,7 +1033,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Isactive
             End If
-            Return LoadItem(Serial).Isactive
+            Return LoadCheckedItem(Serial).Isactive
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1088,7 +1095,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As DateTime)
             If UpdateDB Then
@@ -1149,7 +1156,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EventDate
             End If
-            Return LoadItem(Serial).EventDate
+            Return LoadCheckedItem(Serial).EventDate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1210,7 +1217,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remindtype
             End If
-            Return LoadItem(Serial).Remindtype
+            Return LoadCheckedItem(Serial).Remindtype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
