@@ -151,6 +151,13 @@ Public Class IMExpMoves_DAO
         Return Obj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As IMExpMoveInfo
+        Dim Obj As IMExpMoveInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("IMExpMoves.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Inserts when Serial is 0 and otherwise updates that row. Servernow is written by neither
     ''' statement. With DBTrans, the caller's connection and transaction are used and left open.
@@ -797,7 +804,7 @@ Public Class IMExpMoves_DAO
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate
-            Return LoadItem(Serial, True).Movedate
+            Return LoadCheckedItem(Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             ' UpdateDB False changes only the cache. UpdateInternalObj False changes only the
@@ -854,7 +861,7 @@ Public Class IMExpMoves_DAO
     Public Property Lc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Lc
-            Return LoadItem(Serial, True).Lc
+            Return LoadCheckedItem(Serial).Lc
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -904,7 +911,7 @@ Public Class IMExpMoves_DAO
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext
-            Return LoadItem(Serial, True).Movetext
+            Return LoadCheckedItem(Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -954,7 +961,7 @@ Public Class IMExpMoves_DAO
     Public Property Amount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
-            Return LoadItem(Serial, True).Amount
+            Return LoadCheckedItem(Serial).Amount
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1004,7 +1011,7 @@ Public Class IMExpMoves_DAO
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin
-            Return LoadItem(Serial, True).Coin
+            Return LoadCheckedItem(Serial).Coin
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1054,7 +1061,7 @@ Public Class IMExpMoves_DAO
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate
-            Return LoadItem(Serial, True).Coinrate
+            Return LoadCheckedItem(Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1104,7 +1111,7 @@ Public Class IMExpMoves_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadItem(Serial, True).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1154,7 +1161,7 @@ Public Class IMExpMoves_DAO
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
-            Return LoadItem(Serial, True).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1204,7 +1211,7 @@ Public Class IMExpMoves_DAO
     Public Property Imetype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Imetype
-            Return LoadItem(Serial, True).Imetype
+            Return LoadCheckedItem(Serial).Imetype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1254,7 +1261,7 @@ Public Class IMExpMoves_DAO
     Public Property Safemove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove
-            Return LoadItem(Serial, True).Safemove
+            Return LoadCheckedItem(Serial).Safemove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1304,7 +1311,7 @@ Public Class IMExpMoves_DAO
     Public Property Bankmove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Bankmove
-            Return LoadItem(Serial, True).Bankmove
+            Return LoadCheckedItem(Serial).Bankmove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1354,7 +1361,7 @@ Public Class IMExpMoves_DAO
     Public Property Guard(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Guard
-            Return LoadItem(Serial, True).Guard
+            Return LoadCheckedItem(Serial).Guard
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1404,7 +1411,7 @@ Public Class IMExpMoves_DAO
     Public Property Adjustment(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Adjustment
-            Return LoadItem(Serial, True).Adjustment
+            Return LoadCheckedItem(Serial).Adjustment
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1454,7 +1461,7 @@ Public Class IMExpMoves_DAO
     Public Property IMExpClassType(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.IMExpClassType
-            Return LoadItem(Serial, True).IMExpClassType
+            Return LoadCheckedItem(Serial).IMExpClassType
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1504,7 +1511,7 @@ Public Class IMExpMoves_DAO
     Public Property AdjMoveID(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.AdjMoveID
-            Return LoadItem(Serial, True).AdjMoveID
+            Return LoadCheckedItem(Serial).AdjMoveID
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1554,7 +1561,7 @@ Public Class IMExpMoves_DAO
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document
-            Return LoadItem(Serial, True).Document
+            Return LoadCheckedItem(Serial).Document
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
