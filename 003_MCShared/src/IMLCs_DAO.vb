@@ -243,6 +243,13 @@ Public Class IMLCs_DAO
         If UpdateInternalObj Then DataObj = obj
         Return obj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As IMLCInfo
+        Dim Obj As IMLCInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("IMLCs.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
 #End Region
 #Region "4- Save Data Row Function"
     Public Function SaveData(ByVal Serial As Integer,
@@ -875,7 +882,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadItem(Serial).Name
+                Return LoadCheckedItem(Serial).Name
             End If
         End Get
         Set(ByVal value As String)
@@ -938,7 +945,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplierinvoiceno
             Else
-                Return LoadItem(Serial).Supplierinvoiceno
+                Return LoadCheckedItem(Serial).Supplierinvoiceno
             End If
         End Get
         Set(ByVal value As String)
@@ -994,7 +1001,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplierproformano
             Else
-                Return LoadItem(Serial).Supplierproformano
+                Return LoadCheckedItem(Serial).Supplierproformano
             End If
         End Get
         Set(ByVal value As String)
@@ -1050,7 +1057,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal value As String)
@@ -1106,7 +1113,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bank
             Else
-                Return LoadItem(Serial).Bank
+                Return LoadCheckedItem(Serial).Bank
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1162,7 +1169,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Estfreightdate
             Else
-                Return LoadItem(Serial).Estfreightdate
+                Return LoadCheckedItem(Serial).Estfreightdate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1218,7 +1225,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actualfreightdate
             Else
-                Return LoadItem(Serial).Actualfreightdate
+                Return LoadCheckedItem(Serial).Actualfreightdate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1274,7 +1281,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Blno
             Else
-                Return LoadItem(Serial).Blno
+                Return LoadCheckedItem(Serial).Blno
             End If
         End Get
         Set(ByVal value As String)
@@ -1330,7 +1337,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ffname
             Else
-                Return LoadItem(Serial).Ffname
+                Return LoadCheckedItem(Serial).Ffname
             End If
         End Get
         Set(ByVal value As String)
@@ -1386,7 +1393,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sealinename
             Else
-                Return LoadItem(Serial).Sealinename
+                Return LoadCheckedItem(Serial).Sealinename
             End If
         End Get
         Set(ByVal value As String)
@@ -1442,7 +1449,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Loadingport
             Else
-                Return LoadItem(Serial).Loadingport
+                Return LoadCheckedItem(Serial).Loadingport
             End If
         End Get
         Set(ByVal value As String)
@@ -1498,7 +1505,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Arrivalport
             Else
-                Return LoadItem(Serial).Arrivalport
+                Return LoadCheckedItem(Serial).Arrivalport
             End If
         End Get
         Set(ByVal value As String)
@@ -1554,7 +1561,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Return LoadItem(Serial).Coinrate
+                Return LoadCheckedItem(Serial).Coinrate
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1610,7 +1617,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Customsbroker
             Else
-                Return LoadItem(Serial).Customsbroker
+                Return LoadCheckedItem(Serial).Customsbroker
             End If
         End Get
         Set(ByVal value As String)
@@ -1666,7 +1673,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Country
             Else
-                Return LoadItem(Serial).Country
+                Return LoadCheckedItem(Serial).Country
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1722,7 +1729,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Customsdocno
             Else
-                Return LoadItem(Serial).Customsdocno
+                Return LoadCheckedItem(Serial).Customsdocno
             End If
         End Get
         Set(ByVal value As String)
@@ -1778,7 +1785,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Estdeliverydate
             Else
-                Return LoadItem(Serial).Estdeliverydate
+                Return LoadCheckedItem(Serial).Estdeliverydate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1834,7 +1841,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actualdeliverydate
             Else
-                Return LoadItem(Serial).Actualdeliverydate
+                Return LoadCheckedItem(Serial).Actualdeliverydate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1890,7 +1897,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Imcontract
             Else
-                Return LoadItem(Serial).Imcontract
+                Return LoadCheckedItem(Serial).Imcontract
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1946,7 +1953,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2003,7 +2010,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -2059,7 +2066,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal value As Integer)
