@@ -183,6 +183,13 @@ Public Class ImConItems_DAO
         Return ObjReturnd
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ImConItemInfo
+        Dim Obj As ImConItemInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ImConItems.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>Saving Data in table [ImConItems]</summary>
     ''' <param name="Serial">Identity Of Item in table.</param>
     ''' <param name="Itemcode">Save new value.</param>
@@ -776,7 +783,7 @@ Public Class ImConItems_DAO
             Else
                 ' LoadItem returns Nothing when the read fails, and an object with default values
                 ' (Serial 0) when no row has this Serial.
-                Return LoadItem(Serial).Itemcode
+                Return LoadCheckedItem(Serial).Itemcode
             End If
         End Get
         Set(ByVal value As Integer) 'Set
@@ -843,7 +850,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty
             Else
-                Return LoadItem(Serial).Qty
+                Return LoadCheckedItem(Serial).Qty
             End If
         End Get
         Set(ByVal value As Decimal) 'Set
@@ -904,7 +911,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
-                Return LoadItem(Serial).Packsize
+                Return LoadCheckedItem(Serial).Packsize
             End If
         End Get
         Set(ByVal value As Decimal) 'Set
@@ -962,7 +969,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packcode
             Else
-                Return LoadItem(Serial).Packcode
+                Return LoadCheckedItem(Serial).Packcode
             End If
         End Get
         Set(ByVal value As Integer) 'Set
@@ -1020,7 +1027,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Weight
             Else
-                Return LoadItem(Serial).Weight
+                Return LoadCheckedItem(Serial).Weight
             End If
         End Get
         Set(ByVal value As Decimal) 'Set
@@ -1078,7 +1085,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Volume
             Else
-                Return LoadItem(Serial).Volume
+                Return LoadCheckedItem(Serial).Volume
             End If
         End Get
         Set(ByVal value As Decimal) 'Set
@@ -1136,7 +1143,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal value As String) 'Set
@@ -1194,7 +1201,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date) 'Set
@@ -1254,7 +1261,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer) 'Set
@@ -1312,7 +1319,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Lc
             Else
-                Return LoadItem(Serial).Lc
+                Return LoadCheckedItem(Serial).Lc
             End If
         End Get
         Set(ByVal value As Integer) 'Set
@@ -1370,7 +1377,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Container
             Else
-                Return LoadItem(Serial).Container
+                Return LoadCheckedItem(Serial).Container
             End If
         End Get
         Set(ByVal value As Integer) 'Set
