@@ -148,6 +148,13 @@ Public Class ImContainers_DAO
         End If
         Return DataObject_
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ImContainerInfo
+        Dim Obj As ImContainerInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ImContainers.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
     ''' <summary>
     ''' Saves through the AddImContainer procedure. Parameter names come from GetColumnName, so they
     ''' must match the procedure's parameters. Servernow is not sent. Failures are reported in the
@@ -759,7 +766,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Containerno
             End If
-            Return LoadItem(Serial).Containerno
+            Return LoadCheckedItem(Serial).Containerno
         End Get
         Set(ByVal Value As String)
             ' With UpdateDB False only the cached object changes.
@@ -826,7 +833,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Lc
             End If
-            Return LoadItem(Serial).Lc
+            Return LoadCheckedItem(Serial).Lc
         End Get
         Set(ByVal Value As Integer)
             If UpdateDB Then
@@ -890,7 +897,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal Value As Integer)
             If UpdateDB Then
@@ -954,7 +961,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal Value As Date)
             If UpdateDB Then
@@ -1018,7 +1025,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packinglistno
             End If
-            Return LoadItem(Serial).Packinglistno
+            Return LoadCheckedItem(Serial).Packinglistno
         End Get
         Set(ByVal Value As String)
             If UpdateDB Then
@@ -1082,7 +1089,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Markings
             End If
-            Return LoadItem(Serial).Markings
+            Return LoadCheckedItem(Serial).Markings
         End Get
         Set(ByVal Value As String)
             If UpdateDB Then
@@ -1146,7 +1153,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
-            Return LoadItem(Serial).Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal Value As String)
             If UpdateDB Then
