@@ -60,6 +60,13 @@ Partial Public Class ImItems_DAO
         Return tObj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ImItemInfo
+        Dim Obj As ImItemInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ImItems.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     '''Save Record From ImItems. Store Result In Last Saved Id , And Last Result. 
     ''' </summary>
@@ -715,14 +722,13 @@ Partial Public Class ImItems_DAO
     ''' </summary>
     Default Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' The getter returns the cached value when DataObj holds this Serial. Otherwise it
-            ' loads the row, and that LoadItem call also fills the cache, so later reads for this
-            ' Serial return this row. If LoadItem returns Nothing, reading the field from it
-            ' throws.
+            ' The getter returns the cached value when DataObj holds this Serial. Otherwise it loads
+            ' the row, and that LoadItem call also fills the cache, so later reads for this Serial
+            ' return this row. If LoadItem returns Nothing, LoadCheckedItem throws.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return LoadItem(Serial).Itemcode
+                Return LoadCheckedItem(Serial).Itemcode
             End If
 
         End Get ' End of Get
@@ -787,7 +793,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
-                Return LoadItem(Serial).Price
+                Return LoadCheckedItem(Serial).Price
             End If
 
         End Get ' End of Get
@@ -845,7 +851,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty
             Else
-                Return LoadItem(Serial).Qty
+                Return LoadCheckedItem(Serial).Qty
             End If
 
         End Get ' End of Get
@@ -903,7 +909,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2
             Else
-                Return LoadItem(Serial).Qty2
+                Return LoadCheckedItem(Serial).Qty2
             End If
 
         End Get ' End of Get
@@ -961,7 +967,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
 
         End Get ' End of Get
@@ -1019,7 +1025,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidetype
             Else
-                Return LoadItem(Serial).Sidetype
+                Return LoadCheckedItem(Serial).Sidetype
             End If
 
         End Get ' End of Get
@@ -1077,7 +1083,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
-                Return LoadItem(Serial).Sidecode
+                Return LoadCheckedItem(Serial).Sidecode
             End If
 
         End Get ' End of Get
@@ -1135,7 +1141,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
-                Return LoadItem(Serial).Packsize
+                Return LoadCheckedItem(Serial).Packsize
             End If
 
         End Get ' End of Get
@@ -1193,7 +1199,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packcode
             Else
-                Return LoadItem(Serial).Packcode
+                Return LoadCheckedItem(Serial).Packcode
             End If
 
         End Get ' End of Get
