@@ -145,6 +145,13 @@ Public Class ImRequiredDocs_DAO
         If UpdateInternalObj Then Me.DataObj = Result_o
         Return Result_o
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ImRequiredDocInfo
+        Dim Obj As ImRequiredDocInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ImRequiredDocs.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
 #End Region
 
 #Region " SaveData Function "
@@ -656,7 +663,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Contract
-            Else : Return LoadItem(Serial).Contract
+            Else : Return LoadCheckedItem(Serial).Contract
             End If
         End Get
         Set(ByVal value As Integer)
@@ -713,7 +720,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
-            Else : Return LoadItem(Serial).Remarks
+            Else : Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal value As String)
@@ -764,7 +771,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
-            Else : Return LoadItem(Serial).Scode
+            Else : Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -816,7 +823,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
-            Else : Return LoadItem(Serial).Servernow
+            Else : Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -867,7 +874,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LC
-            Else : Return LoadItem(Serial).LC
+            Else : Return LoadCheckedItem(Serial).LC
             End If
         End Get
         Set(ByVal value As Integer)
@@ -918,7 +925,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Duedate
-            Else : Return LoadItem(Serial).Duedate
+            Else : Return LoadCheckedItem(Serial).Duedate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -969,7 +976,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
-            Else : Return LoadItem(Serial).Movedate
+            Else : Return LoadCheckedItem(Serial).Movedate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1020,7 +1027,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
-            Else : Return LoadItem(Serial).Status
+            Else : Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1071,7 +1078,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Opremarks
-            Else : Return LoadItem(Serial).Opremarks
+            Else : Return LoadCheckedItem(Serial).Opremarks
             End If
         End Get
         Set(ByVal value As String)
@@ -1122,7 +1129,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.DocName
-            Else : Return LoadItem(Serial).DocName
+            Else : Return LoadCheckedItem(Serial).DocName
             End If
         End Get
         Set(ByVal value As String)
