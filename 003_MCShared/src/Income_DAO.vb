@@ -103,6 +103,13 @@ Public Class Income_DAO
         Return Objx
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As IncomeInfo
+        Dim Obj As IncomeInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Income.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Serial 0 inserts a new row; any other value updates that row. Servernow is never written
     ''' here. The result carries the new or updated serial on success and 0 on any failure. Inside a
@@ -684,7 +691,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Movedate
             Else
-                Return (LoadItem(Serial).Movedate)
+                Return (LoadCheckedItem(Serial).Movedate)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -754,7 +761,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Itype
             Else
-                Return (LoadItem(Serial).Itype)
+                Return (LoadCheckedItem(Serial).Itype)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -821,7 +828,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Movetext
             Else
-                Return (LoadItem(Serial).Movetext)
+                Return (LoadCheckedItem(Serial).Movetext)
             End If
         End Get
         Set(ByVal Value As String)
@@ -884,7 +891,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Safemove
             Else
-                Return (LoadItem(Serial).Safemove)
+                Return (LoadCheckedItem(Serial).Safemove)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -947,7 +954,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Guard
             Else
-                Return (LoadItem(Serial).Guard)
+                Return (LoadCheckedItem(Serial).Guard)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1010,7 +1017,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Bankmove
             Else
-                Return (LoadItem(Serial).Bankmove)
+                Return (LoadCheckedItem(Serial).Bankmove)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1073,7 +1080,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Amount
             Else
-                Return (LoadItem(Serial).Amount)
+                Return (LoadCheckedItem(Serial).Amount)
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1136,7 +1143,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Coin
             Else
-                Return (LoadItem(Serial).Coin)
+                Return (LoadCheckedItem(Serial).Coin)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1199,7 +1206,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Coinrate
             Else
-                Return (LoadItem(Serial).Coinrate)
+                Return (LoadCheckedItem(Serial).Coinrate)
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1262,7 +1269,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Cc
             Else
-                Return (LoadItem(Serial).Cc)
+                Return (LoadCheckedItem(Serial).Cc)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1325,7 +1332,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Activity
             Else
-                Return (LoadItem(Serial).Activity)
+                Return (LoadCheckedItem(Serial).Activity)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1393,7 +1400,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             Else
-                Return (LoadItem(Serial).Servernow)
+                Return (LoadCheckedItem(Serial).Servernow)
             End If
         End Get
         Set(ByVal Value As DateTime)
@@ -1456,7 +1463,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Adjustment
             Else
-                Return (LoadItem(Serial).Adjustment)
+                Return (LoadCheckedItem(Serial).Adjustment)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1514,7 +1521,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Document
             Else
-                Return (LoadItem(Serial).Document)
+                Return (LoadCheckedItem(Serial).Document)
             End If
         End Get
         Set(ByVal Value As Integer)
