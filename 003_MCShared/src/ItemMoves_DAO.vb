@@ -213,6 +213,13 @@ Public Class ItemMoves_DAO
         Return ItemObj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As itemmoveInfo
+        Dim Obj As itemmoveInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Itemmoves.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
 
     ''' <summary>
     ''' Serial 0 inserts a new row and returns its identity through the SaveResult. Any other Serial
@@ -925,10 +932,10 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
-                ' If LoadItem fails it returns Nothing, and reading the member here throws
-                ' NullReferenceException. If no row has that serial, LoadItem returns a default
-                ' object, so the getter yields 0 and an empty object stays cached.
-                Return LoadItem(Serial).Movedate
+                ' If LoadItem fails it returns Nothing, and LoadCheckedItem then throws an exception
+                ' naming the Serial. If no row has that serial, LoadItem returns a default object,
+                ' so the getter yields 0 and an empty object stays cached.
+                Return LoadCheckedItem(Serial).Movedate
             End If
         End Get
         Set (value As Integer)
@@ -1001,7 +1008,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Store
             Else
-                Return LoadItem(Serial).Store
+                Return LoadCheckedItem(Serial).Store
             End If
         End Get
         Set (value As Integer)
@@ -1059,7 +1066,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return LoadItem(Serial).Itemcode
+                Return LoadCheckedItem(Serial).Itemcode
             End If
         End Get
         Set (value As Integer)
@@ -1117,7 +1124,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
-                Return LoadItem(Serial).Qtyin
+                Return LoadCheckedItem(Serial).Qtyin
             End If
         End Get
         Set (value As Decimal)
@@ -1175,7 +1182,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
-                Return LoadItem(Serial).Qtyout
+                Return LoadCheckedItem(Serial).Qtyout
             End If
         End Get
         Set (value As Decimal)
@@ -1233,7 +1240,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
-                Return LoadItem(Serial).Price
+                Return LoadCheckedItem(Serial).Price
             End If
         End Get
         Set (value As Decimal)
@@ -1291,7 +1298,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Document
             Else
-                Return LoadItem(Serial).Document
+                Return LoadCheckedItem(Serial).Document
             End If
         End Get
         Set (value As Integer)
@@ -1349,7 +1356,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Posdoc
             Else
-                Return LoadItem(Serial).Posdoc
+                Return LoadCheckedItem(Serial).Posdoc
             End If
         End Get
         Set (value As Integer)
@@ -1407,7 +1414,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
-                Return LoadItem(Serial).Movecode
+                Return LoadCheckedItem(Serial).Movecode
             End If
         End Get
         Set (value As Integer)
@@ -1465,7 +1472,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Salestaxes
             Else
-                Return LoadItem(Serial).Salestaxes
+                Return LoadCheckedItem(Serial).Salestaxes
             End If
         End Get
         Set (value As Decimal)
@@ -1524,7 +1531,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
-                Return LoadItem(Serial).Movetext
+                Return LoadCheckedItem(Serial).Movetext
             End If
         End Get
         Set (value As String)
@@ -1582,7 +1589,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Addvalue
             Else
-                Return LoadItem(Serial).Addvalue
+                Return LoadCheckedItem(Serial).Addvalue
             End If
         End Get
         Set (value As Decimal)
@@ -1641,7 +1648,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Batchno
             Else
-                Return LoadItem(Serial).Batchno
+                Return LoadCheckedItem(Serial).Batchno
             End If
         End Get
         Set (value As String)
@@ -1699,7 +1706,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discount
             Else
-                Return LoadItem(Serial).Discount
+                Return LoadCheckedItem(Serial).Discount
             End If
         End Get
         Set (value As Decimal)
@@ -1758,7 +1765,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discountprecentage
             Else
-                Return LoadItem(Serial).Discountprecentage
+                Return LoadCheckedItem(Serial).Discountprecentage
             End If
         End Get
         Set (value As Decimal)
@@ -1817,7 +1824,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set (value As String)
@@ -1875,7 +1882,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2in
             Else
-                Return LoadItem(Serial).Qty2in
+                Return LoadCheckedItem(Serial).Qty2in
             End If
         End Get
         Set (value As Decimal)
@@ -1933,7 +1940,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2out
             Else
-                Return LoadItem(Serial).Qty2out
+                Return LoadCheckedItem(Serial).Qty2out
             End If
         End Get
         Set (value As Decimal)
@@ -1991,7 +1998,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Relateditem
             Else
-                Return LoadItem(Serial).Relateditem
+                Return LoadCheckedItem(Serial).Relateditem
             End If
         End Get
         Set (value As Integer)
@@ -2049,7 +2056,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
-                Return LoadItem(Serial).Packsize
+                Return LoadCheckedItem(Serial).Packsize
             End If
         End Get
         Set (value As Decimal)
@@ -2107,7 +2114,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packcode
             Else
-                Return LoadItem(Serial).Packcode
+                Return LoadCheckedItem(Serial).Packcode
             End If
         End Get
         Set (value As Integer)
@@ -2165,7 +2172,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Worker
             Else
-                Return LoadItem(Serial).Worker
+                Return LoadCheckedItem(Serial).Worker
             End If
         End Get
         Set (value As Integer)
@@ -2223,7 +2230,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Avgbprice
             Else
-                Return LoadItem(Serial).Avgbprice
+                Return LoadCheckedItem(Serial).Avgbprice
             End If
         End Get
         Set (value As Decimal)
@@ -2282,7 +2289,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set (value As Date)
@@ -2340,7 +2347,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Rentalcontract
             Else
-                Return LoadItem(Serial).Rentalcontract
+                Return LoadCheckedItem(Serial).Rentalcontract
             End If
         End Get
         Set (value As Integer)
@@ -2398,7 +2405,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LinkedTransType
             Else
-                Return LoadItem(Serial).LinkedTransType
+                Return LoadCheckedItem(Serial).LinkedTransType
             End If
         End Get
         Set (value As Integer)
@@ -2456,7 +2463,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LinkedTransID
             Else
-                Return LoadItem(Serial).LinkedTransID
+                Return LoadCheckedItem(Serial).LinkedTransID
             End If
         End Get
         Set (value As Integer)
@@ -2514,7 +2521,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C1
             Else
-                Return LoadItem(Serial).C1
+                Return LoadCheckedItem(Serial).C1
             End If
         End Get
         Set (value As Integer)
@@ -2572,7 +2579,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C2
             Else
-                Return LoadItem(Serial).C2
+                Return LoadCheckedItem(Serial).C2
             End If
         End Get
         Set (value As Integer)
