@@ -116,6 +116,13 @@ Public Class ItemPrices_DAO
         End If
         Return ReturnedObj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As ItemPriceInfo
+        Dim Obj As ItemPriceInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ItemPrices.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
     ''' <summary>
     ''' Serial 0 inserts a new row and returns its identity in the SaveResult; any other Serial
     ''' updates that row. On any failure the result carries serial 0. With a shared transaction,
@@ -799,7 +806,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Startdatetime
             Else
-                Return Me.LoadItem(Serial).Startdatetime
+                Return Me.LoadCheckedItem(Serial).Startdatetime
             End If
         End Get
         Set(ByVal value As Int32)
@@ -870,7 +877,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Enddatetime
             Else
-                Return Me.LoadItem(Serial).Enddatetime
+                Return Me.LoadCheckedItem(Serial).Enddatetime
             End If
         End Get
         Set(ByVal value As Int32)
@@ -932,7 +939,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return Me.LoadItem(Serial).Itemcode
+                Return Me.LoadCheckedItem(Serial).Itemcode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -994,7 +1001,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return Me.LoadItem(Serial).Status
+                Return Me.LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1056,7 +1063,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
-                Return Me.LoadItem(Serial).Price
+                Return Me.LoadCheckedItem(Serial).Price
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1118,7 +1125,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Fromqty
             Else
-                Return Me.LoadItem(Serial).Fromqty
+                Return Me.LoadCheckedItem(Serial).Fromqty
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1180,7 +1187,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Toqty
             Else
-                Return Me.LoadItem(Serial).Toqty
+                Return Me.LoadCheckedItem(Serial).Toqty
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1242,7 +1249,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packname
             Else
-                Return Me.LoadItem(Serial).Packname
+                Return Me.LoadCheckedItem(Serial).Packname
             End If
         End Get
         Set(ByVal value As String)
@@ -1304,7 +1311,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discount
             Else
-                Return Me.LoadItem(Serial).Discount
+                Return Me.LoadCheckedItem(Serial).Discount
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1366,7 +1373,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Offertype
             Else
-                Return Me.LoadItem(Serial).Offertype
+                Return Me.LoadCheckedItem(Serial).Offertype
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1427,7 +1434,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C1
             Else
-                Return Me.LoadItem(Serial).C1
+                Return Me.LoadCheckedItem(Serial).C1
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1488,7 +1495,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C2
             Else
-                Return Me.LoadItem(Serial).C2
+                Return Me.LoadCheckedItem(Serial).C2
             End If
         End Get
         Set(ByVal value As Int32)
