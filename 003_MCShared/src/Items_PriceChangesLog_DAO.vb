@@ -97,6 +97,13 @@ Public Class Items_PriceChangesLog_DAO
         End If
         Return DataObj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As Items_PriceChangesLogInfo
+        Dim Obj As Items_PriceChangesLogInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Items_PriceChangesLog.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
 #End Region
 
 #Region "SaveData"
@@ -665,7 +672,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Itemcode
             End If
-            Return LoadItem(Serial).Itemcode
+            Return LoadCheckedItem(Serial).Itemcode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -726,7 +733,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.FieldType
             End If
-            Return LoadItem(Serial).FieldType
+            Return LoadCheckedItem(Serial).FieldType
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -776,7 +783,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernowx
             End If
-            Return LoadItem(Serial).Servernowx
+            Return LoadCheckedItem(Serial).Servernowx
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -826,7 +833,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Originalfieldvalue
             End If
-            Return LoadItem(Serial).Originalfieldvalue
+            Return LoadCheckedItem(Serial).Originalfieldvalue
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -876,7 +883,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Newfieldvalue
             End If
-            Return LoadItem(Serial).Newfieldvalue
+            Return LoadCheckedItem(Serial).Newfieldvalue
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -926,7 +933,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Scode
             End If
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -976,7 +983,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             End If
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As DateTime)
             If UpdateDB Then
