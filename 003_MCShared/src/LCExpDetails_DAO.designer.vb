@@ -117,6 +117,13 @@ Public Class LCExpDetails_DAO
 
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As LCExpDetailInfo
+        Dim Obj As LCExpDetailInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("LCExpDetails.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     Public Function SaveData(Serial As Int32,
  _
                             Lc As Int32,
@@ -701,7 +708,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Lc
-            Return LoadItem(Serial).Lc
+            Return LoadCheckedItem(Serial).Lc
         End Get
 
         Set(ByVal value As Int32)
@@ -766,7 +773,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Imetype
-            Return LoadItem(Serial).Imetype
+            Return LoadCheckedItem(Serial).Imetype
         End Get
 
         Set(ByVal value As Int32)
@@ -831,7 +838,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Imexpcategory
-            Return LoadItem(Serial).Imexpcategory
+            Return LoadCheckedItem(Serial).Imexpcategory
         End Get
 
         Set(ByVal value As Int32)
@@ -896,7 +903,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
-            Return LoadItem(Serial).Amount
+            Return LoadCheckedItem(Serial).Amount
         End Get
 
         Set(ByVal value As Decimal)
@@ -961,7 +968,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Estamount
-            Return LoadItem(Serial).Estamount
+            Return LoadCheckedItem(Serial).Estamount
         End Get
 
         Set(ByVal value As Decimal)
@@ -1026,7 +1033,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
 
         Set(ByVal value As DateTime)
@@ -1091,7 +1098,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
 
         Set(ByVal value As Int32)
@@ -1156,7 +1163,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Precentage
-            Return LoadItem(Serial).Precentage
+            Return LoadCheckedItem(Serial).Precentage
         End Get
 
         Set(ByVal value As Decimal)
@@ -1221,7 +1228,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Qty
-            Return LoadItem(Serial).Qty
+            Return LoadCheckedItem(Serial).Qty
         End Get
 
         Set(ByVal value As Decimal)
@@ -1286,7 +1293,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Itemcode
-            Return LoadItem(Serial).Itemcode
+            Return LoadCheckedItem(Serial).Itemcode
         End Get
 
         Set(ByVal value As Int32)
@@ -1351,7 +1358,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Packsize
-            Return LoadItem(Serial).Packsize
+            Return LoadCheckedItem(Serial).Packsize
         End Get
 
         Set(ByVal value As Decimal)
@@ -1416,7 +1423,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Packcode
-            Return LoadItem(Serial).Packcode
+            Return LoadCheckedItem(Serial).Packcode
         End Get
 
         Set(ByVal value As Int32)
