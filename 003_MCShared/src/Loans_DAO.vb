@@ -125,6 +125,13 @@ Implements IDisposable
         Return DataObj_
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As LoanInfo
+        Dim Obj As LoanInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Loans.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Serial 0 inserts a row and returns the new identity. Any other Serial updates that row. With
     ''' DBTrans, the caller's open connection and transaction are used and nothing is opened, closed
@@ -608,7 +615,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadItem(Serial).Name
+                Return LoadCheckedItem(Serial).Name
             End If
         End Get
         Set(value As String)
@@ -666,7 +673,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(value As Int32)
@@ -711,7 +718,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(value As String)
@@ -756,7 +763,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
-                Return LoadItem(Serial).Code
+                Return LoadCheckedItem(Serial).Code
             End If
         End Get
         Set(value As Int32)
@@ -801,7 +808,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             Else
-                Return LoadItem(Serial).Branch
+                Return LoadCheckedItem(Serial).Branch
             End If
         End Get
         Set(value As Int32)
@@ -846,7 +853,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(value As Int32)
@@ -891,7 +898,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(value As Date)
