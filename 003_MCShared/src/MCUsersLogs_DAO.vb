@@ -271,6 +271,13 @@ Public Class MCUsersLogs_DAO
         Return ItmInfo
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As MCUsersLogInfo
+        Dim Obj As MCUsersLogInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("MCUsersLogs.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
 #End Region
 
 #Region "IUD"
@@ -839,7 +846,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadItem(Serial, True).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -900,7 +907,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadItem(Serial, True).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -952,7 +959,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Entitytype
             End If
-            Return LoadItem(Serial, True).Entitytype
+            Return LoadCheckedItem(Serial).Entitytype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1004,7 +1011,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             End If
-            Return LoadItem(Serial, True).Sidecode
+            Return LoadCheckedItem(Serial).Sidecode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1056,7 +1063,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Details
             End If
-            Return LoadItem(Serial, True).Details
+            Return LoadCheckedItem(Serial).Details
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1108,7 +1115,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actioncategory
             End If
-            Return LoadItem(Serial, True).Actioncategory
+            Return LoadCheckedItem(Serial).Actioncategory
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1160,7 +1167,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actiontype
             End If
-            Return LoadItem(Serial, True).Actiontype
+            Return LoadCheckedItem(Serial).Actiontype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1212,7 +1219,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Userremarks
             End If
-            Return LoadItem(Serial, True).Userremarks
+            Return LoadCheckedItem(Serial).Userremarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
