@@ -258,6 +258,13 @@ Partial Public Class POS_DAO
         End If
         Return Obj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As posInfo
+        Dim Obj As posInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Pos.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
 #End Region
 
 #Region " Save Data "
@@ -815,7 +822,7 @@ Partial Public Class POS_DAO
             End If
             ' A missing Serial yields a blank posInfo, so the getter returns "" instead of
             ' failing. A database error makes LoadItem return Nothing, and this line then throws.
-            Return LoadItem(Serial, True).Name
+            Return LoadCheckedItem(Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -884,7 +891,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             End If
-            Return LoadItem(Serial, True).Status
+            Return LoadCheckedItem(Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -944,7 +951,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Store
             End If
-            Return LoadItem(Serial, True).Store
+            Return LoadCheckedItem(Serial).Store
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1004,7 +1011,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Passx
             End If
-            Return LoadItem(Serial, True).Passx
+            Return LoadCheckedItem(Serial).Passx
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1065,7 +1072,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Allowdelete
             End If
-            Return LoadItem(Serial, True).Allowdelete
+            Return LoadCheckedItem(Serial).Allowdelete
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1126,7 +1133,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             End If
-            Return LoadItem(Serial, True).Client
+            Return LoadCheckedItem(Serial).Client
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1186,7 +1193,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maingroup
             End If
-            Return LoadItem(Serial, True).Maingroup
+            Return LoadCheckedItem(Serial).Maingroup
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1247,7 +1254,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pricepolicy
             End If
-            Return LoadItem(Serial, True).Pricepolicy
+            Return LoadCheckedItem(Serial).Pricepolicy
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1307,7 +1314,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             End If
-            Return LoadItem(Serial, True).Branch
+            Return LoadCheckedItem(Serial).Branch
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1368,7 +1375,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Setupfields
             End If
-            Return LoadItem(Serial, True).Setupfields
+            Return LoadCheckedItem(Serial).Setupfields
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1429,7 +1436,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadItem(Serial, True).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1489,7 +1496,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadItem(Serial, True).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
