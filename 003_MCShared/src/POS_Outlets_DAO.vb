@@ -81,6 +81,13 @@ Public Class POS_Outlets_DAO
         Return DataObj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As POS_OutletInfo
+        Dim Obj As POS_OutletInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("POS_Outlets.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     Public Function SaveData(ByVal Serial As Integer,
 ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
         Dim Res As New SaveResult
@@ -626,7 +633,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Pos
             Else
-                Return LoadItem(Serial).Pos
+                Return LoadCheckedItem(Serial).Pos
             End If
         End Get
         Set(ByVal value As Integer)
@@ -702,7 +709,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Outlet
             Else
-                Return LoadItem(Serial).Outlet
+                Return LoadCheckedItem(Serial).Outlet
             End If
         End Get
         Set(ByVal value As Integer)
@@ -772,7 +779,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -842,7 +849,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
