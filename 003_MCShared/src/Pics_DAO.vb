@@ -117,6 +117,13 @@ Public Class Pics_DAO
         Return Pic
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As PicInfo
+        Dim Obj As PicInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Pics.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     Public Function SaveData(ByVal Serial As Integer, ByVal Picx() As Byte, ByVal Category As Integer, ByVal Keycode As Integer, ByVal Status As Integer, ByVal Smallpic() As Byte, Optional ByRef DBTrans As SqlTransaction = Nothing) As SaveResult
         Dim SaveStatus As New SaveResult
         Dim Sqlcon As SqlConnection = Nothing
@@ -565,7 +572,7 @@ Public Class Pics_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Picx
             Else
-                Return LoadItem(Serial).Picx
+                Return LoadCheckedItem(Serial).Picx
             End If
         End Get
         Set(ByVal Value As Byte())
@@ -623,7 +630,7 @@ Public Class Pics_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Category
             Else
-                Return LoadItem(Serial).Category
+                Return LoadCheckedItem(Serial).Category
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -675,7 +682,7 @@ Public Class Pics_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Keycode
             Else
-                Return LoadItem(Serial).Keycode
+                Return LoadCheckedItem(Serial).Keycode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -727,7 +734,7 @@ Public Class Pics_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -779,7 +786,7 @@ Public Class Pics_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Smallpic
             Else
-                Return LoadItem(Serial).Smallpic
+                Return LoadCheckedItem(Serial).Smallpic
             End If
         End Get
         Set(ByVal Value As Byte())
