@@ -197,6 +197,13 @@ Partial Public Class RentalContracts_DAO
         Return I
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As RentalContractInfo
+        Dim Obj As RentalContractInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("RentalContracts.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Serial 0 inserts a new row; any other Serial updates the row with that Serial. On success
     ''' the returned SaveResult carries the serial, which is the new identity for inserts; on
@@ -867,7 +874,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
-            Return LoadItem(Serial).Code
+            Return LoadCheckedItem(Serial).Code
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Code)
@@ -918,7 +925,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Fromdate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromdate
-            Return LoadItem(Serial).Fromdate
+            Return LoadCheckedItem(Serial).Fromdate
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Fromdate)
@@ -961,7 +968,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Fromtime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromtime
-            Return LoadItem(Serial).Fromtime
+            Return LoadCheckedItem(Serial).Fromtime
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Fromtime)
@@ -1004,7 +1011,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Todate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Todate
-            Return LoadItem(Serial).Todate
+            Return LoadCheckedItem(Serial).Todate
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Todate)
@@ -1047,7 +1054,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Totime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Totime
-            Return LoadItem(Serial).Totime
+            Return LoadCheckedItem(Serial).Totime
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Totime)
@@ -1090,7 +1097,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client
-            Return LoadItem(Serial).Client
+            Return LoadCheckedItem(Serial).Client
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Client)
@@ -1133,7 +1140,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Maxhours(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Maxhours
-            Return LoadItem(Serial).Maxhours
+            Return LoadCheckedItem(Serial).Maxhours
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Maxhours)
@@ -1176,7 +1183,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Maxkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Maxkm
-            Return LoadItem(Serial).Maxkm
+            Return LoadCheckedItem(Serial).Maxkm
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Maxkm)
@@ -1219,7 +1226,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Sidetype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidetype
-            Return LoadItem(Serial).Sidetype
+            Return LoadCheckedItem(Serial).Sidetype
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Sidetype)
@@ -1262,7 +1269,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
-            Return LoadItem(Serial).Sidecode
+            Return LoadCheckedItem(Serial).Sidecode
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Sidecode)
@@ -1305,7 +1312,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Scode)
@@ -1352,7 +1359,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             Dim ColName As String = GetColumnName(EnumColumns.Servernow)
@@ -1399,7 +1406,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
-            Return LoadItem(Serial).Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Remarks)
@@ -1442,7 +1449,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Startlocation(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Startlocation
-            Return LoadItem(Serial).Startlocation
+            Return LoadCheckedItem(Serial).Startlocation
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Startlocation)
@@ -1485,7 +1492,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Endlocation(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Endlocation
-            Return LoadItem(Serial).Endlocation
+            Return LoadCheckedItem(Serial).Endlocation
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Endlocation)
@@ -1528,7 +1535,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Fromworker(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromworker
-            Return LoadItem(Serial).Fromworker
+            Return LoadCheckedItem(Serial).Fromworker
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Fromworker)
@@ -1571,7 +1578,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Toworker(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Toworker
-            Return LoadItem(Serial).Toworker
+            Return LoadCheckedItem(Serial).Toworker
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Toworker)
@@ -1614,7 +1621,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Startkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Startkm
-            Return LoadItem(Serial).Startkm
+            Return LoadCheckedItem(Serial).Startkm
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Startkm)
@@ -1657,7 +1664,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Endkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Endkm
-            Return LoadItem(Serial).Endkm
+            Return LoadCheckedItem(Serial).Endkm
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Endkm)
@@ -1700,7 +1707,7 @@ Partial Public Class RentalContracts_DAO
     Public Property ContractStatus(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.ContractStatus
-            Return LoadItem(Serial).ContractStatus
+            Return LoadCheckedItem(Serial).ContractStatus
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.ContractStatus)
@@ -1747,7 +1754,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document
-            Return LoadItem(Serial).Document
+            Return LoadCheckedItem(Serial).Document
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Document)
@@ -1790,7 +1797,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Itemcode
-            Return LoadItem(Serial).Itemcode
+            Return LoadCheckedItem(Serial).Itemcode
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Itemcode)
@@ -1836,7 +1843,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Amount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
-            Return LoadItem(Serial).Amount
+            Return LoadCheckedItem(Serial).Amount
         End Get
         Set(ByVal value As Decimal)
             Dim ColName As String = GetColumnName(EnumColumns.Amount)
@@ -1879,7 +1886,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin
-            Return LoadItem(Serial).Coin
+            Return LoadCheckedItem(Serial).Coin
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Coin)
