@@ -89,6 +89,13 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
         Return li
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As Res_TableMoveInfo
+        Dim Obj As Res_TableMoveInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Res_TableMoves.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     Public Function SaveData(
         ByVal Serial As Integer,
         ByVal Restable As Integer,
@@ -669,12 +676,12 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     Default Public Property Restable(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
             ' The getter returns the cached DataObj when it holds the requested Serial. Otherwise
-            ' LoadItem reads the row and stores it as the new cache. A failed load returns
-            ' Nothing, so reading the field throws.
+            ' LoadItem reads the row and stores it as the new cache. A failed load returns Nothing,
+            ' and LoadCheckedItem then throws.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Restable
             Else
-                Return LoadItem(Serial).Restable
+                Return LoadCheckedItem(Serial).Restable
             End If
         End Get
         Set(ByVal value As Integer)
@@ -741,7 +748,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal value As Integer)
@@ -798,7 +805,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return LoadItem(Serial).Itemcode
+                Return LoadCheckedItem(Serial).Itemcode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -855,7 +862,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty
             Else
-                Return LoadItem(Serial).Qty
+                Return LoadCheckedItem(Serial).Qty
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -912,7 +919,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
-                Return LoadItem(Serial).Price
+                Return LoadCheckedItem(Serial).Price
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -969,7 +976,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Document
             Else
-                Return LoadItem(Serial).Document
+                Return LoadCheckedItem(Serial).Document
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1026,7 +1033,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ordertime
             Else
-                Return Me.LoadItem(Serial).Ordertime
+                Return Me.LoadCheckedItem(Serial).Ordertime
             End If
         End Get
         Set(ByVal value As Date)
@@ -1083,7 +1090,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Closetime
             Else
-                Return Me.LoadItem(Serial).Closetime
+                Return Me.LoadCheckedItem(Serial).Closetime
             End If
         End Get
         Set(ByVal value As Date)
@@ -1140,7 +1147,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Salesman
             Else
-                Return LoadItem(Serial).Salesman
+                Return LoadCheckedItem(Serial).Salesman
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1197,7 +1204,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return Me.LoadItem(Serial).Remarks
+                Return Me.LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal value As String)
@@ -1254,7 +1261,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pos
             Else
-                Return LoadItem(Serial).Pos
+                Return LoadCheckedItem(Serial).Pos
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1311,7 +1318,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             Else
-                Return LoadItem(Serial).Groupkey
+                Return LoadCheckedItem(Serial).Groupkey
             End If
         End Get
         Set(ByVal value As String)
