@@ -52,6 +52,13 @@ Partial Public Class Res_Tables_DAO
         If UpdateInternalObj Then DataObj = ItemObj
         Return ItemObj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As Res_TableInfo
+        Dim Obj As Res_TableInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Res_Tables.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
     Public Function SaveData(ByVal Serial As Integer, ByVal Name As String, ByVal Scode As Integer, ByVal Status As Integer, ByVal Outlet As Integer, ByVal Section As Integer, ByVal Pax As Integer, ByVal Remarks As String, ByVal Mincharge As Integer, Optional ByRef DBTrans As SqlTransaction = Nothing) As SaveResult
         Dim cn As SqlConnection = Nothing
         Dim SaveRes As New SaveResult
@@ -517,7 +524,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadItem(Serial).Name
+                Return LoadCheckedItem(Serial).Name
             End If
         End Get
         Set(ByVal value As String)
@@ -574,7 +581,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -623,7 +630,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal value As Integer)
@@ -672,7 +679,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Outlet
             Else
-                Return LoadItem(Serial).Outlet
+                Return LoadCheckedItem(Serial).Outlet
             End If
         End Get
         Set(ByVal value As Integer)
@@ -721,7 +728,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Section
             Else
-                Return LoadItem(Serial).Section
+                Return LoadCheckedItem(Serial).Section
             End If
         End Get
         Set(ByVal value As Integer)
@@ -770,7 +777,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pax
             Else
-                Return LoadItem(Serial).Pax
+                Return LoadCheckedItem(Serial).Pax
             End If
         End Get
         Set(ByVal value As Integer)
@@ -819,7 +826,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal value As String)
@@ -868,7 +875,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Mincharge
             Else
-                Return LoadItem(Serial).Mincharge
+                Return LoadCheckedItem(Serial).Mincharge
             End If
         End Get
         Set(ByVal value As Integer)
@@ -917,7 +924,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As System.DateTime)
