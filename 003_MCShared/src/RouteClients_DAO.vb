@@ -66,6 +66,13 @@ Public Class RouteClients_DAO
         Return TempObj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As RouteClientInfo
+        Dim Obj As RouteClientInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("RouteClients.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Saves through the AddRouteClient procedure. Errors are logged and returned as a result,
     ''' never thrown, even inside a transaction, so callers must check the result before
@@ -521,7 +528,7 @@ Public Class RouteClients_DAO
                 Return DataObj.Client
             Else
                 ' A serial with no row loads an object with default values, so this returns 0.
-                Return LoadItem(Serial).Client
+                Return LoadCheckedItem(Serial).Client
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -578,7 +585,7 @@ Public Class RouteClients_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -629,7 +636,7 @@ Public Class RouteClients_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal Value As String)
@@ -680,7 +687,7 @@ Public Class RouteClients_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Route
             Else
-                Return LoadItem(Serial).Route
+                Return LoadCheckedItem(Serial).Route
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -731,7 +738,7 @@ Public Class RouteClients_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal Value As Date)
