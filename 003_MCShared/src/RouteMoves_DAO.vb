@@ -104,6 +104,13 @@ Public Class RouteMoves_DAO
         Return tmpObj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As RouteMoveInfo
+        Dim Obj As RouteMoveInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("RouteMoves.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Saves through the AddRouteMove procedure. Pass Serial 0 to get a new serial back in the
     ''' result. A non-zero Serial is passed through and returned unchanged.
@@ -955,7 +962,7 @@ Public Class RouteMoves_DAO
             ' Otherwise Serial is loaded, and that load then becomes the cache. If the load
             ' fails, LoadItem returns Nothing and this line throws.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate
-            Return LoadItem(Serial).Movedate
+            Return LoadCheckedItem(Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             ' UpdateDB False changes only the cache. UpdateInternalObj False changes only the
@@ -1026,7 +1033,7 @@ Public Class RouteMoves_DAO
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client
-            Return LoadItem(Serial).Client
+            Return LoadCheckedItem(Serial).Client
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1085,7 +1092,7 @@ Public Class RouteMoves_DAO
     Public Property Route(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Route
-            Return LoadItem(Serial).Route
+            Return LoadCheckedItem(Serial).Route
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1144,7 +1151,7 @@ Public Class RouteMoves_DAO
     Public Property Supervisor(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Supervisor
-            Return LoadItem(Serial).Supervisor
+            Return LoadCheckedItem(Serial).Supervisor
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1203,7 +1210,7 @@ Public Class RouteMoves_DAO
     Public Property Salesman(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salesman
-            Return LoadItem(Serial).Salesman
+            Return LoadCheckedItem(Serial).Salesman
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1262,7 +1269,7 @@ Public Class RouteMoves_DAO
     Public Property Vehicle(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Vehicle
-            Return LoadItem(Serial).Vehicle
+            Return LoadCheckedItem(Serial).Vehicle
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1321,7 +1328,7 @@ Public Class RouteMoves_DAO
     Public Property Driver(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Driver
-            Return LoadItem(Serial).Driver
+            Return LoadCheckedItem(Serial).Driver
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1380,7 +1387,7 @@ Public Class RouteMoves_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1439,7 +1446,7 @@ Public Class RouteMoves_DAO
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Date
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1498,7 +1505,7 @@ Public Class RouteMoves_DAO
     Public Property Routeremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Routeremarks
-            Return LoadItem(Serial).Routeremarks
+            Return LoadCheckedItem(Serial).Routeremarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1557,7 +1564,7 @@ Public Class RouteMoves_DAO
     Public Property Opremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Opremarks
-            Return LoadItem(Serial).Opremarks
+            Return LoadCheckedItem(Serial).Opremarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1616,7 +1623,7 @@ Public Class RouteMoves_DAO
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
-            Return LoadItem(Serial).Status
+            Return LoadCheckedItem(Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
