@@ -274,6 +274,13 @@ Public Class SafeMoves_DAO
         Return Ret
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As safemoveInfo
+        Dim Obj As safemoveInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Safemoves.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
 
     ''' <summary>
     ''' Get formatted string with Safe move details for using in listing
@@ -739,12 +746,12 @@ Public Class SafeMoves_DAO
     Public Property Movedate(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
             ' When the cached object holds this Serial, the getter returns it. Otherwise it loads
-            ' the record and caches it. If
-            ' that load fails, LoadItem returns Nothing and reading the field throws.
+            ' the record and caches it. If that load fails, LoadItem returns Nothing and
+            ' LoadCheckedItem throws.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
-                Return LoadItem(Serial).Movedate
+                Return LoadCheckedItem(Serial).Movedate
             End If
         End Get
         Set(ByVal value As Int32)
@@ -818,7 +825,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safe
             Else
-                Return LoadItem(Serial).Safe
+                Return LoadCheckedItem(Serial).Safe
             End If
         End Get
         Set(ByVal value As Int32)
@@ -876,7 +883,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
-                Return LoadItem(Serial).Qtyin
+                Return LoadCheckedItem(Serial).Qtyin
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -936,7 +943,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
-                Return LoadItem(Serial).Qtyout
+                Return LoadCheckedItem(Serial).Qtyout
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -994,7 +1001,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1052,7 +1059,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
-                Return LoadItem(Serial).Movetext
+                Return LoadCheckedItem(Serial).Movetext
             End If
         End Get
         Set(ByVal value As String)
@@ -1113,7 +1120,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Flag
             Else
-                Return LoadItem(Serial).Flag
+                Return LoadCheckedItem(Serial).Flag
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1171,7 +1178,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
-                Return LoadItem(Serial).Movecode
+                Return LoadCheckedItem(Serial).Movecode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1229,7 +1236,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
-                Return LoadItem(Serial).Sidecode
+                Return LoadCheckedItem(Serial).Sidecode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1287,7 +1294,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
-                Return LoadItem(Serial).Code
+                Return LoadCheckedItem(Serial).Code
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1345,7 +1352,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Check
             Else
-                Return LoadItem(Serial).Check
+                Return LoadCheckedItem(Serial).Check
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1403,7 +1410,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bankmove
             Else
-                Return LoadItem(Serial).Bankmove
+                Return LoadCheckedItem(Serial).Bankmove
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1461,7 +1468,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidename
             Else
-                Return LoadItem(Serial).Sidename
+                Return LoadCheckedItem(Serial).Sidename
             End If
         End Get
         Set(ByVal value As String)
@@ -1519,7 +1526,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pos
             Else
-                Return LoadItem(Serial).Pos
+                Return LoadCheckedItem(Serial).Pos
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1577,7 +1584,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Adjustment
             Else
-                Return LoadItem(Serial).Adjustment
+                Return LoadCheckedItem(Serial).Adjustment
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1635,7 +1642,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -1695,7 +1702,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             Else
-                Return LoadItem(Serial).Cc
+                Return LoadCheckedItem(Serial).Cc
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1753,7 +1760,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
-                Return LoadItem(Serial).Coin
+                Return LoadCheckedItem(Serial).Coin
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1813,7 +1820,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             Else
-                Return LoadItem(Serial).Groupkey
+                Return LoadCheckedItem(Serial).Groupkey
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1871,7 +1878,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Return LoadItem(Serial).Coinrate
+                Return LoadCheckedItem(Serial).Coinrate
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1929,7 +1936,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Collector
             Else
-                Return LoadItem(Serial).Collector
+                Return LoadCheckedItem(Serial).Collector
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1987,7 +1994,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.PaidToPersonName
             Else
-                Return LoadItem(Serial).PaidToPersonName
+                Return LoadCheckedItem(Serial).PaidToPersonName
             End If
         End Get
         Set(ByVal value As String)
@@ -2045,7 +2052,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.PaidToIDNo
             Else
-                Return LoadItem(Serial).PaidToIDNo
+                Return LoadCheckedItem(Serial).PaidToIDNo
             End If
         End Get
         Set(ByVal value As String)
