@@ -88,6 +88,13 @@ Public Class StoresCustomItemLimits_DAO
         Return DataObj_
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As StoresCustomItemLimitInfo
+        Dim Obj As StoresCustomItemLimitInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("StoresCustomItemLimits.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
 
 #End Region
 
@@ -665,7 +672,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return Me.LoadItem(Serial).Itemcode
+                Return Me.LoadCheckedItem(Serial).Itemcode
             End If
 
         End Get
@@ -723,7 +730,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Store
             Else
-                Return Me.LoadItem(Serial).Store
+                Return Me.LoadCheckedItem(Serial).Store
             End If
 
         End Get
@@ -782,7 +789,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minqty
             Else
-                Return Me.LoadItem(Serial).Minqty
+                Return Me.LoadCheckedItem(Serial).Minqty
             End If
 
         End Get
@@ -841,7 +848,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maxqty
             Else
-                Return Me.LoadItem(Serial).Maxqty
+                Return Me.LoadCheckedItem(Serial).Maxqty
             End If
 
         End Get
@@ -900,7 +907,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Reorderlimit
             Else
-                Return Me.LoadItem(Serial).Reorderlimit
+                Return Me.LoadCheckedItem(Serial).Reorderlimit
             End If
 
         End Get
@@ -959,7 +966,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return Me.LoadItem(Serial).Scode
+                Return Me.LoadCheckedItem(Serial).Scode
             End If
 
         End Get
