@@ -231,6 +231,13 @@ Partial Public Class items_DAO
         End If
         Return obj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As itemInfo
+        Dim Obj As itemInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Items.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
     ''' <summary>
     ''' Deletes one row by serial. Without DBTrans it opens and disposes its own connection and
     ''' returns Error_ on failure. With DBTrans it runs on that transaction's connection and throws
@@ -733,7 +740,7 @@ Partial Public Class items_DAO
                 Return DataObj.Name
             Else
                 ' LoadItem runs with its default, so the loaded item is cached for later reads.
-                Return LoadItem(Serial).Name
+                Return LoadCheckedItem(Serial).Name
             End If
         End Get
         Set(ByVal Value As String)
@@ -806,7 +813,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
-                Return LoadItem(Serial).Code
+                Return LoadCheckedItem(Serial).Code
             End If
         End Get
         Set(ByVal Value As String)
@@ -872,7 +879,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplier
             Else
-                Return LoadItem(Serial).Supplier
+                Return LoadCheckedItem(Serial).Supplier
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -936,7 +943,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maingroup
             Else
-                Return LoadItem(Serial).Maingroup
+                Return LoadCheckedItem(Serial).Maingroup
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -999,7 +1006,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Subgroup
             Else
-                Return LoadItem(Serial).Subgroup
+                Return LoadCheckedItem(Serial).Subgroup
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1062,7 +1069,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal Value As String)
@@ -1126,7 +1133,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Buyprice
             Else
-                Return LoadItem(Serial).Buyprice
+                Return LoadCheckedItem(Serial).Buyprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1190,7 +1197,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice
             Else
-                Return LoadItem(Serial).Sellprice
+                Return LoadCheckedItem(Serial).Sellprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1253,7 +1260,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minstock
             Else
-                Return LoadItem(Serial).Minstock
+                Return LoadCheckedItem(Serial).Minstock
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1316,7 +1323,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maxstock
             Else
-                Return LoadItem(Serial).Maxstock
+                Return LoadCheckedItem(Serial).Maxstock
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1380,7 +1387,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1444,7 +1451,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Salestaxes
             Else
-                Return LoadItem(Serial).Salestaxes
+                Return LoadCheckedItem(Serial).Salestaxes
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1507,7 +1514,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
-                Return LoadItem(Serial).Packsize
+                Return LoadCheckedItem(Serial).Packsize
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1570,7 +1577,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Orderqty
             Else
-                Return LoadItem(Serial).Orderqty
+                Return LoadCheckedItem(Serial).Orderqty
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1634,7 +1641,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Lastupdate
             Else
-                Return LoadItem(Serial).Lastupdate
+                Return LoadCheckedItem(Serial).Lastupdate
             End If
         End Get
         Set(ByVal Value As DateTime)
@@ -1699,7 +1706,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Partno
             Else
-                Return LoadItem(Serial).Partno
+                Return LoadCheckedItem(Serial).Partno
             End If
         End Get
         Set(ByVal Value As String)
@@ -1763,7 +1770,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Weight
             Else
-                Return LoadItem(Serial).Weight
+                Return LoadCheckedItem(Serial).Weight
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1826,7 +1833,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Volume
             Else
-                Return LoadItem(Serial).Volume
+                Return LoadCheckedItem(Serial).Volume
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1889,7 +1896,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             Else
-                Return LoadItem(Serial).Branch
+                Return LoadCheckedItem(Serial).Branch
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1952,7 +1959,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Treegroup
             Else
-                Return LoadItem(Serial).Treegroup
+                Return LoadCheckedItem(Serial).Treegroup
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2015,7 +2022,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Group3
             Else
-                Return LoadItem(Serial).Group3
+                Return LoadCheckedItem(Serial).Group3
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2078,7 +2085,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Isproduct
             Else
-                Return LoadItem(Serial).Isproduct
+                Return LoadCheckedItem(Serial).Isproduct
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2141,7 +2148,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Israw
             Else
-                Return LoadItem(Serial).Israw
+                Return LoadCheckedItem(Serial).Israw
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2204,7 +2211,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Showonline
             Else
-                Return LoadItem(Serial).Showonline
+                Return LoadCheckedItem(Serial).Showonline
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2268,7 +2275,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice2
             Else
-                Return LoadItem(Serial).Sellprice2
+                Return LoadCheckedItem(Serial).Sellprice2
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2331,7 +2338,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice3
             Else
-                Return LoadItem(Serial).Sellprice3
+                Return LoadCheckedItem(Serial).Sellprice3
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2394,7 +2401,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice4
             Else
-                Return LoadItem(Serial).Sellprice4
+                Return LoadCheckedItem(Serial).Sellprice4
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2458,7 +2465,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minsellprice
             Else
-                Return LoadItem(Serial).Minsellprice
+                Return LoadCheckedItem(Serial).Minsellprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2521,7 +2528,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Internetprice
             Else
-                Return LoadItem(Serial).Internetprice
+                Return LoadCheckedItem(Serial).Internetprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2584,7 +2591,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Group4
             Else
-                Return LoadItem(Serial).Group4
+                Return LoadCheckedItem(Serial).Group4
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2650,7 +2657,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Hasbatchno
             Else
-                Return LoadItem(Serial).Hasbatchno
+                Return LoadCheckedItem(Serial).Hasbatchno
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2713,7 +2720,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ename
             Else
-                Return LoadItem(Serial).Ename
+                Return LoadCheckedItem(Serial).Ename
             End If
         End Get
         Set(ByVal Value As String)
@@ -2777,7 +2784,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemtype
             Else
-                Return LoadItem(Serial).Itemtype
+                Return LoadCheckedItem(Serial).Itemtype
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2840,7 +2847,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Costcoin
             Else
-                Return LoadItem(Serial).Costcoin
+                Return LoadCheckedItem(Serial).Costcoin
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2903,7 +2910,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Exwork
             Else
-                Return LoadItem(Serial).Exwork
+                Return LoadCheckedItem(Serial).Exwork
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2966,7 +2973,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.DiffCacheTime
             Else
-                Return LoadItem(Serial).DiffCacheTime
+                Return LoadCheckedItem(Serial).DiffCacheTime
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -3029,7 +3036,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Unit
             Else
-                Return LoadItem(Serial).Unit
+                Return LoadCheckedItem(Serial).Unit
             End If
         End Get
         Set(ByVal Value As String)
