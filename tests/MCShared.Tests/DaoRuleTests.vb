@@ -207,6 +207,11 @@ Public Class DaoRuleTests
             Assert.Equal("B,C", Found(D, K))
             Assert.True(D.DeleteSomeItems(New List(Of C.Criteria) From {Bank(K), New C.Criteria(C.EnumColumns.Amount, SoftexDAO.EnumDataType.Dec, 250D, SoftexDAO.EnumOperation.GreaterThan)}))
             Assert.Equal("B", Found(D, K))
+            ' A variable passed as Nothing comes back as Nothing, so it can be passed again.
+            Dim Tr As SqlTransaction = Nothing
+            Assert.True(D.DeleteSomeItems(New List(Of Integer), Tr))
+            Assert.True(D.DeleteSomeItems(New List(Of Integer) From {S(1)}, Tr))
+            Assert.Equal("", Found(D, K))
         End Using
     End Sub
 
