@@ -174,12 +174,12 @@ Public Class ExceptionLogs_DAO
                     SortColumnExist = False
                 End If
 
-                ' EnumColumns contains Serial, so this search always finds it and numbering falls
-                ' back to serial.
+                ' EnumColumns contains Serial, so numbering falls back to serial unless a group by
+                ' leaves serial out; then it falls back to the first column.
                 If SortColumnExist = False Then
                     Dim ColumnsArr() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To ColumnsArr.Length - 1
-                        If ColumnsArr(i).ToLower = "serial" Then
+                        If ColumnsArr(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortColumnExist = True
                             Exit For
@@ -223,7 +223,7 @@ Public Class ExceptionLogs_DAO
 
                 .Append(" * from tbl")
                 If RowNumber.Enable Then
-                    .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
+                    .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue)).Append(" order by RowNumber")
                 End If
                 .Append(";").Append(SelectQuery).Append(" count(*) as RowsCount from tbl")
             End If
@@ -362,14 +362,17 @@ Public Class ExceptionLogs_DAO
 
                         Select Case F.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own numbered parameter, so two criteria on
+                                ' one column don't declare the same name twice.
+                                Dim PName As String = "@" & GetColumnName(F.ColName) & PList.Count
                                 Select Case F.Operation
                                     ' Contains text is rewritten into a search condition by
                                     ' GetSearchQuery.
-                                    Case EnumOperation.Contains : PList.Add(New SqlParameter("@" & GetColumnName(F.ColName), GetSearchQuery(F.KeyValue.ToString, F.ContainsType)))
-                                    Case Else : PList.Add(New SqlParameter("@" & GetColumnName(F.ColName), F.KeyValue.ToString))
+                                    Case EnumOperation.Contains : PList.Add(New SqlParameter(PName, GetSearchQuery(F.KeyValue.ToString, F.ContainsType)))
+                                    Case Else : PList.Add(New SqlParameter(PName, F.KeyValue.ToString))
                                 End Select
 
-                                .Append("@").Append(GetColumnName(F.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger : .Append(GetSerialsStrFromList(DirectCast(F.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int : .Append(CInt(F.KeyValue))
                             Case EnumDataType.RangeValues
@@ -400,12 +403,12 @@ Public Class ExceptionLogs_DAO
     End Function
 
     ''' <summary>
-    ''' Splits on single spaces and joins words with And or Or according to ContainsType; Empty_
+    ''' Splits on spaces, dropping empty words, and joins words with And or Or according to ContainsType; Empty_
     ''' joins them with nothing. Inside double quotes, words are joined with near instead. For
     ''' example, "disk full" with And_ gives "disk And full".
     ''' </summary>
     Private Function GetSearchQuery(Str As String, Optional ContainsType As ZallevexDAO.EnumCondition_And_Or = ZallevexDAO.EnumCondition_And_Or.And_) As String
-        Dim Arr() As String = Str.Split(" ")
+        Dim Arr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim sb As New StringBuilder
         Dim i As Integer = 0
         Dim withQuotation As Boolean = False
@@ -426,8 +429,8 @@ Public Class ExceptionLogs_DAO
                     End If
                 End If
 
-                ' A word toggles quoted mode once, however many quotes it holds.
-                If Arr(i).Contains("""") Then
+                ' A word with an odd number of quotes toggles quoted mode.
+                If (Arr(i).Length - Arr(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If withQuotation Then
                         withQuotation = False
                     Else
@@ -444,15 +447,15 @@ Public Class ExceptionLogs_DAO
         Return sb.ToString
     End Function
     ''' <summary>
-    ''' Removes the listed English words, digits and single letters except i, ignoring case. It then
+    ''' Removes the listed English words, digits and single letters, ignoring case. It then
     ''' collapses whitespace and trims. For example, "the disk is full" gives "disk full".
     ''' </summary>
     Public Function StripNoiseWords(s As String) As String
         Dim DropTheseNoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|" + _
         "being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|" + _
         "into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|" + _
-        "since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|" + _
-        "were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        "since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|" + _
+        "were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim stripped As String
         stripped = Regex.Replace(s, DropTheseNoiseWords, " ", RegexOptions.IgnoreCase)
         stripped = Regex.Replace(stripped, "\s+", " ")
