@@ -115,8 +115,8 @@ Public Class Bankmoves_DAO
     End Enum
 
     ''' <summary>
-    ''' The single cached record behind the column properties. Once it is set, getters stop reading
-    ''' the database.
+    ''' The single cached record behind the column properties. Once it is set, getters for its
+    ''' Serial stop reading the database.
     ''' </summary>
     Private DataObj As bankmoveInfo = Nothing
 
@@ -396,6 +396,13 @@ Public Class Bankmoves_DAO
         If UpdateInternalObj Then DataObj = RetObj
         Return RetObj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As bankmoveInfo
+        Dim Obj As bankmoveInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Bankmoves.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
     ''' <summary>
     ''' Serial 0 inserts a new row and returns its identity in the result; any other serial updates
     ''' that row. Servernow appears in neither statement, so this method never writes it. The
@@ -559,8 +566,9 @@ Public Class Bankmoves_DAO
         Try
             If Not IncludedInTrans Then
                 concnx.Open()
-                ' DBTrans is ByRef, so when the caller passed none, the caller's variable ends up
-                ' holding the transaction opened here.
+                ' DBTrans is ByRef, so when the caller passed none, the caller's variable holds the
+                ' transaction opened here during the call. It is set back to Nothing once committed
+                ' or rolled back.
                 DBTrans = concnx.BeginTransaction
             End If
             Dim SerialItem As Integer
@@ -571,6 +579,7 @@ Public Class Bankmoves_DAO
             Next
             If Not IncludedInTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 concnx.Close()
             End If
             RetObj = True
@@ -581,6 +590,8 @@ Public Class Bankmoves_DAO
             ' leaves the rollback to the caller.
             If IncludedInTrans Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
+            concnx.Dispose()
         End Try
         Return RetObj
     End Function
@@ -595,7 +606,9 @@ Public Class Bankmoves_DAO
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
         Dim row As DataRow
-        For Each row In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row In Ds.Tables(0).Rows
             Serials.Add(row.Item(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) = True Then
@@ -653,11 +666,11 @@ Public Class Bankmoves_DAO
                     SortQestionNeeded = False
                 End If
                 ' Without sort columns the numbering follows serial, since the enum names include
-                ' Serial.
+                ' Serial, unless a group by leaves serial out.
                 If SortQestionNeeded = False Then
                     Dim TableColumns() As String = [Enum].GetNames(GetType(EnumColumns))
                     For countcols = 0 To TableColumns.Length - 1
-                        If TableColumns(countcols).ToLower = "serial" Then
+                        If TableColumns(countcols).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortQestionNeeded = True
                             Exit For
@@ -709,6 +722,7 @@ Public Class Bankmoves_DAO
                     ' converted to Integer and written as numbers.
                     .Append(" where RowNumber between ").Append(CType(RowNumber.FromValue, Integer)).Append(" and ").Append(CType(RowNumber.ToValue, Integer))
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(g).Append(" count(*) as RowsCount from tbl")
                 g = Nothing
             End If
@@ -754,8 +768,9 @@ Public Class Bankmoves_DAO
     End Function
     ''' <summary>
     ''' Writes added, modified and deleted rows in one transaction and skips unchanged rows. Columns
-    ''' lists the columns written, and PrimaryColumn identifies rows for update and delete. Row
-    ''' states are not accepted afterwards, so the table still shows its changes.
+    ''' lists the columns written, PrimaryColumn identifies rows for update, and deleted rows are
+    ''' removed by their Serial. Row states are not accepted afterwards, so the table still shows
+    ''' its changes.
     ''' </summary>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), ByVal PrimaryColumn As EnumColumns, Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
 
@@ -769,7 +784,7 @@ Public Class Bankmoves_DAO
             sb_Query.Append("[").Append(GetColumnName(Col)).Append("]").Append(",")
             If sb_Params_val.Length <> 0 Then sb_Params_val.Append(",")
             sb_Params_val.Append("@").Append(GetColumnName(Col))
-            sb_Query_Update.Append(GetColumnName(Col)).Append("=@").Append(GetColumnName(Col)).Append(",")
+            sb_Query_Update.Append("[").Append(GetColumnName(Col)).Append("]=@").Append(GetColumnName(Col)).Append(",")
         Next
         sb_Query.Remove(sb_Query.Length - 1, 1)
         sb_Query.Append(") values (").Append(sb_Params_val.ToString).Append("); set @newcode=@@identity")
@@ -820,14 +835,15 @@ Public Class Bankmoves_DAO
                             ' PrimaryColumn is, so a table with added rows needs a Serial column.
                             If row.RowState = DataRowState.Added Then row.Item(GetColumnName(EnumColumns.Serial)) = cmd.Parameters.Item("@newcode").Value
                         Case DataRowState.Deleted
-                            ' A deleted row only exposes its Original version, so the key is read
-                            ' from there. Inside the transaction DeleteItem throws on failure,
-                            ' which aborts the whole batch.
-                            DeleteItem(row.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' A deleted row only exposes its Original version, so its Serial is read
+                            ' from there, whatever PrimaryColumn is. Inside the transaction
+                            ' DeleteItem throws on failure, which aborts the whole batch.
+                            DeleteItem(row.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not IncludedInTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     concnx.Close()
                 End If
                 RetObj = True
@@ -836,6 +852,8 @@ Public Class Bankmoves_DAO
                 RetObj = False
                 If IncludedInTrans Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                concnx.Dispose()
             End Try
         End Using
         Return RetObj
@@ -1123,7 +1141,7 @@ Public Class Bankmoves_DAO
                         Select Case Filter.ColName
                             Case EnumColumns.NoColumnName
                             Case Else
-                                .Append(GetColumnName(Filter.ColName))
+                                .Append("[").Append(GetColumnName(Filter.ColName)).Append("]")
                         End Select
 
                         Select Case Filter.Operation
@@ -1137,17 +1155,17 @@ Public Class Bankmoves_DAO
 
                         Select Case Filter.DataType
                             Case SoftexDAO.EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Filter.ColName) & PList.Count
                                 Select Case Filter.Operation
                                     Case SoftexDAO.EnumOperation.Contains
-                                        ' A text value becomes a parameter named after its column.
-                                        ' SqlCommand parameter names must be unique, so only one
-                                        ' text filter per column fits in one query. Contains text
-                                        ' is first rewritten by GetSearchQuery.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        ' Contains text is first rewritten by GetSearchQuery.
+                                        PList.Add(New SqlParameter(PName, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(PName, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append(PName)
                             Case SoftexDAO.EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(DirectCast(Filter.KeyValue, List(Of Integer))))
                             Case SoftexDAO.EnumDataType.Int
@@ -1189,17 +1207,17 @@ Public Class Bankmoves_DAO
     ''' <summary>
     ''' Splits on single spaces and joins the words with " And " or " Or " according to
     ''' ContainsType. Inside a double-quoted phrase, words are joined with " near " instead.
-    ''' Example: "bank fee" rent gives "bank near fee" And rent. A token holding any number of
-    ''' quotes toggles the phrase state once. A token that is a lone quote gets no near on either
-    ''' side, so " bank fee " becomes "bank near fee". Two spaces in a row produce an empty word, so
-    ''' "a  b" becomes "a And  And b".
+    ''' Example: "bank fee" rent gives "bank near fee" And rent. A token holding an odd number of
+    ''' quotes toggles the phrase state, so a quoted single word leaves it as it was. A token that
+    ''' is a lone quote gets no near on either side, so " bank fee " becomes "bank near fee". Empty
+    ''' words from repeated spaces are dropped, so "a  b" becomes "a And b".
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim I As Integer
         Dim Openstr As Boolean
         Dim qstr As New StringBuilder
         With qstr
-            Dim instr() As String = Str.Split(" "c)
+            Dim instr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
             For I = 0 To (instr.Length - 1)
                 If I <> 0 Then
@@ -1216,7 +1234,7 @@ Public Class Bankmoves_DAO
                         End Select
                     End If
                 End If
-                If instr(I).Contains("""") Then
+                If (instr(I).Length - instr(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If Openstr = True Then
                         Openstr = False
                     Else
@@ -1231,7 +1249,7 @@ Public Class Bankmoves_DAO
     ' Remove Noise words and Multiple Spaces leaving one space only
     Public Function StripNoiseWords(ByVal s As String) As String
         Dim strippedX As String
-        Dim NoiseWordPattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim NoiseWordPattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         strippedX = Regex.Replace(s, NoiseWordPattern, " ", RegexOptions.IgnoreCase)
         ' Get rid of the multiple spaces, leaving one space
         strippedX = Regex.Replace(strippedX, "\s+", " ")
@@ -1256,20 +1274,19 @@ Public Class Bankmoves_DAO
 
 #Region "Properties"
     ''' <summary>
-    ''' Every column property follows this pattern. The getter returns the cached record whenever
-    ''' one exists and then ignores Serial, so one instance should serve one voucher. With no cache,
-    ''' the getter loads Serial and caches it. The setter writes one column by serial when UpdateDB
-    ''' is True, and updates the cache when UpdateInternalObj is True.
+    ''' Every column property follows this pattern. The getter returns the cached record when it
+    ''' holds Serial; otherwise it loads Serial and caches it. The setter writes one column by
+    ''' serial when UpdateDB is True, and updates the cache when UpdateInternalObj is True.
     ''' </summary>
     Public Property Movedate(ByVal Serial As Integer, _
                         Optional ByVal UpdateDB As Boolean = True, _
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
-                Return LoadItem(Serial).Movedate
+                Return LoadCheckedItem(Serial).Movedate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1301,21 +1318,22 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        ' Inside a caller's transaction, a failed write raises a new, empty
-                        ' exception. Outside one, it is only logged and the setter returns
-                        ' normally.
-                        If IncludedInTrans = True Then Throw New Exception
+                        ' Inside a caller's transaction, a failed write raises a new exception that
+                        ' carries the original. Outside one, it is logged and then raised the same
+                        ' way, so the cache below is not updated.
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Movedate")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                ' With no cached record, a new empty one is created. Later getters then return
-                ' defaults for the other fields instead of loading from the database.
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                ' With no cached record for this Serial, a new empty one is created. Later getters
+                ' then return defaults for the other fields instead of loading from the database.
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movedate = value
             End If
@@ -1326,10 +1344,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
-                Return LoadItem(Serial).Movetext
+                Return LoadCheckedItem(Serial).Movetext
             End If
         End Get
         Set(ByVal value As String)
@@ -1359,16 +1377,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Movetext")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movetext = value
             End If
@@ -1379,10 +1398,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bank
             Else
-                Return LoadItem(Serial).Bank
+                Return LoadCheckedItem(Serial).Bank
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1412,16 +1431,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Bank")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Bank = value
             End If
@@ -1435,10 +1455,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
-                Return LoadItem(Serial).Qtyin
+                Return LoadCheckedItem(Serial).Qtyin
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1468,16 +1488,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Qtyin")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Qtyin = value
             End If
@@ -1488,10 +1509,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
-                Return LoadItem(Serial).Qtyout
+                Return LoadCheckedItem(Serial).Qtyout
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1521,16 +1542,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Qtyout")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Qtyout = value
             End If
@@ -1541,10 +1563,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safemove
             Else
-                Return LoadItem(Serial).Safemove
+                Return LoadCheckedItem(Serial).Safemove
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1574,16 +1596,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Safemove")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Safemove = value
             End If
@@ -1594,10 +1617,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Guard
             Else
-                Return LoadItem(Serial).Guard
+                Return LoadCheckedItem(Serial).Guard
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1627,16 +1650,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Guard")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Guard = value
             End If
@@ -1647,10 +1671,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1680,16 +1704,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Scode")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -1703,10 +1728,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
-                Return LoadItem(Serial).Movecode
+                Return LoadCheckedItem(Serial).Movecode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1736,16 +1761,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Movecode")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movecode = value
             End If
@@ -1760,10 +1786,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Check
             Else
-                Return LoadItem(Serial).Check
+                Return LoadCheckedItem(Serial).Check
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1793,16 +1819,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Check")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Check = value
             End If
@@ -1813,10 +1840,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
-                Return LoadItem(Serial).Sidecode
+                Return LoadCheckedItem(Serial).Sidecode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1846,16 +1873,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Sidecode")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Sidecode = value
             End If
@@ -1866,10 +1894,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidename
             Else
-                Return LoadItem(Serial).Sidename
+                Return LoadCheckedItem(Serial).Sidename
             End If
         End Get
         Set(ByVal value As String)
@@ -1899,16 +1927,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Sidename")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Sidename = value
             End If
@@ -1919,10 +1948,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movename
             Else
-                Return LoadItem(Serial).Movename
+                Return LoadCheckedItem(Serial).Movename
             End If
         End Get
         Set(ByVal value As String)
@@ -1952,16 +1981,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Movename")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movename = value
             End If
@@ -1972,10 +2002,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Adjustment
             Else
-                Return LoadItem(Serial).Adjustment
+                Return LoadCheckedItem(Serial).Adjustment
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2005,16 +2035,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Adjustment")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Adjustment = value
             End If
@@ -2028,10 +2059,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -2061,16 +2092,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Servernow")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -2081,10 +2113,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             Else
-                Return LoadItem(Serial).Cc
+                Return LoadCheckedItem(Serial).Cc
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2114,16 +2146,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Cc")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Cc = value
             End If
@@ -2137,10 +2170,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
-                Return LoadItem(Serial).Coin
+                Return LoadCheckedItem(Serial).Coin
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2170,16 +2203,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Coin")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Coin = value
             End If
@@ -2190,10 +2224,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Return LoadItem(Serial).Coinrate
+                Return LoadCheckedItem(Serial).Coinrate
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -2223,16 +2257,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Coinrate")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Coinrate = value
             End If
@@ -2247,10 +2282,10 @@ Public Class Bankmoves_DAO
                         Optional ByVal UpdateInternalObj As Boolean = True, _
                         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             Else
-                Return LoadItem(Serial).Groupkey
+                Return LoadCheckedItem(Serial).Groupkey
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2280,16 +2315,17 @@ Public Class Bankmoves_DAO
                         cmd.ExecuteNonQuery()
                         If IncludedInTrans = False Then concnx.Close()
                     Catch ex As Exception
-                        If IncludedInTrans = True Then Throw New Exception
+                        If IncludedInTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Bankmoves.Groupkey")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If IncludedInTrans = False Then concnx.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True Then
-                    DataObj = New bankmoveInfo
+                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
+                    DataObj = New bankmoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Groupkey = value
             End If

@@ -11,7 +11,7 @@ Public Class Banks_DAO
     End Enum
     ''' <summary>
     ''' Cache for the column property getters and setters. LoadItem and the setters fill it and
-    ''' Dispose clears it. It is not tied to one Serial.
+    ''' Dispose clears it. The getters use it only for the Serial it holds.
     ''' </summary>
     Private DataObj As bankInfo = Nothing
 
@@ -150,6 +150,13 @@ Public Class Banks_DAO
         End Using 'Cn   
         If UpdateInternalObj Then DataObj = RetObj
         Return RetObj
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As bankInfo
+        Dim Obj As bankInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Banks.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
     End Function
 #End Region
 
@@ -304,8 +311,8 @@ Public Class Banks_DAO
         Try
             If Not IsPartOfTransaction Then
                 Cn.Open()
-                ' DBTrans is ByRef, so a caller that passed Nothing ends up holding this
-                ' transaction, already committed or rolled back.
+                ' DBTrans is ByRef, so a caller that passed Nothing holds this transaction during
+                ' the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = Cn.BeginTransaction
             End If
 
@@ -316,6 +323,7 @@ Public Class Banks_DAO
 
             If Not IsPartOfTransaction Then
                 DBTrans.Commit() 'Commit
+                DBTrans = Nothing
                 Cn.Close()
             End If
             RetObj = True
@@ -326,6 +334,8 @@ Public Class Banks_DAO
             If IsPartOfTransaction Then Throw New Exception()
             ' DBTrans is still Nothing here if opening the connection failed.
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
+            Cn.Dispose()
         End Try
         Return RetObj
     End Function
@@ -344,7 +354,9 @@ Public Class Banks_DAO
         Cols.Add(EnumColumns.Serial)
 
         Dim Serials As New List(Of Integer)
-        For Each Row As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Data As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Data.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Data.Tables(0).Rows
             Serials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
         Next
 
@@ -412,10 +424,10 @@ Public Class Banks_DAO
             ' through GetSortQuery.
             If Not OrderByAdded Then
                 Dim collections As String() = [Enum].GetNames(GetType(EnumColumns))
-                ' EnumColumns has a Serial member, so this search always succeeds and the Cols(0)
-                ' line below is not reached.
+                ' EnumColumns has a Serial member, so this search succeeds unless a group by leaves
+                ' serial out; only then is the Cols(0) line below reached.
                 For i As Integer = 0 To collections.Length - 1
-                    If collections(i).ToLower = "serial" Then
+                    If collections(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                         StrBuider.Append("serial")
                         OrderByAdded = True
                         Exit For
@@ -428,9 +440,14 @@ Public Class Banks_DAO
 
             StrBuider.Append(") as 'RowNumber'")
         Else
-            ' Without paging, this removes the comma after the last column. In paged mode the
-            ' Row_number column follows the comma instead.
-            StrBuider.Remove(StrBuider.Length - 1, 1)
+            ' Without paging, this removes the comma after the last column, or selects all
+            ' columns when Cols is empty. In paged mode the Row_number column follows the comma
+            ' instead.
+            If Cols.Count > 0 Then
+                StrBuider.Remove(StrBuider.Length - 1, 1)
+            Else
+                StrBuider.Append("*")
+            End If
         End If
 
         ' Every query starts from Serial<>0, and each criterion's And/Or joins onto that. An OR_
@@ -472,6 +489,7 @@ Public Class Banks_DAO
             ' to 40, which is page 2 at 20 rows a page; a ResultsCount above 0 further caps this
             ' with top N.
             If RowNumber.Enable Then StrBuider.Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
+            StrBuider.Append(" order by RowNumber")
             StrBuider.Append(";").Append(CountQuery).Append(" count(*) as RowsCount from tbl")
             CountQuery = Nothing
         End If
@@ -577,8 +595,8 @@ Public Class Banks_DAO
             Try
                 If Not IsPartOfTransaction Then
                     Cn.Open()
-                    ' DBTrans is ByRef, so a caller that passed Nothing ends up holding this
-                    ' transaction, already committed or rolled back.
+                    ' DBTrans is ByRef, so a caller that passed Nothing holds this transaction
+                    ' during the call. It is set back to Nothing once committed or rolled back.
                     DBTrans = Cn.BeginTransaction
                 End If
 
@@ -617,11 +635,11 @@ Public Class Banks_DAO
                             If Row.RowState = DataRowState.Added Then Row.Item(GetColumnName(EnumColumns.Serial)) = Cmd.Parameters("@newcode").Value
 
                         Case DataRowState.Deleted
-                            ' Deleted rows have no current version, so the key is read from the
-                            ' original one. DeleteItem matches this value against Serial whatever
-                            ' PrimaryColumn is. Inside this transaction it throws on failure,
+                            ' Deleted rows have no current version, so the row's Serial is read
+                            ' from the original one, whatever PrimaryColumn is, since DeleteItem
+                            ' deletes by Serial. Inside this transaction it throws on failure,
                             ' which rolls back the whole batch.
-                            DeleteItem(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
 
                     End Select
 
@@ -629,6 +647,7 @@ Public Class Banks_DAO
 
                 If Not IsPartOfTransaction Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Cn.Close()
                 End If
                 RetObj = True
@@ -642,6 +661,8 @@ Public Class Banks_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
+                    Cn.Dispose()
                 End If
 
             End Try
@@ -735,15 +756,15 @@ Public Class Banks_DAO
 #Region "Get & Set Column Data"
     ''' <summary>
     ''' This is the default member, so dao(serial) reads Name. All column properties share one
-    ''' pattern. The getter returns the cached object's field whenever an object is cached, whatever
-    ''' Serial is passed, and loads Serial into the cache only when none is. The setter writes the
+    ''' pattern. The getter returns the cached object's field when the cached object holds the
+    ''' Serial passed, and otherwise loads Serial into the cache. The setter writes the
     ''' single column when UpdateDB is True and updates the cache when UpdateInternalObj is True.
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Name
-            ' LoadItem returns Nothing when the load fails, and reading .Name from it then throws.
-            Return LoadItem(Serial, True).Name
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
+            ' LoadItem returns Nothing when the load fails, and LoadCheckedItem then throws.
+            Return LoadCheckedItem(Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -774,11 +795,12 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        ' Inside a transaction the failure is thrown on, without its details, so
-                        ' the caller can roll back. Otherwise it is only logged, and the cache
-                        ' below is still updated with the new value.
-                        If IsPartOfTransaction Then Throw New Exception()
+                        ' Inside a transaction the failure is thrown on, with its details, so the
+                        ' caller can roll back. Otherwise it is logged and then thrown on, so the
+                        ' cache below is not updated.
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Name")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -786,9 +808,9 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                ' A cache object created here has only this field set. Its other fields keep their
-                ' defaults and its Serial stays 0.
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                ' A cache object created here has only this field and Serial set. Its other fields
+                ' keep their defaults.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
         End Set
@@ -796,8 +818,8 @@ Public Class Banks_DAO
 
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Remarks
-            Return LoadItem(Serial, True).Remarks
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -828,8 +850,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Remarks")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -837,7 +860,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -845,8 +868,8 @@ Public Class Banks_DAO
 
     Public Property Accno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Accno
-            Return LoadItem(Serial, True).Accno
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Accno
+            Return LoadCheckedItem(Serial).Accno
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -877,8 +900,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Accno")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -886,7 +910,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Accno = value
             End If
         End Set
@@ -894,8 +918,8 @@ Public Class Banks_DAO
 
     Public Property Phone(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Phone
-            Return LoadItem(Serial, True).Phone
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Phone
+            Return LoadCheckedItem(Serial).Phone
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -926,8 +950,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Phone")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -935,7 +960,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Phone = value
             End If
         End Set
@@ -943,8 +968,8 @@ Public Class Banks_DAO
 
     Public Property Fax(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fax
-            Return LoadItem(Serial, True).Fax
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fax
+            Return LoadCheckedItem(Serial).Fax
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -975,8 +1000,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Fax")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -984,7 +1010,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Fax = value
             End If
         End Set
@@ -992,8 +1018,8 @@ Public Class Banks_DAO
 
     Public Property Swiftdata(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Swiftdata
-            Return LoadItem(Serial, True).Swiftdata
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Swiftdata
+            Return LoadCheckedItem(Serial).Swiftdata
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1024,8 +1050,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Swiftdata")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1033,7 +1060,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Swiftdata = value
             End If
         End Set
@@ -1041,8 +1068,8 @@ Public Class Banks_DAO
 
     Public Property Person(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Person
-            Return LoadItem(Serial, True).Person
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Person
+            Return LoadCheckedItem(Serial).Person
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1073,8 +1100,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Person")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1082,7 +1110,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Person = value
             End If
         End Set
@@ -1090,8 +1118,8 @@ Public Class Banks_DAO
 
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Status
-            Return LoadItem(Serial, True).Status
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
+            Return LoadCheckedItem(Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1122,8 +1150,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Status")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1131,7 +1160,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Status = value
             End If
         End Set
@@ -1139,8 +1168,8 @@ Public Class Banks_DAO
 
     Public Property Branch(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Branch
-            Return LoadItem(Serial, True).Branch
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Branch
+            Return LoadCheckedItem(Serial).Branch
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1171,8 +1200,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Branch")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1180,7 +1210,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Branch = value
             End If
         End Set
@@ -1188,8 +1218,8 @@ Public Class Banks_DAO
 
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Code
-            Return LoadItem(Serial, True).Code
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
+            Return LoadCheckedItem(Serial).Code
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1220,8 +1250,9 @@ Public Class Banks_DAO
                         If Not IsPartOfTransaction Then Cn.Close()
 
                     Catch ex As Exception
-                        If IsPartOfTransaction Then Throw New Exception()
+                        If IsPartOfTransaction Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Banks.Code")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsPartOfTransaction Then Cn.Dispose()
                     End Try
@@ -1229,7 +1260,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New bankInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
                 DataObj.Code = value
             End If
         End Set
@@ -1371,16 +1402,16 @@ Public Class Banks_DAO
 
                         Select Case Criterion.DataType
                             Case EnumDataType.Txt
+                                ' The parameter name is the column name followed by the number of
+                                ' parameters already in PList, so each Txt criterion has its own name.
+                                Dim PName As String = "@" & GetColumnName(Criterion.ColName) & PList.Count
                                 Select Case Criterion.Operation
                                     Case EnumOperation.Contains
-                                        ' The parameter name is the column name alone, so two Txt
-                                        ' criteria on the same column in one query produce the
-                                        ' same parameter name twice.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Criterion.ColName), GetSearchQuery(CStr(Criterion.KeyValue.ToString), Criterion.ContainsType)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(CStr(Criterion.KeyValue.ToString), Criterion.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Criterion.ColName), CStr(Criterion.KeyValue.ToString)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, CStr(Criterion.KeyValue.ToString)))
                                 End Select
-                                .Append("@").Append(GetColumnName(Criterion.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Criterion.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
@@ -1420,15 +1451,15 @@ Public Class Banks_DAO
         Return RetObj.ToString
     End Function
     ''' <summary>
-    ''' Joins the words of a Contains search into one expression. Words are split on single spaces
+    ''' Joins the words of a Contains search into one expression. Words are split on spaces
     ''' and joined with the ContainsType connector; words inside a quoted phrase are joined with
     ''' near. With And_, 'cash bank' gives 'cash And bank', and 'bank "main office"' gives 'bank And
     ''' "main near office"'.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim RetObj As New StringBuilder
-        ' Two spaces in a row give an empty word, which still receives its own connector.
-        Dim MyStrs() As String = Str.Split(New [Char]() {" "c})
+        ' Empty words from repeated spaces are dropped, so each word gets one connector.
+        Dim MyStrs() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim LastWasPhrase As Boolean = False
         With RetObj
@@ -1449,10 +1480,9 @@ Public Class Banks_DAO
                         End Select
                     End If
                 End If
-                ' Any quote in a word flips phrase mode once, however many quotes the word holds.
-                ' A single word quoted at both ends therefore turns phrase mode on for the words
-                ' after it.
-                If MyStrs(i).Contains("""") Then
+                ' A word with an odd number of quotes flips phrase mode. A single word quoted at
+                ' both ends therefore leaves phrase mode as it was.
+                If (MyStrs(i).Length - MyStrs(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If LastWasPhrase Then
                         LastWasPhrase = False
                     Else
@@ -1482,9 +1512,9 @@ Public Class Banks_DAO
         "many|me|might|more|most|much|must|my|never|no|now|of|on|" & _
         "only|or|other|our|out|over|re|said|same|see|should|since|" & _
         "so|some|still|such|take|than|that|the|their|them|then|" & _
-        "there|these| they|this|those|through|to|too|under|up|use|" & _
+        "there|these|they|this|those|through|to|too|under|up|use|" & _
         "very|want|was|way|we|well|were|what|when|where|which|while|" & _
-        "who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|" & _
+        "who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|" & _
         "p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
 

@@ -93,7 +93,7 @@ Public Class Checks_DAO
     End Class
     ''' <summary>
     ''' This is a cache of the last loaded or edited row. Every property getter returns from it
-    ''' whenever it is set, whatever Serial is passed. Serial is used only when the cache is empty.
+    ''' when it holds the Serial passed, and loads that Serial otherwise.
     ''' </summary>
     Private DataObj As checkInfo = Nothing
     Public Sub New(ByVal _ConStr As String, ByVal _DBName As String)
@@ -162,6 +162,13 @@ Public Class Checks_DAO
             DataObj = ItemInfo
         End If
         Return ItemInfo
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As checkInfo
+        Dim Obj As checkInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Checks.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
     End Function
     ''' <summary>
     ''' Serial 0 inserts a new row. Any other value updates all fifteen columns of that row. Inside
@@ -297,9 +304,9 @@ Public Class Checks_DAO
     End Function
     ''' <summary>
     ''' This deletes the listed serials all-or-nothing. Without DBTrans it opens a connection and
-    ''' its own transaction. Because DBTrans is ByRef, a caller that passed Nothing gets back that
-    ''' transaction, already committed or rolled back. An empty list commits nothing and returns
-    ''' True.
+    ''' its own transaction. Because DBTrans is ByRef, a caller that passed Nothing holds that
+    ''' transaction during the call; it is set back to Nothing once committed or rolled back. An
+    ''' empty list commits nothing and returns True.
     ''' </summary>
     Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As Boolean
         Dim Result As Boolean = False
@@ -325,6 +332,7 @@ Public Class Checks_DAO
             Next
             If Not IsWithinTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 cn.Close()
             End If
             Result = True
@@ -337,6 +345,8 @@ Public Class Checks_DAO
                 ' DBTrans is still Nothing when Open failed before BeginTransaction, so there is
                 ' nothing to roll back.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                cn.Dispose()
             End If
         End Try
         Return Result
@@ -354,7 +364,9 @@ Public Class Checks_DAO
         Dim ColList As New List(Of EnumColumns)
         ColList.Add(EnumColumns.Serial)
         Dim SerialsList As New List(Of Integer)
-        For Each Row As DataRow In GetDataTable(ColList, Filters, Nothing, Nothing, Nothing, False, Nothing, DBTrans).Tables(0).Rows
+        Dim ds As DataSet = GetDataTable(ColList, Filters, Nothing, Nothing, Nothing, False, Nothing, DBTrans)
+        If ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In ds.Tables(0).Rows
             SerialsList.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(SerialsList, DBTrans) Then
@@ -409,11 +421,11 @@ Public Class Checks_DAO
                 Else : SortColusmnFound = False
                 End If
                 ' EnumColumns contains Serial, so the paged numbering falls back to serial order.
-                ' Cols(0) is used only if that member is removed.
+                ' Cols(0) is used only when a group by leaves serial out.
                 If SortColusmnFound = False Then
                     Dim ColsNameArr() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To ColsNameArr.Length - 1
-                        If ColsNameArr(I).ToLower = "serial" Then
+                        If ColsNameArr(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial") : SortColusmnFound = True : Exit For
                         End If
                     Next
@@ -455,6 +467,7 @@ Public Class Checks_DAO
                     ' 21 to 40.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The count runs over tbl without the RowNumber range, so RowsCount is the total
                 ' number of matching rows, not the page size. Example: Cols {Serial, Amount},
                 ' range 1 to 20 and no sort give "with tbl as (select Serial,Amount,Row_number()
@@ -578,14 +591,15 @@ Public Class Checks_DAO
                                 row(GetColumnName(EnumColumns.Serial)) = cmd.Parameters("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so the key comes from
-                            ' the Original version. DeleteItem throws inside a transaction, which
-                            ' sends a failure to the rollback below.
-                            DeleteItem(CInt(row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            ' A deleted row's current values cannot be read, so its Serial comes
+                            ' from the Original version, whatever PrimaryColumn is. DeleteItem throws
+                            ' inside a transaction, which sends a failure to the rollback below.
+                            DeleteItem(CInt(row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
                 If Not IsWithinTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     cn.Close()
                 End If
                 Retval = True
@@ -596,6 +610,8 @@ Public Class Checks_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
+                    cn.Dispose()
                 End If
             End Try
         End Using
@@ -750,10 +766,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Paydate
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Paydate
             End If
         End Get
@@ -786,18 +802,19 @@ Public Class Checks_DAO
                     Catch ex As Exception
                         ' Inside a caller's transaction the error is rethrown before it is logged,
                         ' and before the cache update below runs. Outside a transaction the error
-                        ' is only logged, and the cache is still updated.
-                        If IsWithinTrans Then Throw New Exception
+                        ' is logged and then rethrown, so the cache is not updated.
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Paydate")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A blank cache is created when none exists. After this, getters for the other
-                ' fields return 0 or "" instead of loading the row from the database.
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                ' A blank cache for this Serial is created when none exists. After this, getters
+                ' for the other fields return 0 or "" instead of loading the row from the database.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Paydate = Value
             End If
         End Set
@@ -809,10 +826,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Amount
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Amount
             End If
         End Get
@@ -841,15 +858,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Amount")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Amount = Value
             End If
         End Set
@@ -861,10 +879,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Person
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Person
             End If
         End Get
@@ -893,15 +911,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Person")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Person = Value
             End If
         End Set
@@ -913,10 +932,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bankname
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Bankname
             End If
         End Get
@@ -945,15 +964,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Bankname")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Bankname = Value
             End If
         End Set
@@ -965,10 +985,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Status
             End If
         End Get
@@ -997,15 +1017,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Status")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Status = Value
             End If
         End Set
@@ -1017,10 +1038,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Rejected
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Rejected
             End If
         End Get
@@ -1049,15 +1070,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Rejected")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Rejected = Value
             End If
         End Set
@@ -1069,10 +1091,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Checktype
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Checktype
             End If
         End Get
@@ -1101,15 +1123,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Checktype")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Checktype = Value
             End If
         End Set
@@ -1121,10 +1144,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Remarks
             End If
         End Get
@@ -1153,15 +1176,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Remarks")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Remarks = Value
             End If
         End Set
@@ -1173,10 +1197,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Manualno
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Manualno
             End If
         End Get
@@ -1205,15 +1229,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Manualno")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Manualno = Value
             End If
         End Set
@@ -1225,10 +1250,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safe
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Safe
             End If
         End Get
@@ -1257,15 +1282,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Safe")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Safe = Value
             End If
         End Set
@@ -1277,10 +1303,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bank
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Bank
             End If
         End Get
@@ -1309,15 +1335,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Bank")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Bank = Value
             End If
         End Set
@@ -1329,10 +1356,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Closetext
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Closetext
             End If
         End Get
@@ -1361,15 +1388,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Closetext")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Closetext = Value
             End If
         End Set
@@ -1381,10 +1409,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Closedate
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Closedate
             End If
         End Get
@@ -1413,15 +1441,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Closedate")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Closedate = Value
             End If
         End Set
@@ -1433,10 +1462,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Coin
             End If
         End Get
@@ -1465,15 +1494,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Coin")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Coin = Value
             End If
         End Set
@@ -1485,10 +1515,10 @@ Public Class Checks_DAO
         Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing _
         ) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Dim obj As checkInfo = LoadItem(Serial)
+                Dim obj As checkInfo = LoadCheckedItem(Serial)
                 Return obj.Coinrate
             End If
         End Get
@@ -1517,15 +1547,16 @@ Public Class Checks_DAO
                         cmd.ExecuteNonQuery()
                         If Not IsWithinTrans Then cn.Close()
                     Catch ex As Exception
-                        If IsWithinTrans Then Throw New Exception
+                        If IsWithinTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Checks.Coinrate")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If Not IsWithinTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New checkInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
                 DataObj.Coinrate = Value
             End If
         End Set
@@ -1654,16 +1685,16 @@ Public Class Checks_DAO
                         End Select
                         Select Case Filter.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Filter.ColName) & PList.Count
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        ' A Txt parameter is named after its column. Two Txt
-                                        ' filters on the same column in one query would therefore
-                                        ' produce two parameters with the same name.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlClient.SqlParameter(PName, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
@@ -1707,12 +1738,13 @@ Public Class Checks_DAO
     ''' <summary>
     ''' This turns a search phrase into a full-text style condition. Words are split on single
     ''' spaces and joined with And or Or. Words inside double quotes are joined with near. Example:
-    ''' cash "blue ink" with And_ gives cash And "blue near ink". Consecutive spaces produce empty
-    ''' words. A ContainsType other than And_ or OR_ adds no separator, so the words run together.
+    ''' cash "blue ink" with And_ gives cash And "blue near ink". Empty words from consecutive
+    ''' spaces are dropped. A ContainsType other than And_ or OR_ adds no separator, so the words
+    ''' run together.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim strResult As New Text.StringBuilder
-        Dim lst() As String = Str.Split(" "c)
+        Dim lst() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim IsDoubleQuoteStart As Boolean = False
         With strResult
@@ -1733,9 +1765,9 @@ Public Class Checks_DAO
                         End Select
                     End If
                 End If
-                ' Presence of a quote flips the in-quote state once per token, however many quotes
-                ' the token holds.
-                If lst(i).Contains("""") Then
+                ' A token with an odd number of quotes flips the in-quote state; one quoted at
+                ' both ends leaves it as it was.
+                If (lst(i).Length - lst(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If IsDoubleQuoteStart Then
                         IsDoubleQuoteStart = False
                     Else
@@ -1752,7 +1784,7 @@ Public Class Checks_DAO
     ''' Example: "Pay the bank 5 times" becomes "Pay bank times".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim t As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim t As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim s1 As String = System.Text.RegularExpressions.Regex.Replace(s, t, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         s1 = System.Text.RegularExpressions.Regex.Replace(s1, "\s+", " ")
         Return s1.Trim

@@ -96,8 +96,8 @@ Public Class ClientsAssets_DAO
 
 
     ''' <summary>
-    ''' Cache of one record, shared by all the Get/Set properties. It is not keyed by Serial: once
-    ''' it is set, every getter returns its field whatever Serial is passed.
+    ''' Cache of one record, shared by all the Get/Set properties. A getter returns its field only
+    ''' for the Serial it holds, and loads any other Serial.
     ''' </summary>
     Private DataObj As ClientsAssetInfo = Nothing
     Public Sub New(ByVal _ConStr As String, ByVal _DBName As String)
@@ -172,6 +172,13 @@ Public Class ClientsAssets_DAO
         If UpdateInternalObj Then
             DataObj = LoadItem
         End If
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsAssetInfo
+        Dim Obj As ClientsAssetInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ClientsAssets.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
     End Function
 
 #End Region
@@ -363,8 +370,8 @@ Public Class ClientsAssets_DAO
         Try
             If Not TransActionUsedFlag Then
                 Con.Open()
-                ' DBTrans is ByRef, so a caller variable passed in as Nothing receives this
-                ' transaction.
+                ' DBTrans is ByRef, so a caller variable passed in as Nothing holds this transaction
+                ' during the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = Con.BeginTransaction()
             End If
 
@@ -376,6 +383,7 @@ Public Class ClientsAssets_DAO
             Next
             If Not TransActionUsedFlag Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
             Ret = True
@@ -388,7 +396,9 @@ Public Class ClientsAssets_DAO
                 ' DBTrans is still Nothing if opening the connection failed.
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
+                Con.Dispose()
             End If
         End Try
         Return Ret
@@ -404,7 +414,9 @@ Public Class ClientsAssets_DAO
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
         Dim R As DataRow
-        For Each R In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each R In Ds.Tables(0).Rows
             Serials.Add(CType(R(GetColumnName(EnumColumns.Serial)), Integer))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
@@ -474,11 +486,12 @@ Public Class ClientsAssets_DAO
                 If Not IsSortColumn Then
 
 
-                    ' EnumColumns contains Serial, so this loop always finds it. Rows are numbered
-                    ' by serial whenever no sort columns are given.
+                    ' EnumColumns contains Serial, so this loop finds it unless a group by leaves
+                    ' serial out. Rows are numbered by serial whenever no sort columns are given and
+                    ' serial is grouped or no group by is used.
                     Dim Colsx() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To Colsx.Length - 1
-                        If Colsx(i).ToLower = "serial" Then
+                        If Colsx(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsSortColumn = True
                             Exit For
@@ -533,6 +546,7 @@ Public Class ClientsAssets_DAO
                     ' the first twenty rows.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The second statement counts the whole filtered set, not just the page. The
                 ' DataSet therefore holds table d0 with the page rows and table d1 with one
                 ' RowsCount row. Example: FromValue 21 and ToValue 40 over 95 matching rows gives
@@ -636,8 +650,9 @@ Public Class ClientsAssets_DAO
             Try
                 If Not TransActionUsedFlag Then
                     Con.Open()
-                    ' DBTrans is ByRef, so a caller variable passed in as Nothing receives this
-                    ' transaction.
+                    ' DBTrans is ByRef, so a caller variable passed in as Nothing holds this
+                    ' transaction during the call. It is set back to Nothing once committed or
+                    ' rolled back.
                     DBTrans = Con.BeginTransaction
                 End If
                 Cmd.Transaction = DBTrans
@@ -669,15 +684,16 @@ Public Class ClientsAssets_DAO
                             R(GetColumnName(EnumColumns.Serial)) = Cmd.Parameters("@newcode").Value
                         End If
                     ElseIf R.RowState = DataRowState.Deleted Then
-                        ' A deleted row's current values cannot be read, so the key comes from its
+                        ' A deleted row's current values cannot be read, so its Serial comes from its
                         ' Original version. Inside the transaction DeleteItem throws on failure,
                         ' which stops the loop and rolls back.
-                        DeleteItem(R(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                        DeleteItem(R(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End If
                 Next
 
                 If Not TransActionUsedFlag Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
                 UpdateDataTable = True
@@ -691,7 +707,9 @@ Public Class ClientsAssets_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
+                    Con.Dispose()
                 End If
             End Try
         End Using
@@ -823,17 +841,17 @@ Public Class ClientsAssets_DAO
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes Status. With UpdateDB, the column is
     ''' written for that Serial. With UpdateInternalObj, the cache is updated too, and an empty
-    ''' cache object is created if none exists. From then on, getters for the other fields return
+    ''' cache object is created if none exists for Serial. From then on, getters for the other fields return
     ''' defaults instead of loading the row.
     ''' </summary>
     Default Property [Status](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            ' A cached record is returned for any Serial. Only when there is no cache is the row
-            ' loaded, and that load then becomes the cache.
-            If Not IsNothing(DataObj) Then
+            ' A cached record is returned only for its own Serial. Otherwise the row is loaded,
+            ' and that load then becomes the cache.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial, True).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -866,14 +884,15 @@ Public Class ClientsAssets_DAO
                             Con.Close()
                         End If
                     Catch ex As Exception
-                        ' Inside a caller's transaction the error is rethrown as a plain Exception
-                        ' so the caller can roll back, and it is not logged here. Outside a
-                        ' transaction it is logged and swallowed, and the cache below is still
-                        ' updated.
+                        ' Inside a caller's transaction the error is rethrown in a new Exception
+                        ' that carries it, so the caller can roll back, and it is not logged here.
+                        ' Outside a transaction it is logged and then thrown the same way, so the
+                        ' cache below is not updated.
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Status")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -883,10 +902,10 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A newly created cache object has only this field set; the other fields keep
-                ' their defaults.
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                ' A newly created cache object has only this field and Serial set; the other
+                ' fields keep their defaults.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = Value
             End If
@@ -900,10 +919,10 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Name](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadItem(Serial, True).Name
+                Return LoadCheckedItem(Serial).Name
             End If
         End Get
         Set(ByVal Value As String)
@@ -935,9 +954,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Name")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -947,8 +967,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Name = Value
             End If
@@ -961,10 +981,10 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Client](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             Else
-                Return LoadItem(Serial, True).Client
+                Return LoadCheckedItem(Serial).Client
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -996,9 +1016,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Client")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1008,8 +1029,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Client = Value
             End If
@@ -1022,10 +1043,10 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [AssetType](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.AssetType
             Else
-                Return LoadItem(Serial, True).AssetType
+                Return LoadCheckedItem(Serial).AssetType
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1057,9 +1078,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.AssetType")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1069,8 +1091,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.AssetType = Value
             End If
@@ -1083,10 +1105,10 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Remarks](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial, True).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal Value As String)
@@ -1118,9 +1140,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Remarks")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1130,8 +1153,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Remarks = Value
             End If
@@ -1144,10 +1167,10 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Description](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Description
             Else
-                Return LoadItem(Serial, True).Description
+                Return LoadCheckedItem(Serial).Description
             End If
         End Get
         Set(ByVal Value As String)
@@ -1179,9 +1202,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Description")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1191,8 +1215,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Description = Value
             End If
@@ -1205,10 +1229,10 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Scode](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial, True).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1240,9 +1264,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Scode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1252,8 +1277,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = Value
             End If
@@ -1266,10 +1291,10 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Owner](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Owner
             Else
-                Return LoadItem(Serial, True).Owner
+                Return LoadCheckedItem(Serial).Owner
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1301,9 +1326,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Owner")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1313,8 +1339,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Owner = Value
             End If
@@ -1327,10 +1353,10 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Emailconnector](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Emailconnector
             Else
-                Return LoadItem(Serial, True).Emailconnector
+                Return LoadCheckedItem(Serial).Emailconnector
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1362,9 +1388,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Emailconnector")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1374,8 +1401,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Emailconnector = Value
             End If
@@ -1388,10 +1415,10 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Createdon](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Createdon
             Else
-                Return LoadItem(Serial, True).Createdon
+                Return LoadCheckedItem(Serial).Createdon
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1423,9 +1450,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Createdon")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1435,8 +1463,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Createdon = Value
             End If
@@ -1450,10 +1478,10 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Servernow](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial, True).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal Value As Date)
@@ -1485,9 +1513,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Servernow")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1497,8 +1526,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = Value
             End If
@@ -1511,10 +1540,10 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Property [Notifylist](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Notifylist
             Else
-                Return LoadItem(Serial, True).Notifylist
+                Return LoadCheckedItem(Serial).Notifylist
             End If
         End Get
         Set(ByVal Value As String)
@@ -1546,9 +1575,10 @@ Public Class ClientsAssets_DAO
                         End If
                     Catch ex As Exception
                         If TransActionUsedFlag Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ClientsAssets.Notifylist")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransActionUsedFlag Then
@@ -1558,8 +1588,8 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsAssetInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
                 End If
                 DataObj.Notifylist = Value
             End If
@@ -1695,16 +1725,16 @@ Public Class ClientsAssets_DAO
 
                     Select Case C.DataType
                         Case EnumDataType.Txt
+                            ' Each text value gets its own parameter, named after the column and numbered by
+                            ' PList.Count, so two text criteria on one column can stand in one query.
+                            Dim PName As String = "@" & GetColumnName(C.ColName) & PList.Count
                             Select Case C.Operation
                                 Case EnumOperation.Contains
-                                    ' The parameter name is @ plus the column name. Two text
-                                    ' criteria on the same column in one filter list therefore add
-                                    ' the same name twice, and the query fails.
-                                    PList.Add(New SqlParameter("@" & GetColumnName(C.ColName), GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
+                                    PList.Add(New SqlParameter(PName, GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
                                 Case Else
-                                    PList.Add(New SqlParameter("@" & GetColumnName(C.ColName), C.KeyValue.ToString))
+                                    PList.Add(New SqlParameter(PName, C.KeyValue.ToString))
                             End Select
-                            .Append("@").Append(GetColumnName(C.ColName))
+                            .Append(PName)
                         Case EnumDataType.ListOfInteger
                             .Append(GetSerialsStrFromList(C.KeyValue))
                         Case EnumDataType.Int
@@ -1751,9 +1781,8 @@ Public Class ClientsAssets_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Search As New StringBuilder
-        ' Splitting on single spaces means two adjacent spaces give an empty word, which still
-        ' gets a connector on each side.
-        Dim Words() As String = Str.Split(" "c)
+        ' Splitting on spaces drops the empty words that adjacent spaces would give.
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         With Search
             Dim OpenQuotes As Boolean = False
@@ -1777,9 +1806,9 @@ Public Class ClientsAssets_DAO
                 End If
 
 
-                ' A word containing a quote character toggles the phrase state once, however many
-                ' quotes it holds.
-                If Words(i).Contains(ControlChars.Quote) Then
+                ' A word with an odd number of quote characters toggles the phrase state; one
+                ' quoted at both ends leaves it as it was.
+                If (Words(i).Length - Words(i).Replace(ControlChars.Quote, "").Length) Mod 2 = 1 Then
                     If OpenQuotes Then
                         OpenQuotes = False
                     Else
@@ -1807,9 +1836,9 @@ Public Class ClientsAssets_DAO
                               "each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|" & _
                               "in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|" & _
                               "no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|" & _
-                              "still|such|take|than|that|the|their|them|then|there|these| they|this|those|" & _
+                              "still|such|take|than|that|the|their|them|then|there|these|they|this|those|" & _
                               "through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|" & _
-                              "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|" & _
+                              "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|" & _
                               "s|t|u|v|w|x|y|z)\b\s?"
         Dim sNoiseWordsRemoved As String
         sNoiseWordsRemoved = Text.RegularExpressions.Regex.Replace(s, noise, " ", Text.RegularExpressions.RegexOptions.IgnoreCase) 'replaces the words with spaces

@@ -11,9 +11,9 @@ Public Class ClientsItemsLocks_DAO
 
 #Region "             --- Properties ---"
     ''' <summary>
-    ''' Cache of the last record loaded or set. Once it is not Nothing, every per-column property
-    ''' getter returns its field whatever Serial is passed. This lasts until LoadItem with
-    ''' UpdateInternalObj replaces it or Dispose clears it.
+    ''' Cache of the last record loaded or set. Every per-column property getter returns its field
+    ''' when it holds the Serial passed, and loads that Serial otherwise. This lasts until LoadItem
+    ''' with UpdateInternalObj replaces it or Dispose clears it.
     ''' </summary>
     Private DataObj As ClientsItemsLockinfo = Nothing
 
@@ -139,6 +139,13 @@ Public Class ClientsItemsLocks_DAO
         ' failed.
         If UpdateInternalObj Then DataObj = ClientsItemsLock
         Return ClientsItemsLock
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsItemsLockinfo
+        Dim Obj As ClientsItemsLockinfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ClientsItemsLocks.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
     End Function
 
 #End Region
@@ -294,9 +301,8 @@ Public Class ClientsItemsLocks_DAO
         Try
             If myTrans = False Then
                 Con.Open()
-                ' DBTrans is ByRef, so the transaction started here is written back to the
-                ' caller's variable. After the call the caller holds a finished transaction
-                ' object, not Nothing.
+                ' DBTrans is ByRef, so the transaction started here is written back to the caller's
+                ' variable during the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = Con.BeginTransaction
             End If
 
@@ -306,6 +312,7 @@ Public Class ClientsItemsLocks_DAO
 
             If myTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
 
@@ -316,6 +323,8 @@ Public Class ClientsItemsLocks_DAO
             ' Inside a caller's transaction the error is rethrown for the caller to roll back.
             ' Otherwise this method's own transaction is rolled back, if it was started.
             If myTrans = True Then Throw (New Exception) Else If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+            DBTrans = Nothing
+            Con.Dispose()
         End Try
 
         Return Res
@@ -332,7 +341,9 @@ Public Class ClientsItemsLocks_DAO
         Dim MyCols As New List(Of EnumColumns)
         MyCols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
-        For Each row As DataRow In GetDataTable(MyCols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(MyCols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row As DataRow In Ds.Tables(0).Rows
             Serials.Add(row(GetColumnName(EnumColumns.Serial)))
         Next
 
@@ -401,15 +412,15 @@ Public Class ClientsItemsLocks_DAO
                 If OrderOK = False Then  'set serial as default for sorting
                     Dim Names() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For i1 As Integer = 0 To Names.Length - 1
-                        If Names(i1).ToLower = "serial" Then
+                        If Names(i1).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrderOK = True
                             Exit For
                         End If
                     Next
 
-                    ' EnumColumns contains Serial, so the loop above always succeeds. This
-                    ' fallback runs only if that member is removed.
+                    ' EnumColumns contains Serial, so the loop above succeeds unless a group by
+                    ' leaves serial out. This fallback runs only then.
                     If OrderOK = False Then .Append(GetColumnName(Cols(0)))
                 End If
                 .Append(") as 'RowNumber'")
@@ -448,6 +459,7 @@ Public Class ClientsItemsLocks_DAO
                 ' Bounds are inclusive and ROW_NUMBER starts at 1, so page 2 of 10 rows is 11 to
                 ' 20. FromValue and ToValue must convert with CInt.
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
+                .Append(" order by RowNumber")
                 .Append(";").Append(tmp).Append(" count(*) as RowsCount from tbl")
                 tmp = Nothing
             End If
@@ -549,7 +561,7 @@ Public Class ClientsItemsLocks_DAO
                 If MyTrans = False Then
                     Con.Open()
                     ' As in DeleteSomeItems, a transaction started here is written back to the
-                    ' caller's variable.
+                    ' caller's variable and set back to Nothing once finished.
                     DBTrans = Con.BeginTransaction
                 End If
                 cmd.Transaction = DBTrans
@@ -588,12 +600,13 @@ Public Class ClientsItemsLocks_DAO
                             ' version. Inside this transaction DeleteItem throws on failure. That
                             ' ends in the Catch below, which undoes the whole batch when the
                             ' transaction is this method's own.
-                            DeleteItem(row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
 
                 If MyTrans = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
 
@@ -602,6 +615,8 @@ Public Class ClientsItemsLocks_DAO
                 LogError(ex, " ::ClientsItemsLocks.UpdateDataTbl")
                 stRes = False
                 If MyTrans = True Then Throw New Exception Else If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+                DBTrans = Nothing
+                Con.Dispose()
             End Try
         End Using
 
@@ -766,16 +781,16 @@ Public Class ClientsItemsLocks_DAO
 
     ''' <summary>
     ''' All the per-column properties below follow this pattern. Get returns the cached value if
-    ''' there is one, otherwise calls LoadItem(Serial), which also fills the cache. If that load
-    ''' fails, LoadItem returns Nothing and the getter throws NullReferenceException. Set with
-    ''' UpdateDB updates only this column for Serial. Inside a caller's transaction a failure throws
-    ''' a new plain Exception; otherwise it is logged and swallowed. With UpdateInternalObj the
-    ''' cache takes the value even when the database write failed without throwing.
+    ''' the cache holds Serial, otherwise calls LoadItem(Serial), which also fills the cache. If
+    ''' that load fails, LoadItem returns Nothing and the getter throws an exception naming it. Set
+    ''' with UpdateDB updates only this column for Serial. Inside a caller's transaction a failure
+    ''' throws a new Exception that carries it; otherwise it is logged and then thrown the same
+    ''' way. With UpdateInternalObj the cache takes the value once the database write succeeded.
     ''' </summary>
     Public Property ClientID(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.ClientID
-            Return LoadItem(Serial).ClientID
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ClientID
+            Return LoadCheckedItem(Serial).ClientID
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -806,14 +821,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ClientID")
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.ClientID") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.ClientID = value
             End If
         End Set
@@ -825,8 +840,8 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property ItemCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.ItemCode
-            Return LoadItem(Serial).ItemCode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ItemCode
+            Return LoadCheckedItem(Serial).ItemCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -857,14 +872,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ItemCode")
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.ItemCode") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.ItemCode = value
             End If
         End Set
@@ -876,8 +891,8 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property Store(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Store
-            Return LoadItem(Serial).Store
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Store
+            Return LoadCheckedItem(Serial).Store
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -908,14 +923,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Store")
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.Store") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.Store = value
             End If
         End Set
@@ -927,8 +942,8 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property QTY(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.QTY
-            Return LoadItem(Serial).QTY
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.QTY
+            Return LoadCheckedItem(Serial).QTY
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -959,14 +974,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.QTY")
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.QTY") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.QTY = value
             End If
         End Set
@@ -978,8 +993,8 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property PackSize(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.PackSize
-            Return LoadItem(Serial).PackSize
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.PackSize
+            Return LoadCheckedItem(Serial).PackSize
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1010,14 +1025,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.PackSize")
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.PackSize") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.PackSize = value
             End If
         End Set
@@ -1029,8 +1044,8 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property PackCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.PackCode
-            Return LoadItem(Serial).PackCode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.PackCode
+            Return LoadCheckedItem(Serial).PackCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1061,14 +1076,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.PackCode")
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.PackCode") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.PackCode = value
             End If
         End Set
@@ -1080,8 +1095,8 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1112,14 +1127,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Scode")
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.Scode") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -1131,8 +1146,8 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property ServerNow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.ServerNow
-            Return LoadItem(Serial).ServerNow
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ServerNow
+            Return LoadCheckedItem(Serial).ServerNow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1163,14 +1178,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.ServerNow")
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.ServerNow") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.ServerNow = value
             End If
         End Set
@@ -1186,8 +1201,8 @@ Public Class ClientsItemsLocks_DAO
     ''' </summary>
     Public Property LockStatus(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.LockStatus
-            Return LoadItem(Serial).LockStatus
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.LockStatus
+            Return LoadCheckedItem(Serial).LockStatus
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1218,14 +1233,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.LockStatus")
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.LockStatus") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.LockStatus = value
             End If
         End Set
@@ -1237,8 +1252,8 @@ Public Class ClientsItemsLocks_DAO
 
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Remarks
-            Return LoadItem(Serial).Remarks
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1269,14 +1284,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.Remarks")
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.Remarks") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -1292,8 +1307,8 @@ Public Class ClientsItemsLocks_DAO
     ''' </summary>
     Public Property LockValidTill(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.LockValidTill
-            Return LoadItem(Serial).LockValidTill
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.LockValidTill
+            Return LoadCheckedItem(Serial).LockValidTill
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1324,14 +1339,14 @@ Public Class ClientsItemsLocks_DAO
                         cmd.ExecuteNonQuery()
                         If myTrans = False Then Con.Close()
                     Catch ex As Exception
-                        If myTrans = True Then Throw (New Exception) Else LogError(ex, " ::ClientsItemsLocks.LockValidTill")
+                        If myTrans = True Then Throw New Exception(ex.Message, ex) Else LogError(ex, " ::ClientsItemsLocks.LockValidTill") : Throw New Exception(ex.Message, ex)
                     Finally
                         If myTrans = False Then Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsItemsLockinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
                 DataObj.LockValidTill = value
             End If
         End Set
@@ -1541,17 +1556,17 @@ Public Class ClientsItemsLocks_DAO
     End Function
 
     ''' <summary>
-    ''' Turns a search string into a word query for a Contains criterion. Words are split on single
+    ''' Turns a search string into a word query for a Contains criterion. Words are split on
     ''' spaces and joined with " And " or " Or " by ContainsType, or with nothing for any other
     ''' value. Words inside a double-quoted phrase are joined with " near " instead. With And_, the
-    ''' input "ab cd" ef (quotes included) becomes "ab near cd" And ef. Repeated spaces give empty
-    ''' words, which are joined like any other.
+    ''' input "ab cd" ef (quotes included) becomes "ab near cd" And ef. Repeated spaces give no
+    ''' empty words.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim res As New StringBuilder
         Dim i As Integer
         Dim AddingPhases As Boolean = False 'add quoted string as single word
-        Dim Parts() As String = Str.Split(New Char() {" "c})
+        Dim Parts() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
         With res
             For i = 0 To Parts.Length - 1
@@ -1574,7 +1589,7 @@ Public Class ClientsItemsLocks_DAO
                     End If
                 End If
 
-                If Parts(i).Contains("""") Then
+                If (Parts(i).Length - Parts(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If AddingPhases Then
                         AddingPhases = False
                     Else
@@ -1595,7 +1610,7 @@ Public Class ClientsItemsLocks_DAO
     Function StripNoiseWords(ByVal s As String) As String
         Dim noiseWords As String
         Dim cleanString As String
-        noiseWords = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        noiseWords = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         cleanString = System.Text.RegularExpressions.Regex.Replace(s, noiseWords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         cleanString = System.Text.RegularExpressions.Regex.Replace(cleanString, "\s+", " ")
         Return cleanString.Trim

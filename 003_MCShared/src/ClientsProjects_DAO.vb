@@ -6,7 +6,7 @@ Public Class ClientsProjects_DAO
 
 #Region " --- Variables --- "
    ''' <summary>
-   ''' A single cached record shared by all property getters and setters. It is not keyed by Serial.
+   ''' A single cached record shared by all property getters and setters. It holds one Serial at a time.
    ''' </summary>
    Private DataObj As ClientsProjectInfo = Nothing
 
@@ -303,8 +303,8 @@ Public Class ClientsProjects_DAO
       Try
          If Not InsideTrans Then
             Conn.Open()
-            ' DBTrans is ByRef, so the caller's variable receives this local transaction even when
-            ' the caller passed Nothing.
+            ' DBTrans is ByRef, so the caller's variable holds this local transaction during the
+            ' call. It is set back to Nothing before returning.
             DBTrans = Conn.BeginTransaction()
          End If
          ' An empty list commits an empty transaction and returns True.
@@ -328,6 +328,8 @@ Public Class ClientsProjects_DAO
          Else
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
          End If
+      Finally
+         If Not InsideTrans Then DBTrans = Nothing : Conn.Dispose()
       End Try
       Return Result
    End Function
@@ -342,7 +344,9 @@ Public Class ClientsProjects_DAO
       Dim ToBeDeletedSerials As New List(Of Int32)
       ' Only Serial is selected, and the matching rows are then deleted one by one in a single
       ' transaction. Filters set to Nothing match every row with a non-zero Serial.
-      For Each Row As DataRow In GetDataTable(FilterColumns, Filters, , , , , , DBTrans).Tables(0).Rows
+      Dim Ds As DataSet = GetDataTable(FilterColumns, Filters, , , , , , DBTrans)
+      If Ds.Tables.Count = 0 Then Return False
+      For Each Row As DataRow In Ds.Tables(0).Rows
          ToBeDeletedSerials.Add(Row(GetColumnName(EnumColumns.Serial)))
       Next
       If DeleteSomeItems(ToBeDeletedSerials, DBTrans) Then Result = True
@@ -393,12 +397,13 @@ Public Class ClientsProjects_DAO
             Else
                Found = False
             End If
-            ' With no sort columns, ROW_NUMBER is ordered by serial. EnumColumns contains Serial,
-            ' so this search finds it and the Cols(0) fallback is not reached.
+            ' With no sort columns, ROW_NUMBER is ordered by serial. EnumColumns contains Serial, so
+            ' this search finds it and the Cols(0) fallback is reached only when a group by leaves
+            ' serial out.
             If Not Found Then
                Dim Names() As String = System.Enum.GetNames(GetType(EnumColumns))
                For i As Int32 = 0 To Names.Length - 1
-                  If Names(i).ToLower = "serial" Then
+                  If Names(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                      .Append("serial") : Found = True : Exit For
                   End If
                Next
@@ -436,6 +441,7 @@ Public Class ClientsProjects_DAO
             If RowNumber.Enable Then
                .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
             End If
+            .Append(" order by RowNumber")
             ' Tmp holds everything up to ")select ", which is the whole WITH block. Appending it
             ' again after ";" repeats the CTE, so a second result set (table d1) holds the total
             ' matching row count while table d0 holds only the page. For example, a range of 11 to
@@ -549,9 +555,13 @@ Public Class ClientsProjects_DAO
                      End If
                   Case DataRowState.Deleted
                      ' Deleted rows expose only their original values, so the key is read from
-                     ' DataRowVersion.Original. Inside this transaction DeleteItem throws on
-                     ' failure, which rolls back the whole table.
-                     DeleteItem(row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                     ' DataRowVersion.Original. A failed delete throws, which rolls back the
+                     ' whole table.
+                     Comm.CommandText = "DELETE FROM ClientsProjects WHERE [" & GetColumnName(PrimaryColumn) & "]=@" & GetColumnName(PrimaryColumn)
+                     With Comm.Parameters : .Clear()
+                        .AddWithValue("@" & GetColumnName(PrimaryColumn), row(GetColumnName(PrimaryColumn), DataRowVersion.Original))
+                     End With
+                     Comm.ExecuteNonQuery()
                End Select
             Next
             If Not InsideTrans Then
@@ -567,6 +577,8 @@ Public Class ClientsProjects_DAO
             Else
                If Not IsNothing(DBTrans) Then DBTrans.Rollback()
             End If
+         Finally
+            If Not InsideTrans Then DBTrans = Nothing : Conn.Dispose()
          End Try
       End Using
       Return Result
@@ -645,6 +657,11 @@ Public Class ClientsProjects_DAO
 #End Region
 
 #Region " --- Field Properties --- "
+   Private Function GetCachedItem(ByVal Serial As Int32) As ClientsProjectInfo
+      If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+      If IsNothing(DataObj) Then Throw New Exception("ClientsProjects record could not be loaded")
+      Return DataObj
+   End Function
    ''' <summary>
    ''' As the default property, Name can be read and set as dao(serial) without naming it.
    ''' </summary>
@@ -652,9 +669,9 @@ Public Class ClientsProjects_DAO
                                              , Optional ByVal UpdateInternalObj As Boolean = True _
                                              , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
       Get
-         ' Once DataObj is set, the getter returns the cached record and ignores the Serial
-         ' argument. Loading also replaces the cache with the record for that Serial.
-         If Not IsNothing(DataObj) Then Return DataObj.Name Else Return LoadItem(Serial).Name
+         ' The getter returns the cached record when it holds this Serial. Otherwise it loads
+         ' the record for that Serial, which also replaces the cache.
+         Return GetCachedItem(Serial).Name
       End Get
       Set(ByVal Value As String)
          If UpdateDB Then
@@ -677,8 +694,8 @@ Public Class ClientsProjects_DAO
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
                   ' Inside a caller's transaction the error is thrown again so the caller can roll
-                  ' back. Without one it is only logged and the setter returns normally.
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Name")
+                  ' back. Without one it is logged and then thrown, so the cached copy is not changed.
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Name") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
@@ -686,8 +703,8 @@ Public Class ClientsProjects_DAO
          End If
          If UpdateInternalObj Then
             ' UpdateDB False with UpdateInternalObj True changes only the cached copy. The cache
-            ' is created empty if nothing was loaded before.
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            ' is created empty for this Serial if nothing was loaded before or it holds another Serial.
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Name = Value
          End If
       End Set
@@ -696,7 +713,7 @@ Public Class ClientsProjects_DAO
                                            , Optional ByVal UpdateInternalObj As Boolean = True _
                                            , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Scode Else Return LoadItem(Serial).Scode
+         Return GetCachedItem(Serial).Scode
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -714,14 +731,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Scode")
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Scode") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Scode = Value
          End If
       End Set
@@ -730,7 +747,7 @@ Public Class ClientsProjects_DAO
                                              , Optional ByVal UpdateInternalObj As Boolean = True _
                                              , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Clientasset Else Return LoadItem(Serial).Clientasset
+         Return GetCachedItem(Serial).Clientasset
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -748,14 +765,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Clientasset")
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Clientasset") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Clientasset = Value
          End If
       End Set
@@ -764,7 +781,7 @@ Public Class ClientsProjects_DAO
                                            , Optional ByVal UpdateInternalObj As Boolean = True _
                                            , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Status Else Return LoadItem(Serial).Status
+         Return GetCachedItem(Serial).Status
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -782,14 +799,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Status")
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Status") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Status = Value
          End If
       End Set
@@ -798,7 +815,7 @@ Public Class ClientsProjects_DAO
                                                        , Optional ByVal UpdateInternalObj As Boolean = True _
                                                        , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Emailconnector Else Return LoadItem(Serial).Emailconnector
+         Return GetCachedItem(Serial).Emailconnector
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -816,14 +833,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Emailconnector")
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Emailconnector") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Emailconnector = Value
          End If
       End Set
@@ -832,7 +849,7 @@ Public Class ClientsProjects_DAO
                                        , Optional ByVal UpdateInternalObj As Boolean = True _
                                        , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Worker Else Return LoadItem(Serial).Worker
+         Return GetCachedItem(Serial).Worker
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -850,14 +867,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Worker")
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Worker") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Worker = Value
          End If
       End Set
@@ -866,7 +883,7 @@ Public Class ClientsProjects_DAO
                                                      , Optional ByVal UpdateInternalObj As Boolean = True _
                                                      , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Plannedstart Else Return LoadItem(Serial).Plannedstart
+         Return GetCachedItem(Serial).Plannedstart
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -884,14 +901,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Plannedstart")
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Plannedstart") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Plannedstart = Value
          End If
       End Set
@@ -900,7 +917,7 @@ Public Class ClientsProjects_DAO
                                                    , Optional ByVal UpdateInternalObj As Boolean = True _
                                                    , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Plannedend Else Return LoadItem(Serial).Plannedend
+         Return GetCachedItem(Serial).Plannedend
       End Get
       Set(ByVal Value As Integer)
          If UpdateDB Then
@@ -918,14 +935,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Plannedend")
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Plannedend") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Plannedend = Value
          End If
       End Set
@@ -934,7 +951,7 @@ Public Class ClientsProjects_DAO
                                                , Optional ByVal UpdateInternalObj As Boolean = True _
                                                , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Remarks Else Return LoadItem(Serial).Remarks
+         Return GetCachedItem(Serial).Remarks
       End Get
       Set(ByVal Value As String)
          If UpdateDB Then
@@ -952,14 +969,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Remarks")
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Remarks") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Remarks = Value
          End If
       End Set
@@ -968,7 +985,7 @@ Public Class ClientsProjects_DAO
                                                   , Optional ByVal UpdateInternalObj As Boolean = True _
                                                   , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Notifylist Else Return LoadItem(Serial).Notifylist
+         Return GetCachedItem(Serial).Notifylist
       End Get
       Set(ByVal Value As String)
          If UpdateDB Then
@@ -986,14 +1003,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Notifylist")
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Notifylist") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Notifylist = Value
          End If
       End Set
@@ -1002,7 +1019,7 @@ Public Class ClientsProjects_DAO
                                                   , Optional ByVal UpdateInternalObj As Boolean = True _
                                                   , Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
       Get
-         If Not IsNothing(DataObj) Then Return DataObj.Servernow Else Return LoadItem(Serial).Servernow
+         Return GetCachedItem(Serial).Servernow
       End Get
       Set(ByVal Value As Date)
          If UpdateDB Then
@@ -1020,14 +1037,14 @@ Public Class ClientsProjects_DAO
                   Comm.ExecuteNonQuery()
                   If Not TransDefined Then Conn.Close()
                Catch ex As Exception
-                  If TransDefined Then Throw New Exception Else LogError(ex, " ::ClientsProjects.Servernow")
+                  If TransDefined Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ClientsProjects.Servernow") : Throw New Exception(ex.ToString)
                Finally
                   If Not TransDefined Then Conn.Dispose()
                End Try
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) Then DataObj = New ClientsProjectInfo
+            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
             DataObj.Servernow = Value
          End If
       End Set
@@ -1143,15 +1160,16 @@ Public Class ClientsProjects_DAO
                   End Select
                   Select Case cr.DataType
                      Case EnumDataType.Txt
+                        ' Each text value gets its own parameter, named after the column and numbered by
+                        ' PList.Count, so two text criteria on one column can stand in one query.
+                        Dim PName As String = "@" & GetColumnName(cr.ColName) & PList.Count
                         Select Case cr.Operation
                            Case EnumOperation.Contains
-                              ' Text filters are named after their column (for example @Name), so
-                              ' a query can carry only one text filter per column.
-                              PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(cr.ColName), GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
+                              PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
                            Case Else
-                              PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(cr.ColName), cr.KeyValue.ToString))
+                              PList.Add(New SqlClient.SqlParameter(PName, cr.KeyValue.ToString))
                         End Select
-                        .Append("@").Append(GetColumnName(cr.ColName))
+                        .Append(PName)
                      Case EnumDataType.ListOfInteger
                         ' The integer list is written into the SQL text rather than passed as a
                         ' parameter.
@@ -1293,9 +1311,9 @@ Public Class ClientsProjects_DAO
    ''' </summary>
    Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
       Dim StrAfterEdit As New StringBuilder
-      ' Splitting is on a single space only. An empty input yields one empty token and the result
-      ' is an empty string.
-      Dim StrArr() As String = Str.Split(" ")
+      ' Splitting is on spaces, and the empty tokens of repeated spaces are dropped. An empty
+      ' input yields no token and the result is an empty string.
+      Dim StrArr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
       Dim SerachIndex As Integer = 0
       Dim QuatesExist As Boolean = False
       With StrAfterEdit
@@ -1321,7 +1339,7 @@ Public Class ClientsProjects_DAO
                   End Select
                End If
             End If
-            If StrArr(SerachIndex).Contains("""") Then
+            If (StrArr(SerachIndex).Length - StrArr(SerachIndex).Replace("""", "").Length) Mod 2 = 1 Then
                If QuatesExist Then
                   QuatesExist = False
                Else
@@ -1340,7 +1358,7 @@ Public Class ClientsProjects_DAO
       ' Each match takes up to one space on each side and is replaced by one space. Example: "the
       ' red car" becomes " red car" and then "red car" after the collapse and trim. IgnoreCase
       ' makes "The" match as well.
-      Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+      Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
       Dim sNew As String = System.Text.RegularExpressions.Regex.Replace(s, NoiseWords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
       ' Removing adjacent noise words can leave runs of spaces. These are collapsed to one before
       ' trimming.

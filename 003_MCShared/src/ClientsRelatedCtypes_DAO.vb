@@ -100,6 +100,13 @@ Public Class ClientsRelatedCtypes_DAO
         Return DataObjTMP
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsRelatedCtypeInfo
+        Dim Obj As ClientsRelatedCtypeInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ClientsRelatedCtypes.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     'Save
     Public Function SaveData(ByVal Serial As Integer, ByVal Scode As Integer, ByVal Client As Integer, ByVal Ctype_ As Integer, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
         ' Errors are never rethrown here, even inside a caller's transaction, so callers must
@@ -217,8 +224,8 @@ Public Class ClientsRelatedCtypes_DAO
         Try
             If CnIsItParamter = False Then
                 Cn.Open()
-                ' DBTrans is ByRef, so the caller's variable receives this transaction, which is
-                ' committed or rolled back here.
+                ' DBTrans is ByRef, so the caller's variable holds this transaction during the call.
+                ' It is committed or rolled back here and then set back to Nothing.
                 DBTrans = Cn.BeginTransaction()
             End If
             ' All deletions succeed together or are rolled back together. An empty list commits
@@ -230,6 +237,7 @@ Public Class ClientsRelatedCtypes_DAO
             Next
             If CnIsItParamter = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Cn.Close()
             End If
             result = True
@@ -242,6 +250,8 @@ Public Class ClientsRelatedCtypes_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                Cn.Dispose()
             End If
         End Try
         Return result
@@ -253,7 +263,9 @@ Public Class ClientsRelatedCtypes_DAO
         Dim SerialsList As New List(Of Integer)
         ' Empty or Nothing filters select every row with a nonzero serial, so all of them are
         ' deleted.
-        For Each r As DataRow In GetDataTable(gCols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(gCols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each r As DataRow In Ds.Tables(0).Rows
             SerialsList.Add(CType(r(GetColumnName(EnumColumns.Serial)), Integer))
         Next
         ' Deletion is by serial, one row at a time, in one transaction.
@@ -309,7 +321,7 @@ Public Class ClientsRelatedCtypes_DAO
                     '''''''add sort column
                     Dim ColumnsList As String() = System.Enum.GetNames(GetType(EnumColumns))
                     For n As Integer = 0 To ColumnsList.Length - 1
-                        If ColumnsList(n).ToLower = "serial" Then
+                        If ColumnsList(n).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsAdd = True
                             Exit For
@@ -367,6 +379,7 @@ Public Class ClientsRelatedCtypes_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' With FromValue 11 and ToValue 20, the first statement returns rows numbered 11
                 ' to 20 and the second returns the total count of all matching rows, for example
                 ' 57. They come back as tables d0 and d1.
@@ -446,8 +459,8 @@ Public Class ClientsRelatedCtypes_DAO
             Try
                 If CnIsItParamter = False Then
                     Cn.Open()
-                    ' DBTrans is ByRef, so the caller's variable receives the transaction opened
-                    ' here.
+                    ' DBTrans is ByRef, so the caller's variable holds the transaction opened here
+                    ' until it is committed or rolled back and set back to Nothing.
                     DBTrans = Cn.BeginTransaction()
                 End If
                 cmd.Transaction = DBTrans
@@ -477,14 +490,15 @@ Public Class ClientsRelatedCtypes_DAO
                                 i(GetColumnName(EnumColumns.Serial)) = cmd.Parameters("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so the key comes from
+                            ' A deleted row's current values cannot be read, so its Serial comes from
                             ' the Original version. DBTrans is always set here, so DeleteItem
                             ' throws on failure and the whole batch rolls back.
-                            DeleteItem(CType(i(GetColumnName(PrimaryColumn), DataRowVersion.Original), Integer), DBTrans)
+                            DeleteItem(CType(i(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), Integer), DBTrans)
                     End Select
                 Next
                 If CnIsItParamter = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Cn.Close()
                 End If
                 result = True
@@ -495,6 +509,8 @@ Public Class ClientsRelatedCtypes_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
+                    Cn.Dispose()
                 End If
             End Try
         End Using
@@ -548,14 +564,14 @@ Public Class ClientsRelatedCtypes_DAO
     ''' </summary>
     Default Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' Once DataObj is loaded, the getter returns the cached value whatever Serial is
-            ' passed. It reads the database only while nothing is cached.
-            If Not IsNothing(DataObj) Then
+            ' The getter returns the cached value only when DataObj holds the passed Serial.
+            ' Otherwise it reads the database.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
                 ' LoadItem returns Nothing on a database error, and then this read throws. A
                 ' missing row gives 0.
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -583,30 +599,31 @@ Public Class ClientsRelatedCtypes_DAO
                         cmd.ExecuteNonQuery()
                         If CnIsItParamter = False Then Cn.Close()
                     Catch ex As Exception
-                        ' Inside a caller's transaction the failure is rethrown and the original
-                        ' exception is lost. Without one it is only logged, but DataObj is still
+                        ' Inside a caller's transaction the failure is rethrown with the original
+                        ' exception inside. Without one it is logged and rethrown, so DataObj is not
                         ' updated below.
-                        If CnIsItParamter = True Then Throw New Exception
+                        If CnIsItParamter = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ClientsRelatedCtypes.Scode")
+                        Throw
                     Finally
                         If CnIsItParamter = False Then Cn.Dispose()
                     End Try
                 End Using
             End If
-            ' This only overwrites the one field. A DataObj created here has zeros in every other
-            ' field, and later getters return those zeros for any Serial.
+            ' This only overwrites the one field. A DataObj created here for Serial has zeros in
+            ' every other field, and later getters return those zeros for that Serial.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsRelatedCtypeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
                 DataObj.Scode = Value
             End If
         End Set
     End Property
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             Else
-                Return LoadItem(Serial).Client
+                Return LoadCheckedItem(Serial).Client
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -634,25 +651,26 @@ Public Class ClientsRelatedCtypes_DAO
                         cmd.ExecuteNonQuery()
                         If CnIsItParamter = False Then Cn.Close()
                     Catch ex As Exception
-                        If CnIsItParamter = True Then Throw New Exception
+                        If CnIsItParamter = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ClientsRelatedCtypes.Client")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If CnIsItParamter = False Then Cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsRelatedCtypeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
                 DataObj.Client = Value
             End If
         End Set
     End Property
     Public Property Ctype_(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ctype_
             Else
-                Return LoadItem(Serial).Ctype_
+                Return LoadCheckedItem(Serial).Ctype_
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -680,15 +698,16 @@ Public Class ClientsRelatedCtypes_DAO
                         cmd.ExecuteNonQuery()
                         If CnIsItParamter = False Then Cn.Close()
                     Catch ex As Exception
-                        If CnIsItParamter = True Then Throw New Exception
+                        If CnIsItParamter = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ClientsRelatedCtypes.Ctype_")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If CnIsItParamter = False Then Cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ClientsRelatedCtypeInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
                 DataObj.Ctype_ = Value
             End If
         End Set
@@ -782,18 +801,18 @@ Public Class ClientsRelatedCtypes_DAO
                         End Select
                         Select Case q.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(q.ColName) & PList.Count
                                 Select Case q.Operation
                                     Case EnumOperation.Contains
-                                        ' Text parameters are named after the column, so each
-                                        ' column can carry only one Txt criterion per query, or
-                                        ' the parameter name repeats.
-                                        PList.Add(New sqlclient.sqlparameter("@" & GetColumnName(q.ColName), GetSearchQuery(q.KeyValue.ToString, q.ContainsType)))
+                                        PList.Add(New sqlclient.sqlparameter(PName, GetSearchQuery(q.KeyValue.ToString, q.ContainsType)))
 
                                     Case Else
-                                        PList.Add(New sqlclient.sqlparameter("@" & GetColumnName(q.ColName), q.KeyValue.ToString))
+                                        PList.Add(New sqlclient.sqlparameter(PName, q.KeyValue.ToString))
                                 End Select
 
-                                .Append("@").Append(GetColumnName(q.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(q.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
@@ -835,7 +854,7 @@ Public Class ClientsRelatedCtypes_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim strSQL As New StringBuilder
-        Dim Tokens As String() = Str.Split(New Char() {" "c})
+        Dim Tokens As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim Index As Integer = 0
         Dim MustWriteNear As Boolean = False
         With strSQL
@@ -855,9 +874,9 @@ Public Class ClientsRelatedCtypes_DAO
                         End Select
                     End If
                 End If
-                ' Any token containing a quote toggles near mode, so quotes must come in pairs or
-                ' the rest of the text is joined with near.
-                If Tokens(Index).Contains("""") Then
+                ' A token with an odd number of quotes toggles near mode, so quotes must come in
+                ' pairs or the rest of the text is joined with near.
+                If (Tokens(Index).Length - Tokens(Index).Replace("""", "").Length) Mod 2 = 1 Then
                     If MustWriteNear Then
                         MustWriteNear = False
                     Else
@@ -882,9 +901,9 @@ Public Class ClientsRelatedCtypes_DAO
                "each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|" & _
                "into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|" & _
                "now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|" & _
-               "still|such|take|than|that|the|their|them|then|there|these| they|this|those|" & _
+               "still|such|take|than|that|the|their|them|then|there|these|they|this|those|" & _
                "through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|" & _
-               "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|" & _
+               "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|" & _
                "t|u|v|w|x|y|z" & _
                ")\b\s?"
 

@@ -116,9 +116,8 @@ Public Class ClientsSubscriptions_DAO
         Public Status As Integer
     End Class
     ''' <summary>
-    ''' Cached record shared by every field property. Once it is set, each getter returns the cached
-    ''' value whatever Serial it is given, so reading a different record means calling LoadItem
-    ''' first.
+    ''' Cached record shared by every field property. Each getter returns the cached value when it
+    ''' holds the Serial given, and loads that Serial otherwise.
     ''' </summary>
     Private DataObj As ClientsSubscriptionInfo = Nothing
 
@@ -195,6 +194,13 @@ Public Class ClientsSubscriptions_DAO
             DataObj = Tmp
         End If
         Return Tmp
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsSubscriptionInfo
+        Dim Obj As ClientsSubscriptionInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ClientsSubscriptions.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
     End Function
 
     ' insert/update data
@@ -327,9 +333,9 @@ Public Class ClientsSubscriptions_DAO
         Try
             If Not _ExternalTrans Then
                 _Con.Open()
-                ' DBTrans is ByRef, so a caller that passed Nothing gets back this transaction
-                ' after it has been committed or rolled back. An empty list commits an empty
-                ' transaction and returns True.
+                ' DBTrans is ByRef, so a caller that passed Nothing holds this transaction during
+                ' the call; it is set back to Nothing once committed or rolled back. An empty list
+                ' commits an empty transaction and returns True.
                 DBTrans = _Con.BeginTransaction
             End If
             For Each _Serial As Integer In Serials
@@ -341,6 +347,7 @@ Public Class ClientsSubscriptions_DAO
             Next
             If _ExternalTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 _Con.Close()
             End If
             _Result = True
@@ -354,7 +361,9 @@ Public Class ClientsSubscriptions_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
+                _Con.Dispose()
             End If
         End Try
         Return _Result
@@ -368,7 +377,9 @@ Public Class ClientsSubscriptions_DAO
         Dim Cols As New List(Of EnumColumns)
         Cols.Add(EnumColumns.Serial)
         Dim _List As New List(Of Integer)
-        For Each _dr As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each _dr As DataRow In Ds.Tables(0).Rows
             _List.Add(_dr(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(_List, DBTrans) Then
@@ -421,7 +432,7 @@ Public Class ClientsSubscriptions_DAO
                 If Not _Found Then
                     Dim Names() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To Names.Length - 1
-                        If Names(i).ToLower = "serial" Then
+                        If Names(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             _Found = True
                             Exit For
@@ -464,6 +475,7 @@ Public Class ClientsSubscriptions_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue)
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(Str).Append(" count(*) as RowsCount from tbl")
                 Str = Nothing
             End If
@@ -540,8 +552,8 @@ Public Class ClientsSubscriptions_DAO
             Try
                 If Not _ExternalTrans Then
                     _Con.Open()
-                    ' DBTrans is ByRef. A caller that passed Nothing gets back the transaction
-                    ' started here, already committed or rolled back.
+                    ' DBTrans is ByRef. A caller that passed Nothing holds the transaction started
+                    ' here during the call; it is set back to Nothing once committed or rolled back.
                     DBTrans = _Con.BeginTransaction
                 End If
                 cmd.Transaction = DBTrans
@@ -572,14 +584,15 @@ Public Class ClientsSubscriptions_DAO
                                 dr(GetColumnName(EnumColumns.Serial)) = cmd.Parameters("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' A deleted row only exposes its original values, so the key has to be
+                            ' A deleted row only exposes its original values, so its Serial has to be
                             ' read from the Original version. With the transaction set, DeleteItem
                             ' throws on failure, which leads to the rollback below.
-                            DeleteItem(dr(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(dr(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not _ExternalTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     _Con.Close()
                 End If
                 _Result = True
@@ -591,7 +604,9 @@ Public Class ClientsSubscriptions_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
+                    _Con.Dispose()
                 End If
             End Try
         End Using
@@ -696,16 +711,17 @@ Public Class ClientsSubscriptions_DAO
 
     ''' <summary>
     ''' This is the default property, so dao(serial) = value sets Fromdate. The getter uses the
-    ''' cached record when there is one and otherwise loads and caches the record for Serial.
+    ''' cached record when it holds Serial and otherwise loads and caches the record for Serial.
     ''' UpdateDB writes this single column. UpdateInternalObj updates the cache, creating a blank
-    ''' record when none exists, so the other getters then return 0 or "" until LoadItem runs.
+    ''' record for Serial when none exists, so the other getters then return 0 or "" until
+    ''' LoadItem runs.
     ''' </summary>
     Default Public Property Fromdate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Fromdate
             End If
-            Return LoadItem(Serial).Fromdate
+            Return LoadCheckedItem(Serial).Fromdate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -734,20 +750,21 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         ' With a shared transaction, the failure is thrown to the caller instead
-                        ' of being logged. Without one, it is logged, and the cache below is still
-                        ' updated.
+                        ' of being logged. Without one, it is logged and then thrown, so the cache
+                        ' below is not updated.
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Fromdate")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Fromdate = value
             End If
@@ -760,10 +777,10 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Todate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Todate
             End If
-            Return LoadItem(Serial).Todate
+            Return LoadCheckedItem(Serial).Todate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -792,17 +809,18 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Todate")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Todate = value
             End If
@@ -815,10 +833,10 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             End If
-            Return LoadItem(Serial).Itemcode
+            Return LoadCheckedItem(Serial).Itemcode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -847,17 +865,18 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Itemcode")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Itemcode = value
             End If
@@ -870,10 +889,10 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             End If
-            Return LoadItem(Serial).Movetext
+            Return LoadCheckedItem(Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -902,17 +921,18 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Movetext")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Movetext = value
             End If
@@ -925,10 +945,10 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Price(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             End If
-            Return LoadItem(Serial).Price
+            Return LoadCheckedItem(Serial).Price
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -957,17 +977,18 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Price")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Price = value
             End If
@@ -980,10 +1001,10 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             End If
-            Return LoadItem(Serial).Coin
+            Return LoadCheckedItem(Serial).Coin
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1012,17 +1033,18 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Coin")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Coin = value
             End If
@@ -1035,10 +1057,10 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             End If
-            Return LoadItem(Serial).Coinrate
+            Return LoadCheckedItem(Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1067,17 +1089,18 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Coinrate")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Coinrate = value
             End If
@@ -1090,10 +1113,10 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             End If
-            Return LoadItem(Serial).Client
+            Return LoadCheckedItem(Serial).Client
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1122,17 +1145,18 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Client")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Client = value
             End If
@@ -1145,10 +1169,10 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
-            Return LoadItem(Serial).Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1177,17 +1201,18 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Remarks")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Remarks = value
             End If
@@ -1201,10 +1226,10 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As DateTime
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As DateTime)
             If UpdateDB Then
@@ -1233,17 +1258,18 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Servernow")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -1256,10 +1282,10 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1288,17 +1314,18 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Scode")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -1311,10 +1338,10 @@ Public Class ClientsSubscriptions_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             End If
-            Return LoadItem(Serial).Status
+            Return LoadCheckedItem(Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1343,17 +1370,18 @@ Public Class ClientsSubscriptions_DAO
                         If _ExternalTrans = False Then _Con.Close()
                     Catch ex As Exception
                         If _ExternalTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::ClientsSubscriptions.Status")
+                        Throw New Exception(ex.Message, ex)
                     Finally
                         If _ExternalTrans = False Then _Con.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ClientsSubscriptionInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = value
             End If
@@ -1480,15 +1508,16 @@ Public Class ClientsSubscriptions_DAO
                         End Select
                         Select Case Filter.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Filter.ColName) & PList.Count
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt values go in as a parameter named after the column,
-                                        ' so each column can carry only one Txt filter per query.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        PList.Add(New SqlParameter(PName, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(PName, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Filter.KeyValue))
                             Case EnumDataType.Int
@@ -1525,7 +1554,7 @@ Public Class ClientsSubscriptions_DAO
 
     ' Private Function used with Contains operation to return search condition including all words or any word
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
-        Dim Tokens() As String = Str.Split(New Char() {" "c})
+        Dim Tokens() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim Str2 As New StringBuilder
         Dim i As Integer = 0
         Dim _Exact As Boolean = False
@@ -1548,7 +1577,7 @@ Public Class ClientsSubscriptions_DAO
                         End Select
                     End If
                 End If
-                If Tokens(i).Contains("""") Then
+                If (Tokens(i).Length - Tokens(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If _Exact Then   ' FOUND ANOTHER "
                         _Exact = False
                     Else
@@ -1566,7 +1595,7 @@ Public Class ClientsSubscriptions_DAO
     ''' collapses the spaces and trims. For example, "The price of 5 cars" becomes "price cars".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim x As String = ("\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?")
+        Dim x As String = ("\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?")
 
         Dim y As String = Regex.Replace(s, x, " ", RegexOptions.IgnoreCase)
         y = System.Text.RegularExpressions.Regex.Replace(y, "\s+", " ")

@@ -11,7 +11,7 @@ Public Class Clients_DAO
         Inherits SoftexDAO
         Implements IDisposable
         ''' <summary>
-        ''' The single client cached by the column properties. It is not tied to a serial: LoadItem
+        ''' The single client cached by the column properties, for the serial it holds: LoadItem
         ''' and any setter called with UpdateInternalObj replace it or change it.
         ''' </summary>
         Private DataObj As clientinfo = Nothing
@@ -135,6 +135,13 @@ Public Class Clients_DAO
                 DataObj = ObjClient
             End If
             Return ObjClient
+        End Function
+
+        ' Loads the record for a property getter and throws when the load fails.
+        Private Function LoadCheckedItem(ByVal Serial As Integer) As clientinfo
+            Dim Obj As clientinfo = LoadItem(Serial)
+            If IsNothing(Obj) Then Throw New Exception("Clients.LoadItem failed for Serial " & Serial.ToString())
+            Return Obj
         End Function
 #End Region
 
@@ -351,8 +358,9 @@ Public Class Clients_DAO
             Try
                 If Not Trans_Flag Then
                     Cnn.Open()
-                    ' DBTrans is ByRef, so a caller that passed a variable holding Nothing gets
-                    ' this method's transaction back in that variable.
+                    ' DBTrans is ByRef, so a caller that passed a variable holding Nothing holds
+                    ' this method's transaction during the call. It is set back to Nothing once
+                    ' committed or rolled back.
                     DBTrans = Cnn.BeginTransaction()
                 End If
                 For Each Serial As Integer In Serials
@@ -364,6 +372,7 @@ Public Class Clients_DAO
                 Next
                 If Not Trans_Flag Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Cnn.Close()
                 End If
                 Sucss = True
@@ -375,6 +384,8 @@ Public Class Clients_DAO
                 Else
                     If Not IsNothing(DBTrans) Then _
                         DBTrans.Rollback()
+                    DBTrans = Nothing
+                    Cnn.Dispose()
                 End If
             End Try
             Return Sucss
@@ -393,7 +404,9 @@ Public Class Clients_DAO
             Dim Serials As List(Of Integer) = New List(Of Integer)
             ' The serial lookup runs in the same transaction when one is given, so it sees the
             ' caller's uncommitted rows. It uses no paging, no TOP, no sorting and no grouping.
-            For Each Row As DataRow In GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans).Tables(0).Rows
+            Dim Ds As DataSet = GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans)
+            If Ds.Tables.Count = 0 Then Return False
+            For Each Row As DataRow In Ds.Tables(0).Rows
                 Serials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
             Next
             If DeleteSomeItems(Serials, DBTrans) Then
@@ -453,14 +466,13 @@ Public Class Clients_DAO
                         Sort_Flag = False
                     End If
                     ' ROW_NUMBER needs an ORDER BY, so an order is picked when no sort columns are
-                    ' given. EnumColumns has a member named Serial, so this scan always finds it
-                    ' and orders by serial. Cols(0) is used only if that member is renamed or
-                    ' removed.
+                    ' given. EnumColumns has a member named Serial, so this scan finds it and orders
+                    ' by serial. Cols(0) is used only when a group by leaves serial out.
                     If Not Sort_Flag Then
                         'In case the sort columns are not defined.
                         Dim arr = [Enum].GetNames(GetType(EnumColumns))
                         For i As Integer = 0 To arr.Length - 1
-                            If arr(i).ToLower = "serial" Then
+                            If arr(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                                 .Append("serial")
                                 Sort_Flag = True
                                 Exit For
@@ -509,6 +521,7 @@ Public Class Clients_DAO
                     If RowNumber.Enable Then
                         .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                     End If
+                    .Append(" order by RowNumber")
                     ' Adds a second statement that repeats the CTE and counts all its rows. The
                     ' DataSet then holds a page table d0 and a one-row table d1 with RowsCount.
                     ' For FromValue 11 and ToValue 20 over 57 matching clients, d0 holds rows 11
@@ -606,8 +619,8 @@ Public Class Clients_DAO
                 Try
                     If Not Trans_Flag Then
                         Cnn.Open()
-                        ' As in DeleteSomeItems, the ByRef DBTrans hands this method's transaction
-                        ' back to a caller that passed Nothing.
+                        ' As in DeleteSomeItems, the ByRef DBTrans holds this method's transaction
+                        ' during the call and is set back to Nothing once it is finished.
                         DBTrans = Cnn.BeginTransaction
                     End If
                     Command.Transaction = DBTrans
@@ -643,12 +656,13 @@ Public Class Clients_DAO
                                 ' A deleted row exposes only its Original version. Inside the
                                 ' transaction DeleteItem throws on failure, which rolls back the
                                 ' whole batch.
-                                DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                                DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                                 Exit Select
                         End Select
                     Next
                     If Not Trans_Flag Then
                         DBTrans.Commit()
+                        DBTrans = Nothing
                         Cnn.Close()
                     End If
                     Success = True
@@ -662,7 +676,9 @@ Public Class Clients_DAO
                     Else
                         If Not IsNothing(DBTrans) Then
                             DBTrans.Rollback()
+                            DBTrans = Nothing
                         End If
+                        Cnn.Dispose()
                     End If
                 End Try
             End Using
@@ -935,22 +951,20 @@ Public Class Clients_DAO
 #Region "   Name Getter & Setter   "
         ''' <summary>
         ''' Default property, so dao(serial) reads the client name. The getter returns the cached
-        ''' DataObj whenever one exists, without comparing Serial. Only when there is no cache does
-        ''' it load the client, and that load also becomes the cache. All the column properties
-        ''' below follow this same pattern.
+        ''' DataObj when it holds Serial. Otherwise it loads the client, and that load also becomes
+        ''' the cache. All the column properties below follow this same pattern.
         ''' </summary>
         Default Overloads Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                                 Optional ByVal UpdateInternalObj As Boolean = True, _
                                 Optional ByVal DBTrans As SqlTransaction = Nothing) As _
             String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Name
                 Else
-                    ' LoadItem returns Nothing on a database error, and reading .Name then throws
-                    ' NullReferenceException. For a serial with no row it returns an empty object,
-                    ' so this gives "".
-                    Return LoadItem(Serial).Name
+                    ' LoadItem returns Nothing on a database error, and LoadCheckedItem then
+                    ' throws. For a serial with no row it returns an empty object, so this gives "".
+                    Return LoadCheckedItem(Serial).Name
                 End If
             End Get
             Set(ByVal value As String)
@@ -984,12 +998,14 @@ Public Class Clients_DAO
                                 Cnn.Close()
                             End If
                         Catch ex As Exception
-                            ' Inside a transaction the error is rethrown as an empty Exception
-                            ' without logging. Otherwise it is logged and swallowed.
+                            ' Inside a transaction the error is rethrown in a new Exception that
+                            ' carries it, without logging. Otherwise it is logged and then rethrown
+                            ' the same way.
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Name")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -998,11 +1014,11 @@ Public Class Clients_DAO
                         End Try
                     End Using
                 End If
-                ' The cache is updated even when a write without a transaction failed. If no cache
-                ' exists, a blank clientinfo is created. Later getters then return its defaults
-                ' for every other column instead of loading from the database.
+                ' The cache is updated only after the write succeeded or was skipped. If no cache
+                ' exists for Serial, a blank clientinfo is created. Later getters then return its
+                ' defaults for every other column instead of loading from the database.
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Name = value
                 End If
             End Set
@@ -1017,10 +1033,10 @@ Public Class Clients_DAO
                                  Optional ByVal UpdateInternalObj As Boolean = True, _
                                  Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Phone
                 Else
-                    Return LoadItem(Serial).Phone
+                    Return LoadCheckedItem(Serial).Phone
                 End If
             End Get
             Set(ByVal value As String)
@@ -1051,9 +1067,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Phone")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1063,7 +1080,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Phone = value
                 End If
             End Set
@@ -1078,10 +1095,10 @@ Public Class Clients_DAO
                                Optional ByVal UpdateInternalObj As Boolean = True, _
                                Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Fax
                 Else
-                    Return LoadItem(Serial).Fax
+                    Return LoadCheckedItem(Serial).Fax
                 End If
             End Get
             Set(ByVal value As String)
@@ -1112,9 +1129,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Fax")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1124,7 +1142,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Fax = value
                 End If
             End Set
@@ -1139,10 +1157,10 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Mobile
                 Else
-                    Return LoadItem(Serial).Mobile
+                    Return LoadCheckedItem(Serial).Mobile
                 End If
             End Get
             Set(ByVal value As String)
@@ -1173,9 +1191,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Mobile")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1185,7 +1204,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Mobile = value
                 End If
             End Set
@@ -1200,10 +1219,10 @@ Public Class Clients_DAO
                                    Optional ByVal UpdateInternalObj As Boolean = True, _
                                    Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Address
                 Else
-                    Return LoadItem(Serial).Address
+                    Return LoadCheckedItem(Serial).Address
                 End If
             End Get
             Set(ByVal value As String)
@@ -1234,9 +1253,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Address")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1246,7 +1266,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Address = value
                 End If
             End Set
@@ -1261,10 +1281,10 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Person
                 Else
-                    Return LoadItem(Serial).Person
+                    Return LoadCheckedItem(Serial).Person
                 End If
             End Get
             Set(ByVal value As String)
@@ -1295,9 +1315,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Person")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1307,7 +1328,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Person = value
                 End If
             End Set
@@ -1322,10 +1343,10 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Climit
                 Else
-                    Return LoadItem(Serial).Climit
+                    Return LoadCheckedItem(Serial).Climit
                 End If
             End Get
             Set(ByVal value As Decimal)
@@ -1356,9 +1377,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Climit")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1368,7 +1390,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Climit = value
                 End If
             End Set
@@ -1383,10 +1405,10 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Status
                 Else
-                    Return LoadItem(Serial).Status
+                    Return LoadCheckedItem(Serial).Status
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1417,9 +1439,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Status")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1429,7 +1452,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Status = value
                 End If
             End Set
@@ -1444,10 +1467,10 @@ Public Class Clients_DAO
                                 Optional ByVal UpdateInternalObj As Boolean = True, _
                                 Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.City
                 Else
-                    Return LoadItem(Serial).City
+                    Return LoadCheckedItem(Serial).City
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1478,9 +1501,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.City")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1490,7 +1514,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.City = value
                 End If
             End Set
@@ -1505,10 +1529,10 @@ Public Class Clients_DAO
                                 Optional ByVal UpdateInternalObj As Boolean = True, _
                                 Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Area
                 Else
-                    Return LoadItem(Serial).Area
+                    Return LoadCheckedItem(Serial).Area
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1539,9 +1563,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Area")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1551,7 +1576,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Area = value
                 End If
             End Set
@@ -1567,10 +1592,10 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Ctype_
                 Else
-                    Return LoadItem(Serial).Ctype_
+                    Return LoadCheckedItem(Serial).Ctype_
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1601,9 +1626,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Ctype")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1613,7 +1639,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Ctype_ = value
                 End If
             End Set
@@ -1628,10 +1654,10 @@ Public Class Clients_DAO
                                   Optional ByVal UpdateInternalObj As Boolean = True, _
                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Branch
                 Else
-                    Return LoadItem(Serial).Branch
+                    Return LoadCheckedItem(Serial).Branch
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1662,9 +1688,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Branch")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1674,7 +1701,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Branch = value
                 End If
             End Set
@@ -1689,10 +1716,10 @@ Public Class Clients_DAO
                                    Optional ByVal UpdateInternalObj As Boolean = True, _
                                    Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Taxesno
                 Else
-                    Return LoadItem(Serial).Taxesno
+                    Return LoadCheckedItem(Serial).Taxesno
                 End If
             End Get
             Set(ByVal value As String)
@@ -1723,9 +1750,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Taxesno")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1735,7 +1763,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Taxesno = value
                 End If
             End Set
@@ -1750,10 +1778,10 @@ Public Class Clients_DAO
                                         Optional ByVal UpdateInternalObj As Boolean = True, _
                                         Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Commercialno
                 Else
-                    Return LoadItem(Serial).Commercialno
+                    Return LoadCheckedItem(Serial).Commercialno
                 End If
             End Get
             Set(ByVal value As String)
@@ -1784,9 +1812,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Commercialno")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1796,7 +1825,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Commercialno = value
                 End If
             End Set
@@ -1811,10 +1840,10 @@ Public Class Clients_DAO
                                  Optional ByVal UpdateInternalObj As Boolean = True, _
                                  Optional ByVal DBTrans As SqlTransaction = Nothing) As String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Email
                 Else
-                    Return LoadItem(Serial).Email
+                    Return LoadCheckedItem(Serial).Email
                 End If
             End Get
             Set(ByVal value As String)
@@ -1845,9 +1874,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Email")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1857,7 +1887,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Email = value
                 End If
             End Set
@@ -1872,10 +1902,10 @@ Public Class Clients_DAO
                                     Optional ByVal UpdateInternalObj As Boolean = True, _
                                     Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Freedays
                 Else
-                    Return LoadItem(Serial).Freedays
+                    Return LoadCheckedItem(Serial).Freedays
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1906,9 +1936,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Freedays")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1918,7 +1949,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Freedays = value
                 End If
             End Set
@@ -1933,10 +1964,10 @@ Public Class Clients_DAO
                                 Optional ByVal UpdateInternalObj As Boolean = True, _
                                 Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Code
                 Else
-                    Return LoadItem(Serial).Code
+                    Return LoadCheckedItem(Serial).Code
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1967,9 +1998,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Code")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -1979,7 +2011,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Code = value
                 End If
             End Set
@@ -1994,10 +2026,10 @@ Public Class Clients_DAO
                                        Optional ByVal UpdateInternalObj As Boolean = True, _
                                        Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Paymenttype
                 Else
-                    Return LoadItem(Serial).Paymenttype
+                    Return LoadCheckedItem(Serial).Paymenttype
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2028,9 +2060,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Paymenttype")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2040,7 +2073,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Paymenttype = value
                 End If
             End Set
@@ -2055,10 +2088,10 @@ Public Class Clients_DAO
                                     Optional ByVal UpdateInternalObj As Boolean = True, _
                                     Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Salesman
                 Else
-                    Return LoadItem(Serial).Salesman
+                    Return LoadCheckedItem(Serial).Salesman
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2089,9 +2122,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Salesman")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2101,7 +2135,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Salesman = value
                 End If
             End Set
@@ -2117,10 +2151,10 @@ Public Class Clients_DAO
                                      Optional ByVal DBTrans As SqlTransaction = Nothing) _
             As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Allowcoin
                 Else
-                    Return LoadItem(Serial).Allowcoin
+                    Return LoadCheckedItem(Serial).Allowcoin
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2151,9 +2185,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Allowcoin")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2163,7 +2198,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Allowcoin = value
                 End If
             End Set
@@ -2179,10 +2214,10 @@ Public Class Clients_DAO
                                      Optional ByVal UpdateInternalObj As Boolean = True, _
                                      Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Servernow
                 Else
-                    Return LoadItem(Serial).Servernow
+                    Return LoadCheckedItem(Serial).Servernow
                 End If
             End Get
             Set(ByVal value As Date)
@@ -2213,9 +2248,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Servernow")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2225,7 +2261,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Servernow = value
                 End If
             End Set
@@ -2240,10 +2276,10 @@ Public Class Clients_DAO
                                  Optional ByVal UpdateInternalObj As Boolean = True, _
                                  Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Scode
                 Else
-                    Return LoadItem(Serial).Scode
+                    Return LoadCheckedItem(Serial).Scode
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2274,9 +2310,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.Scode")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2286,7 +2323,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.Scode = value
                 End If
             End Set
@@ -2302,10 +2339,10 @@ Public Class Clients_DAO
                                          Optional ByVal DBTrans As SqlTransaction = Nothing) As _
             Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.DiffCacheTime
                 Else
-                    Return LoadItem(Serial).DiffCacheTime
+                    Return LoadCheckedItem(Serial).DiffCacheTime
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2336,9 +2373,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.DiffCacheTime")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2348,7 +2386,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.DiffCacheTime = value
                 End If
             End Set
@@ -2364,10 +2402,10 @@ Public Class Clients_DAO
                                        Optional ByVal DBTrans As SqlTransaction = Nothing) As _
             String
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.ManualCode
                 Else
-                    Return LoadItem(Serial).ManualCode
+                    Return LoadCheckedItem(Serial).ManualCode
                 End If
             End Get
             Set(ByVal value As String)
@@ -2398,9 +2436,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.ManualCode")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2410,7 +2449,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.ManualCode = value
                 End If
             End Set
@@ -2426,10 +2465,10 @@ Public Class Clients_DAO
                                                   Optional ByVal DBTrans As SqlTransaction = Nothing) As _
             Decimal
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.MaxAllowedUnpaidChecks
                 Else
-                    Return LoadItem(Serial).MaxAllowedUnpaidChecks
+                    Return LoadCheckedItem(Serial).MaxAllowedUnpaidChecks
                 End If
             End Get
             Set(ByVal value As Decimal)
@@ -2460,9 +2499,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.MaxAllowedUnpaidChecks")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2472,7 +2512,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.MaxAllowedUnpaidChecks = value
                 End If
             End Set
@@ -2488,10 +2528,10 @@ Public Class Clients_DAO
                                                       Optional ByVal DBTrans As SqlTransaction = Nothing) As _
             Integer
             Get
-                If Not IsNothing(DataObj) Then
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.MaxAllowedChecksCreditDays
                 Else
-                    Return LoadItem(Serial).MaxAllowedChecksCreditDays
+                    Return LoadCheckedItem(Serial).MaxAllowedChecksCreditDays
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2522,9 +2562,10 @@ Public Class Clients_DAO
                             End If
                         Catch ex As Exception
                             If Trans_Flag Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::Clients.MaxAllowedChecksCreditDays")
+                                Throw New Exception(ex.Message, ex)
                             End If
                         Finally
                             If Not Trans_Flag Then
@@ -2534,7 +2575,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) Then DataObj = New clientinfo()
+                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
                     DataObj.MaxAllowedChecksCreditDays = value
                 End If
             End Set
@@ -2820,7 +2861,7 @@ Public Class Clients_DAO
 
 #Region "   Get Search Query   "
         ''' <summary>
-        ''' Splits on single spaces and rejoins the words for a word search. Outside double quotes,
+        ''' Splits on spaces and rejoins the words for a word search. Outside double quotes,
         ''' words are joined with " And " or " Or " according to ContainsType. Inside a quoted
         ''' phrase they are joined with " near ". With Empty_, words outside quotes are joined with
         ''' nothing, so red car becomes redcar.
@@ -2830,9 +2871,9 @@ Public Class Clients_DAO
             As _
             String
             Dim sb As New System.Text.StringBuilder()
-            ' Consecutive spaces yield empty words, and each empty word still gets a connector.
-            ' The input a  b (two spaces) becomes "a And  And b".
-            Dim Words() As String = Str.Split(" "c)
+            ' The empty words of consecutive spaces are dropped, so the input a  b (two spaces)
+            ' becomes "a And b".
+            Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
             Dim i As Integer = 0
             Dim Is_Between_Quat As Boolean = False
             With sb
@@ -2857,9 +2898,9 @@ Public Class Clients_DAO
                             End Select
                         End If
                     End If
-                    ' Any word containing a quote mark toggles the phrase state once. A single
-                    ' word with quotes at both ends therefore opens a phrase without closing it.
-                    If Words(i).Contains(CStr(Chr(34))) Then
+                    ' A word with an odd number of quote marks toggles the phrase state. A single
+                    ' word with quotes at both ends therefore leaves it as it was.
+                    If (Words(i).Length - Words(i).Replace(CStr(Chr(34)), "").Length) Mod 2 = 1 Then
                         Is_Between_Quat = IIf(Is_Between_Quat, False, True)
                     End If
                     sb.Append(Words(i))
@@ -2882,9 +2923,9 @@ Public Class Clients_DAO
                                        "himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|" &
                                        "most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|" &
                                        "same|see|should|since|so|some|still|such|take|than|that|the|their|them|" &
-                                       "then|there|these| they|this|those|through|to|too|under|up|use|very|want|" &
+                                       "then|there|these|they|this|those|through|to|too|under|up|use|very|want|" &
                                        "was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|" &
-                                       "your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+                                       "your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
             ' Each match is replaced by one space so neighbouring words do not run together. The
             ' next line then squeezes the repeated spaces.

@@ -276,7 +276,8 @@ Public Class CustomFieldsTemplates_DAO
             If (Not UseTrans) Then
                 SqlCon.Open()
                 ' When no transaction is given, one is opened here so the whole list is deleted or
-                ' none of it is. The ByRef DBTrans then holds this transaction after the call.
+                ' none of it is. The ByRef DBTrans holds this transaction during the call and is set
+                ' back to Nothing afterwards.
                 DBTrans = SqlCon.BeginTransaction()
             End If
             ' An empty list deletes nothing and still commits and returns True.
@@ -300,6 +301,8 @@ Public Class CustomFieldsTemplates_DAO
             Else
                 If (Not IsNothing(DBTrans)) Then DBTrans.Rollback()
             End If
+        Finally
+            If Not UseTrans Then DBTrans = Nothing : SqlCon.Dispose()
         End Try
         Return Res
     End Function
@@ -316,7 +319,9 @@ Public Class CustomFieldsTemplates_DAO
         Dim Serials As New List(Of Int32)
         Dim Row As DataRow
 
-        For Each Row In GetDataTable(Cols, Filters, DBTrans:=DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, DBTrans:=DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row In Ds.Tables(0).Rows
             Serials.Add(CType(Row(GetColumnName(EnumColumns.Serial)), Int32))
         Next
 
@@ -371,11 +376,11 @@ Public Class CustomFieldsTemplates_DAO
                 End If
 
                 ' Without sort columns the row number falls back to serial. The enum always has a
-                ' Serial member, so this loop finds it.
+                ' Serial member, so this loop finds it unless a group by leaves serial out.
                 If Not Temp Then
                     Dim ColsNames As String() = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To ColsNames.Length - 1
-                        If ColsNames(i).ToLower = "serial" Then
+                        If ColsNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             Temp = True
                             Exit For
@@ -424,6 +429,7 @@ Public Class CustomFieldsTemplates_DAO
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
 
+                .Append(" order by RowNumber")
                 ' The second statement repeats the whole CTE text captured in TempStr and counts
                 ' its rows. So table d1 holds the total number of filtered rows, before paging and
                 ' before top are applied. Example: with Cols = {Serial, Name}, rows 11 to 20 and
@@ -488,7 +494,8 @@ Public Class CustomFieldsTemplates_DAO
     ''' <summary>
     ''' Writes the pending changes of an edited DataTable back to the table. Added rows become
     ''' inserts of Columns, Modified rows become updates keyed by PrimaryColumn, and Deleted rows
-    ''' are removed. The DataTable must have a column for each listed column and for PrimaryColumn.
+    ''' are removed by their Serial. The DataTable must have a column for each listed column, for
+    ''' PrimaryColumn and for Serial.
     ''' </summary>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), ByVal PrimaryColumn As EnumColumns, Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
 
@@ -528,8 +535,8 @@ Public Class CustomFieldsTemplates_DAO
         Using SqlCmd As New SqlCommand("", SqlCon)
             Try
                 ' Without a caller transaction, all row changes go into one local transaction, so
-                ' either the whole table is written or nothing is. The ByRef DBTrans then holds
-                ' that transaction after the call.
+                ' either the whole table is written or nothing is. The ByRef DBTrans holds that
+                ' transaction during the call and is set back to Nothing afterwards.
                 If Not UseTrans Then
                     SqlCon.Open()
                     DBTrans = SqlCon.BeginTransaction()
@@ -559,10 +566,10 @@ Public Class CustomFieldsTemplates_DAO
                             If (Row.RowState = DataRowState.Added) Then Row(GetColumnName(EnumColumns.Serial)) = SqlCmd.Parameters.Item("@newcode").Value
 
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so the key comes from
+                            ' A deleted row's current values cannot be read, so its Serial comes from
                             ' the Original version. Inside the transaction DeleteItem throws on
                             ' failure, which aborts the whole loop.
-                            DeleteItem(CType(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), Integer), DBTrans)
+                            DeleteItem(CType(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), Integer), DBTrans)
 
                     End Select
                 Next
@@ -581,6 +588,8 @@ Public Class CustomFieldsTemplates_DAO
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
                 End If
+            Finally
+                If Not UseTrans Then DBTrans = Nothing : SqlCon.Dispose()
             End Try
         End Using
         UpdateDataTable = ResuFlag
@@ -648,11 +657,10 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Default Public Property Entitytype(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            ' While an object is cached, the Serial argument is not used. The cached value is
-            ' returned, whichever record it came from. Only when nothing is cached is the record
-            ' loaded, and LoadItem then caches it by default.
-            If Not IsNothing(DataObj) Then Return DataObj.Entitytype
-            Return LoadItem(Serial).Entitytype
+            ' The cached value is returned only when the cached object holds Serial. Otherwise
+            ' the record is loaded, and LoadItem then caches it by default.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Entitytype
+            Return LoadCheckedItem(Serial).Entitytype
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -685,21 +693,22 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Entitytype")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
                     End Try
                 End Using
             End If
-            ' The cache is updated even when the database update above failed and was only logged.
+            ' The cache is updated only when the database update above succeeded or was skipped.
             If UpdateInternalObj Then
-                ' If nothing was cached, a blank object is created that holds only this field.
-                ' Later getters then return its defaults for the other fields instead of loading
-                ' the record.
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                ' If nothing was cached for Serial, a blank object is created that holds only this
+                ' field. Later getters then return its defaults for the other fields instead of
+                ' loading the record.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Entitytype = Value
             End If
         End Set
@@ -709,8 +718,8 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Description(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Description
-            Return LoadItem(Serial).Description
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Description
+            Return LoadCheckedItem(Serial).Description
         End Get
         Set(ByVal Value As String)
             If (UpdateDB) Then
@@ -741,9 +750,10 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Description")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -751,7 +761,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Description = Value
             End If
         End Set
@@ -761,8 +771,8 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -793,9 +803,10 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Scode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -803,7 +814,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Scode = Value
             End If
         End Set
@@ -813,8 +824,8 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
-            Return LoadItem(Serial).Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal Value As Date)
             If (UpdateDB) Then
@@ -845,9 +856,10 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Servernow")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -855,7 +867,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Servernow = Value
             End If
         End Set
@@ -865,8 +877,8 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Name(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Name
-            Return LoadItem(Serial).Name
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
+            Return LoadCheckedItem(Serial).Name
         End Get
         Set(ByVal Value As String)
             If (UpdateDB) Then
@@ -897,9 +909,10 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Name")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -907,7 +920,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Name = Value
             End If
         End Set
@@ -917,8 +930,8 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Datatype(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Datatype
-            Return LoadItem(Serial).Datatype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Datatype
+            Return LoadCheckedItem(Serial).Datatype
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -949,9 +962,10 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Datatype")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -959,7 +973,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Datatype = Value
             End If
         End Set
@@ -969,8 +983,8 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Status
-            Return LoadItem(Serial).Status
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
+            Return LoadCheckedItem(Serial).Status
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -1001,9 +1015,10 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Status")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -1011,7 +1026,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Status = Value
             End If
         End Set
@@ -1021,8 +1036,8 @@ Public Class CustomFieldsTemplates_DAO
     ''' </summary>
     Public Property Category(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Category
-            Return LoadItem(Serial).Category
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Category
+            Return LoadCheckedItem(Serial).Category
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -1053,9 +1068,10 @@ Public Class CustomFieldsTemplates_DAO
                         If Not UseTrans Then SqlCon.Close()
                     Catch ex As Exception
                         If UseTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::CustomFieldsTemplates.Category")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not UseTrans Then SqlCon.Dispose()
@@ -1063,7 +1079,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldsTemplateInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
                 DataObj.Category = Value
             End If
         End Set
@@ -1177,13 +1193,12 @@ Public Class CustomFieldsTemplates_DAO
                     Select Case Item.DataType
                         Case EnumDataType.Txt
                             Select Case Item.Operation
-                                ' Text values become parameters named after the column, for
-                                ' example @Name. A Contains value is first turned into a search
+                                ' Text values become numbered parameters, for example
+                                ' @FilterValue0. A Contains value is first turned into a search
                                 ' expression by GetSearchQuery.
-                                Case EnumOperation.Contains : PList.Add(New SqlParameter("@" & GetColumnName(Item.ColName), GetSearchQuery(Item.KeyValue.ToString(), Item.ContainsType)))
-                                Case Else : PList.Add(New SqlParameter("@" & GetColumnName(Item.ColName), Item.KeyValue.ToString()))
+                                Case EnumOperation.Contains : SqlQry.Append(AddFilterParameter(GetSearchQuery(Item.KeyValue.ToString(), Item.ContainsType), PList))
+                                Case Else : SqlQry.Append(AddFilterParameter(Item.KeyValue.ToString(), PList))
                             End Select
-                            SqlQry.Append("@").Append(GetColumnName(Item.ColName))
                         Case EnumDataType.ListOfInteger : SqlQry.Append(GetSerialsStrFromList(CType(Item.KeyValue, List(Of Integer))))
                         ' Int values are written into the SQL as literal digits, not as
                         ' parameters.
@@ -1213,6 +1228,13 @@ Public Class CustomFieldsTemplates_DAO
         Return FilterStr.ToString()
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As CustomFieldsTemplateInfo
+        Dim Obj As CustomFieldsTemplateInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("CustomFieldsTemplates.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     Private Function AddFilterParameter(ByVal Value As Object, ByRef PList As List(Of SqlParameter)) As String
         ' The name comes from the current list size, so names stay unique within one query.
         ' Example: after one Txt parameter, the next one is @FilterValue1.
@@ -1234,15 +1256,15 @@ Public Class CustomFieldsTemplates_DAO
     ''' <remarks></remarks>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SearchQry As New StringBuilder()
-        ' Splits on single spaces only. With Empty_ as ContainsType, the words are joined with
-        ' nothing between them.
-        Dim Searchkeys As String() = Str.Split(" "c)
+        ' Splits on spaces, dropping the empty words of repeated spaces. With Empty_ as
+        ' ContainsType, the words are joined with nothing between them.
+        Dim Searchkeys As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim WithNear As Boolean = False
         With SearchQry
             While i < Searchkeys.Length
                 If i <> 0 Then
-                    ' A token with a double quote toggles near mode. Until the closing quote,
+                    ' A token with an odd number of double quotes toggles near mode. Until the closing quote,
                     ' words are joined with " near " instead of And or Or. Example: "\"big red\"
                     ' car" gives "\"big near red\" And car".
                     If WithNear Then
@@ -1256,7 +1278,7 @@ Public Class CustomFieldsTemplates_DAO
                         End Select
                     End If
                 End If
-                If Searchkeys(i).Contains("""") Then
+                If (Searchkeys(i).Length - Searchkeys(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If WithNear Then
                         WithNear = False
                     Else
@@ -1279,7 +1301,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Function StripNoiseWords(ByVal s As String) As String
         ' Removes the listed words and single letters and digits, each with one optional space on
         ' either side, ignoring case, and puts a space in their place.
-        Dim sw As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim sw As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim tmp As String = Regex.Replace(s, sw, " ", RegexOptions.IgnoreCase)
         ' Collapses the spaces left by removal and trims. Example: "The price of a car" becomes
         ' "price car".

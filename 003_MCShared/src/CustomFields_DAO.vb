@@ -19,8 +19,8 @@ Partial Public Class CustomFields_DAO
 
     End Class
     ''' <summary>
-    ''' Cached row shared by all the indexed properties. Once it is set, every getter returns its
-    ''' value whatever Serial is passed, until LoadItem or Dispose replaces it.
+    ''' Cached row shared by all the indexed properties. A getter returns its value only for the
+    ''' Serial it holds, and loads any other Serial, until LoadItem or Dispose replaces it.
     ''' </summary>
     Private DataObj As CustomFieldInfo = Nothing
 
@@ -97,15 +97,15 @@ Partial Public Class CustomFields_DAO
 #Region ":: Pulic Property"
 
     ''' <summary>
-    ''' Default indexed property. Get returns the cached row if any; otherwise it loads the row by
+    ''' Default indexed property. Get returns the cached row if it holds Serial; otherwise it loads the row by
     ''' Serial, which also caches it. If the load fails LoadItem returns Nothing, so this read
     ''' throws.
     ''' </summary>
     Default Public Property Entitytype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Entitytype
-            Return LoadItem(Serial).Entitytype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Entitytype
+            Return LoadCheckedItem(Serial).Entitytype
         End Get
 
         Set(ByVal value As Integer)
@@ -150,12 +150,12 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        ' Inside a caller's transaction the failure is rethrown as a bare
-                        ' Exception so the caller can roll back; the original error is only
-                        ' logged. Without a transaction it is logged and the setter returns
-                        ' normally.
-                        If InternaConnection Then Throw New Exception()
+                        ' Inside a caller's transaction the failure is rethrown in a new Exception
+                        ' that carries it, so the caller can roll back. Without a transaction it is
+                        ' logged and thrown the same way, so the cache below is not updated.
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Entitytype")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -166,10 +166,11 @@ Partial Public Class CustomFields_DAO
 
             End If
 
-            ' The cache is updated even when UpdateDB is False or the database write failed, so
-            ' the cache can differ from the stored row.
+            ' The cache is updated even when UpdateDB is False, so the cache can differ from the
+            ' stored row. A cache that does not hold Serial is first loaded with that row.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Entitytype = value
             End If
 
@@ -183,8 +184,8 @@ Partial Public Class CustomFields_DAO
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Sidecode
-            Return LoadItem(Serial).Sidecode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
+            Return LoadCheckedItem(Serial).Sidecode
         End Get
 
         Set(ByVal value As Integer)
@@ -223,8 +224,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Sidecode")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -236,7 +238,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Sidecode = value
             End If
 
@@ -250,8 +253,8 @@ Partial Public Class CustomFields_DAO
     Public Property Fieldname(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fieldname
-            Return LoadItem(Serial).Fieldname
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fieldname
+            Return LoadCheckedItem(Serial).Fieldname
         End Get
 
         Set(ByVal value As String)
@@ -290,8 +293,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Fieldname")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -303,7 +307,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Fieldname = value
             End If
 
@@ -318,8 +323,8 @@ Partial Public Class CustomFields_DAO
     Public Property Fieldvalue(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fieldvalue
-            Return LoadItem(Serial).Fieldvalue
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fieldvalue
+            Return LoadCheckedItem(Serial).Fieldvalue
         End Get
 
         Set(ByVal value As String)
@@ -358,8 +363,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Fieldvalue")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -371,7 +377,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Fieldvalue = value
             End If
 
@@ -385,8 +392,8 @@ Partial Public Class CustomFields_DAO
     Public Property Datatype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Datatype
-            Return LoadItem(Serial).Datatype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Datatype
+            Return LoadCheckedItem(Serial).Datatype
         End Get
 
         Set(ByVal value As Integer)
@@ -425,8 +432,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Datatype")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -438,7 +446,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Datatype = value
             End If
 
@@ -452,8 +461,8 @@ Partial Public Class CustomFields_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
 
         Set(ByVal value As Integer)
@@ -492,8 +501,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Scode")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -505,7 +515,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
 
@@ -520,8 +531,8 @@ Partial Public Class CustomFields_DAO
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
-            Return LoadItem(Serial).Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
 
         Set(ByVal value As Date)
@@ -560,8 +571,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Servernow")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -573,7 +585,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
 
@@ -588,8 +601,8 @@ Partial Public Class CustomFields_DAO
     Public Property Customfield(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
 
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Customfield
-            Return LoadItem(Serial).Customfield
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Customfield
+            Return LoadCheckedItem(Serial).Customfield
         End Get
 
         Set(ByVal value As Integer)
@@ -628,8 +641,9 @@ Partial Public Class CustomFields_DAO
                         If Not InternaConnection Then DBcon.Close()
 
                     Catch ex As Exception
-                        If InternaConnection Then Throw New Exception()
+                        If InternaConnection Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::CustomFields.Customfield")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not InternaConnection Then DBcon.Dispose()
@@ -641,7 +655,8 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New CustomFieldInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
                 DataObj.Customfield = value
             End If
 

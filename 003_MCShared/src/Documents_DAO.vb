@@ -15,9 +15,9 @@ Public Class Documents_DAO
     Private disposedValue As Boolean = False
 
     ''' <summary>
-    ''' The one cached document behind every indexed property, filled by LoadItem. It is not
-    ''' keyed by Serial. Once set, every getter returns this object's field whatever Serial it
-    ''' is passed, until LoadItem, a setter with UpdateInternalObj or Dispose replaces or clears
+    ''' The one cached document behind every indexed property, filled by LoadItem. A getter
+    ''' returns this object's field only for the Serial it holds, and loads any other Serial. The
+    ''' cache lasts until LoadItem, a setter with UpdateInternalObj or Dispose replaces or clears
     ''' it.
     ''' </summary>
     Dim DataObj As documentInfo = Nothing
@@ -267,6 +267,13 @@ Public Class Documents_DAO
         Return ItemObj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As documentInfo
+        Dim Obj As documentInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Documents.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Inserts when Serial is 0; otherwise updates every column of the row with that Serial.
     ''' Serial comes first here, but GetObject takes Movedate first; both are Integers, so
@@ -475,9 +482,9 @@ Public Class Documents_DAO
         Try
             If Not IsTrans Then
                 Conx.Open()
-                ' DBTrans is ByRef, so a caller who passed a variable holding Nothing gets
-                ' this new transaction back in it. After the commit below that variable refers
-                ' to a finished transaction.
+                ' DBTrans is ByRef, so a caller who passed a variable holding Nothing holds this new
+                ' transaction during the call. It is set back to Nothing once committed or rolled
+                ' back.
                 DBTrans = Conx.BeginTransaction
             End If
 
@@ -491,6 +498,7 @@ Public Class Documents_DAO
                 ' Commits only a transaction created here. A caller's transaction is committed
                 ' by the caller.
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Conx.Close()
             End If
 
@@ -506,6 +514,8 @@ Public Class Documents_DAO
                 ' DBTrans is still Nothing if Open failed before BeginTransaction, hence the
                 ' check before rolling back.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                Conx.Dispose()
             End If
         End Try
 
@@ -528,7 +538,9 @@ Public Class Documents_DAO
 
         Dim Serials As New List(Of Integer)
         '2. Call Get Datatable 
-        For Each row As DataRow In GetDataTable(Columns, Filters, Nothing, , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Columns, Filters, Nothing, , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row As DataRow In Ds.Tables(0).Rows
             '3. Fetch the Serials
             Serials.Add(CInt(row.Item(GetColumnName(EnumColumns.Serial))))
         Next
@@ -592,13 +604,13 @@ Public Class Documents_DAO
                     End If
                 Else : haveOrderBy = False
                 End If
-                ' With no sort columns the rows are numbered by serial, found by name among
-                ' the EnumColumns members.
+                ' With no sort columns the rows are numbered by serial, found by name among the
+                ' EnumColumns members, unless a group by leaves serial out.
                 If haveOrderBy = False Then
                     Dim KeysList() As String = System.Enum.GetNames(GetType(EnumColumns))
                     Dim x As Integer
                     For x = 0 To KeysList.Length - 1
-                        If KeysList(x).ToLower = "serial" Then
+                        If KeysList(x).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             haveOrderBy = True
                             Exit For
@@ -661,6 +673,7 @@ Public Class Documents_DAO
                 End If
 
 
+                .Append(" order by RowNumber")
                 'Count
                 .Append(";").Append(CountSQL).Append(" count(*) as RowsCount from tbl")
 
@@ -762,8 +775,8 @@ Public Class Documents_DAO
             Try
                 If Not IsTrans Then
                     Conx.Open()
-                    ' As in DeleteSomeItems, the transaction created here is written back
-                    ' through the ByRef DBTrans.
+                    ' As in DeleteSomeItems, the transaction created here is held in the ByRef
+                    ' DBTrans during the call and set back to Nothing once finished.
                     DBTrans = Conx.BeginTransaction
                 End If
                 cmd.Transaction = DBTrans
@@ -806,12 +819,13 @@ Public Class Documents_DAO
                             ' current one throws. DeleteItem under this transaction throws on
                             ' failure, which lands in the Catch and rolls back every row
                             ' written so far.
-                            DeleteItem(CInt(dr.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            DeleteItem(CInt(dr.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
 
                 If Not IsTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Conx.Close()
                 End If
                 ' Returning from here still disposes the command through Using.
@@ -823,6 +837,8 @@ Public Class Documents_DAO
                 Else
                     ' Guards against Open failing before a transaction existed.
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
+                    Conx.Dispose()
                     Return False
                 End If
             End Try
@@ -983,12 +999,11 @@ Public Class Documents_DAO
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            ' Once DataObj holds anything, this returns its Movedate without checking that it
-            ' belongs to Serial. The database is read only when the cache is empty. Every
-            ' other indexed property follows the same rule.
-            If Not IsNothing(DataObj) Then Return DataObj.Movedate
+            ' This returns the cached Movedate only when DataObj belongs to Serial. Otherwise
+            ' the database is read. Every other indexed property follows the same rule.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate
 
-            Return LoadItem(Serial, True).Movedate
+            Return LoadCheckedItem(Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             ' With UpdateDB False only the cache changes. The row keeps its old value until
@@ -1024,15 +1039,15 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            ' Inside the caller's transaction the failure is rethrown as a
-                            ' plain Exception with no message and is not logged here. The
-                            ' caller learns only that the update failed and can roll back.
-                            Throw New Exception
+                            ' Inside the caller's transaction the failure is rethrown in a
+                            ' new Exception that carries it, and is not logged here. The
+                            ' caller can roll back.
+                            Throw New Exception(ex.Message, ex)
                         Else
-                            ' Outside a transaction a failed update is logged and swallowed,
-                            ' and the caller gets no signal. The cache below is still set to
-                            ' the new value.
+                            ' Outside a transaction a failed update is logged and then thrown
+                            ' the same way, so the cache below is not set to the new value.
                             LogError(ex, " ::Documents.Movedate")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1042,11 +1057,11 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' With an empty cache a setter creates a blank documentInfo that holds only
-                ' this field. From then on the getters for all other fields return that blank
-                ' object's defaults (0, "" or the default Date) and never read the row,
-                ' because getters load only when DataObj is Nothing.
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                ' With no cache for Serial a setter creates a blank documentInfo that holds
+                ' only Serial and this field. From then on the getters for all other fields of
+                ' that Serial return that blank object's defaults (0, "" or the default Date)
+                ' and never read the row.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Movedate = value
             End If
         End Set
@@ -1057,9 +1072,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Code
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
 
-            Return LoadItem(Serial, True).Code
+            Return LoadCheckedItem(Serial).Code
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1091,9 +1106,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Code")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1103,7 +1119,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Code = value
             End If
         End Set
@@ -1114,9 +1130,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Doctype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Doctype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Doctype
 
-            Return LoadItem(Serial, True).Doctype
+            Return LoadCheckedItem(Serial).Doctype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1148,9 +1164,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Doctype")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1160,7 +1177,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Doctype = value
             End If
         End Set
@@ -1171,9 +1188,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Store(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Store
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Store
 
-            Return LoadItem(Serial, True).Store
+            Return LoadCheckedItem(Serial).Store
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1205,9 +1222,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Store")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1217,7 +1235,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Store = value
             End If
         End Set
@@ -1228,9 +1246,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Sidecode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
 
-            Return LoadItem(Serial, True).Sidecode
+            Return LoadCheckedItem(Serial).Sidecode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1262,9 +1280,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Sidecode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1274,7 +1293,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Sidecode = value
             End If
         End Set
@@ -1286,9 +1305,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Amount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Amount
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
 
-            Return LoadItem(Serial, True).Amount
+            Return LoadCheckedItem(Serial).Amount
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1320,9 +1339,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Amount")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1332,7 +1352,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Amount = value
             End If
         End Set
@@ -1343,9 +1363,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Salestaxes(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Salestaxes
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salestaxes
 
-            Return LoadItem(Serial, True).Salestaxes
+            Return LoadCheckedItem(Serial).Salestaxes
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1377,9 +1397,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Salestaxes")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1389,7 +1410,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Salestaxes = value
             End If
         End Set
@@ -1400,9 +1421,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Discount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Discount
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount
 
-            Return LoadItem(Serial, True).Discount
+            Return LoadCheckedItem(Serial).Discount
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1434,9 +1455,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Discount")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1446,7 +1468,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Discount = value
             End If
         End Set
@@ -1457,9 +1479,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Additions(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Additions
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Additions
 
-            Return LoadItem(Serial, True).Additions
+            Return LoadCheckedItem(Serial).Additions
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1491,9 +1513,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Additions")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1503,7 +1526,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Additions = value
             End If
         End Set
@@ -1515,9 +1538,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Remarks
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
 
-            Return LoadItem(Serial, True).Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1549,9 +1572,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Remarks")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1561,7 +1585,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -1572,9 +1596,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
 
-            Return LoadItem(Serial, True).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1606,9 +1630,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Scode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1618,7 +1643,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -1630,9 +1655,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Movetext
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext
 
-            Return LoadItem(Serial, True).Movetext
+            Return LoadCheckedItem(Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1664,9 +1689,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Movetext")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1676,7 +1702,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Movetext = value
             End If
         End Set
@@ -1687,9 +1713,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Basedocument(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Basedocument
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Basedocument
 
-            Return LoadItem(Serial, True).Basedocument
+            Return LoadCheckedItem(Serial).Basedocument
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1721,9 +1747,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Basedocument")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1733,7 +1760,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Basedocument = value
             End If
         End Set
@@ -1744,9 +1771,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Salesman(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Salesman
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salesman
 
-            Return LoadItem(Serial, True).Salesman
+            Return LoadCheckedItem(Serial).Salesman
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1778,9 +1805,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Salesman")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1790,7 +1818,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Salesman = value
             End If
         End Set
@@ -1801,9 +1829,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Hasmovement(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Hasmovement
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Hasmovement
 
-            Return LoadItem(Serial, True).Hasmovement
+            Return LoadCheckedItem(Serial).Hasmovement
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1835,9 +1863,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Hasmovement")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1847,7 +1876,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Hasmovement = value
             End If
         End Set
@@ -1858,9 +1887,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Pos(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Pos
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Pos
 
-            Return LoadItem(Serial, True).Pos
+            Return LoadCheckedItem(Serial).Pos
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1892,9 +1921,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Pos")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1904,7 +1934,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Pos = value
             End If
         End Set
@@ -1916,9 +1946,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
 
-            Return LoadItem(Serial, True).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1950,9 +1980,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Servernow")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1962,7 +1993,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -1973,9 +2004,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Safemove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Safemove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove
 
-            Return LoadItem(Serial, True).Safemove
+            Return LoadCheckedItem(Serial).Safemove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2007,9 +2038,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Safemove")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2019,7 +2051,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Safemove = value
             End If
         End Set
@@ -2030,9 +2062,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Discount1(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Discount1
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount1
 
-            Return LoadItem(Serial, True).Discount1
+            Return LoadCheckedItem(Serial).Discount1
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2064,9 +2096,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Discount1")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2076,7 +2109,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Discount1 = value
             End If
         End Set
@@ -2087,9 +2120,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Discount2(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Discount2
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount2
 
-            Return LoadItem(Serial, True).Discount2
+            Return LoadCheckedItem(Serial).Discount2
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2121,9 +2154,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Discount2")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2133,7 +2167,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Discount2 = value
             End If
         End Set
@@ -2144,9 +2178,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Duedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Duedate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Duedate
 
-            Return LoadItem(Serial, True).Duedate
+            Return LoadCheckedItem(Serial).Duedate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2178,9 +2212,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Duedate")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2190,7 +2225,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Duedate = value
             End If
         End Set
@@ -2201,9 +2236,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Docclass(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Docclass
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Docclass
 
-            Return LoadItem(Serial, True).Docclass
+            Return LoadCheckedItem(Serial).Docclass
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2235,9 +2270,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Docclass")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2247,7 +2283,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Docclass = value
             End If
         End Set
@@ -2258,9 +2294,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Discount3(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Discount3
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount3
 
-            Return LoadItem(Serial, True).Discount3
+            Return LoadCheckedItem(Serial).Discount3
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2292,9 +2328,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Discount3")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2304,7 +2341,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Discount3 = value
             End If
         End Set
@@ -2315,9 +2352,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Shift(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Shift
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Shift
 
-            Return LoadItem(Serial, True).Shift
+            Return LoadCheckedItem(Serial).Shift
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2349,9 +2386,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Shift")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2361,7 +2399,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Shift = value
             End If
         End Set
@@ -2372,9 +2410,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Cc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Cc
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Cc
 
-            Return LoadItem(Serial, True).Cc
+            Return LoadCheckedItem(Serial).Cc
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2406,9 +2444,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Cc")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2418,7 +2457,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Cc = value
             End If
         End Set
@@ -2429,9 +2468,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Coin
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin
 
-            Return LoadItem(Serial, True).Coin
+            Return LoadCheckedItem(Serial).Coin
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2463,9 +2502,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Coin")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2475,7 +2515,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Coin = value
             End If
         End Set
@@ -2486,9 +2526,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Coinrate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate
 
-            Return LoadItem(Serial, True).Coinrate
+            Return LoadCheckedItem(Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2520,9 +2560,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Coinrate")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2532,7 +2573,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Coinrate = value
             End If
         End Set
@@ -2543,9 +2584,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Activity(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Activity
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Activity
 
-            Return LoadItem(Serial, True).Activity
+            Return LoadCheckedItem(Serial).Activity
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2577,9 +2618,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Activity")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2589,7 +2631,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Activity = value
             End If
         End Set
@@ -2600,9 +2642,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Visatype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Visatype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visatype
 
-            Return LoadItem(Serial, True).Visatype
+            Return LoadCheckedItem(Serial).Visatype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2634,9 +2676,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Visatype")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2646,7 +2689,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Visatype = value
             End If
         End Set
@@ -2658,9 +2701,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Visano(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Visano
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visano
 
-            Return LoadItem(Serial, True).Visano
+            Return LoadCheckedItem(Serial).Visano
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -2692,9 +2735,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Visano")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2704,7 +2748,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Visano = value
             End If
         End Set
@@ -2716,9 +2760,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Visacustomername(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Visacustomername
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visacustomername
 
-            Return LoadItem(Serial, True).Visacustomername
+            Return LoadCheckedItem(Serial).Visacustomername
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -2750,9 +2794,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Visacustomername")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2762,7 +2807,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Visacustomername = value
             End If
         End Set
@@ -2773,9 +2818,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Visacommission(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Visacommission
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visacommission
 
-            Return LoadItem(Serial, True).Visacommission
+            Return LoadCheckedItem(Serial).Visacommission
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2807,9 +2852,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Visacommission")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2819,7 +2865,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Visacommission = value
             End If
         End Set
@@ -2830,9 +2876,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property InventorySideCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.InventorySideCode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.InventorySideCode
 
-            Return LoadItem(Serial, True).InventorySideCode
+            Return LoadCheckedItem(Serial).InventorySideCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2864,9 +2910,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.InventorySideCode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2876,7 +2923,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.InventorySideCode = value
             End If
         End Set
@@ -2887,9 +2934,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property Vehicle(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Vehicle
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Vehicle
 
-            Return LoadItem(Serial, True).Vehicle
+            Return LoadCheckedItem(Serial).Vehicle
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2921,9 +2968,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.Vehicle")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2933,7 +2981,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.Vehicle = value
             End If
         End Set
@@ -2944,9 +2992,9 @@ Public Class Documents_DAO
     ''' </summary>
     Public Property VisaPayment(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.VisaPayment
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.VisaPayment
 
-            Return LoadItem(Serial, True).VisaPayment
+            Return LoadCheckedItem(Serial).VisaPayment
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2978,9 +3026,10 @@ Public Class Documents_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Documents.VisaPayment")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2990,7 +3039,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New documentInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
                 DataObj.VisaPayment = value
             End If
         End Set
@@ -3183,16 +3232,15 @@ Public Class Documents_DAO
                         'Value
                         Select Case Crit.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Crit.ColName) & PList.Count
                                 If Crit.Operation = EnumOperation.Contains Then
-                                    ' Text parameters are named after the column, e.g.
-                                    ' @Remarks. A filter list may therefore hold at most one
-                                    ' Txt criterion per column, because two would declare the
-                                    ' same name twice and SQL Server rejects the batch. For
-                                    ' Contains the words are first joined by GetSearchQuery.
-                                    PList.Add(New SqlParameter("@" & GetColumnName(Crit.ColName), GetSearchQuery(Crit.KeyValue.ToString(), Crit.ContainsType)))
-                                Else : PList.Add(New SqlParameter("@" & GetColumnName(Crit.ColName), Crit.KeyValue.ToString()))
+                                    ' Contains text is first rewritten by GetSearchQuery.
+                                    PList.Add(New SqlParameter(PName, GetSearchQuery(Crit.KeyValue.ToString(), Crit.ContainsType)))
+                                Else : PList.Add(New SqlParameter(PName, Crit.KeyValue.ToString()))
                                 End If
-                                .Append("@").Append(GetColumnName(Crit.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 ' The list is written into the SQL text by
                                 ' GetSerialsStrFromList, not sent as a parameter.
@@ -3255,16 +3303,15 @@ Public Class Documents_DAO
         Dim ss As New StringBuilder
         Dim x As Integer
         Dim NeverCheck As Boolean
-        ' Splits on single spaces only, so repeated spaces give empty words: "a  b" becomes "a
-        ' And  And b".
-        Dim arr() As String = Str.Split(" "c)
+        ' Splits on spaces and drops the empty words of repeated spaces: "a  b" becomes "a And
+        ' b".
+        Dim arr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         For x = 0 To arr.Length - 1
             If x <> 0 Then 'Don;t write the (AND/OR) in the First Time 
                 If NeverCheck = True Then 'To Know we are Searching for exact words not Seperated one
-                    ' Each token that contains a quote flips the in-phrase state. A token
-                    ' holding both quotes, like "box", flips it only once, so the words after
-                    ' it are joined with near. When either neighbour is a lone quote token,
-                    ' nothing at all is written between them.
+                    ' Each token with an odd number of quotes flips the in-phrase state. A
+                    ' token holding both quotes, like "box", leaves it as it was. When either
+                    ' neighbour is a lone quote token, nothing at all is written between them.
                     If Not arr(x - 1) = ControlChars.Quote And Not arr(x) = ControlChars.Quote Then ss.Append(" near ")
                 Else
                     Select Case ContainsType
@@ -3275,7 +3322,7 @@ Public Class Documents_DAO
                     End Select
                 End If
             End If
-            If arr(x).Contains(ControlChars.Quote) Then
+            If (arr(x).Length - arr(x).Replace(ControlChars.Quote, "").Length) Mod 2 = 1 Then
                 If NeverCheck = True Then
                     NeverCheck = False
                 Else : NeverCheck = True
@@ -3293,7 +3340,7 @@ Public Class Documents_DAO
     ''' and 30" gives "red car 30"; 30 stays because only whole single digits match.
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String 'Remove the Word  " is"
-        Const noise As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Const noise As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim cleaned As String = Text.RegularExpressions.Regex.Replace(s, noise, " ", Text.RegularExpressions.RegexOptions.IgnoreCase)
         ' Each removed word leaves a space behind, so runs of spaces are folded to one.
         cleaned = Text.RegularExpressions.Regex.Replace(cleaned, "\s+", " ")

@@ -73,6 +73,13 @@ Public Class GeneralEvents_DAO
         Return ret
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As GeneralEventInfo
+        Dim Obj As GeneralEventInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("GeneralEvents_DAO.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     Public Function SaveData(ByVal Serial As Integer, ByVal EntityType As Integer, ByVal EntityCode As Integer, _
                              ByVal Scode As Integer, ByVal Name As String, ByVal Remarks As String, _
                              ByVal Isactive As Integer, ByVal EventDate As Integer, _
@@ -217,8 +224,8 @@ Public Class GeneralEvents_DAO
         Try
             If Not TransactionIsUsed Then
                 cn.Open()
-                ' DBTrans is ByRef, so a caller that passed Nothing gets this transaction back
-                ' after the call, already committed or rolled back.
+                ' DBTrans is ByRef, so a caller that passed Nothing holds this transaction during
+                ' the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = cn.BeginTransaction()
             End If
 
@@ -231,6 +238,7 @@ Public Class GeneralEvents_DAO
             Next
             If Not TransactionIsUsed Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 cn.Close()
             End If
             ret = True
@@ -242,7 +250,9 @@ Public Class GeneralEvents_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
+                cn.Dispose()
             End If
 
         End Try
@@ -261,7 +271,9 @@ Public Class GeneralEvents_DAO
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
 
-        For Each DR As DataRow In GetDataTable(Cols, Filters, , , , False, , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , False, , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each DR As DataRow In Ds.Tables(0).Rows
             Serials.Add(DR.Item(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
@@ -323,13 +335,13 @@ Public Class GeneralEvents_DAO
                     SortByExistsInCols = False
                 End If
 
-                ' With no sort columns, rows are numbered by serial. EnumColumns contains
-                ' Serial, so this loop always finds it and the first-column fallback is not
-                ' reached.
+                ' With no sort columns, rows are numbered by serial. EnumColumns contains Serial, so
+                ' this loop finds it and the first-column fallback is reached only when a group by
+                ' leaves serial out.
                 If Not SortByExistsInCols Then
                     Dim s() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To s.Length - 1
-                        If s(i).ToLower = "serial" Then
+                        If s(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortByExistsInCols = True
                             Exit For
@@ -386,6 +398,7 @@ Public Class GeneralEvents_DAO
                     .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue)
                 End If
 
+                .Append(" order by RowNumber")
                 .Append(";")
                 ' A CTE only exists for one statement, so the whole "with tbl as (...)select"
                 ' prefix is repeated to run the count. Example: "with tbl as (...)select top
@@ -519,16 +532,17 @@ Public Class GeneralEvents_DAO
                             End If
 
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so the key comes
+                            ' A deleted row's current values cannot be read, so its Serial comes
                             ' from its Original version. Inside this transaction, DeleteItem
                             ' throws on failure, so one failed delete rolls back the whole
                             ' batch.
-                            DeleteItem(DR.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(DR.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
 
                     End Select
                 Next
                 If Not TransactionIsUsed Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     cn.Close()
                 End If
                 SaveSuccess = True
@@ -542,7 +556,9 @@ Public Class GeneralEvents_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
+                    cn.Dispose()
                 End If
             End Try
         End Using
@@ -694,7 +710,7 @@ Public Class GeneralEvents_DAO
 
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes EntityType. The getter returns the
-    ''' cached item's value when one exists and loads the row only when nothing is cached. The
+    ''' cached item's value when it holds Serial and loads the row otherwise. The
     ''' setter writes one column with a parameterized UPDATE keyed by Serial, then copies the
     ''' value into the cached item. UpdateDB False changes only the cache; UpdateInternalObj
     ''' False changes only the database.
@@ -702,10 +718,10 @@ Public Class GeneralEvents_DAO
     Default Public Property EntityType(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EntityType
             End If
-            Return LoadItem(Serial).EntityType
+            Return LoadCheckedItem(Serial).EntityType
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -738,11 +754,13 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         ' Inside a caller's transaction, the failure is rethrown without
-                        ' logging so the caller can roll back. Otherwise it is only logged.
+                        ' logging so the caller can roll back. Otherwise it is logged and then
+                        ' rethrown the same way.
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.EntityType")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -752,8 +770,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.EntityType = value
             End If
@@ -767,10 +785,10 @@ Public Class GeneralEvents_DAO
     Public Property EntityCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EntityCode
             End If
-            Return LoadItem(Serial).EntityCode
+            Return LoadCheckedItem(Serial).EntityCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -801,9 +819,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.EntityCode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -813,8 +832,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.EntityCode = value
             End If
@@ -827,10 +846,10 @@ Public Class GeneralEvents_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -861,9 +880,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Scode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -873,8 +893,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -888,10 +908,10 @@ Public Class GeneralEvents_DAO
     Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             End If
-            Return LoadItem(Serial).Name
+            Return LoadCheckedItem(Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -922,9 +942,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Name")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -934,8 +955,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Name = value
             End If
@@ -948,10 +969,10 @@ Public Class GeneralEvents_DAO
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
-            Return LoadItem(Serial).Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -982,9 +1003,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Remarks")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -994,8 +1016,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Remarks = value
             End If
@@ -1008,10 +1030,10 @@ Public Class GeneralEvents_DAO
     Public Property Isactive(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Isactive
             End If
-            Return LoadItem(Serial).Isactive
+            Return LoadCheckedItem(Serial).Isactive
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1042,9 +1064,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Isactive")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1054,8 +1077,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Isactive = value
             End If
@@ -1069,10 +1092,10 @@ Public Class GeneralEvents_DAO
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As DateTime
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As DateTime)
             If UpdateDB Then
@@ -1103,9 +1126,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Servernow")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1115,8 +1139,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -1129,10 +1153,10 @@ Public Class GeneralEvents_DAO
     Public Property EventDate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EventDate
             End If
-            Return LoadItem(Serial).EventDate
+            Return LoadCheckedItem(Serial).EventDate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1163,9 +1187,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.EventDate")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1175,8 +1200,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.EventDate = value
             End If
@@ -1189,10 +1214,10 @@ Public Class GeneralEvents_DAO
     Public Property Remindtype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
                              Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remindtype
             End If
-            Return LoadItem(Serial).Remindtype
+            Return LoadCheckedItem(Serial).Remindtype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1223,9 +1248,10 @@ Public Class GeneralEvents_DAO
                         End If
                     Catch ex As Exception
                         If TransactionIsUsed Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::GeneralEvents_DAO.Remindtype")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not TransactionIsUsed Then
@@ -1235,8 +1261,8 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New GeneralEventInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New GeneralEventInfo With {.Serial = Serial}
                 End If
                 DataObj.Remindtype = value
             End If
@@ -1365,18 +1391,17 @@ Public Class GeneralEvents_DAO
                         End Select
                         Select Case Fil.DataType
                             Case EnumDataType.Txt
+                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' PList.Count, so two text criteria on one column can stand in one query.
+                                Dim PName As String = "@" & GetColumnName(Fil.ColName) & PList.Count
                                 Select Case Fil.Operation
                                     Case EnumOperation.Contains
-                                        ' The parameter is named after the column, so only one
-                                        ' Txt criterion per column fits in one filter list; a
-                                        ' second would add a parameter with the same name.
-                                        ' Contains text is first turned into a search
-                                        ' condition by GetSearchQuery.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fil.ColName), GetSearchQuery(Fil.KeyValue.ToString, Fil.ContainsType)))
+                                        ' Contains text is first rewritten by GetSearchQuery.
+                                        PList.Add(New SqlParameter(PName, GetSearchQuery(Fil.KeyValue.ToString, Fil.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fil.ColName), Fil.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(PName, Fil.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Fil.ColName))
+                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Fil.KeyValue))
                             Case EnumDataType.Int
@@ -1421,9 +1446,8 @@ Public Class GeneralEvents_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim ret As New StringBuilder
-        ' Splitting on single spaces means two spaces in a row give an empty word, which is
-        ' joined like any other.
-        Dim AA() As String = Str.Split(" ")
+        ' Splitting on spaces drops the empty words that two spaces in a row would give.
+        Dim AA() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim QuoteIsActive As Boolean = False
 
@@ -1446,7 +1470,7 @@ Public Class GeneralEvents_DAO
                         End Select
                     End If
                 End If
-                If AA(i).Contains("""") Then
+                If (AA(i).Length - AA(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If QuoteIsActive Then
                         QuoteIsActive = False
                     Else
@@ -1467,7 +1491,7 @@ Public Class GeneralEvents_DAO
     ''' then collapses runs of whitespace and trims. Example: "The red car" gives "red car".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim Exp As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim Exp As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim Res As String = System.Text.RegularExpressions.Regex.Replace(s, Exp, " ", _
             System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Res = System.Text.RegularExpressions.Regex.Replace(Res, "\s+", " ")

@@ -170,6 +170,8 @@ Public Class IMLC_DataProcessor
     Private Sub AddItemToTotalItemsTBL(TBLData As DataTable, _ItemCode As Integer, _InvoiceQty As Decimal, _ContainerQty As Decimal, _PackSize As Decimal, _PackCode As Integer, _price As Decimal, _totalvolume As Decimal, _totalWeight As Decimal)
 
         Dim NewRow_ As Boolean = False
+        ' A pack size of 0 means the quantity is already in single pieces.
+        If _PackSize = 0 Then _PackSize = 1
         Dim Row_ As DataRow
         ' The filter is built from an Integer, so no quoting is needed.
         Dim Rows_ As DataRow() = TBLData.Select("itemcode=" & _ItemCode)
@@ -394,10 +396,11 @@ Public Class IMLC_DataProcessor
 
                     TblPricinSheet.Columns.Add("unitcost", GetType(Decimal)).DefaultValue = 0
                     For Each _Data_Row_ As DataRow In TblPricinSheet.Rows
-                        ' A qty of 0 or less leaves unitcost at its default of 0 instead of
-                        ' dividing.
+                        ' A qty of 0 or less sets unitcost to 0 instead of dividing.
                         If _Data_Row_.Item("qty") > 0 Then
                             _Data_Row_.Item("unitcost") = _Data_Row_.Item("netcost") / _Data_Row_.Item("qty")
+                        Else
+                            _Data_Row_.Item("unitcost") = 0
                         End If
 
                     Next
@@ -682,7 +685,7 @@ Public Class IMLC_DataProcessor
         As Decimal
         Get
             ' A type with no dcol column returns 0 instead of failing inside Compute.
-            If IsNothing(_BreakDownDataTable.Columns("dcol" & _ImEtype)) Then
+            If IsNothing(_BreakDownDataTable.Columns("dcol" & _ImEtype)) OrElse _BreakDownDataTable.Rows.Count = 0 Then
                 Return 0
             End If
 

@@ -243,6 +243,13 @@ Public Class IMLCs_DAO
         If UpdateInternalObj Then DataObj = obj
         Return obj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As IMLCInfo
+        Dim Obj As IMLCInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("IMLCs.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
 #End Region
 #Region "4- Save Data Row Function"
     Public Function SaveData(ByVal Serial As Integer,
@@ -415,8 +422,8 @@ Public Class IMLCs_DAO
         Try
             If Not UsingTrans Then
                 con.Open()
-                ' DBTrans is ByRef, so the caller's variable is left holding this transaction
-                ' after the call.
+                ' DBTrans is ByRef, so the caller's variable holds this transaction during the call.
+                ' It is set back to Nothing once committed or rolled back.
                 DBTrans = con.BeginTransaction
             End If
             For Each Serial In Serials
@@ -428,6 +435,7 @@ Public Class IMLCs_DAO
             Next
             If Not UsingTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 con.Close()
             End If
             done = True
@@ -438,6 +446,8 @@ Public Class IMLCs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                con.Dispose()
             End If
         End Try
         Return done
@@ -454,7 +464,9 @@ Public Class IMLCs_DAO
         Cols.Add(EnumColumns.Serial)
 
         Dim Serials As New List(Of Integer)
-        For Each Row As DataRow In GetDataTable(Cols, Filters, DBTrans:=DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, DBTrans:=DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             Serials.Add(Row(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
@@ -515,12 +527,12 @@ Public Class IMLCs_DAO
                 Else
                     Colfound = False
                 End If
-                ' Without sort columns the row numbers follow serial, which the loop finds among
-                ' the EnumColumns names.
+                ' Without sort columns the row numbers follow serial, which the loop finds among the
+                ' EnumColumns names, unless a group by leaves serial out.
                 If Not Colfound Then 'Order By serial or first column
                     Dim colNames() = System.Enum.GetNames(GetType(EnumColumns))
                     For i = 0 To colNames.Length - 1
-                        If colNames(i).ToLower = "serial" Then
+                        If colNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             Colfound = True
                             Exit For
@@ -566,6 +578,7 @@ Public Class IMLCs_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The count statement reuses the text captured before TOP and the RowNumber range
                 ' were added, so RowsCount is the total number of matching rows, not the page
                 ' size. Example: Cols Serial and Name, rows 11 to 20, no sort, gives "with tbl as
@@ -691,12 +704,13 @@ Public Class IMLCs_DAO
                             End If
                         Case DataRowState.Deleted
                             ' A deleted row can only be read through its Original version.
-                            DeleteItem(rw.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(rw.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
 
                 If Not UsingTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
                 Res = True
@@ -710,7 +724,9 @@ Public Class IMLCs_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
+                    Con.Dispose()
                 End If
 
             End Try
@@ -861,13 +877,12 @@ Public Class IMLCs_DAO
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            ' The cache holds a single record and is not keyed by Serial. Once DataObj is set, by
-            ' LoadItem or by any setter, the Serial argument is ignored and the cached value is
-            ' returned.
-            If Not IsNothing(DataObj) Then
+            ' The cache holds a single record. When DataObj holds this Serial, set by LoadItem or by
+            ' any setter, the cached value is returned.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadItem(Serial).Name
+                Return LoadCheckedItem(Serial).Name
             End If
         End Get
         Set(ByVal value As String)
@@ -902,11 +917,12 @@ Public Class IMLCs_DAO
                     Catch ex As Exception
                         ' Inside a caller's transaction the failure is thrown again without
                         ' logging, so the caller can roll back. Outside one it is logged and
-                        ' swallowed, and the cache below is still updated.
+                        ' rethrown, so the cache below is not updated.
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Name")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -916,7 +932,7 @@ Public Class IMLCs_DAO
             If UpdateInternalObj Then
                 ' When nothing is cached yet, the setter creates a blank record. Later getters
                 ' then return defaults for every other field instead of loading the row.
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
         End Set
@@ -926,10 +942,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Supplierinvoiceno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplierinvoiceno
             Else
-                Return LoadItem(Serial).Supplierinvoiceno
+                Return LoadCheckedItem(Serial).Supplierinvoiceno
             End If
         End Get
         Set(ByVal value As String)
@@ -961,9 +977,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Supplierinvoiceno")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -971,7 +988,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Supplierinvoiceno = value
             End If
         End Set
@@ -981,10 +998,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Supplierproformano(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplierproformano
             Else
-                Return LoadItem(Serial).Supplierproformano
+                Return LoadCheckedItem(Serial).Supplierproformano
             End If
         End Get
         Set(ByVal value As String)
@@ -1016,9 +1033,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Supplierproformano")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1026,7 +1044,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Supplierproformano = value
             End If
         End Set
@@ -1036,10 +1054,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal value As String)
@@ -1071,9 +1089,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Remarks")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1081,7 +1100,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -1091,10 +1110,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Bank(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bank
             Else
-                Return LoadItem(Serial).Bank
+                Return LoadCheckedItem(Serial).Bank
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1126,9 +1145,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Bank")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1136,7 +1156,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Bank = value
             End If
         End Set
@@ -1146,10 +1166,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Estfreightdate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Estfreightdate
             Else
-                Return LoadItem(Serial).Estfreightdate
+                Return LoadCheckedItem(Serial).Estfreightdate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1181,9 +1201,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Estfreightdate")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1191,7 +1212,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Estfreightdate = value
             End If
         End Set
@@ -1201,10 +1222,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Actualfreightdate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actualfreightdate
             Else
-                Return LoadItem(Serial).Actualfreightdate
+                Return LoadCheckedItem(Serial).Actualfreightdate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1236,9 +1257,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Actualfreightdate")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1246,7 +1268,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Actualfreightdate = value
             End If
         End Set
@@ -1256,10 +1278,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Blno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Blno
             Else
-                Return LoadItem(Serial).Blno
+                Return LoadCheckedItem(Serial).Blno
             End If
         End Get
         Set(ByVal value As String)
@@ -1291,9 +1313,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Blno")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1301,7 +1324,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Blno = value
             End If
         End Set
@@ -1311,10 +1334,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Ffname(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ffname
             Else
-                Return LoadItem(Serial).Ffname
+                Return LoadCheckedItem(Serial).Ffname
             End If
         End Get
         Set(ByVal value As String)
@@ -1346,9 +1369,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Ffname")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1356,7 +1380,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Ffname = value
             End If
         End Set
@@ -1366,10 +1390,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Sealinename(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sealinename
             Else
-                Return LoadItem(Serial).Sealinename
+                Return LoadCheckedItem(Serial).Sealinename
             End If
         End Get
         Set(ByVal value As String)
@@ -1401,9 +1425,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Sealinename")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1411,7 +1436,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Sealinename = value
             End If
         End Set
@@ -1421,10 +1446,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Loadingport(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Loadingport
             Else
-                Return LoadItem(Serial).Loadingport
+                Return LoadCheckedItem(Serial).Loadingport
             End If
         End Get
         Set(ByVal value As String)
@@ -1456,9 +1481,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Loadingport")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1466,7 +1492,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Loadingport = value
             End If
         End Set
@@ -1476,10 +1502,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Arrivalport(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Arrivalport
             Else
-                Return LoadItem(Serial).Arrivalport
+                Return LoadCheckedItem(Serial).Arrivalport
             End If
         End Get
         Set(ByVal value As String)
@@ -1511,9 +1537,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Arrivalport")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1521,7 +1548,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Arrivalport = value
             End If
         End Set
@@ -1531,10 +1558,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Return LoadItem(Serial).Coinrate
+                Return LoadCheckedItem(Serial).Coinrate
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1566,9 +1593,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Coinrate")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1576,7 +1604,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Coinrate = value
             End If
         End Set
@@ -1586,10 +1614,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Customsbroker(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Customsbroker
             Else
-                Return LoadItem(Serial).Customsbroker
+                Return LoadCheckedItem(Serial).Customsbroker
             End If
         End Get
         Set(ByVal value As String)
@@ -1621,9 +1649,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Customsbroker")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1631,7 +1660,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Customsbroker = value
             End If
         End Set
@@ -1641,10 +1670,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Country(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Country
             Else
-                Return LoadItem(Serial).Country
+                Return LoadCheckedItem(Serial).Country
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1676,9 +1705,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Country")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1686,7 +1716,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Country = value
             End If
         End Set
@@ -1696,10 +1726,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Customsdocno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Customsdocno
             Else
-                Return LoadItem(Serial).Customsdocno
+                Return LoadCheckedItem(Serial).Customsdocno
             End If
         End Get
         Set(ByVal value As String)
@@ -1731,9 +1761,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Customsdocno")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1741,7 +1772,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Customsdocno = value
             End If
         End Set
@@ -1751,10 +1782,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Estdeliverydate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Estdeliverydate
             Else
-                Return LoadItem(Serial).Estdeliverydate
+                Return LoadCheckedItem(Serial).Estdeliverydate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1786,9 +1817,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Estdeliverydate")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1796,7 +1828,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Estdeliverydate = value
             End If
         End Set
@@ -1806,10 +1838,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Actualdeliverydate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actualdeliverydate
             Else
-                Return LoadItem(Serial).Actualdeliverydate
+                Return LoadCheckedItem(Serial).Actualdeliverydate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1841,9 +1873,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Actualdeliverydate")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1851,7 +1884,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Actualdeliverydate = value
             End If
         End Set
@@ -1861,10 +1894,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Imcontract(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Imcontract
             Else
-                Return LoadItem(Serial).Imcontract
+                Return LoadCheckedItem(Serial).Imcontract
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1896,9 +1929,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Imcontract")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1906,7 +1940,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Imcontract = value
             End If
         End Set
@@ -1916,10 +1950,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1951,9 +1985,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Scode")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -1961,7 +1996,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -1972,10 +2007,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -2007,9 +2042,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Servernow")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -2017,7 +2053,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -2027,10 +2063,10 @@ Public Class IMLCs_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2062,9 +2098,10 @@ Public Class IMLCs_DAO
                         If Not UsingTrans Then Con.Close()
                     Catch ex As Exception
                         If UsingTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::IMLCs.Status")
+                            Throw
                         End If
                     Finally
                         If Not UsingTrans Then Con.Dispose()
@@ -2072,7 +2109,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New IMLCInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
                 DataObj.Status = value
             End If
         End Set
@@ -2169,16 +2206,15 @@ Public Class IMLCs_DAO
                             Case EnumDataType.Txt
                                 Select Case Crt.Operation
                                     Case EnumOperation.Contains
-                                        ' The parameter is named after the column. One query can
-                                        ' therefore carry only one text criterion per column,
-                                        ' because a second would add a parameter with the same
-                                        ' name.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Crt.ColName), GetSearchQuery(Crt.KeyValue.ToString, Crt.ContainsType)))
+                                        ' The parameter is named after the column and numbered by
+                                        ' its place in PList, so one query can carry several text
+                                        ' criteria per column.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Crt.ColName) & PList.Count, GetSearchQuery(Crt.KeyValue.ToString, Crt.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Crt.ColName), Crt.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Crt.ColName) & PList.Count, Crt.KeyValue.ToString))
                                 End Select
 
-                                .Append("@").Append(GetColumnName(Crt.ColName))
+                                .Append("@").Append(GetColumnName(Crt.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Crt.KeyValue))
                             Case EnumDataType.Int
@@ -2214,14 +2250,14 @@ Public Class IMLCs_DAO
         Return str.ToString
     End Function
     ''' <summary>
-    ''' Joins the search words for a Contains filter. Words split on single spaces are joined by "
+    ''' Joins the search words for a Contains filter. Words split on spaces are joined by "
     ''' And " or " Or " according to ContainsType, and words inside a quoted phrase are joined by "
     ''' near " instead. Example with And_: red car gives "red And car", and "red car" blue, with the
     ''' first two words quoted, gives "red near car" And blue, keeping the quotes.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim s As New StringBuilder
-        Dim ss() As String = Str.Split(" ")
+        Dim ss() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim AddQuots As Boolean = False
         With s
@@ -2245,10 +2281,11 @@ Public Class IMLCs_DAO
                         End Select
                     End If
                 End If
-                ' A word containing a quote toggles the phrase state only after its connector is
+                ' A word with an odd number of quotes toggles the phrase state only after its
+                ' connector is
                 ' written. The opening word of a phrase is therefore joined with And or Or, and
                 ' the closing word with near.
-                If ss(i).Contains("""") Then
+                If (ss(i).Length - ss(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If AddQuots Then
                         AddQuots = False
                     Else
@@ -2270,8 +2307,8 @@ Public Class IMLCs_DAO
         exp &= "being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|"
         exp &= "him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|"
         exp &= "only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|"
-        exp &= "there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|"
-        exp &= "while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        exp &= "there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|"
+        exp &= "while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         ' Each match, together with one space on either side, becomes a single space so the
         ' neighbouring words stay apart. The next line collapses any runs of spaces this leaves.
         Dim str1 As String = System.Text.RegularExpressions.Regex.Replace(s, exp, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)

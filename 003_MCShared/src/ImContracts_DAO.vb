@@ -87,6 +87,13 @@ Public Class ImContracts_DAO
 		Return Obj
 	End Function
 
+	' Loads the record for a property getter and throws when the load fails.
+	Private Function LoadCheckedItem(ByVal Serial As Integer) As ImContractInfo
+		Dim Obj As ImContractInfo = LoadItem(Serial)
+		If IsNothing(Obj) Then Throw New Exception("ImContracts.LoadItem failed for Serial " & Serial.ToString())
+		Return Obj
+	End Function
+
 #End Region
 
 	Public Function SaveData(Serial As Integer, Scode As Integer, Movedate As Integer, Coin As Integer, Coinrate As Decimal, Remarks As String, Name As String, Code As String, Status As Integer, Supplier As Integer, _
@@ -230,8 +237,8 @@ Public Class ImContracts_DAO
 		Try
 			If Not IsTrans Then
 				Con.Open()
-				' DBTrans is ByRef, so the transaction started here is also written back to the
-				' caller's variable.
+				' DBTrans is ByRef, so the transaction started here is also held in the caller's
+				' variable during the call. It is set back to Nothing once committed or rolled back.
 				DBTrans = Con.BeginTransaction
 			End If
 
@@ -243,6 +250,7 @@ Public Class ImContracts_DAO
 
 			If Not IsTrans Then
 				DBTrans.Commit()
+				DBTrans = Nothing
 				Con.Close()
 			End If
 			res = True
@@ -251,6 +259,8 @@ Public Class ImContracts_DAO
 			LogError(ex, " ::ImContracts.DeleteSomeItems")
 			res = False
 			If IsTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+			DBTrans = Nothing
+			Con.Dispose()
 		End Try
 		Return res
 
@@ -266,7 +276,9 @@ Public Class ImContracts_DAO
 		Dim Cols As New List(Of EnumColumns)
 		Cols.Add(EnumColumns.Serial)
 		Dim SerialsList As New List(Of Integer)
-		For Each Row As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+		Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+		If Ds.Tables.Count = 0 Then Return False
+		For Each Row As DataRow In Ds.Tables(0).Rows
 			SerialsList.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
 		Next
 		If DeleteSomeItems(SerialsList, DBTrans) Then _
@@ -321,12 +333,13 @@ Public Class ImContracts_DAO
 				End If
 
 				' EnumColumns has a Serial member, so with no sort columns rows are numbered by
-				' serial. Random ordering is not applied in that case.
+				' serial, unless a group by leaves serial out. Random ordering is not applied in
+				' that case.
 				If IsOrderByFound = False Then
 					Dim ColNames() As String = [Enum].GetNames(GetType(EnumColumns))
 
 					For i As Integer = 0 To ColNames.Length - 1
-						If ColNames(i).ToLower() = "serial" Then
+						If ColNames(i).ToLower() = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
 							.Append("serial")
 							IsOrderByFound = True
 							Exit For
@@ -379,6 +392,7 @@ Public Class ImContracts_DAO
 				If RowNumber.Enable Then _
 					.Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
 
+				.Append(" order by RowNumber")
 				' The second statement repeats the CTE text captured before TOP and the page range
 				' were added, so result set d1 holds the total row count for the filters, not the
 				' page size. Example: 57 matching rows with range 21 to 40 give 20 rows in d0 and
@@ -517,12 +531,13 @@ Public Class ImContracts_DAO
 							' A deleted row's current values cannot be read, so its key is taken
 							' from the original version. DeleteItem throws on failure here, which
 							' rolls back the batch.
-							DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+							DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
 					End Select
 
 				Next
 				If Not IsTrans Then
 					DBTrans.Commit()
+					DBTrans = Nothing
 					Con.Close()
 				End If
 				' Row states are not accepted here, so the same rows are sent again on a later
@@ -534,6 +549,8 @@ Public Class ImContracts_DAO
 				' Inside a caller's transaction the error is rethrown and rollback is left to the
 				' caller. Otherwise the transaction started here is rolled back.
 				If IsTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+				DBTrans = Nothing
+				Con.Dispose()
 			End Try
 		End Using
 		Return IsProccess
@@ -645,9 +662,8 @@ Public Class ImContracts_DAO
 #Region "Public Properites"
 #Region "Scode"
 	''' <summary>
-	''' Scode is the default property. The getter returns the cached DataObj field whenever any
-	''' contract is cached, ignoring Serial. Only when nothing is cached does it load the row for
-	''' Serial, which also caches it.
+	''' Scode is the default property. The getter returns the cached DataObj field when the cached
+	''' contract is this Serial. Otherwise it loads the row for Serial, which also caches it.
 	''' </summary>
 	Default Public Property Scode(Serial As Integer, _
 					   Optional UpdateDB As Boolean = True, _
@@ -655,10 +671,10 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Dim Info As ImContractInfo = LoadItem(Serial)
+                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
                 Return Info.Scode
             End If
         End Get
@@ -696,20 +712,21 @@ Public Class ImContracts_DAO
                                     Con.Close()
                     Catch ex As Exception
                         ' Inside a caller's transaction the error is rethrown before logging.
-                        ' Otherwise it is logged and swallowed.
-                        If IsTrans Then Throw New Exception
+                        ' Otherwise it is logged and rethrown.
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Scode")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
                 End Using
             End If
 
-            ' The cache is updated even when the database write failed and was swallowed. If
-            ' nothing was cached, a new object holds only this field, with Serial 0 and defaults
-            ' elsewhere.
+            ' The cache is updated only after a successful write or when UpdateDB is False. If
+            ' nothing was cached for this Serial, a new object holds only this field and Serial,
+            ' with defaults elsewhere.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Scode = Value
             End If
 
@@ -730,10 +747,10 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
-                Dim Info As ImContractInfo = LoadItem(Serial)
+                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
                 Return Info.Movedate
             End If
         End Get
@@ -768,8 +785,9 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Movedate")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -777,7 +795,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Movedate = Value
             End If
 
@@ -794,10 +812,10 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
-                Dim Info As ImContractInfo = LoadItem(Serial)
+                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
                 Return Info.Coin
             End If
         End Get
@@ -832,8 +850,9 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Coin")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -841,7 +860,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Coin = Value
             End If
 
@@ -858,10 +877,10 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Dim Info As ImContractInfo = LoadItem(Serial)
+                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
                 Return Info.Coinrate
             End If
         End Get
@@ -896,8 +915,9 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Coinrate")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -905,7 +925,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Coinrate = Value
             End If
 
@@ -922,10 +942,10 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Dim Info As ImContractInfo = LoadItem(Serial)
+                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
                 Return Info.Remarks
             End If
         End Get
@@ -960,8 +980,9 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Remarks")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -969,7 +990,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Remarks = Value
             End If
 
@@ -986,10 +1007,10 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Dim Info As ImContractInfo = LoadItem(Serial)
+                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
                 Return Info.Name
             End If
         End Get
@@ -1024,8 +1045,9 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Name")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1033,7 +1055,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Name = Value
             End If
 
@@ -1050,10 +1072,10 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
-                Dim Info As ImContractInfo = LoadItem(Serial)
+                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
                 Return Info.Code
             End If
         End Get
@@ -1088,8 +1110,9 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Code")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1097,7 +1120,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Code = Value
             End If
 
@@ -1114,10 +1137,10 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Dim Info As ImContractInfo = LoadItem(Serial)
+                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
                 Return Info.Status
             End If
         End Get
@@ -1152,8 +1175,9 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Status")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1161,7 +1185,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Status = Value
             End If
 
@@ -1178,10 +1202,10 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Dim Info As ImContractInfo = LoadItem(Serial)
+                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
                 Return Info.Servernow
             End If
         End Get
@@ -1216,8 +1240,9 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Servernow")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1225,7 +1250,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Servernow = Value
             End If
 
@@ -1242,10 +1267,10 @@ Public Class ImContracts_DAO
 					   Optional ByVal DBTrans As SqlTransaction = Nothing _
 					   ) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplier
             Else
-                Dim Info As ImContractInfo = LoadItem(Serial)
+                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
                 Return Info.Supplier
             End If
         End Get
@@ -1280,8 +1305,9 @@ Public Class ImContracts_DAO
                         If Not IsTrans Then _
                                     Con.Close()
                     Catch ex As Exception
-                        If IsTrans Then Throw New Exception
+                        If IsTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::ImContracts.Supplier")
+                        Throw
                     Finally
                         If Not IsTrans Then Con.Dispose()
                     End Try
@@ -1289,7 +1315,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImContractInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
                 DataObj.Supplier = Value
             End If
 
@@ -1414,13 +1440,14 @@ Public Class ImContracts_DAO
 						Select Case Filter.DataType
 							Case EnumDataType.Txt
 								If Filter.Operation = EnumOperation.Contains Then
-									' The parameter is named after the column, so one query can
-									' hold only one Txt filter per column.
-									PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString(), Filter.ContainsType)))
+									' The parameter is named after the column and numbered by its
+									' place in PList, so one query can hold several Txt filters
+									' per column.
+									PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, GetSearchQuery(Filter.KeyValue.ToString(), Filter.ContainsType)))
 								Else
-									PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString()))
+									PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue.ToString()))
 								End If
-								.Append("@").Append(GetColumnName(Filter.ColName))
+								.Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
 							Case EnumDataType.ListOfInteger
 								.Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Integer))))
 							Case EnumDataType.Int
@@ -1459,9 +1486,8 @@ Public Class ImContracts_DAO
 		Dim IsQuoted As Boolean
 		Dim Words() As String
 		Dim SearchQuery As New StringBuilder
-		' Splitting on single spaces keeps empty entries, so repeated spaces yield empty terms
-		' between connectors.
-		Words = Str.Split(" "c)
+		' Splitting on spaces drops empty entries, so repeated spaces yield no empty terms.
+		Words = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 		i = 0
 		IsQuoted = False
 		With SearchQuery
@@ -1481,9 +1507,10 @@ Public Class ImContracts_DAO
 					End If
 				End If
 
-				' Any word holding a quote toggles the quoted state, so the opening and closing
-				' words both count. An odd number of quotes leaves the rest of the string quoted.
-				If Words(i).Contains("""") Then
+				' A word holding an odd number of quotes toggles the quoted state, so the opening
+				' and closing words both count. An odd number of such words leaves the rest of the
+				' string quoted.
+				If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then
 					If IsQuoted Then
 						IsQuoted = False
 					Else
@@ -1503,7 +1530,7 @@ Public Class ImContracts_DAO
 	''' "12" stays because there is no word boundary inside it.
 	''' </summary>
 	Public Function StripNoiseWords(s As String) As String
-		Dim NoisePattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+		Dim NoisePattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 		Dim Result As String = Regex.Replace(s, NoisePattern, " ", RegexOptions.IgnoreCase)
 		Result = Regex.Replace(Result, "\s+", " ")
 		Return Result.Trim()

@@ -60,6 +60,13 @@ Partial Public Class ImItems_DAO
         Return tObj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ImItemInfo
+        Dim Obj As ImItemInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ImItems.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     '''Save Record From ImItems. Store Result In Last Saved Id , And Last Result. 
     ''' </summary>
@@ -215,8 +222,8 @@ Partial Public Class ImItems_DAO
         Try
             If Not TransFlag Then
                 myCn.Open()                                 'if i am using isolated connection open it
-                ' DBTrans is ByRef, so after the call the caller's variable refers to this
-                ' transaction.
+                ' DBTrans is ByRef, so during the call the caller's variable refers to this
+                ' transaction. It is set back to Nothing once committed or rolled back.
                 DBTrans = myCn.BeginTransaction
             End If
             For Each tSerial As Integer In Serials
@@ -226,6 +233,7 @@ Partial Public Class ImItems_DAO
             Next
             If Not TransFlag Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 myCn.Close() 'if i am using isolated connection i only and except closing
             End If
             Res = True
@@ -240,6 +248,8 @@ Partial Public Class ImItems_DAO
                 ' DBTrans is Nothing only when Open or BeginTransaction failed before a
                 ' transaction existed.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                myCn.Dispose()
             End If
         End Try
 
@@ -258,7 +268,9 @@ Partial Public Class ImItems_DAO
         Dim Serials As New List(Of Integer)
         ' Reads Tables(0) directly. If the select fails without a transaction, the DataSet has no
         ' tables and this line throws.
-        For Each rw As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each rw As DataRow In Ds.Tables(0).Rows
             Serials.Add(rw(GetColumnName(EnumColumns.Serial)))
         Next
 
@@ -324,13 +336,12 @@ Partial Public Class ImItems_DAO
                 ' Reached when no sort columns are given, including when only RandomResults is
                 ' set, so random order is not applied under paging in that case.
                 If Not abc Then                         'Key cols just in case of Not User defined sort
-                    ' EnumColumns contains a member named Serial, so this loop always finds it and
-                    ' the Cols(0) fallback below does not run with the current enum. If that
-                    ' member is renamed, the fallback takes Cols(0), which throws when Cols is
-                    ' empty.
+                    ' EnumColumns contains a member named Serial, so this loop finds it unless a
+                    ' group by leaves serial out. The fallback then takes Cols(0), which throws when
+                    ' Cols is empty.
                     Dim ColNames As String() = [Enum].GetNames(GetType(EnumColumns)) 'to get All Columns in this table
                     For tCO = 0 To ColNames.Length - 1
-                        If ColNames(tCO).ToLower = "serial" Then .Append("serial") : abc = True : Exit For  'if serial is one of column names then sort by serial
+                        If ColNames(tCO).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then .Append("serial") : abc = True : Exit For  'if serial is one of column names then sort by serial
                     Next
                     If Not abc Then .Append(GetColumnName(Cols(0)))  'just to make sure that not nothing is in sort by cols 
                 End If
@@ -358,8 +369,7 @@ Partial Public Class ImItems_DAO
             End If
 
             ' Without paging the order by goes at the end. Under paging the order lives inside
-            ' over(...), and the final select from tbl has no order by, so the server does not
-            ' promise any row order on the page.
+            ' over(...), and the final select from tbl orders the page by RowNumber.
             If Not IsPaging Then 'in case of not paging (whether ALL OR Top) add order by here (if not (random))
                 .Append(GetSortQuery(SortColumns, RandomResults))   'GetSortquery Does not Work in case of Random Query Under Paging
             Else
@@ -380,6 +390,7 @@ Partial Public Class ImItems_DAO
                     ' text as number literals.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The two statements come back as two result sets. Tables(0) is the page and
                 ' Tables(1) holds the single RowsCount value. Both statements use the same
                 ' parameter names, which is why one parameter list serves both.
@@ -495,8 +506,8 @@ Partial Public Class ImItems_DAO
             Try
                 If Not TransFlag Then
                     myCn.Open()                                 'if i am using isolated connection open it
-                    ' The own transaction is stored in the ByRef DBTrans, so the caller's variable
-                    ' refers to it afterwards.
+                    ' The own transaction is stored in the ByRef DBTrans during the call and set
+                    ' back to Nothing once committed or rolled back.
                     DBTrans = myCn.BeginTransaction
                 End If
                 cmdx.Transaction = DBTrans                      'signing cmdx On Tran
@@ -532,7 +543,7 @@ Partial Public Class ImItems_DAO
                             ' Deleted rows only expose their original values. DeleteItem throws
                             ' under this transaction on failure, which sends everything to the
                             ' rollback.
-                            DeleteItem(tRw(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(tRw(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
 
                         Case Else 'No thing To Do
 
@@ -541,6 +552,7 @@ Partial Public Class ImItems_DAO
 
                 If Not TransFlag Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     myCn.Close()                            'if i am using isolated connection i only and except closing
                 End If
 
@@ -552,6 +564,8 @@ Partial Public Class ImItems_DAO
                 ' Only the method's own transaction is rolled back here.
                 If TransFlag Then Throw New Exception       'if I am using transaction THROW Exception  to make the user do rollback
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback() ' in case of my transaction isolated 
+                DBTrans = Nothing
+                myCn.Dispose()
             End Try
         End Using ' cmdx
         Return Res
@@ -703,18 +717,18 @@ Partial Public Class ImItems_DAO
     End Enum ' End Of Enum Columns
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Default Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' The getter ignores Serial whenever DataObj is set and returns the cached value,
-            ' whichever row it came from. With no cache it loads the row, and that LoadItem call
-            ' also fills the cache, so later reads for any Serial return this row. If LoadItem
-            ' returns Nothing, reading the field from it throws.
-            If Not IsNothing(DataObj) Then
+            ' The getter returns the cached value when DataObj holds this Serial. Otherwise it loads
+            ' the row, and that LoadItem call also fills the cache, so later reads for this Serial
+            ' return this row. If LoadItem returns Nothing, LoadCheckedItem throws.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return LoadItem(Serial).Itemcode
+                Return LoadCheckedItem(Serial).Itemcode
             End If
 
         End Get ' End of Get
@@ -747,38 +761,39 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        ' Under a transaction the error is rethrown as a bare Exception before
-                        ' LogError runs, so it is not logged. Without a transaction it is logged
-                        ' and swallowed.
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        ' Under a transaction the error is rethrown, carried by a new Exception,
+                        ' before LogError runs, so it is not logged. Without a transaction it is
+                        ' logged and rethrown.
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Itemcode") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' The cache is updated even when UpdateDB is False, or when the database write failed
-            ' without a transaction.
+            ' The cache is updated after a successful write, and also when UpdateDB is False.
             If UpdateInternalObj Then
-                ' A new cache object carries only this field. Its other fields, Serial included,
-                ' stay at their defaults, and later getters return those defaults.
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                ' A new cache object carries only this field and Serial. Its other fields stay at
+                ' their defaults, and later getters return those defaults.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Itemcode = Value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Price(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
-                Return LoadItem(Serial).Price
+                Return LoadCheckedItem(Serial).Price
             End If
 
         End Get ' End of Get
@@ -809,32 +824,34 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Price") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Price = Value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Qty(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty
             Else
-                Return LoadItem(Serial).Qty
+                Return LoadCheckedItem(Serial).Qty
             End If
 
         End Get ' End of Get
@@ -865,32 +882,34 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Qty") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Qty = Value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Qty2(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2
             Else
-                Return LoadItem(Serial).Qty2
+                Return LoadCheckedItem(Serial).Qty2
             End If
 
         End Get ' End of Get
@@ -921,32 +940,34 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Qty2") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Qty2 = Value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
             ' Same caching rule as Itemcode. A missing row yields "" here, not Nothing.
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
 
         End Get ' End of Get
@@ -977,32 +998,34 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Remarks") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Remarks = Value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Sidetype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidetype
             Else
-                Return LoadItem(Serial).Sidetype
+                Return LoadCheckedItem(Serial).Sidetype
             End If
 
         End Get ' End of Get
@@ -1033,32 +1056,34 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Sidetype") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Sidetype = Value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
-                Return LoadItem(Serial).Sidecode
+                Return LoadCheckedItem(Serial).Sidecode
             End If
 
         End Get ' End of Get
@@ -1089,32 +1114,34 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Sidecode") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Sidecode = Value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Packsize(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
-                Return LoadItem(Serial).Packsize
+                Return LoadCheckedItem(Serial).Packsize
             End If
 
         End Get ' End of Get
@@ -1145,32 +1172,34 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Packsize") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Packsize = Value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and Sync with internal Object)
+    ''' Load From ImItems.  for Updating Purpuse Only ( By default it is sync  with Database and
+    ''' Sync with internal Object)
     ''' </summary>
     Public Property Packcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' Same caching rule as Itemcode: Serial is ignored while DataObj is set.
-            If Not IsNothing(DataObj) Then
+            ' Same caching rule as Itemcode: the cache is used only for its own Serial.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packcode
             Else
-                Return LoadItem(Serial).Packcode
+                Return LoadCheckedItem(Serial).Packcode
             End If
 
         End Get ' End of Get
@@ -1201,17 +1230,18 @@ Partial Public Class ImItems_DAO
 
                         If Not TransFlag Then myCn.Close()          'if i am using isolated connection i only and except closing
                     Catch ex As Exception
-                        If TransFlag Then Throw New Exception       'if i am using Transaction THROW Exception to   rollback
+                        If TransFlag Then Throw New Exception(ex.Message, ex) 'if i am using Transaction THROW Exception to   rollback
                         LogError(ex, " ::ImItems.Packcode") 'to send this error in the mail
+                        Throw
                     Finally
                         If Not TransFlag Then myCn.Dispose()        'if i am using isolated connection i only and except closing  
                     End Try
                 End Using ' cmdx
             End If
 
-            ' Updated even when the write failed outside a transaction.
+            ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImItemInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
                 DataObj.Packcode = Value
             End If
         End Set
@@ -1333,15 +1363,15 @@ Partial Public Class ImItems_DAO
                                 'at slastttt any interger field within the datbase that will be search with txt
                                 Select Case tCR.Operation 'in case of (contains) use different seach operation
                                     Case EnumOperation.Contains 'special characters are avoided
-                                        ' Txt parameters are named after the column, for example
-                                        ' "@Remarks", so two Txt criteria on the same column in
-                                        ' one query add that name twice. Contains values pass
-                                        ' through GetSearchQuery first.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(tCR.ColName), GetSearchQuery(tCR.KeyValue.ToString, tCR.ContainsType)))
+                                        ' Txt parameters are named after the column and numbered
+                                        ' by their place in PList, for example "@Remarks0", so two
+                                        ' Txt criteria on the same column get distinct names.
+                                        ' Contains values pass through GetSearchQuery first.
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(tCR.ColName) & PList.Count, GetSearchQuery(tCR.KeyValue.ToString, tCR.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(tCR.ColName), tCR.KeyValue.ToString))
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(tCR.ColName) & PList.Count, tCR.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(tCR.ColName))
+                                .Append("@").Append(GetColumnName(tCR.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 ' The text returned by GetSerialsStrFromList goes into the SQL as
                                 ' is.
@@ -1404,9 +1434,8 @@ Partial Public Class ImItems_DAO
         ' are joined with " near " instead. Example: big "red apple" box with And_ gives big And
         ' "red near apple" And box.
         Dim strReturn As New Text.StringBuilder
-        ' Splits on single spaces only, so two spaces in a row give an empty word between
-        ' connectors.
-        Dim tArrStr() As String = Str.Split(New Char() {" "}) 'here i break string to words by space cuz default separator = space
+        ' Splits on spaces, dropping the empty word that two spaces in a row would give.
+        Dim tArrStr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries) 'here i break string to words by space cuz default separator = space
         Dim tCO As Integer = 0
         Dim FoundNearPattern As Boolean = False
         With strReturn
@@ -1426,9 +1455,9 @@ Partial Public Class ImItems_DAO
                         End Select
                     End If
                 End If
-                If tArrStr(tCO).Contains("""") Then
-                    ' Every word containing a quote toggles the quoted state, so a word with
-                    ' quotes on both sides opens a quoted run instead of closing one.
+                If (tArrStr(tCO).Length - tArrStr(tCO).Replace("""", "").Length) Mod 2 = 1 Then
+                    ' A word with an odd number of quotes toggles the quoted state, so a word with
+                    ' quotes on both sides neither opens nor closes a quoted run.
                     If FoundNearPattern Then FoundNearPattern = False Else FoundNearPattern = True
                 End If
                 strReturn.Append(tArrStr(tCO))
@@ -1442,7 +1471,7 @@ Partial Public Class ImItems_DAO
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
         'In order to search okay
-        Dim pattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim pattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         ' Remove noise words.
         Dim result As String = System.Text.RegularExpressions.Regex.Replace(s, pattern, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         ' Strip extra spaces.

@@ -6,7 +6,7 @@ Public Class ImRequiredDocs_DAO
     Implements IDisposable
     ''' <summary>
     ''' Cached copy of the last row loaded or written through the column properties. All those
-    ''' properties share it, and it is not keyed by Serial.
+    ''' properties share it, and use it only for its own Serial.
     ''' </summary>
     Private DataObj As ImRequiredDocInfo = Nothing
 #Region "Constructor"
@@ -144,6 +144,13 @@ Public Class ImRequiredDocs_DAO
         End Using
         If UpdateInternalObj Then Me.DataObj = Result_o
         Return Result_o
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ImRequiredDocInfo
+        Dim Obj As ImRequiredDocInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ImRequiredDocs.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
     End Function
 #End Region
 
@@ -288,8 +295,9 @@ Public Class ImRequiredDocs_DAO
         Try
             If Not UseExistsTrans Then
                 cn.Open()
-                ' DBTrans is ByRef, so a variable that the caller passed as Nothing comes back
-                ' holding this transaction, already committed or rolled back.
+                ' DBTrans is ByRef, so a variable that the caller passed as Nothing holds this
+                ' transaction during the call. It is set back to Nothing once committed or rolled
+                ' back.
                 DBTrans = cn.BeginTransaction
             End If
             For Each i As Integer In Serials
@@ -299,6 +307,7 @@ Public Class ImRequiredDocs_DAO
             Next
             If Not UseExistsTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 cn.Close()
             End If
             Result_ = True
@@ -311,6 +320,8 @@ Public Class ImRequiredDocs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                cn.Dispose()
             End If
         End Try
         Return Result_
@@ -324,7 +335,9 @@ Public Class ImRequiredDocs_DAO
         Dim Cols As New List(Of EnumColumns)
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
-        For Each r As DataRow In Me.GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows 'Second parameter for filters
+        Dim Ds As DataSet = Me.GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each r As DataRow In Ds.Tables(0).Rows 'Second parameter for filters
             Serials.Add(r(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then Result_ = True
@@ -374,14 +387,14 @@ Public Class ImRequiredDocs_DAO
                         t_ = False
                     End If
                 End If
-                ' With no sort columns the window is ordered by serial. EnumColumns contains
-                ' Serial, so the search always finds it and the fallback to the first requested
-                ' column is never reached with this enum.
+                ' With no sort columns the window is ordered by serial. EnumColumns contains Serial,
+                ' so the search finds it, and the fallback to the first requested column is reached
+                ' only when a group by leaves serial out.
                 If t_ = False Then
                     Dim i_ As Integer
                     Dim arr() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i_ = 0 To arr.Length - 1
-                        If arr(i_).ToLower = "serial" Then
+                        If arr(i_).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             t_ = True
                             Exit For
@@ -422,6 +435,7 @@ Public Class ImRequiredDocs_DAO
                 ' ten rows at most. WithRow is only set when Enable is true, so this test always
                 ' passes here.
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue)
+                .Append(" order by RowNumber")
                 ' The second statement reuses the text saved in s1, which is the whole CTE up to
                 ' ")select ". It therefore reads "with tbl as (...)select count(*) as RowsCount
                 ' from tbl". The DataSet then holds the page in d0 and the total count of filtered
@@ -477,7 +491,7 @@ Public Class ImRequiredDocs_DAO
     ''' <summary>
     ''' Writes every Added, Modified and Deleted row of Tablex in one transaction; Unchanged and
     ''' Detached rows are skipped. Columns lists the columns written, and each must exist in Tablex.
-    ''' PrimaryColumn picks the row to update or delete. Row states are not reset here, so Added
+    ''' PrimaryColumn picks the row to update; a deleted row goes by its Serial. Row states are not reset here, so Added
     ''' rows stay Added after a successful call.
     ''' </summary>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), ByVal PrimaryColumn As EnumColumns, Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
@@ -553,11 +567,12 @@ Public Class ImRequiredDocs_DAO
                         ' The current values of a Deleted row can't be read, so the key comes from
                         ' the Original version. Inside the transaction a failed delete throws and
                         ' lands in the catch.
-                        DeleteItem(r(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                        DeleteItem(r(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                 End Select
             Next
             If Not UseExistsTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 cn.Close()
             End If
             Result = True
@@ -568,6 +583,8 @@ Public Class ImRequiredDocs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                cn.Dispose()
             End If
         Finally
             If Not cmd Is Nothing Then DirectCast(cmd, IDisposable).Dispose()
@@ -638,16 +655,15 @@ Public Class ImRequiredDocs_DAO
 
 #Region " Get and Set Depending on Internal Obj "
     ''' <summary>
-    ''' Default property, so dao(serial) = value works. Get returns the cached Contract whenever a
-    ''' cache exists, even one loaded for another Serial. Serial only matters when the cache is
-    ''' empty, and LoadItem then fills the cache. If LoadItem hits a database error it returns
-    ''' Nothing and this read throws.
+    ''' Default property, so dao(serial) = value works. Get returns the cached Contract when the
+    ''' cache holds this Serial. Otherwise LoadItem loads Serial and fills the cache. If LoadItem
+    ''' hits a database error it returns Nothing and this read throws.
     ''' </summary>
     Default Public Property Contract(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Contract
-            Else : Return LoadItem(Serial).Contract
+            Else : Return LoadCheckedItem(Serial).Contract
             End If
         End Get
         Set(ByVal value As Integer)
@@ -678,20 +694,21 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         ' With a caller's transaction the error is thrown before logging so the
-                        ' caller can roll back. Without one it is logged and swallowed.
+                        ' caller can roll back. Without one it is logged and rethrown.
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Contract")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
-            ' The cache is updated even when the database write failed. A cache created here has
-            ' every other field at its default.
+            ' A failed database write throws above, so the cache is not updated then. A cache
+            ' created here has every other field at its default.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Contract = value
             End If
         End Set
@@ -701,9 +718,9 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
-            Else : Return LoadItem(Serial).Remarks
+            Else : Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal value As String)
@@ -732,16 +749,17 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Remarks")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -751,9 +769,9 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
-            Else : Return LoadItem(Serial).Scode
+            Else : Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -782,16 +800,17 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Scode")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -802,9 +821,9 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
-            Else : Return LoadItem(Serial).Servernow
+            Else : Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -833,16 +852,17 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Servernow")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -852,9 +872,9 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property LC(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LC
-            Else : Return LoadItem(Serial).LC
+            Else : Return LoadCheckedItem(Serial).LC
             End If
         End Get
         Set(ByVal value As Integer)
@@ -883,16 +903,17 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.LC")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.LC = value
             End If
         End Set
@@ -902,9 +923,9 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Duedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Duedate
-            Else : Return LoadItem(Serial).Duedate
+            Else : Return LoadCheckedItem(Serial).Duedate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -933,16 +954,17 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Duedate")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Duedate = value
             End If
         End Set
@@ -952,9 +974,9 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
-            Else : Return LoadItem(Serial).Movedate
+            Else : Return LoadCheckedItem(Serial).Movedate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -983,16 +1005,17 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Movedate")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Movedate = value
             End If
         End Set
@@ -1002,9 +1025,9 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
-            Else : Return LoadItem(Serial).Status
+            Else : Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1033,16 +1056,17 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Status")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Status = value
             End If
         End Set
@@ -1052,9 +1076,9 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property Opremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Opremarks
-            Else : Return LoadItem(Serial).Opremarks
+            Else : Return LoadCheckedItem(Serial).Opremarks
             End If
         End Get
         Set(ByVal value As String)
@@ -1083,16 +1107,17 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.Opremarks")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.Opremarks = value
             End If
         End Set
@@ -1102,9 +1127,9 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Public Property DocName(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.DocName
-            Else : Return LoadItem(Serial).DocName
+            Else : Return LoadCheckedItem(Serial).DocName
             End If
         End Get
         Set(ByVal value As String)
@@ -1133,16 +1158,17 @@ Public Class ImRequiredDocs_DAO
                         If Not UseExistsTrans Then cn.Close()
                     Catch exp As Exception
                         If UseExistsTrans Then
-                            Throw New Exception
+                            Throw New Exception(exp.Message, exp)
                         End If
                         LogError(exp, " ::ImRequiredDocs.DocName")
+                        Throw
                     Finally
                         If Not UseExistsTrans Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ImRequiredDocInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
                 DataObj.DocName = value
             End If
         End Set
@@ -1278,14 +1304,14 @@ Public Class ImRequiredDocs_DAO
                             Case EnumDataType.Txt
                                 Select Case c.Operation
                                     Case EnumOperation.Contains
-                                        ' Parameters are named after the column. Two Txt criteria
-                                        ' on the same column would give two parameters with one
-                                        ' name, so keep to one per column.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(c.ColName), GetSearchQuery(c.KeyValue.ToString, c.ContainsType)))
+                                        ' Parameters are named after the column and numbered by
+                                        ' their place in PList, so two Txt criteria on the same
+                                        ' column get distinct names.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(c.ColName) & PList.Count, GetSearchQuery(c.KeyValue.ToString, c.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(c.ColName), c.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(c.ColName) & PList.Count, c.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(c.ColName))
+                                .Append("@").Append(GetColumnName(c.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(c.KeyValue))
                             Case EnumDataType.Int
@@ -1327,9 +1353,8 @@ Public Class ImRequiredDocs_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SQL As New StringBuilder
-        ' Splitting on single spaces means that consecutive spaces give empty tokens, and each one
-        ' is still joined with the connector.
-        Dim s1 As String() = Str.Split(" "c)
+        ' Splitting on spaces drops the empty tokens that consecutive spaces would give.
+        Dim s1 As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
 
         Dim NearCondition As Boolean = False
@@ -1348,9 +1373,9 @@ Public Class ImRequiredDocs_DAO
                         End Select
                     End If
                 End If
-                ' Any token containing a quote mark toggles phrase mode, whether it opens or
-                ' closes the phrase.
-                If s1(i).Contains("""") Then
+                ' A token with an odd number of quote marks toggles phrase mode, whether it opens
+                ' or closes the phrase.
+                If (s1(i).Length - s1(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If NearCondition Then
                         NearCondition = False
                     Else
@@ -1373,7 +1398,7 @@ Public Class ImRequiredDocs_DAO
     ''' Example: "the red box" becomes "red box".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim str As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim str As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim s1 As String = System.Text.RegularExpressions.Regex.Replace(s, str, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         s1 = System.Text.RegularExpressions.Regex.Replace(s1, "\s+", " ")
         Return s1.Trim

@@ -103,6 +103,13 @@ Public Class Income_DAO
         Return Objx
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As IncomeInfo
+        Dim Obj As IncomeInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Income.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Serial 0 inserts a new row; any other value updates that row. Servernow is never written
     ''' here. The result carries the new or updated serial on success and 0 on any failure. Inside a
@@ -268,9 +275,9 @@ Public Class Income_DAO
         Try
             If HasNoTrans = False Then
                 cn.Open()
-                ' DBTrans is ByRef, so a caller that passed a variable holding Nothing gets this
-                ' transaction back in it. It also makes every DeleteItem call below run in the
-                ' transaction.
+                ' DBTrans is ByRef, so a caller that passed a variable holding Nothing holds this
+                ' transaction during the call; it is set back to Nothing once committed or rolled
+                ' back. It also makes every DeleteItem call below run in the transaction.
                 DBTrans = cn.BeginTransaction()
 
             End If
@@ -285,6 +292,7 @@ Public Class Income_DAO
 
             If HasNoTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 cn.Close()
             End If
 
@@ -298,6 +306,8 @@ Public Class Income_DAO
                 ' Rolls back only the transaction this method began. A failure before
                 ' BeginTransaction leaves DBTrans as Nothing.
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                cn.Dispose()
             End If
         End Try
         Return Result
@@ -314,7 +324,9 @@ Public Class Income_DAO
         ColList.Add(EnumColumns.Serial)
 
         Dim SerialList As New List(Of Integer)
-        For Each SerialRow As DataRow In GetDataTable(ColList, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(ColList, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each SerialRow As DataRow In Ds.Tables(0).Rows
             SerialList.Add(SerialRow.Item(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(SerialList, DBTrans) Then
@@ -369,12 +381,12 @@ Public Class Income_DAO
                 Else
                     HasSort = False
                 End If
-                ' ROW_NUMBER requires an ORDER BY, so without sort columns the rows are numbered
-                ' by serial, found by its name in EnumColumns.
+                ' ROW_NUMBER requires an ORDER BY, so without sort columns the rows are numbered by
+                ' serial, found by its name in EnumColumns, unless a group by leaves serial out.
                 If Not HasSort Then
                     Dim Cols1 As String() = [Enum].GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To Cols1.Length - 1
-                        If Cols1(I).ToLower = "serial" Then
+                        If Cols1(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             HasSort = True
                             Exit For
@@ -435,6 +447,7 @@ Public Class Income_DAO
                     ' CInt into the text, so they must convert to Integer.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(temp).Append(" count(*) as RowsCount from tbl")
             End If
 
@@ -518,8 +531,8 @@ Public Class Income_DAO
             Try
                 If NoNewEditing = False Then
                     cn.Open()
-                    ' As in DeleteSomeItems, the ByRef DBTrans is replaced with this transaction,
-                    ' and the caller's variable sees it.
+                    ' As in DeleteSomeItems, the ByRef DBTrans holds this transaction during the
+                    ' call and is set back to Nothing once it is finished.
                     DBTrans = cn.BeginTransaction()
                 End If
                 cmd.Transaction = DBTrans
@@ -557,11 +570,12 @@ Public Class Income_DAO
                             ' A deleted row's values can only be read through the Original
                             ' version. DeleteItem runs in the transaction and throws on failure,
                             ' which leads to the rollback below.
-                            Me.DeleteItem(Row.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            Me.DeleteItem(Row.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If NoNewEditing = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     cn.Close()
                 End If
                 Result = True
@@ -575,6 +589,8 @@ Public Class Income_DAO
                     ' Rolls back only a transaction begun here. With a caller's transaction the
                     ' error is rethrown for the caller to roll back.
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
+                    cn.Dispose()
 
                 End If
             End Try
@@ -665,17 +681,17 @@ Public Class Income_DAO
 
     ''' <summary>
     ''' As the Default property, dao(serial) reads or writes Movedate. The getter returns the cached
-    ''' DataObj whenever one exists, whatever Serial is passed. Only with an empty cache does it
-    ''' load Serial, which also caches that record. The setter writes one column when UpdateDB is
+    ''' DataObj when it holds this Serial. Otherwise it loads Serial, which also caches that
+    ''' record. The setter writes one column when UpdateDB is
     ''' True, then updates the cache when UpdateInternalObj is True. The other column properties
     ''' below follow the same rules.
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Movedate
             Else
-                Return (LoadItem(Serial).Movedate)
+                Return (LoadCheckedItem(Serial).Movedate)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -711,11 +727,12 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         ' Inside a caller's transaction the error is rethrown without logging.
-                        ' Outside one it is only logged, and the cache below is still updated.
+                        ' Outside one it is logged and rethrown, so the cache below is not updated.
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Movedate")
+                            Throw
 
 
                         End If
@@ -726,14 +743,14 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Movedate = Value
                 Else
 
-                    ' A cache created here holds only this field, with Serial 0. Later getters
-                    ' return its defaults for every other field instead of loading from the
+                    ' A cache created here holds only this field and Serial. Later getters for this
+                    ' Serial return its defaults for every other field instead of loading from the
                     ' database.
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Movedate = Value
                 End If
             End If
@@ -741,10 +758,10 @@ Public Class Income_DAO
     End Property
     Public Property Itype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Itype
             Else
-                Return (LoadItem(Serial).Itype)
+                Return (LoadCheckedItem(Serial).Itype)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -778,9 +795,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Itype")
+                            Throw
 
 
                         End If
@@ -791,11 +809,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Itype = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Itype = Value
                 End If
             End If
@@ -807,10 +825,10 @@ Public Class Income_DAO
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Movetext
             Else
-                Return (LoadItem(Serial).Movetext)
+                Return (LoadCheckedItem(Serial).Movetext)
             End If
         End Get
         Set(ByVal Value As String)
@@ -844,9 +862,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Movetext")
+                            Throw
 
 
                         End If
@@ -857,11 +876,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Movetext = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Movetext = Value
                 End If
             End If
@@ -869,10 +888,10 @@ Public Class Income_DAO
     End Property
     Public Property Safemove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Safemove
             Else
-                Return (LoadItem(Serial).Safemove)
+                Return (LoadCheckedItem(Serial).Safemove)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -906,9 +925,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Safemove")
+                            Throw
 
 
                         End If
@@ -919,11 +939,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Safemove = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Safemove = Value
                 End If
             End If
@@ -931,10 +951,10 @@ Public Class Income_DAO
     End Property
     Public Property Guard(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Guard
             Else
-                Return (LoadItem(Serial).Guard)
+                Return (LoadCheckedItem(Serial).Guard)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -968,9 +988,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Guard")
+                            Throw
 
 
                         End If
@@ -981,11 +1002,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Guard = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Guard = Value
                 End If
             End If
@@ -993,10 +1014,10 @@ Public Class Income_DAO
     End Property
     Public Property Bankmove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Bankmove
             Else
-                Return (LoadItem(Serial).Bankmove)
+                Return (LoadCheckedItem(Serial).Bankmove)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1030,9 +1051,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Bankmove")
+                            Throw
 
 
                         End If
@@ -1043,11 +1065,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Bankmove = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Bankmove = Value
                 End If
             End If
@@ -1055,10 +1077,10 @@ Public Class Income_DAO
     End Property
     Public Property Amount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Amount
             Else
-                Return (LoadItem(Serial).Amount)
+                Return (LoadCheckedItem(Serial).Amount)
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1092,9 +1114,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Amount")
+                            Throw
 
 
                         End If
@@ -1105,11 +1128,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Amount = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Amount = Value
                 End If
             End If
@@ -1117,10 +1140,10 @@ Public Class Income_DAO
     End Property
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Coin
             Else
-                Return (LoadItem(Serial).Coin)
+                Return (LoadCheckedItem(Serial).Coin)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1154,9 +1177,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Coin")
+                            Throw
 
 
                         End If
@@ -1167,11 +1191,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Coin = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Coin = Value
                 End If
             End If
@@ -1179,10 +1203,10 @@ Public Class Income_DAO
     End Property
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Coinrate
             Else
-                Return (LoadItem(Serial).Coinrate)
+                Return (LoadCheckedItem(Serial).Coinrate)
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1216,9 +1240,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Coinrate")
+                            Throw
 
 
                         End If
@@ -1229,11 +1254,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Coinrate = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Coinrate = Value
                 End If
             End If
@@ -1241,10 +1266,10 @@ Public Class Income_DAO
     End Property
     Public Property Cc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Cc
             Else
-                Return (LoadItem(Serial).Cc)
+                Return (LoadCheckedItem(Serial).Cc)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1278,9 +1303,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Cc")
+                            Throw
 
 
                         End If
@@ -1291,11 +1317,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Cc = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Cc = Value
                 End If
             End If
@@ -1303,10 +1329,10 @@ Public Class Income_DAO
     End Property
     Public Property Activity(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Activity
             Else
-                Return (LoadItem(Serial).Activity)
+                Return (LoadCheckedItem(Serial).Activity)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1340,9 +1366,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Activity")
+                            Throw
 
 
                         End If
@@ -1353,11 +1380,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Activity = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Activity = Value
                 End If
             End If
@@ -1370,10 +1397,10 @@ Public Class Income_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As DateTime
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             Else
-                Return (LoadItem(Serial).Servernow)
+                Return (LoadCheckedItem(Serial).Servernow)
             End If
         End Get
         Set(ByVal Value As DateTime)
@@ -1407,9 +1434,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Servernow")
+                            Throw
 
 
                         End If
@@ -1420,11 +1448,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Servernow = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Servernow = Value
                 End If
             End If
@@ -1432,10 +1460,10 @@ Public Class Income_DAO
     End Property
     Public Property Adjustment(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Adjustment
             Else
-                Return (LoadItem(Serial).Adjustment)
+                Return (LoadCheckedItem(Serial).Adjustment)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1467,9 +1495,10 @@ Public Class Income_DAO
                         If HasNoTrans = False Then cn.Close()
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Adjustment")
+                            Throw
                         End If
                     Finally
                         If HasNoTrans = False Then cn.Dispose()
@@ -1477,11 +1506,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Adjustment = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Adjustment = Value
                 End If
             End If
@@ -1489,10 +1518,10 @@ Public Class Income_DAO
     End Property
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Document
             Else
-                Return (LoadItem(Serial).Document)
+                Return (LoadCheckedItem(Serial).Document)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1526,9 +1555,10 @@ Public Class Income_DAO
 
                     Catch ex As Exception
                         If HasNoTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Income.Document")
+                            Throw
 
 
                         End If
@@ -1539,11 +1569,11 @@ Public Class Income_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If Not IsNothing(Me.DataObj) Then
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Document = Value
                 Else
 
-                    Me.DataObj = New IncomeInfo()
+                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Document = Value
                 End If
             End If
@@ -1681,14 +1711,14 @@ Public Class Income_DAO
                             Case EnumDataType.Txt
                                 Select Case Item.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt values are named after their column, so at most one
-                                        ' Txt criterion per column fits into one query. A Nothing
-                                        ' KeyValue raises here.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Item.ColName), GetSearchQuery(Item.KeyValue.ToString, Item.ContainsType)))
+                                        ' Txt values are named after their column and numbered by
+                                        ' their place in PList, so several Txt criteria per column
+                                        ' fit into one query. A Nothing KeyValue raises here.
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Item.ColName) & PList.Count, GetSearchQuery(Item.KeyValue.ToString, Item.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Item.ColName), Item.KeyValue.ToString))
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Item.ColName) & PList.Count, Item.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Item.ColName))
+                                .Append("@").Append(GetColumnName(Item.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Item.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
@@ -1743,9 +1773,8 @@ Public Class Income_DAO
         Dim SplitString As String = Str
         Dim SplitArr As Char() = New Char(0) {}
         SplitArr(0) = " "
-        ' Splitting on single spaces keeps an empty word for each repeated space, and each empty
-        ' word still gets a joining word.
-        lst = SplitString.Split(SplitArr)
+        ' Splitting on single spaces drops the empty word each repeated space would give.
+        lst = SplitString.Split(SplitArr, StringSplitOptions.RemoveEmptyEntries)
 
         With Result
             While I < lst.Length
@@ -1766,9 +1795,9 @@ Public Class Income_DAO
                         End Select
                     End If
                 End If
-                ' A word toggles quoted mode just by containing a quote, however many it has. So a
-                ' fully quoted word such as "cash" followed by bank yields "cash" near bank.
-                If lst(I).Contains("""") Then
+                ' A word toggles quoted mode when it holds an odd number of quotes. So a fully
+                ' quoted word such as "cash" followed by bank yields "cash" And bank.
+                If (lst(I).Length - lst(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If YesSeconedPart Then
                         YesSeconedPart = False
                     Else
@@ -1788,7 +1817,7 @@ Public Class Income_DAO
     ''' neighbouring words stay apart. "The cash of a bank" becomes "cash bank".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim noisewords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\" & _
+        Dim noisewords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\" & _
 "b\s?"
         Dim cleanstring As String
         cleanstring = System.Text.RegularExpressions.Regex.Replace(s, noisewords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)

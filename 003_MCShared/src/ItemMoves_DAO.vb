@@ -10,9 +10,8 @@ Public Class ItemMoves_DAO
     Implements IDisposable
 
     ''' <summary>
-    ''' The single cached row behind every column property. It is not keyed by serial. Whatever row
-    ''' LoadItem last stored, or whatever fields a setter last wrote, is what every getter returns,
-    ''' no matter which Serial the getter is given.
+    ''' The single cached row behind every column property: the row LoadItem last stored, or the
+    ''' fields a setter last wrote. A getter returns from it only for its own Serial.
     ''' </summary>
     Private DataObj As itemmoveInfo = Nothing
 
@@ -214,6 +213,13 @@ Public Class ItemMoves_DAO
         Return ItemObj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As itemmoveInfo
+        Dim Obj As itemmoveInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Itemmoves.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
 
     ''' <summary>
     ''' Serial 0 inserts a new row and returns its identity through the SaveResult. Any other Serial
@@ -390,9 +396,9 @@ Public Class ItemMoves_DAO
         Try
             If ExternalTrans = False Then
                 SqlConn.Open()
-                ' DBTrans is ByRef, so a caller who passed a variable holding Nothing gets back
-                ' this method's transaction, already committed or rolled back by the time the call
-                ' returns.
+                ' DBTrans is ByRef, so a caller who passed a variable holding Nothing holds this
+                ' method's transaction during the call. It is set back to Nothing once committed or
+                ' rolled back.
                 DBTrans = SqlConn.BeginTransaction
             End If
 
@@ -405,6 +411,7 @@ Public Class ItemMoves_DAO
 
             If ExternalTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 SqlConn.Close()
             End If
             Out_ = True
@@ -418,7 +425,9 @@ Public Class ItemMoves_DAO
             Else
                 If IsNothing(DBTrans) = False Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
+                SqlConn.Dispose()
             End If
         End Try
         Return Out_
@@ -436,7 +445,9 @@ Public Class ItemMoves_DAO
         Dim Serials As New List(Of Integer)
         ' Only the Serial column is fetched, and it runs on the caller's transaction when there is
         ' one, so the select and the deletes see the same data.
-        For Each Dr As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Dr As DataRow In Ds.Tables(0).Rows
             Serials.Add(Dr(GetColumnName(EnumColumns.Serial)))
         Next
 
@@ -506,7 +517,7 @@ Public Class ItemMoves_DAO
                     'Get the Primary Column
                     Dim ColNames() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For cId = 0 To ColNames.Length - 1
-                        If ColNames(cId).ToLower = "serial" Then
+                        If ColNames(cId).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             priCol = True
                             Exit For
@@ -559,6 +570,7 @@ Public Class ItemMoves_DAO
                     ' converted with CInt and written as literals.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' In paged mode the command holds two statements that share the same CTE text. For
                 ' example, with FromValue 11 and ToValue 20 it runs "with tbl as (select ...)
                 ' select * from tbl where RowNumber between 11 and 20;with tbl as (select
@@ -659,8 +671,9 @@ Public Class ItemMoves_DAO
         Using Command As New SqlCommand("", SqlConn)
             Try
                 ' Without a caller's transaction, this method opens the connection and begins a
-                ' transaction on it. DBTrans is ByRef, so the caller's variable receives that
-                ' transaction.
+                ' transaction on it. DBTrans is ByRef, so the caller's variable holds that
+                ' transaction during the call; it is set back to Nothing once committed or rolled
+                ' back.
                 If ExternalTrans = False Then
                     SqlConn.Open()
                     DBTrans = SqlConn.BeginTransaction
@@ -709,7 +722,7 @@ Public Class ItemMoves_DAO
                             ' A Deleted row's current values cannot be read, so the key comes from
                             ' the Original version. Running under the transaction, DeleteItem
                             ' throws on failure, and the whole batch then rolls back.
-                            DeleteItem(dr(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(dr(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                             Exit Select
                         Case Else
                             'Do nothing
@@ -717,6 +730,7 @@ Public Class ItemMoves_DAO
                 Next
                 If ExternalTrans = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     SqlConn.Close()
                 End If
                 Out_ = True
@@ -730,7 +744,9 @@ Public Class ItemMoves_DAO
                 Else
                     If IsNothing(DBTrans) = False Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
+                    SqlConn.Dispose()
                 End If
             End Try
         End Using
@@ -910,17 +926,16 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            ' Once anything is cached, the getter returns the cached value and ignores the Serial
-            ' argument. The row is loaded only when the cache is empty. LoadItem also fills the
-            ' cache, so the first serial read stays in effect until the cache is replaced or the
-            ' object is disposed. All the column properties below follow this same rule.
-            If IsNothing(DataObj) = False Then
+            ' When the cache holds this Serial, the getter returns the cached value. Otherwise the
+            ' row is loaded, and LoadItem also fills the cache with it. All the column properties
+            ' below follow this same rule.
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
-                ' If LoadItem fails it returns Nothing, and reading the member here throws
-                ' NullReferenceException. If no row has that serial, LoadItem returns a default
-                ' object, so the getter yields 0 and an empty object stays cached.
-                Return LoadItem(Serial).Movedate
+                ' If LoadItem fails it returns Nothing, and LoadCheckedItem then throws an exception
+                ' naming the Serial. If no row has that serial, LoadItem returns a default object,
+                ' so the getter yields 0 and an empty object stays cached.
+                Return LoadCheckedItem(Serial).Movedate
             End If
         End Get
         Set (value As Integer)
@@ -953,30 +968,29 @@ Public Class ItemMoves_DAO
                         Command.ExecuteNonQuery()
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
-                        ' With a caller's transaction, the failure is rethrown as a bare Exception
-                        ' before LogError runs. Nothing is logged here, and the original message
-                        ' and SqlException number do not travel with the new exception. The
-                        ' caller's transaction is left for the caller to roll back. Without a
-                        ' transaction, the error is logged and the setter returns normally.
+                        ' With a caller's transaction, the failure is rethrown before LogError runs,
+                        ' with the original as the new exception's inner exception. Nothing is
+                        ' logged here. The caller's transaction is left for the caller to roll back.
+                        ' Without a transaction, the error is logged and rethrown.
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Movedate")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
                 End Using
             End If
 
-            ' The cache is updated after the write whether or not the write succeeded. Without a
-            ' caller's transaction a failed write is logged and swallowed above, so the cache can
-            ' then hold a value the table does not.
+            ' The cache is updated only after a successful write, or when UpdateDB is False; a
+            ' failed write throws above.
             If UpdateInternalObj Then
                 ' With an empty cache, a setter creates a blank object that holds only this one
                 ' field. After that, getters for the other columns return the defaults (0, "" or
                 ' the default Date) rather than loading the row, because the cache is no longer
                 ' empty.
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Movedate = value
             End If
         End Set
@@ -991,10 +1005,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Store
             Else
-                Return LoadItem(Serial).Store
+                Return LoadCheckedItem(Serial).Store
             End If
         End Get
         Set (value As Integer)
@@ -1023,9 +1037,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Store")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1033,7 +1048,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Store = value
             End If
         End Set
@@ -1048,10 +1063,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return LoadItem(Serial).Itemcode
+                Return LoadCheckedItem(Serial).Itemcode
             End If
         End Get
         Set (value As Integer)
@@ -1080,9 +1095,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Itemcode")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1090,7 +1106,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Itemcode = value
             End If
         End Set
@@ -1105,10 +1121,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
-                Return LoadItem(Serial).Qtyin
+                Return LoadCheckedItem(Serial).Qtyin
             End If
         End Get
         Set (value As Decimal)
@@ -1137,9 +1153,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Qtyin")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1147,7 +1164,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Qtyin = value
             End If
         End Set
@@ -1162,10 +1179,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
-                Return LoadItem(Serial).Qtyout
+                Return LoadCheckedItem(Serial).Qtyout
             End If
         End Get
         Set (value As Decimal)
@@ -1194,9 +1211,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Qtyout")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1204,7 +1222,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Qtyout = value
             End If
         End Set
@@ -1219,10 +1237,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
-                Return LoadItem(Serial).Price
+                Return LoadCheckedItem(Serial).Price
             End If
         End Get
         Set (value As Decimal)
@@ -1251,9 +1269,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Price")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1261,7 +1280,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Price = value
             End If
         End Set
@@ -1276,10 +1295,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Document
             Else
-                Return LoadItem(Serial).Document
+                Return LoadCheckedItem(Serial).Document
             End If
         End Get
         Set (value As Integer)
@@ -1308,9 +1327,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Document")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1318,7 +1338,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Document = value
             End If
         End Set
@@ -1333,10 +1353,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Posdoc
             Else
-                Return LoadItem(Serial).Posdoc
+                Return LoadCheckedItem(Serial).Posdoc
             End If
         End Get
         Set (value As Integer)
@@ -1365,9 +1385,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Posdoc")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1375,7 +1396,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Posdoc = value
             End If
         End Set
@@ -1390,10 +1411,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
-                Return LoadItem(Serial).Movecode
+                Return LoadCheckedItem(Serial).Movecode
             End If
         End Get
         Set (value As Integer)
@@ -1422,9 +1443,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Movecode")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1432,7 +1454,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Movecode = value
             End If
         End Set
@@ -1447,10 +1469,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Salestaxes
             Else
-                Return LoadItem(Serial).Salestaxes
+                Return LoadCheckedItem(Serial).Salestaxes
             End If
         End Get
         Set (value As Decimal)
@@ -1479,9 +1501,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Salestaxes")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1489,7 +1512,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Salestaxes = value
             End If
         End Set
@@ -1505,10 +1528,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
-                Return LoadItem(Serial).Movetext
+                Return LoadCheckedItem(Serial).Movetext
             End If
         End Get
         Set (value As String)
@@ -1537,9 +1560,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Movetext")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1547,7 +1571,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Movetext = value
             End If
         End Set
@@ -1562,10 +1586,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Addvalue
             Else
-                Return LoadItem(Serial).Addvalue
+                Return LoadCheckedItem(Serial).Addvalue
             End If
         End Get
         Set (value As Decimal)
@@ -1594,9 +1618,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Addvalue")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1604,7 +1629,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Addvalue = value
             End If
         End Set
@@ -1620,10 +1645,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Batchno
             Else
-                Return LoadItem(Serial).Batchno
+                Return LoadCheckedItem(Serial).Batchno
             End If
         End Get
         Set (value As String)
@@ -1652,9 +1677,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Batchno")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1662,7 +1688,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Batchno = value
             End If
         End Set
@@ -1677,10 +1703,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discount
             Else
-                Return LoadItem(Serial).Discount
+                Return LoadCheckedItem(Serial).Discount
             End If
         End Get
         Set (value As Decimal)
@@ -1709,9 +1735,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Discount")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1719,7 +1746,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Discount = value
             End If
         End Set
@@ -1735,10 +1762,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discountprecentage
             Else
-                Return LoadItem(Serial).Discountprecentage
+                Return LoadCheckedItem(Serial).Discountprecentage
             End If
         End Get
         Set (value As Decimal)
@@ -1767,9 +1794,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Discountprecentage")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1777,7 +1805,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Discountprecentage = value
             End If
         End Set
@@ -1793,10 +1821,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set (value As String)
@@ -1825,9 +1853,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Remarks")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1835,7 +1864,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -1850,10 +1879,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2in
             Else
-                Return LoadItem(Serial).Qty2in
+                Return LoadCheckedItem(Serial).Qty2in
             End If
         End Get
         Set (value As Decimal)
@@ -1882,9 +1911,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Qty2in")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1892,7 +1922,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Qty2in = value
             End If
         End Set
@@ -1907,10 +1937,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2out
             Else
-                Return LoadItem(Serial).Qty2out
+                Return LoadCheckedItem(Serial).Qty2out
             End If
         End Get
         Set (value As Decimal)
@@ -1939,9 +1969,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Qty2out")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -1949,7 +1980,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Qty2out = value
             End If
         End Set
@@ -1964,10 +1995,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Relateditem
             Else
-                Return LoadItem(Serial).Relateditem
+                Return LoadCheckedItem(Serial).Relateditem
             End If
         End Get
         Set (value As Integer)
@@ -1996,9 +2027,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Relateditem")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2006,7 +2038,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Relateditem = value
             End If
         End Set
@@ -2021,10 +2053,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
-                Return LoadItem(Serial).Packsize
+                Return LoadCheckedItem(Serial).Packsize
             End If
         End Get
         Set (value As Decimal)
@@ -2053,9 +2085,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Packsize")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2063,7 +2096,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Packsize = value
             End If
         End Set
@@ -2078,10 +2111,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packcode
             Else
-                Return LoadItem(Serial).Packcode
+                Return LoadCheckedItem(Serial).Packcode
             End If
         End Get
         Set (value As Integer)
@@ -2110,9 +2143,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Packcode")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2120,7 +2154,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Packcode = value
             End If
         End Set
@@ -2135,10 +2169,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Worker
             Else
-                Return LoadItem(Serial).Worker
+                Return LoadCheckedItem(Serial).Worker
             End If
         End Get
         Set (value As Integer)
@@ -2167,9 +2201,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Worker")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2177,7 +2212,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Worker = value
             End If
         End Set
@@ -2192,10 +2227,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Avgbprice
             Else
-                Return LoadItem(Serial).Avgbprice
+                Return LoadCheckedItem(Serial).Avgbprice
             End If
         End Get
         Set (value As Decimal)
@@ -2224,9 +2259,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Avgbprice")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2234,7 +2270,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Avgbprice = value
             End If
         End Set
@@ -2250,10 +2286,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set (value As Date)
@@ -2282,9 +2318,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Servernow")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2292,7 +2329,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -2307,10 +2344,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Rentalcontract
             Else
-                Return LoadItem(Serial).Rentalcontract
+                Return LoadCheckedItem(Serial).Rentalcontract
             End If
         End Get
         Set (value As Integer)
@@ -2339,9 +2376,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.Rentalcontract")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2349,7 +2387,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.Rentalcontract = value
             End If
         End Set
@@ -2364,10 +2402,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LinkedTransType
             Else
-                Return LoadItem(Serial).LinkedTransType
+                Return LoadCheckedItem(Serial).LinkedTransType
             End If
         End Get
         Set (value As Integer)
@@ -2396,9 +2434,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.LinkedTransType")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2406,7 +2445,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.LinkedTransType = value
             End If
         End Set
@@ -2421,10 +2460,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LinkedTransID
             Else
-                Return LoadItem(Serial).LinkedTransID
+                Return LoadCheckedItem(Serial).LinkedTransID
             End If
         End Get
         Set (value As Integer)
@@ -2453,9 +2492,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.LinkedTransID")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2463,7 +2503,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.LinkedTransID = value
             End If
         End Set
@@ -2478,10 +2518,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C1
             Else
-                Return LoadItem(Serial).C1
+                Return LoadCheckedItem(Serial).C1
             End If
         End Get
         Set (value As Integer)
@@ -2510,9 +2550,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.C1")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2520,7 +2561,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.C1 = value
             End If
         End Set
@@ -2535,10 +2576,10 @@ Public Class ItemMoves_DAO
                            Optional UpdateInternalObj As Boolean = True,
                            Optional DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C2
             Else
-                Return LoadItem(Serial).C2
+                Return LoadCheckedItem(Serial).C2
             End If
         End Get
         Set (value As Integer)
@@ -2567,9 +2608,10 @@ Public Class ItemMoves_DAO
                         If Not ExternalTrans Then SqlConn.Close()
                     Catch Ex As Exception
                         If ExternalTrans Then
-                            Throw New Exception()
+                            Throw New Exception(Ex.Message, Ex)
                         End If
                         LogError(Ex, " ::Itemmoves.C2")
+                        Throw
                     Finally
                         If Not ExternalTrans Then SqlConn.Dispose()
                     End Try
@@ -2577,7 +2619,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New itemmoveInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
                 DataObj.C2 = value
             End If
         End Set
@@ -2832,14 +2874,15 @@ Public Class ItemMoves_DAO
                             Case EnumDataType.Txt
                                 Select Case Fillter.Operation
                                     Case EnumOperation.Contains
-                                        ' A Txt parameter is named after its column, so only one
-                                        ' Txt criterion per column can appear in a query. Contains
-                                        ' values are first rebuilt by GetSearchQuery.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fillter.ColName), GetSearchQuery(Fillter.KeyValue.ToString, Fillter.ContainsType)))
+                                        ' A Txt parameter is named after its column and numbered
+                                        ' by its place in PList, so several Txt criteria per column
+                                        ' can appear in a query. Contains values are first rebuilt
+                                        ' by GetSearchQuery.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Fillter.ColName) & PList.Count, GetSearchQuery(Fillter.KeyValue.ToString, Fillter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fillter.ColName), Fillter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Fillter.ColName) & PList.Count, Fillter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Fillter.ColName))
+                                .Append("@").Append(GetColumnName(Fillter.ColName)).Append(PList.Count - 1)
                                 Exit Select
                             Case EnumDataType.ListOfInteger
                                 ' The list text returned here is put straight into the SQL without
@@ -2903,9 +2946,9 @@ Public Class ItemMoves_DAO
     ''' </summary>
     Private Function GetSearchQuery(Str As String, Optional ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Out_ As New StringBuilder()
-        ' Splitting on single spaces means a double space yields an empty word. For example, "a
-        ' b" becomes "a And  And b".
-        Dim Words() As String = Str.Split(" ")
+        ' Splitting on spaces drops the empty word a double space would give, so "a  b" becomes
+        ' "a And b".
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim IsBetweenQouts As Boolean = False
         With Out_
@@ -2930,9 +2973,9 @@ Public Class ItemMoves_DAO
 
                 End If
 
-                ' Any word that contains a quote toggles the phrase state once, even if it holds
-                ' two quotes, as "abc" does.
-                If Words(i).Contains("""") Then
+                ' A word with an odd number of quotes toggles the phrase state, so one holding two
+                ' quotes, as "abc" does, leaves it as it was.
+                If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If IsBetweenQouts = True Then
                         IsBetweenQouts = False
                     Else
@@ -2986,13 +3029,13 @@ Public Class ItemMoves_DAO
     End Class
 
     ''' <summary>
-    ''' Removes common words, single digits and single letters other than i, matching whole words
+    ''' Removes common words, single digits and single letters, matching whole words
     ''' without regard to case. Each match is replaced by a space, then runs of whitespace are
     ''' collapsed and the result is trimmed. For example, "The box of 3 red cups" becomes "box red
     ''' cups".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim CleanedStr As String = System.Text.RegularExpressions.Regex.Replace(s, NoiseWords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         'remove duplicate spaces
         CleanedStr = System.Text.RegularExpressions.Regex.Replace(CleanedStr, "\s+", " ")

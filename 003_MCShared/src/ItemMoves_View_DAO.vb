@@ -83,12 +83,12 @@ Public Class ItemMoves_View_DAO
                 End If
 
                 If SortAdded = False Then
-                    ' EnumColumns has a Serial member, so this loop always finds it and unsorted
-                    ' pages are numbered in serial order. The Cols(0) fallback below is reached
-                    ' only if that member is renamed or removed.
+                    ' EnumColumns has a Serial member, so this loop finds it and unsorted pages are
+                    ' numbered in serial order. The Cols(0) fallback below is reached only when a
+                    ' group by leaves serial out.
                     Dim ColNames() As String = [Enum].GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To ColNames.Length - 1
-                        If ColNames(I).ToLower = "serial" Then
+                        If ColNames(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortAdded = True
                             Exit For
@@ -144,6 +144,7 @@ Public Class ItemMoves_View_DAO
                     ' before being written into the text.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' Adds a second statement that counts every row of tbl, ignoring the page range
                 ' and any top. A paged call therefore fills two tables: d0 holds the page rows and
                 ' d1 holds one row with RowsCount.
@@ -910,9 +911,9 @@ Public Class ItemMoves_View_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim sb As New StringBuilder
-        ' The input splits on single spaces, so two spaces in a row give an empty word, which
-        ' still gets a connector. An empty input returns an empty string.
-        Dim Subs As String() = Str.Split(" ")
+        ' The input splits on spaces, dropping the empty word two spaces in a row would give. An
+        ' empty input returns an empty string.
+        Dim Subs As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim I As Integer = 0
         Dim CloseQuotes As Boolean = False
         With sb
@@ -933,10 +934,9 @@ Public Class ItemMoves_View_DAO
                     End If
                 End If
 
-                ' The phrase state flips once per token that contains any quote. A single token
-                ' such as "word" therefore opens a phrase, and the words after it are joined with
-                ' near.
-                If Subs(I).Contains("""") Then
+                ' The phrase state flips once per token with an odd number of quotes. A single
+                ' token such as "word" therefore opens no phrase.
+                If (Subs(I).Length - Subs(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If CloseQuotes Then
                         CloseQuotes = False
                     Else
@@ -962,8 +962,8 @@ Public Class ItemMoves_View_DAO
          & "for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|" _
          & "make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|" _
          & "re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|" _
-         & " they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|" _
-         & "while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+         & "they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|" _
+         & "while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         ' Remove common noise words.
         Dim result As String = System.Text.RegularExpressions.Regex.Replace( _

@@ -116,6 +116,13 @@ Public Class ItemPrices_DAO
         End If
         Return ReturnedObj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As ItemPriceInfo
+        Dim Obj As ItemPriceInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ItemPrices.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
     ''' <summary>
     ''' Serial 0 inserts a new row and returns its identity in the SaveResult; any other Serial
     ''' updates that row. On any failure the result carries serial 0. With a shared transaction,
@@ -297,8 +304,8 @@ Public Class ItemPrices_DAO
         Try
             If ExistingConAndTrans = False Then
                 Con.Open()
-                ' DBTrans is ByRef, so the transaction created here is written back to the
-                ' caller's variable.
+                ' DBTrans is ByRef, so the transaction created here is held in the caller's variable
+                ' during the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = Con.BeginTransaction
             End If
             For Each itemserial In Serials
@@ -311,6 +318,7 @@ Public Class ItemPrices_DAO
             Next
             If ExistingConAndTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
             result = True
@@ -324,7 +332,9 @@ Public Class ItemPrices_DAO
                 ' to roll back.
                 If IsNothing(DBTrans) = False Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
+                Con.Dispose()
             End If
         End Try
         Return result
@@ -341,7 +351,9 @@ Public Class ItemPrices_DAO
 
         Dim DelSerials As New List(Of Integer)
         ' With a shared transaction a failed select throws here, so no delete is attempted.
-        For Each row As DataRow In GetDataTable(cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row As DataRow In Ds.Tables(0).Rows
             DelSerials.Add(row(GetColumnName(ItemPrices_DAO.EnumColumns.Serial)))
         Next
         If DeleteSomeItems(DelSerials, DBTrans) = True Then
@@ -399,12 +411,12 @@ Public Class ItemPrices_DAO
                     Sorted = False
                 End If
                 ' ROW_NUMBER() needs an ORDER BY, so without sort columns the rows are numbered by
-                ' serial. EnumColumns contains Serial, so this loop always finds it and the
-                ' Cols(0) fallback is not reached.
+                ' serial. EnumColumns contains Serial, so this loop finds it and the Cols(0)
+                ' fallback is reached only when a group by leaves serial out.
                 If Sorted = False Then
                     Dim x As String() = System.Enum.GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To x.Length - 1
-                        If x(i).ToLower = "serial" Then
+                        If x(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             Sorted = True
                             Exit For
@@ -449,6 +461,7 @@ Public Class ItemPrices_DAO
                     ' return the first 20 rows in sort order.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The snapshot x holds the whole CTE text ending in "select ", so this appends a
                 ' second statement that rebuilds tbl and counts all of its rows. Paging rows 11 to
                 ' 20 over 57 matching rows gives table d0 with rows 11 to 20 and table d1 with a
@@ -536,8 +549,8 @@ Public Class ItemPrices_DAO
             Try
                 If ExistingConAndTrans = False Then
                     Con.Open()
-                    ' DBTrans is ByRef, so the caller's variable receives the transaction created
-                    ' here.
+                    ' DBTrans is ByRef, so the caller's variable holds the transaction created here
+                    ' during the call. It is set back to Nothing once committed or rolled back.
                     DBTrans = Con.BeginTransaction()
                 End If
                 Comand.Transaction = DBTrans
@@ -572,11 +585,12 @@ Public Class ItemPrices_DAO
                             ' A deleted row's fields can only be read from its Original version;
                             ' reading the current version throws. Inside the transaction
                             ' DeleteItem throws on failure, which rolls back the whole batch.
-                            DeleteItem(row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If ExistingConAndTrans = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
                 Sucess = True
@@ -590,7 +604,9 @@ Public Class ItemPrices_DAO
                 Else
                     If IsNothing(DBTrans) = False Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
+                    Con.Dispose()
                 End If
             End Try
         End Using
@@ -784,14 +800,13 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Default Public Property Startdatetime(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            ' The cache is not keyed by Serial. Once DataObj is set, every get returns the cached
-            ' row's value and the Serial argument is ignored. The row is loaded only when the
-            ' cache is empty, and that load also fills the cache. If no row has that Serial, the
+            ' When DataObj holds this Serial, the get returns the cached row's value. Otherwise the
+            ' row is loaded, and that load also fills the cache. If no row has that Serial, the
             ' loaded object holds defaults and the get returns 0.
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Startdatetime
             Else
-                Return Me.LoadItem(Serial).Startdatetime
+                Return Me.LoadCheckedItem(Serial).Startdatetime
             End If
         End Get
         Set(ByVal value As Int32)
@@ -824,13 +839,14 @@ Public Class ItemPrices_DAO
                             DBCon.Close()
                         End If
                     Catch ex As Exception
-                        ' Inside a shared transaction the error is rethrown as a bare exception so
-                        ' the owner rolls back, and it is not logged on this path. With an own
-                        ' connection it is only logged, and the setter returns normally.
+                        ' Inside a shared transaction the error is rethrown, carried by a new
+                        ' exception, so the owner rolls back, and it is not logged on this path.
+                        ' With an own connection it is logged and rethrown.
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Startdatetime")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -840,12 +856,13 @@ Public Class ItemPrices_DAO
                 End Using
 
             End If
-            ' The cache is updated even when the database write failed and was only logged. When
-            ' there was no cache, a new ItemPriceInfo is created with only this field set. Later
-            ' gets of the other fields then return their defaults instead of loading the row.
+            ' The cache is updated only after a successful write or when UpdateDB is False. When
+            ' there was no cache for this Serial, a new ItemPriceInfo is created with only this
+            ' field set. Later gets of the other fields then return their defaults instead of
+            ' loading the row.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Startdatetime = value
             End If
@@ -857,10 +874,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Enddatetime(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Enddatetime
             Else
-                Return Me.LoadItem(Serial).Enddatetime
+                Return Me.LoadCheckedItem(Serial).Enddatetime
             End If
         End Get
         Set(ByVal value As Int32)
@@ -892,9 +909,10 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Enddatetime")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -905,8 +923,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Enddatetime = value
             End If
@@ -918,10 +936,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Itemcode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return Me.LoadItem(Serial).Itemcode
+                Return Me.LoadCheckedItem(Serial).Itemcode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -953,9 +971,10 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Itemcode")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -966,8 +985,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Itemcode = value
             End If
@@ -979,10 +998,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return Me.LoadItem(Serial).Status
+                Return Me.LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1014,9 +1033,10 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Status")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1027,8 +1047,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = value
             End If
@@ -1040,10 +1060,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Price(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
-                Return Me.LoadItem(Serial).Price
+                Return Me.LoadCheckedItem(Serial).Price
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1075,9 +1095,10 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Price")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1088,8 +1109,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Price = value
             End If
@@ -1101,10 +1122,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Fromqty(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Fromqty
             Else
-                Return Me.LoadItem(Serial).Fromqty
+                Return Me.LoadCheckedItem(Serial).Fromqty
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1136,9 +1157,10 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Fromqty")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1149,8 +1171,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Fromqty = value
             End If
@@ -1162,10 +1184,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Toqty(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Toqty
             Else
-                Return Me.LoadItem(Serial).Toqty
+                Return Me.LoadCheckedItem(Serial).Toqty
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1197,9 +1219,10 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Toqty")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1210,8 +1233,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Toqty = value
             End If
@@ -1223,10 +1246,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Packname(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packname
             Else
-                Return Me.LoadItem(Serial).Packname
+                Return Me.LoadCheckedItem(Serial).Packname
             End If
         End Get
         Set(ByVal value As String)
@@ -1258,9 +1281,10 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Packname")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1271,8 +1295,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Packname = value
             End If
@@ -1284,10 +1308,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Discount(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discount
             Else
-                Return Me.LoadItem(Serial).Discount
+                Return Me.LoadCheckedItem(Serial).Discount
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1319,9 +1343,10 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Discount")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1332,8 +1357,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Discount = value
             End If
@@ -1345,10 +1370,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property Offertype(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Offertype
             Else
-                Return Me.LoadItem(Serial).Offertype
+                Return Me.LoadCheckedItem(Serial).Offertype
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1380,9 +1405,10 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.Offertype")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1393,8 +1419,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.Offertype = value
             End If
@@ -1405,10 +1431,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property C1(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C1
             Else
-                Return Me.LoadItem(Serial).C1
+                Return Me.LoadCheckedItem(Serial).C1
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1440,9 +1466,10 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.C1")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1453,8 +1480,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.C1 = value
             End If
@@ -1465,10 +1492,10 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Property C2(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C2
             Else
-                Return Me.LoadItem(Serial).C2
+                Return Me.LoadCheckedItem(Serial).C2
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1500,9 +1527,10 @@ Public Class ItemPrices_DAO
                         End If
                     Catch ex As Exception
                         If ExistingConAndTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::ItemPrices.C2")
+                            Throw
                         End If
                     Finally
                         If ExistingConAndTrans = False Then
@@ -1513,8 +1541,8 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then
-                    DataObj = New ItemPriceInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New ItemPriceInfo With {.Serial = Serial}
                 End If
                 DataObj.C2 = value
             End If
@@ -1740,7 +1768,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Output As New StringBuilder
-        Dim x() As String = Str.Split(" ")
+        Dim x() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim I As Int32 = 0
         Dim ExactStr As Boolean = False
         With Output
@@ -1759,9 +1787,9 @@ Public Class ItemPrices_DAO
                         End Select
                     End If
                 End If
-                ' Any word holding a quote toggles phrase mode, whether it opens or closes the
-                ' phrase.
-                If x(I).Contains("""") = True Then
+                ' A word holding an odd number of quotes toggles phrase mode, whether it opens or
+                ' closes the phrase.
+                If (x(I).Length - x(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If ExactStr = True Then
                         ExactStr = False
                     Else
@@ -1781,7 +1809,7 @@ Public Class ItemPrices_DAO
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
         'http://en.wikipedia.org/wiki/Wikipedia:Stop_words
-        Dim Str As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim Str As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim noiseless As String = System.Text.RegularExpressions.Regex.Replace(s, Str, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         ' replace all groups of spaces by a single space
         noiseless = System.Text.RegularExpressions.Regex.Replace(noiseless, "\s+", " ")

@@ -9,8 +9,8 @@ Public Class ItemsAddOns_DAO
     Inherits SoftexDAO
     Implements IDisposable
     ''' <summary>
-    ''' One cached record for the whole instance, not keyed by Serial. It is shared by Itemcode,
-    ''' Status and Name.
+    ''' One cached record for the whole instance, used only for its own Serial. It is shared by
+    ''' Itemcode, Status and Name.
     ''' </summary>
     Private DataObj As ItemsAddOnInfo = Nothing
     Public Enum EnumColumns
@@ -114,6 +114,13 @@ Public Class ItemsAddOns_DAO
         If UpdateInternalObj Then DataObj = _DataObj
         Return _DataObj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As ItemsAddOnInfo
+        Dim Obj As ItemsAddOnInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("ItemsAddOns.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
     Public Function SaveData(ByVal Serial As Integer, ByVal Itemcode As Integer, ByVal Status As Integer, ByVal Name As String, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
         Dim ReturnObj As New SaveResult
         Dim Conn As SqlConnection = Nothing
@@ -199,15 +206,15 @@ Public Class ItemsAddOns_DAO
         If IsNothing(DBTrans) Then Conn = New SqlConnection(ConStr) Else Conn = DBTrans.Connection : IsInTrans = True
         Try
             ' Both Conn.Open and BeginTransaction run only when no transaction was passed in.
-            ' Because DBTrans is ByRef, a caller variable passed as Nothing ends up holding the
-            ' transaction created here.
+            ' Because DBTrans is ByRef, a caller variable passed as Nothing holds the transaction
+            ' created here during the call; it is set back to Nothing once committed or rolled back.
             If Not IsInTrans Then Conn.Open() : DBTrans = Conn.BeginTransaction
             For Each srl In Serials
                 If Me.DeleteItem(srl, DBTrans) <> EnumDeleteItemsAddOn.Success Then Throw New Exception
             Next
             ' Commit and Close happen only for a transaction this method opened. An empty Serials
             ' list commits an empty transaction and returns True.
-            If Not IsInTrans Then DBTrans.Commit() : Conn.Close()
+            If Not IsInTrans Then DBTrans.Commit() : DBTrans = Nothing : Conn.Close()
             ReturnValue = True
         Catch ex As Exception
             LogError(ex, " ::ItemsAddOns.DeleteSomeItems")
@@ -215,6 +222,8 @@ Public Class ItemsAddOns_DAO
             ' Rollback is done only for a transaction this method opened. A caller's transaction
             ' gets an exception instead.
             If IsInTrans Then Throw New Exception Else If Not (IsNothing(DBTrans)) Then DBTrans.Rollback()
+            DBTrans = Nothing
+            Conn.Dispose()
         End Try
         Return ReturnValue
     End Function
@@ -225,7 +234,9 @@ Public Class ItemsAddOns_DAO
         Dim Itemcodes As New List(Of Integer)
         ' The matching serials are read first and then deleted one by one. Without DBTrans the
         ' read and the deletes do not share a transaction.
-        For Each row As DataRow In Me.GetDataTable(Columns, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = Me.GetDataTable(Columns, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row As DataRow In Ds.Tables(0).Rows
             Itemcodes.Add(CType(row(GetColumnName(EnumColumns.Serial)), Integer))
         Next
         If DeleteSomeItems(Itemcodes, DBTrans) Then ReturnValue = True
@@ -271,12 +282,12 @@ Public Class ItemsAddOns_DAO
                     gotOrderBy = False
                 End If
                 If gotOrderBy = False Then
-                    ' EnumColumns contains Serial, so this loop always finds it and orders the row
-                    ' numbers by serial. The Cols(0) fallback below is reached only if that member
-                    ' is renamed.
+                    ' EnumColumns contains Serial, so this loop finds it and orders the row numbers
+                    ' by serial. The Cols(0) fallback below is reached only when a group by leaves
+                    ' serial out.
                     Dim sz() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To sz.Length - 1
-                        If sz(i).ToLower = "serial" Then
+                        If sz(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             gotOrderBy = True
                             Exit For
@@ -321,6 +332,7 @@ Public Class ItemsAddOns_DAO
                     ' the text.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 'Count(*)
                 .Append(";").Append(Str).Append(" count(*) as RowsCount from tbl")
                 Str = Nothing
@@ -361,7 +373,7 @@ Public Class ItemsAddOns_DAO
     End Function
     ''' <summary>
     ''' Writes Added and Modified rows as INSERT or UPDATE over the listed Columns, and deletes
-    ''' Deleted rows by PrimaryColumn. Unchanged and Detached rows are skipped. All of it runs in
+    ''' Deleted rows by Serial. Unchanged and Detached rows are skipped. All of it runs in
     ''' one transaction, and RowState is not reset afterwards.
     ''' </summary>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), ByVal PrimaryColumn As EnumColumns, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As Boolean
@@ -409,14 +421,16 @@ Public Class ItemsAddOns_DAO
                             ' A deleted row's current values cannot be read, so the key comes from
                             ' the Original version. DeleteItem throws inside the transaction,
                             ' which leads to the rollback below.
-                            DeleteItem(CType(row(GetColumnName(PrimaryColumn), DataRowVersion.Original), Integer), DBTrans)
+                            DeleteItem(CType(row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), Integer), DBTrans)
                     End Select
                 Next
-                If Not IsinTrans Then DBTrans.Commit() : Conn.Close()
+                If Not IsinTrans Then DBTrans.Commit() : DBTrans = Nothing : Conn.Close()
                 Return True
             Catch ex As Exception
                 LogError(ex, " ::ItemsAddOns.UpdateDataTable")
                 If IsinTrans Then Throw New Exception Else If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                Conn.Dispose()
                 Return False
             End Try
         End Using
@@ -460,10 +474,10 @@ Public Class ItemsAddOns_DAO
 
     Default Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            ' The cached record is returned whatever Serial is passed. A load happens only when
-            ' nothing is cached, and LoadItem then caches the loaded record.
-            If Not IsNothing(DataObj) Then Return DataObj.Itemcode
-            Return LoadItem(Serial).Itemcode
+            ' The cached record is returned when it holds this Serial. Otherwise a load happens,
+            ' and LoadItem then caches the loaded record.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Itemcode
+            Return LoadCheckedItem(Serial).Itemcode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -484,26 +498,27 @@ Public Class ItemsAddOns_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then Conn.Close()
                     Catch ex As Exception
-                        ' Outside a transaction a failed update is only logged. The cached value
-                        ' below is still changed.
-                        If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Itemcode")
+                        ' Outside a transaction a failed update is logged and rethrown, so the
+                        ' cached value below is not changed.
+                        If InTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ItemsAddOns.Itemcode")
+                        Throw
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
                     End Try
                 End Using
             End If
-            ' The cache is updated after the database write and also when UpdateDB is False, so it
-            ' can differ from the stored row.
+            ' The cache is updated after a successful database write, and also when UpdateDB is
+            ' False, so then it can differ from the stored row.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ItemsAddOnInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ItemsAddOnInfo With {.Serial = Serial}
                 DataObj.Itemcode = value
             End If
         End Set
     End Property
     Public Property [Status](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Status
-            Return LoadItem(Serial).Status
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
+            Return LoadCheckedItem(Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -523,22 +538,23 @@ Public Class ItemsAddOns_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then Conn.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Status")
+                        If InTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ItemsAddOns.Status")
+                        Throw
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ItemsAddOnInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ItemsAddOnInfo With {.Serial = Serial}
                 DataObj.Status = value
             End If
         End Set
     End Property
     Public Property [Name](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Name
-            Return LoadItem(Serial).Name
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
+            Return LoadCheckedItem(Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -558,14 +574,15 @@ Public Class ItemsAddOns_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then Conn.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception Else LogError(ex, " ::ItemsAddOns.Name")
+                        If InTrans Then Throw New Exception(ex.Message, ex)Else LogError(ex, " ::ItemsAddOns.Name")
+                        Throw
                     Finally
                         If Not (InTrans) Then Conn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New ItemsAddOnInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ItemsAddOnInfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
         End Set
@@ -656,12 +673,12 @@ Public Class ItemsAddOns_DAO
                             Case EnumDataType.Txt
                                 Select Case C.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlParameter("@" & GetColumnName(C.ColName), GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
 
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(C.ColName), C.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, C.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(C.ColName))
+                                .Append("@").Append(GetColumnName(C.ColName)).Append(PList.Count - 1)
                             ' ListOfInteger is written through GetSerialsStrFromList instead of a
                             ' parameter.
                             Case EnumDataType.ListOfInteger : .Append(Me.GetSerialsStrFromList(C.KeyValue))
@@ -692,13 +709,13 @@ Public Class ItemsAddOns_DAO
     End Function
     ''' <summary>
     ''' Builds a full-text term from space-separated words. "red car" with And_ gives "red And car".
-    ''' A word containing a double quote toggles phrase mode, where words are joined by " near ":
-    ''' "big red" in quotes gives "big near red" in quotes. No separator is written next to a lone
-    ''' quote.
+    ''' A word with an odd number of double quotes toggles phrase mode, where words are joined by "
+    ''' near ": "big red" in quotes gives "big near red" in quotes. No separator is written next to
+    ''' a lone quote.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim ReturnStr As New StringBuilder
-        Dim W() As String = Str.Split(" "c)
+        Dim W() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim I As Integer = 0
         Dim _near As Boolean = False
         With ReturnStr
@@ -715,7 +732,7 @@ Public Class ItemsAddOns_DAO
                     End If
 
                 End If
-                If W(I).Contains(Chr(34)) Then
+                If (W(I).Length - W(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If _near Then _near = False Else _near = True
                 End If
                 ReturnStr.Append(W(I))
@@ -734,9 +751,9 @@ Public Class ItemsAddOns_DAO
            "has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|" + _
            "make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|" + _
            "our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|" + _
-           "the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|" + _
+           "the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|" + _
            "very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|" + _
-           "you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+           "you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim Result As String = Text.RegularExpressions.Regex.Replace(s, Pattern, " ", Text.RegularExpressions.RegexOptions.IgnoreCase)
         Result = Text.RegularExpressions.Regex.Replace(Result, "\s+", " ")
         Return Result.Trim()

@@ -97,6 +97,13 @@ Public Class Items_PriceChangesLog_DAO
         End If
         Return DataObj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As Items_PriceChangesLogInfo
+        Dim Obj As Items_PriceChangesLogInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Items_PriceChangesLog.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
 #End Region
 
 #Region "SaveData"
@@ -283,6 +290,7 @@ Public Class Items_PriceChangesLog_DAO
             Next
             If Not IsInnerConnection Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 DBCon.Close()
             End If
             DeleteDone = True
@@ -295,6 +303,8 @@ Public Class Items_PriceChangesLog_DAO
                 Throw New Exception
             End If
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
+            DBCon.Dispose()
         End Try
         Return DeleteDone
     End Function
@@ -311,7 +321,9 @@ Public Class Items_PriceChangesLog_DAO
         Dim Cols As New List(Of EnumColumns)
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Int32)
-        For Each Row As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             Serials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
@@ -360,11 +372,12 @@ Public Class Items_PriceChangesLog_DAO
                     Else
                         IsSort = False
                     End If
-                    ' With no sort columns the row numbers follow serial.
+                    ' With no sort columns the row numbers follow serial, unless a group by leaves
+                    ' serial out.
                     If Not IsSort Then
                         Dim ColNames = System.Enum.GetNames(GetType(EnumColumns))
                         For i As Integer = 0 To ColNames.Length - 1
-                            If ColNames(i).ToLower = "serial" Then
+                            If ColNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                                 .Append("serial")
                                 IsSort = True
                                 Exit For
@@ -412,6 +425,7 @@ Public Class Items_PriceChangesLog_DAO
                         ' bounds are converted with CInt.
                         .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                     End If
+                    .Append(" order by RowNumber")
                     .Append(";").Append(sss).Append(" count(*) as RowsCount from tbl")
                     sss = Nothing
                 End If
@@ -494,9 +508,9 @@ Public Class Items_PriceChangesLog_DAO
             Try
                 If Not IsInnerConnection Then
                     DBCon.Open()
-                    ' DBTrans is ByRef, so a caller that passed a variable holding Nothing gets
-                    ' this transaction back. By the time the method returns, it is already
-                    ' committed or rolled back.
+                    ' DBTrans is ByRef, so a caller that passed a variable holding Nothing holds
+                    ' this transaction during the call. It is set back to Nothing once committed or
+                    ' rolled back.
                     DBTrans = DBCon.BeginTransaction
                 End If
                 DBCmd.Transaction = DBTrans
@@ -533,11 +547,12 @@ Public Class Items_PriceChangesLog_DAO
                             ' current value throws. The return of DeleteItem is not checked
                             ' because inside a transaction it throws on failure. That exception
                             ' reaches the catch below, which rolls everything back.
-                            DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
                 If Not IsInnerConnection Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     DBCon.Close()
                 End If
                 result = True
@@ -551,6 +566,8 @@ Public Class Items_PriceChangesLog_DAO
                     Throw New Exception
                 End If
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                DBCon.Dispose()
             End Try
         End Using
         Return result
@@ -646,16 +663,16 @@ Public Class Items_PriceChangesLog_DAO
 #Region "Get Properties From Table"
     ''' <summary>
     ''' This is the default property, so dao(serial) reads or writes Itemcode. The getter returns
-    ''' the cached object's value whenever any object is cached, whatever Serial is passed. Serial
-    ''' only matters when nothing is cached, and then LoadItem also caches that row. If that load
+    ''' the cached object's value when the cached object holds this Serial. Otherwise LoadItem
+    ''' loads Serial and also caches that row. If that load
     ''' fails, LoadItem returns Nothing and the read throws.
     ''' </summary>
     Default Public Overloads Property Itemcode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Itemcode
             End If
-            Return LoadItem(Serial).Itemcode
+            Return LoadCheckedItem(Serial).Itemcode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -684,14 +701,15 @@ Public Class Items_PriceChangesLog_DAO
                         DBCmd.ExecuteNonQuery()
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
-                        ' Inside a caller's transaction the error is rethrown as a plain Exception
-                        ' before logging and with no details, so the caller aborts and the cache
-                        ' below is left untouched. With its own connection the error is logged and
-                        ' swallowed, and the cache is still updated with the unsaved value.
+                        ' Inside a caller's transaction the error is rethrown before logging,
+                        ' carried by a new Exception, so the caller aborts and the cache below is
+                        ' left untouched. With its own connection the error is logged and rethrown,
+                        ' so the cache is left untouched too.
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Itemcode")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
@@ -700,8 +718,8 @@ Public Class Items_PriceChangesLog_DAO
             If UpdateInternalObj Then
                 ' With no cached object a new one is created holding only this field. Later reads
                 ' of the other fields then return its zero defaults instead of loading the row.
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Itemcode = value
             End If
@@ -712,10 +730,10 @@ Public Class Items_PriceChangesLog_DAO
     ''' </summary>
     Public Overloads Property FieldType(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.FieldType
             End If
-            Return LoadItem(Serial).FieldType
+            Return LoadCheckedItem(Serial).FieldType
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -743,17 +761,18 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.FieldType")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.FieldType = value
             End If
@@ -761,10 +780,10 @@ Public Class Items_PriceChangesLog_DAO
     End Property
     Public Overloads Property Servernowx(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernowx
             End If
-            Return LoadItem(Serial).Servernowx
+            Return LoadCheckedItem(Serial).Servernowx
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -792,17 +811,18 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Servernowx")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Servernowx = value
             End If
@@ -810,10 +830,10 @@ Public Class Items_PriceChangesLog_DAO
     End Property
     Public Overloads Property Originalfieldvalue(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Originalfieldvalue
             End If
-            Return LoadItem(Serial).Originalfieldvalue
+            Return LoadCheckedItem(Serial).Originalfieldvalue
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -841,17 +861,18 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Originalfieldvalue")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Originalfieldvalue = value
             End If
@@ -859,10 +880,10 @@ Public Class Items_PriceChangesLog_DAO
     End Property
     Public Overloads Property Newfieldvalue(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Newfieldvalue
             End If
-            Return LoadItem(Serial).Newfieldvalue
+            Return LoadCheckedItem(Serial).Newfieldvalue
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -890,17 +911,18 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Newfieldvalue")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Newfieldvalue = value
             End If
@@ -908,10 +930,10 @@ Public Class Items_PriceChangesLog_DAO
     End Property
     Public Overloads Property Scode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Scode
             End If
-            Return LoadItem(Serial).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -939,17 +961,18 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Scode")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Scode = value
             End If
@@ -957,10 +980,10 @@ Public Class Items_PriceChangesLog_DAO
     End Property
     Public Overloads Property Servernow(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As DateTime
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             End If
-            Return LoadItem(Serial).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As DateTime)
             If UpdateDB Then
@@ -988,17 +1011,18 @@ Public Class Items_PriceChangesLog_DAO
                         If Not IsInnerConnection Then DBCon.Close()
                     Catch ex As Exception
                         If IsInnerConnection Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::Items_PriceChangesLog.Servernow")
+                        Throw
                     Finally
                         If Not IsInnerConnection Then DBCon.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New Items_PriceChangesLogInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Servernow = value
             End If
@@ -1176,14 +1200,15 @@ Public Class Items_PriceChangesLog_DAO
                             Case EnumDataType.Txt
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after their column, for example
-                                        ' @Itemcode, and KeyValue must not be Nothing here since
+                                        ' Txt parameters are named after their column and numbered
+                                        ' by their place in PList, for example @Itemcode0, and
+                                        ' KeyValue must not be Nothing here since
                                         ' ToString is called on it.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Int32))))
                             Case EnumDataType.Int
@@ -1229,14 +1254,14 @@ Public Class Items_PriceChangesLog_DAO
 
 #Region "IN Filter string"
     ''' <summary>
-    ''' Words split on single spaces are joined by " And " or " Or " according to ContainsType.
+    ''' Words split on spaces are joined by " And " or " Or " according to ContainsType.
     ''' Words inside a double-quoted phrase are joined by " near " instead. With And_, the input red
     ''' "big box" car gives red And "big near box" And car. A quote standing alone as a word gets no
     ''' " near " beside it, so a phrase with spaced quotes around big and box gives "big near box".
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim sb As New StringBuilder
-        Dim Strings As String() = Str.Split(" "c)
+        Dim Strings As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim I As Integer = 0
         Dim IsSentence As Boolean = False
         With sb
@@ -1255,9 +1280,9 @@ Public Class Items_PriceChangesLog_DAO
                         End Select
                     End If
                 End If
-                ' Any word containing a quote toggles phrase mode once, so quotes are expected on
+                ' A word with an odd number of quotes toggles phrase mode, so quotes are expected on
                 ' the outer words of a phrase.
-                If Strings(I).Contains("""") Then
+                If (Strings(I).Length - Strings(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If IsSentence Then
                         IsSentence = False
                     Else
@@ -1274,12 +1299,12 @@ Public Class Items_PriceChangesLog_DAO
 
 #Region "Taken"
     ''' <summary>
-    ''' Removes the listed common words, single digits and most single letters as whole words,
+    ''' Removes the listed common words, single digits and single letters as whole words,
     ''' ignoring case. It then collapses whitespace and trims. "The red box of 3 items" gives "red
     ''' box items".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim pattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim pattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim temp As String = System.Text.RegularExpressions.Regex.Replace(s, pattern, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         temp = System.Text.RegularExpressions.Regex.Replace(temp, "\s+", " ")
         Return temp.Trim

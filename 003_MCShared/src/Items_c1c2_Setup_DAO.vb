@@ -12,7 +12,7 @@ Imports System.Text.RegularExpressions
 Public Class Items_c1c2_Setup_DAO : Inherits SoftexDAO  : Implements IDisposable
 ''' <summary>
 ''' Cache of the last record loaded through LoadItem or written through a property setter. The
-''' property getters return from it whenever it is set, whatever Serial they are given.
+''' property getters return from it only when it holds the Serial they are given.
 ''' </summary>
 Private DataObj As Items_c1c2_SetupInfo = Nothing
 Private disposedValue As Boolean = False        ' To detect redundant calls
@@ -164,6 +164,13 @@ Public Function LoadItem(ByVal Serial As Integer, Optional ByVal UpdateInternalO
     Return ObjectInformation
 End Function
 
+' Loads the record for a property getter and throws when the load fails.
+Private Function LoadCheckedItem(ByVal Serial As Integer) As Items_c1c2_SetupInfo
+    Dim Obj As Items_c1c2_SetupInfo = LoadItem(Serial)
+    If IsNothing(Obj) Then Throw New Exception("Items_c1c2_Setup.LoadItem failed for Serial " & Serial.ToString())
+    Return Obj
+End Function
+
 Public Function SaveData(ByVal Serial As Integer, ByVal Itemcode As Integer, ByVal SideType As Integer, ByVal Sidecode As Integer, ByVal BuyPriceModifier As Decimal, ByVal SellPrice1Modifier As Decimal, ByVal SellPrice2Modifier As Decimal, ByVal Sellprice3Modifier As Decimal, ByVal Sellprice4modifier As Decimal, ByVal Scode As Integer, ByVal Displayorder As Integer,Optional ByRef DBTrans As SqlTransaction = Nothing) As SaveResult
 	Dim Res As New SaveResult
     Dim DBCon As SqlConnection = Nothing
@@ -298,8 +305,8 @@ Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRe
 	Try
 		If Not ExtCon Then
 			DBCon.Open()
-			' DBTrans is ByRef, so a caller who passed a variable holding Nothing gets this
-			' transaction back in it.
+			' DBTrans is ByRef, so a caller who passed a variable holding Nothing holds this
+			' transaction during the call. It is set back to Nothing once committed or rolled back.
 			DBTrans = DBCon.BeginTransaction()
 		End If
 		For Each Serial As Integer In Serials
@@ -311,6 +318,7 @@ Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRe
 		Next
 		If Not ExtCon Then
 			DBTrans.Commit()
+			DBTrans = Nothing
 			DBCon.Close()
 		End If
 		Res = True
@@ -323,6 +331,8 @@ Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRe
 			Throw New Exception
 		End If
 		If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+		DBTrans = Nothing
+		DBCon.Dispose()
 	End Try
 	Return Res
 End Function
@@ -335,7 +345,9 @@ Public Function DeleteSomeItems(ByVal Filters As List(Of Criteria), Optional ByR
 	Dim Cols As New List(Of EnumColumns)
 	Cols.Add(EnumColumns.Serial)
 	Dim Serials As New List(Of Integer)
-	For Each Row As DataRow In GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans).Tables(0).Rows
+	Dim Ds As DataSet = GetDataTable(Cols, Filters, Nothing, 0, Nothing, False, Nothing, DBTrans)
+	If Ds.Tables.Count = 0 Then Return False
+	For Each Row As DataRow In Ds.Tables(0).Rows
 		Serials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
 	Next
 	If DeleteSomeItems(Serials, DBTrans) Then
@@ -382,11 +394,12 @@ Public Function GetDataTable(ByVal Cols As List(Of EnumColumns), ByVal Filters A
 			Else
 				SortFound = False
 			End If
-			' Without sort columns, numbering falls back to serial, which EnumColumns contains.
+			' Without sort columns, numbering falls back to serial, which EnumColumns contains,
+			' unless a group by leaves serial out.
 			If Not SortFound Then
 				Dim ColNames As String() = [Enum].GetNames(GetType(EnumColumns))
 				For Ctr As Integer = 0 To ColNames.Length - 1
-					If ColNames(Ctr).ToLower = "serial" Then
+					If ColNames(Ctr).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
 						.Append("serial")
 						SortFound = True
 						Exit For
@@ -425,6 +438,7 @@ Public Function GetDataTable(ByVal Cols As List(Of EnumColumns), ByVal Filters A
 			If RowNumber.Enable Then
 				.Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
 			End If
+			.Append(" order by RowNumber")
 			.Append(";").Append(FirstPart).Append(" count(*) as RowsCount from tbl")
 			FirstPart = Nothing
 		End If
@@ -535,11 +549,12 @@ Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List
 					Case DataRowState.Deleted
 						' A deleted row's current values cannot be read, so the key comes from its
 						' Original version.
-						DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+						DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
 				End Select
 			Next
 			If Not ExtCon Then
 				DBTrans.Commit()
+				DBTrans = Nothing
 				DBCon.Close()
 			End If
 			Res = True
@@ -552,6 +567,8 @@ Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List
 				Throw New Exception
 			End If
 			If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+			DBTrans = Nothing
+			DBCon.Dispose()
 		End Try
 	End Using
 	Return Res
@@ -646,16 +663,16 @@ End Function
 #Region "ItemCode Property"
 ''' <summary>
 ''' Default property, so dao(serial) reads or writes Itemcode, and each field property below follows
-''' the same pattern. The getter returns the cached DataObj value when one exists, even for a
-''' different Serial; otherwise it loads the row and caches it. The setter writes the column when
+''' the same pattern. The getter returns the cached DataObj value when it holds this Serial;
+''' otherwise it loads the row and caches it. The setter writes the column when
 ''' UpdateDB is True, then updates the cache when UpdateInternalObj is True.
 ''' </summary>
 Default Public Property [Itemcode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Itemcode
 		Else
-			Return LoadItem(Serial, True).Itemcode
+			Return LoadCheckedItem(Serial).Itemcode
 		End If
 	End Get
 	Set(ByVal Value As Integer)
@@ -684,13 +701,14 @@ Default Public Property [Itemcode] (ByVal Serial As Integer, Optional ByVal Upda
 					DBComm.ExecuteNonQuery()
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
-					' Inside a caller's transaction the failure is thrown as a bare Exception and
-					' not logged here. Without one it is logged, and the cache below is still
-					' updated.
+					' Inside a caller's transaction the failure is thrown, carried by a new
+					' Exception, and not logged here. Without one it is logged and rethrown, so the
+					' cache below is not updated.
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Itemcode")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -698,7 +716,7 @@ Default Public Property [Itemcode] (ByVal Serial As Integer, Optional ByVal Upda
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Itemcode = Value
 		End If
 	End Set
@@ -707,10 +725,10 @@ End Property
 #Region "SideType Property"
 Public Property [SideType] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.SideType
 		Else
-			Return LoadItem(Serial, True).SideType
+			Return LoadCheckedItem(Serial).SideType
 		End If
 	End Get
 	Set(ByVal Value As Integer)
@@ -739,9 +757,10 @@ Public Property [SideType] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.SideType")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -749,7 +768,7 @@ Public Property [SideType] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.SideType = Value
 		End If
 	End Set
@@ -758,10 +777,10 @@ End Property
 #Region "Sidecode Property"
 Public Property [Sidecode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Sidecode
 		Else
-			Return LoadItem(Serial, True).Sidecode
+			Return LoadCheckedItem(Serial).Sidecode
 		End If
 	End Get
 	Set(ByVal Value As Integer)
@@ -790,9 +809,10 @@ Public Property [Sidecode] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Sidecode")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -800,7 +820,7 @@ Public Property [Sidecode] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Sidecode = Value
 		End If
 	End Set
@@ -809,10 +829,10 @@ End Property
 #Region "BuyPriceModifier Property"
 Public Property [BuyPriceModifier] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.BuyPriceModifier
 		Else
-			Return LoadItem(Serial, True).BuyPriceModifier
+			Return LoadCheckedItem(Serial).BuyPriceModifier
 		End If
 	End Get
 	Set(ByVal Value As Decimal)
@@ -841,9 +861,10 @@ Public Property [BuyPriceModifier] (ByVal Serial As Integer, Optional ByVal Upda
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.BuyPriceModifier")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -851,7 +872,7 @@ Public Property [BuyPriceModifier] (ByVal Serial As Integer, Optional ByVal Upda
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.BuyPriceModifier = Value
 		End If
 	End Set
@@ -860,10 +881,10 @@ End Property
 #Region "SellPrice1Modifier Property"
 Public Property [SellPrice1Modifier] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.SellPrice1Modifier
 		Else
-			Return LoadItem(Serial, True).SellPrice1Modifier
+			Return LoadCheckedItem(Serial).SellPrice1Modifier
 		End If
 	End Get
 	Set(ByVal Value As Decimal)
@@ -892,9 +913,10 @@ Public Property [SellPrice1Modifier] (ByVal Serial As Integer, Optional ByVal Up
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.SellPrice1Modifier")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -902,7 +924,7 @@ Public Property [SellPrice1Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.SellPrice1Modifier = Value
 		End If
 	End Set
@@ -911,10 +933,10 @@ End Property
 #Region "SellPrice2Modifier Property"
 Public Property [SellPrice2Modifier] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.SellPrice2Modifier
 		Else
-			Return LoadItem(Serial, True).SellPrice2Modifier
+			Return LoadCheckedItem(Serial).SellPrice2Modifier
 		End If
 	End Get
 	Set(ByVal Value As Decimal)
@@ -943,9 +965,10 @@ Public Property [SellPrice2Modifier] (ByVal Serial As Integer, Optional ByVal Up
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.SellPrice2Modifier")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -953,7 +976,7 @@ Public Property [SellPrice2Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.SellPrice2Modifier = Value
 		End If
 	End Set
@@ -962,10 +985,10 @@ End Property
 #Region "Sellprice3Modifier Property"
 Public Property [Sellprice3Modifier] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Sellprice3Modifier
 		Else
-			Return LoadItem(Serial, True).Sellprice3Modifier
+			Return LoadCheckedItem(Serial).Sellprice3Modifier
 		End If
 	End Get
 	Set(ByVal Value As Decimal)
@@ -994,9 +1017,10 @@ Public Property [Sellprice3Modifier] (ByVal Serial As Integer, Optional ByVal Up
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Sellprice3Modifier")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -1004,7 +1028,7 @@ Public Property [Sellprice3Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Sellprice3Modifier = Value
 		End If
 	End Set
@@ -1013,10 +1037,10 @@ End Property
 #Region "Sellprice4modifier Property"
 Public Property [Sellprice4modifier] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Sellprice4modifier
 		Else
-			Return LoadItem(Serial, True).Sellprice4modifier
+			Return LoadCheckedItem(Serial).Sellprice4modifier
 		End If
 	End Get
 	Set(ByVal Value As Decimal)
@@ -1045,9 +1069,10 @@ Public Property [Sellprice4modifier] (ByVal Serial As Integer, Optional ByVal Up
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Sellprice4modifier")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -1055,7 +1080,7 @@ Public Property [Sellprice4modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Sellprice4modifier = Value
 		End If
 	End Set
@@ -1064,10 +1089,10 @@ End Property
 #Region "Scode Property"
 Public Property [Scode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Scode
 		Else
-			Return LoadItem(Serial, True).Scode
+			Return LoadCheckedItem(Serial).Scode
 		End If
 	End Get
 	Set(ByVal Value As Integer)
@@ -1096,9 +1121,10 @@ Public Property [Scode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boo
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Scode")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -1106,7 +1132,7 @@ Public Property [Scode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boo
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Scode = Value
 		End If
 	End Set
@@ -1115,10 +1141,10 @@ End Property
 #Region "Displayorder Property"
 Public Property [Displayorder] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
 	Get
-		If IsNothing(DataObj) = False Then
+		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Displayorder
 		Else
-			Return LoadItem(Serial, True).Displayorder
+			Return LoadCheckedItem(Serial).Displayorder
 		End If
 	End Get
 	Set(ByVal Value As Integer)
@@ -1147,9 +1173,10 @@ Public Property [Displayorder] (ByVal Serial As Integer, Optional ByVal UpdateDB
 					If Not ExtCon Then DBCon.Close()
 				Catch ex As Exception
 					If ExtCon Then
-						Throw New Exception
+						Throw New Exception(ex.Message, ex)
 					Else
 						LogError(ex, " ::Items_c1c2_Setup.Displayorder")
+						Throw
 					End If
 				Finally
 					If Not ExtCon Then DBCon.Dispose()
@@ -1157,7 +1184,7 @@ Public Property [Displayorder] (ByVal Serial As Integer, Optional ByVal UpdateDB
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) Then DataObj = New Items_c1c2_SetupInfo
+			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
 			DataObj.Displayorder = Value
 		End If
 	End Set
@@ -1269,13 +1296,14 @@ Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As L
 						Case SoftexDAO.EnumDataType.Txt
 							Select Case FItm.Operation
 								Case EnumOperation.Contains
-									' The parameter is named after the column, so one call can
-									' hold only one text filter per column.
-									PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName), GetSearchQuery(FItm.KeyValue.ToString, FItm.ContainsType)))
+									' The parameter is named after the column and numbered by its
+									' place in PList, so one call can hold several text filters
+									' per column.
+									PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, GetSearchQuery(FItm.KeyValue.ToString, FItm.ContainsType)))
 								Case Else
-									PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName), FItm.KeyValue.ToString))
+									PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, FItm.KeyValue.ToString))
 							End Select
-							.Append("@").Append(GetColumnName(FItm.ColName))
+							.Append("@").Append(GetColumnName(FItm.ColName)).Append(PList.Count - 1)
 						' List, Int, range and other values go into the SQL text as written, not
 						' as parameters. For a range, FromValue 5 and ToValue 9 give "5 And 9"
 						' after the operator.
@@ -1309,14 +1337,14 @@ Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As L
 End Function
 ''' <summary>
 ''' Turns a phrase into a search condition for Contains. Words are joined by " And " or " Or "
-''' according to ContainsType. A word holding a quote toggles phrase mode, in which words are joined
-''' by " near " instead. Example: red blue with And_ gives "red And blue"; the same two words in
-''' quotes give "red near blue" with the quotes kept.
+''' according to ContainsType. A word holding an odd number of quotes toggles phrase mode, in which
+''' words are joined by " near " instead. Example: red blue with And_ gives "red And blue"; the same
+''' two words in quotes give "red near blue" with the quotes kept.
 ''' </summary>
 Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
 	Dim SBuild As New StringBuilder
 	With SBuild
-		Dim SArr As String() = Str.Split(" ")
+		Dim SArr As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 		Dim ctr As Integer = 0
 		Dim Near As Boolean = False
         For ctr = 0 To SArr.Length - 1
@@ -1335,7 +1363,7 @@ Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType
                         .Append(" Or ")
                 End Select
             End If
-            If SArr(ctr).Contains("""") Then
+            If (SArr(ctr).Length - SArr(ctr).Replace("""", "").Length) Mod 2 = 1 Then
 				If Near = True Then
 					Near = False
 				Else
@@ -1352,7 +1380,7 @@ End Function
 ''' then collapses whitespace and trims. Example: "The red box" gives "red box".
 ''' </summary>
 Public Function StripNoiseWords(ByVal s As String) As String
-    Const noiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+    Const noiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
     ' Remove noise words from query
     Dim query As String = Regex.Replace(s, noiseWords, " ", RegexOptions.IgnoreCase)
     ' tidy up whitespace    

@@ -117,6 +117,13 @@ Public Class LCExpDetails_DAO
 
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As LCExpDetailInfo
+        Dim Obj As LCExpDetailInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("LCExpDetails.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     Public Function SaveData(Serial As Int32,
  _
                             Lc As Int32,
@@ -301,6 +308,7 @@ Public Class LCExpDetails_DAO
 
             If ISExternalCon = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
 
@@ -313,8 +321,10 @@ Public Class LCExpDetails_DAO
                 Throw New Exception
             ElseIf IsNothing(DBTrans) = False Then
                 DBTrans.Rollback()
+                DBTrans = Nothing
 
             End If
+            Con.Dispose()
         Finally
 
         End Try
@@ -329,7 +339,9 @@ Public Class LCExpDetails_DAO
 
 
         Dim ListLCExpDetails As New List(Of Int32)
-        For Each LCExpDetail As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each LCExpDetail As DataRow In Ds.Tables(0).Rows
             ListLCExpDetails.Add(LCExpDetail.Item(GetColumnName(EnumColumns.Serial)))
         Next
 
@@ -392,7 +404,7 @@ Public Class LCExpDetails_DAO
                     'sort by  serial
                     Dim Names As String() = [Enum].GetNames(GetType(EnumColumns))
                     For i As Int32 = 0 To Names.Length - 1
-                        If Names(i).ToLower = "serial" Then
+                        If Names(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             NoSortColumn = True
                             Exit For
@@ -440,6 +452,7 @@ Public Class LCExpDetails_DAO
                     .Append(" where RowNumber between ").Append(RowNumber.FromValue).Append(" and ").Append(RowNumber.ToValue)
                 End If
 
+                .Append(" order by RowNumber")
                 .Append(";").Append(CTE)
                 .Append(" count(*) as RowsCount from tbl")
             End If
@@ -570,12 +583,13 @@ Public Class LCExpDetails_DAO
                             If Dr.RowState = DataRowState.Added Then Dr.Item(GetColumnName(EnumColumns.Serial)) = com.Parameters.Item("@newcode").Value
 
                         Case DataRowState.Deleted
-                            DeleteItem(Dr.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(Dr.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
 
                 If ExternalCon = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
 
@@ -588,8 +602,10 @@ Public Class LCExpDetails_DAO
                     Throw New Exception
                 ElseIf IsNothing(DBTrans) = False Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
 
                 End If
+                Con.Dispose()
             Finally
             End Try
 
@@ -691,8 +707,8 @@ Packcode As Int32) As LCExpDetailInfo
     Default Property Lc(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Lc
-            Return LoadItem(Serial).Lc
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Lc
+            Return LoadCheckedItem(Serial).Lc
         End Get
 
         Set(ByVal value As Int32)
@@ -729,9 +745,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Lc")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -743,7 +760,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Lc = value
             End If
 
@@ -755,8 +772,8 @@ Packcode As Int32) As LCExpDetailInfo
     Property Imetype(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Imetype
-            Return LoadItem(Serial).Imetype
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Imetype
+            Return LoadCheckedItem(Serial).Imetype
         End Get
 
         Set(ByVal value As Int32)
@@ -793,9 +810,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Imetype")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -807,7 +825,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Imetype = value
             End If
 
@@ -819,8 +837,8 @@ Packcode As Int32) As LCExpDetailInfo
     Property Imexpcategory(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Imexpcategory
-            Return LoadItem(Serial).Imexpcategory
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Imexpcategory
+            Return LoadCheckedItem(Serial).Imexpcategory
         End Get
 
         Set(ByVal value As Int32)
@@ -857,9 +875,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Imexpcategory")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -871,7 +890,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Imexpcategory = value
             End If
 
@@ -883,8 +902,8 @@ Packcode As Int32) As LCExpDetailInfo
     Property Amount(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Amount
-            Return LoadItem(Serial).Amount
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
+            Return LoadCheckedItem(Serial).Amount
         End Get
 
         Set(ByVal value As Decimal)
@@ -921,9 +940,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Amount")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -935,7 +955,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Amount = value
             End If
 
@@ -947,8 +967,8 @@ Packcode As Int32) As LCExpDetailInfo
     Property Estamount(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Estamount
-            Return LoadItem(Serial).Estamount
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Estamount
+            Return LoadCheckedItem(Serial).Estamount
         End Get
 
         Set(ByVal value As Decimal)
@@ -985,9 +1005,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Estamount")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -999,7 +1020,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Estamount = value
             End If
 
@@ -1011,8 +1032,8 @@ Packcode As Int32) As LCExpDetailInfo
     Property Servernow(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As DateTime
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Servernow
-            Return LoadItem(Serial).Servernow
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
 
         Set(ByVal value As DateTime)
@@ -1049,9 +1070,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Servernow")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1063,7 +1085,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
 
@@ -1075,8 +1097,8 @@ Packcode As Int32) As LCExpDetailInfo
     Property Scode(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
 
         Set(ByVal value As Int32)
@@ -1113,9 +1135,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Scode")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1127,7 +1150,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
 
@@ -1139,8 +1162,8 @@ Packcode As Int32) As LCExpDetailInfo
     Property Precentage(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Precentage
-            Return LoadItem(Serial).Precentage
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Precentage
+            Return LoadCheckedItem(Serial).Precentage
         End Get
 
         Set(ByVal value As Decimal)
@@ -1177,9 +1200,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Precentage")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1191,7 +1215,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Precentage = value
             End If
 
@@ -1203,8 +1227,8 @@ Packcode As Int32) As LCExpDetailInfo
     Property Qty(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Qty
-            Return LoadItem(Serial).Qty
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Qty
+            Return LoadCheckedItem(Serial).Qty
         End Get
 
         Set(ByVal value As Decimal)
@@ -1241,9 +1265,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Qty")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1255,7 +1280,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Qty = value
             End If
 
@@ -1267,8 +1292,8 @@ Packcode As Int32) As LCExpDetailInfo
     Property Itemcode(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Itemcode
-            Return LoadItem(Serial).Itemcode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Itemcode
+            Return LoadCheckedItem(Serial).Itemcode
         End Get
 
         Set(ByVal value As Int32)
@@ -1305,9 +1330,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Itemcode")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1319,7 +1345,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Itemcode = value
             End If
 
@@ -1331,8 +1357,8 @@ Packcode As Int32) As LCExpDetailInfo
     Property Packsize(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Packsize
-            Return LoadItem(Serial).Packsize
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Packsize
+            Return LoadCheckedItem(Serial).Packsize
         End Get
 
         Set(ByVal value As Decimal)
@@ -1369,9 +1395,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Packsize")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1383,7 +1410,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Packsize = value
             End If
 
@@ -1395,8 +1422,8 @@ Packcode As Int32) As LCExpDetailInfo
     Property Packcode(Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
 
         Get
-            If IsNothing(DataObj) = False Then Return DataObj.Packcode
-            Return LoadItem(Serial).Packcode
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Packcode
+            Return LoadCheckedItem(Serial).Packcode
         End Get
 
         Set(ByVal value As Int32)
@@ -1433,9 +1460,10 @@ Packcode As Int32) As LCExpDetailInfo
                             If ExternalCon = False Then Con.Close()
                         Catch ex As Exception
                             If ExternalCon Then
-                                Throw New Exception
+                                Throw New Exception(ex.Message, ex)
                             Else
                                 LogError(ex, " ::LCExpDetails.Packcode")
+                                Throw
                             End If
                         Finally
                             If ExternalCon = False Then Con.Dispose()
@@ -1447,7 +1475,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New LCExpDetailInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
                 DataObj.Packcode = value
             End If
 
@@ -1583,11 +1611,11 @@ Packcode As Int32) As LCExpDetailInfo
                             Case EnumDataType.Txt
                                 Select Case Col.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName), GetSearchQuery(Col.KeyValue.ToString, Col.ContainsType)))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName) & PList.Count, GetSearchQuery(Col.KeyValue.ToString, Col.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName), Col.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName) & PList.Count, Col.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Col.ColName))
+                                .Append("@").Append(GetColumnName(Col.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Col.KeyValue))
                             Case EnumDataType.Int
@@ -1632,7 +1660,7 @@ Packcode As Int32) As LCExpDetailInfo
 
     Private Function GetSearchQuery(Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SQL As New StringBuilder
-        Dim Words() As String = Str.Split(" ")
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim WordIndex As Int32 = 0
         Dim ExactMatch As Boolean = False
         With SQL
@@ -1652,7 +1680,7 @@ Packcode As Int32) As LCExpDetailInfo
                     End If
 
                 End If
-                If Words(WordIndex).Contains(Chr(34)) Then 'DoubleQuotes
+                If (Words(WordIndex).Length - Words(WordIndex).Replace("""", "").Length) Mod 2 = 1 Then 'DoubleQuotes
                     If ExactMatch Then
                         ExactMatch = False
                     Else
@@ -1673,8 +1701,8 @@ Packcode As Int32) As LCExpDetailInfo
        & "|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now" _
        & "|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such" _
        & "|take|than|that|the|their|them|then|there|these|" _
-       & " they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when" _
-       & "|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s" _
+       & "they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when" _
+       & "|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s" _
        & "|t|u|v|w|x|y|z)\b\s?"
         Dim result As String = Regex.Replace(s, NoiseWords, " ", RegexOptions.IgnoreCase)
         result = Regex.Replace(result, "\s+", " ") ' replace multiple spaces with just one space

@@ -271,6 +271,13 @@ Public Class MCUsersLogs_DAO
         Return ItmInfo
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As MCUsersLogInfo
+        Dim Obj As MCUsersLogInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("MCUsersLogs.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
 #End Region
 
 #Region "IUD"
@@ -430,8 +437,8 @@ Public Class MCUsersLogs_DAO
         Try
             If Not InTrans Then
                 ConObj.Open()
-                ' DBTrans is ByRef, so a caller variable passed in as Nothing ends up holding this
-                ' transaction after it has been committed or rolled back.
+                ' DBTrans is ByRef, so a caller variable passed in as Nothing holds this transaction
+                ' during the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = ConObj.BeginTransaction
             End If
             For Each Serial As Integer In Serials
@@ -441,6 +448,7 @@ Public Class MCUsersLogs_DAO
             Next
             If Not InTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 ConObj.Close()
             End If
             Rslt = True
@@ -454,6 +462,8 @@ Public Class MCUsersLogs_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                ConObj.Dispose()
             End If
         End Try
 
@@ -474,7 +484,9 @@ Public Class MCUsersLogs_DAO
         Dim SerialList As New List(Of Integer)
         ' Without DBTrans this search runs before DeleteSomeItems opens its transaction. Rows that
         ' start matching in between are not deleted.
-        For Each DR As DataRow In GetDataTable(SearchCols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(SearchCols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each DR As DataRow In Ds.Tables(0).Rows
             SerialList.Add(DR.Item(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(SerialList, DBTrans) Then Rslt = True
@@ -532,12 +544,12 @@ Public Class MCUsersLogs_DAO
                     IsOrdered = False
                 End If
 
-                ' With no sort columns the row number orders by serial. EnumColumns contains
-                ' Serial, so the fallback to Cols(0) is reached only if that member is removed.
+                ' With no sort columns the row number orders by serial. EnumColumns contains Serial,
+                ' so the fallback to Cols(0) is reached only when a group by leaves serial out.
                 If Not IsOrdered Then
                     Dim CLNames As String() = System.Enum.GetNames(GetType(EnumColumns))
                     For K As Integer = 0 To CLNames.Length - 1
-                        If CLNames(K).ToLower = "serial" Then
+                        If CLNames(K).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsOrdered = True
                             Exit For
@@ -583,6 +595,7 @@ Public Class MCUsersLogs_DAO
                 ' The bounds are inclusive and cast with CInt. For example, 11 to 20 returns rows
                 ' 11 through 20.
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
+                .Append(" order by RowNumber")
                 .Append(";").Append(TmpStr).Append(" count(*) as RowsCount from tbl")
                 TmpStr = Nothing
             End If
@@ -639,7 +652,7 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     ''' <param name="Tablex">DataTable To Be Updated</param>
     ''' <param name="Columns">Selected Columns That Have Values ,Each Row Has Row-State (Added , Deleted , Modified)</param>
-    ''' <param name="PrimaryColumn">Identifer Column Used For Deleting Items</param>
+    ''' <param name="PrimaryColumn">Identifer Column Used For Updating Items (Deleted Items Go By Serial)</param>
     ''' <param name="DBTrans">If Transaction Obj Not Null This Call Is Nested In Other Transaction Context</param>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), ByVal PrimaryColumn As EnumColumns, Optional ByRef DBTrans As SqlTransaction = Nothing) As Boolean
         Dim InsertCmdStr As New StringBuilder("Insert Into MCUsersLogs (")
@@ -717,11 +730,12 @@ Public Class MCUsersLogs_DAO
                             ' A deleted row's current values cannot be read, so the key comes from
                             ' the Original version. DeleteItem runs in the transaction and throws
                             ' on failure, which sends control to the rollback below.
-                            DeleteItem(ROW.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(ROW.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not InTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     ConObj.Close()
                 End If
                 Return True
@@ -734,6 +748,8 @@ Public Class MCUsersLogs_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
+                    ConObj.Dispose()
                 End If
                 Return False
             End Try
@@ -825,13 +841,12 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Default Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            ' Once DataObj holds a row, this getter returns that cached value whatever Serial is
-            ' passed. Only an empty cache triggers LoadItem, which then caches the loaded row for
-            ' every later getter on this instance.
-            If Not IsNothing(DataObj) Then
+            ' When DataObj holds this Serial, this getter returns that cached value. Otherwise
+            ' LoadItem runs, and then caches the loaded row for later getters on this instance.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadItem(Serial, True).Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -862,8 +877,9 @@ Public Class MCUsersLogs_DAO
                     Catch ex As Exception
                         ' In a transaction the error is rethrown before logging, so it is not
                         ' logged here.
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Scode")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -871,12 +887,12 @@ Public Class MCUsersLogs_DAO
                     End Try
                 End Using
             End If
-            ' The cached value is updated even when the database update above failed outside a
-            ' transaction, because that failure is only logged.
+            ' A failed database update above throws, so the cached value is updated only after a
+            ' successful one or when UpdateDB is False.
             If UpdateInternalObj Then
                 ' If the cache is empty, a blank object is created and only this field is set.
                 ' Later getters for other fields then return 0 or "" instead of loading the row.
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -888,10 +904,10 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadItem(Serial, True).Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -918,8 +934,9 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Servernow")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -928,7 +945,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -939,10 +956,10 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Entitytype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Entitytype
             End If
-            Return LoadItem(Serial, True).Entitytype
+            Return LoadCheckedItem(Serial).Entitytype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -969,8 +986,9 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Entitytype")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -979,7 +997,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Entitytype = value
             End If
         End Set
@@ -990,10 +1008,10 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             End If
-            Return LoadItem(Serial, True).Sidecode
+            Return LoadCheckedItem(Serial).Sidecode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1020,8 +1038,9 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Sidecode")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -1030,7 +1049,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Sidecode = value
             End If
         End Set
@@ -1041,10 +1060,10 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Details(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Details
             End If
-            Return LoadItem(Serial, True).Details
+            Return LoadCheckedItem(Serial).Details
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1071,8 +1090,9 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Details")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -1081,7 +1101,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Details = value
             End If
         End Set
@@ -1092,10 +1112,10 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Actioncategory(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actioncategory
             End If
-            Return LoadItem(Serial, True).Actioncategory
+            Return LoadCheckedItem(Serial).Actioncategory
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1122,8 +1142,9 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Actioncategory")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -1132,7 +1153,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Actioncategory = value
             End If
         End Set
@@ -1143,10 +1164,10 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Actiontype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actiontype
             End If
-            Return LoadItem(Serial, True).Actiontype
+            Return LoadCheckedItem(Serial).Actiontype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1173,8 +1194,9 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Actiontype")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -1183,7 +1205,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Actiontype = value
             End If
         End Set
@@ -1194,10 +1216,10 @@ Public Class MCUsersLogs_DAO
     ''' </summary>
     Public Property Userremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Userremarks
             End If
-            Return LoadItem(Serial, True).Userremarks
+            Return LoadCheckedItem(Serial).Userremarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1224,8 +1246,9 @@ Public Class MCUsersLogs_DAO
                         CMD.ExecuteNonQuery()
                         If Not InTrans Then ConObj.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New Exception
+                        If InTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::MCUsersLogs.Userremarks")
+                        Throw
                     Finally
                         If Not InTrans Then
                             ConObj.Dispose()
@@ -1234,7 +1257,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New MCUsersLogInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
                 DataObj.Userremarks = value
             End If
         End Set
@@ -1367,14 +1390,14 @@ Public Class MCUsersLogs_DAO
                             Case EnumDataType.Txt
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains 'Free Text Search
-                                        ' Txt parameters are named after the column, so two Txt
-                                        ' filters on the same column would add two parameters with
-                                        ' one name. Use one per column.
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        ' Txt parameters are named after the column and numbered
+                                        ' by their place in PList, so two Txt filters on the same
+                                        ' column get distinct names.
+                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName) & PList.Count, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Filter.KeyValue))
                             Case EnumDataType.Int
@@ -1432,9 +1455,9 @@ Public Class MCUsersLogs_DAO
     ''' <param name="Str">Search String</param>
     ''' <param name="ContainsType">AND / OR</param>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
-        ' Words are split on single spaces, so repeated spaces give empty words. For example, "a
-        ' b" with And_ gives "a And  And b". StripNoiseWords collapses spaces first.
-        Dim Texts As String() = Str.Split(" ")
+        ' Words are split on spaces, dropping the empty words repeated spaces would give, so "a
+        ' b" with two spaces and And_ gives "a And b".
+        Dim Texts As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim I As Integer = 0
         Dim SinqCotsFound As Boolean = False
         Dim ResStr As New StringBuilder
@@ -1459,7 +1482,7 @@ Public Class MCUsersLogs_DAO
                         End Select
                     End If
                 End If
-                If Texts(I).Contains(ChrW(34)) Then
+                If (Texts(I).Length - Texts(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If SinqCotsFound Then
                         SinqCotsFound = False
                     Else
@@ -1487,9 +1510,9 @@ Public Class MCUsersLogs_DAO
                 "might|more|most|" & _
                 "much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|" & _
                 "still|such|" & _
-                "take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|" & _
+                "take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|" & _
                 "want|was|way|we|well|were|" & _
-                "what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|" & _
+                "what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|" & _
                 "v|w|x|y|z)" & _
                 "\b\s?"
 

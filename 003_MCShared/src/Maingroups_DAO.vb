@@ -106,6 +106,13 @@ Public Class Maingroups_DAO
         Return item
 
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As maingroupinfo
+        Dim Obj As maingroupinfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Maingroups.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
 #End Region
 
 #Region "Save Item"
@@ -271,8 +278,9 @@ Public Class Maingroups_DAO
         Try
             If IsTrans = False Then
                 Con.Open()
-                ' DBTrans is ByRef, so a caller variable passed in as Nothing comes back holding
-                ' this method's own transaction, already committed or rolled back.
+                ' DBTrans is ByRef, so a caller variable passed in as Nothing holds this method's
+                ' own transaction during the call. It is set back to Nothing once committed or
+                ' rolled back.
                 DBTrans = Con.BeginTransaction()
             End If
             Dim val As Integer
@@ -287,6 +295,7 @@ Public Class Maingroups_DAO
             ' Reached with an empty list too, which commits an empty transaction and returns True.
             If IsTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
             Result = True
@@ -301,7 +310,9 @@ Public Class Maingroups_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
+                Con.Dispose()
             End If
         End Try
 
@@ -322,7 +333,9 @@ Public Class Maingroups_DAO
         ' The serials are selected first, inside the caller's transaction if one is given, and
         ' then deleted one at a time. With Filters Nothing or empty, every group whose serial is
         ' not 0 is selected and deleted.
-        For Each rows In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each rows In Ds.Tables(0).Rows
             Serials.Add(rows(Me.GetColumnName(EnumColumns.Serial)))
         Next
 
@@ -412,7 +425,7 @@ Public Class Maingroups_DAO
                     Dim aryAllCols() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To aryAllCols.Length - 1
                         'if serial column is exist in table add it  to row_number order by
-                        If aryAllCols(i).ToLower = "serial" Then
+                        If aryAllCols(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrderByAdded = True
                             Exit For
@@ -466,6 +479,7 @@ Public Class Maingroups_DAO
                     ' 20 return rows 11 to 20, which is the second page of ten.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 .Append(";").Append(SqlText).Append(" count(*) as RowsCount from tbl")
                 SqlText = Nothing
             End If
@@ -621,15 +635,15 @@ Public Class Maingroups_DAO
                         Case DataRowState.Deleted
 
                             ' A deleted row's current values can no longer be read, so the
-                            ' original value of PrimaryColumn is used. DeleteItem matches that
-                            ' value against Serial.
-                            Me.DeleteItem(row.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' original value of Serial is used, which DeleteItem matches.
+                            Me.DeleteItem(row.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
 
                     End Select
                 Next
 
                 If IsTrans = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
 
@@ -645,6 +659,8 @@ Public Class Maingroups_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
+                    Con.Dispose()
                 End If
             End Try
         End Using
@@ -842,10 +858,10 @@ Public Class Maingroups_DAO
 
     Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            ' Once DataObj is set, by LoadItem or by any setter, every getter returns the cached
-            ' value and ignores the Serial passed in. Serial is only used when nothing is cached.
-            If Not IsNothing(DataObj) Then Return DataObj.Name
-            Return LoadItem(Serial).Name
+            ' When DataObj holds the Serial passed in, set by LoadItem or by any setter, every
+            ' getter returns the cached value. Otherwise the row of that Serial is loaded.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
+            Return LoadCheckedItem(Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -879,13 +895,13 @@ Public Class Maingroups_DAO
                         If IsTrans = False Then Con.Close()
 
                     Catch ex As Exception
-                        ' Inside a caller's transaction the error is rethrown as a bare Exception,
-                        ' neither logged nor passed on. Outside one, the setter shows failure only
-                        ' in the log.
+                        ' Inside a caller's transaction the error is rethrown inside a new
+                        ' Exception, not logged. Outside one, it is logged and rethrown.
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Maingroups.Name")
+                            Throw
                         End If
 
                     Finally
@@ -894,12 +910,12 @@ Public Class Maingroups_DAO
                 End Using
             End If
 
-            ' The cached value changes even when the database write above failed outside a
-            ' transaction, because that failure is only logged.
+            ' A failed database write above throws, so the cached value changes only after a
+            ' successful one or when UpdateDB is False.
             If UpdateInternalObj Then
                 ' A new cache object starts with Name "" and zero codes. After one property is set
                 ' this way, the other getters return those defaults instead of loading the row.
-                If IsNothing(DataObj) Then DataObj = New maingroupinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
         End Set
@@ -907,8 +923,8 @@ Public Class Maingroups_DAO
 
     Public Property SalesAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.SalesAccountingCode
-            Return LoadItem(Serial).SalesAccountingCode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.SalesAccountingCode
+            Return LoadCheckedItem(Serial).SalesAccountingCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -941,9 +957,10 @@ Public Class Maingroups_DAO
 
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Maingroups.SalesAccountingCode")
+                            Throw
                         End If
 
                     Finally
@@ -953,7 +970,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New maingroupinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
                 DataObj.SalesAccountingCode = value
             End If
         End Set
@@ -961,8 +978,8 @@ Public Class Maingroups_DAO
 
     Public Property PurchasesAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.PurchasesAccountingCode
-            Return LoadItem(Serial).PurchasesAccountingCode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.PurchasesAccountingCode
+            Return LoadCheckedItem(Serial).PurchasesAccountingCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -995,9 +1012,10 @@ Public Class Maingroups_DAO
 
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Maingroups.PurchasesAccountingCode")
+                            Throw
                         End If
 
                     Finally
@@ -1007,7 +1025,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New maingroupinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
                 DataObj.PurchasesAccountingCode = value
             End If
         End Set
@@ -1015,8 +1033,8 @@ Public Class Maingroups_DAO
 
     Public Property SalesReturnsAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.SalesReturnsAccountingCode
-            Return LoadItem(Serial).SalesReturnsAccountingCode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.SalesReturnsAccountingCode
+            Return LoadCheckedItem(Serial).SalesReturnsAccountingCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1049,9 +1067,10 @@ Public Class Maingroups_DAO
 
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Maingroups.SalesReturnsAccountingCode")
+                            Throw
                         End If
 
                     Finally
@@ -1061,7 +1080,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New maingroupinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
                 DataObj.SalesReturnsAccountingCode = value
             End If
         End Set
@@ -1069,8 +1088,8 @@ Public Class Maingroups_DAO
 
     Public Property PurchaseReturnsAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.PurchaseReturnsAccountingCode
-            Return LoadItem(Serial).PurchaseReturnsAccountingCode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.PurchaseReturnsAccountingCode
+            Return LoadCheckedItem(Serial).PurchaseReturnsAccountingCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1103,9 +1122,10 @@ Public Class Maingroups_DAO
 
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Maingroups.PurchaseReturnsAccountingCode")
+                            Throw
                         End If
 
                     Finally
@@ -1115,7 +1135,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New maingroupinfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
                 DataObj.PurchaseReturnsAccountingCode = value
             End If
         End Set
@@ -1306,11 +1326,12 @@ Public Class Maingroups_DAO
     End Function
 
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
-        ' Splits on single spaces and joins the words with And or Or, by ContainsType. A word
-        ' holding a double quote switches near mode on or off, so the words of a quoted phrase are
-        ' joined with near. With And_, red "big box" car gives red And "big near box" And car.
+        ' Splits on spaces, dropping empty words, and joins the words with And or Or, by
+        ' ContainsType. A word holding an odd number of double quotes switches near mode on or
+        ' off, so the words of a quoted phrase are joined with near. With And_, red "big box" car
+        ' gives red And "big near box" And car.
         Dim SearchQuery As New StringBuilder
-        Dim ary() As String = Str.Split(" ")
+        Dim ary() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim UseNear As Boolean = False
         With SearchQuery
@@ -1333,7 +1354,7 @@ Public Class Maingroups_DAO
                 ' The toggle comes after this word's connector was written. So the word that opens
                 ' a quote is still joined with And or Or, and the word that closes it is joined
                 ' with near.
-                If ary(i).Contains("""") Then
+                If (ary(i).Length - ary(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If UseNear = True Then
                         UseNear = False
                     Else
@@ -1350,7 +1371,7 @@ Public Class Maingroups_DAO
         ' Each listed word is replaced by one space, ignoring case, together with one optional
         ' space on either side. The \b anchors keep this to whole words. Runs of whitespace then
         ' collapse and the ends are trimmed, so "The red box" gives "red box".
-        Dim pattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim pattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim str As String = Regex.Replace(s, pattern, " ", RegexOptions.IgnoreCase)
         str = Regex.Replace(str, "\s+", " ")
         Return str.Trim

@@ -81,6 +81,13 @@ Public Class POS_Outlets_DAO
         Return DataObj
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As POS_OutletInfo
+        Dim Obj As POS_OutletInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("POS_Outlets.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     Public Function SaveData(ByVal Serial As Integer,
 ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
         Dim Res As New SaveResult
@@ -199,9 +206,9 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
 
     ''' <summary>
     ''' Deletes all listed serials as one unit. Without a caller's transaction it opens and commits
-    ''' its own, and DBTrans, being ByRef, is left holding it. An empty list commits nothing and
-    ''' returns True. A failure rolls back and returns False, or rethrows when the transaction came
-    ''' from the caller.
+    ''' its own, and DBTrans, being ByRef, holds it during the call and is set back to Nothing
+    ''' afterwards. An empty list commits nothing and returns True. A failure rolls back and returns
+    ''' False, or rethrows when the transaction came from the caller.
     ''' </summary>
     Public Function DeleteSomeItems(ByVal Serials As List(Of Integer), Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As Boolean
         Dim Res As Boolean = False
@@ -232,6 +239,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
             Next
             If TransFlag = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 DBCon.Close()
             End If
             Res = True
@@ -243,7 +251,9 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
+                DBCon.Dispose()
             End If
         End Try
         Return Res
@@ -258,7 +268,9 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
         Dim Cols As New List(Of EnumColumns)
         Cols.Add(EnumColumns.Serial)
         Dim Serials As New List(Of Integer)
-        For Each DataRow As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each DataRow As DataRow In Ds.Tables(0).Rows
             Serials.Add(CInt(DataRow.Item(GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(Serials, DBTrans) = True Then
@@ -319,12 +331,13 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                     CheckC = False
                 End If
                 ' With no sort columns, numbering falls back to the member of EnumColumns named
-                ' serial. Cols(0) is used only if no member has that name.
+                ' serial. Cols(0) is used only if no member has that name or a group by leaves
+                ' serial out.
                 If CheckC = False Then
                     Dim X = [Enum].GetNames((GetType(EnumColumns)))
                     Dim J As Integer
                     For J = 0 To X.Length - 1
-                        If X(J).ToLower = "serial" Then
+                        If X(J).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             CheckC = True
                             Exit For
@@ -377,6 +390,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
 
+                .Append(" order by RowNumber")
                 .Append(";").Append(st).Append(" count(*) as RowsCount from tbl")
                 st = Nothing
             End If
@@ -477,7 +491,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                 If TransFlag = False Then
                     DBCon.Open()
                     ' DBTrans is ByRef, so when no transaction is passed, the caller's variable
-                    ' receives the one opened here.
+                    ' holds the one opened here during the call. It is set back to Nothing once
+                    ' committed or rolled back.
                     DBTrans = DBCon.BeginTransaction()
                 End If
                 DbComm.Transaction = DBTrans
@@ -515,13 +530,14 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                             ' A deleted row exposes its values only through the Original version;
                             ' reading the current version throws. DeleteItem rethrows inside the
                             ' transaction, so one failed delete rolls back the whole batch.
-                            DeleteItem(CInt(DataRow.Item(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            DeleteItem(CInt(DataRow.Item(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
 
                 ' Row states are left as they were; AcceptChanges is not called here.
                 If TransFlag = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     DBCon.Close()
                 End If
                 Res = True
@@ -534,7 +550,9 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional 
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
+                    DBCon.Dispose()
                 End If
             End Try
         End Using
@@ -606,16 +624,16 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
 
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes Pos. The getter returns the cached object
-    ''' whenever one exists, whatever Serial is passed. Only with nothing cached does it load by
-    ''' Serial, and it throws if LoadItem returns Nothing.
+    ''' when it holds this Serial. Otherwise it loads by Serial, and it throws if LoadItem returns
+    ''' Nothing.
     ''' </summary>
     Default Public Property Pos(ByVal Serial As Integer, _
  Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Pos
             Else
-                Return LoadItem(Serial).Pos
+                Return LoadCheckedItem(Serial).Pos
             End If
         End Get
         Set(ByVal value As Integer)
@@ -653,13 +671,14 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                             DBCon.Close()
                         End If
                     Catch ex As Exception
-                        ' Outside a transaction the error is only logged, and the cached value
-                        ' below is still set although the database did not change.
+                        ' Outside a transaction the error is logged and rethrown, so the cached
+                        ' value below is not set.
                         If TransFlag Then
                             'Throw an exception to be catched by Calling Function and rolledback there
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::POS_Outlets.Pos")
+                        Throw
                     Finally
                         If TransFlag = False Then
                             DBCon.Dispose()
@@ -672,8 +691,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             ' With UpdateDB False only the cached object changes. An empty cache gets a new object
             ' whose other fields are defaults.
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New POS_OutletInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Pos = value
             End If
@@ -681,16 +700,16 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
     End Property
 
     ''' <summary>
-    ''' Same rules as Pos: a cached object wins over Serial, and a failed write outside a
-    ''' transaction is only logged.
+    ''' Same rules as Pos: a cached object is used only for its own Serial, and a failed write
+    ''' outside a transaction is logged and rethrown.
     ''' </summary>
     Public Property Outlet(ByVal Serial As Integer, _
  Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Outlet
             Else
-                Return LoadItem(Serial).Outlet
+                Return LoadCheckedItem(Serial).Outlet
             End If
         End Get
         Set(ByVal value As Integer)
@@ -728,9 +747,10 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                     Catch ex As Exception
                         If TransFlag Then
                             'Throw an exception to be catched by Calling Function and rolledback there
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::POS_Outlets.Outlet")
+                        Throw
                     Finally
                         If TransFlag = False Then
                             DBCon.Dispose()
@@ -741,8 +761,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             End If
 
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New POS_OutletInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Outlet = value
             End If
@@ -750,16 +770,16 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
     End Property
 
     ''' <summary>
-    ''' Same rules as Pos: a cached object wins over Serial, and a failed write outside a
-    ''' transaction is only logged.
+    ''' Same rules as Pos: a cached object is used only for its own Serial, and a failed write
+    ''' outside a transaction is logged and rethrown.
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, _
  Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -797,9 +817,10 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                     Catch ex As Exception
                         If TransFlag Then
                             'Throw an exception to be catched by Calling Function and rolledback there
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::POS_Outlets.Scode")
+                        Throw
                     Finally
                         If TransFlag = False Then
                             DBCon.Dispose()
@@ -810,8 +831,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             End If
 
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New POS_OutletInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Scode = value
             End If
@@ -819,16 +840,16 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
     End Property
 
     ''' <summary>
-    ''' Same rules as Pos: a cached object wins over Serial, and a failed write outside a
-    ''' transaction is only logged.
+    ''' Same rules as Pos: a cached object is used only for its own Serial, and a failed write
+    ''' outside a transaction is logged and rethrown.
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, _
  Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(Me.DataObj) Then
+            If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -866,9 +887,10 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                     Catch ex As Exception
                         If TransFlag Then
                             'Throw an exception to be catched by Calling Function and rolledback there
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         End If
                         LogError(ex, " ::POS_Outlets.Servernow")
+                        Throw
                     Finally
                         If TransFlag = False Then
                             DBCon.Dispose()
@@ -879,8 +901,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             End If
 
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) Then
-                    Me.DataObj = New POS_OutletInfo
+                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
+                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
                 End If
                 Me.DataObj.Servernow = value
             End If
@@ -1053,15 +1075,16 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                             Case EnumDataType.Txt
                                 Select Case Criteria.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after their column, so one
-                                        ' filter list can hold only one Txt criterion per column.
-                                        ' Other values use the numbered @FilterValue names.
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Criteria.ColName), GetSearchQuery(Criteria.KeyValue.ToString, Criteria.ContainsType)))
+                                        ' Txt parameters are named after their column and numbered
+                                        ' by their place in PList, so one filter list can hold
+                                        ' several Txt criteria per column. Other values use the
+                                        ' numbered @FilterValue names.
+                                        PList.Add(New SqlParameter("@" + GetColumnName(Criteria.ColName) & PList.Count, GetSearchQuery(Criteria.KeyValue.ToString, Criteria.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Criteria.ColName), Criteria.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" + GetColumnName(Criteria.ColName) & PList.Count, Criteria.KeyValue.ToString))
                                 End Select
 
-                                .Append("@").Append(GetColumnName(Criteria.ColName))
+                                .Append("@").Append(GetColumnName(Criteria.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Criteria.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
@@ -1119,9 +1142,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
 
         Dim QueryBuilder As StringBuilder = New StringBuilder()
-        ' Splitting on single spaces keeps empty entries, so two spaces in a row give an empty
-        ' word with a connector on each side.
-        Dim AllWords() As String = Str.Split(New Char() {" "c})
+        ' Splitting on spaces drops empty entries, so two spaces in a row give no empty word.
+        Dim AllWords() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
 
         Dim concatToNextWord As Boolean = False
@@ -1146,9 +1168,8 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                     End If
                 End If
 
-                ' Phrase mode flips once for each word that holds any quote, however many quotes
-                ' that word holds.
-                If AllWords(i).Contains("""") Then
+                ' Phrase mode flips once for each word that holds an odd number of quotes.
+                If (AllWords(i).Length - AllWords(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If concatToNextWord Then
                         concatToNextWord = False
                     Else
@@ -1175,10 +1196,10 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             "before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|" & _
             "has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|" & _
             "might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|" & _
-            "see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|" & _
+            "see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|" & _
             "this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|" & _
             "while|who|will|with|would|you|your" & _
-            "|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" & _
+            "|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" & _
             ")\b\s?"
         Dim strNoise As String = Regex.Replace(s, noiseWords, " ", RegexOptions.IgnoreCase)
 

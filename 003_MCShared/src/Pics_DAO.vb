@@ -117,6 +117,13 @@ Public Class Pics_DAO
         Return Pic
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As PicInfo
+        Dim Obj As PicInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Pics.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     Public Function SaveData(ByVal Serial As Integer, ByVal Picx() As Byte, ByVal Category As Integer, ByVal Keycode As Integer, ByVal Status As Integer, ByVal Smallpic() As Byte, Optional ByRef DBTrans As SqlTransaction = Nothing) As SaveResult
         Dim SaveStatus As New SaveResult
         Dim Sqlcon As SqlConnection = Nothing
@@ -239,9 +246,8 @@ Public Class Pics_DAO
         Try
             If Not DBTransEnable Then
                 Sqlcon.Open()
-                ' With no caller transaction, this method starts its own and stores it in the
-                ' ByRef DBTrans, so the caller's variable ends up holding a transaction that is
-                ' already committed or rolled back.
+                ' With no caller transaction, this method starts its own and stores it in the ByRef
+                ' DBTrans during the call. It is set back to Nothing once committed or rolled back.
                 DBTrans = Sqlcon.BeginTransaction
             End If
             ' An empty list commits an empty transaction and returns True.
@@ -252,6 +258,7 @@ Public Class Pics_DAO
             Next
             If Not DBTransEnable Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Sqlcon.Close()
             End If
             RetVal = True
@@ -262,6 +269,8 @@ Public Class Pics_DAO
                 Throw New Exception
             Else
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                Sqlcon.Dispose()
             End If
         End Try
         Return RetVal
@@ -274,7 +283,9 @@ Public Class Pics_DAO
         Dim L As New List(Of Integer)
         ' A Nothing or empty Filters list selects every row with Serial<>0, so everything found is
         ' deleted.
-        For Each Row As DataRow In GetDataTable(Columns, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Columns, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             L.Add(Row.Item(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(L, DBTrans) Then RetVal = True
@@ -314,11 +325,11 @@ Public Class Pics_DAO
                     SortColMatch = False
                 End If
                 If Not SortColMatch Then
-                    ' With no sort columns, rows are numbered by serial so that paging has a
-                    ' stable order.
+                    ' With no sort columns, rows are numbered by serial so that paging has a stable
+                    ' order, unless a group by leaves serial out.
                     Dim ColumnNames() As String = System.Enum.GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To ColumnNames.Length - 1
-                        If ColumnNames(I).ToLower = "serial" Then
+                        If ColumnNames(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortColMatch = True
                             Exit For
@@ -365,6 +376,7 @@ Public Class Pics_DAO
                     ' rows is FromValue 21 and ToValue 40.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' RowsCount counts every row matching the filters, not just the requested page,
                 ' and ignores ResultsCount. It comes back as the second table, d1.
                 .Append(";").Append(FilterQuery).Append(" count(*) as RowsCount from tbl")
@@ -476,11 +488,12 @@ Public Class Pics_DAO
                         Case DataRowState.Deleted
                             ' A deleted row's current values cannot be read, so the key comes from
                             ' the Original version.
-                            DeleteItem(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not DBTransEnable Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Sqlcon.Close()
                 End If
                 RetVal = True
@@ -491,6 +504,8 @@ Public Class Pics_DAO
                     Throw New Exception
                 Else
                     If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                    DBTrans = Nothing
+                    Sqlcon.Dispose()
                 End If
             End Try
         End Using
@@ -549,16 +564,15 @@ Public Class Pics_DAO
     ' start Propert For Picx 
 #Region "Properties"
     ''' <summary>
-    ''' The getters return the cached DataObj whenever one exists and ignore the Serial argument, so
-    ''' after any load or set they keep returning that one record. Only when nothing is cached do
-    ''' they call LoadItem(Serial), which also caches that record.
+    ''' The getters return the cached DataObj when it holds the Serial argument. Otherwise they
+    ''' call LoadItem(Serial), which also caches that record.
     ''' </summary>
     Default Public Property Picx(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Byte()
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Picx
             Else
-                Return LoadItem(Serial).Picx
+                Return LoadCheckedItem(Serial).Picx
             End If
         End Get
         Set(ByVal Value As Byte())
@@ -588,13 +602,14 @@ Public Class Pics_DAO
                         SqlCmdObj.ExecuteNonQuery()
                         If Not DBTransEnable Then Sqlcon.Close()
                     Catch ex As Exception
-                        ' With a transaction, a failed write throws a plain Exception for the
-                        ' caller to roll back. Without one, it is only logged, and the cache below
-                        ' is still updated.
+                        ' With a transaction, a failed write throws an Exception carrying the error
+                        ' for the caller to roll back. Without one, it is logged and rethrown, so
+                        ' the cache below is not updated.
                         If DBTransEnable Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Pics.Picx")
+                            Throw
                         End If
                     Finally
                         If Not DBTransEnable Then Sqlcon.Dispose()
@@ -604,7 +619,7 @@ Public Class Pics_DAO
             If UpdateInternalObj Then
                 ' A setter that creates the cache fills only its own field, so later getters
                 ' return defaults for the other fields.
-                If IsNothing(DataObj) Then DataObj = New PicInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
                 DataObj.Picx = Value
             End If
         End Set
@@ -612,10 +627,10 @@ Public Class Pics_DAO
 
     Public Property Category(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Category
             Else
-                Return LoadItem(Serial).Category
+                Return LoadCheckedItem(Serial).Category
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -645,9 +660,10 @@ Public Class Pics_DAO
                         If Not DBTransEnable Then Sqlcon.Close()
                     Catch ex As Exception
                         If DBTransEnable Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Pics.Category")
+                            Throw
                         End If
                     Finally
                         If Not DBTransEnable Then Sqlcon.Dispose()
@@ -655,7 +671,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New PicInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
                 DataObj.Category = Value
             End If
         End Set
@@ -663,10 +679,10 @@ Public Class Pics_DAO
 
     Public Property Keycode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Keycode
             Else
-                Return LoadItem(Serial).Keycode
+                Return LoadCheckedItem(Serial).Keycode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -696,9 +712,10 @@ Public Class Pics_DAO
                         If Not DBTransEnable Then Sqlcon.Close()
                     Catch ex As Exception
                         If DBTransEnable Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Pics.Keycode")
+                            Throw
                         End If
                     Finally
                         If Not DBTransEnable Then Sqlcon.Dispose()
@@ -706,7 +723,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New PicInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
                 DataObj.Keycode = Value
             End If
         End Set
@@ -714,10 +731,10 @@ Public Class Pics_DAO
 
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -747,9 +764,10 @@ Public Class Pics_DAO
                         If Not DBTransEnable Then Sqlcon.Close()
                     Catch ex As Exception
                         If DBTransEnable Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Pics.Status")
+                            Throw
                         End If
                     Finally
                         If Not DBTransEnable Then Sqlcon.Dispose()
@@ -757,7 +775,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New PicInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
                 DataObj.Status = Value
             End If
         End Set
@@ -765,10 +783,10 @@ Public Class Pics_DAO
 
     Public Property Smallpic(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Byte()
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Smallpic
             Else
-                Return LoadItem(Serial).Smallpic
+                Return LoadCheckedItem(Serial).Smallpic
             End If
         End Get
         Set(ByVal Value As Byte())
@@ -798,9 +816,10 @@ Public Class Pics_DAO
                         If Not DBTransEnable Then Sqlcon.Close()
                     Catch ex As Exception
                         If DBTransEnable Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Pics.Smallpic")
+                            Throw
                         End If
                     Finally
                         If Not DBTransEnable Then Sqlcon.Dispose()
@@ -808,7 +827,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New PicInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
                 DataObj.Smallpic = Value
             End If
         End Set
@@ -915,15 +934,14 @@ Public Class Pics_DAO
                             Case EnumDataType.Txt
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        ' Text parameters are named after their column, so each
-                                        ' column may appear in at most one Txt filter per query. A
-                                        ' second one would declare the same parameter name twice
-                                        ' in the command.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        ' Text parameters are named after their column and
+                                        ' numbered by their place in PList, so a column may appear
+                                        ' in several Txt filters per query.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName), Filter.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
+                                .Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Filter.KeyValue))
                             Case EnumDataType.Int
@@ -954,14 +972,15 @@ Public Class Pics_DAO
     End Function
 
     ''' <summary>
-    ''' Splits on single spaces and joins the words with And or Or. Inside double quotes the words
-    ''' are joined with near instead. Example: red "big car" with And_ gives red And "big near car".
+    ''' Splits on spaces, dropping empty words, and joins the words with And or Or. Inside double
+    ''' quotes the words are joined with near instead. Example: red "big car" with And_ gives red
+    ''' And "big near car".
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         '##### Start Search
         Dim nSearchQuery As New StringBuilder
 
-        Dim words() As String = Str.Split(" ")
+        Dim words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim WordCount As Integer = 0
         Dim ReachedDoubleQuote As Boolean = False
 
@@ -986,7 +1005,7 @@ Public Class Pics_DAO
                         End Select
                     End If
                 End If
-                If words(WordCount).Contains("""") Then
+                If (words(WordCount).Length - words(WordCount).Replace("""", "").Length) Mod 2 = 1 Then
                     If ReachedDoubleQuote = True Then
                         ReachedDoubleQuote = False
                     Else
@@ -1005,7 +1024,7 @@ Public Class Pics_DAO
     Public Function StripNoiseWords(ByVal s As String) As String
         ' Removes whole-word matches of the listed words, digits and single letters, then
         ' collapses spaces. Example: "the red car" becomes "red car".
-        Dim NoisePattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim NoisePattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim CleanKeys As String = System.Text.RegularExpressions.Regex.Replace(s, NoisePattern, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         CleanKeys = System.Text.RegularExpressions.Regex.Replace(CleanKeys, "\s+", " ")
         Return CleanKeys.Trim

@@ -5,9 +5,9 @@ Partial Public Class RentalContracts_DAO
     Inherits SoftexDAO
     Implements IDisposable
     ''' <summary>
-    ''' Cache shared by all per-field properties. While it is not Nothing, every property getter
-    ''' returns its field from here and ignores the Serial it is given, so one instance serves one
-    ''' contract at a time. LoadItem and the property setters replace or fill it.
+    ''' Cache shared by all per-field properties. While it holds the Serial a property getter is
+    ''' given, the getter returns its field from here, so one instance caches one contract at a
+    ''' time. LoadItem and the property setters replace or fill it.
     ''' </summary>
     Private DataObj As RentalContractInfo = Nothing
 
@@ -197,6 +197,13 @@ Partial Public Class RentalContracts_DAO
         Return I
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As RentalContractInfo
+        Dim Obj As RentalContractInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("RentalContracts.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
     ''' <summary>
     ''' Serial 0 inserts a new row; any other Serial updates the row with that Serial. On success
     ''' the returned SaveResult carries the serial, which is the new identity for inserts; on
@@ -382,9 +389,9 @@ Partial Public Class RentalContracts_DAO
         Try
             If Not UseTrans Then
                 Cn.Open()
-                ' DBTrans is ByRef, so a variable the caller passed in as Nothing now holds this
-                ' transaction. That transaction is already committed or rolled back when the call
-                ' returns.
+                ' DBTrans is ByRef, so a variable the caller passed in as Nothing holds this
+                ' transaction during the call. It is set back to Nothing once committed or rolled
+                ' back.
                 DBTrans = Cn.BeginTransaction()
             End If
             For Each ID As Integer In Serials
@@ -394,6 +401,7 @@ Partial Public Class RentalContracts_DAO
             Next
             If Not UseTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Cn.Close()
             End If
             ResultValue = True
@@ -406,6 +414,8 @@ Partial Public Class RentalContracts_DAO
             ' DBTrans is still Nothing when Open itself failed, and then there is nothing to roll
             ' back.
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
+            Cn.Dispose()
         End Try
         Return ResultValue
     End Function
@@ -423,7 +433,9 @@ Partial Public Class RentalContracts_DAO
         Dim Results As New List(Of Integer)
         ' Without paging GetDataTable returns a single table, so Tables(0) holds every matching
         ' row.
-        For Each Row As DataRow In GetDataTable(ColsList, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(ColsList, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             ' The cell value is converted implicitly to Integer.
             Results.Add(Row(GetColumnName(EnumColumns.Serial)))
         Next
@@ -484,11 +496,12 @@ Partial Public Class RentalContracts_DAO
                     SortType = False
                 End If
                 ' Without sort columns the rows are numbered by serial. EnumColumns has a Serial
-                ' member, so this loop always finds it and the Cols(0) branch is not reached.
+                ' member, so this loop finds it and the Cols(0) branch is reached only when a group
+                ' by leaves serial out.
                 If Not SortType Then
                     Dim _EnumArr As String() = [Enum].GetNames(GetType(EnumColumns))
                     For iCount As Integer = 0 To _EnumArr.Length - 1
-                        If _EnumArr(iCount).ToLower = "serial" Then
+                        If _EnumArr(iCount).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortType = True
                             Exit For
@@ -538,6 +551,7 @@ Partial Public Class RentalContracts_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The count ignores TOP and the page bounds, giving the total number of matching
                 ' rows.
                 .Append(";").Append(SubQ).Append(" count(*) as RowsCount").Append(" from tbl")
@@ -639,7 +653,8 @@ Partial Public Class RentalContracts_DAO
             Try
                 If Not UseTrans Then
                     Cn.Open()
-                    ' ByRef again: the caller's variable receives the transaction opened here.
+                    ' ByRef again: the caller's variable holds the transaction opened here until it
+                    ' is finished and set back to Nothing.
                     DBTrans = Cn.BeginTransaction()
                 End If
                 ' One command serves every row; only its text and parameters change.
@@ -674,12 +689,13 @@ Partial Public Class RentalContracts_DAO
                             ' A Deleted row exposes only its Original version; reading it without
                             ' DataRowVersion.Original throws. Given a transaction, DeleteItem
                             ' throws on failure and stops the loop.
-                            DeleteItem(CInt(j(GetColumnName(PrimaryColumn), DataRowVersion.Original)), DBTrans)
+                            DeleteItem(CInt(j(GetColumnName(EnumColumns.Serial), DataRowVersion.Original)), DBTrans)
 
                     End Select
                 Next
                 If Not UseTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Cn.Close()
                 End If
                 ResultValue = True
@@ -688,6 +704,8 @@ Partial Public Class RentalContracts_DAO
                 ResultValue = False
                 If UseTrans Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                Cn.Dispose()
             End Try
         End Using
         Return ResultValue
@@ -846,16 +864,17 @@ Partial Public Class RentalContracts_DAO
 
     ''' <summary>
     ''' Per-field access; every property below follows this pattern and differs only in column and
-    ''' type. Get returns the cached field whenever the cache is set, whatever Serial is passed;
-    ''' otherwise it loads Serial and caches the whole record. Set with UpdateDB writes this one
-    ''' column for Serial. With UpdateInternalObj it stores the value in the cache, creating a blank
-    ''' object first if needed. The cache is updated even when the write failed. Without DBTrans a
-    ''' failed write is only logged; with DBTrans it is rethrown as a bare Exception.
+    ''' type. Get returns the cached field when the cache holds this Serial; otherwise it loads
+    ''' Serial and caches the whole record. Set with UpdateDB writes this one column for Serial.
+    ''' With UpdateInternalObj it stores the value in the cache, creating a blank object for
+    ''' Serial first if needed. The cache is not updated when the write failed: without
+    ''' DBTrans a failed write is logged and rethrown; with DBTrans it is rethrown in a new
+    ''' Exception that carries it.
     ''' </summary>
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Code
-            Return LoadItem(Serial).Code
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
+            Return LoadCheckedItem(Serial).Code
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Code)
@@ -885,8 +904,9 @@ Partial Public Class RentalContracts_DAO
                     Catch ex As Exception
                         ' The throw comes before LogError, so inside a transaction the failure is
                         ' not logged here.
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Code")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -896,7 +916,7 @@ Partial Public Class RentalContracts_DAO
             If UpdateInternalObj Then
                 ' A blank object made here then answers every other getter with defaults, since
                 ' the getters only check whether the cache exists.
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Code = value
             End If
         End Set
@@ -904,8 +924,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Fromdate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fromdate
-            Return LoadItem(Serial).Fromdate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromdate
+            Return LoadCheckedItem(Serial).Fromdate
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Fromdate)
@@ -929,8 +949,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Fromdate")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -938,7 +959,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Fromdate = value
             End If
         End Set
@@ -946,8 +967,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Fromtime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fromtime
-            Return LoadItem(Serial).Fromtime
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromtime
+            Return LoadCheckedItem(Serial).Fromtime
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Fromtime)
@@ -971,8 +992,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Fromtime")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -980,7 +1002,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Fromtime = value
             End If
         End Set
@@ -988,8 +1010,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Todate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Todate
-            Return LoadItem(Serial).Todate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Todate
+            Return LoadCheckedItem(Serial).Todate
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Todate)
@@ -1013,8 +1035,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Todate")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1022,7 +1045,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Todate = value
             End If
         End Set
@@ -1030,8 +1053,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Totime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Totime
-            Return LoadItem(Serial).Totime
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Totime
+            Return LoadCheckedItem(Serial).Totime
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Totime)
@@ -1055,8 +1078,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Totime")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1064,7 +1088,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Totime = value
             End If
         End Set
@@ -1072,8 +1096,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Client
-            Return LoadItem(Serial).Client
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client
+            Return LoadCheckedItem(Serial).Client
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Client)
@@ -1097,8 +1121,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Client")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1106,7 +1131,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Client = value
             End If
         End Set
@@ -1114,8 +1139,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Maxhours(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Maxhours
-            Return LoadItem(Serial).Maxhours
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Maxhours
+            Return LoadCheckedItem(Serial).Maxhours
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Maxhours)
@@ -1139,8 +1164,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Maxhours")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1148,7 +1174,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Maxhours = value
             End If
         End Set
@@ -1156,8 +1182,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Maxkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Maxkm
-            Return LoadItem(Serial).Maxkm
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Maxkm
+            Return LoadCheckedItem(Serial).Maxkm
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Maxkm)
@@ -1181,8 +1207,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Maxkm")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1190,7 +1217,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Maxkm = value
             End If
         End Set
@@ -1198,8 +1225,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Sidetype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Sidetype
-            Return LoadItem(Serial).Sidetype
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidetype
+            Return LoadCheckedItem(Serial).Sidetype
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Sidetype)
@@ -1223,8 +1250,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Sidetype")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1232,7 +1260,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Sidetype = value
             End If
         End Set
@@ -1240,8 +1268,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Sidecode
-            Return LoadItem(Serial).Sidecode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
+            Return LoadCheckedItem(Serial).Sidecode
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Sidecode)
@@ -1265,8 +1293,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Sidecode")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1274,7 +1303,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Sidecode = value
             End If
         End Set
@@ -1282,8 +1311,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Scode)
@@ -1307,8 +1336,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Scode")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1316,7 +1346,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Scode = value
             End If
         End Set
@@ -1328,8 +1358,8 @@ Partial Public Class RentalContracts_DAO
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
-            Return LoadItem(Serial).Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             Dim ColName As String = GetColumnName(EnumColumns.Servernow)
@@ -1353,8 +1383,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Servernow")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1362,7 +1393,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
         End Set
@@ -1374,8 +1405,8 @@ Partial Public Class RentalContracts_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Remarks
-            Return LoadItem(Serial).Remarks
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
+            Return LoadCheckedItem(Serial).Remarks
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Remarks)
@@ -1399,8 +1430,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Remarks")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1408,7 +1440,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
         End Set
@@ -1416,8 +1448,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Startlocation(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Startlocation
-            Return LoadItem(Serial).Startlocation
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Startlocation
+            Return LoadCheckedItem(Serial).Startlocation
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Startlocation)
@@ -1441,8 +1473,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Startlocation")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1450,7 +1483,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Startlocation = value
             End If
         End Set
@@ -1458,8 +1491,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Endlocation(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Endlocation
-            Return LoadItem(Serial).Endlocation
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Endlocation
+            Return LoadCheckedItem(Serial).Endlocation
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Endlocation)
@@ -1483,8 +1516,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Endlocation")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1492,7 +1526,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Endlocation = value
             End If
         End Set
@@ -1500,8 +1534,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Fromworker(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Fromworker
-            Return LoadItem(Serial).Fromworker
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromworker
+            Return LoadCheckedItem(Serial).Fromworker
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Fromworker)
@@ -1525,8 +1559,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Fromworker")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1534,7 +1569,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Fromworker = value
             End If
         End Set
@@ -1542,8 +1577,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Toworker(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Toworker
-            Return LoadItem(Serial).Toworker
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Toworker
+            Return LoadCheckedItem(Serial).Toworker
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Toworker)
@@ -1567,8 +1602,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Toworker")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1576,7 +1612,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Toworker = value
             End If
         End Set
@@ -1584,8 +1620,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Startkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Startkm
-            Return LoadItem(Serial).Startkm
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Startkm
+            Return LoadCheckedItem(Serial).Startkm
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Startkm)
@@ -1609,8 +1645,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Startkm")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1618,7 +1655,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Startkm = value
             End If
         End Set
@@ -1626,8 +1663,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Endkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Endkm
-            Return LoadItem(Serial).Endkm
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Endkm
+            Return LoadCheckedItem(Serial).Endkm
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Endkm)
@@ -1651,8 +1688,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Endkm")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1660,7 +1698,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Endkm = value
             End If
         End Set
@@ -1668,8 +1706,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property ContractStatus(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.ContractStatus
-            Return LoadItem(Serial).ContractStatus
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.ContractStatus
+            Return LoadCheckedItem(Serial).ContractStatus
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.ContractStatus)
@@ -1693,8 +1731,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.ContractStatus")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1702,7 +1741,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.ContractStatus = value
             End If
         End Set
@@ -1714,8 +1753,8 @@ Partial Public Class RentalContracts_DAO
     ''' </summary>
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Document
-            Return LoadItem(Serial).Document
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document
+            Return LoadCheckedItem(Serial).Document
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Document)
@@ -1739,8 +1778,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Document")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1748,7 +1788,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Document = value
             End If
         End Set
@@ -1756,8 +1796,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Itemcode
-            Return LoadItem(Serial).Itemcode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Itemcode
+            Return LoadCheckedItem(Serial).Itemcode
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Itemcode)
@@ -1781,8 +1821,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Itemcode")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1790,7 +1831,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Itemcode = value
             End If
         End Set
@@ -1801,8 +1842,8 @@ Partial Public Class RentalContracts_DAO
     ''' </summary>
     Public Property Amount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Amount
-            Return LoadItem(Serial).Amount
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
+            Return LoadCheckedItem(Serial).Amount
         End Get
         Set(ByVal value As Decimal)
             Dim ColName As String = GetColumnName(EnumColumns.Amount)
@@ -1826,8 +1867,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Amount")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1835,7 +1877,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Amount = value
             End If
         End Set
@@ -1843,8 +1885,8 @@ Partial Public Class RentalContracts_DAO
 
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Coin
-            Return LoadItem(Serial).Coin
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin
+            Return LoadCheckedItem(Serial).Coin
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Coin)
@@ -1868,8 +1910,9 @@ Partial Public Class RentalContracts_DAO
                         Cm.ExecuteNonQuery()
                         If Not UseTrans Then Cn.Close()
                     Catch ex As Exception
-                        If UseTrans Then Throw New Exception
+                        If UseTrans Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::RentalContracts.Coin")
+                        Throw
                     Finally
                         If Not UseTrans Then Cn.Dispose()
                     End Try
@@ -1877,7 +1920,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RentalContractInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
                 DataObj.Coin = value
             End If
         End Set
@@ -2012,8 +2055,8 @@ Partial Public Class RentalContracts_DAO
     ''' <summary>
     ''' Builds the filter text that follows "Serial&lt;&gt;0 ". Each condition is written as joiner,
     ''' optional "(", column, operator from GetOperation, value, optional ")". Txt values become a
-    ''' parameter named after the column. RangeValues add two numbered parameters. Int values are
-    ''' written into the text as digits.
+    ''' parameter named after the column and numbered by its place in PList. RangeValues add two
+    ''' numbered parameters. Int values are written into the text as digits.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
         Dim WhereSTR As New StringBuilder
@@ -2067,16 +2110,15 @@ Partial Public Class RentalContracts_DAO
                                     Case EnumOperation.Contains
                                         ' Contains text is first reshaped by GetSearchQuery into
                                         ' words joined by ContainsType.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Condition.ColName), GetSearchQuery(Condition.KeyValue.ToString, Condition.ContainsType)))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Condition.ColName) & PList.Count, GetSearchQuery(Condition.KeyValue.ToString, Condition.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Condition.ColName), Condition.KeyValue.ToString))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Condition.ColName) & PList.Count, Condition.KeyValue.ToString))
                                 End Select
 
-                                ' The parameter name is "@" plus the column name. A second Txt
-                                ' condition on the same column would declare it twice and the
-                                ' query would fail, so one query holds at most one Txt condition
-                                ' per column.
-                                .Append("@").Append(GetColumnName(Condition.ColName))
+                                ' The parameter name is "@" plus the column name plus its place
+                                ' in PList, so a second Txt condition on the same column gets its
+                                ' own name.
+                                .Append("@").Append(GetColumnName(Condition.ColName)).Append(PList.Count - 1)
 
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Condition.KeyValue))
@@ -2134,7 +2176,7 @@ Partial Public Class RentalContracts_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim SearchString As String
-        Dim PartsS() As String = Str.Split(CChar(" "))
+        Dim PartsS() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim iCount As Integer = 0
         Dim StartS As New System.Text.StringBuilder
         Dim DoubleQuotes As Boolean = False
@@ -2156,9 +2198,9 @@ Partial Public Class RentalContracts_DAO
                     End If
                 End If
 
-                ' Any quote mark in a part toggles phrase mode, whether it opens or closes the
-                ' phrase.
-                If PartsS(iCount).Contains("""") Then
+                ' An odd number of quote marks in a part toggles phrase mode, whether it opens or
+                ' closes the phrase.
+                If (PartsS(iCount).Length - PartsS(iCount).Replace("""", "").Length) Mod 2 = 1 Then
                     If DoubleQuotes Then
                         DoubleQuotes = False
                     Else
@@ -2181,7 +2223,7 @@ Partial Public Class RentalContracts_DAO
     ''' collapses whitespace and trims. "The red car of 2" gives "red car".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim NoiseWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim S1 As String = System.Text.RegularExpressions.Regex.Replace(s, NoiseWords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         S1 = System.Text.RegularExpressions.Regex.Replace(S1, "\s+", " ")
         Return S1.Trim()

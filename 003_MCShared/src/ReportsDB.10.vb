@@ -39,11 +39,9 @@ Partial Public Class ReportsDB
                 For Each _rw As DataRow In GetInventoryReport(FromDate_ - 1, Store_, 0, 0, 0, 0, 0, Decimal.MinValue, Decimal.MaxValue, 0, 0, False, Nothing, False, False, ShowC1C2Cols_, "", True, False).Rows
                     If ShowC1C2Cols_ Then
                         Dim _NuRw As DataRow = GetOrCreate_TableRow(rval, _rw("itemcode"), "itemcode", "and c1=" & _rw("c1") & " and c2=" & _rw("c2"))
-                        If Val(_rw("qty")) <> 0 Then
-                            _NuRw("startb") += _rw("qty")
-                            _NuRw("c1") = _rw("c1")
-                            _NuRw("c2") = _rw("c2")
-                        End If
+                        _NuRw("c1") = _rw("c1")
+                        _NuRw("c2") = _rw("c2")
+                        If Val(_rw("qty")) <> 0 Then _NuRw("startb") += _rw("qty")
                     Else
                         ' The row is created even when the opening quantity is zero, so items with
                         ' no opening balance still get a row.
@@ -331,6 +329,7 @@ Partial Public Class ReportsDB
         ' ShowCost and ShowIncome are both passed as True so each cost center has income and cost
         ' rows to sum.
         Using _dt As DataTable = GetCostCentersTotalsRep(FromDate, toDate, ShowUnAllocatedRecords, True, True, _Branch)
+            If _dt.TableName = "err" Then Return Nothing
             Dim rdt As DataTable = GetUniqueTable(_dt, "cc")
             With rdt.Columns
                 .Add("qtyin", GetType(Decimal))

@@ -77,7 +77,7 @@ Partial Public Class ReportsDB
                 ' Visacommission is treated as a percentage, so a visapayment of 200 at 2.5 gives
                 ' a comvalue of 5. Documents with visatype 0 are left out, and one row comes back
                 ' per visa type.
-                Using _Com As New System.Data.SqlClient.SqlCommand("select visatype,sum(visapayment) as amount,sum(visapayment*0.01*Visacommission) as comvalue from documents where visatype<>0 and doctype in (" & GetSqlStringFromListOfObjects(_DocTypes) & ") and movedate between @startx and @endx group by visatype", _Con)
+                Using _Com As New System.Data.SqlClient.SqlCommand("select visatype,sum(visapayment) as amount,sum(visapayment*0.01*Visacommission) as comvalue from documents where visatype<>0" & IIf(_DocTypes.Count > 0, " and doctype in (" & GetSqlStringFromListOfObjects(_DocTypes) & ")", "") & " and movedate between @startx and @endx group by visatype", _Con)
                     With _Com.Parameters
                         .AddWithValue("@startx", _FromDate)
                         .AddWithValue("@endx", _ToDate)
@@ -440,11 +440,13 @@ Partial Public Class ReportsDB
                     End With
 
                     ' The percentage is netprofit over netsales times 100, so 270 on 900 gives 30.
-                    ' Rows with zero netsales or zero salesvalue keep the default 0. This covers
+                    ' Rows with zero netsales or zero salesvalue are set to 0. This covers
                     ' every row from the second query and avoids division by zero.
                     For Each _R As DataRow In _Res.Rows
                         If _R("netsales") <> 0 AndAlso _R("salesvalue") <> 0 Then
                             _R("profitPrecentage") = _R("netprofit") / _R("netsales") * 100
+                        Else
+                            _R("profitPrecentage") = 0
                         End If
                     Next
                     ' Setting profitPrecentage marks rows as modified, so this resets them to

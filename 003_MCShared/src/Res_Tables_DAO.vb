@@ -52,6 +52,13 @@ Partial Public Class Res_Tables_DAO
         If UpdateInternalObj Then DataObj = ItemObj
         Return ItemObj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As Res_TableInfo
+        Dim Obj As Res_TableInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Res_Tables.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
     Public Function SaveData(ByVal Serial As Integer, ByVal Name As String, ByVal Scode As Integer, ByVal Status As Integer, ByVal Outlet As Integer, ByVal Section As Integer, ByVal Pax As Integer, ByVal Remarks As String, ByVal Mincharge As Integer, Optional ByRef DBTrans As SqlTransaction = Nothing) As SaveResult
         Dim cn As SqlConnection = Nothing
         Dim SaveRes As New SaveResult
@@ -161,7 +168,7 @@ Partial Public Class Res_Tables_DAO
                 If Not DeleteItem(SerialNo, DBTrans) = EnumDeleteRes_Table.Success Then Throw New Exception
             Next
             If UseInputDBTrans = False Then
-                DBTrans.Commit() : cn.Close()
+                DBTrans.Commit() : DBTrans = Nothing : cn.Close()
             End If
             Res = True
         Catch ex As Exception
@@ -171,6 +178,8 @@ Partial Public Class Res_Tables_DAO
             ' the rollback to the caller.
             If UseInputDBTrans = True Then Throw New Exception
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
+            cn.Dispose()
         End Try
         Return Res
     End Function
@@ -186,7 +195,9 @@ Partial Public Class Res_Tables_DAO
         Dim Serials As New List(Of Integer)
         ' The transaction is passed on so the selection sees uncommitted changes made earlier in
         ' the same transaction.
-        For Each row As DataRow In GetDataTable(PrimaryColumnsList, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(PrimaryColumnsList, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each row As DataRow In Ds.Tables(0).Rows
             Serials.Add(CType(row(GetColumnName(EnumColumns.Serial)), Integer))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then Res = True
@@ -223,12 +234,12 @@ Partial Public Class Res_Tables_DAO
                     HasSortOrDistinct = False
                 End If
                 ' Without sort columns, Row_number falls back to ordering by serial. "Serial" is
-                ' always among the enum names, so the Cols(0) fallback is not reached for this
-                ' enum.
+                ' always among the enum names, so the Cols(0) fallback is reached only when a group
+                ' by leaves serial out.
                 If HasSortOrDistinct = False Then
                     Dim ColList() As String = [Enum].GetNames(GetType(EnumColumns))
                     For iCol As Integer = 0 To ColList.Length - 1
-                        If ColList(iCol).ToLower = "serial" Then
+                        If ColList(iCol).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             HasSortOrDistinct = True : Exit For
                         End If
@@ -270,6 +281,7 @@ Partial Public Class Res_Tables_DAO
                 If ResultsCount > 0 Then .Append(" top " & ResultsCount)
                 .Append(" * from tbl")
                 If RowNumber.Enable = True Then .Append(" where RowNumber between " & RowNumber.FromValue & " and " & RowNumber.ToValue)
+                .Append(" order by RowNumber")
                 ' The batch returns two tables: d0 holds the requested page and d1 holds a single
                 ' RowsCount. For example, range 1 to 20 over 57 matching rows gives at most 20
                 ' rows plus 57.
@@ -377,11 +389,11 @@ Partial Public Class Res_Tables_DAO
                             ' A deleted row's current values cannot be read, so the key comes from
                             ' the Original version. DeleteItem runs under DBTrans, so a failure
                             ' throws into the catch below.
-                            DeleteItem(drow(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            DeleteItem(drow(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If UseInputDBTrans = False Then
-                    DBTrans.Commit() : cn.Close()
+                    DBTrans.Commit() : DBTrans = Nothing : cn.Close()
                 End If
                 res = True
             Catch ex As Exception
@@ -392,6 +404,8 @@ Partial Public Class Res_Tables_DAO
                 ' returned.
                 If UseInputDBTrans = True Then Throw New Exception
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                cn.Dispose()
             End Try
         End Using
         Return res
@@ -505,12 +519,12 @@ Partial Public Class Res_Tables_DAO
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            ' Once DataObj is set, the getter returns the cached value whatever Serial is passed.
-            ' LoadItem runs only when nothing is cached.
-            If Not IsNothing(DataObj) Then
+            ' When DataObj holds this Serial, the getter returns the cached value. Otherwise
+            ' LoadItem runs.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadItem(Serial).Name
+                Return LoadCheckedItem(Serial).Name
             End If
         End Get
         Set(ByVal value As String)
@@ -541,20 +555,22 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        ' Inside a caller's transaction a bare exception is rethrown. Otherwise
-                        ' the error is logged and swallowed.
-                        If UseInputDBTrans = True Then Throw New Exception
+                        ' Inside a caller's transaction a new exception carrying the original is
+                        ' rethrown. Otherwise the error is logged and rethrown.
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Name")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
                 End Using
             End If
-            ' The cache is updated whether or not the database write succeeded. If no object was
-            ' cached, a new one is created holding only this field, and the getters then return
-            ' defaults for every other field.
+            ' A failed database write throws above, so the cache is updated only after a successful
+            ' one or when UpdateDB is False. If no object was cached for this Serial, a new one is
+            ' created holding only this field, and the getters then return defaults for every
+            ' other field.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Name = value
             End If
 
@@ -562,10 +578,10 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -594,15 +610,16 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Scode")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Scode = value
             End If
 
@@ -610,10 +627,10 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal value As Integer)
@@ -642,15 +659,16 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Status")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Status = value
             End If
 
@@ -658,10 +676,10 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Outlet(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Outlet
             Else
-                Return LoadItem(Serial).Outlet
+                Return LoadCheckedItem(Serial).Outlet
             End If
         End Get
         Set(ByVal value As Integer)
@@ -690,15 +708,16 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Outlet")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Outlet = value
             End If
 
@@ -706,10 +725,10 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Section(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Section
             Else
-                Return LoadItem(Serial).Section
+                Return LoadCheckedItem(Serial).Section
             End If
         End Get
         Set(ByVal value As Integer)
@@ -738,15 +757,16 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Section")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Section = value
             End If
 
@@ -754,10 +774,10 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Pax(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pax
             Else
-                Return LoadItem(Serial).Pax
+                Return LoadCheckedItem(Serial).Pax
             End If
         End Get
         Set(ByVal value As Integer)
@@ -786,15 +806,16 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Pax")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Pax = value
             End If
 
@@ -802,10 +823,10 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal value As String)
@@ -834,15 +855,16 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Remarks")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Remarks = value
             End If
 
@@ -850,10 +872,10 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Mincharge(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Mincharge
             Else
-                Return LoadItem(Serial).Mincharge
+                Return LoadCheckedItem(Serial).Mincharge
             End If
         End Get
         Set(ByVal value As Integer)
@@ -882,15 +904,16 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Mincharge")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Mincharge = value
             End If
 
@@ -898,10 +921,10 @@ Partial Public Class Res_Tables_DAO
     End Property
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As System.DateTime
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As System.DateTime)
@@ -930,15 +953,16 @@ Partial Public Class Res_Tables_DAO
                         cmd.ExecuteNonQuery()
                         If UseInputDBTrans = False Then cn.Close()
                     Catch ex As Exception
-                        If UseInputDBTrans = True Then Throw New Exception
+                        If UseInputDBTrans = True Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::Res_Tables.Servernow")
+                        Throw
                     Finally
                         If UseInputDBTrans = False Then cn.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New Res_TableInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
                 DataObj.Servernow = value
             End If
 
@@ -1049,12 +1073,13 @@ Partial Public Class Res_Tables_DAO
                         Select Case fil.DataType
                             Case EnumDataType.Txt
                                 Select Case fil.Operation
-                                    ' Text parameters are named after their column, so each column
-                                    ' can carry only one Txt filter per query.
-                                    Case EnumOperation.Contains : PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName), GetSearchQuery(fil.KeyValue.ToString, fil.ContainsType)))
-                                    Case Else : PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName), fil.KeyValue.ToString))
+                                    ' Text parameters are named after their column and numbered by
+                                    ' their place in PList, so a column can carry several Txt
+                                    ' filters per query.
+                                    Case EnumOperation.Contains : PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, GetSearchQuery(fil.KeyValue.ToString, fil.ContainsType)))
+                                    Case Else : PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, fil.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(fil.ColName))
+                                .Append("@").Append(GetColumnName(fil.ColName)).Append(PList.Count - 1)
                             ' List, integer and range values are written into the SQL text rather
                             ' than passed as parameters. For example, a range of 5 to 10 emits "5
                             ' And 10" after the operation.
@@ -1083,13 +1108,13 @@ Partial Public Class Res_Tables_DAO
         Return sb.ToString
     End Function
     ''' <summary>
-    ''' The text is split on single spaces and words are joined with And or Or. Words inside double
-    ''' quotes are joined with " near ". For example, red "big table" with And becomes red And "big
-    ''' near table".
+    ''' The text is split on spaces, dropping empty words, and words are joined with And or Or.
+    ''' Words inside double quotes are joined with " near ". For example, red "big table" with And
+    ''' becomes red And "big near table".
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim sb As New Text.StringBuilder
-        Dim SplittedValue() As String = Str.Split(" ")
+        Dim SplittedValue() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim InsideQoutes = False
         With sb
@@ -1107,7 +1132,7 @@ Partial Public Class Res_Tables_DAO
                         End Select
                     End If
                 End If
-                If SplittedValue(i).Contains("""") Then
+                If (SplittedValue(i).Length - SplittedValue(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If InsideQoutes = True Then InsideQoutes = False Else InsideQoutes = True
                 End If
                 sb.Append(SplittedValue(i))
@@ -1119,8 +1144,8 @@ Partial Public Class Res_Tables_DAO
     Public Function StripNoiseWords(ByVal s As String) As String
         Dim ListOfIgnoredWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|" & _
             "come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|" & _
-            "my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|" & _
-            "through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+            "my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|" & _
+            "through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         ' Listed words, single letters and digits are removed as whole words, ignoring case, and
         ' the whitespace is then collapsed. For example, "The big table" becomes "big table".
         Dim noise_free_text As String = Text.RegularExpressions.Regex.Replace(s, ListOfIgnoredWords, " ", Text.RegularExpressions.RegexOptions.IgnoreCase)

@@ -10,8 +10,8 @@ Public Class RouteClients_DAO
     Implements IDisposable
 
     ''' <summary>
-    ''' Cache read by the column properties. It holds one record, is not keyed by serial, and
-    ''' answers for whatever serial is asked.
+    ''' Cache read by the column properties. It holds one record, and answers only for the
+    ''' serial it holds.
     ''' </summary>
     Private DataObj As RouteClientInfo = Nothing
 
@@ -64,6 +64,13 @@ Public Class RouteClients_DAO
         If UpdateInternalObj Then DataObj = TempObj
 
         Return TempObj
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As RouteClientInfo
+        Dim Obj As RouteClientInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("RouteClients.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
     End Function
 
     ''' <summary>
@@ -191,8 +198,8 @@ Public Class RouteClients_DAO
         Try
             If Not InTrans Then
                 _Connection.Open()
-                ' DBTrans is ByRef, so a caller that passed a variable holding Nothing gets
-                ' back the transaction created here, already committed or rolled back.
+                ' DBTrans is ByRef and holds the transaction created here during the call. It is
+                ' set back to Nothing once committed or rolled back.
                 DBTrans = _Connection.BeginTransaction()
             End If
             ' All deletes share one transaction. The first failure stops the loop and none of
@@ -203,6 +210,7 @@ Public Class RouteClients_DAO
             Next
             If Not InTrans Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 _Connection.Close()
             End If
             ReturnResult = True
@@ -213,6 +221,8 @@ Public Class RouteClients_DAO
             ' decision to the caller.
             If InTrans Then Throw New System.Exception()
             If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+            DBTrans = Nothing
+            _Connection.Dispose()
         End Try
         Return ReturnResult
     End Function
@@ -224,7 +234,9 @@ Public Class RouteClients_DAO
         Dim Serials As New List(Of Integer)
         ' Reading through DBTrans lets the lookup see the caller's uncommitted changes. With
         ' Filters empty or Nothing, every row whose serial is not 0 is deleted.
-        For Each DataRow As DataRow In Me.GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = Me.GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each DataRow As DataRow In Ds.Tables(0).Rows
             Serials.Add(DataRow(GetColumnName(EnumColumns.Serial)))
         Next
         If Me.DeleteSomeItems(Serials, DBTrans) Then _
@@ -266,11 +278,11 @@ Public Class RouteClients_DAO
                 End If
                 ' Row_number needs an ORDER BY. With no sort columns the numbering falls back
                 ' to serial, which EnumColumns contains, so the Cols(0) fallback is reached
-                ' only if that enum has no Serial member.
+                ' only when a group by leaves serial out.
                 If Not SortColDone Then
                     Dim AllLinesNames() As String = [Enum].GetNames(GetType(EnumColumns))
                     For I As Integer = 0 To AllLinesNames.Length - 1
-                        If AllLinesNames(I).ToLower = "serial" Then
+                        If AllLinesNames(I).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortColDone = True
                             Exit For
@@ -315,6 +327,7 @@ Public Class RouteClients_DAO
                     ' returns the first ten rows of the ordering.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The second statement counts every row of tbl, not just the page, so the
                 ' result set has two tables: d0 holds the page and d1 holds one row with
                 ' RowsCount. Example: FromValue 21 and ToValue 40 with 95 matching rows gives
@@ -430,13 +443,15 @@ Public Class RouteClients_DAO
                             If Row.RowState = DataRowState.Added Then Row(GetColumnName(EnumColumns.Serial)) = _Command.Parameters("@newcode").Value
                         Case DataRowState.Deleted
                             ' A deleted row only has its Original version readable. DeleteItem
-                            ' throws inside the transaction on failure, which rolls back the
-                            ' whole batch.
-                            Me.DeleteItem(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' takes a serial, so the row's own Serial is passed, whatever
+                            ' PrimaryColumn is. It throws inside the transaction on failure, which
+                            ' rolls back the whole batch.
+                            Me.DeleteItem(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not InTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     _Connection.Close()
                 End If
                 ReturnResult = True
@@ -445,6 +460,8 @@ Public Class RouteClients_DAO
                 ReturnResult = False
                 If InTrans Then Throw New System.Exception()
                 If Not IsNothing(DBTrans) Then DBTrans.Rollback()
+                DBTrans = Nothing
+                _Connection.Dispose()
             End Try
         End Using
         Return ReturnResult
@@ -502,16 +519,16 @@ Public Class RouteClients_DAO
 
     ''' <summary>
     ''' Default property. Like the other column properties, the getter returns the cached
-    ''' DataObj once one exists, whatever Serial is passed. Only when there is no cache does it
-    ''' load Serial, and that load fills the cache.
+    ''' DataObj when it holds the Serial passed. Otherwise it loads Serial, and that load fills
+    ''' the cache.
     ''' </summary>
     Default Public Property [Client](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             Else
                 ' A serial with no row loads an object with default values, so this returns 0.
-                Return LoadItem(Serial).Client
+                Return LoadCheckedItem(Serial).Client
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -541,19 +558,20 @@ Public Class RouteClients_DAO
                         _Command.ExecuteNonQuery()
                         If Not InTrans Then _Connection.Close()
                     Catch ex As Exception
-                        ' Outside a transaction a failed write is only logged, and the cached
-                        ' field below is still set to Value.
-                        If InTrans Then Throw New System.Exception()
+                        ' Outside a transaction a failed write is logged and then thrown, so the
+                        ' cached field below is not set either.
+                        If InTrans Then Throw New System.Exception(ex.Message, ex)
                         LogError(ex, " ::RouteClients.Client")
+                        Throw New System.Exception(ex.Message, ex)
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A cache created here holds only this field, so the getters return defaults
-                ' for all the others.
-                If IsNothing(DataObj) Then DataObj = New RouteClientInfo
+                ' A cache created here holds only this field and Serial, so the getters return
+                ' defaults for all the others.
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
                 DataObj.Client = Value
             End If
         End Set
@@ -564,10 +582,10 @@ Public Class RouteClients_DAO
     ''' </summary>
     Public Property [Scode](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -595,15 +613,16 @@ Public Class RouteClients_DAO
                         _Command.ExecuteNonQuery()
                         If Not InTrans Then _Connection.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New System.Exception()
+                        If InTrans Then Throw New System.Exception(ex.Message, ex)
                         LogError(ex, " ::RouteClients.Scode")
+                        Throw New System.Exception(ex.Message, ex)
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RouteClientInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
                 DataObj.Scode = Value
             End If
         End Set
@@ -614,10 +633,10 @@ Public Class RouteClients_DAO
     ''' </summary>
     Public Property [Remarks](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal Value As String)
@@ -645,15 +664,16 @@ Public Class RouteClients_DAO
                         _Command.ExecuteNonQuery()
                         If Not InTrans Then _Connection.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New System.Exception()
+                        If InTrans Then Throw New System.Exception(ex.Message, ex)
                         LogError(ex, " ::RouteClients.Remarks")
+                        Throw New System.Exception(ex.Message, ex)
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RouteClientInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
                 DataObj.Remarks = Value
             End If
         End Set
@@ -664,10 +684,10 @@ Public Class RouteClients_DAO
     ''' </summary>
     Public Property [Route](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Route
             Else
-                Return LoadItem(Serial).Route
+                Return LoadCheckedItem(Serial).Route
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -695,15 +715,16 @@ Public Class RouteClients_DAO
                         _Command.ExecuteNonQuery()
                         If Not InTrans Then _Connection.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New System.Exception()
+                        If InTrans Then Throw New System.Exception(ex.Message, ex)
                         LogError(ex, " ::RouteClients.Route")
+                        Throw New System.Exception(ex.Message, ex)
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RouteClientInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
                 DataObj.Route = Value
             End If
         End Set
@@ -714,10 +735,10 @@ Public Class RouteClients_DAO
     ''' </summary>
     Public Property [Servernow](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal Value As Date)
@@ -745,15 +766,16 @@ Public Class RouteClients_DAO
                         _Command.ExecuteNonQuery()
                         If Not InTrans Then _Connection.Close()
                     Catch ex As Exception
-                        If InTrans Then Throw New System.Exception()
+                        If InTrans Then Throw New System.Exception(ex.Message, ex)
                         LogError(ex, " ::RouteClients.Servernow")
+                        Throw New System.Exception(ex.Message, ex)
                     Finally
                         If Not InTrans Then _Connection.Dispose()
                     End Try
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New RouteClientInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
                 DataObj.Servernow = Value
             End If
         End Set
@@ -871,14 +893,13 @@ Public Class RouteClients_DAO
                             Case EnumDataType.Txt
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after the column, so a
-                                        ' query can hold only one Txt filter per column. A
-                                        ' second one would add a duplicate name.
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName), GetSearchQuery(Filter.KeyValue.ToString(), Filter.ContainsType)))
+                                        ' Txt parameters get numbered names, like the other
+                                        ' values, so two Txt filters on one column do not
+                                        ' add a duplicate name.
+                                        .Append(AddFilterParameter(GetSearchQuery(Filter.KeyValue.ToString(), Filter.ContainsType), PList))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName), Filter.KeyValue.ToString()))
+                                        .Append(AddFilterParameter(Filter.KeyValue.ToString(), PList))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName))
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
@@ -935,9 +956,9 @@ Public Class RouteClients_DAO
     Private Function GetSearchQuery(Str As String, Optional ContainsType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_) As String
         Dim I As Integer
         Dim ReturnValue As New StringBuilder()
-        ' Split is on single spaces, so two spaces in a row yield an empty word that still
-        ' gets a joiner.
-        Dim StrArr() As String = Str.Split(" ")
+        ' Split is on spaces, and the empty words that repeated, leading or trailing spaces
+        ' would leave are dropped.
+        Dim StrArr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         I = 0
         Dim PhraseSearch As Boolean = False
         With ReturnValue
@@ -962,9 +983,9 @@ Public Class RouteClients_DAO
                         End Select
                     End If
                 End If
-                ' Any word holding a double quote toggles phrase mode, opening or closing a
-                ' phrase.
-                If StrArr(I).Contains("""") Then
+                ' A word holding an odd number of double quotes toggles phrase mode, opening or
+                ' closing a phrase.
+                If (StrArr(I).Length - StrArr(I).Replace("""", "").Length) Mod 2 = 1 Then
                     If PhraseSearch Then
                         PhraseSearch = False
                     Else
@@ -983,7 +1004,7 @@ Public Class RouteClients_DAO
     ''' and trims. Example: "The big truck" becomes "big truck".
     ''' </summary>
     Public Function StripNoiseWords(s As String) As String
-        Dim noisewords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim noisewords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim noiseRemoved As String = System.Text.RegularExpressions.Regex.Replace(s, noisewords, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         noiseRemoved = System.Text.RegularExpressions.Regex.Replace(noiseRemoved, "\s+", " ")
         Return noiseRemoved.Trim()

@@ -5,7 +5,7 @@ Imports Telerik.WinControls.UI
 
 ''' <summary>
 ''' Data access for the [RouteMoves] table. One RouteMoveInfo is cached in DataObj and shared by
-''' every indexed property, whatever Serial they are given. Methods that accept DBTrans run on that
+''' every indexed property, and answers only for the Serial it holds. Methods that accept DBTrans run on that
 ''' transaction's connection and leave opening, committing and closing to the caller. Without
 ''' DBTrans they open and close their own connection.
 ''' </summary>
@@ -102,6 +102,13 @@ Public Class RouteMoves_DAO
         ' becomes Nothing, and the next getter reloads.
         If UpdateInternalObj Then DataObj = tmpObj
         Return tmpObj
+    End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Integer) As RouteMoveInfo
+        Dim Obj As RouteMoveInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("RouteMoves.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
     End Function
 
     ''' <summary>
@@ -278,8 +285,8 @@ Public Class RouteMoves_DAO
         Try
             If Not Trans_Outside Then
                 Conn.Open()
-                ' DBTrans is ByRef, so a variable the caller passed in as Nothing now holds this
-                ' internal transaction.
+                ' DBTrans is ByRef, so a variable the caller passed in as Nothing holds this
+                ' internal transaction during the call. It is set back to Nothing when finished.
                 DBTrans = Conn.BeginTransaction
             End If
             For Each item In Serials
@@ -291,6 +298,7 @@ Public Class RouteMoves_DAO
             Next
             If Not Trans_Outside Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Conn.Close()
             End If
             result = True
@@ -306,8 +314,9 @@ Public Class RouteMoves_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
-
+                Conn.Dispose()
             End If
 
         End Try
@@ -365,7 +374,9 @@ Public Class RouteMoves_DAO
 
         ' Reads only the Serial column, on the same transaction, so the selection sees the
         ' caller's uncommitted changes.
-        For Each Row As DataRow In GetDataTable(tmpCols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(tmpCols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each Row As DataRow In Ds.Tables(0).Rows
             tmpSerials.Add(CInt(Row(GetColumnName(EnumColumns.Serial))))
         Next
         If DeleteSomeItems(tmpSerials, DBTrans) Then
@@ -439,12 +450,12 @@ Public Class RouteMoves_DAO
                     OrderByisSet = False
                 End If
 
-                ' With no sort columns, rows are numbered by serial. EnumColumns always contains
-                ' Serial, so this loop always finds it.
+                ' With no sort columns, rows are numbered by serial, unless a group by leaves serial
+                ' out; then the first column, which is grouped, numbers them.
                 If Not OrderByisSet Then
                     Dim colnames() = [Enum].GetNames(GetType(EnumColumns))
                     For x = 0 To colnames.Length - 1
-                        If colnames(x).ToLower = "serial" Then
+                        If colnames(x).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrderByisSet = True
                             Exit For
@@ -500,6 +511,7 @@ Public Class RouteMoves_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' Second statement: the same CTE followed by "count(*) as RowsCount from tbl". It
                 ' is the total across all pages and ignores the between range and the top limit.
                 .Append(";").Append(tmpstr).Append(" count(*) as RowsCount from tbl")
@@ -654,19 +666,21 @@ Public Class RouteMoves_DAO
 
                         Select Case item.DataType
                             Case SoftexDAO.EnumDataType.Txt
+                                Dim TxtParamName As String = "@" & GetColumnName(item.ColName) & PList.Count
                                 Select Case item.Operation
                                     Case SoftexDAO.EnumOperation.Contains
 
                                         ' The search text is first turned into the full-text form
                                         ' built by GetSearchQuery, using ContainsType.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(item.ColName), GetSearchQuery(item.KeyValue.ToString, item.ContainsType)))
+                                        PList.Add(New SqlParameter(TxtParamName, GetSearchQuery(item.KeyValue.ToString, item.ContainsType)))
                                     Case Else
 
-                                        PList.Add(New SqlParameter("@" & GetColumnName(item.ColName), item.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(TxtParamName, item.KeyValue.ToString))
                                 End Select
-                                ' The placeholder is "@" plus the column name, the same name as
-                                ' the parameter added above.
-                                .Append("@").Append(GetColumnName(item.ColName))
+                                ' The placeholder is "@" plus the column name and the parameter's
+                                ' place in the list, the same name as the parameter added above, so
+                                ' two Txt filters on one column get two names.
+                                .Append(TxtParamName)
                             Case SoftexDAO.EnumDataType.ListOfInteger
 
                                 .Append(GetSerialsStrFromList(CType(item.KeyValue, List(Of Integer))))
@@ -718,8 +732,8 @@ Public Class RouteMoves_DAO
         Dim noisewords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|" _
   + "but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|" _
   + "much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|" _
-  + " they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|" _
-  + "a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+  + "they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|" _
+  + "a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         ' Each match, together with one space on each side, becomes a single space. The next step
         ' merges the runs of spaces this leaves.
@@ -739,8 +753,8 @@ Public Class RouteMoves_DAO
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As SoftexDAO.EnumCondition_And_Or = SoftexDAO.EnumCondition_And_Or.And_) As String
         Dim tmpsb As New StringBuilder
         Dim tmpStrArr() As String
-        ' Splits on single spaces only, so two spaces in a row yield an empty token.
-        tmpStrArr = Str.Split(" ")
+        ' Splits on spaces, dropping the empty tokens left by repeated, leading or trailing spaces.
+        tmpStrArr = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim index As Integer = 0
         Dim LastQ As Boolean = False
         With tmpsb
@@ -760,10 +774,10 @@ Public Class RouteMoves_DAO
                         End Select
                     End If
                 End If
-                ' Any token containing a quote opens or closes a phrase. The check runs after the
+                ' A token holding an odd number of quotes opens or closes a phrase. The check runs after the
                 ' separator is written, so the token that opens the phrase is still joined by
                 ' And/Or.
-                If tmpStrArr(index).Contains("""") Then
+                If (tmpStrArr(index).Length - tmpStrArr(index).Replace("""", "").Length) Mod 2 = 1 Then
                     If LastQ Then
                         LastQ = False
                     Else
@@ -880,14 +894,16 @@ Public Class RouteMoves_DAO
                             End If
                         Case DataRowState.Deleted
                             ' A deleted row's current values cannot be read, so the key comes from
-                            ' its original version. Passing DBTrans makes DeleteItem throw on
-                            ' failure, which aborts the whole batch.
-                            DeleteItem(CInt(Row(GetColumnName(PrimaryColumn), Data.DataRowVersion.Original)), DBTrans)
+                            ' its original version. DeleteItem takes a serial, so the row's own
+                            ' Serial is passed, whatever PrimaryColumn is. Passing DBTrans makes
+                            ' DeleteItem throw on failure, which aborts the whole batch.
+                            DeleteItem(CInt(Row(GetColumnName(EnumColumns.Serial), Data.DataRowVersion.Original)), DBTrans)
                     End Select
                 Next
 
                 If Not Trans_Outside Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Conn.Close()
                 End If
                 Result = True
@@ -903,8 +919,9 @@ Public Class RouteMoves_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
-
+                    Conn.Dispose()
                 End If
             End Try
         End Using
@@ -941,11 +958,11 @@ Public Class RouteMoves_DAO
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            ' The getter returns the cached record's value whatever Serial is passed. Serial is
-            ' used only when nothing is cached, and that load then becomes the cache. If the load
+            ' The getter returns the cached record's value when it holds the Serial passed.
+            ' Otherwise Serial is loaded, and that load then becomes the cache. If the load
             ' fails, LoadItem returns Nothing and this line throws.
-            If Not IsNothing(DataObj) Then Return DataObj.Movedate
-            Return LoadItem(Serial).Movedate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate
+            Return LoadCheckedItem(Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             ' UpdateDB False changes only the cache. UpdateInternalObj False changes only the
@@ -985,13 +1002,14 @@ Public Class RouteMoves_DAO
                         End If
 
                     Catch ex As Exception
-                        ' Inside a transaction the failure is rethrown without logging and without
-                        ' the cause, so the caller can roll back. On its own connection it is
-                        ' logged and swallowed.
+                        ' Inside a transaction the failure is rethrown without logging, carrying the
+                        ' cause, so the caller can roll back. On its own connection it is logged and
+                        ' then thrown, so the cache below is not touched.
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Movedate")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1000,12 +1018,12 @@ Public Class RouteMoves_DAO
                     End Try
                 End Using
             End If
-            ' The cache is updated even after a failed database write. A cache created here holds
-            ' only this one field, and the others stay at their defaults, which later getters
+            ' The cache is updated only after a database write that worked or was skipped. A cache created here holds
+            ' only this one field and Serial, and the others stay at their defaults, which later getters
             ' return without reloading.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movedate = value
             End If
@@ -1014,8 +1032,8 @@ Public Class RouteMoves_DAO
 
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Client
-            Return LoadItem(Serial).Client
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client
+            Return LoadCheckedItem(Serial).Client
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1050,9 +1068,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Client")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1062,8 +1081,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Client = value
             End If
@@ -1072,8 +1091,8 @@ Public Class RouteMoves_DAO
 
     Public Property Route(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Route
-            Return LoadItem(Serial).Route
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Route
+            Return LoadCheckedItem(Serial).Route
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1108,9 +1127,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Route")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1120,8 +1140,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Route = value
             End If
@@ -1130,8 +1150,8 @@ Public Class RouteMoves_DAO
 
     Public Property Supervisor(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Supervisor
-            Return LoadItem(Serial).Supervisor
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Supervisor
+            Return LoadCheckedItem(Serial).Supervisor
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1166,9 +1186,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Supervisor")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1178,8 +1199,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Supervisor = value
             End If
@@ -1188,8 +1209,8 @@ Public Class RouteMoves_DAO
 
     Public Property Salesman(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Salesman
-            Return LoadItem(Serial).Salesman
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salesman
+            Return LoadCheckedItem(Serial).Salesman
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1224,9 +1245,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Salesman")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1236,8 +1258,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Salesman = value
             End If
@@ -1246,8 +1268,8 @@ Public Class RouteMoves_DAO
 
     Public Property Vehicle(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Vehicle
-            Return LoadItem(Serial).Vehicle
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Vehicle
+            Return LoadCheckedItem(Serial).Vehicle
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1282,9 +1304,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Vehicle")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1294,8 +1317,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Vehicle = value
             End If
@@ -1304,8 +1327,8 @@ Public Class RouteMoves_DAO
 
     Public Property Driver(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Driver
-            Return LoadItem(Serial).Driver
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Driver
+            Return LoadCheckedItem(Serial).Driver
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1340,9 +1363,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Driver")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1352,8 +1376,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Driver = value
             End If
@@ -1362,8 +1386,8 @@ Public Class RouteMoves_DAO
 
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Scode
-            Return LoadItem(Serial).Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
+            Return LoadCheckedItem(Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1398,9 +1422,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Scode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1410,8 +1435,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -1420,8 +1445,8 @@ Public Class RouteMoves_DAO
 
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Servernow
-            Return LoadItem(Serial).Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
+            Return LoadCheckedItem(Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1456,9 +1481,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Servernow")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1468,8 +1494,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -1478,8 +1504,8 @@ Public Class RouteMoves_DAO
 
     Public Property Routeremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Routeremarks
-            Return LoadItem(Serial).Routeremarks
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Routeremarks
+            Return LoadCheckedItem(Serial).Routeremarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1514,9 +1540,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Routeremarks")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1526,8 +1553,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Routeremarks = value
             End If
@@ -1536,8 +1563,8 @@ Public Class RouteMoves_DAO
 
     Public Property Opremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Opremarks
-            Return LoadItem(Serial).Opremarks
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Opremarks
+            Return LoadCheckedItem(Serial).Opremarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1572,9 +1599,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Opremarks")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1584,8 +1612,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Opremarks = value
             End If
@@ -1594,8 +1622,8 @@ Public Class RouteMoves_DAO
 
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) Then Return DataObj.Status
-            Return LoadItem(Serial).Status
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
+            Return LoadCheckedItem(Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1630,9 +1658,10 @@ Public Class RouteMoves_DAO
 
                     Catch ex As Exception
                         If Trans_Outside Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::RouteMoves.Status")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not Trans_Outside Then
@@ -1642,8 +1671,8 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New RouteMoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New RouteMoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Status = value
             End If

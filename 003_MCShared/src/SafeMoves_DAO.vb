@@ -274,6 +274,13 @@ Public Class SafeMoves_DAO
         Return Ret
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As safemoveInfo
+        Dim Obj As safemoveInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Safemoves.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
 
     ''' <summary>
     ''' Get formatted string with Safe move details for using in listing
@@ -409,12 +416,12 @@ Public Class SafeMoves_DAO
                 End If
 
                 ' With no sort columns the numbering falls back to the serial column. EnumColumns
-                ' has a Serial member, so this search always finds it. Cols(0) is reached only if
-                ' that member is renamed, and in that case Cols must not be empty.
+                ' has a Serial member, so this search always finds it. Cols(0) is reached only when
+                ' a group by leaves serial out, and in that case Cols must not be empty.
                 If Not IsFound Then
                     Dim Names() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To Names.Length - 1
-                        If Names(i).ToLower = "serial" Then
+                        If Names(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsFound = True
                             Exit For
@@ -470,11 +477,12 @@ Public Class SafeMoves_DAO
                 If RowNumber.Enable Then
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
 
                 ' With paging this is the text actually sent for columns Serial and Qtyin, no sort
                 ' and range 1 to 10: "with tbl as (select Serial,Qtyin,Row_number() over ( order
                 ' by serial) as 'RowNumber' From [safemoves] where Serial<>0 )select  * from tbl
-                ' where RowNumber between 1 and 10;with tbl as (select ... )select  count(*) as
+                ' where RowNumber between 1 and 10 order by RowNumber;with tbl as (select ... )select  count(*) as
                 ' RowsCount from tbl". The count is taken before paging and before TOP.
                 .Append(";").Append(strUpperQuery).Append(" count(*) as RowsCount from tbl")
                 strUpperQuery = Nothing
@@ -737,13 +745,13 @@ Public Class SafeMoves_DAO
 
     Public Property Movedate(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            ' When an object is cached, the getter returns it and ignores Serial, even if that
-            ' object belongs to another record. Otherwise it loads the record and caches it. If
-            ' that load fails, LoadItem returns Nothing and reading the field throws.
-            If Not IsNothing(DataObj) Then
+            ' When the cached object holds this Serial, the getter returns it. Otherwise it loads
+            ' the record and caches it. If that load fails, LoadItem returns Nothing and
+            ' LoadCheckedItem throws.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
-                Return LoadItem(Serial).Movedate
+                Return LoadCheckedItem(Serial).Movedate
             End If
         End Get
         Set(ByVal value As Int32)
@@ -782,14 +790,15 @@ Public Class SafeMoves_DAO
                             Con.Close()
                         End If
                     Catch ex As Exception
-                        ' Inside a transaction a failure is rethrown as a plain Exception so the
-                        ' caller can roll back. On that path nothing is logged, and the cache
-                        ' update below is skipped. Outside a transaction the failure is only
-                        ' logged and execution carries on.
+                        ' Inside a transaction a failure is rethrown, carried by a new Exception, so
+                        ' the caller can roll back. On that path nothing is logged, and the cache
+                        ' update below is skipped. Outside a transaction the failure is logged and
+                        ' then thrown, so the cache update is skipped there too.
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Movedate")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         ' Only a connection created in this setter is disposed.
@@ -799,13 +808,12 @@ Public Class SafeMoves_DAO
                     End Try
                 End Using
             End If
-            ' This step also runs after a write that failed and was only logged, so the cached
-            ' object can then hold a value the database does not have. A cache created here starts
-            ' out empty. From then on the getters return its defaults for every other field and no
+            ' This step runs only after a write that worked or was skipped. A cache created here, or
+            ' in place of one holding another Serial, starts out empty but for Serial. From then on the getters return its defaults for every other field and no
             ' longer load the record.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movedate = value
             End If
@@ -814,10 +822,10 @@ Public Class SafeMoves_DAO
 
     Public Property Safe(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safe
             Else
-                Return LoadItem(Serial).Safe
+                Return LoadCheckedItem(Serial).Safe
             End If
         End Get
         Set(ByVal value As Int32)
@@ -849,9 +857,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Safe")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -861,8 +870,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Safe = value
             End If
@@ -871,10 +880,10 @@ Public Class SafeMoves_DAO
 
     Public Property Qtyin(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
-                Return LoadItem(Serial).Qtyin
+                Return LoadCheckedItem(Serial).Qtyin
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -908,9 +917,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Qtyin")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -920,8 +930,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Qtyin = value
             End If
@@ -930,10 +940,10 @@ Public Class SafeMoves_DAO
 
     Public Property Qtyout(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
-                Return LoadItem(Serial).Qtyout
+                Return LoadCheckedItem(Serial).Qtyout
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -965,9 +975,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Qtyout")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -977,8 +988,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Qtyout = value
             End If
@@ -987,10 +998,10 @@ Public Class SafeMoves_DAO
 
     Public Property Scode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadItem(Serial).Scode
+                Return LoadCheckedItem(Serial).Scode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1022,9 +1033,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Scode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1034,8 +1046,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Scode = value
             End If
@@ -1044,10 +1056,10 @@ Public Class SafeMoves_DAO
 
     Public Property Movetext(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
-                Return LoadItem(Serial).Movetext
+                Return LoadCheckedItem(Serial).Movetext
             End If
         End Get
         Set(ByVal value As String)
@@ -1082,9 +1094,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Movetext")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1094,8 +1107,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movetext = value
             End If
@@ -1104,10 +1117,10 @@ Public Class SafeMoves_DAO
 
     Public Property Flag(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Flag
             Else
-                Return LoadItem(Serial).Flag
+                Return LoadCheckedItem(Serial).Flag
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1139,9 +1152,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Flag")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1151,8 +1165,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Flag = value
             End If
@@ -1161,10 +1175,10 @@ Public Class SafeMoves_DAO
 
     Public Property Movecode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
-                Return LoadItem(Serial).Movecode
+                Return LoadCheckedItem(Serial).Movecode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1196,9 +1210,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Movecode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1208,8 +1223,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Movecode = value
             End If
@@ -1218,10 +1233,10 @@ Public Class SafeMoves_DAO
 
     Public Property Sidecode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
-                Return LoadItem(Serial).Sidecode
+                Return LoadCheckedItem(Serial).Sidecode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1253,9 +1268,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Sidecode")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1265,8 +1281,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Sidecode = value
             End If
@@ -1275,10 +1291,10 @@ Public Class SafeMoves_DAO
 
     Public Property Code(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
-                Return LoadItem(Serial).Code
+                Return LoadCheckedItem(Serial).Code
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1310,9 +1326,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Code")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1322,8 +1339,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Code = value
             End If
@@ -1332,10 +1349,10 @@ Public Class SafeMoves_DAO
 
     Public Property Check(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Check
             Else
-                Return LoadItem(Serial).Check
+                Return LoadCheckedItem(Serial).Check
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1367,9 +1384,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Check")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1379,8 +1397,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Check = value
             End If
@@ -1389,10 +1407,10 @@ Public Class SafeMoves_DAO
 
     Public Property Bankmove(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bankmove
             Else
-                Return LoadItem(Serial).Bankmove
+                Return LoadCheckedItem(Serial).Bankmove
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1424,9 +1442,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Bankmove")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1436,8 +1455,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Bankmove = value
             End If
@@ -1446,10 +1465,10 @@ Public Class SafeMoves_DAO
 
     Public Property Sidename(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidename
             Else
-                Return LoadItem(Serial).Sidename
+                Return LoadCheckedItem(Serial).Sidename
             End If
         End Get
         Set(ByVal value As String)
@@ -1481,9 +1500,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Sidename")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1493,8 +1513,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Sidename = value
             End If
@@ -1503,10 +1523,10 @@ Public Class SafeMoves_DAO
 
     Public Property Pos(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pos
             Else
-                Return LoadItem(Serial).Pos
+                Return LoadCheckedItem(Serial).Pos
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1538,9 +1558,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Pos")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1550,8 +1571,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Pos = value
             End If
@@ -1560,10 +1581,10 @@ Public Class SafeMoves_DAO
 
     Public Property Adjustment(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Adjustment
             Else
-                Return LoadItem(Serial).Adjustment
+                Return LoadCheckedItem(Serial).Adjustment
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1595,9 +1616,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Adjustment")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1607,8 +1629,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Adjustment = value
             End If
@@ -1617,10 +1639,10 @@ Public Class SafeMoves_DAO
 
     Public Property Servernow(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadItem(Serial).Servernow
+                Return LoadCheckedItem(Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -1654,9 +1676,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Servernow")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1666,8 +1689,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Servernow = value
             End If
@@ -1676,10 +1699,10 @@ Public Class SafeMoves_DAO
 
     Public Property Cc(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             Else
-                Return LoadItem(Serial).Cc
+                Return LoadCheckedItem(Serial).Cc
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1711,9 +1734,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Cc")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1723,8 +1747,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Cc = value
             End If
@@ -1733,10 +1757,10 @@ Public Class SafeMoves_DAO
 
     Public Property Coin(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
-                Return LoadItem(Serial).Coin
+                Return LoadCheckedItem(Serial).Coin
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1770,9 +1794,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Coin")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1782,8 +1807,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Coin = value
             End If
@@ -1792,10 +1817,10 @@ Public Class SafeMoves_DAO
 
     Public Property Groupkey(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             Else
-                Return LoadItem(Serial).Groupkey
+                Return LoadCheckedItem(Serial).Groupkey
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1827,9 +1852,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Groupkey")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1839,8 +1865,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Groupkey = value
             End If
@@ -1849,10 +1875,10 @@ Public Class SafeMoves_DAO
 
     Public Property Coinrate(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Return LoadItem(Serial).Coinrate
+                Return LoadCheckedItem(Serial).Coinrate
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1884,9 +1910,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Coinrate")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1896,8 +1923,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Coinrate = value
             End If
@@ -1906,10 +1933,10 @@ Public Class SafeMoves_DAO
 
     Public Property Collector(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Collector
             Else
-                Return LoadItem(Serial).Collector
+                Return LoadCheckedItem(Serial).Collector
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1941,9 +1968,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.Collector")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -1953,8 +1981,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.Collector = value
             End If
@@ -1963,10 +1991,10 @@ Public Class SafeMoves_DAO
 
     Public Property PaidToPersonName(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.PaidToPersonName
             Else
-                Return LoadItem(Serial).PaidToPersonName
+                Return LoadCheckedItem(Serial).PaidToPersonName
             End If
         End Get
         Set(ByVal value As String)
@@ -1998,9 +2026,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.PaidToPersonName")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2010,8 +2039,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.PaidToPersonName = value
             End If
@@ -2020,10 +2049,10 @@ Public Class SafeMoves_DAO
 
     Public Property PaidToIDNo(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.PaidToIDNo
             Else
-                Return LoadItem(Serial).PaidToIDNo
+                Return LoadCheckedItem(Serial).PaidToIDNo
             End If
         End Get
         Set(ByVal value As String)
@@ -2055,9 +2084,10 @@ Public Class SafeMoves_DAO
                         End If
                     Catch ex As Exception
                         If IsTrans Then
-                            Throw New Exception()
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Safemoves.PaidToIDNo")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If Not IsTrans Then
@@ -2067,8 +2097,8 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then
-                    DataObj = New safemoveInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
+                    DataObj = New safemoveInfo With {.Serial = Serial}
                 End If
                 DataObj.PaidToIDNo = value
             End If
@@ -2261,12 +2291,12 @@ Public Class SafeMoves_DAO
                                 If filterInfo.Operation = EnumOperation.Contains Then
                                     ' A Contains search string is first rewritten by
                                     ' GetSearchQuery, which joins its words.
-                                    PList.Add(New SqlParameter("@" & GetColumnName(filterInfo.ColName), GetSearchQuery(filterInfo.KeyValue.ToString, filterInfo.ContainsType)))
+                                    .Append(AddFilterParameter(GetSearchQuery(filterInfo.KeyValue.ToString, filterInfo.ContainsType), PList))
                                 Else
-                                    PList.Add(New SqlParameter("@" & GetColumnName(filterInfo.ColName), filterInfo.KeyValue.ToString))
+                                    .Append(AddFilterParameter(filterInfo.KeyValue.ToString, PList))
                                 End If
-                                ' The parameter name is "@" followed by the column name.
-                                .Append("@").Append(GetColumnName(filterInfo.ColName))
+                                ' The parameter gets a numbered name, so two Txt filters on one
+                                ' column do not repeat a name.
 
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(filterInfo.KeyValue, List(Of Integer))))
@@ -2327,11 +2357,11 @@ Public Class SafeMoves_DAO
     End Function
 
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
-        ' Words are split on single spaces and joined by And or Or as ContainsType says. Words
+        ' Words are split on spaces, empty ones dropped, and joined by And or Or as ContainsType says. Words
         ' inside a quoted phrase are joined by near instead. Example: a "b c" d becomes a And "b
         ' near c" And d.
         Dim Ret As New StringBuilder
-        Dim WordsArray() As String = Str.Split(New Char() {" "})
+        Dim WordsArray() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim connecterFound As Boolean = False
 
@@ -2354,9 +2384,9 @@ Public Class SafeMoves_DAO
                     End If
                 End If
 
-                ' Each word containing a quote toggles whether the following words are inside a
-                ' phrase.
-                If WordsArray(i).Contains(Chr(34)) Then
+                ' Each word containing an odd number of quotes toggles whether the following words
+                ' are inside a phrase.
+                If (WordsArray(i).Length - WordsArray(i).Replace(Chr(34), "").Length) Mod 2 = 1 Then
                     If connecterFound Then
                         connecterFound = False
                     Else
@@ -2378,8 +2408,8 @@ Public Class SafeMoves_DAO
         Dim commonWords As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|" _
             & "did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|" _
             & "never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|" _
-            & " they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|" _
-            & "f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+            & "they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|" _
+            & "f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         ' The optional space on each side is consumed with the word, and one space is put back so
         ' that the neighbouring words do not join. Runs of spaces are collapsed next, and the ends
         ' are trimmed.
@@ -2393,8 +2423,8 @@ Public Class SafeMoves_DAO
 #Region " IDisposable Support "
 
     ''' <summary>
-    ''' Holds one record per DAO instance. It is shared by every property getter and setter,
-    ''' whatever Serial they are given.
+    ''' Holds one record per DAO instance. It is shared by every property getter and setter, and
+    ''' answers only for the Serial it holds.
     ''' </summary>
     Private DataObj As safemoveInfo = Nothing
     Private disposedValue As Boolean = False        ' To detect redundant calls

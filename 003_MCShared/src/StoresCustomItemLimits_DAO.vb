@@ -88,6 +88,13 @@ Public Class StoresCustomItemLimits_DAO
         Return DataObj_
     End Function
 
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As StoresCustomItemLimitInfo
+        Dim Obj As StoresCustomItemLimitInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("StoresCustomItemLimits.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
+
 
 #End Region
 
@@ -229,8 +236,8 @@ Public Class StoresCustomItemLimits_DAO
     ''' <summary>
     ''' Deletes every listed Serial as one unit: all succeed or none do. An empty list commits
     ''' nothing and returns True. When no transaction is passed, one is begun here and stored in the
-    ''' ByRef DBTrans, so afterwards the caller's variable holds this committed or rolled-back
-    ''' transaction.
+    ''' ByRef DBTrans for the call, and the caller's variable is set back to Nothing once it is
+    ''' committed or rolled back.
     ''' </summary>
     Public Function DeleteSomeItems(ByVal Serials As List(Of Int32), Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As Boolean
         Dim Res_ As Boolean = False
@@ -255,6 +262,7 @@ Public Class StoresCustomItemLimits_DAO
             Next
             If Not CommitTrans_ Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Con.Close()
             End If
             Res_ = True
@@ -268,8 +276,9 @@ Public Class StoresCustomItemLimits_DAO
             Else
                 If Not IsNothing(DBTrans) Then
                     DBTrans.Rollback()
+                    DBTrans = Nothing
                 End If
-
+                Con.Dispose()
             End If
         End Try
         Return Res_
@@ -286,7 +295,9 @@ Public Class StoresCustomItemLimits_DAO
         Cols_.Add(EnumColumns.Serial)
         Dim Serials_ As New List(Of Int32)
         Dim Dr As DataRow
-        For Each Dr In GetDataTable(Cols_, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds_ As DataSet = GetDataTable(Cols_, Filters, , , , , , DBTrans)
+        If Ds_.Tables.Count = 0 Then Return False
+        For Each Dr In Ds_.Tables(0).Rows
             Serials_.Add(Dr(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials_, DBTrans) Then Res_ = True
@@ -344,12 +355,12 @@ Public Class StoresCustomItemLimits_DAO
                     OrderFound = False
                 End If
                 ' Without sort columns the row number is ordered by serial. EnumColumns has a
-                ' member named Serial, so the loop finds it; Cols(0) is used only if that member
-                ' is renamed or removed.
+                ' member named Serial, so the loop finds it; Cols(0) is used only when a group by
+                ' leaves serial out.
                 If OrderFound = False Then
                     Dim OrderColumnName_arr() = [Enum].GetNames(GetType(EnumColumns))
                     For k As Integer = 0 To OrderColumnName_arr.Length - 1
-                        If OrderColumnName_arr(k).ToLower = "serial" Then
+                        If OrderColumnName_arr(k).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrderFound = True
                             Exit For
@@ -401,6 +412,7 @@ Public Class StoresCustomItemLimits_DAO
                 ' Enable is always True on this path. Both bounds are inclusive and are cast to
                 ' Integer before being written into the text.
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
+                .Append(" order by RowNumber")
 
                 .Append(";").Append(x).Append(" count(*) as RowsCount from tbl")
                 x = Nothing
@@ -457,8 +469,8 @@ Public Class StoresCustomItemLimits_DAO
     ''' Writes back the changed rows of Tablex in one transaction: Added rows are inserted, Modified
     ''' rows are updated by PrimaryColumn, Deleted rows go through DeleteItem, and other rows are
     ''' skipped. Every entry in Columns must exist in Tablex. Row states are not accepted here, so
-    ''' rows keep their Added or Modified state after success. A transaction begun here is handed
-    ''' back through ByRef DBTrans.
+    ''' rows keep their Added or Modified state after success. A transaction begun here is held in
+    ''' ByRef DBTrans during the call and set back to Nothing once finished.
     ''' </summary>
     Public Function UpdateDataTable(ByRef Tablex As DataTable, ByVal Columns As List(Of EnumColumns), _
                                     ByVal PrimaryColumn As EnumColumns, _
@@ -546,14 +558,16 @@ Public Class StoresCustomItemLimits_DAO
                                 Dr(GetColumnName(EnumColumns.Serial)) = cmd.Parameters.Item("@newcode").Value
                             End If
                         Case DataRowState.Deleted
-                            ' A deleted row's current values cannot be read, so its key comes from
-                            ' the Original version. DeleteItem throws here on failure, which rolls
+                            ' A deleted row's current values cannot be read, so its Serial comes
+                            ' from the Original version; DeleteItem takes a serial whatever
+                            ' PrimaryColumn is. DeleteItem throws here on failure, which rolls
                             ' the whole table back.
-                            Me.DeleteItem(Dr(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            Me.DeleteItem(Dr(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If Not CommitTrans Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     Con.Close()
                 End If
                 Res = True
@@ -567,7 +581,9 @@ Public Class StoresCustomItemLimits_DAO
                 Else
                     If Not IsNothing(DBTrans) Then
                         DBTrans.Rollback()
+                        DBTrans = Nothing
                     End If
+                    Con.Dispose()
                 End If
             End Try
         End Using
@@ -644,18 +660,19 @@ Public Class StoresCustomItemLimits_DAO
 #Region "Public properties"
 
     ''' <summary>
-    ''' While DataObj holds an object, the getter answers from it; Serial is used only when nothing
-    ''' is cached. The setter writes the column of the given Serial unless UpdateDB is False, then
+    ''' While DataObj holds the object of this Serial, the getter answers from it; otherwise Serial
+    ''' is loaded. The setter writes the column of the given Serial unless UpdateDB is False, then
     ''' updates the cache unless UpdateInternalObj is False. A cache created by a setter has only
-    ''' this field set and the others at 0. Inside a caller's transaction a failed write is thrown
-    ''' on as a new Exception before logging; without one it is logged and swallowed.
+    ''' this field and Serial set and the others at 0. Inside a caller's transaction a failed write is thrown
+    ''' on as a new Exception before logging; without one it is logged and then thrown, and the
+    ''' cache is left as it was.
     ''' </summary>
     Public Property Itemcode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return Me.LoadItem(Serial).Itemcode
+                Return Me.LoadCheckedItem(Serial).Itemcode
             End If
 
         End Get
@@ -687,8 +704,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Itemcode")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -697,7 +715,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Itemcode = Value
             End If
 
@@ -709,10 +727,10 @@ Public Class StoresCustomItemLimits_DAO
     ''' </summary>
     Public Property Store(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Store
             Else
-                Return Me.LoadItem(Serial).Store
+                Return Me.LoadCheckedItem(Serial).Store
             End If
 
         End Get
@@ -744,8 +762,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Store")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -754,7 +773,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Store = Value
             End If
 
@@ -767,10 +786,10 @@ Public Class StoresCustomItemLimits_DAO
     ''' </summary>
     Public Property Minqty(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minqty
             Else
-                Return Me.LoadItem(Serial).Minqty
+                Return Me.LoadCheckedItem(Serial).Minqty
             End If
 
         End Get
@@ -802,8 +821,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Minqty")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -812,7 +832,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Minqty = Value
             End If
 
@@ -825,10 +845,10 @@ Public Class StoresCustomItemLimits_DAO
     ''' </summary>
     Public Property Maxqty(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maxqty
             Else
-                Return Me.LoadItem(Serial).Maxqty
+                Return Me.LoadCheckedItem(Serial).Maxqty
             End If
 
         End Get
@@ -860,8 +880,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Maxqty")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -870,7 +891,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Maxqty = Value
             End If
 
@@ -883,10 +904,10 @@ Public Class StoresCustomItemLimits_DAO
     ''' </summary>
     Public Property Reorderlimit(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Reorderlimit
             Else
-                Return Me.LoadItem(Serial).Reorderlimit
+                Return Me.LoadCheckedItem(Serial).Reorderlimit
             End If
 
         End Get
@@ -918,8 +939,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Reorderlimit")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -928,7 +950,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Reorderlimit = Value
             End If
 
@@ -941,10 +963,10 @@ Public Class StoresCustomItemLimits_DAO
     ''' </summary>
     Public Property Scode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If Not IsNothing(DataObj) Then
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return Me.LoadItem(Serial).Scode
+                Return Me.LoadCheckedItem(Serial).Scode
             End If
 
         End Get
@@ -976,8 +998,9 @@ Public Class StoresCustomItemLimits_DAO
                         Cmd.ExecuteNonQuery()
                         If Not CommitTrans_ Then Con.Close()
                     Catch ex As Exception
-                        If CommitTrans_ Then Throw New Exception
+                        If CommitTrans_ Then Throw New Exception(ex.Message, ex)
                         LogError(ex, " ::StoresCustomItemLimits.Scode")
+                        Throw New Exception(ex.Message, ex)
 
                     Finally
                         If Not CommitTrans_ Then Con.Dispose()
@@ -986,7 +1009,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) Then DataObj = New StoresCustomItemLimitInfo
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
                 DataObj.Scode = Value
             End If
 
@@ -1189,16 +1212,19 @@ Public Class StoresCustomItemLimits_DAO
 
                         Select Case Fl.DataType
                             Case EnumDataType.Txt
+                                ' The name is the column's followed by the parameter's place in
+                                ' the list, so two Txt filters on one column get two names.
+                                Dim TxtParamName As String = "@" & GetColumnName(Fl.ColName) & PList.Count
                                 Select Case Fl.Operation
                                     Case EnumOperation.Contains
                                         ' For Contains, the parameter holds the full-text search
                                         ' string built by GetSearchQuery, not the raw value.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fl.ColName), GetSearchQuery(Fl.KeyValue.ToString, Fl.ContainsType)))
+                                        PList.Add(New SqlParameter(TxtParamName, GetSearchQuery(Fl.KeyValue.ToString, Fl.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fl.ColName), Fl.KeyValue.ToString))
+                                        PList.Add(New SqlParameter(TxtParamName, Fl.KeyValue.ToString))
                                 End Select
 
-                                .Append("@").Append(GetColumnName(Fl.ColName))
+                                .Append(TxtParamName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Fl.KeyValue))
                             Case EnumDataType.Int
@@ -1232,14 +1258,14 @@ Public Class StoresCustomItemLimits_DAO
     ''' <summary>
     ''' Joins the space-separated words with And or Or according to ContainsType. Words inside a
     ''' double-quoted phrase are joined with " near " instead. Example: red "big box" blue with And_
-    ''' gives red And "big near box" And blue. Any word containing a quote toggles the phrase state,
-    ''' and a word that is only a quote gets no near on either side. Empty_ joins words with nothing
-    ''' between them, and consecutive spaces produce empty words.
+    ''' gives red And "big near box" And blue. Any word containing an odd number of quotes toggles the
+    ''' phrase state, and a word that is only a quote gets no near on either side. Empty_ joins words
+    ''' with nothing between them, and the empty words of consecutive spaces are dropped.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim i, c As Integer
         Dim sb As New StringBuilder
-        Dim Words() As String = Str.Split(" ")
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
 
         i = 0
         c = 0
@@ -1267,7 +1293,7 @@ Public Class StoresCustomItemLimits_DAO
                 End If
 
 
-                If Words(i).Contains("""") Then
+                If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If c > 0 Then
                         c = 0
                     Else
@@ -1281,7 +1307,7 @@ Public Class StoresCustomItemLimits_DAO
         Return sb.ToString
     End Function
     ''' <summary>
-    ''' Removes the listed words, including most single letters and the digits 0 to 9,
+    ''' Removes the listed words, including the single letters and the digits 0 to 9,
     ''' case-insensitively and as whole words, then collapses whitespace. Example: "The box of 5
     ''' bolts" becomes "box bolts".
     ''' </summary>
@@ -1291,9 +1317,9 @@ Public Class StoresCustomItemLimits_DAO
                                      "do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|" + _
                                      "how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|" + _
                                      "never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|" + _
-                                     "so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|" + _
+                                     "so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|" + _
                                      "those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|" + _
-                                     "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|" + _
+                                     "which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|" + _
                                      "s|t|u|v|w|x|y|z)\b\s?"
 
         Dim tmp As String = Regex.Replace(s, noiseWords, " ", RegexOptions.IgnoreCase) 'remove all noise words 

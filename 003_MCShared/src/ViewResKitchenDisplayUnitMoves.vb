@@ -185,6 +185,7 @@ Public Class ViewResKitchenDisplayUnitMoves
                 ' The count covers every filtered row, not just the page, so callers can work out
                 ' the page count. It is a separate statement because a CTE is only visible to the
                 ' single statement that follows it.
+                .Append(" order by RowNumber")
                 .Append(";").Append(TableQuery).Append(" count(*) as RowsCount from tbl")
                 TableQuery = Nothing
             End If
@@ -463,15 +464,13 @@ Public Class ViewResKitchenDisplayUnitMoves
                             Case EnumDataType.Txt
                                 Select Case _fil.Operation
                                     Case EnumOperation.Contains
-                                        ' Text values are bound as a parameter named after the
-                                        ' column, for example @Remarks. With Contains, the value
+                                        ' Text values are bound as a numbered parameter, for
+                                        ' example @f0. With Contains, the value
                                         ' is first rewritten into search syntax.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(_fil.ColName), GetSearchQuery(_fil.KeyValue.ToString, _fil.ContainsType)))
+                                        .Append(AddFilterParameter(PList, GetSearchQuery(_fil.KeyValue.ToString, _fil.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(_fil.ColName), _fil.KeyValue.ToString))
+                                        .Append(AddFilterParameter(PList, _fil.KeyValue.ToString))
                                 End Select
-
-                                .Append("@").Append(GetColumnName(_fil.ColName))
                             Case EnumDataType.ListOfInteger
                                 ' Integer lists and integers are written into the SQL text itself
                                 ' rather than as parameters. CInt makes sure only a number is
@@ -518,14 +517,14 @@ Public Class ViewResKitchenDisplayUnitMoves
     End Function
 
     ''' <summary>
-    ''' This turns plain words into a full-text search condition. Words are split on single spaces
+    ''' This turns plain words into a full-text search condition. Words are split on spaces
     ''' and joined with And or Or according to ContainsType. Empty_ joins them with nothing. Words
     ''' inside a double-quoted phrase are joined with " near " instead. For example, hot "extra
     ''' cheese" becomes hot And "extra near cheese".
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim _Str As New StringBuilder
-        Dim SpArr() As String = Str.Split(" "c)
+        Dim SpArr() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim InQuotes As Boolean = False
         With _Str
@@ -547,9 +546,9 @@ Public Class ViewResKitchenDisplayUnitMoves
                         End Select
                     End If
                 End If
-                ' Any token containing a quote mark toggles the phrase state, so an unmatched
-                ' quote keeps every later word in near mode.
-                If SpArr(i).Contains("""") Then
+                ' Any token containing an odd number of quote marks toggles the phrase state, so an
+                ' unmatched quote keeps every later word in near mode.
+                If (SpArr(i).Length - SpArr(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If InQuotes Then
                         InQuotes = False
                     Else
@@ -568,7 +567,7 @@ Public Class ViewResKitchenDisplayUnitMoves
     ''' collapses the leftover spaces. For example, "the hot soup" becomes "hot soup".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
-        Dim sPattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim sPattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim XX As String = Regex.Replace(s, sPattern, " ", RegexOptions.IgnoreCase)
         XX = Regex.Replace(XX, "\s+", " ")
         Return XX.Trim

@@ -195,9 +195,10 @@ Public Class View_ItemsPrices_DAO
                     'if no sort then order based  on serila column if exists else order according to first column passed  
                     Dim Arr As String() = [Enum].GetNames(GetType(EnumColumns))
                     ' EnumColumns has a Serial member, so this loop finds it, and row numbers
-                    ' follow serial whenever no sort columns are given.
+                    ' follow serial whenever no sort columns are given and serial is grouped or
+                    ' no group by is used.
                     For i = 0 To Arr.Length - 1
-                        If Arr(i).ToLower = "serial" Then
+                        If Arr(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             OrderByFlag = True
                             Exit For
@@ -244,6 +245,7 @@ Public Class View_ItemsPrices_DAO
                 End If
                 '--------------------------------------------------------- 
                 'to return total results count 
+                .Append(" order by RowNumber")
                 .Append(";").Append(Innersql).Append(" count(*) as RowsCount from tbl")
                 Innersql = Nothing
                 '--------------------------------------------------------- 
@@ -589,13 +591,13 @@ Public Class View_ItemsPrices_DAO
         Return retname
     End Function
     ''' <summary>
-    ''' Builds the search text for a Contains filter. Words are split on single spaces and joined
-    ''' with And or Or per ContainsType; any other ContainsType adds no separator. Inside a quoted
+    ''' Builds the search text for a Contains filter. Words are split on spaces, empty entries dropped,
+    ''' and joined with And or Or per ContainsType; any other ContainsType adds no separator. Inside a quoted
     ''' phrase, words are joined with " near ". With And_, red "big box" lid becomes red And "big
     ''' near box" And lid.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
-        Dim Strarr As String() = Str.Split(" "c)
+        Dim Strarr As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim Quot As Boolean = False
         Dim sb As New StringBuilder
@@ -615,9 +617,9 @@ Public Class View_ItemsPrices_DAO
                         End Select
                     End If
                 End If
-                ' Any token containing a quote toggles the phrase state, whether the quote opens
-                ' or closes the phrase.
-                If Strarr(i).Contains("""") Then
+                ' Any token containing an odd number of quotes toggles the phrase state, whether
+                ' the quote opens or closes the phrase.
+                If (Strarr(i).Length - Strarr(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If Quot = True Then
                         Quot = False
                     Else
@@ -640,9 +642,9 @@ Public Class View_ItemsPrices_DAO
         Dim noise As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|" & _
           "being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|" & _
           "his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|" & _
-          "our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|" & _
+          "our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|" & _
           "those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|" & _
-          "your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+          "your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
 
         Dim clean_s As String = Regex.Replace(s, noise, " ", RegexOptions.IgnoreCase)
 

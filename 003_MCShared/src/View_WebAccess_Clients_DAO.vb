@@ -58,11 +58,11 @@ Public Class View_WebAccess_Clients_DAO
                 End If
                 If Not IsOrder Then
                     ' EnumColumns contains Serial, so row numbering without sort columns orders by
-                    ' serial.
+                    ' serial, unless a group by leaves serial out.
                     Dim strings() As String = System.Enum.GetNames(GetType(EnumColumns))
                     Dim f As Integer
                     For f = 0 To strings.Length - 1
-                        If strings(f).ToLower = "serial" Then
+                        If strings(f).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             IsOrder = True
                             Exit For
@@ -98,7 +98,7 @@ Public Class View_WebAccess_Clients_DAO
             Else
                 .Append(")select ")
                 ' The batch repeats the CTE text captured here, so it becomes "with tbl as
-                ' (...)select top N * from tbl where RowNumber between a and b;with tbl as
+                ' (...)select top N * from tbl where RowNumber between a and b order by RowNumber;with tbl as
                 ' (...)select count(*) as RowsCount from tbl". Both statements share the same
                 ' parameters, and the count covers every row of tbl, ignoring top and the page
                 ' range.
@@ -113,6 +113,7 @@ Public Class View_WebAccess_Clients_DAO
                     ' page 2 at ten rows per page.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' This second statement yields the total row count as its own result set, which
                 ' Fill stores as table d1 after table d0 holds the page.
                 .Append(";").Append(tempstr).Append(" count(*) as RowsCount from tbl")
@@ -603,13 +604,13 @@ Public Class View_WebAccess_Clients_DAO
     End Function
 
     ''' <summary>
-    ''' Splits on single spaces and joins the words with And or Or according to ContainsType.
-    ''' Between a word holding a quote and the next word holding a quote, the words are joined with
+    ''' Splits on spaces, dropping empty words, and joins the words with And or Or according to
+    ''' ContainsType. Between a word holding an odd number of quotes and the next such word, the words are joined with
     ''' " near " instead. For example, red "big car" with And_ becomes red And "big near car".
     ''' </summary>
     Private Function GetSearchQuery(Str As String, Optional ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim strBuilder As New System.Text.StringBuilder
-        Dim x() As String = (Str.Split(" "c))
+        Dim x() As String = (Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries))
         Dim i As Integer = 0
         Dim b As Boolean = False
 
@@ -630,7 +631,7 @@ Public Class View_WebAccess_Clients_DAO
                         End Select
                     End If
                 End If
-                If x(i).Contains("""") Then
+                If (x(i).Length - x(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If b Then
                         b = False
                     Else
@@ -655,9 +656,9 @@ Public Class View_WebAccess_Clients_DAO
                                "else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|" & _
                                "its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|" & _
                                "our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|" & _
-                               "them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|" & _
+                               "them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|" & _
                                "we|well|were|what|when|where|which|while|who|will|with|would|you|your|" & _
-                               "a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+                               "a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         s = System.Text.RegularExpressions.Regex.Replace(s, _
                                                          noiseWords, _
                                                          " ", _

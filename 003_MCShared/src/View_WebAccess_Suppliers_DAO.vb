@@ -169,11 +169,11 @@ Public Class View_WebAccess_Suppliers_DAO
                 End If
 
                 ' EnumColumns has a Serial member, so with no sort columns the row numbering
-                ' orders by serial.
+                ' orders by serial, unless a group by leaves serial out.
                 If Not SortExist Then
                     Dim ColsNames() As String = [Enum].GetNames(GetType(EnumColumns))
                     For i As Integer = 0 To ColsNames.Length - 1
-                        If ColsNames(i).ToLower = "serial" Then
+                        If ColsNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                             .Append("serial")
                             SortExist = True
                             Exit For
@@ -209,7 +209,7 @@ Public Class View_WebAccess_Suppliers_DAO
                 ' The paged query runs as two statements over the same CTE: the page, then a
                 ' count. For rows 11 to 20 it reads "with tbl as (select ..., Row_number() over (
                 ' order by [Name]) as 'RowNumber' From ... )select * from tbl where RowNumber
-                ' between 11 and 20;with tbl as (...)select count(*) as RowsCount from tbl".
+                ' between 11 and 20 order by RowNumber;with tbl as (...)select count(*) as RowsCount from tbl".
                 .Append(")select ")
                 ' Captured before top and the page filter are added, so the count covers every
                 ' matching row, not just the page.
@@ -220,6 +220,7 @@ Public Class View_WebAccess_Suppliers_DAO
                 ' Page bounds are inlined as integers and are inclusive at both ends, so 11 to 20
                 ' returns ten rows.
                 If RowNumber.Enable Then .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue)) 'Rowcount
+                .Append(" order by RowNumber")
                 .Append(";").Append(QueryUntilNow).Append(" count(*) as RowsCount from tbl")
                 QueryUntilNow = Nothing
             End If
@@ -578,13 +579,13 @@ Public Class View_WebAccess_Suppliers_DAO
     End Function
 
     ''' <summary>
-    ''' Splits on single spaces and joins words with And or Or. Words from an opening quote to a
+    ''' Splits on spaces, dropping empty words, and joins words with And or Or. Words from an opening quote to a
     ''' closing quote are joined with near, so `"big red" car` with And_ becomes `"big near red" And
     ''' car`.
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim Q As New StringBuilder()
-        Dim words As String() = Str.Split(" "c)
+        Dim words As String() = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim InsidePhrase As Boolean = False
         With Q
@@ -602,7 +603,8 @@ Public Class View_WebAccess_Suppliers_DAO
                         End Select
                     End If
                 End If
-                If words(i).Contains("""") Then
+                ' A word with two quotes ("red") opens and closes its own phrase.
+                If (words(i).Length - words(i).Replace("""", "").Length) Mod 2 = 1 Then
                     InsidePhrase = Not InsidePhrase
                 End If
 
@@ -615,7 +617,7 @@ Public Class View_WebAccess_Suppliers_DAO
     End Function
 
     ''' <summary>
-    ''' Removes the listed words, every single digit and single letters other than i as whole words,
+    ''' Removes the listed words, every single digit and single letter as whole words,
     ''' ignoring case, then collapses whitespace: "the red car" becomes "red car".
     ''' </summary>
     Function StripNoiseWords(ByVal s As String) As String
@@ -630,10 +632,10 @@ Public Class View_WebAccess_Suppliers_DAO
        "only|or|other|our|out|over|re|said|same|see|should|" +
        "since|so|some|still|such|take|than|that|the|their|" +
        "them|then|there|these|" +
-       " they|this|those|through|to|too|under|up|use|very|" +
+       "they|this|those|through|to|too|under|up|use|very|" +
        "want|was|way|we|well|were|what|when|where|which|" +
        "while|who|will|with|would|you|your|" +
-        "a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" +
+        "a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z" +
     ")\b\s?"
         Dim t1 As String = System.Text.RegularExpressions.Regex.Replace(s, noiseWordsPattern, " ", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim t2 As String = System.Text.RegularExpressions.Regex.Replace(t1, "\s+", " ")

@@ -231,6 +231,13 @@ Partial Public Class items_DAO
         End If
         Return obj
     End Function
+
+    ' Loads the record for a property getter and throws when the load fails.
+    Private Function LoadCheckedItem(ByVal Serial As Int32) As itemInfo
+        Dim Obj As itemInfo = LoadItem(Serial)
+        If IsNothing(Obj) Then Throw New Exception("Items.LoadItem failed for Serial " & Serial.ToString())
+        Return Obj
+    End Function
     ''' <summary>
     ''' Deletes one row by serial. Without DBTrans it opens and disposes its own connection and
     ''' returns Error_ on failure. With DBTrans it runs on that transaction's connection and throws
@@ -303,8 +310,8 @@ Partial Public Class items_DAO
         Try
             If InsideTrans = False Then
                 Moduleconnection.Open()
-                ' DBTrans is ByRef, so a caller who passed Nothing gets back this transaction,
-                ' already committed or rolled back.
+                ' DBTrans is ByRef, so a caller who passed Nothing holds this transaction during
+                ' the call; it is set back to Nothing once committed or rolled back.
                 DBTrans = Moduleconnection.BeginTransaction
             End If
             For Each serial In Serials
@@ -314,6 +321,7 @@ Partial Public Class items_DAO
             Next
             If InsideTrans = False Then
                 DBTrans.Commit()
+                DBTrans = Nothing
                 Moduleconnection.Close()
             End If
             blnSuccess = True
@@ -325,6 +333,8 @@ Partial Public Class items_DAO
             Else
                 ' Rolls back only the transaction started above.
                 If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+                DBTrans = Nothing
+                Moduleconnection.Dispose()
             End If
         End Try
         Return blnSuccess
@@ -340,7 +350,9 @@ Partial Public Class items_DAO
         Dim Serials As New List(Of Int32)
         ' Only Serial is selected. Rows with serial 0 never appear, because GetDataTable always
         ' excludes them.
-        For Each dr As DataRow In GetDataTable(Cols, Filters, , , , , , DBTrans).Tables(0).Rows
+        Dim Ds As DataSet = GetDataTable(Cols, Filters, , , , , , DBTrans)
+        If Ds.Tables.Count = 0 Then Return False
+        For Each dr As DataRow In Ds.Tables(0).Rows
             Serials.Add(dr(GetColumnName(EnumColumns.Serial)))
         Next
         If DeleteSomeItems(Serials, DBTrans) Then
@@ -394,11 +406,11 @@ Partial Public Class items_DAO
                     sortColFound = False
                 End If
                 ' With no sort list, row numbers follow Serial, which the scan of EnumColumns
-                ' names finds.
+                ' names finds, unless a group by leaves serial out.
                 If sortColFound = False Then
                     Dim lst As String() = System.Enum.GetNames(GetType(EnumColumns))
                     For i = 0 To lst.Length - 1
-                        If lst(i).ToLower = "serial" Then .Append("serial") : sortColFound = True : Exit For
+                        If lst(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then .Append("serial") : sortColFound = True : Exit For
                     Next
                     If sortColFound = False Then .Append(GetColumnName(Cols(0)))
                 End If
@@ -442,6 +454,7 @@ Partial Public Class items_DAO
                     ' rounds fractional bounds.
                     .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                 End If
+                .Append(" order by RowNumber")
                 ' The second statement repeats the CTE and counts all filtered rows, for example
                 ' "...;with tbl as (...)select  count(*) as RowsCount from tbl". Both statements
                 ' share one parameter set.
@@ -535,8 +548,8 @@ Partial Public Class items_DAO
             Try
                 If InsideTrans = False Then
                     _connection.Open()
-                    ' DBTrans is ByRef, so a caller who passed Nothing gets back this transaction,
-                    ' already finished.
+                    ' DBTrans is ByRef, so a caller who passed Nothing holds this transaction during
+                    ' the call; it is set back to Nothing once finished.
                     DBTrans = _connection.BeginTransaction
                 End If
                 ' One enlisted command is reused for every row, with new text and parameters each
@@ -572,13 +585,15 @@ Partial Public Class items_DAO
                             ' PrimaryColumn is, so the table needs a Serial column.
                             If Row.RowState = DataRowState.Added Then Row.Item(GetColumnName(EnumColumns.Serial)) = cmd.Parameters("@newcode").Value
                         Case DataRowState.Deleted
-                            ' A Deleted row exposes only its Original version, so the key is read
-                            ' from that. Inside this transaction DeleteItem throws on failure.
-                            DeleteItem(Row(GetColumnName(PrimaryColumn), DataRowVersion.Original), DBTrans)
+                            ' A Deleted row exposes only its Original version, so its Serial is
+                            ' read from that; DeleteItem takes a serial whatever PrimaryColumn is.
+                            ' Inside this transaction DeleteItem throws on failure.
+                            DeleteItem(Row(GetColumnName(EnumColumns.Serial), DataRowVersion.Original), DBTrans)
                     End Select
                 Next
                 If InsideTrans = False Then
                     DBTrans.Commit()
+                    DBTrans = Nothing
                     _connection.Close()
                 End If
                 blnSuccess = True
@@ -589,6 +604,8 @@ Partial Public Class items_DAO
                     Throw New Exception
                 Else
                     If IsNothing(DBTrans) = False Then DBTrans.Rollback()
+                    DBTrans = Nothing
+                    _connection.Dispose()
                 End If
             End Try
         End Using
@@ -713,17 +730,17 @@ Partial Public Class items_DAO
 
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes the item name. A read returns the cached
-    ''' item's value when one is held, and otherwise loads the row, which then becomes the cached
+    ''' item's value when it holds this serial, and otherwise loads the row, which then becomes the cached
     ''' item. A write updates the column, the cached item or both, as UpdateDB and UpdateInternalObj
     ''' say.
     ''' </summary>
     Default Public Property Name(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
                 ' LoadItem runs with its default, so the loaded item is cached for later reads.
-                Return LoadItem(Serial).Name
+                Return LoadCheckedItem(Serial).Name
             End If
         End Get
         Set(ByVal Value As String)
@@ -763,12 +780,13 @@ Partial Public Class items_DAO
                         End If
                     Catch ex As Exception
                         ' Inside a caller's transaction the failure is raised so the caller can
-                        ' roll back. Outside one it is only logged, and the setter returns
-                        ' normally.
+                        ' roll back. Outside one it is logged and then raised too, so the cache
+                        ' below is left as it was.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Name")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -777,10 +795,10 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' This runs after the database step whatever its outcome. With no cached item, a blank
-            ' itemInfo is created that holds only this field and has Serial 0.
+            ' This runs after a database step that worked or was skipped. With no cached item, or one
+            ' of another serial, a blank itemInfo is created that holds only this field and Serial.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Name = Value
             End If
         End Set
@@ -792,10 +810,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Code(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
-                Return LoadItem(Serial).Code
+                Return LoadCheckedItem(Serial).Code
             End If
         End Get
         Set(ByVal Value As String)
@@ -830,11 +848,12 @@ Partial Public Class items_DAO
                         End If
                     Catch ex As Exception
                         ' A caller's transaction receives the error; without one the failure is
-                        ' only logged.
+                        ' logged and then raised.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Code")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -845,7 +864,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one is made that holds only the code.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Code = Value
             End If
         End Set
@@ -857,10 +876,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Supplier(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplier
             Else
-                Return LoadItem(Serial).Supplier
+                Return LoadCheckedItem(Serial).Supplier
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -893,11 +912,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Supplier")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -908,7 +928,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the supplier.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Supplier = Value
             End If
         End Set
@@ -920,10 +940,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Maingroup(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maingroup
             Else
-                Return LoadItem(Serial).Maingroup
+                Return LoadCheckedItem(Serial).Maingroup
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -956,11 +976,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Maingroup")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -969,9 +990,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' The cached value is set after the database step whatever its outcome.
+            ' The cached value is set after a database step that worked or was skipped.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Maingroup = Value
             End If
         End Set
@@ -982,10 +1003,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Subgroup(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Subgroup
             Else
-                Return LoadItem(Serial).Subgroup
+                Return LoadCheckedItem(Serial).Subgroup
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1018,11 +1039,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Subgroup")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1033,7 +1055,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the subgroup.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Subgroup = Value
             End If
         End Set
@@ -1044,10 +1066,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Remarks(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadItem(Serial).Remarks
+                Return LoadCheckedItem(Serial).Remarks
             End If
         End Get
         Set(ByVal Value As String)
@@ -1081,11 +1103,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Remarks")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1096,7 +1119,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the remarks.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Remarks = Value
             End If
         End Set
@@ -1107,10 +1130,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Buyprice(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Buyprice
             Else
-                Return LoadItem(Serial).Buyprice
+                Return LoadCheckedItem(Serial).Buyprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1144,11 +1167,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Buyprice")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1159,7 +1183,7 @@ Partial Public Class items_DAO
             End If
             ' The cached value is set even when UpdateDB is False.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Buyprice = Value
             End If
         End Set
@@ -1170,10 +1194,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Sellprice(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice
             Else
-                Return LoadItem(Serial).Sellprice
+                Return LoadCheckedItem(Serial).Sellprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1206,11 +1230,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Sellprice")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1221,7 +1246,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Sellprice = Value
             End If
         End Set
@@ -1232,10 +1257,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Minstock(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minstock
             Else
-                Return LoadItem(Serial).Minstock
+                Return LoadCheckedItem(Serial).Minstock
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1268,11 +1293,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Minstock")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1283,7 +1309,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Minstock = Value
             End If
         End Set
@@ -1294,10 +1320,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Maxstock(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maxstock
             Else
-                Return LoadItem(Serial).Maxstock
+                Return LoadCheckedItem(Serial).Maxstock
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1330,11 +1356,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Maxstock")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1345,7 +1372,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Maxstock = Value
             End If
         End Set
@@ -1357,10 +1384,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Status(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadItem(Serial).Status
+                Return LoadCheckedItem(Serial).Status
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1393,11 +1420,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Status")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1408,7 +1436,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the status.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Status = Value
             End If
         End Set
@@ -1420,10 +1448,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Salestaxes(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Salestaxes
             Else
-                Return LoadItem(Serial).Salestaxes
+                Return LoadCheckedItem(Serial).Salestaxes
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1456,11 +1484,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Salestaxes")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1471,7 +1500,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Salestaxes = Value
             End If
         End Set
@@ -1482,10 +1511,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Packsize(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
-                Return LoadItem(Serial).Packsize
+                Return LoadCheckedItem(Serial).Packsize
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1518,11 +1547,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Packsize")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1533,7 +1563,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the pack size.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Packsize = Value
             End If
         End Set
@@ -1544,10 +1574,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Orderqty(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Orderqty
             Else
-                Return LoadItem(Serial).Orderqty
+                Return LoadCheckedItem(Serial).Orderqty
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1580,11 +1610,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Orderqty")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1595,7 +1626,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Orderqty = Value
             End If
         End Set
@@ -1607,10 +1638,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Lastupdate(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As DateTime
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Lastupdate
             Else
-                Return LoadItem(Serial).Lastupdate
+                Return LoadCheckedItem(Serial).Lastupdate
             End If
         End Get
         Set(ByVal Value As DateTime)
@@ -1644,11 +1675,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Lastupdate")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1659,7 +1691,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this time.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Lastupdate = Value
             End If
         End Set
@@ -1671,10 +1703,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Partno(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Partno
             Else
-                Return LoadItem(Serial).Partno
+                Return LoadCheckedItem(Serial).Partno
             End If
         End Get
         Set(ByVal Value As String)
@@ -1708,11 +1740,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Partno")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1723,7 +1756,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the part number.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Partno = Value
             End If
         End Set
@@ -1734,10 +1767,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Weight(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Weight
             Else
-                Return LoadItem(Serial).Weight
+                Return LoadCheckedItem(Serial).Weight
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1770,11 +1803,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Weight")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1785,7 +1819,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the weight.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Weight = Value
             End If
         End Set
@@ -1796,10 +1830,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Volume(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Volume
             Else
-                Return LoadItem(Serial).Volume
+                Return LoadCheckedItem(Serial).Volume
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1832,11 +1866,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Volume")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1847,7 +1882,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the volume.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Volume = Value
             End If
         End Set
@@ -1858,10 +1893,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Branch(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             Else
-                Return LoadItem(Serial).Branch
+                Return LoadCheckedItem(Serial).Branch
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1894,11 +1929,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Branch")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1909,7 +1945,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Branch = Value
             End If
         End Set
@@ -1920,10 +1956,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Treegroup(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Treegroup
             Else
-                Return LoadItem(Serial).Treegroup
+                Return LoadCheckedItem(Serial).Treegroup
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1956,11 +1992,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Treegroup")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -1971,7 +2008,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Treegroup = Value
             End If
         End Set
@@ -1982,10 +2019,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Group3(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Group3
             Else
-                Return LoadItem(Serial).Group3
+                Return LoadCheckedItem(Serial).Group3
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2018,11 +2055,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Group3")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2033,7 +2071,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Group3 = Value
             End If
         End Set
@@ -2044,10 +2082,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Isproduct(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Isproduct
             Else
-                Return LoadItem(Serial).Isproduct
+                Return LoadCheckedItem(Serial).Isproduct
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2080,11 +2118,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Isproduct")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2095,7 +2134,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Isproduct = Value
             End If
         End Set
@@ -2106,10 +2145,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Israw(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Israw
             Else
-                Return LoadItem(Serial).Israw
+                Return LoadCheckedItem(Serial).Israw
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2142,11 +2181,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Israw")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2157,7 +2197,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Israw = Value
             End If
         End Set
@@ -2168,10 +2208,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Showonline(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Showonline
             Else
-                Return LoadItem(Serial).Showonline
+                Return LoadCheckedItem(Serial).Showonline
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2204,11 +2244,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Showonline")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2219,7 +2260,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Showonline = Value
             End If
         End Set
@@ -2231,10 +2272,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Sellprice2(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice2
             Else
-                Return LoadItem(Serial).Sellprice2
+                Return LoadCheckedItem(Serial).Sellprice2
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2267,11 +2308,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Sellprice2")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2282,7 +2324,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Sellprice2 = Value
             End If
         End Set
@@ -2293,10 +2335,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Sellprice3(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice3
             Else
-                Return LoadItem(Serial).Sellprice3
+                Return LoadCheckedItem(Serial).Sellprice3
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2329,11 +2371,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Sellprice3")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2344,7 +2387,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Sellprice3 = Value
             End If
         End Set
@@ -2355,10 +2398,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Sellprice4(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice4
             Else
-                Return LoadItem(Serial).Sellprice4
+                Return LoadCheckedItem(Serial).Sellprice4
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2391,11 +2434,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Sellprice4")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2406,7 +2450,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Sellprice4 = Value
             End If
         End Set
@@ -2418,10 +2462,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Minsellprice(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minsellprice
             Else
-                Return LoadItem(Serial).Minsellprice
+                Return LoadCheckedItem(Serial).Minsellprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2454,11 +2498,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Minsellprice")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2469,7 +2514,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Minsellprice = Value
             End If
         End Set
@@ -2480,10 +2525,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Internetprice(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Internetprice
             Else
-                Return LoadItem(Serial).Internetprice
+                Return LoadCheckedItem(Serial).Internetprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2516,11 +2561,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Internetprice")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2531,7 +2577,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this price.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Internetprice = Value
             End If
         End Set
@@ -2542,10 +2588,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Group4(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Group4
             Else
-                Return LoadItem(Serial).Group4
+                Return LoadCheckedItem(Serial).Group4
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2578,11 +2624,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Group4")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2593,7 +2640,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Group4 = Value
             End If
         End Set
@@ -2610,7 +2657,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Hasbatchno
             Else
-                Return LoadItem(Serial).Hasbatchno
+                Return LoadCheckedItem(Serial).Hasbatchno
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2643,11 +2690,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Hasbatchno")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2658,7 +2706,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Hasbatchno = Value
             End If
         End Set
@@ -2669,10 +2717,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Ename(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ename
             Else
-                Return LoadItem(Serial).Ename
+                Return LoadCheckedItem(Serial).Ename
             End If
         End Get
         Set(ByVal Value As String)
@@ -2706,11 +2754,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Ename")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2721,7 +2770,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Ename = Value
             End If
         End Set
@@ -2732,10 +2781,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Itemtype(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemtype
             Else
-                Return LoadItem(Serial).Itemtype
+                Return LoadCheckedItem(Serial).Itemtype
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2768,11 +2817,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Itemtype")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2783,7 +2833,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Itemtype = Value
             End If
         End Set
@@ -2794,10 +2844,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Costcoin(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Costcoin
             Else
-                Return LoadItem(Serial).Costcoin
+                Return LoadCheckedItem(Serial).Costcoin
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2830,11 +2880,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Costcoin")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2845,7 +2896,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Costcoin = Value
             End If
         End Set
@@ -2856,10 +2907,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Exwork(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Exwork
             Else
-                Return LoadItem(Serial).Exwork
+                Return LoadCheckedItem(Serial).Exwork
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2892,11 +2943,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Exwork")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2907,7 +2959,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Exwork = Value
             End If
         End Set
@@ -2918,10 +2970,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property DiffCacheTime(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.DiffCacheTime
             Else
-                Return LoadItem(Serial).DiffCacheTime
+                Return LoadCheckedItem(Serial).DiffCacheTime
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2954,11 +3006,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.DiffCacheTime")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -2969,7 +3022,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only this value.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.DiffCacheTime = Value
             End If
         End Set
@@ -2980,10 +3033,10 @@ Partial Public Class items_DAO
     ''' </summary>
     Public Property Unit(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If IsNothing(DataObj) = False Then
+            If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Unit
             Else
-                Return LoadItem(Serial).Unit
+                Return LoadCheckedItem(Serial).Unit
             End If
         End Get
         Set(ByVal Value As String)
@@ -3017,11 +3070,12 @@ Partial Public Class items_DAO
                             _connection.Close()
                         End If
                     Catch ex As Exception
-                        ' The error is raised inside a caller's transaction and logged otherwise.
+                        ' The error is raised inside a caller's transaction, and logged and raised otherwise.
                         If InsideTrans = True Then
-                            Throw New Exception
+                            Throw New Exception(ex.Message, ex)
                         Else
                             LogError(ex, " ::Items.Unit")
+                            Throw New Exception(ex.Message, ex)
                         End If
                     Finally
                         If InsideTrans = False Then
@@ -3032,7 +3086,7 @@ Partial Public Class items_DAO
             End If
             ' Without a cached item, a blank one holds only the unit.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) Then DataObj = New itemInfo()
+                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
                 DataObj.Unit = Value
             End If
         End Set
@@ -3250,13 +3304,12 @@ Partial Public Class items_DAO
                         Select Case Filtr.DataType
                             Case EnumDataType.Txt
                                 If Filtr.Operation = EnumOperation.Contains Then
-                                    ' Text parameters are named after the column, so two Txt
-                                    ' filters on one column in the same list add one name twice.
-                                    PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Filtr.ColName), GetSearchQuery(Filtr.KeyValue.ToString, Filtr.ContainsType)))
+                                    ' Text parameters get numbered names like the other values,
+                                    ' so two Txt filters on one column have two names.
+                                    .Append(AddFilterParameter(PList, GetSearchQuery(Filtr.KeyValue.ToString, Filtr.ContainsType)))
                                 Else
-                                    PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Filtr.ColName), Filtr.KeyValue.ToString))
+                                    .Append(AddFilterParameter(PList, Filtr.KeyValue.ToString))
                                 End If
-                                .Append("@").Append(GetColumnName(Filtr.ColName))
                             ' ListOfInteger and Int values are written into the SQL text rather
                             ' than as parameters. Int goes through CInt, which throws on
                             ' non-numeric values and rounds fractions.
@@ -3313,9 +3366,9 @@ Partial Public Class items_DAO
     ''' </summary>
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim sb As New System.Text.StringBuilder
-        ' This splits on single spaces, so a double space yields an empty word that is still
-        ' joined.
-        Dim strs() As String = Str.Split(" ")
+        ' This splits on spaces, and drops the empty words that a double, leading or trailing
+        ' space would leave.
+        Dim strs() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Int32 = 0
         Dim blnExactPhase As Boolean = False
         With sb
@@ -3333,9 +3386,9 @@ Partial Public Class items_DAO
                         End Select
                     End If
                 End If
-                ' A quote anywhere in a word toggles phrase mode, so a word with two quotes leaves
-                ' the mode unchanged.
-                If strs(i).Contains("""") Then
+                ' An odd number of quotes in a word toggles phrase mode, so a word with two quotes
+                ' leaves the mode unchanged.
+                If (strs(i).Length - strs(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If blnExactPhase = True Then
                         blnExactPhase = False
                     Else
@@ -3351,14 +3404,14 @@ Partial Public Class items_DAO
     End Function
 
     ''' <summary>
-    ''' Removes the listed English stop words, single digits and most single letters as whole words,
+    ''' Removes the listed English stop words, single digits and single letters as whole words,
     ''' ignoring case. It then collapses whitespace and trims. Example: "The Red Cup of Tea" gives
     ''' "Red Cup Tea".
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
         ' english attempt to implement a remove stop functions
         ' http://www.ranks.nl/stopwords
-        Dim pattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these| they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
+        Dim pattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
         Dim compRegEx As New System.Text.RegularExpressions.Regex(pattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         ' Each match, with up to one space on each side, becomes a single space, so the words
         ' around it stay apart.
