@@ -396,13 +396,6 @@ Public Class Bankmoves_DAO
         If UpdateInternalObj Then DataObj = RetObj
         Return RetObj
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As bankmoveInfo
-        Dim Obj As bankmoveInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Bankmoves.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
     ''' <summary>
     ''' Serial 0 inserts a new row and returns its identity in the result; any other serial updates
     ''' that row. Servernow appears in neither statement, so this method never writes it. The
@@ -1286,7 +1279,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
-                Return LoadCheckedItem(Serial).Movedate
+                Return CheckLoaded(LoadItem(Serial), Serial).Movedate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1347,7 +1340,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
-                Return LoadCheckedItem(Serial).Movetext
+                Return CheckLoaded(LoadItem(Serial), Serial).Movetext
             End If
         End Get
         Set(ByVal value As String)
@@ -1401,7 +1394,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bank
             Else
-                Return LoadCheckedItem(Serial).Bank
+                Return CheckLoaded(LoadItem(Serial), Serial).Bank
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1458,7 +1451,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
-                Return LoadCheckedItem(Serial).Qtyin
+                Return CheckLoaded(LoadItem(Serial), Serial).Qtyin
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1512,7 +1505,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
-                Return LoadCheckedItem(Serial).Qtyout
+                Return CheckLoaded(LoadItem(Serial), Serial).Qtyout
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1566,7 +1559,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safemove
             Else
-                Return LoadCheckedItem(Serial).Safemove
+                Return CheckLoaded(LoadItem(Serial), Serial).Safemove
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1620,7 +1613,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Guard
             Else
-                Return LoadCheckedItem(Serial).Guard
+                Return CheckLoaded(LoadItem(Serial), Serial).Guard
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1674,7 +1667,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1731,7 +1724,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
-                Return LoadCheckedItem(Serial).Movecode
+                Return CheckLoaded(LoadItem(Serial), Serial).Movecode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1789,7 +1782,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Check
             Else
-                Return LoadCheckedItem(Serial).Check
+                Return CheckLoaded(LoadItem(Serial), Serial).Check
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1843,7 +1836,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
-                Return LoadCheckedItem(Serial).Sidecode
+                Return CheckLoaded(LoadItem(Serial), Serial).Sidecode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1897,7 +1890,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidename
             Else
-                Return LoadCheckedItem(Serial).Sidename
+                Return CheckLoaded(LoadItem(Serial), Serial).Sidename
             End If
         End Get
         Set(ByVal value As String)
@@ -1951,7 +1944,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movename
             Else
-                Return LoadCheckedItem(Serial).Movename
+                Return CheckLoaded(LoadItem(Serial), Serial).Movename
             End If
         End Get
         Set(ByVal value As String)
@@ -2005,7 +1998,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Adjustment
             Else
-                Return LoadCheckedItem(Serial).Adjustment
+                Return CheckLoaded(LoadItem(Serial), Serial).Adjustment
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2062,7 +2055,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -2116,7 +2109,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             Else
-                Return LoadCheckedItem(Serial).Cc
+                Return CheckLoaded(LoadItem(Serial), Serial).Cc
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2173,7 +2166,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
-                Return LoadCheckedItem(Serial).Coin
+                Return CheckLoaded(LoadItem(Serial), Serial).Coin
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2227,7 +2220,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Return LoadCheckedItem(Serial).Coinrate
+                Return CheckLoaded(LoadItem(Serial), Serial).Coinrate
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -2285,7 +2278,7 @@ Public Class Bankmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             Else
-                Return LoadCheckedItem(Serial).Groupkey
+                Return CheckLoaded(LoadItem(Serial), Serial).Groupkey
             End If
         End Get
         Set(ByVal value As Integer)

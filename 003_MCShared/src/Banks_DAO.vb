@@ -151,13 +151,6 @@ Public Class Banks_DAO
         If UpdateInternalObj Then DataObj = RetObj
         Return RetObj
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As bankInfo
-        Dim Obj As bankInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Banks.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
 #End Region
 
 #Region "Insert & Update Row"
@@ -763,8 +756,8 @@ Public Class Banks_DAO
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
-            ' LoadItem returns Nothing when the load fails, and LoadCheckedItem then throws.
-            Return LoadCheckedItem(Serial).Name
+            ' LoadItem returns Nothing when the load fails, and CheckLoaded then throws.
+            Return CheckLoaded(LoadItem(Serial), Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -819,7 +812,7 @@ Public Class Banks_DAO
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
-            Return LoadCheckedItem(Serial).Remarks
+            Return CheckLoaded(LoadItem(Serial), Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -869,7 +862,7 @@ Public Class Banks_DAO
     Public Property Accno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Accno
-            Return LoadCheckedItem(Serial).Accno
+            Return CheckLoaded(LoadItem(Serial), Serial).Accno
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -919,7 +912,7 @@ Public Class Banks_DAO
     Public Property Phone(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Phone
-            Return LoadCheckedItem(Serial).Phone
+            Return CheckLoaded(LoadItem(Serial), Serial).Phone
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -969,7 +962,7 @@ Public Class Banks_DAO
     Public Property Fax(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fax
-            Return LoadCheckedItem(Serial).Fax
+            Return CheckLoaded(LoadItem(Serial), Serial).Fax
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1019,7 +1012,7 @@ Public Class Banks_DAO
     Public Property Swiftdata(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Swiftdata
-            Return LoadCheckedItem(Serial).Swiftdata
+            Return CheckLoaded(LoadItem(Serial), Serial).Swiftdata
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1069,7 +1062,7 @@ Public Class Banks_DAO
     Public Property Person(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Person
-            Return LoadCheckedItem(Serial).Person
+            Return CheckLoaded(LoadItem(Serial), Serial).Person
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1119,7 +1112,7 @@ Public Class Banks_DAO
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
-            Return LoadCheckedItem(Serial).Status
+            Return CheckLoaded(LoadItem(Serial), Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1169,7 +1162,7 @@ Public Class Banks_DAO
     Public Property Branch(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Branch
-            Return LoadCheckedItem(Serial).Branch
+            Return CheckLoaded(LoadItem(Serial), Serial).Branch
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1219,7 +1212,7 @@ Public Class Banks_DAO
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
-            Return LoadCheckedItem(Serial).Code
+            Return CheckLoaded(LoadItem(Serial), Serial).Code
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then

@@ -163,13 +163,6 @@ Public Class Checks_DAO
         End If
         Return ItemInfo
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As checkInfo
-        Dim Obj As checkInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Checks.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
     ''' <summary>
     ''' Serial 0 inserts a new row. Any other value updates all fifteen columns of that row. Inside
     ''' a caller's transaction, failures are reported through the result, not thrown, so the caller
@@ -769,7 +762,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Paydate
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Paydate
             End If
         End Get
@@ -829,7 +822,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Amount
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Amount
             End If
         End Get
@@ -882,7 +875,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Person
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Person
             End If
         End Get
@@ -935,7 +928,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bankname
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Bankname
             End If
         End Get
@@ -988,7 +981,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Status
             End If
         End Get
@@ -1041,7 +1034,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Rejected
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Rejected
             End If
         End Get
@@ -1094,7 +1087,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Checktype
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Checktype
             End If
         End Get
@@ -1147,7 +1140,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Remarks
             End If
         End Get
@@ -1200,7 +1193,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Manualno
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Manualno
             End If
         End Get
@@ -1253,7 +1246,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safe
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Safe
             End If
         End Get
@@ -1306,7 +1299,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bank
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Bank
             End If
         End Get
@@ -1359,7 +1352,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Closetext
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Closetext
             End If
         End Get
@@ -1412,7 +1405,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Closedate
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Closedate
             End If
         End Get
@@ -1465,7 +1458,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Coin
             End If
         End Get
@@ -1518,7 +1511,7 @@ Public Class Checks_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Dim obj As checkInfo = LoadCheckedItem(Serial)
+                Dim obj As checkInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return obj.Coinrate
             End If
         End Get

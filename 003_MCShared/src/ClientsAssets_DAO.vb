@@ -174,13 +174,6 @@ Public Class ClientsAssets_DAO
         End If
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsAssetInfo
-        Dim Obj As ClientsAssetInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("ClientsAssets.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
 #End Region
 
     ''' <summary>
@@ -851,7 +844,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadCheckedItem(Serial).Status
+                Return CheckLoaded(LoadItem(Serial), Serial).Status
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -922,7 +915,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadCheckedItem(Serial).Name
+                Return CheckLoaded(LoadItem(Serial), Serial).Name
             End If
         End Get
         Set(ByVal Value As String)
@@ -984,7 +977,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             Else
-                Return LoadCheckedItem(Serial).Client
+                Return CheckLoaded(LoadItem(Serial), Serial).Client
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1046,7 +1039,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.AssetType
             Else
-                Return LoadCheckedItem(Serial).AssetType
+                Return CheckLoaded(LoadItem(Serial), Serial).AssetType
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1108,7 +1101,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadCheckedItem(Serial).Remarks
+                Return CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
         End Get
         Set(ByVal Value As String)
@@ -1170,7 +1163,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Description
             Else
-                Return LoadCheckedItem(Serial).Description
+                Return CheckLoaded(LoadItem(Serial), Serial).Description
             End If
         End Get
         Set(ByVal Value As String)
@@ -1232,7 +1225,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1294,7 +1287,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Owner
             Else
-                Return LoadCheckedItem(Serial).Owner
+                Return CheckLoaded(LoadItem(Serial), Serial).Owner
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1356,7 +1349,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Emailconnector
             Else
-                Return LoadCheckedItem(Serial).Emailconnector
+                Return CheckLoaded(LoadItem(Serial), Serial).Emailconnector
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1418,7 +1411,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Createdon
             Else
-                Return LoadCheckedItem(Serial).Createdon
+                Return CheckLoaded(LoadItem(Serial), Serial).Createdon
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1481,7 +1474,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set(ByVal Value As Date)
@@ -1543,7 +1536,7 @@ Public Class ClientsAssets_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Notifylist
             Else
-                Return LoadCheckedItem(Serial).Notifylist
+                Return CheckLoaded(LoadItem(Serial), Serial).Notifylist
             End If
         End Get
         Set(ByVal Value As String)

@@ -141,13 +141,6 @@ Public Class ClientsItemsLocks_DAO
         Return ClientsItemsLock
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsItemsLockinfo
-        Dim Obj As ClientsItemsLockinfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("ClientsItemsLocks.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
 #End Region
 
 #Region "         -------  Save Data  ----------"
@@ -790,7 +783,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property ClientID(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ClientID
-            Return LoadCheckedItem(Serial).ClientID
+            Return CheckLoaded(LoadItem(Serial), Serial).ClientID
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -841,7 +834,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property ItemCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ItemCode
-            Return LoadCheckedItem(Serial).ItemCode
+            Return CheckLoaded(LoadItem(Serial), Serial).ItemCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -892,7 +885,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property Store(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Store
-            Return LoadCheckedItem(Serial).Store
+            Return CheckLoaded(LoadItem(Serial), Serial).Store
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -943,7 +936,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property QTY(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.QTY
-            Return LoadCheckedItem(Serial).QTY
+            Return CheckLoaded(LoadItem(Serial), Serial).QTY
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -994,7 +987,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property PackSize(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.PackSize
-            Return LoadCheckedItem(Serial).PackSize
+            Return CheckLoaded(LoadItem(Serial), Serial).PackSize
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1045,7 +1038,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property PackCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.PackCode
-            Return LoadCheckedItem(Serial).PackCode
+            Return CheckLoaded(LoadItem(Serial), Serial).PackCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1096,7 +1089,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1147,7 +1140,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property ServerNow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.ServerNow
-            Return LoadCheckedItem(Serial).ServerNow
+            Return CheckLoaded(LoadItem(Serial), Serial).ServerNow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1202,7 +1195,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property LockStatus(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.LockStatus
-            Return LoadCheckedItem(Serial).LockStatus
+            Return CheckLoaded(LoadItem(Serial), Serial).LockStatus
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1253,7 +1246,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
-            Return LoadCheckedItem(Serial).Remarks
+            Return CheckLoaded(LoadItem(Serial), Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1308,7 +1301,7 @@ Public Class ClientsItemsLocks_DAO
     Public Property LockValidTill(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.LockValidTill
-            Return LoadCheckedItem(Serial).LockValidTill
+            Return CheckLoaded(LoadItem(Serial), Serial).LockValidTill
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then

@@ -100,13 +100,6 @@ Public Class ClientsRelatedCtypes_DAO
         Return DataObjTMP
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsRelatedCtypeInfo
-        Dim Obj As ClientsRelatedCtypeInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("ClientsRelatedCtypes.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     'Save
     Public Function SaveData(ByVal Serial As Integer, ByVal Scode As Integer, ByVal Client As Integer, ByVal Ctype_ As Integer, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
         ' Errors are never rethrown here, even inside a caller's transaction, so callers must
@@ -571,7 +564,7 @@ Public Class ClientsRelatedCtypes_DAO
             Else
                 ' LoadItem returns Nothing on a database error, and then this read throws. A
                 ' missing row gives 0.
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -623,7 +616,7 @@ Public Class ClientsRelatedCtypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             Else
-                Return LoadCheckedItem(Serial).Client
+                Return CheckLoaded(LoadItem(Serial), Serial).Client
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -670,7 +663,7 @@ Public Class ClientsRelatedCtypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ctype_
             Else
-                Return LoadCheckedItem(Serial).Ctype_
+                Return CheckLoaded(LoadItem(Serial), Serial).Ctype_
             End If
         End Get
         Set(ByVal Value As Integer)

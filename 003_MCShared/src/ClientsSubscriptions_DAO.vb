@@ -196,13 +196,6 @@ Public Class ClientsSubscriptions_DAO
         Return Tmp
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As ClientsSubscriptionInfo
-        Dim Obj As ClientsSubscriptionInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("ClientsSubscriptions.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     ' insert/update data
     Public Function SaveData(ByVal Serial As Integer, ByVal Fromdate As Integer, ByVal Todate As Integer, ByVal Itemcode As Integer, ByVal Movetext As String, ByVal Price As Decimal, ByVal Coin As Integer, ByVal Coinrate As Decimal, ByVal Client As Integer, ByVal Remarks As String, ByVal Scode As Integer, ByVal Status As Integer, Optional ByRef DBTrans As SqlTransaction = Nothing) As SaveResult
         ' Serial 0 inserts a row. Any other value updates every column except Serial and
@@ -721,7 +714,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Fromdate
             End If
-            Return LoadCheckedItem(Serial).Fromdate
+            Return CheckLoaded(LoadItem(Serial), Serial).Fromdate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -780,7 +773,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Todate
             End If
-            Return LoadCheckedItem(Serial).Todate
+            Return CheckLoaded(LoadItem(Serial), Serial).Todate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -836,7 +829,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             End If
-            Return LoadCheckedItem(Serial).Itemcode
+            Return CheckLoaded(LoadItem(Serial), Serial).Itemcode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -892,7 +885,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             End If
-            Return LoadCheckedItem(Serial).Movetext
+            Return CheckLoaded(LoadItem(Serial), Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -948,7 +941,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             End If
-            Return LoadCheckedItem(Serial).Price
+            Return CheckLoaded(LoadItem(Serial), Serial).Price
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1004,7 +997,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             End If
-            Return LoadCheckedItem(Serial).Coin
+            Return CheckLoaded(LoadItem(Serial), Serial).Coin
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1060,7 +1053,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             End If
-            Return LoadCheckedItem(Serial).Coinrate
+            Return CheckLoaded(LoadItem(Serial), Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1116,7 +1109,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             End If
-            Return LoadCheckedItem(Serial).Client
+            Return CheckLoaded(LoadItem(Serial), Serial).Client
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1172,7 +1165,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
-            Return LoadCheckedItem(Serial).Remarks
+            Return CheckLoaded(LoadItem(Serial), Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1229,7 +1222,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal value As DateTime)
             If UpdateDB Then
@@ -1285,7 +1278,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1341,7 +1334,7 @@ Public Class ClientsSubscriptions_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             End If
-            Return LoadCheckedItem(Serial).Status
+            Return CheckLoaded(LoadItem(Serial), Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then

@@ -136,13 +136,6 @@ Public Class Clients_DAO
             End If
             Return ObjClient
         End Function
-
-        ' Loads the record for a property getter and throws when the load fails.
-        Private Function LoadCheckedItem(ByVal Serial As Integer) As clientinfo
-            Dim Obj As clientinfo = LoadItem(Serial)
-            If IsNothing(Obj) Then Throw New Exception("Clients.LoadItem failed for Serial " & Serial.ToString())
-            Return Obj
-        End Function
 #End Region
 
 #Region "   Save   "
@@ -962,9 +955,9 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Name
                 Else
-                    ' LoadItem returns Nothing on a database error, and LoadCheckedItem then
+                    ' LoadItem returns Nothing on a database error, and CheckLoaded then
                     ' throws. For a serial with no row it returns an empty object, so this gives "".
-                    Return LoadCheckedItem(Serial).Name
+                    Return CheckLoaded(LoadItem(Serial), Serial).Name
                 End If
             End Get
             Set(ByVal value As String)
@@ -1036,7 +1029,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Phone
                 Else
-                    Return LoadCheckedItem(Serial).Phone
+                    Return CheckLoaded(LoadItem(Serial), Serial).Phone
                 End If
             End Get
             Set(ByVal value As String)
@@ -1098,7 +1091,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Fax
                 Else
-                    Return LoadCheckedItem(Serial).Fax
+                    Return CheckLoaded(LoadItem(Serial), Serial).Fax
                 End If
             End Get
             Set(ByVal value As String)
@@ -1160,7 +1153,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Mobile
                 Else
-                    Return LoadCheckedItem(Serial).Mobile
+                    Return CheckLoaded(LoadItem(Serial), Serial).Mobile
                 End If
             End Get
             Set(ByVal value As String)
@@ -1222,7 +1215,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Address
                 Else
-                    Return LoadCheckedItem(Serial).Address
+                    Return CheckLoaded(LoadItem(Serial), Serial).Address
                 End If
             End Get
             Set(ByVal value As String)
@@ -1284,7 +1277,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Person
                 Else
-                    Return LoadCheckedItem(Serial).Person
+                    Return CheckLoaded(LoadItem(Serial), Serial).Person
                 End If
             End Get
             Set(ByVal value As String)
@@ -1346,7 +1339,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Climit
                 Else
-                    Return LoadCheckedItem(Serial).Climit
+                    Return CheckLoaded(LoadItem(Serial), Serial).Climit
                 End If
             End Get
             Set(ByVal value As Decimal)
@@ -1408,7 +1401,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Status
                 Else
-                    Return LoadCheckedItem(Serial).Status
+                    Return CheckLoaded(LoadItem(Serial), Serial).Status
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1470,7 +1463,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.City
                 Else
-                    Return LoadCheckedItem(Serial).City
+                    Return CheckLoaded(LoadItem(Serial), Serial).City
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1532,7 +1525,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Area
                 Else
-                    Return LoadCheckedItem(Serial).Area
+                    Return CheckLoaded(LoadItem(Serial), Serial).Area
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1595,7 +1588,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Ctype_
                 Else
-                    Return LoadCheckedItem(Serial).Ctype_
+                    Return CheckLoaded(LoadItem(Serial), Serial).Ctype_
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1657,7 +1650,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Branch
                 Else
-                    Return LoadCheckedItem(Serial).Branch
+                    Return CheckLoaded(LoadItem(Serial), Serial).Branch
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1719,7 +1712,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Taxesno
                 Else
-                    Return LoadCheckedItem(Serial).Taxesno
+                    Return CheckLoaded(LoadItem(Serial), Serial).Taxesno
                 End If
             End Get
             Set(ByVal value As String)
@@ -1781,7 +1774,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Commercialno
                 Else
-                    Return LoadCheckedItem(Serial).Commercialno
+                    Return CheckLoaded(LoadItem(Serial), Serial).Commercialno
                 End If
             End Get
             Set(ByVal value As String)
@@ -1843,7 +1836,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Email
                 Else
-                    Return LoadCheckedItem(Serial).Email
+                    Return CheckLoaded(LoadItem(Serial), Serial).Email
                 End If
             End Get
             Set(ByVal value As String)
@@ -1905,7 +1898,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Freedays
                 Else
-                    Return LoadCheckedItem(Serial).Freedays
+                    Return CheckLoaded(LoadItem(Serial), Serial).Freedays
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -1967,7 +1960,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Code
                 Else
-                    Return LoadCheckedItem(Serial).Code
+                    Return CheckLoaded(LoadItem(Serial), Serial).Code
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2029,7 +2022,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Paymenttype
                 Else
-                    Return LoadCheckedItem(Serial).Paymenttype
+                    Return CheckLoaded(LoadItem(Serial), Serial).Paymenttype
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2091,7 +2084,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Salesman
                 Else
-                    Return LoadCheckedItem(Serial).Salesman
+                    Return CheckLoaded(LoadItem(Serial), Serial).Salesman
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2154,7 +2147,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Allowcoin
                 Else
-                    Return LoadCheckedItem(Serial).Allowcoin
+                    Return CheckLoaded(LoadItem(Serial), Serial).Allowcoin
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2217,7 +2210,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Servernow
                 Else
-                    Return LoadCheckedItem(Serial).Servernow
+                    Return CheckLoaded(LoadItem(Serial), Serial).Servernow
                 End If
             End Get
             Set(ByVal value As Date)
@@ -2279,7 +2272,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.Scode
                 Else
-                    Return LoadCheckedItem(Serial).Scode
+                    Return CheckLoaded(LoadItem(Serial), Serial).Scode
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2342,7 +2335,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.DiffCacheTime
                 Else
-                    Return LoadCheckedItem(Serial).DiffCacheTime
+                    Return CheckLoaded(LoadItem(Serial), Serial).DiffCacheTime
                 End If
             End Get
             Set(ByVal value As Integer)
@@ -2405,7 +2398,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.ManualCode
                 Else
-                    Return LoadCheckedItem(Serial).ManualCode
+                    Return CheckLoaded(LoadItem(Serial), Serial).ManualCode
                 End If
             End Get
             Set(ByVal value As String)
@@ -2468,7 +2461,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.MaxAllowedUnpaidChecks
                 Else
-                    Return LoadCheckedItem(Serial).MaxAllowedUnpaidChecks
+                    Return CheckLoaded(LoadItem(Serial), Serial).MaxAllowedUnpaidChecks
                 End If
             End Get
             Set(ByVal value As Decimal)
@@ -2531,7 +2524,7 @@ Public Class Clients_DAO
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                     Return DataObj.MaxAllowedChecksCreditDays
                 Else
-                    Return LoadCheckedItem(Serial).MaxAllowedChecksCreditDays
+                    Return CheckLoaded(LoadItem(Serial), Serial).MaxAllowedChecksCreditDays
                 End If
             End Get
             Set(ByVal value As Integer)

@@ -172,13 +172,6 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
         Return Obj
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As cmoveInfo
-        Dim Obj As cmoveInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Cmoves.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     ''' <summary>
     ''' Saves a full row: inserts when Serial is 0, otherwise overwrites every column of that row.
     ''' Returns the row's Serial through SaveResult.
@@ -684,8 +677,8 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             ' The cached value is returned only when DataObj holds Serial; otherwise the row is
-            ' loaded. A failed load returns Nothing, and LoadCheckedItem then throws.
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate Else Return LoadCheckedItem(Serial).Movedate
+            ' loaded. A failed load returns Nothing, and CheckLoaded then throws.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate Else Return CheckLoaded(LoadItem(Serial), Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -733,7 +726,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client Else Return LoadCheckedItem(Serial).Client
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client Else Return CheckLoaded(LoadItem(Serial), Serial).Client
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -771,7 +764,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document Else Return LoadCheckedItem(Serial).Document
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document Else Return CheckLoaded(LoadItem(Serial), Serial).Document
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -809,7 +802,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Safemove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove Else Return LoadCheckedItem(Serial).Safemove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove Else Return CheckLoaded(LoadItem(Serial), Serial).Safemove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -848,7 +841,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext Else Return LoadCheckedItem(Serial).Movetext
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext Else Return CheckLoaded(LoadItem(Serial), Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -886,7 +879,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Invoices(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Invoices Else Return LoadCheckedItem(Serial).Invoices
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Invoices Else Return CheckLoaded(LoadItem(Serial), Serial).Invoices
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -924,7 +917,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Payments(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Payments Else Return LoadCheckedItem(Serial).Payments
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Payments Else Return CheckLoaded(LoadItem(Serial), Serial).Payments
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -962,7 +955,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Discount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount Else Return LoadCheckedItem(Serial).Discount
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount Else Return CheckLoaded(LoadItem(Serial), Serial).Discount
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1000,7 +993,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Returned(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Returned Else Return LoadCheckedItem(Serial).Returned
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Returned Else Return CheckLoaded(LoadItem(Serial), Serial).Returned
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1038,7 +1031,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Movecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movecode Else Return LoadCheckedItem(Serial).Movecode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movecode Else Return CheckLoaded(LoadItem(Serial), Serial).Movecode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1076,7 +1069,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Guard(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Guard Else Return LoadCheckedItem(Serial).Guard
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Guard Else Return CheckLoaded(LoadItem(Serial), Serial).Guard
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1114,7 +1107,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Bankmove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Bankmove Else Return LoadCheckedItem(Serial).Bankmove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Bankmove Else Return CheckLoaded(LoadItem(Serial), Serial).Bankmove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1152,7 +1145,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property SourceDoc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.SourceDoc Else Return LoadCheckedItem(Serial).SourceDoc
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.SourceDoc Else Return CheckLoaded(LoadItem(Serial), Serial).SourceDoc
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1190,7 +1183,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Recno(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Recno Else Return LoadCheckedItem(Serial).Recno
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Recno Else Return CheckLoaded(LoadItem(Serial), Serial).Recno
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1228,7 +1221,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Adjustment(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Adjustment Else Return LoadCheckedItem(Serial).Adjustment
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Adjustment Else Return CheckLoaded(LoadItem(Serial), Serial).Adjustment
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1267,7 +1260,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow Else Return LoadCheckedItem(Serial).Servernow
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow Else Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1305,7 +1298,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Groupkey(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Groupkey Else Return LoadCheckedItem(Serial).Groupkey
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Groupkey Else Return CheckLoaded(LoadItem(Serial), Serial).Groupkey
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1343,7 +1336,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin Else Return LoadCheckedItem(Serial).Coin
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin Else Return CheckLoaded(LoadItem(Serial), Serial).Coin
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1381,7 +1374,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate Else Return LoadCheckedItem(Serial).Coinrate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate Else Return CheckLoaded(LoadItem(Serial), Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1419,7 +1412,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Cc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Cc Else Return LoadCheckedItem(Serial).Cc
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Cc Else Return CheckLoaded(LoadItem(Serial), Serial).Cc
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1457,7 +1450,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Activity(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Activity Else Return LoadCheckedItem(Serial).Activity
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Activity Else Return CheckLoaded(LoadItem(Serial), Serial).Activity
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1495,7 +1488,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
     ''' </summary>
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode Else Return LoadCheckedItem(Serial).Scode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode Else Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then

@@ -81,13 +81,6 @@ Public Class Ctypes_DAO
         Return Obj
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As ctypeInfo
-        Dim Obj As ctypeInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Ctypes.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
 
     Public Function SaveData(ByVal Serial As Integer, ByVal Name As String, ByVal Treecode As String, ByVal Scode As Integer, ByVal Parent As Integer, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
         Dim Res As New SaveResult
@@ -623,7 +616,7 @@ Public Class Ctypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadCheckedItem(Serial).Name
+                Return CheckLoaded(LoadItem(Serial), Serial).Name
             End If
 
 
@@ -681,7 +674,7 @@ Public Class Ctypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Treecode
             Else
-                Return LoadCheckedItem(Serial).Treecode
+                Return CheckLoaded(LoadItem(Serial), Serial).Treecode
             End If
 
 
@@ -735,7 +728,7 @@ Public Class Ctypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
 
 
@@ -789,7 +782,7 @@ Public Class Ctypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
 
 
@@ -843,7 +836,7 @@ Public Class Ctypes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Parent
             Else
-                Return LoadCheckedItem(Serial).Parent
+                Return CheckLoaded(LoadItem(Serial), Serial).Parent
             End If
 
 

@@ -660,7 +660,7 @@ Public Class CustomFieldsTemplates_DAO
             ' The cached value is returned only when the cached object holds Serial. Otherwise
             ' the record is loaded, and LoadItem then caches it by default.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Entitytype
-            Return LoadCheckedItem(Serial).Entitytype
+            Return CheckLoaded(LoadItem(Serial), Serial).Entitytype
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -719,7 +719,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Description(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Description
-            Return LoadCheckedItem(Serial).Description
+            Return CheckLoaded(LoadItem(Serial), Serial).Description
         End Get
         Set(ByVal Value As String)
             If (UpdateDB) Then
@@ -772,7 +772,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Scode(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -825,7 +825,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Servernow(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Date
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal Value As Date)
             If (UpdateDB) Then
@@ -878,7 +878,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Name(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
-            Return LoadCheckedItem(Serial).Name
+            Return CheckLoaded(LoadItem(Serial), Serial).Name
         End Get
         Set(ByVal Value As String)
             If (UpdateDB) Then
@@ -931,7 +931,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Datatype(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Datatype
-            Return LoadCheckedItem(Serial).Datatype
+            Return CheckLoaded(LoadItem(Serial), Serial).Datatype
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -984,7 +984,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Status(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
-            Return LoadCheckedItem(Serial).Status
+            Return CheckLoaded(LoadItem(Serial), Serial).Status
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -1037,7 +1037,7 @@ Public Class CustomFieldsTemplates_DAO
     Public Property Category(ByVal Serial As Int32, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Category
-            Return LoadCheckedItem(Serial).Category
+            Return CheckLoaded(LoadItem(Serial), Serial).Category
         End Get
         Set(ByVal Value As Int32)
             If (UpdateDB) Then
@@ -1226,13 +1226,6 @@ Public Class CustomFieldsTemplates_DAO
             Next
         End If
         Return FilterStr.ToString()
-    End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Int32) As CustomFieldsTemplateInfo
-        Dim Obj As CustomFieldsTemplateInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("CustomFieldsTemplates.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
     End Function
 
     Private Function AddFilterParameter(ByVal Value As Object, ByRef PList As List(Of SqlParameter)) As String

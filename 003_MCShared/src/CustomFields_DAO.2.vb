@@ -74,13 +74,6 @@ Partial Public Class CustomFields_DAO
 
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As CustomFieldInfo
-        Dim Obj As CustomFieldInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("CustomFields.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
 
     ''' <summary>
     ''' Calls the AddCustomField procedure. Parameter names come from GetColumnName, so they must

@@ -105,7 +105,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Entitytype
-            Return LoadCheckedItem(Serial).Entitytype
+            Return CheckLoaded(LoadItem(Serial), Serial).Entitytype
         End Get
 
         Set(ByVal value As Integer)
@@ -185,7 +185,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
-            Return LoadCheckedItem(Serial).Sidecode
+            Return CheckLoaded(LoadItem(Serial), Serial).Sidecode
         End Get
 
         Set(ByVal value As Integer)
@@ -254,7 +254,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fieldname
-            Return LoadCheckedItem(Serial).Fieldname
+            Return CheckLoaded(LoadItem(Serial), Serial).Fieldname
         End Get
 
         Set(ByVal value As String)
@@ -324,7 +324,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fieldvalue
-            Return LoadCheckedItem(Serial).Fieldvalue
+            Return CheckLoaded(LoadItem(Serial), Serial).Fieldvalue
         End Get
 
         Set(ByVal value As String)
@@ -393,7 +393,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Datatype
-            Return LoadCheckedItem(Serial).Datatype
+            Return CheckLoaded(LoadItem(Serial), Serial).Datatype
         End Get
 
         Set(ByVal value As Integer)
@@ -462,7 +462,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
 
         Set(ByVal value As Integer)
@@ -532,7 +532,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
 
         Set(ByVal value As Date)
@@ -602,7 +602,7 @@ Partial Public Class CustomFields_DAO
 
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Customfield
-            Return LoadCheckedItem(Serial).Customfield
+            Return CheckLoaded(LoadItem(Serial), Serial).Customfield
         End Get
 
         Set(ByVal value As Integer)

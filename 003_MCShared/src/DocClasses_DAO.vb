@@ -53,13 +53,6 @@ Public Class DocClasses_DAO
         If UpdateInternalObj Then DataObj = Data
         Return Data
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As DocClasseInfo
-        Dim Obj As DocClasseInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("DocClasses.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
     Public Function SaveData(ByVal Serial As Integer, ByVal Name As String, ByVal Doctype As Integer, Optional ByRef DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As SaveResult
         Dim Res As New SaveResult
         Dim cn As SqlConnection = Nothing
@@ -430,7 +423,7 @@ Public Class DocClasses_DAO
             ' Once DataObj is set for this Serial, by LoadItem or a setter, the cached value is
             ' returned.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
-            Return LoadCheckedItem(Serial).Name
+            Return CheckLoaded(LoadItem(Serial), Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -475,7 +468,7 @@ Public Class DocClasses_DAO
     Public Property Doctype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Doctype
-            Return LoadCheckedItem(Serial).Doctype
+            Return CheckLoaded(LoadItem(Serial), Serial).Doctype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then

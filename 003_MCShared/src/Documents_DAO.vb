@@ -267,13 +267,6 @@ Public Class Documents_DAO
         Return ItemObj
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As documentInfo
-        Dim Obj As documentInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Documents.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     ''' <summary>
     ''' Inserts when Serial is 0; otherwise updates every column of the row with that Serial.
     ''' Serial comes first here, but GetObject takes Movedate first; both are Integers, so
@@ -1003,7 +996,7 @@ Public Class Documents_DAO
             ' the database is read. Every other indexed property follows the same rule.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate
 
-            Return LoadCheckedItem(Serial).Movedate
+            Return CheckLoaded(LoadItem(Serial), Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             ' With UpdateDB False only the cache changes. The row keeps its old value until
@@ -1074,7 +1067,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
 
-            Return LoadCheckedItem(Serial).Code
+            Return CheckLoaded(LoadItem(Serial), Serial).Code
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1132,7 +1125,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Doctype
 
-            Return LoadCheckedItem(Serial).Doctype
+            Return CheckLoaded(LoadItem(Serial), Serial).Doctype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1190,7 +1183,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Store
 
-            Return LoadCheckedItem(Serial).Store
+            Return CheckLoaded(LoadItem(Serial), Serial).Store
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1248,7 +1241,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
 
-            Return LoadCheckedItem(Serial).Sidecode
+            Return CheckLoaded(LoadItem(Serial), Serial).Sidecode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1307,7 +1300,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
 
-            Return LoadCheckedItem(Serial).Amount
+            Return CheckLoaded(LoadItem(Serial), Serial).Amount
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1365,7 +1358,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salestaxes
 
-            Return LoadCheckedItem(Serial).Salestaxes
+            Return CheckLoaded(LoadItem(Serial), Serial).Salestaxes
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1423,7 +1416,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount
 
-            Return LoadCheckedItem(Serial).Discount
+            Return CheckLoaded(LoadItem(Serial), Serial).Discount
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1481,7 +1474,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Additions
 
-            Return LoadCheckedItem(Serial).Additions
+            Return CheckLoaded(LoadItem(Serial), Serial).Additions
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1540,7 +1533,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
 
-            Return LoadCheckedItem(Serial).Remarks
+            Return CheckLoaded(LoadItem(Serial), Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1598,7 +1591,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
 
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1657,7 +1650,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext
 
-            Return LoadCheckedItem(Serial).Movetext
+            Return CheckLoaded(LoadItem(Serial), Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1715,7 +1708,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Basedocument
 
-            Return LoadCheckedItem(Serial).Basedocument
+            Return CheckLoaded(LoadItem(Serial), Serial).Basedocument
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1773,7 +1766,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salesman
 
-            Return LoadCheckedItem(Serial).Salesman
+            Return CheckLoaded(LoadItem(Serial), Serial).Salesman
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1831,7 +1824,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Hasmovement
 
-            Return LoadCheckedItem(Serial).Hasmovement
+            Return CheckLoaded(LoadItem(Serial), Serial).Hasmovement
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1889,7 +1882,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Pos
 
-            Return LoadCheckedItem(Serial).Pos
+            Return CheckLoaded(LoadItem(Serial), Serial).Pos
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1948,7 +1941,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
 
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -2006,7 +1999,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove
 
-            Return LoadCheckedItem(Serial).Safemove
+            Return CheckLoaded(LoadItem(Serial), Serial).Safemove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2064,7 +2057,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount1
 
-            Return LoadCheckedItem(Serial).Discount1
+            Return CheckLoaded(LoadItem(Serial), Serial).Discount1
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2122,7 +2115,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount2
 
-            Return LoadCheckedItem(Serial).Discount2
+            Return CheckLoaded(LoadItem(Serial), Serial).Discount2
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2180,7 +2173,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Duedate
 
-            Return LoadCheckedItem(Serial).Duedate
+            Return CheckLoaded(LoadItem(Serial), Serial).Duedate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2238,7 +2231,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Docclass
 
-            Return LoadCheckedItem(Serial).Docclass
+            Return CheckLoaded(LoadItem(Serial), Serial).Docclass
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2296,7 +2289,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Discount3
 
-            Return LoadCheckedItem(Serial).Discount3
+            Return CheckLoaded(LoadItem(Serial), Serial).Discount3
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2354,7 +2347,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Shift
 
-            Return LoadCheckedItem(Serial).Shift
+            Return CheckLoaded(LoadItem(Serial), Serial).Shift
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2412,7 +2405,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Cc
 
-            Return LoadCheckedItem(Serial).Cc
+            Return CheckLoaded(LoadItem(Serial), Serial).Cc
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2470,7 +2463,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin
 
-            Return LoadCheckedItem(Serial).Coin
+            Return CheckLoaded(LoadItem(Serial), Serial).Coin
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2528,7 +2521,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate
 
-            Return LoadCheckedItem(Serial).Coinrate
+            Return CheckLoaded(LoadItem(Serial), Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2586,7 +2579,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Activity
 
-            Return LoadCheckedItem(Serial).Activity
+            Return CheckLoaded(LoadItem(Serial), Serial).Activity
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2644,7 +2637,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visatype
 
-            Return LoadCheckedItem(Serial).Visatype
+            Return CheckLoaded(LoadItem(Serial), Serial).Visatype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2703,7 +2696,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visano
 
-            Return LoadCheckedItem(Serial).Visano
+            Return CheckLoaded(LoadItem(Serial), Serial).Visano
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -2762,7 +2755,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visacustomername
 
-            Return LoadCheckedItem(Serial).Visacustomername
+            Return CheckLoaded(LoadItem(Serial), Serial).Visacustomername
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -2820,7 +2813,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Visacommission
 
-            Return LoadCheckedItem(Serial).Visacommission
+            Return CheckLoaded(LoadItem(Serial), Serial).Visacommission
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -2878,7 +2871,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.InventorySideCode
 
-            Return LoadCheckedItem(Serial).InventorySideCode
+            Return CheckLoaded(LoadItem(Serial), Serial).InventorySideCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2936,7 +2929,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Vehicle
 
-            Return LoadCheckedItem(Serial).Vehicle
+            Return CheckLoaded(LoadItem(Serial), Serial).Vehicle
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -2994,7 +2987,7 @@ Public Class Documents_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.VisaPayment
 
-            Return LoadCheckedItem(Serial).VisaPayment
+            Return CheckLoaded(LoadItem(Serial), Serial).VisaPayment
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then

@@ -73,13 +73,6 @@ Public Class GeneralEvents_DAO
         Return ret
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As GeneralEventInfo
-        Dim Obj As GeneralEventInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("GeneralEvents_DAO.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     Public Function SaveData(ByVal Serial As Integer, ByVal EntityType As Integer, ByVal EntityCode As Integer, _
                              ByVal Scode As Integer, ByVal Name As String, ByVal Remarks As String, _
                              ByVal Isactive As Integer, ByVal EventDate As Integer, _
@@ -721,7 +714,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EntityType
             End If
-            Return LoadCheckedItem(Serial).EntityType
+            Return CheckLoaded(LoadItem(Serial), Serial).EntityType
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -788,7 +781,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EntityCode
             End If
-            Return LoadCheckedItem(Serial).EntityCode
+            Return CheckLoaded(LoadItem(Serial), Serial).EntityCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -849,7 +842,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -911,7 +904,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             End If
-            Return LoadCheckedItem(Serial).Name
+            Return CheckLoaded(LoadItem(Serial), Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -972,7 +965,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
-            Return LoadCheckedItem(Serial).Remarks
+            Return CheckLoaded(LoadItem(Serial), Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1033,7 +1026,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Isactive
             End If
-            Return LoadCheckedItem(Serial).Isactive
+            Return CheckLoaded(LoadItem(Serial), Serial).Isactive
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1095,7 +1088,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal value As DateTime)
             If UpdateDB Then
@@ -1156,7 +1149,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.EventDate
             End If
-            Return LoadCheckedItem(Serial).EventDate
+            Return CheckLoaded(LoadItem(Serial), Serial).EventDate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1217,7 +1210,7 @@ Public Class GeneralEvents_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remindtype
             End If
-            Return LoadCheckedItem(Serial).Remindtype
+            Return CheckLoaded(LoadItem(Serial), Serial).Remindtype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then

@@ -151,13 +151,6 @@ Public Class IMExpMoves_DAO
         Return Obj
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As IMExpMoveInfo
-        Dim Obj As IMExpMoveInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("IMExpMoves.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     ''' <summary>
     ''' Inserts when Serial is 0 and otherwise updates that row. Servernow is written by neither
     ''' statement. With DBTrans, the caller's connection and transaction are used and left open.
@@ -804,7 +797,7 @@ Public Class IMExpMoves_DAO
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate
-            Return LoadCheckedItem(Serial).Movedate
+            Return CheckLoaded(LoadItem(Serial), Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             ' UpdateDB False changes only the cache. UpdateInternalObj False changes only the
@@ -861,7 +854,7 @@ Public Class IMExpMoves_DAO
     Public Property Lc(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Lc
-            Return LoadCheckedItem(Serial).Lc
+            Return CheckLoaded(LoadItem(Serial), Serial).Lc
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -911,7 +904,7 @@ Public Class IMExpMoves_DAO
     Public Property Movetext(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext
-            Return LoadCheckedItem(Serial).Movetext
+            Return CheckLoaded(LoadItem(Serial), Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -961,7 +954,7 @@ Public Class IMExpMoves_DAO
     Public Property Amount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
-            Return LoadCheckedItem(Serial).Amount
+            Return CheckLoaded(LoadItem(Serial), Serial).Amount
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1011,7 +1004,7 @@ Public Class IMExpMoves_DAO
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin
-            Return LoadCheckedItem(Serial).Coin
+            Return CheckLoaded(LoadItem(Serial), Serial).Coin
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1061,7 +1054,7 @@ Public Class IMExpMoves_DAO
     Public Property Coinrate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coinrate
-            Return LoadCheckedItem(Serial).Coinrate
+            Return CheckLoaded(LoadItem(Serial), Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -1111,7 +1104,7 @@ Public Class IMExpMoves_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1161,7 +1154,7 @@ Public Class IMExpMoves_DAO
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1211,7 +1204,7 @@ Public Class IMExpMoves_DAO
     Public Property Imetype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Imetype
-            Return LoadCheckedItem(Serial).Imetype
+            Return CheckLoaded(LoadItem(Serial), Serial).Imetype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1261,7 +1254,7 @@ Public Class IMExpMoves_DAO
     Public Property Safemove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove
-            Return LoadCheckedItem(Serial).Safemove
+            Return CheckLoaded(LoadItem(Serial), Serial).Safemove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1311,7 +1304,7 @@ Public Class IMExpMoves_DAO
     Public Property Bankmove(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Bankmove
-            Return LoadCheckedItem(Serial).Bankmove
+            Return CheckLoaded(LoadItem(Serial), Serial).Bankmove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1361,7 +1354,7 @@ Public Class IMExpMoves_DAO
     Public Property Guard(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Guard
-            Return LoadCheckedItem(Serial).Guard
+            Return CheckLoaded(LoadItem(Serial), Serial).Guard
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1411,7 +1404,7 @@ Public Class IMExpMoves_DAO
     Public Property Adjustment(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Adjustment
-            Return LoadCheckedItem(Serial).Adjustment
+            Return CheckLoaded(LoadItem(Serial), Serial).Adjustment
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1461,7 +1454,7 @@ Public Class IMExpMoves_DAO
     Public Property IMExpClassType(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.IMExpClassType
-            Return LoadCheckedItem(Serial).IMExpClassType
+            Return CheckLoaded(LoadItem(Serial), Serial).IMExpClassType
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1511,7 +1504,7 @@ Public Class IMExpMoves_DAO
     Public Property AdjMoveID(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.AdjMoveID
-            Return LoadCheckedItem(Serial).AdjMoveID
+            Return CheckLoaded(LoadItem(Serial), Serial).AdjMoveID
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1561,7 +1554,7 @@ Public Class IMExpMoves_DAO
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document
-            Return LoadCheckedItem(Serial).Document
+            Return CheckLoaded(LoadItem(Serial), Serial).Document
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then

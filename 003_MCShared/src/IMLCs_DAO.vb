@@ -243,13 +243,6 @@ Public Class IMLCs_DAO
         If UpdateInternalObj Then DataObj = obj
         Return obj
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As IMLCInfo
-        Dim Obj As IMLCInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("IMLCs.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
 #End Region
 #Region "4- Save Data Row Function"
     Public Function SaveData(ByVal Serial As Integer,
@@ -882,7 +875,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadCheckedItem(Serial).Name
+                Return CheckLoaded(LoadItem(Serial), Serial).Name
             End If
         End Get
         Set(ByVal value As String)
@@ -945,7 +938,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplierinvoiceno
             Else
-                Return LoadCheckedItem(Serial).Supplierinvoiceno
+                Return CheckLoaded(LoadItem(Serial), Serial).Supplierinvoiceno
             End If
         End Get
         Set(ByVal value As String)
@@ -1001,7 +994,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplierproformano
             Else
-                Return LoadCheckedItem(Serial).Supplierproformano
+                Return CheckLoaded(LoadItem(Serial), Serial).Supplierproformano
             End If
         End Get
         Set(ByVal value As String)
@@ -1057,7 +1050,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadCheckedItem(Serial).Remarks
+                Return CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
         End Get
         Set(ByVal value As String)
@@ -1113,7 +1106,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bank
             Else
-                Return LoadCheckedItem(Serial).Bank
+                Return CheckLoaded(LoadItem(Serial), Serial).Bank
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1169,7 +1162,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Estfreightdate
             Else
-                Return LoadCheckedItem(Serial).Estfreightdate
+                Return CheckLoaded(LoadItem(Serial), Serial).Estfreightdate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1225,7 +1218,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actualfreightdate
             Else
-                Return LoadCheckedItem(Serial).Actualfreightdate
+                Return CheckLoaded(LoadItem(Serial), Serial).Actualfreightdate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1281,7 +1274,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Blno
             Else
-                Return LoadCheckedItem(Serial).Blno
+                Return CheckLoaded(LoadItem(Serial), Serial).Blno
             End If
         End Get
         Set(ByVal value As String)
@@ -1337,7 +1330,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ffname
             Else
-                Return LoadCheckedItem(Serial).Ffname
+                Return CheckLoaded(LoadItem(Serial), Serial).Ffname
             End If
         End Get
         Set(ByVal value As String)
@@ -1393,7 +1386,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sealinename
             Else
-                Return LoadCheckedItem(Serial).Sealinename
+                Return CheckLoaded(LoadItem(Serial), Serial).Sealinename
             End If
         End Get
         Set(ByVal value As String)
@@ -1449,7 +1442,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Loadingport
             Else
-                Return LoadCheckedItem(Serial).Loadingport
+                Return CheckLoaded(LoadItem(Serial), Serial).Loadingport
             End If
         End Get
         Set(ByVal value As String)
@@ -1505,7 +1498,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Arrivalport
             Else
-                Return LoadCheckedItem(Serial).Arrivalport
+                Return CheckLoaded(LoadItem(Serial), Serial).Arrivalport
             End If
         End Get
         Set(ByVal value As String)
@@ -1561,7 +1554,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Return LoadCheckedItem(Serial).Coinrate
+                Return CheckLoaded(LoadItem(Serial), Serial).Coinrate
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1617,7 +1610,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Customsbroker
             Else
-                Return LoadCheckedItem(Serial).Customsbroker
+                Return CheckLoaded(LoadItem(Serial), Serial).Customsbroker
             End If
         End Get
         Set(ByVal value As String)
@@ -1673,7 +1666,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Country
             Else
-                Return LoadCheckedItem(Serial).Country
+                Return CheckLoaded(LoadItem(Serial), Serial).Country
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1729,7 +1722,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Customsdocno
             Else
-                Return LoadCheckedItem(Serial).Customsdocno
+                Return CheckLoaded(LoadItem(Serial), Serial).Customsdocno
             End If
         End Get
         Set(ByVal value As String)
@@ -1785,7 +1778,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Estdeliverydate
             Else
-                Return LoadCheckedItem(Serial).Estdeliverydate
+                Return CheckLoaded(LoadItem(Serial), Serial).Estdeliverydate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1841,7 +1834,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actualdeliverydate
             Else
-                Return LoadCheckedItem(Serial).Actualdeliverydate
+                Return CheckLoaded(LoadItem(Serial), Serial).Actualdeliverydate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1897,7 +1890,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Imcontract
             Else
-                Return LoadCheckedItem(Serial).Imcontract
+                Return CheckLoaded(LoadItem(Serial), Serial).Imcontract
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1953,7 +1946,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -2010,7 +2003,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -2066,7 +2059,7 @@ Public Class IMLCs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadCheckedItem(Serial).Status
+                Return CheckLoaded(LoadItem(Serial), Serial).Status
             End If
         End Get
         Set(ByVal value As Integer)

@@ -183,13 +183,6 @@ Public Class ImConItems_DAO
         Return ObjReturnd
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As ImConItemInfo
-        Dim Obj As ImConItemInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("ImConItems.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     ''' <summary>Saving Data in table [ImConItems]</summary>
     ''' <param name="Serial">Identity Of Item in table.</param>
     ''' <param name="Itemcode">Save new value.</param>
@@ -783,7 +776,7 @@ Public Class ImConItems_DAO
             Else
                 ' LoadItem returns Nothing when the read fails, and an object with default values
                 ' (Serial 0) when no row has this Serial.
-                Return LoadCheckedItem(Serial).Itemcode
+                Return CheckLoaded(LoadItem(Serial), Serial).Itemcode
             End If
         End Get
         Set(ByVal value As Integer) 'Set
@@ -850,7 +843,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty
             Else
-                Return LoadCheckedItem(Serial).Qty
+                Return CheckLoaded(LoadItem(Serial), Serial).Qty
             End If
         End Get
         Set(ByVal value As Decimal) 'Set
@@ -911,7 +904,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
-                Return LoadCheckedItem(Serial).Packsize
+                Return CheckLoaded(LoadItem(Serial), Serial).Packsize
             End If
         End Get
         Set(ByVal value As Decimal) 'Set
@@ -969,7 +962,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packcode
             Else
-                Return LoadCheckedItem(Serial).Packcode
+                Return CheckLoaded(LoadItem(Serial), Serial).Packcode
             End If
         End Get
         Set(ByVal value As Integer) 'Set
@@ -1027,7 +1020,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Weight
             Else
-                Return LoadCheckedItem(Serial).Weight
+                Return CheckLoaded(LoadItem(Serial), Serial).Weight
             End If
         End Get
         Set(ByVal value As Decimal) 'Set
@@ -1085,7 +1078,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Volume
             Else
-                Return LoadCheckedItem(Serial).Volume
+                Return CheckLoaded(LoadItem(Serial), Serial).Volume
             End If
         End Get
         Set(ByVal value As Decimal) 'Set
@@ -1143,7 +1136,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadCheckedItem(Serial).Remarks
+                Return CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
         End Get
         Set(ByVal value As String) 'Set
@@ -1201,7 +1194,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date) 'Set
@@ -1261,7 +1254,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer) 'Set
@@ -1319,7 +1312,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Lc
             Else
-                Return LoadCheckedItem(Serial).Lc
+                Return CheckLoaded(LoadItem(Serial), Serial).Lc
             End If
         End Get
         Set(ByVal value As Integer) 'Set
@@ -1377,7 +1370,7 @@ Public Class ImConItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Container
             Else
-                Return LoadCheckedItem(Serial).Container
+                Return CheckLoaded(LoadItem(Serial), Serial).Container
             End If
         End Get
         Set(ByVal value As Integer) 'Set

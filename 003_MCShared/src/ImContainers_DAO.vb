@@ -148,13 +148,6 @@ Public Class ImContainers_DAO
         End If
         Return DataObject_
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As ImContainerInfo
-        Dim Obj As ImContainerInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("ImContainers.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
     ''' <summary>
     ''' Saves through the AddImContainer procedure. Parameter names come from GetColumnName, so they
     ''' must match the procedure's parameters. Servernow is not sent. Failures are reported in the
@@ -766,7 +759,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Containerno
             End If
-            Return LoadCheckedItem(Serial).Containerno
+            Return CheckLoaded(LoadItem(Serial), Serial).Containerno
         End Get
         Set(ByVal Value As String)
             ' With UpdateDB False only the cached object changes.
@@ -833,7 +826,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Lc
             End If
-            Return LoadCheckedItem(Serial).Lc
+            Return CheckLoaded(LoadItem(Serial), Serial).Lc
         End Get
         Set(ByVal Value As Integer)
             If UpdateDB Then
@@ -897,7 +890,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal Value As Integer)
             If UpdateDB Then
@@ -961,7 +954,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal Value As Date)
             If UpdateDB Then
@@ -1025,7 +1018,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packinglistno
             End If
-            Return LoadCheckedItem(Serial).Packinglistno
+            Return CheckLoaded(LoadItem(Serial), Serial).Packinglistno
         End Get
         Set(ByVal Value As String)
             If UpdateDB Then
@@ -1089,7 +1082,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Markings
             End If
-            Return LoadCheckedItem(Serial).Markings
+            Return CheckLoaded(LoadItem(Serial), Serial).Markings
         End Get
         Set(ByVal Value As String)
             If UpdateDB Then
@@ -1153,7 +1146,7 @@ Public Class ImContainers_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
-            Return LoadCheckedItem(Serial).Remarks
+            Return CheckLoaded(LoadItem(Serial), Serial).Remarks
         End Get
         Set(ByVal Value As String)
             If UpdateDB Then

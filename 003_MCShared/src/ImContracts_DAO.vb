@@ -87,13 +87,6 @@ Public Class ImContracts_DAO
 		Return Obj
 	End Function
 
-	' Loads the record for a property getter and throws when the load fails.
-	Private Function LoadCheckedItem(ByVal Serial As Integer) As ImContractInfo
-		Dim Obj As ImContractInfo = LoadItem(Serial)
-		If IsNothing(Obj) Then Throw New Exception("ImContracts.LoadItem failed for Serial " & Serial.ToString())
-		Return Obj
-	End Function
-
 #End Region
 
 	Public Function SaveData(Serial As Integer, Scode As Integer, Movedate As Integer, Coin As Integer, Coinrate As Decimal, Remarks As String, Name As String, Code As String, Status As Integer, Supplier As Integer, _
@@ -674,7 +667,7 @@ Public Class ImContracts_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
+                Dim Info As ImContractInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return Info.Scode
             End If
         End Get
@@ -750,7 +743,7 @@ Public Class ImContracts_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
-                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
+                Dim Info As ImContractInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return Info.Movedate
             End If
         End Get
@@ -815,7 +808,7 @@ Public Class ImContracts_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
-                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
+                Dim Info As ImContractInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return Info.Coin
             End If
         End Get
@@ -880,7 +873,7 @@ Public Class ImContracts_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
+                Dim Info As ImContractInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return Info.Coinrate
             End If
         End Get
@@ -945,7 +938,7 @@ Public Class ImContracts_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
+                Dim Info As ImContractInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return Info.Remarks
             End If
         End Get
@@ -1010,7 +1003,7 @@ Public Class ImContracts_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
+                Dim Info As ImContractInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return Info.Name
             End If
         End Get
@@ -1075,7 +1068,7 @@ Public Class ImContracts_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
-                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
+                Dim Info As ImContractInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return Info.Code
             End If
         End Get
@@ -1140,7 +1133,7 @@ Public Class ImContracts_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
+                Dim Info As ImContractInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return Info.Status
             End If
         End Get
@@ -1205,7 +1198,7 @@ Public Class ImContracts_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
+                Dim Info As ImContractInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return Info.Servernow
             End If
         End Get
@@ -1270,7 +1263,7 @@ Public Class ImContracts_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplier
             Else
-                Dim Info As ImContractInfo = LoadCheckedItem(Serial)
+                Dim Info As ImContractInfo = CheckLoaded(LoadItem(Serial), Serial)
                 Return Info.Supplier
             End If
         End Get

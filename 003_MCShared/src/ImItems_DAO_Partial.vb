@@ -60,13 +60,6 @@ Partial Public Class ImItems_DAO
         Return tObj
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As ImItemInfo
-        Dim Obj As ImItemInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("ImItems.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     ''' <summary>
     '''Save Record From ImItems. Store Result In Last Saved Id , And Last Result. 
     ''' </summary>
@@ -724,11 +717,11 @@ Partial Public Class ImItems_DAO
         Get
             ' The getter returns the cached value when DataObj holds this Serial. Otherwise it loads
             ' the row, and that LoadItem call also fills the cache, so later reads for this Serial
-            ' return this row. If LoadItem returns Nothing, LoadCheckedItem throws.
+            ' return this row. If LoadItem returns Nothing, CheckLoaded throws.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return LoadCheckedItem(Serial).Itemcode
+                Return CheckLoaded(LoadItem(Serial), Serial).Itemcode
             End If
 
         End Get ' End of Get
@@ -793,7 +786,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
-                Return LoadCheckedItem(Serial).Price
+                Return CheckLoaded(LoadItem(Serial), Serial).Price
             End If
 
         End Get ' End of Get
@@ -851,7 +844,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty
             Else
-                Return LoadCheckedItem(Serial).Qty
+                Return CheckLoaded(LoadItem(Serial), Serial).Qty
             End If
 
         End Get ' End of Get
@@ -909,7 +902,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2
             Else
-                Return LoadCheckedItem(Serial).Qty2
+                Return CheckLoaded(LoadItem(Serial), Serial).Qty2
             End If
 
         End Get ' End of Get
@@ -967,7 +960,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadCheckedItem(Serial).Remarks
+                Return CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
 
         End Get ' End of Get
@@ -1025,7 +1018,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidetype
             Else
-                Return LoadCheckedItem(Serial).Sidetype
+                Return CheckLoaded(LoadItem(Serial), Serial).Sidetype
             End If
 
         End Get ' End of Get
@@ -1083,7 +1076,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
-                Return LoadCheckedItem(Serial).Sidecode
+                Return CheckLoaded(LoadItem(Serial), Serial).Sidecode
             End If
 
         End Get ' End of Get
@@ -1141,7 +1134,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
-                Return LoadCheckedItem(Serial).Packsize
+                Return CheckLoaded(LoadItem(Serial), Serial).Packsize
             End If
 
         End Get ' End of Get
@@ -1199,7 +1192,7 @@ Partial Public Class ImItems_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packcode
             Else
-                Return LoadCheckedItem(Serial).Packcode
+                Return CheckLoaded(LoadItem(Serial), Serial).Packcode
             End If
 
         End Get ' End of Get

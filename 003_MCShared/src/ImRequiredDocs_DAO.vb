@@ -145,13 +145,6 @@ Public Class ImRequiredDocs_DAO
         If UpdateInternalObj Then Me.DataObj = Result_o
         Return Result_o
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As ImRequiredDocInfo
-        Dim Obj As ImRequiredDocInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("ImRequiredDocs.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
 #End Region
 
 #Region " SaveData Function "
@@ -663,7 +656,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Contract
-            Else : Return LoadCheckedItem(Serial).Contract
+            Else : Return CheckLoaded(LoadItem(Serial), Serial).Contract
             End If
         End Get
         Set(ByVal value As Integer)
@@ -720,7 +713,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
-            Else : Return LoadCheckedItem(Serial).Remarks
+            Else : Return CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
         End Get
         Set(ByVal value As String)
@@ -771,7 +764,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
-            Else : Return LoadCheckedItem(Serial).Scode
+            Else : Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -823,7 +816,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
-            Else : Return LoadCheckedItem(Serial).Servernow
+            Else : Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -874,7 +867,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LC
-            Else : Return LoadCheckedItem(Serial).LC
+            Else : Return CheckLoaded(LoadItem(Serial), Serial).LC
             End If
         End Get
         Set(ByVal value As Integer)
@@ -925,7 +918,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Duedate
-            Else : Return LoadCheckedItem(Serial).Duedate
+            Else : Return CheckLoaded(LoadItem(Serial), Serial).Duedate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -976,7 +969,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
-            Else : Return LoadCheckedItem(Serial).Movedate
+            Else : Return CheckLoaded(LoadItem(Serial), Serial).Movedate
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1027,7 +1020,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
-            Else : Return LoadCheckedItem(Serial).Status
+            Else : Return CheckLoaded(LoadItem(Serial), Serial).Status
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1078,7 +1071,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Opremarks
-            Else : Return LoadCheckedItem(Serial).Opremarks
+            Else : Return CheckLoaded(LoadItem(Serial), Serial).Opremarks
             End If
         End Get
         Set(ByVal value As String)
@@ -1129,7 +1122,7 @@ Public Class ImRequiredDocs_DAO
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.DocName
-            Else : Return LoadCheckedItem(Serial).DocName
+            Else : Return CheckLoaded(LoadItem(Serial), Serial).DocName
             End If
         End Get
         Set(ByVal value As String)

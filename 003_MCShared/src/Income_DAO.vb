@@ -103,13 +103,6 @@ Public Class Income_DAO
         Return Objx
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As IncomeInfo
-        Dim Obj As IncomeInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Income.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     ''' <summary>
     ''' Serial 0 inserts a new row; any other value updates that row. Servernow is never written
     ''' here. The result carries the new or updated serial on success and 0 on any failure. Inside a
@@ -691,7 +684,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Movedate
             Else
-                Return (LoadCheckedItem(Serial).Movedate)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Movedate)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -761,7 +754,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Itype
             Else
-                Return (LoadCheckedItem(Serial).Itype)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Itype)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -828,7 +821,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Movetext
             Else
-                Return (LoadCheckedItem(Serial).Movetext)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Movetext)
             End If
         End Get
         Set(ByVal Value As String)
@@ -891,7 +884,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Safemove
             Else
-                Return (LoadCheckedItem(Serial).Safemove)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Safemove)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -954,7 +947,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Guard
             Else
-                Return (LoadCheckedItem(Serial).Guard)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Guard)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1017,7 +1010,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Bankmove
             Else
-                Return (LoadCheckedItem(Serial).Bankmove)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Bankmove)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1080,7 +1073,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Amount
             Else
-                Return (LoadCheckedItem(Serial).Amount)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Amount)
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1143,7 +1136,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Coin
             Else
-                Return (LoadCheckedItem(Serial).Coin)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Coin)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1206,7 +1199,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Coinrate
             Else
-                Return (LoadCheckedItem(Serial).Coinrate)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Coinrate)
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1269,7 +1262,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Cc
             Else
-                Return (LoadCheckedItem(Serial).Cc)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Cc)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1332,7 +1325,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Activity
             Else
-                Return (LoadCheckedItem(Serial).Activity)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Activity)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1400,7 +1393,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             Else
-                Return (LoadCheckedItem(Serial).Servernow)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Servernow)
             End If
         End Get
         Set(ByVal Value As DateTime)
@@ -1463,7 +1456,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Adjustment
             Else
-                Return (LoadCheckedItem(Serial).Adjustment)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Adjustment)
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -1521,7 +1514,7 @@ Public Class Income_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Document
             Else
-                Return (LoadCheckedItem(Serial).Document)
+                Return (CheckLoaded(LoadItem(Serial), Serial).Document)
             End If
         End Get
         Set(ByVal Value As Integer)

@@ -213,13 +213,6 @@ Public Class ItemMoves_DAO
         Return ItemObj
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As itemmoveInfo
-        Dim Obj As itemmoveInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Itemmoves.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
 
     ''' <summary>
     ''' Serial 0 inserts a new row and returns its identity through the SaveResult. Any other Serial
@@ -932,10 +925,10 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
-                ' If LoadItem fails it returns Nothing, and LoadCheckedItem then throws an exception
+                ' If LoadItem fails it returns Nothing, and CheckLoaded then throws an exception
                 ' naming the Serial. If no row has that serial, LoadItem returns a default object,
                 ' so the getter yields 0 and an empty object stays cached.
-                Return LoadCheckedItem(Serial).Movedate
+                Return CheckLoaded(LoadItem(Serial), Serial).Movedate
             End If
         End Get
         Set (value As Integer)
@@ -1008,7 +1001,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Store
             Else
-                Return LoadCheckedItem(Serial).Store
+                Return CheckLoaded(LoadItem(Serial), Serial).Store
             End If
         End Get
         Set (value As Integer)
@@ -1066,7 +1059,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return LoadCheckedItem(Serial).Itemcode
+                Return CheckLoaded(LoadItem(Serial), Serial).Itemcode
             End If
         End Get
         Set (value As Integer)
@@ -1124,7 +1117,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
-                Return LoadCheckedItem(Serial).Qtyin
+                Return CheckLoaded(LoadItem(Serial), Serial).Qtyin
             End If
         End Get
         Set (value As Decimal)
@@ -1182,7 +1175,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
-                Return LoadCheckedItem(Serial).Qtyout
+                Return CheckLoaded(LoadItem(Serial), Serial).Qtyout
             End If
         End Get
         Set (value As Decimal)
@@ -1240,7 +1233,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
-                Return LoadCheckedItem(Serial).Price
+                Return CheckLoaded(LoadItem(Serial), Serial).Price
             End If
         End Get
         Set (value As Decimal)
@@ -1298,7 +1291,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Document
             Else
-                Return LoadCheckedItem(Serial).Document
+                Return CheckLoaded(LoadItem(Serial), Serial).Document
             End If
         End Get
         Set (value As Integer)
@@ -1356,7 +1349,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Posdoc
             Else
-                Return LoadCheckedItem(Serial).Posdoc
+                Return CheckLoaded(LoadItem(Serial), Serial).Posdoc
             End If
         End Get
         Set (value As Integer)
@@ -1414,7 +1407,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
-                Return LoadCheckedItem(Serial).Movecode
+                Return CheckLoaded(LoadItem(Serial), Serial).Movecode
             End If
         End Get
         Set (value As Integer)
@@ -1472,7 +1465,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Salestaxes
             Else
-                Return LoadCheckedItem(Serial).Salestaxes
+                Return CheckLoaded(LoadItem(Serial), Serial).Salestaxes
             End If
         End Get
         Set (value As Decimal)
@@ -1531,7 +1524,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
-                Return LoadCheckedItem(Serial).Movetext
+                Return CheckLoaded(LoadItem(Serial), Serial).Movetext
             End If
         End Get
         Set (value As String)
@@ -1589,7 +1582,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Addvalue
             Else
-                Return LoadCheckedItem(Serial).Addvalue
+                Return CheckLoaded(LoadItem(Serial), Serial).Addvalue
             End If
         End Get
         Set (value As Decimal)
@@ -1648,7 +1641,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Batchno
             Else
-                Return LoadCheckedItem(Serial).Batchno
+                Return CheckLoaded(LoadItem(Serial), Serial).Batchno
             End If
         End Get
         Set (value As String)
@@ -1706,7 +1699,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discount
             Else
-                Return LoadCheckedItem(Serial).Discount
+                Return CheckLoaded(LoadItem(Serial), Serial).Discount
             End If
         End Get
         Set (value As Decimal)
@@ -1765,7 +1758,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discountprecentage
             Else
-                Return LoadCheckedItem(Serial).Discountprecentage
+                Return CheckLoaded(LoadItem(Serial), Serial).Discountprecentage
             End If
         End Get
         Set (value As Decimal)
@@ -1824,7 +1817,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadCheckedItem(Serial).Remarks
+                Return CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
         End Get
         Set (value As String)
@@ -1882,7 +1875,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2in
             Else
-                Return LoadCheckedItem(Serial).Qty2in
+                Return CheckLoaded(LoadItem(Serial), Serial).Qty2in
             End If
         End Get
         Set (value As Decimal)
@@ -1940,7 +1933,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty2out
             Else
-                Return LoadCheckedItem(Serial).Qty2out
+                Return CheckLoaded(LoadItem(Serial), Serial).Qty2out
             End If
         End Get
         Set (value As Decimal)
@@ -1998,7 +1991,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Relateditem
             Else
-                Return LoadCheckedItem(Serial).Relateditem
+                Return CheckLoaded(LoadItem(Serial), Serial).Relateditem
             End If
         End Get
         Set (value As Integer)
@@ -2056,7 +2049,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
-                Return LoadCheckedItem(Serial).Packsize
+                Return CheckLoaded(LoadItem(Serial), Serial).Packsize
             End If
         End Get
         Set (value As Decimal)
@@ -2114,7 +2107,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packcode
             Else
-                Return LoadCheckedItem(Serial).Packcode
+                Return CheckLoaded(LoadItem(Serial), Serial).Packcode
             End If
         End Get
         Set (value As Integer)
@@ -2172,7 +2165,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Worker
             Else
-                Return LoadCheckedItem(Serial).Worker
+                Return CheckLoaded(LoadItem(Serial), Serial).Worker
             End If
         End Get
         Set (value As Integer)
@@ -2230,7 +2223,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Avgbprice
             Else
-                Return LoadCheckedItem(Serial).Avgbprice
+                Return CheckLoaded(LoadItem(Serial), Serial).Avgbprice
             End If
         End Get
         Set (value As Decimal)
@@ -2289,7 +2282,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set (value As Date)
@@ -2347,7 +2340,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Rentalcontract
             Else
-                Return LoadCheckedItem(Serial).Rentalcontract
+                Return CheckLoaded(LoadItem(Serial), Serial).Rentalcontract
             End If
         End Get
         Set (value As Integer)
@@ -2405,7 +2398,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LinkedTransType
             Else
-                Return LoadCheckedItem(Serial).LinkedTransType
+                Return CheckLoaded(LoadItem(Serial), Serial).LinkedTransType
             End If
         End Get
         Set (value As Integer)
@@ -2463,7 +2456,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.LinkedTransID
             Else
-                Return LoadCheckedItem(Serial).LinkedTransID
+                Return CheckLoaded(LoadItem(Serial), Serial).LinkedTransID
             End If
         End Get
         Set (value As Integer)
@@ -2521,7 +2514,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C1
             Else
-                Return LoadCheckedItem(Serial).C1
+                Return CheckLoaded(LoadItem(Serial), Serial).C1
             End If
         End Get
         Set (value As Integer)
@@ -2579,7 +2572,7 @@ Public Class ItemMoves_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C2
             Else
-                Return LoadCheckedItem(Serial).C2
+                Return CheckLoaded(LoadItem(Serial), Serial).C2
             End If
         End Get
         Set (value As Integer)

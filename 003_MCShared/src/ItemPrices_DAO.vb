@@ -116,13 +116,6 @@ Public Class ItemPrices_DAO
         End If
         Return ReturnedObj
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Int32) As ItemPriceInfo
-        Dim Obj As ItemPriceInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("ItemPrices.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
     ''' <summary>
     ''' Serial 0 inserts a new row and returns its identity in the SaveResult; any other Serial
     ''' updates that row. On any failure the result carries serial 0. With a shared transaction,
@@ -806,7 +799,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Startdatetime
             Else
-                Return Me.LoadCheckedItem(Serial).Startdatetime
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Startdatetime
             End If
         End Get
         Set(ByVal value As Int32)
@@ -877,7 +870,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Enddatetime
             Else
-                Return Me.LoadCheckedItem(Serial).Enddatetime
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Enddatetime
             End If
         End Get
         Set(ByVal value As Int32)
@@ -939,7 +932,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return Me.LoadCheckedItem(Serial).Itemcode
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Itemcode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1001,7 +994,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return Me.LoadCheckedItem(Serial).Status
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Status
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1063,7 +1056,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
-                Return Me.LoadCheckedItem(Serial).Price
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Price
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1125,7 +1118,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Fromqty
             Else
-                Return Me.LoadCheckedItem(Serial).Fromqty
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Fromqty
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1187,7 +1180,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Toqty
             Else
-                Return Me.LoadCheckedItem(Serial).Toqty
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Toqty
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1249,7 +1242,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packname
             Else
-                Return Me.LoadCheckedItem(Serial).Packname
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Packname
             End If
         End Get
         Set(ByVal value As String)
@@ -1311,7 +1304,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discount
             Else
-                Return Me.LoadCheckedItem(Serial).Discount
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Discount
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1373,7 +1366,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Offertype
             Else
-                Return Me.LoadCheckedItem(Serial).Offertype
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Offertype
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1434,7 +1427,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C1
             Else
-                Return Me.LoadCheckedItem(Serial).C1
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).C1
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1495,7 +1488,7 @@ Public Class ItemPrices_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.C2
             Else
-                Return Me.LoadCheckedItem(Serial).C2
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).C2
             End If
         End Get
         Set(ByVal value As Int32)

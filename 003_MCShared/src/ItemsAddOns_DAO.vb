@@ -114,13 +114,6 @@ Public Class ItemsAddOns_DAO
         If UpdateInternalObj Then DataObj = _DataObj
         Return _DataObj
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As ItemsAddOnInfo
-        Dim Obj As ItemsAddOnInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("ItemsAddOns.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
     Public Function SaveData(ByVal Serial As Integer, ByVal Itemcode As Integer, ByVal Status As Integer, ByVal Name As String, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
         Dim ReturnObj As New SaveResult
         Dim Conn As SqlConnection = Nothing
@@ -477,7 +470,7 @@ Public Class ItemsAddOns_DAO
             ' The cached record is returned when it holds this Serial. Otherwise a load happens,
             ' and LoadItem then caches the loaded record.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Itemcode
-            Return LoadCheckedItem(Serial).Itemcode
+            Return CheckLoaded(LoadItem(Serial), Serial).Itemcode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -518,7 +511,7 @@ Public Class ItemsAddOns_DAO
     Public Property [Status](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
-            Return LoadCheckedItem(Serial).Status
+            Return CheckLoaded(LoadItem(Serial), Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -554,7 +547,7 @@ Public Class ItemsAddOns_DAO
     Public Property [Name](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
-            Return LoadCheckedItem(Serial).Name
+            Return CheckLoaded(LoadItem(Serial), Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then

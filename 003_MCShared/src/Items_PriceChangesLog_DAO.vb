@@ -97,13 +97,6 @@ Public Class Items_PriceChangesLog_DAO
         End If
         Return DataObj
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Int32) As Items_PriceChangesLogInfo
-        Dim Obj As Items_PriceChangesLogInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Items_PriceChangesLog.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
 #End Region
 
 #Region "SaveData"
@@ -672,7 +665,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Itemcode
             End If
-            Return LoadCheckedItem(Serial).Itemcode
+            Return CheckLoaded(LoadItem(Serial), Serial).Itemcode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -733,7 +726,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.FieldType
             End If
-            Return LoadCheckedItem(Serial).FieldType
+            Return CheckLoaded(LoadItem(Serial), Serial).FieldType
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -783,7 +776,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernowx
             End If
-            Return LoadCheckedItem(Serial).Servernowx
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernowx
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -833,7 +826,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Originalfieldvalue
             End If
-            Return LoadCheckedItem(Serial).Originalfieldvalue
+            Return CheckLoaded(LoadItem(Serial), Serial).Originalfieldvalue
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -883,7 +876,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Newfieldvalue
             End If
-            Return LoadCheckedItem(Serial).Newfieldvalue
+            Return CheckLoaded(LoadItem(Serial), Serial).Newfieldvalue
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -933,7 +926,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Scode
             End If
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -983,7 +976,7 @@ Public Class Items_PriceChangesLog_DAO
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             End If
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal value As DateTime)
             If UpdateDB Then

@@ -164,13 +164,6 @@ Public Function LoadItem(ByVal Serial As Integer, Optional ByVal UpdateInternalO
     Return ObjectInformation
 End Function
 
-' Loads the record for a property getter and throws when the load fails.
-Private Function LoadCheckedItem(ByVal Serial As Integer) As Items_c1c2_SetupInfo
-    Dim Obj As Items_c1c2_SetupInfo = LoadItem(Serial)
-    If IsNothing(Obj) Then Throw New Exception("Items_c1c2_Setup.LoadItem failed for Serial " & Serial.ToString())
-    Return Obj
-End Function
-
 Public Function SaveData(ByVal Serial As Integer, ByVal Itemcode As Integer, ByVal SideType As Integer, ByVal Sidecode As Integer, ByVal BuyPriceModifier As Decimal, ByVal SellPrice1Modifier As Decimal, ByVal SellPrice2Modifier As Decimal, ByVal Sellprice3Modifier As Decimal, ByVal Sellprice4modifier As Decimal, ByVal Scode As Integer, ByVal Displayorder As Integer,Optional ByRef DBTrans As SqlTransaction = Nothing) As SaveResult
 	Dim Res As New SaveResult
     Dim DBCon As SqlConnection = Nothing
@@ -672,7 +665,7 @@ Default Public Property [Itemcode] (ByVal Serial As Integer, Optional ByVal Upda
 		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Itemcode
 		Else
-			Return LoadCheckedItem(Serial).Itemcode
+			Return CheckLoaded(LoadItem(Serial), Serial).Itemcode
 		End If
 	End Get
 	Set(ByVal Value As Integer)
@@ -728,7 +721,7 @@ Public Property [SideType] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.SideType
 		Else
-			Return LoadCheckedItem(Serial).SideType
+			Return CheckLoaded(LoadItem(Serial), Serial).SideType
 		End If
 	End Get
 	Set(ByVal Value As Integer)
@@ -780,7 +773,7 @@ Public Property [Sidecode] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Sidecode
 		Else
-			Return LoadCheckedItem(Serial).Sidecode
+			Return CheckLoaded(LoadItem(Serial), Serial).Sidecode
 		End If
 	End Get
 	Set(ByVal Value As Integer)
@@ -832,7 +825,7 @@ Public Property [BuyPriceModifier] (ByVal Serial As Integer, Optional ByVal Upda
 		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.BuyPriceModifier
 		Else
-			Return LoadCheckedItem(Serial).BuyPriceModifier
+			Return CheckLoaded(LoadItem(Serial), Serial).BuyPriceModifier
 		End If
 	End Get
 	Set(ByVal Value As Decimal)
@@ -884,7 +877,7 @@ Public Property [SellPrice1Modifier] (ByVal Serial As Integer, Optional ByVal Up
 		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.SellPrice1Modifier
 		Else
-			Return LoadCheckedItem(Serial).SellPrice1Modifier
+			Return CheckLoaded(LoadItem(Serial), Serial).SellPrice1Modifier
 		End If
 	End Get
 	Set(ByVal Value As Decimal)
@@ -936,7 +929,7 @@ Public Property [SellPrice2Modifier] (ByVal Serial As Integer, Optional ByVal Up
 		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.SellPrice2Modifier
 		Else
-			Return LoadCheckedItem(Serial).SellPrice2Modifier
+			Return CheckLoaded(LoadItem(Serial), Serial).SellPrice2Modifier
 		End If
 	End Get
 	Set(ByVal Value As Decimal)
@@ -988,7 +981,7 @@ Public Property [Sellprice3Modifier] (ByVal Serial As Integer, Optional ByVal Up
 		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Sellprice3Modifier
 		Else
-			Return LoadCheckedItem(Serial).Sellprice3Modifier
+			Return CheckLoaded(LoadItem(Serial), Serial).Sellprice3Modifier
 		End If
 	End Get
 	Set(ByVal Value As Decimal)
@@ -1040,7 +1033,7 @@ Public Property [Sellprice4modifier] (ByVal Serial As Integer, Optional ByVal Up
 		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Sellprice4modifier
 		Else
-			Return LoadCheckedItem(Serial).Sellprice4modifier
+			Return CheckLoaded(LoadItem(Serial), Serial).Sellprice4modifier
 		End If
 	End Get
 	Set(ByVal Value As Decimal)
@@ -1092,7 +1085,7 @@ Public Property [Scode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boo
 		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Scode
 		Else
-			Return LoadCheckedItem(Serial).Scode
+			Return CheckLoaded(LoadItem(Serial), Serial).Scode
 		End If
 	End Get
 	Set(ByVal Value As Integer)
@@ -1144,7 +1137,7 @@ Public Property [Displayorder] (ByVal Serial As Integer, Optional ByVal UpdateDB
 		If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
 			Return DataObj.Displayorder
 		Else
-			Return LoadCheckedItem(Serial).Displayorder
+			Return CheckLoaded(LoadItem(Serial), Serial).Displayorder
 		End If
 	End Get
 	Set(ByVal Value As Integer)

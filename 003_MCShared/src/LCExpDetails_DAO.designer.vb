@@ -117,13 +117,6 @@ Public Class LCExpDetails_DAO
 
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Int32) As LCExpDetailInfo
-        Dim Obj As LCExpDetailInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("LCExpDetails.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     Public Function SaveData(Serial As Int32,
  _
                             Lc As Int32,
@@ -708,7 +701,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Lc
-            Return LoadCheckedItem(Serial).Lc
+            Return CheckLoaded(LoadItem(Serial), Serial).Lc
         End Get
 
         Set(ByVal value As Int32)
@@ -773,7 +766,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Imetype
-            Return LoadCheckedItem(Serial).Imetype
+            Return CheckLoaded(LoadItem(Serial), Serial).Imetype
         End Get
 
         Set(ByVal value As Int32)
@@ -838,7 +831,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Imexpcategory
-            Return LoadCheckedItem(Serial).Imexpcategory
+            Return CheckLoaded(LoadItem(Serial), Serial).Imexpcategory
         End Get
 
         Set(ByVal value As Int32)
@@ -903,7 +896,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
-            Return LoadCheckedItem(Serial).Amount
+            Return CheckLoaded(LoadItem(Serial), Serial).Amount
         End Get
 
         Set(ByVal value As Decimal)
@@ -968,7 +961,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Estamount
-            Return LoadCheckedItem(Serial).Estamount
+            Return CheckLoaded(LoadItem(Serial), Serial).Estamount
         End Get
 
         Set(ByVal value As Decimal)
@@ -1033,7 +1026,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
 
         Set(ByVal value As DateTime)
@@ -1098,7 +1091,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
 
         Set(ByVal value As Int32)
@@ -1163,7 +1156,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Precentage
-            Return LoadCheckedItem(Serial).Precentage
+            Return CheckLoaded(LoadItem(Serial), Serial).Precentage
         End Get
 
         Set(ByVal value As Decimal)
@@ -1228,7 +1221,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Qty
-            Return LoadCheckedItem(Serial).Qty
+            Return CheckLoaded(LoadItem(Serial), Serial).Qty
         End Get
 
         Set(ByVal value As Decimal)
@@ -1293,7 +1286,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Itemcode
-            Return LoadCheckedItem(Serial).Itemcode
+            Return CheckLoaded(LoadItem(Serial), Serial).Itemcode
         End Get
 
         Set(ByVal value As Int32)
@@ -1358,7 +1351,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Packsize
-            Return LoadCheckedItem(Serial).Packsize
+            Return CheckLoaded(LoadItem(Serial), Serial).Packsize
         End Get
 
         Set(ByVal value As Decimal)
@@ -1423,7 +1416,7 @@ Packcode As Int32) As LCExpDetailInfo
 
         Get
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then Return DataObj.Packcode
-            Return LoadCheckedItem(Serial).Packcode
+            Return CheckLoaded(LoadItem(Serial), Serial).Packcode
         End Get
 
         Set(ByVal value As Int32)

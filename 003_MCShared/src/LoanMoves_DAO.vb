@@ -98,13 +98,6 @@ Public Class LoanMoves_DAO
 
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As LoanMoveInfo
-        Dim Obj As LoanMoveInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("LoanMoves.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
 #End Region
 
 #Region "Add/Update"
@@ -642,7 +635,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate Else Return LoadCheckedItem(Serial).Movedate
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate Else Return CheckLoaded(LoadItem(Serial), Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -692,7 +685,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext Else Return LoadCheckedItem(Serial).Movetext
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movetext Else Return CheckLoaded(LoadItem(Serial), Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -731,7 +724,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Safemove(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove Else Return LoadCheckedItem(Serial).Safemove
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Safemove Else Return CheckLoaded(LoadItem(Serial), Serial).Safemove
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -770,7 +763,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Loan(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Loan Else Return LoadCheckedItem(Serial).Loan
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Loan Else Return CheckLoaded(LoadItem(Serial), Serial).Loan
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -809,7 +802,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Payment(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Decimal
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Payment Else Return LoadCheckedItem(Serial).Payment
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Payment Else Return CheckLoaded(LoadItem(Serial), Serial).Payment
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then
@@ -848,7 +841,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Loancode(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Loancode Else Return LoadCheckedItem(Serial).Loancode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Loancode Else Return CheckLoaded(LoadItem(Serial), Serial).Loancode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -887,7 +880,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Movecode(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movecode Else Return LoadCheckedItem(Serial).Movecode
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movecode Else Return CheckLoaded(LoadItem(Serial), Serial).Movecode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -926,7 +919,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
 
     Public Property Adjustment(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
-            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Adjustment Else Return LoadCheckedItem(Serial).Adjustment
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Adjustment Else Return CheckLoaded(LoadItem(Serial), Serial).Adjustment
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then

@@ -125,13 +125,6 @@ Implements IDisposable
         Return DataObj_
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Int32) As LoanInfo
-        Dim Obj As LoanInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Loans.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     ''' <summary>
     ''' Serial 0 inserts a row and returns the new identity. Any other Serial updates that row. With
     ''' DBTrans, the caller's open connection and transaction are used and nothing is opened, closed
@@ -615,7 +608,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadCheckedItem(Serial).Name
+                Return CheckLoaded(LoadItem(Serial), Serial).Name
             End If
         End Get
         Set(value As String)
@@ -673,7 +666,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadCheckedItem(Serial).Status
+                Return CheckLoaded(LoadItem(Serial), Serial).Status
             End If
         End Get
         Set(value As Int32)
@@ -718,7 +711,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadCheckedItem(Serial).Remarks
+                Return CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
         End Get
         Set(value As String)
@@ -763,7 +756,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
-                Return LoadCheckedItem(Serial).Code
+                Return CheckLoaded(LoadItem(Serial), Serial).Code
             End If
         End Get
         Set(value As Int32)
@@ -808,7 +801,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             Else
-                Return LoadCheckedItem(Serial).Branch
+                Return CheckLoaded(LoadItem(Serial), Serial).Branch
             End If
         End Get
         Set(value As Int32)
@@ -853,7 +846,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(value As Int32)
@@ -898,7 +891,7 @@ Implements IDisposable
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set(value As Date)

@@ -271,13 +271,6 @@ Public Class MCUsersLogs_DAO
         Return ItmInfo
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As MCUsersLogInfo
-        Dim Obj As MCUsersLogInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("MCUsersLogs.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
 #End Region
 
 #Region "IUD"
@@ -846,7 +839,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -907,7 +900,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -959,7 +952,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Entitytype
             End If
-            Return LoadCheckedItem(Serial).Entitytype
+            Return CheckLoaded(LoadItem(Serial), Serial).Entitytype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1011,7 +1004,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             End If
-            Return LoadCheckedItem(Serial).Sidecode
+            Return CheckLoaded(LoadItem(Serial), Serial).Sidecode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1063,7 +1056,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Details
             End If
-            Return LoadCheckedItem(Serial).Details
+            Return CheckLoaded(LoadItem(Serial), Serial).Details
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1115,7 +1108,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actioncategory
             End If
-            Return LoadCheckedItem(Serial).Actioncategory
+            Return CheckLoaded(LoadItem(Serial), Serial).Actioncategory
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1167,7 +1160,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Actiontype
             End If
-            Return LoadCheckedItem(Serial).Actiontype
+            Return CheckLoaded(LoadItem(Serial), Serial).Actiontype
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1219,7 +1212,7 @@ Public Class MCUsersLogs_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Userremarks
             End If
-            Return LoadCheckedItem(Serial).Userremarks
+            Return CheckLoaded(LoadItem(Serial), Serial).Userremarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then

@@ -106,13 +106,6 @@ Public Class Maingroups_DAO
         Return item
 
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As maingroupinfo
-        Dim Obj As maingroupinfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Maingroups.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
 #End Region
 
 #Region "Save Item"
@@ -861,7 +854,7 @@ Public Class Maingroups_DAO
             ' When DataObj holds the Serial passed in, set by LoadItem or by any setter, every
             ' getter returns the cached value. Otherwise the row of that Serial is loaded.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
-            Return LoadCheckedItem(Serial).Name
+            Return CheckLoaded(LoadItem(Serial), Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -924,7 +917,7 @@ Public Class Maingroups_DAO
     Public Property SalesAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.SalesAccountingCode
-            Return LoadCheckedItem(Serial).SalesAccountingCode
+            Return CheckLoaded(LoadItem(Serial), Serial).SalesAccountingCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -979,7 +972,7 @@ Public Class Maingroups_DAO
     Public Property PurchasesAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.PurchasesAccountingCode
-            Return LoadCheckedItem(Serial).PurchasesAccountingCode
+            Return CheckLoaded(LoadItem(Serial), Serial).PurchasesAccountingCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1034,7 +1027,7 @@ Public Class Maingroups_DAO
     Public Property SalesReturnsAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.SalesReturnsAccountingCode
-            Return LoadCheckedItem(Serial).SalesReturnsAccountingCode
+            Return CheckLoaded(LoadItem(Serial), Serial).SalesReturnsAccountingCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1089,7 +1082,7 @@ Public Class Maingroups_DAO
     Public Property PurchaseReturnsAccountingCode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.PurchaseReturnsAccountingCode
-            Return LoadCheckedItem(Serial).PurchaseReturnsAccountingCode
+            Return CheckLoaded(LoadItem(Serial), Serial).PurchaseReturnsAccountingCode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then

@@ -258,13 +258,6 @@ Partial Public Class POS_DAO
         End If
         Return Obj
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As posInfo
-        Dim Obj As posInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Pos.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
 #End Region
 
 #Region " Save Data "
@@ -822,7 +815,7 @@ Partial Public Class POS_DAO
             End If
             ' A missing Serial yields a blank posInfo, so the getter returns "" instead of
             ' failing. A database error makes LoadItem return Nothing, and this line then throws.
-            Return LoadCheckedItem(Serial).Name
+            Return CheckLoaded(LoadItem(Serial), Serial).Name
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -891,7 +884,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             End If
-            Return LoadCheckedItem(Serial).Status
+            Return CheckLoaded(LoadItem(Serial), Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -951,7 +944,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Store
             End If
-            Return LoadCheckedItem(Serial).Store
+            Return CheckLoaded(LoadItem(Serial), Serial).Store
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1011,7 +1004,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Passx
             End If
-            Return LoadCheckedItem(Serial).Passx
+            Return CheckLoaded(LoadItem(Serial), Serial).Passx
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1072,7 +1065,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Allowdelete
             End If
-            Return LoadCheckedItem(Serial).Allowdelete
+            Return CheckLoaded(LoadItem(Serial), Serial).Allowdelete
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1133,7 +1126,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Client
             End If
-            Return LoadCheckedItem(Serial).Client
+            Return CheckLoaded(LoadItem(Serial), Serial).Client
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1193,7 +1186,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maingroup
             End If
-            Return LoadCheckedItem(Serial).Maingroup
+            Return CheckLoaded(LoadItem(Serial), Serial).Maingroup
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1254,7 +1247,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pricepolicy
             End If
-            Return LoadCheckedItem(Serial).Pricepolicy
+            Return CheckLoaded(LoadItem(Serial), Serial).Pricepolicy
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1314,7 +1307,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             End If
-            Return LoadCheckedItem(Serial).Branch
+            Return CheckLoaded(LoadItem(Serial), Serial).Branch
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1375,7 +1368,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Setupfields
             End If
-            Return LoadCheckedItem(Serial).Setupfields
+            Return CheckLoaded(LoadItem(Serial), Serial).Setupfields
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1436,7 +1429,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1496,7 +1489,7 @@ Partial Public Class POS_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then

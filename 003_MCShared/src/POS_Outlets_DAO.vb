@@ -81,13 +81,6 @@ Public Class POS_Outlets_DAO
         Return DataObj
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As POS_OutletInfo
-        Dim Obj As POS_OutletInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("POS_Outlets.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     Public Function SaveData(ByVal Serial As Integer,
 ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
         Dim Res As New SaveResult
@@ -633,7 +626,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Pos
             Else
-                Return LoadCheckedItem(Serial).Pos
+                Return CheckLoaded(LoadItem(Serial), Serial).Pos
             End If
         End Get
         Set(ByVal value As Integer)
@@ -709,7 +702,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Outlet
             Else
-                Return LoadCheckedItem(Serial).Outlet
+                Return CheckLoaded(LoadItem(Serial), Serial).Outlet
             End If
         End Get
         Set(ByVal value As Integer)
@@ -779,7 +772,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Scode
             Else
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -849,7 +842,7 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                 Return Me.DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)

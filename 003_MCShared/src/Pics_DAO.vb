@@ -117,13 +117,6 @@ Public Class Pics_DAO
         Return Pic
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As PicInfo
-        Dim Obj As PicInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Pics.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     Public Function SaveData(ByVal Serial As Integer, ByVal Picx() As Byte, ByVal Category As Integer, ByVal Keycode As Integer, ByVal Status As Integer, ByVal Smallpic() As Byte, Optional ByRef DBTrans As SqlTransaction = Nothing) As SaveResult
         Dim SaveStatus As New SaveResult
         Dim Sqlcon As SqlConnection = Nothing
@@ -572,7 +565,7 @@ Public Class Pics_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Picx
             Else
-                Return LoadCheckedItem(Serial).Picx
+                Return CheckLoaded(LoadItem(Serial), Serial).Picx
             End If
         End Get
         Set(ByVal Value As Byte())
@@ -630,7 +623,7 @@ Public Class Pics_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Category
             Else
-                Return LoadCheckedItem(Serial).Category
+                Return CheckLoaded(LoadItem(Serial), Serial).Category
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -682,7 +675,7 @@ Public Class Pics_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Keycode
             Else
-                Return LoadCheckedItem(Serial).Keycode
+                Return CheckLoaded(LoadItem(Serial), Serial).Keycode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -734,7 +727,7 @@ Public Class Pics_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadCheckedItem(Serial).Status
+                Return CheckLoaded(LoadItem(Serial), Serial).Status
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -786,7 +779,7 @@ Public Class Pics_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Smallpic
             Else
-                Return LoadCheckedItem(Serial).Smallpic
+                Return CheckLoaded(LoadItem(Serial), Serial).Smallpic
             End If
         End Get
         Set(ByVal Value As Byte())

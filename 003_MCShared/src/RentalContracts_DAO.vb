@@ -197,13 +197,6 @@ Partial Public Class RentalContracts_DAO
         Return I
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As RentalContractInfo
-        Dim Obj As RentalContractInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("RentalContracts.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     ''' <summary>
     ''' Serial 0 inserts a new row; any other Serial updates the row with that Serial. On success
     ''' the returned SaveResult carries the serial, which is the new identity for inserts; on
@@ -874,7 +867,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Code(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Code
-            Return LoadCheckedItem(Serial).Code
+            Return CheckLoaded(LoadItem(Serial), Serial).Code
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Code)
@@ -925,7 +918,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Fromdate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromdate
-            Return LoadCheckedItem(Serial).Fromdate
+            Return CheckLoaded(LoadItem(Serial), Serial).Fromdate
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Fromdate)
@@ -968,7 +961,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Fromtime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromtime
-            Return LoadCheckedItem(Serial).Fromtime
+            Return CheckLoaded(LoadItem(Serial), Serial).Fromtime
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Fromtime)
@@ -1011,7 +1004,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Todate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Todate
-            Return LoadCheckedItem(Serial).Todate
+            Return CheckLoaded(LoadItem(Serial), Serial).Todate
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Todate)
@@ -1054,7 +1047,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Totime(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Totime
-            Return LoadCheckedItem(Serial).Totime
+            Return CheckLoaded(LoadItem(Serial), Serial).Totime
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Totime)
@@ -1097,7 +1090,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client
-            Return LoadCheckedItem(Serial).Client
+            Return CheckLoaded(LoadItem(Serial), Serial).Client
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Client)
@@ -1140,7 +1133,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Maxhours(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Maxhours
-            Return LoadCheckedItem(Serial).Maxhours
+            Return CheckLoaded(LoadItem(Serial), Serial).Maxhours
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Maxhours)
@@ -1183,7 +1176,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Maxkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Maxkm
-            Return LoadCheckedItem(Serial).Maxkm
+            Return CheckLoaded(LoadItem(Serial), Serial).Maxkm
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Maxkm)
@@ -1226,7 +1219,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Sidetype(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidetype
-            Return LoadCheckedItem(Serial).Sidetype
+            Return CheckLoaded(LoadItem(Serial), Serial).Sidetype
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Sidetype)
@@ -1269,7 +1262,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Sidecode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Sidecode
-            Return LoadCheckedItem(Serial).Sidecode
+            Return CheckLoaded(LoadItem(Serial), Serial).Sidecode
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Sidecode)
@@ -1312,7 +1305,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Scode)
@@ -1359,7 +1352,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Date
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal value As Date)
             Dim ColName As String = GetColumnName(EnumColumns.Servernow)
@@ -1406,7 +1399,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Remarks
-            Return LoadCheckedItem(Serial).Remarks
+            Return CheckLoaded(LoadItem(Serial), Serial).Remarks
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Remarks)
@@ -1449,7 +1442,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Startlocation(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Startlocation
-            Return LoadCheckedItem(Serial).Startlocation
+            Return CheckLoaded(LoadItem(Serial), Serial).Startlocation
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Startlocation)
@@ -1492,7 +1485,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Endlocation(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Endlocation
-            Return LoadCheckedItem(Serial).Endlocation
+            Return CheckLoaded(LoadItem(Serial), Serial).Endlocation
         End Get
         Set(ByVal value As String)
             Dim ColName As String = GetColumnName(EnumColumns.Endlocation)
@@ -1535,7 +1528,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Fromworker(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Fromworker
-            Return LoadCheckedItem(Serial).Fromworker
+            Return CheckLoaded(LoadItem(Serial), Serial).Fromworker
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Fromworker)
@@ -1578,7 +1571,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Toworker(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Toworker
-            Return LoadCheckedItem(Serial).Toworker
+            Return CheckLoaded(LoadItem(Serial), Serial).Toworker
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Toworker)
@@ -1621,7 +1614,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Startkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Startkm
-            Return LoadCheckedItem(Serial).Startkm
+            Return CheckLoaded(LoadItem(Serial), Serial).Startkm
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Startkm)
@@ -1664,7 +1657,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Endkm(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Endkm
-            Return LoadCheckedItem(Serial).Endkm
+            Return CheckLoaded(LoadItem(Serial), Serial).Endkm
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Endkm)
@@ -1707,7 +1700,7 @@ Partial Public Class RentalContracts_DAO
     Public Property ContractStatus(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.ContractStatus
-            Return LoadCheckedItem(Serial).ContractStatus
+            Return CheckLoaded(LoadItem(Serial), Serial).ContractStatus
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.ContractStatus)
@@ -1754,7 +1747,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Document(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Document
-            Return LoadCheckedItem(Serial).Document
+            Return CheckLoaded(LoadItem(Serial), Serial).Document
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Document)
@@ -1797,7 +1790,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Itemcode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Itemcode
-            Return LoadCheckedItem(Serial).Itemcode
+            Return CheckLoaded(LoadItem(Serial), Serial).Itemcode
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Itemcode)
@@ -1843,7 +1836,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Amount(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Decimal
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Amount
-            Return LoadCheckedItem(Serial).Amount
+            Return CheckLoaded(LoadItem(Serial), Serial).Amount
         End Get
         Set(ByVal value As Decimal)
             Dim ColName As String = GetColumnName(EnumColumns.Amount)
@@ -1886,7 +1879,7 @@ Partial Public Class RentalContracts_DAO
     Public Property Coin(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Coin
-            Return LoadCheckedItem(Serial).Coin
+            Return CheckLoaded(LoadItem(Serial), Serial).Coin
         End Get
         Set(ByVal value As Integer)
             Dim ColName As String = GetColumnName(EnumColumns.Coin)

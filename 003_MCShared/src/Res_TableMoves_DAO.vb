@@ -89,13 +89,6 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
         Return li
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As Res_TableMoveInfo
-        Dim Obj As Res_TableMoveInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Res_TableMoves.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     Public Function SaveData(
         ByVal Serial As Integer,
         ByVal Restable As Integer,
@@ -677,11 +670,11 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
         Get
             ' The getter returns the cached DataObj when it holds the requested Serial. Otherwise
             ' LoadItem reads the row and stores it as the new cache. A failed load returns Nothing,
-            ' and LoadCheckedItem then throws.
+            ' and CheckLoaded then throws.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Restable
             Else
-                Return LoadCheckedItem(Serial).Restable
+                Return CheckLoaded(LoadItem(Serial), Serial).Restable
             End If
         End Get
         Set(ByVal value As Integer)
@@ -748,7 +741,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadCheckedItem(Serial).Status
+                Return CheckLoaded(LoadItem(Serial), Serial).Status
             End If
         End Get
         Set(ByVal value As Integer)
@@ -805,7 +798,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return LoadCheckedItem(Serial).Itemcode
+                Return CheckLoaded(LoadItem(Serial), Serial).Itemcode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -862,7 +855,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qty
             Else
-                Return LoadCheckedItem(Serial).Qty
+                Return CheckLoaded(LoadItem(Serial), Serial).Qty
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -919,7 +912,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Price
             Else
-                Return LoadCheckedItem(Serial).Price
+                Return CheckLoaded(LoadItem(Serial), Serial).Price
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -976,7 +969,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Document
             Else
-                Return LoadCheckedItem(Serial).Document
+                Return CheckLoaded(LoadItem(Serial), Serial).Document
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1033,7 +1026,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ordertime
             Else
-                Return Me.LoadCheckedItem(Serial).Ordertime
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Ordertime
             End If
         End Get
         Set(ByVal value As Date)
@@ -1090,7 +1083,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Closetime
             Else
-                Return Me.LoadCheckedItem(Serial).Closetime
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Closetime
             End If
         End Get
         Set(ByVal value As Date)
@@ -1147,7 +1140,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Salesman
             Else
-                Return LoadCheckedItem(Serial).Salesman
+                Return CheckLoaded(LoadItem(Serial), Serial).Salesman
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1204,7 +1197,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return Me.LoadCheckedItem(Serial).Remarks
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
         End Get
         Set(ByVal value As String)
@@ -1261,7 +1254,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pos
             Else
-                Return LoadCheckedItem(Serial).Pos
+                Return CheckLoaded(LoadItem(Serial), Serial).Pos
             End If
         End Get
         Set(ByVal value As Integer)
@@ -1318,7 +1311,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             Else
-                Return LoadCheckedItem(Serial).Groupkey
+                Return CheckLoaded(LoadItem(Serial), Serial).Groupkey
             End If
         End Get
         Set(ByVal value As String)

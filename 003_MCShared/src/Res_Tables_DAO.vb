@@ -52,13 +52,6 @@ Partial Public Class Res_Tables_DAO
         If UpdateInternalObj Then DataObj = ItemObj
         Return ItemObj
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As Res_TableInfo
-        Dim Obj As Res_TableInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Res_Tables.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
     Public Function SaveData(ByVal Serial As Integer, ByVal Name As String, ByVal Scode As Integer, ByVal Status As Integer, ByVal Outlet As Integer, ByVal Section As Integer, ByVal Pax As Integer, ByVal Remarks As String, ByVal Mincharge As Integer, Optional ByRef DBTrans As SqlTransaction = Nothing) As SaveResult
         Dim cn As SqlConnection = Nothing
         Dim SaveRes As New SaveResult
@@ -524,7 +517,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadCheckedItem(Serial).Name
+                Return CheckLoaded(LoadItem(Serial), Serial).Name
             End If
         End Get
         Set(ByVal value As String)
@@ -581,7 +574,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(ByVal value As Integer)
@@ -630,7 +623,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadCheckedItem(Serial).Status
+                Return CheckLoaded(LoadItem(Serial), Serial).Status
             End If
         End Get
         Set(ByVal value As Integer)
@@ -679,7 +672,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Outlet
             Else
-                Return LoadCheckedItem(Serial).Outlet
+                Return CheckLoaded(LoadItem(Serial), Serial).Outlet
             End If
         End Get
         Set(ByVal value As Integer)
@@ -728,7 +721,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Section
             Else
-                Return LoadCheckedItem(Serial).Section
+                Return CheckLoaded(LoadItem(Serial), Serial).Section
             End If
         End Get
         Set(ByVal value As Integer)
@@ -777,7 +770,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pax
             Else
-                Return LoadCheckedItem(Serial).Pax
+                Return CheckLoaded(LoadItem(Serial), Serial).Pax
             End If
         End Get
         Set(ByVal value As Integer)
@@ -826,7 +819,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadCheckedItem(Serial).Remarks
+                Return CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
         End Get
         Set(ByVal value As String)
@@ -875,7 +868,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Mincharge
             Else
-                Return LoadCheckedItem(Serial).Mincharge
+                Return CheckLoaded(LoadItem(Serial), Serial).Mincharge
             End If
         End Get
         Set(ByVal value As Integer)
@@ -924,7 +917,7 @@ Partial Public Class Res_Tables_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set(ByVal value As System.DateTime)

@@ -66,13 +66,6 @@ Public Class RouteClients_DAO
         Return TempObj
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As RouteClientInfo
-        Dim Obj As RouteClientInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("RouteClients.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     ''' <summary>
     ''' Saves through the AddRouteClient procedure. Errors are logged and returned as a result,
     ''' never thrown, even inside a transaction, so callers must check the result before
@@ -528,7 +521,7 @@ Public Class RouteClients_DAO
                 Return DataObj.Client
             Else
                 ' A serial with no row loads an object with default values, so this returns 0.
-                Return LoadCheckedItem(Serial).Client
+                Return CheckLoaded(LoadItem(Serial), Serial).Client
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -585,7 +578,7 @@ Public Class RouteClients_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -636,7 +629,7 @@ Public Class RouteClients_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadCheckedItem(Serial).Remarks
+                Return CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
         End Get
         Set(ByVal Value As String)
@@ -687,7 +680,7 @@ Public Class RouteClients_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Route
             Else
-                Return LoadCheckedItem(Serial).Route
+                Return CheckLoaded(LoadItem(Serial), Serial).Route
             End If
         End Get
         Set(ByVal Value As Integer)
@@ -738,7 +731,7 @@ Public Class RouteClients_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set(ByVal Value As Date)

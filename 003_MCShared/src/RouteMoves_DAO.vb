@@ -104,13 +104,6 @@ Public Class RouteMoves_DAO
         Return tmpObj
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As RouteMoveInfo
-        Dim Obj As RouteMoveInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("RouteMoves.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     ''' <summary>
     ''' Saves through the AddRouteMove procedure. Pass Serial 0 to get a new serial back in the
     ''' result. A non-zero Serial is passed through and returned unchanged.
@@ -962,7 +955,7 @@ Public Class RouteMoves_DAO
             ' Otherwise Serial is loaded, and that load then becomes the cache. If the load
             ' fails, LoadItem returns Nothing and this line throws.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Movedate
-            Return LoadCheckedItem(Serial).Movedate
+            Return CheckLoaded(LoadItem(Serial), Serial).Movedate
         End Get
         Set(ByVal value As Integer)
             ' UpdateDB False changes only the cache. UpdateInternalObj False changes only the
@@ -1033,7 +1026,7 @@ Public Class RouteMoves_DAO
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Client
-            Return LoadCheckedItem(Serial).Client
+            Return CheckLoaded(LoadItem(Serial), Serial).Client
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1092,7 +1085,7 @@ Public Class RouteMoves_DAO
     Public Property Route(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Route
-            Return LoadCheckedItem(Serial).Route
+            Return CheckLoaded(LoadItem(Serial), Serial).Route
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1151,7 +1144,7 @@ Public Class RouteMoves_DAO
     Public Property Supervisor(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Supervisor
-            Return LoadCheckedItem(Serial).Supervisor
+            Return CheckLoaded(LoadItem(Serial), Serial).Supervisor
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1210,7 +1203,7 @@ Public Class RouteMoves_DAO
     Public Property Salesman(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Salesman
-            Return LoadCheckedItem(Serial).Salesman
+            Return CheckLoaded(LoadItem(Serial), Serial).Salesman
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1269,7 +1262,7 @@ Public Class RouteMoves_DAO
     Public Property Vehicle(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Vehicle
-            Return LoadCheckedItem(Serial).Vehicle
+            Return CheckLoaded(LoadItem(Serial), Serial).Vehicle
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1328,7 +1321,7 @@ Public Class RouteMoves_DAO
     Public Property Driver(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Driver
-            Return LoadCheckedItem(Serial).Driver
+            Return CheckLoaded(LoadItem(Serial), Serial).Driver
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1387,7 +1380,7 @@ Public Class RouteMoves_DAO
     Public Property Scode(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Scode
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial), Serial).Scode
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then
@@ -1446,7 +1439,7 @@ Public Class RouteMoves_DAO
     Public Property Servernow(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Date
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Servernow
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial), Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1505,7 +1498,7 @@ Public Class RouteMoves_DAO
     Public Property Routeremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Routeremarks
-            Return LoadCheckedItem(Serial).Routeremarks
+            Return CheckLoaded(LoadItem(Serial), Serial).Routeremarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1564,7 +1557,7 @@ Public Class RouteMoves_DAO
     Public Property Opremarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As String
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Opremarks
-            Return LoadCheckedItem(Serial).Opremarks
+            Return CheckLoaded(LoadItem(Serial), Serial).Opremarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1623,7 +1616,7 @@ Public Class RouteMoves_DAO
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Integer
         Get
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Status
-            Return LoadCheckedItem(Serial).Status
+            Return CheckLoaded(LoadItem(Serial), Serial).Status
         End Get
         Set(ByVal value As Integer)
             If UpdateDB Then

@@ -148,13 +148,6 @@ Public Class Routes_DAO
         Return retObj
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As RouteInfo
-        Dim Obj As RouteInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Routes.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
     Public Function SaveData(ByVal Serial As Integer, ByVal Name As String, ByVal Scode As Integer, ByVal Supervisor As Integer, ByVal Remarks As String, ByVal Status As Integer, ByVal Branch As Integer, Optional ByRef DBTrans As SqlClient.SqlTransaction = Nothing) As SaveResult
         Dim retObj As New SaveResult
         Dim Con As SqlClient.SqlConnection = Nothing
@@ -626,7 +619,7 @@ Public Class Routes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
-                Return LoadCheckedItem(Serial).Name
+                Return CheckLoaded(LoadItem(Serial), Serial).Name
             End If
         End Get
         Set(value As String)
@@ -684,7 +677,7 @@ Public Class Routes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(value As Integer)
@@ -737,7 +730,7 @@ Public Class Routes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set(value As Date)
@@ -790,7 +783,7 @@ Public Class Routes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supervisor
             Else
-                Return LoadCheckedItem(Serial).Supervisor
+                Return CheckLoaded(LoadItem(Serial), Serial).Supervisor
             End If
         End Get
         Set(value As Integer)
@@ -843,7 +836,7 @@ Public Class Routes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadCheckedItem(Serial).Remarks
+                Return CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
         End Get
         Set(value As String)
@@ -896,7 +889,7 @@ Public Class Routes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadCheckedItem(Serial).Status
+                Return CheckLoaded(LoadItem(Serial), Serial).Status
             End If
         End Get
         Set(value As Integer)
@@ -949,7 +942,7 @@ Public Class Routes_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             Else
-                Return LoadCheckedItem(Serial).Branch
+                Return CheckLoaded(LoadItem(Serial), Serial).Branch
             End If
         End Get
         Set(value As Integer)

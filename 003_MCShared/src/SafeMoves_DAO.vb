@@ -274,13 +274,6 @@ Public Class SafeMoves_DAO
         Return Ret
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Int32) As safemoveInfo
-        Dim Obj As safemoveInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Safemoves.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
 
     ''' <summary>
     ''' Get formatted string with Safe move details for using in listing
@@ -747,11 +740,11 @@ Public Class SafeMoves_DAO
         Get
             ' When the cached object holds this Serial, the getter returns it. Otherwise it loads
             ' the record and caches it. If that load fails, LoadItem returns Nothing and
-            ' LoadCheckedItem throws.
+            ' CheckLoaded throws.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             Else
-                Return LoadCheckedItem(Serial).Movedate
+                Return CheckLoaded(LoadItem(Serial), Serial).Movedate
             End If
         End Get
         Set(ByVal value As Int32)
@@ -825,7 +818,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safe
             Else
-                Return LoadCheckedItem(Serial).Safe
+                Return CheckLoaded(LoadItem(Serial), Serial).Safe
             End If
         End Get
         Set(ByVal value As Int32)
@@ -883,7 +876,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyin
             Else
-                Return LoadCheckedItem(Serial).Qtyin
+                Return CheckLoaded(LoadItem(Serial), Serial).Qtyin
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -943,7 +936,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Qtyout
             Else
-                Return LoadCheckedItem(Serial).Qtyout
+                Return CheckLoaded(LoadItem(Serial), Serial).Qtyout
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1001,7 +994,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1059,7 +1052,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             Else
-                Return LoadCheckedItem(Serial).Movetext
+                Return CheckLoaded(LoadItem(Serial), Serial).Movetext
             End If
         End Get
         Set(ByVal value As String)
@@ -1120,7 +1113,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Flag
             Else
-                Return LoadCheckedItem(Serial).Flag
+                Return CheckLoaded(LoadItem(Serial), Serial).Flag
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1178,7 +1171,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             Else
-                Return LoadCheckedItem(Serial).Movecode
+                Return CheckLoaded(LoadItem(Serial), Serial).Movecode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1236,7 +1229,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             Else
-                Return LoadCheckedItem(Serial).Sidecode
+                Return CheckLoaded(LoadItem(Serial), Serial).Sidecode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1294,7 +1287,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
-                Return LoadCheckedItem(Serial).Code
+                Return CheckLoaded(LoadItem(Serial), Serial).Code
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1352,7 +1345,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Check
             Else
-                Return LoadCheckedItem(Serial).Check
+                Return CheckLoaded(LoadItem(Serial), Serial).Check
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1410,7 +1403,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bankmove
             Else
-                Return LoadCheckedItem(Serial).Bankmove
+                Return CheckLoaded(LoadItem(Serial), Serial).Bankmove
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1468,7 +1461,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidename
             Else
-                Return LoadCheckedItem(Serial).Sidename
+                Return CheckLoaded(LoadItem(Serial), Serial).Sidename
             End If
         End Get
         Set(ByVal value As String)
@@ -1526,7 +1519,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Pos
             Else
-                Return LoadCheckedItem(Serial).Pos
+                Return CheckLoaded(LoadItem(Serial), Serial).Pos
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1584,7 +1577,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Adjustment
             Else
-                Return LoadCheckedItem(Serial).Adjustment
+                Return CheckLoaded(LoadItem(Serial), Serial).Adjustment
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1642,7 +1635,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             Else
-                Return LoadCheckedItem(Serial).Servernow
+                Return CheckLoaded(LoadItem(Serial), Serial).Servernow
             End If
         End Get
         Set(ByVal value As Date)
@@ -1702,7 +1695,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             Else
-                Return LoadCheckedItem(Serial).Cc
+                Return CheckLoaded(LoadItem(Serial), Serial).Cc
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1760,7 +1753,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             Else
-                Return LoadCheckedItem(Serial).Coin
+                Return CheckLoaded(LoadItem(Serial), Serial).Coin
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1820,7 +1813,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             Else
-                Return LoadCheckedItem(Serial).Groupkey
+                Return CheckLoaded(LoadItem(Serial), Serial).Groupkey
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1878,7 +1871,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             Else
-                Return LoadCheckedItem(Serial).Coinrate
+                Return CheckLoaded(LoadItem(Serial), Serial).Coinrate
             End If
         End Get
         Set(ByVal value As Decimal)
@@ -1936,7 +1929,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Collector
             Else
-                Return LoadCheckedItem(Serial).Collector
+                Return CheckLoaded(LoadItem(Serial), Serial).Collector
             End If
         End Get
         Set(ByVal value As Int32)
@@ -1994,7 +1987,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.PaidToPersonName
             Else
-                Return LoadCheckedItem(Serial).PaidToPersonName
+                Return CheckLoaded(LoadItem(Serial), Serial).PaidToPersonName
             End If
         End Get
         Set(ByVal value As String)
@@ -2052,7 +2045,7 @@ Public Class SafeMoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.PaidToIDNo
             Else
-                Return LoadCheckedItem(Serial).PaidToIDNo
+                Return CheckLoaded(LoadItem(Serial), Serial).PaidToIDNo
             End If
         End Get
         Set(ByVal value As String)

@@ -146,13 +146,6 @@ Public Class SoftUsersAddOns_DAO
         Return DObj
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Int32) As SoftUsersAddOnInfo
-        Dim DObj As SoftUsersAddOnInfo = LoadItem(Serial)
-        If IsNothing(DObj) Then Throw New Exception("SoftUsersAddOns.LoadItem failed for Serial " & Serial.ToString())
-        Return DObj
-    End Function
-
 
     ''' <summary>
     ''' Serial 0 inserts a new row and returns its identity in the result; any other Serial updates
@@ -687,9 +680,9 @@ Public Class SoftUsersAddOns_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                ' LoadItem returns Nothing when the query fails, and LoadCheckedItem then throws
+                ' LoadItem returns Nothing when the query fails, and CheckLoaded then throws
                 ' instead of returning a default.
-                Return LoadCheckedItem(Serial).Scode
+                Return CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
         End Get
         Set(ByVal value As Int32)
@@ -749,7 +742,7 @@ Public Class SoftUsersAddOns_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Keyname
             Else
-                Return LoadCheckedItem(Serial).Keyname
+                Return CheckLoaded(LoadItem(Serial), Serial).Keyname
             End If
         End Get
         Set(ByVal value As String)
@@ -806,7 +799,7 @@ Public Class SoftUsersAddOns_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Keyvalue
             Else
-                Return LoadCheckedItem(Serial).Keyvalue
+                Return CheckLoaded(LoadItem(Serial), Serial).Keyvalue
             End If
         End Get
         Set(ByVal value As String)

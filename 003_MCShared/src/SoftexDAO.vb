@@ -8,6 +8,14 @@ Public Class SoftexDAO
     End Sub
 
     ''' <summary>
+    ''' Gives a column property getter the record that its DAO's LoadItem gave for Serial. A failed
+    ''' load gives Nothing, and this then throws, naming the DAO and the Serial.
+    ''' </summary>
+    Protected Function CheckLoaded(Of T As Class)(ByVal Item As T, ByVal Serial As Integer) As T
+        If IsNothing(Item) Then Throw New Exception(Me.GetType().Name & ".LoadItem failed for Serial " & Serial.ToString())
+        Return Item
+    End Function
+    ''' <summary>
     ''' Word operators come back padded with spaces because they would otherwise run into the
     ''' column and value text. Symbol operators are unpadded. Between gives only the keyword, so
     ''' the caller must add both bounds.

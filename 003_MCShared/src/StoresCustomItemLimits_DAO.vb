@@ -88,13 +88,6 @@ Public Class StoresCustomItemLimits_DAO
         Return DataObj_
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Int32) As StoresCustomItemLimitInfo
-        Dim Obj As StoresCustomItemLimitInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("StoresCustomItemLimits.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
-
 
 #End Region
 
@@ -672,7 +665,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemcode
             Else
-                Return Me.LoadCheckedItem(Serial).Itemcode
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Itemcode
             End If
 
         End Get
@@ -730,7 +723,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Store
             Else
-                Return Me.LoadCheckedItem(Serial).Store
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Store
             End If
 
         End Get
@@ -789,7 +782,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minqty
             Else
-                Return Me.LoadCheckedItem(Serial).Minqty
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Minqty
             End If
 
         End Get
@@ -848,7 +841,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maxqty
             Else
-                Return Me.LoadCheckedItem(Serial).Maxqty
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Maxqty
             End If
 
         End Get
@@ -907,7 +900,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Reorderlimit
             Else
-                Return Me.LoadCheckedItem(Serial).Reorderlimit
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Reorderlimit
             End If
 
         End Get
@@ -966,7 +959,7 @@ Public Class StoresCustomItemLimits_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             Else
-                Return Me.LoadCheckedItem(Serial).Scode
+                Return Me.CheckLoaded(LoadItem(Serial), Serial).Scode
             End If
 
         End Get

@@ -131,13 +131,6 @@ Public Class Suppmoves_DAO
 
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As suppmoveInfo
-        Dim item As suppmoveInfo = LoadItem(Serial, True)
-        If IsNothing(item) Then Throw New Exception("Suppmoves.LoadItem failed for Serial " & Serial.ToString())
-        Return item
-    End Function
-
     ''' <summary>
     ''' A Serial of 0 inserts a new row, and any other value updates that row. Servernow is never
     ''' written by this method. The result carries the row's serial, or 0 with a status on failure.
@@ -744,7 +737,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             End If
-            Return LoadCheckedItem(Serial).Movedate
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Movedate
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -810,7 +803,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplier
             End If
-            Return LoadCheckedItem(Serial).Supplier
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Supplier
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -868,7 +861,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Document
             End If
-            Return LoadCheckedItem(Serial).Document
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Document
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -926,7 +919,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safemove
             End If
-            Return LoadCheckedItem(Serial).Safemove
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Safemove
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -984,7 +977,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             End If
-            Return LoadCheckedItem(Serial).Movetext
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Movetext
         End Get
         Set(value As String)
             If UpdateDB Then
@@ -1042,7 +1035,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Invoices
             End If
-            Return LoadCheckedItem(Serial).Invoices
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Invoices
         End Get
         Set(value As Decimal)
             If UpdateDB Then
@@ -1100,7 +1093,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Payments
             End If
-            Return LoadCheckedItem(Serial).Payments
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Payments
         End Get
         Set(value As Decimal)
             If UpdateDB Then
@@ -1158,7 +1151,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Returned
             End If
-            Return LoadCheckedItem(Serial).Returned
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Returned
         End Get
         Set(value As Decimal)
             If UpdateDB Then
@@ -1216,7 +1209,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Discount
             End If
-            Return LoadCheckedItem(Serial).Discount
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Discount
         End Get
         Set(value As Decimal)
             If UpdateDB Then
@@ -1274,7 +1267,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             End If
-            Return LoadCheckedItem(Serial).Movecode
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Movecode
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1332,7 +1325,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Guard
             End If
-            Return LoadCheckedItem(Serial).Guard
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Guard
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1390,7 +1383,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Bankmove
             End If
-            Return LoadCheckedItem(Serial).Bankmove
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Bankmove
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1448,7 +1441,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sourcedoc
             End If
-            Return LoadCheckedItem(Serial).Sourcedoc
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Sourcedoc
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1506,7 +1499,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Recno
             End If
-            Return LoadCheckedItem(Serial).Recno
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Recno
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1564,7 +1557,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Adjustment
             End If
-            Return LoadCheckedItem(Serial).Adjustment
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Adjustment
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1623,7 +1616,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Servernow
         End Get
         Set(value As Date)
             If UpdateDB Then
@@ -1681,7 +1674,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Groupkey
             End If
-            Return LoadCheckedItem(Serial).Groupkey
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Groupkey
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1739,7 +1732,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             End If
-            Return LoadCheckedItem(Serial).Coin
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Coin
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1797,7 +1790,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             End If
-            Return LoadCheckedItem(Serial).Coinrate
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Coinrate
         End Get
         Set(value As Decimal)
             If UpdateDB Then
@@ -1855,7 +1848,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             End If
-            Return LoadCheckedItem(Serial).Cc
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Cc
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1913,7 +1906,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Activity
             End If
-            Return LoadCheckedItem(Serial).Activity
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Activity
         End Get
         Set(value As Integer)
             If UpdateDB Then
@@ -1971,7 +1964,7 @@ Public Class Suppmoves_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Scode
         End Get
         Set(value As Integer)
             If UpdateDB Then

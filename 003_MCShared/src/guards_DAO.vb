@@ -146,13 +146,6 @@ Public Class Guards_DAO
         Return objReturn
     End Function
 
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Integer) As guardInfo
-        Dim objReturn As guardInfo = LoadItem(Serial, True)
-        If IsNothing(objReturn) Then Throw New Exception("Guards.LoadItem failed for Serial " & Serial.ToString())
-        Return objReturn
-    End Function
-
     ''' <summary>
     ''' Inserts a new row when Serial is 0 and otherwise updates the row with that serial. With a
     ''' transaction the command joins it, and the connection is neither opened nor closed here.
@@ -774,9 +767,9 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movedate
             End If
-            ' A failed LoadItem returns Nothing, and LoadCheckedItem then throws. A serial that
+            ' A failed LoadItem returns Nothing, and CheckLoaded then throws. A serial that
             ' matches no row returns zeros and empty strings instead, and caches them.
-            Return LoadCheckedItem(Serial).Movedate
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Movedate
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -839,7 +832,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Gtype
             End If
-            Return LoadCheckedItem(Serial).Gtype
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Gtype
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -894,7 +887,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             End If
-            Return LoadCheckedItem(Serial).Code
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Code
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -948,7 +941,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             End If
-            Return LoadCheckedItem(Serial).Remarks
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Remarks
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1002,7 +995,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Scode
             End If
-            Return LoadCheckedItem(Serial).Scode
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Scode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1057,7 +1050,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movecode
             End If
-            Return LoadCheckedItem(Serial).Movecode
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Movecode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1112,7 +1105,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidecode
             End If
-            Return LoadCheckedItem(Serial).Sidecode
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Sidecode
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1167,7 +1160,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sidename
             End If
-            Return LoadCheckedItem(Serial).Sidename
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Sidename
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1222,7 +1215,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movename
             End If
-            Return LoadCheckedItem(Serial).Movename
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Movename
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1277,7 +1270,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Movetext
             End If
-            Return LoadCheckedItem(Serial).Movetext
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Movetext
         End Get
         Set(ByVal value As String)
             If UpdateDB Then
@@ -1331,7 +1324,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Safe
             End If
-            Return LoadCheckedItem(Serial).Safe
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Safe
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1385,7 +1378,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Cc
             End If
-            Return LoadCheckedItem(Serial).Cc
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Cc
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1440,7 +1433,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Activity
             End If
-            Return LoadCheckedItem(Serial).Activity
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Activity
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1495,7 +1488,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Servernow
             End If
-            Return LoadCheckedItem(Serial).Servernow
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Servernow
         End Get
         Set(ByVal value As Date)
             If UpdateDB Then
@@ -1551,7 +1544,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coin
             End If
-            Return LoadCheckedItem(Serial).Coin
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Coin
         End Get
         Set(ByVal value As Int32)
             If UpdateDB Then
@@ -1606,7 +1599,7 @@ Public Class Guards_DAO
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Coinrate
             End If
-            Return LoadCheckedItem(Serial).Coinrate
+            Return CheckLoaded(LoadItem(Serial, True), Serial).Coinrate
         End Get
         Set(ByVal value As Decimal)
             If UpdateDB Then

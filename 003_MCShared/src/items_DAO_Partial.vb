@@ -231,13 +231,6 @@ Partial Public Class items_DAO
         End If
         Return obj
     End Function
-
-    ' Loads the record for a property getter and throws when the load fails.
-    Private Function LoadCheckedItem(ByVal Serial As Int32) As itemInfo
-        Dim Obj As itemInfo = LoadItem(Serial)
-        If IsNothing(Obj) Then Throw New Exception("Items.LoadItem failed for Serial " & Serial.ToString())
-        Return Obj
-    End Function
     ''' <summary>
     ''' Deletes one row by serial. Without DBTrans it opens and disposes its own connection and
     ''' returns Error_ on failure. With DBTrans it runs on that transaction's connection and throws
@@ -740,7 +733,7 @@ Partial Public Class items_DAO
                 Return DataObj.Name
             Else
                 ' LoadItem runs with its default, so the loaded item is cached for later reads.
-                Return LoadCheckedItem(Serial).Name
+                Return CheckLoaded(LoadItem(Serial), Serial).Name
             End If
         End Get
         Set(ByVal Value As String)
@@ -813,7 +806,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Code
             Else
-                Return LoadCheckedItem(Serial).Code
+                Return CheckLoaded(LoadItem(Serial), Serial).Code
             End If
         End Get
         Set(ByVal Value As String)
@@ -879,7 +872,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Supplier
             Else
-                Return LoadCheckedItem(Serial).Supplier
+                Return CheckLoaded(LoadItem(Serial), Serial).Supplier
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -943,7 +936,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maingroup
             Else
-                Return LoadCheckedItem(Serial).Maingroup
+                Return CheckLoaded(LoadItem(Serial), Serial).Maingroup
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1006,7 +999,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Subgroup
             Else
-                Return LoadCheckedItem(Serial).Subgroup
+                Return CheckLoaded(LoadItem(Serial), Serial).Subgroup
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1069,7 +1062,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Remarks
             Else
-                Return LoadCheckedItem(Serial).Remarks
+                Return CheckLoaded(LoadItem(Serial), Serial).Remarks
             End If
         End Get
         Set(ByVal Value As String)
@@ -1133,7 +1126,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Buyprice
             Else
-                Return LoadCheckedItem(Serial).Buyprice
+                Return CheckLoaded(LoadItem(Serial), Serial).Buyprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1197,7 +1190,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice
             Else
-                Return LoadCheckedItem(Serial).Sellprice
+                Return CheckLoaded(LoadItem(Serial), Serial).Sellprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1260,7 +1253,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minstock
             Else
-                Return LoadCheckedItem(Serial).Minstock
+                Return CheckLoaded(LoadItem(Serial), Serial).Minstock
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1323,7 +1316,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Maxstock
             Else
-                Return LoadCheckedItem(Serial).Maxstock
+                Return CheckLoaded(LoadItem(Serial), Serial).Maxstock
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1387,7 +1380,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Status
             Else
-                Return LoadCheckedItem(Serial).Status
+                Return CheckLoaded(LoadItem(Serial), Serial).Status
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1451,7 +1444,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Salestaxes
             Else
-                Return LoadCheckedItem(Serial).Salestaxes
+                Return CheckLoaded(LoadItem(Serial), Serial).Salestaxes
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1514,7 +1507,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Packsize
             Else
-                Return LoadCheckedItem(Serial).Packsize
+                Return CheckLoaded(LoadItem(Serial), Serial).Packsize
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1577,7 +1570,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Orderqty
             Else
-                Return LoadCheckedItem(Serial).Orderqty
+                Return CheckLoaded(LoadItem(Serial), Serial).Orderqty
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1641,7 +1634,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Lastupdate
             Else
-                Return LoadCheckedItem(Serial).Lastupdate
+                Return CheckLoaded(LoadItem(Serial), Serial).Lastupdate
             End If
         End Get
         Set(ByVal Value As DateTime)
@@ -1706,7 +1699,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Partno
             Else
-                Return LoadCheckedItem(Serial).Partno
+                Return CheckLoaded(LoadItem(Serial), Serial).Partno
             End If
         End Get
         Set(ByVal Value As String)
@@ -1770,7 +1763,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Weight
             Else
-                Return LoadCheckedItem(Serial).Weight
+                Return CheckLoaded(LoadItem(Serial), Serial).Weight
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1833,7 +1826,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Volume
             Else
-                Return LoadCheckedItem(Serial).Volume
+                Return CheckLoaded(LoadItem(Serial), Serial).Volume
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -1896,7 +1889,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Branch
             Else
-                Return LoadCheckedItem(Serial).Branch
+                Return CheckLoaded(LoadItem(Serial), Serial).Branch
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -1959,7 +1952,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Treegroup
             Else
-                Return LoadCheckedItem(Serial).Treegroup
+                Return CheckLoaded(LoadItem(Serial), Serial).Treegroup
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2022,7 +2015,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Group3
             Else
-                Return LoadCheckedItem(Serial).Group3
+                Return CheckLoaded(LoadItem(Serial), Serial).Group3
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2085,7 +2078,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Isproduct
             Else
-                Return LoadCheckedItem(Serial).Isproduct
+                Return CheckLoaded(LoadItem(Serial), Serial).Isproduct
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2148,7 +2141,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Israw
             Else
-                Return LoadCheckedItem(Serial).Israw
+                Return CheckLoaded(LoadItem(Serial), Serial).Israw
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2211,7 +2204,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Showonline
             Else
-                Return LoadCheckedItem(Serial).Showonline
+                Return CheckLoaded(LoadItem(Serial), Serial).Showonline
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2275,7 +2268,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice2
             Else
-                Return LoadCheckedItem(Serial).Sellprice2
+                Return CheckLoaded(LoadItem(Serial), Serial).Sellprice2
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2338,7 +2331,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice3
             Else
-                Return LoadCheckedItem(Serial).Sellprice3
+                Return CheckLoaded(LoadItem(Serial), Serial).Sellprice3
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2401,7 +2394,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Sellprice4
             Else
-                Return LoadCheckedItem(Serial).Sellprice4
+                Return CheckLoaded(LoadItem(Serial), Serial).Sellprice4
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2465,7 +2458,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Minsellprice
             Else
-                Return LoadCheckedItem(Serial).Minsellprice
+                Return CheckLoaded(LoadItem(Serial), Serial).Minsellprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2528,7 +2521,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Internetprice
             Else
-                Return LoadCheckedItem(Serial).Internetprice
+                Return CheckLoaded(LoadItem(Serial), Serial).Internetprice
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2591,7 +2584,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Group4
             Else
-                Return LoadCheckedItem(Serial).Group4
+                Return CheckLoaded(LoadItem(Serial), Serial).Group4
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2657,7 +2650,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Hasbatchno
             Else
-                Return LoadCheckedItem(Serial).Hasbatchno
+                Return CheckLoaded(LoadItem(Serial), Serial).Hasbatchno
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2720,7 +2713,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Ename
             Else
-                Return LoadCheckedItem(Serial).Ename
+                Return CheckLoaded(LoadItem(Serial), Serial).Ename
             End If
         End Get
         Set(ByVal Value As String)
@@ -2784,7 +2777,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Itemtype
             Else
-                Return LoadCheckedItem(Serial).Itemtype
+                Return CheckLoaded(LoadItem(Serial), Serial).Itemtype
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2847,7 +2840,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Costcoin
             Else
-                Return LoadCheckedItem(Serial).Costcoin
+                Return CheckLoaded(LoadItem(Serial), Serial).Costcoin
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -2910,7 +2903,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Exwork
             Else
-                Return LoadCheckedItem(Serial).Exwork
+                Return CheckLoaded(LoadItem(Serial), Serial).Exwork
             End If
         End Get
         Set(ByVal Value As Decimal)
@@ -2973,7 +2966,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.DiffCacheTime
             Else
-                Return LoadCheckedItem(Serial).DiffCacheTime
+                Return CheckLoaded(LoadItem(Serial), Serial).DiffCacheTime
             End If
         End Get
         Set(ByVal Value As Int32)
@@ -3036,7 +3029,7 @@ Partial Public Class items_DAO
             If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Unit
             Else
-                Return LoadCheckedItem(Serial).Unit
+                Return CheckLoaded(LoadItem(Serial), Serial).Unit
             End If
         End Get
         Set(ByVal Value As String)
