@@ -35,7 +35,7 @@ Public Class BankAccount
             If Status <> SystemEnums.EnumStatus.ShowAll Then cDv.RowFilter += " and status=" & Status
             ' Single quotes are doubled so the name stays inside the LIKE literal and matches
             ' anywhere in the bank name; *, %, [ and ] are bracketed so they match literally.
-            If Name.Trim.Length > 0 Then cDv.RowFilter += " and name like '%" & System.Text.RegularExpressions.Regex.Replace(Name, "[\[\]*%]", "[$0]").Replace("'", "''") & "%'"
+            If Name.Trim.Length > 0 Then cDv.RowFilter += " and name like '%" & EscapeLikeValue(Name).Replace("'", "''") & "%'"
             ' Paging runs only when RowNumber is given and enabled. With no RowNumber, every
             ' filtered row is returned.
             If cDv.Count > 0 AndAlso Not IsNothing(RowNumber) AndAlso RowNumber.Enable Then

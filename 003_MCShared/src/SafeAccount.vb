@@ -476,19 +476,6 @@ Public Class SafeAccount
             Return DV.ToTable
         End Using
     End Function
-    Private Shared Function EscapeLikeValue(ByVal Value As String) As String
-        ' Wraps the characters that LIKE treats specially in brackets so they match literally.
-        Dim sb As New StringBuilder(Value.Length)
-        For Each ch As Char In Value
-            Select Case ch
-                Case "*"c, "%"c, "["c, "]"c
-                    sb.Append("[").Append(ch).Append("]")
-                Case Else
-                    sb.Append(ch)
-            End Select
-        Next
-        Return sb.ToString
-    End Function
     Private Function GetColumnName(ByVal Col As SafeAccount.EnumColumns) As String
         Select Case Col
             Case SafeAccount.EnumColumns.movedate

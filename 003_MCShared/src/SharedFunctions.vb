@@ -772,4 +772,12 @@ Public Module SharedFunctions
 
     End Sub
 
+    ''' <summary>
+    ''' Wraps the characters that a DataView LIKE filter treats specially (*, %, [ and ]) in
+    ''' brackets, so a typed name matches them literally.
+    ''' </summary>
+    Friend Function EscapeLikeValue(ByVal Value As String) As String
+        Return System.Text.RegularExpressions.Regex.Replace(Value, "[\[\]*%]", "[$0]")
+    End Function
+
 End Module
