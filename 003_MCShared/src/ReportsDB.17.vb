@@ -43,13 +43,14 @@ Partial Public Class ReportsDB
 
                 ' Text fields come from the first source row with this key. The quantities are
                 ' summed over all rows with the key, so rows with qtyin 3 and 5 give 8.
-                ly_LastRowBeforeAdjustment = TBL_.Select("GUID='" & CStr(ly_currentRow(0)).Replace("'", "''") & "'")(0)
+                Dim ly_KeyFilter As String = "GUID='" & CStr(ly_currentRow(0)).Replace("'", "''") & "'"
+                ly_LastRowBeforeAdjustment = TBL_.Select(ly_KeyFilter)(0)
 
                 .Item("maingroup") = ly_LastRowBeforeAdjustment.Item("maingroup")
                 .Item("subgroup") = ly_LastRowBeforeAdjustment.Item("subgroup")
                 .Item("name") = ly_LastRowBeforeAdjustment.Item("name")
-                .Item("qtyin") = TBL_.Compute("sum(qtyin)", "GUID='" & CStr(ly_currentRow(0)).Replace("'", "''") & "'")
-                .Item("qtyout") = TBL_.Compute("sum(qtyout)", "GUID='" & CStr(ly_currentRow(0)).Replace("'", "''") & "'")
+                .Item("qtyin") = TBL_.Compute("sum(qtyin)", ly_KeyFilter)
+                .Item("qtyout") = TBL_.Compute("sum(qtyout)", ly_KeyFilter)
 
             End With
             ly_Resulttbl.Rows.Add(ly_newResultRow)

@@ -113,10 +113,7 @@ Partial Public Class StoreTransDocReport
                     End Using
                 End If
                 Using ms As IO.MemoryStream = SoftexEngine.Softex_Library_Variables_and_Routines.GetMemStreamFromFile(strfileName)
-                    Dim IMG As Bitmap
-                    Using srcImg As Image = Image.FromStream(ms)
-                        IMG = New Bitmap(srcImg)
-                    End Using
+                    Dim IMG As Bitmap = BitmapFromStream(ms)
                     Dim PicHeight As Integer = IMG.Height
                     ' Picture height is capped at 200 pixels. The section loses the designer
                     ' height of the image and gains the new one, so the other header items keep
@@ -149,10 +146,7 @@ Partial Public Class StoreTransDocReport
                     End Using
                 End If
                 Using ms As IO.MemoryStream = SoftexEngine.Softex_Library_Variables_and_Routines.GetMemStreamFromFile(strfileName)
-                    Dim IMG As Bitmap
-                    Using srcImg As Image = Image.FromStream(ms)
-                        IMG = New Bitmap(srcImg)
-                    End Using
+                    Dim IMG As Bitmap = BitmapFromStream(ms)
                     Dim PicHeight As Integer = IMG.Height
                     If PicHeight > 200 Then PicHeight = 200
                     ReportFooterSection.Height = ReportFooterSection.Height.Subtract(ReportFooterImg.Height)
@@ -179,10 +173,7 @@ Partial Public Class StoreTransDocReport
                     End Using
                 End If
                 Using ms As IO.MemoryStream = SoftexEngine.Softex_Library_Variables_and_Routines.GetMemStreamFromFile(strfileName)
-                    Dim IMG As Bitmap
-                    Using srcImg As Image = Image.FromStream(ms)
-                        IMG = New Bitmap(srcImg)
-                    End Using
+                    Dim IMG As Bitmap = BitmapFromStream(ms)
                     Dim PicHeight As Integer = IMG.Height
                     If PicHeight > 200 Then PicHeight = 200
                     PageFooterSection.Height = PageFooterSection.Height.Subtract(PageFooterImage.Height)
@@ -241,5 +232,15 @@ Partial Public Class StoreTransDocReport
                 GetSortCriteriaList.Add(New SoftexEngine.SoftexCTLS2.ListItem(lblunit.Value, .Value.Replace("=", "")))
             End If
         End With
+    End Function
+
+    ''' <summary>
+    ''' Copies the picture in the stream into a new Bitmap and disposes the decoded image, so
+    ''' only the copy holds graphics handles.
+    ''' </summary>
+    Private Shared Function BitmapFromStream(ByVal ms As IO.Stream) As Bitmap
+        Using srcImg As Image = Image.FromStream(ms)
+            Return New Bitmap(srcImg)
+        End Using
     End Function
 End Class
