@@ -425,10 +425,7 @@ Public Class FrmClientsItemsReservations
             End With
             ' Old store buttons are taken off the panel before the new set is added, and are
             ' disposed once the current event has finished.
-            Dim OldBtns As New List(Of Control)
-            For Each OldCtl As Control In Me.PanelFlow_ItemsStocks.Controls
-                OldBtns.Add(OldCtl)
-            Next
+            Dim OldBtns As List(Of Control) = Me.PanelFlow_ItemsStocks.Controls.Cast(Of Control).ToList()
             Me.PanelFlow_ItemsStocks.Controls.Clear()
             If OldBtns.Count > 0 Then
                 Me.BeginInvoke(New Action(Of List(Of Control))(AddressOf DisposeOldStoreButtons), OldBtns)

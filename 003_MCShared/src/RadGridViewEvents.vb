@@ -9,7 +9,7 @@ Public Class RadGridViewEvents
     Implements IDisposable
 
     Private Grid As RadGridView = Nothing
-    Private AttachedGrids As New System.Collections.Generic.List(Of RadGridView)
+    Private AttachedGrids As New List(Of RadGridView)
     Private AddResizeOnRowsChanged As Boolean = False
     Private SelectRowOnAction As Boolean = False
     Private ShowDefaultContextMenu As Boolean = False
