@@ -60,8 +60,8 @@ Partial Public Class MC_Translation
         Public Shared Function Keyword_Report_Space() As String
             Select Case Lang
                 Case 1 : Return "Report "
-                Case 0 : Return "تقرير"
-                Case 3 : Return "Rapport"
+                Case 0 : Return "تقرير "
+                Case 3 : Return "Rapport "
                 Case Else : Return Keyword_Not_Specified()
             End Select
         End Function
@@ -120,7 +120,7 @@ Partial Public Class MC_Translation
             Select Case Lang
                 Case 1 : Return "Pay "
                 Case 0 : Return "سداد "
-                Case 3 : Return "Payer"
+                Case 3 : Return "Payer "
                 Case Else : Return Keyword_Not_Specified()
             End Select
         End Function
@@ -155,7 +155,7 @@ Partial Public Class MC_Translation
         Public Shared Function Print_Voucher_On_Save_CheckBox() As String
             Select Case Lang
                 Case 1 : Return "Auto Print Voucher On Save"
-                Case 0 : Return "طباعة الإذن عند الطباعة"
+                Case 0 : Return "طباعة الإذن عند الحفظ"
                 Case 3 : Return "Auto Imprimer bon sur enregistrer"
                 Case Else : Return Keyword_Not_Specified()
             End Select
@@ -475,7 +475,7 @@ Partial Public Class MC_Translation
             Select Case Lang
                 Case 1 : Return "Select Account"
                 Case 0 : Return "إختيار الحساب"
-                Case 3 : Return "Select Account"
+                Case 3 : Return "Sélectionner le compte"
                 Case Else : Return Keyword_Not_Specified()
             End Select
         End Function
