@@ -472,9 +472,9 @@ Partial Public Class MC_Translation
             End Function
             Public Shared Function DiscountValue() As String
                 Select Case SoftexEngine.Softex_Library_Variables_and_Routines.Lang
-                    Case Langauges.English : Return "Dis. %"
-                    Case Langauges.Arabic : Return "% خصم"
-                    Case Langauges.French : Return "Réd. %"
+                    Case Langauges.English : Return "Dis. Value"
+                    Case Langauges.Arabic : Return "قيمة خصم"
+                    Case Langauges.French : Return "Valeur réd."
                     Case Else
                         Return Keyword_Not_Specified()
                 End Select
