@@ -418,8 +418,8 @@ Partial Public Class MC_Translation
         Public Shared Function ItemMainPackSize() As String
             Select Case Lang
                 Case ELang.English : Return "Item Main Pack size"
-                Case ELang.Arabic : Return "بيانات الصنف/الإنترنت"
-                Case ELang.French : Return "Données produit / Internet"
+                Case ELang.Arabic : Return "حجم العبوة الرئيسية للصنف"
+                Case ELang.French : Return "Taille de l'emballage principal du produit"
                 Case Else : Return Keyword_Not_Specified()
             End Select
         End Function
