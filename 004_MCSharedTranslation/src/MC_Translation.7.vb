@@ -419,7 +419,7 @@ Partial Public Class MC_Translation
                     Case 1
                         Return "Total Actual Cost"
                     Case 3
-                        Return "Coût total des dépenses prévues"
+                        Return "Coût total des dépenses réelles"
                     Case Else
                         Return Keyword_Not_Specified()
                 End Select
