@@ -3417,7 +3417,7 @@ Public Class Student_ManagmentSystem_tanslation
                 Case Softex_Library_Variables_and_Routines.SupportedLanguage.Arabic
                     Return "برجاء تأكيد التاريخ"
                 Case Softex_Library_Variables_and_Routines.SupportedLanguage.French
-                    Return "Please Confirm The  Date"
+                    Return "S'il vous plaît Confirmez la date"
                 Case Else
                     Return Keyword_Not_Specified()
             End Select
@@ -3468,7 +3468,7 @@ Public Class Student_ManagmentSystem_tanslation
                 Case Softex_Library_Variables_and_Routines.SupportedLanguage.Arabic
                     Return "تم اضافة المستند بنجاح"
                 Case Softex_Library_Variables_and_Routines.SupportedLanguage.French
-                    Return "Attachment Added Successfully"
+                    Return "Attachement ajouté avec succès"
                 Case Else
                     Return Keyword_Not_Specified()
             End Select
