@@ -221,7 +221,7 @@ Public Class Addbase
     End Sub
 
     Private Sub saveimage_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles saveimage.MouseUp
-        If Me.Focused Then
+        If Me.ContainsFocus Then
             CType(sender, System.Windows.Forms.PictureBox).Image = LastImage
         End If
     End Sub
