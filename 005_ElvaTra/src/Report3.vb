@@ -95,15 +95,15 @@ Partial Friend Class Report3
         ' EnableGroupFooter is True only if AddSumCol saw at least one column with EnableSum.
         If EnableGroupFooter Then
             For i As Integer = 0 To SumArray.Count - 1
-                If arrayNum = i Then
-                    txt = New SpaceTextBox(RepLeftSpace, lg, FF)
-                    GroupFooterSection1.Items.Add(txt)
-                End If
-
                 If FillColumnName = col.Item(i).ColumnName Then
                     ind = col.IndexOf(col.Item(i))
                     FF = FF Xor True
                     Exit For
+                End If
+
+                If arrayNum = i Then
+                    txt = New SpaceTextBox(RepLeftSpace, lg, FF)
+                    GroupFooterSection1.Items.Add(txt)
                 End If
                 If SumArray(i) Then
                     txt = New DetailTextBox(col.Item(i).DataProperty, col.Item(i).Width, col.Item(i).DetailBackColor, col.Item(i).DetailForeColor, col.Item(i).DetailFormat, col.Item(i).DetailAlignment, col.Item(i).EnablePadding, FF, lg, True, True, FontSize, False, RepColumns.EnumDatatype.String_)
@@ -153,10 +153,10 @@ Partial Friend Class Report3
                 ' Builds one expression that joins the group fields with " - ". For two groups
                 ' this gives first + ' - ' + second.
                 Dim strb As New System.Text.StringBuilder(GroupBy.Item(0).DataProperty)
-                CustomGroup.Grouping.Add(GroupBy.Item(0).ColumnName)
+                CustomGroup.Grouping.Add(GroupBy.Item(0).DataProperty)
                 For i As Integer = 1 To GroupBy.Count - 1
                     CustomGroup.Grouping.Add(GroupBy.Item(i).DataProperty)
-                    strb.Append(" + ' - ' + ").Append(GroupBy.Item(i).ColumnName)
+                    strb.Append(" + ' - ' + ").Append(GroupBy.Item(i).DataProperty)
                 Next
                 With GroupBy.Item(0)
                     ' Left-aligned for English and right-aligned for Arabic, with a fixed width of
