@@ -574,7 +574,7 @@ Partial Public Class MC_Translation
         ''' </summary>
         Public Class KeyWords
             ''' <summary>
-            ''' As the _2Points_Space suffix says, the English and Arabic results end with a colon
+            ''' As the _2Points_Space suffix says, the results end with a colon
             ''' and a space, so a value can be appended straight after the prefix. For example,
             ''' "From: " &amp; "Main Store" gives "From: Main Store". Removing the space joins the
             ''' label and the value.
@@ -583,13 +583,13 @@ Partial Public Class MC_Translation
                 Select Case SoftexEngine.Softex_Library_Variables_and_Routines.Lang
                     Case Langauges.English : Return "From: "
                     Case Langauges.Arabic : Return "من: "
-                    Case Langauges.French : Return "Depuis :"
+                    Case Langauges.French : Return "Depuis : "
                     Case Else
                         Return Keyword_Not_Specified()
                 End Select
             End Function
             ''' <summary>
-            ''' Same rule as From_Keyword_2Points_Space. The English and Arabic texts end in ": ",
+            ''' Same rule as From_Keyword_2Points_Space. The texts end in ": ",
             ''' so "To: " &amp; "Branch 2" reads "To: Branch 2" with no extra separator from the
             ''' caller.
             ''' </summary>
@@ -597,7 +597,7 @@ Partial Public Class MC_Translation
                 Select Case SoftexEngine.Softex_Library_Variables_and_Routines.Lang
                     Case Langauges.English : Return "To: "
                     Case Langauges.Arabic : Return "إلى: "
-                    Case Langauges.French : Return "À:"
+                    Case Langauges.French : Return "À: "
                     Case Else
                         Return Keyword_Not_Specified()
                 End Select
@@ -747,7 +747,7 @@ Partial Public Class MC_Translation
             End Select
         End Function
         ''' <summary>
-        ''' The English and Arabic texts end with ": " so a quantity can be appended. For example,
+        ''' The texts end with ": " so a quantity can be appended. For example,
         ''' "Special Price On Purchasing Qty: " &amp; 12 gives "Special Price On Purchasing Qty:
         ''' 12". Keep the trailing space when rewording.
         ''' </summary>
@@ -755,7 +755,7 @@ Partial Public Class MC_Translation
             Select Case SoftexEngine.Softex_Library_Variables_and_Routines.Lang
                 Case Langauges.English : Return "Special Price On Purchasing Qty: "
                 Case Langauges.Arabic : Return "سعر خاص عند شراء عدد : "
-                Case Langauges.French : Return "Prix spécial lors de l'achat d'une quantité de :"
+                Case Langauges.French : Return "Prix spécial lors de l'achat d'une quantité de : "
                 Case Else
                     Return Keyword_Not_Specified()
             End Select
@@ -778,7 +778,7 @@ Partial Public Class MC_Translation
             Select Case SoftexEngine.Softex_Library_Variables_and_Routines.Lang
                 Case Langauges.English : Return "Special Price on Purchasing qty: "
                 Case Langauges.Arabic : Return "سعر خاص عند شراء عدد : "
-                Case Langauges.French : Return "Prix spécial lors de l'achat d'une quantité de :"
+                Case Langauges.French : Return "Prix spécial lors de l'achat d'une quantité de : "
                 Case Else
                     Return Keyword_Not_Specified()
             End Select

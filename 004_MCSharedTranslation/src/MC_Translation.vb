@@ -2,8 +2,7 @@ Imports SoftexEngine
 Partial Public Class MC_Translation
 
     ''' <summary>
-    ''' The Arabic and English values end in one space, so text appended after them is separated.
-    ''' The French value ends without one.
+    ''' The values end in one space, so text appended after them is separated.
     ''' </summary>
     Public Shared Function Keyword_SetupDefinitions_Space() As String
         Select Case Lang
@@ -13,7 +12,7 @@ Partial Public Class MC_Translation
                 Return "Setup "
 
             Case Languages.French_CH
-                Return "Réglages"
+                Return "Réglages "
             Case Else
                 Return Keyword_Not_Specified()
         End Select
