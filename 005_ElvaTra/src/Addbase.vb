@@ -188,7 +188,7 @@ Public Class Addbase
 
     Private Sub closeimage_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles closeimage.MouseDown
         ' The image before the press is kept so MouseUp can restore it, but only while the form
-        ' has focus.
+        ' or one of its controls has focus.
         LastImage = CType(sender, System.Windows.Forms.PictureBox).Image
         CType(sender, System.Windows.Forms.PictureBox).Image = My.Resources.cancel_down
     End Sub
@@ -202,7 +202,7 @@ Public Class Addbase
     End Sub
 
     Private Sub closeimage_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles closeimage.MouseUp
-        If Me.Focused Then
+        If Me.ContainsFocus Then
             CType(sender, System.Windows.Forms.PictureBox).Image = LastImage
         End If
     End Sub
