@@ -220,6 +220,13 @@ Public Class ReportExportTests
             Viewer.Close()
             Viewer.Dispose()
         End Try
+
+        ' Two group columns named apart from their fields: both group and head by the fields.
+        GroupBy = New List(Of RepColumns) From {New RepColumns("colItem", "Item", "Item", 100), New RepColumns("colQty", "Qty", "Qty", 100)}
+        Dim Grouped As Report = GetTelerikReport(New List(Of RepColumns) From {New RepColumns("Amount", "Amount", "Amount", 100)}, Languages.English, "Grouped", SalesTable().DefaultView, "", EnumReportSize.A4, GroupBy)
+        Dim Groups As Group = Grouped.Groups.First(Function(x) x.Name = "CustomGroup")
+        Assert.Equal({"Item", "Qty"}, Groups.Grouping)
+        Assert.Equal("Item + ' - ' + Qty", Groups.GroupHeader.Items.OfType(Of TextBox)().Single.Value.TrimStart("="c))
     End Sub
 
     <Fact>
@@ -252,6 +259,13 @@ Public Class ReportExportTests
         Assert.Equal({"=Item", "=Amount", "=Price", "=Qty"}, DetailValues(Rep))
         Assert.Equal(DockStyle.Right, DetailCell(Rep, "=Amount").Dock)
         Assert.Equal(DockStyle.Fill, DetailCell(Rep, "=Qty").Dock)
+
+        ' A totalled fill column that crosses the page edge: the totals keep to the detail's cells.
+        Cols = {"Item", "Qty", "Amount"}.Select(Function(n) New RepColumns(n, n, n, 400, Color.Black, Color.White, HorizontalAlign.Left, "", n = "Amount", False, 0, RepColumns.EnumDatatype.String_)).ToList
+        Rep = GetTelerikReport(Cols, Languages.English, "Sales", SalesTable().DefaultView, "Amount", EnumReportSize.A4)
+        Dim Widths = Function(s As SectionBase) s.Items.OfType(Of TextBox)().Select(Function(t) t.Width.Value).ToList
+        Assert.Equal({400.0, 400.0, 266.0, 400.0}, Widths(Section(Of DetailSection)(Rep, "detail")))
+        Assert.Equal(Widths(Section(Of DetailSection)(Rep, "detail")), Widths(Section(Of GroupFooterSection)(Rep, "GroupFooterSection1")))
     End Sub
 
     <Fact>
