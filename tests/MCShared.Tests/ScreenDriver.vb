@@ -97,6 +97,18 @@ Friend Module ScreenDriver
     End Sub
 
     ''' <summary>
+    ''' A session that may pick documents (permission 415) and a new active store "Store K" that
+    ''' FrmPickDoc's store box lists; gives back the store's code.
+    ''' </summary>
+    Friend Function PickDocStore(ByVal K As String) As Integer
+        StartSession()
+        SoftexEngine.GrantedPermissions.Add(415)
+        Dim Store As Integer = InsertRow("stores", "Name", "Store " & K, "Status", 1, "Branch", -1)
+        Touch("stores")
+        Return Store
+    End Function
+
+    ''' <summary>
     ''' Forgets what settings.xml keeps for a form (its text boxes from the last close), as on a
     ''' machine where the form was never used.
     ''' </summary>

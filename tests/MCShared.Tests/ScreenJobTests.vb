@@ -62,11 +62,8 @@ Public Class ScreenJobTests
 
     <Fact>
     Public Sub PickDoc_ListsTheVouchersInTheNumberRangeAndPicksOne()
-        StartSession()
-        GrantedPermissions.Add(415)
         Dim K As String = CoreKey().ToString
-        Dim Store As Integer = InsertRow("stores", "Name", "Store " & K, "Status", 1, "Branch", -1)
-        Touch("stores")
+        Dim Store As Integer = PickDocStore(K)
         Dim Day As Integer = getdatex(Today)
         Dim Doc As Integer = InsertRow("Documents", "Code", 125, "Doctype", 4, "Store", Store, "Movedate", Day, "Sidecode", 77, "Salesman", 3, "Amount", 900D, "Movetext", "Invoice " & K)
         InsertRow("Documents", "Code", 300, "Doctype", 4, "Store", Store, "Movedate", Day, "Sidecode", 78, "Salesman", 3, "Amount", 50D)

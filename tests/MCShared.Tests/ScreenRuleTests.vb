@@ -60,11 +60,8 @@ Public Class ScreenRuleTests
 
     <Fact>
     Public Sub PickDoc_ListsOnlyTheVouchersOfTheDateRange()
-        StartSession()
-        GrantedPermissions.Add(415)
         Dim K As String = CoreKey().ToString
-        Dim Store As Integer = InsertRow("stores", "Name", "Store " & K, "Status", 1, "Branch", -1)
-        Touch("stores")
+        Dim Store As Integer = PickDocStore(K)
         InsertRow("Documents", "Code", 501, "Doctype", 4, "Store", Store, "Movedate", getdatex(Today), "Sidecode", 0, "Salesman", 0)
         InsertRow("Documents", "Code", 502, "Doctype", 4, "Store", Store, "Movedate", getdatex(Today.AddDays(-40)), "Sidecode", 0, "Salesman", 0)
         Using F As New FrmPickDoc(SystemEnums.EnumDocTypes.Sales_Invoice), Boxes As New CoreDialogs, Range As New WhenOpen("FrmGet2Values", Sub(D)
@@ -81,11 +78,8 @@ Public Class ScreenRuleTests
 
     <Fact>
     Public Sub PickDoc_PicksAVoucherWithoutSalesmanOrParty()
-        StartSession()
-        GrantedPermissions.Add(415)
         Dim K As String = CoreKey().ToString
-        Dim Store As Integer = InsertRow("stores", "Name", "Store " & K, "Status", 1, "Branch", -1)
-        Touch("stores")
+        Dim Store As Integer = PickDocStore(K)
         Dim Doc As Integer = InsertRow("Documents", "Code", 601, "Doctype", 4, "Store", Store, "Movedate", getdatex(Today))
         Using F As New FrmPickDoc(SystemEnums.EnumDocTypes.Sales_Invoice), Boxes As New CoreDialogs, Range As New WhenOpen("FrmGet2Values", Sub(D) CType(D.Controls("BtnOK"), Button).PerformClick())
             Open(F)
