@@ -7,7 +7,7 @@ Imports SoftexEngine
 Imports Xunit
 
 ''' <summary>
-''' One test per job of 003's core (issue 7), each through the library's own code as a host program
+''' One test per job of 003's core, each through the library's own code as a host program
 ''' uses it: session start-up, setup keys, industry captions and local caches, lookup caches kept on
 ''' disk, permissions, shared helpers, base forms, and the MCServices client.
 ''' </summary>

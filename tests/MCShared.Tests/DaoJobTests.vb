@@ -3,8 +3,8 @@ Imports MC_Shared
 Imports Xunit
 
 ''' <summary>
-''' The DAOs' own jobs beyond keeping their rows (the survey's job lists), one test each, through
-''' the first commit's code against the stand-in. They use the session (StartupRoutines.DB, setup
+''' The DAOs' own jobs beyond keeping their rows, one test each, through the DAOs' own code
+''' against the stand-in. They use the session (StartupRoutines.DB, setup
 ''' keys, the lookup caches), so they run in the "Lang" collection with the other tests that do.
 ''' </summary>
 <Collection("Lang")>

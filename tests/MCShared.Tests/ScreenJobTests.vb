@@ -5,7 +5,7 @@ Imports SoftexEngine.SoftexCTLS2
 Imports Xunit
 
 ''' <summary>
-''' One test per screen of 003 (issue 11), each opened as the MC programs open it, on rows the test
+''' One test per screen of 003, each opened as the MC programs open it, on rows the test
 ''' puts in the stand-in: the test sets the fields, presses the button and reads the result.
 ''' </summary>
 <Collection("Lang")>

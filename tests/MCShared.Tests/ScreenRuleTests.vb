@@ -6,7 +6,7 @@ Imports Telerik.WinControls.UI
 Imports Xunit
 
 ''' <summary>
-''' The rules the screens' jobs rest on (issue 11): checks that refuse, what a filter passes on, what
+''' The rules the screens' jobs rest on: checks that refuse, what a filter passes on, what
 ''' is kept between openings, and the grid helper RadGridViewEvents.
 ''' </summary>
 <Collection("Lang")>
