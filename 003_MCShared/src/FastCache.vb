@@ -8,7 +8,7 @@ Imports SoftexEngine.OptionalParameters
 Public Module FastCache
     ''' <summary>
     ''' With CallAcceptChanges True, the table is committed before and after the fill, so the
-    ''' filled values do not leave rows in the Modified state. The first commit also removes
+    ''' filled values do not leave rows in the Modified state. The first AcceptChanges also removes
     ''' rows that were marked Deleted.
     ''' </summary>
     Public Sub AttachItemData(ByRef TblData As DataTable, ByRef ITems_ As DataTable, Optional ByVal ItemCodeFieldName As String = "serial", Optional ByVal AddName As Boolean = True, Optional ByVal AddCode As Boolean = False, Optional ByVal AddPartno As Boolean = False, Optional ByVal CallAcceptChanges As Boolean = True, _

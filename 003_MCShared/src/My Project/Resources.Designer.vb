@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 
-' The images of 003's resources, which the first commit does not hold (missing art): each one is
+' The images of 003's resources, which the repository does not hold (missing art): each one is
 ' a blank placeholder bitmap. SharedResources forwards to these.
 Namespace My.Resources
 
