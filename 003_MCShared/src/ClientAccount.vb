@@ -355,8 +355,8 @@ Public Class ClientAccount
             With CM
                 Sql = Nothing
                 If HT.Count > 0 Then
-                    For Each deee As DictionaryEntry In HT
-                        .Parameters.AddWithValue(deee.Key, deee.Value)
+                    For Each ParamEntry As DictionaryEntry In HT
+                        .Parameters.AddWithValue(ParamEntry.Key, ParamEntry.Value)
                     Next
                     HT.Clear()
                 End If

@@ -415,9 +415,9 @@ Public Class FrmFindItem
                 CN.Open()
                 Dim datareader As SqlClient.SqlDataReader = command.ExecuteReader
                 While datareader.Read
-                    Dim x5Node As New TreeNode(datareader.Item("name") & "   (" & datareader.Item("children") & ")")
-                    x5Node.Tag = datareader.Item("serial")
-                    Nodex.Nodes.Add(x5Node)
+                    Dim ChildNode As New TreeNode(datareader.Item("name") & "   (" & datareader.Item("children") & ")")
+                    ChildNode.Tag = datareader.Item("serial")
+                    Nodex.Nodes.Add(ChildNode)
                     Nodex.Expand()
                 End While
                 datareader.Close()

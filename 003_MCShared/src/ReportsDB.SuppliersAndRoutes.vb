@@ -14,21 +14,21 @@ Partial Public Class ReportsDB
         If DBConnStr_Override_.Length > 0 Then ConnStr = DBConnStr_Override_
         Using cn As New SqlConnection(ConnStr)
             Using cmd As New SqlClient.SqlCommand("", cn)
-                Dim strai3 = "status=1"
+                Dim whereclause = "status=1"
                 ' UserBranchCode is an Integer, so Nothing compares as 0; the filter applies only
                 ' when it is nonzero. Rows with branch -1 stay visible alongside the user's
                 ' branch.
-                If StartupRoutines.UserBranchCode <> Nothing Then strai3 += " and branch in (-1," & StartupRoutines.UserBranchCode & ")"
+                If StartupRoutines.UserBranchCode <> Nothing Then whereclause += " and branch in (-1," & StartupRoutines.UserBranchCode & ")"
                 If BranchCode <> 0 Then
-                    strai3 &= " and branch=@branchcode"
+                    whereclause &= " and branch=@branchcode"
                     cmd.Parameters.AddWithValue("@branchcode", BranchCode)
                 End If
                 ' When TillDate is 0, current balances are read straight from SuppliersBalances.
                 ' Otherwise each balance is computed up to TillDate by dbo.GetSupplierBalanceOn.
                 If TillDate = 0 Then
-                    cmd.CommandText = "Select serial,balance" & IIf(ShowSupplierNameCol_, ",name", "") & " from SuppliersBalances where " & strai3 & " order by name"
+                    cmd.CommandText = "Select serial,balance" & IIf(ShowSupplierNameCol_, ",name", "") & " from SuppliersBalances where " & whereclause & " order by name"
                 Else
-                    cmd.CommandText = "select serial,dbo.GetSupplierBalanceOn(serial,@tilldate) as balance" & IIf(ShowSupplierNameCol_, ",name", "") & " from suppliers where " & strai3 & " order by name"
+                    cmd.CommandText = "select serial,dbo.GetSupplierBalanceOn(serial,@tilldate) as balance" & IIf(ShowSupplierNameCol_, ",name", "") & " from suppliers where " & whereclause & " order by name"
                     cmd.Parameters.AddWithValue("@tilldate", TillDate)
                 End If
                 Try
