@@ -1037,7 +1037,7 @@ Public Class MCBaseForm
                     Con.Close()
                     Return result
                 Catch ex As Exception
-                    SoftexEngine.Softex_Library_Variables_and_Routines.LogError(CStr(ex.ToString & " In MCBAseForm.GetServerDatex"))
+                    SoftexEngine.Softex_Library_Variables_and_Routines.LogError(ex.ToString & " In MCBAseForm.GetServerDatex")
                     Return 0
                 End Try
             End Using

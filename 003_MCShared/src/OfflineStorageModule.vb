@@ -251,8 +251,7 @@ Public Module OfflineStorageModule
         ' There is no order by, so rows come in server order, while the other group lists are
         ' sorted by name.
         Dim Y As New SoftexEngine.SoftexSyncClass("maingroups", StartupRoutines.DB.ExposeDbCnString(1234), "SELECT [serial],[name],[SalesAccountingCode],[PurchasesAccountingCode],[SalesReturnsAccountingCode],[PurchaseReturnsAccountingCode] FROM [maingroups]", "")
-        Dim aa = Y.GetDataTable(False)
-        Return aa
+        Return Y.GetDataTable(False)
     End Function
     Public Function GetItemsTbl(Optional ByVal ConnStr_ As String = "", _
                                 Optional ByVal DBName_ As String = "", _
