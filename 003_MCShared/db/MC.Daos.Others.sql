@@ -1,5 +1,5 @@
 -- Tables that 003's DAOs read in their own SQL but that no DAO keeps (their views are in MC.Daos.Views.sql). The accounts
--- (issue 9), report (issue 10) and core (issue 7) schemas may ship the same objects: keep one.
+-- (MC.Ledgers.sql), report (MC.Reports.sql) and core (MC.Core.sql) scripts do not ship them again.
 -- Each is here in the plainest form the DAOs' SQL needs.
 
 -- ============================================================================================
