@@ -1400,9 +1400,9 @@ Public Class Banks_DAO
                                 Dim PName As String = "@" & GetColumnName(Criterion.ColName) & PList.Count
                                 Select Case Criterion.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(CStr(Criterion.KeyValue.ToString), Criterion.ContainsType)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(Criterion.KeyValue.ToString, Criterion.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter(PName, CStr(Criterion.KeyValue.ToString)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, Criterion.KeyValue.ToString))
                                 End Select
                                 .Append(PName)
                             Case EnumDataType.ListOfInteger

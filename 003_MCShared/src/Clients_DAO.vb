@@ -206,32 +206,32 @@ Public Class Clients_DAO
                 Command.CommandType = CommandType.Text
                 With Command.Parameters
                     Command.CommandTimeout = TimeOut
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Serial), CInt(Serial))
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Serial), Serial)
                     .AddWithValue("@" & GetColumnName(EnumColumns.Name), Name)
                     .AddWithValue("@" & GetColumnName(EnumColumns.Phone), Phone)
                     .AddWithValue("@" & GetColumnName(EnumColumns.Fax), Fax)
                     .AddWithValue("@" & GetColumnName(EnumColumns.Mobile), Mobile)
                     .AddWithValue("@" & GetColumnName(EnumColumns.Address), Address)
                     .AddWithValue("@" & GetColumnName(EnumColumns.Person), Person)
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Climit), CDec(Climit))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Status), CInt(Status))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.City), CInt(City))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Area), CInt(Area))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Ctype_), CInt(Ctype_))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Branch), CInt(Branch))
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Climit), Climit)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Status), Status)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.City), City)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Area), Area)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Ctype_), Ctype_)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Branch), Branch)
                     .AddWithValue("@" & GetColumnName(EnumColumns.Taxesno), Taxesno)
                     .AddWithValue("@" & GetColumnName(EnumColumns.Commercialno), Commercialno)
                     .AddWithValue("@" & GetColumnName(EnumColumns.Email), Email)
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Freedays), CInt(Freedays))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Code), CInt(Code))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Paymenttype), CInt(Paymenttype))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Salesman), CInt(Salesman))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Allowcoin), CInt(Allowcoin))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.Scode), CInt(Scode))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.DiffCacheTime), CInt(DiffCacheTime))
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Freedays), Freedays)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Code), Code)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Paymenttype), Paymenttype)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Salesman), Salesman)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Allowcoin), Allowcoin)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.Scode), Scode)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.DiffCacheTime), DiffCacheTime)
                     .AddWithValue("@" & GetColumnName(EnumColumns.ManualCode), ManualCode)
-                    .AddWithValue("@" & GetColumnName(EnumColumns.MaxAllowedUnpaidChecks), CDec(MaxAllowedUnpaidChecks))
-                    .AddWithValue("@" & GetColumnName(EnumColumns.MaxAllowedChecksCreditDays), CInt(MaxAllowedChecksCreditDays))
+                    .AddWithValue("@" & GetColumnName(EnumColumns.MaxAllowedUnpaidChecks), MaxAllowedUnpaidChecks)
+                    .AddWithValue("@" & GetColumnName(EnumColumns.MaxAllowedChecksCreditDays), MaxAllowedChecksCreditDays)
                     .Add("@newcode", SqlDbType.Int).Direction = ParameterDirection.Output
                 End With
                 If Trans_Flag Then
@@ -302,7 +302,7 @@ Public Class Clients_DAO
                 Command.CommandType = CommandType.Text
                 With Command.Parameters
                     Command.CommandTimeout = TimeOut
-                    .AddWithValue("@Serial", CInt(Serial))
+                    .AddWithValue("@Serial", Serial)
                 End With
                 Try
                     If Trans_Flag Then

@@ -625,9 +625,9 @@ Public Class DocumentsView_DAO
 								Dim ParamName As String = "@" & GetColumnName(c.ColName) & PList.Count
 								Select Case c.Operation
 									Case EnumOperation.Contains
-										PList.Add(New SqlParameter(ParamName, GetSearchQuery(CStr(c.KeyValue.ToString), c.ContainsType)))
+										PList.Add(New SqlParameter(ParamName, GetSearchQuery(c.KeyValue.ToString, c.ContainsType)))
 									Case Else
-										PList.Add(New SqlParameter(ParamName, CStr(c.KeyValue.ToString)))
+										PList.Add(New SqlParameter(ParamName, c.KeyValue.ToString))
 								End Select
 								.Append(ParamName)
 
