@@ -1104,8 +1104,7 @@ Public Class CustomFieldsTemplates_DAO
             Case EnumColumns.NoColumnName : Return ""
             Case Else
                 ' Values outside the listed members fall back to the enum name.
-                Dim S As String = Col.ToString()
-                Return S
+                Return Col.ToString()
         End Select
     End Function
 
