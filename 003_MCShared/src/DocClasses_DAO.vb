@@ -763,23 +763,23 @@ Public Class DocClasses_DAO
         Select Case _ClassCategory
             Case EnumDocClassesCategories.ClientDiscountsTypes
                 Select Case [Lang]
-                    Case 0 : Return "أنواع خصومات العملاء"
-                    Case 1 : Return "Clients Discounts Types"
+                    Case SoftexEngine.Languages.Arabic : Return "أنواع خصومات العملاء"
+                    Case SoftexEngine.Languages.English : Return "Clients Discounts Types"
                 End Select
             Case EnumDocClassesCategories.Sales_and_SalesReturn_Documents
                 Select Case [Lang]
-                    Case 0 : Return "تصنيفات مستندات البيع"
-                    Case 1 : Return "Sales Vouchers Categories"
+                    Case SoftexEngine.Languages.Arabic : Return "تصنيفات مستندات البيع"
+                    Case SoftexEngine.Languages.English : Return "Sales Vouchers Categories"
                 End Select
             Case EnumDocClassesCategories.SupplierDiscountTypes
                 Select Case [Lang]
-                    Case 0 : Return "أنواع خصومات الموردين"
-                    Case 1 : Return "Suppliers Discounts Types"
+                    Case SoftexEngine.Languages.Arabic : Return "أنواع خصومات الموردين"
+                    Case SoftexEngine.Languages.English : Return "Suppliers Discounts Types"
                 End Select
             Case EnumDocClassesCategories.Purchases_and_PurchasesReturn_Documents
                 Select Case [Lang]
-                    Case 0 : Return "تصنيفات مستندات المشتريات"
-                    Case 1 : Return "Purchases Vouchers Types"
+                    Case SoftexEngine.Languages.Arabic : Return "تصنيفات مستندات المشتريات"
+                    Case SoftexEngine.Languages.English : Return "Purchases Vouchers Types"
                 End Select
 
             Case EnumDocClassesCategories.ShowAll : Return MC_SharedTranslation.MC_Translation.AllData_CommonValues.AllData

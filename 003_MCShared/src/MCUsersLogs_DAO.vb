@@ -48,23 +48,23 @@ Public Class MCUsersLogs_DAO
         Select Case _ActionCategory
             Case EnumActionCategory.Add
                 Select Case SoftexEngine.Softex_Library_Variables_and_Routines.Lang
-                    Case 0
+                    Case SoftexEngine.Languages.Arabic
                         Return "إضافة"
-                    Case 1
+                    Case SoftexEngine.Languages.English
                         Return "Add"
                 End Select
             Case EnumActionCategory.Edit
                 Select Case SoftexEngine.Softex_Library_Variables_and_Routines.Lang
-                    Case 0
+                    Case SoftexEngine.Languages.Arabic
                         Return "تعديل"
-                    Case 1
+                    Case SoftexEngine.Languages.English
                         Return "Edit"
                 End Select
             Case EnumActionCategory.Delete
                 Select Case SoftexEngine.Softex_Library_Variables_and_Routines.Lang
-                    Case 0
+                    Case SoftexEngine.Languages.Arabic
                         Return "حذف"
-                    Case 1
+                    Case SoftexEngine.Languages.English
                         Return "Delete"
                 End Select
         End Select
