@@ -185,7 +185,7 @@ Public Class Pics_DAO
     End Function
 
     Public Function DeleteItem(ByVal Serial As Integer, Optional ByRef DBTrans As SqlTransaction = Nothing) As EnumDeletePic
-        Dim RetVal As EnumDeletePic = 0 ' default
+        Dim RetVal As EnumDeletePic = EnumDeletePic.Error_ ' default
         Dim Sqlcon As SqlConnection = Nothing
         Dim DBTransEnable As Boolean = False
         If IsNothing(DBTrans) Then
