@@ -416,11 +416,11 @@ Public Class Banks_DAO
             ' in paged mode when SortColumns has entries, because it reaches the numbering only
             ' through GetSortQuery.
             If Not OrderByAdded Then
-                Dim collections As String() = [Enum].GetNames(GetType(EnumColumns))
+                Dim ColNames As String() = [Enum].GetNames(GetType(EnumColumns))
                 ' EnumColumns has a Serial member, so this search succeeds unless a group by leaves
                 ' serial out; only then is the Cols(0) line below reached.
-                For i As Integer = 0 To collections.Length - 1
-                    If collections(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
+                For i As Integer = 0 To ColNames.Length - 1
+                    If ColNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                         StrBuider.Append("serial")
                         OrderByAdded = True
                         Exit For

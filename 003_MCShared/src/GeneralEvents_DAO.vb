@@ -377,7 +377,7 @@ Public Class GeneralEvents_DAO
                 .Append(")select ")
                 ' Captures everything up to and including ")select ", so the count query below
                 ' can reuse the same CTE text.
-                Dim fff As String = .ToString
+                Dim CTEStr As String = .ToString
 
                 If ResultsCount > 0 Then
                     .Append(" top " & ResultsCount)
@@ -397,7 +397,7 @@ Public Class GeneralEvents_DAO
                 ' prefix is repeated to run the count. Example: "with tbl as (...)select top
                 ' 10 * from tbl where RowNumber between 11 and 20;with tbl as (...)select
                 ' count(*) as RowsCount from tbl".
-                .Append(fff)
+                .Append(CTEStr)
                 .Append(" count(*) as RowsCount from tbl")
 
             End If
@@ -1440,18 +1440,18 @@ Public Class GeneralEvents_DAO
     Private Function GetSearchQuery(ByVal Str As String, Optional ByVal ContainsType As EnumCondition_And_Or = EnumCondition_And_Or.And_) As String
         Dim ret As New StringBuilder
         ' Splitting on spaces drops the empty words that two spaces in a row would give.
-        Dim AA() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Dim Words() As String = Str.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
         Dim QuoteIsActive As Boolean = False
 
         With ret
-            While i < AA.Length
+            While i < Words.Length
                 If i <> 0 Then
                     If QuoteIsActive Then
                         ' No near is written beside a quote that stands alone as a word. So a
                         ' phrase typed with spaces inside its quotes gives the same quoted
                         ' result as one typed without them.
-                        If AA(i - 1) <> """" And AA(i) <> """" Then
+                        If Words(i - 1) <> """" And Words(i) <> """" Then
                             .Append(" near ")
                         End If
                     Else
@@ -1463,14 +1463,14 @@ Public Class GeneralEvents_DAO
                         End Select
                     End If
                 End If
-                If (AA(i).Length - AA(i).Replace("""", "").Length) Mod 2 = 1 Then
+                If (Words(i).Length - Words(i).Replace("""", "").Length) Mod 2 = 1 Then
                     If QuoteIsActive Then
                         QuoteIsActive = False
                     Else
                         QuoteIsActive = True
                     End If
                 End If
-                ret.Append(AA(i))
+                ret.Append(Words(i))
                 i += 1
             End While
         End With

@@ -314,7 +314,7 @@ Partial Public Class ImItems_DAO
                 'Execute: select ColNames,ROW_NUMBER() Over (Order By PrimaryKey) as RowNumber FROM [ImItems]
                 'Over Used to Sort this Virtual Column(RowNumber)
                 .Append("Row_number() over ( order by ") 'this is the column collection sorted by
-                Dim abc = True 'just to make sure that user defined sort is exist and valid
+                Dim SortAdded = True 'just to make sure that user defined sort is exist and valid
                 If Not IsNothing(SortColumns) Then      'To check that List Not Set To Nothing
                     If SortColumns.Count > 0 Then       'To Check List Must Have at least one item to sort by
                         ' GetSortQuery returns text starting with " order by ". The prefix is cut
@@ -322,21 +322,21 @@ Partial Public Class ImItems_DAO
                         ' by [Price] desc" becomes "[Price] desc". When RandomResults is set,
                         ' ",newid()" follows, so rows that tie are numbered in random order.
                         .Append(GetSortQuery(SortColumns, RandomResults).Substring(" order by ".Length))
-                    Else : abc = False
+                    Else : SortAdded = False
                     End If
-                Else : abc = False
+                Else : SortAdded = False
                 End If
                 ' Reached when no sort columns are given, including when only RandomResults is
                 ' set, so random order is not applied under paging in that case.
-                If Not abc Then                         'Key cols just in case of Not User defined sort
+                If Not SortAdded Then                         'Key cols just in case of Not User defined sort
                     ' EnumColumns contains a member named Serial, so this loop finds it unless a
                     ' group by leaves serial out. The fallback then takes Cols(0), which throws when
                     ' Cols is empty.
                     Dim ColNames As String() = [Enum].GetNames(GetType(EnumColumns)) 'to get All Columns in this table
                     For tCO = 0 To ColNames.Length - 1
-                        If ColNames(tCO).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then .Append("serial") : abc = True : Exit For  'if serial is one of column names then sort by serial
+                        If ColNames(tCO).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then .Append("serial") : SortAdded = True : Exit For  'if serial is one of column names then sort by serial
                     Next
-                    If Not abc Then .Append(GetColumnName(Cols(0)))  'just to make sure that not nothing is in sort by cols 
+                    If Not SortAdded Then .Append(GetColumnName(Cols(0)))  'just to make sure that not nothing is in sort by cols 
                 End If
                 ' The outer where clause filters on this RowNumber alias.
                 .Append(") as 'RowNumber'")     'Just to lable Rownunmber

@@ -410,7 +410,7 @@ Public Class Items_PriceChangesLog_DAO
                     ' page and d1 the total.
                     .Append(")select ")
 
-                    Dim sss As String = .ToString
+                    Dim CTEStr As String = .ToString
                     If ResultsCount > 0 Then .Append(" top ").Append(ResultsCount)
                     .Append(" * from tbl")
                     If RowNumber.Enable Then
@@ -419,8 +419,8 @@ Public Class Items_PriceChangesLog_DAO
                         .Append(" where RowNumber between ").Append(CInt(RowNumber.FromValue)).Append(" and ").Append(CInt(RowNumber.ToValue))
                     End If
                     .Append(" order by RowNumber")
-                    .Append(";").Append(sss).Append(" count(*) as RowsCount from tbl")
-                    sss = Nothing
+                    .Append(";").Append(CTEStr).Append(" count(*) as RowsCount from tbl")
+                    CTEStr = Nothing
                 End If
             End With
             Dim oDS As New DataSet("D")

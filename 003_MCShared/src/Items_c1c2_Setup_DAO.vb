@@ -1254,14 +1254,14 @@ Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As L
 	Dim Sbuild As New StringBuilder
 	If IsNothing(Filters) = False Then
 		With Sbuild
-			Dim fland As Boolean
-			fland = True
+			Dim ApplyFilter As Boolean
+			ApplyFilter = True
 			For Each FItm As Criteria In Filters
-				fland = True
+				ApplyFilter = True
 				If FItm.DataType = SoftexDAO.EnumDataType.RangeValues AndAlso IsNothing(FItm.KeyValue) = False Then
-					fland = CType(FItm.KeyValue, RangeInfo).Enable
+					ApplyFilter = CType(FItm.KeyValue, RangeInfo).Enable
 				End If
-				If fland Then
+				If ApplyFilter Then
 					Select Case FItm.ConditionType
 						Case EnumCondition_And_Or.And_
 							.Append(" and ")
@@ -1305,7 +1305,7 @@ Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As L
 						Case SoftexDAO.EnumDataType.Int
 							.Append(CInt(FItm.KeyValue))
 						Case SoftexDAO.EnumDataType.RangeValues
-                            If fland Then
+                            If ApplyFilter Then
                                 Dim RInfo As RangeInfo = CType(FItm.KeyValue, RangeInfo)
                                 Sbuild.Append(RInfo.FromValue).Append(" And ").Append(RInfo.ToValue)
                                 RInfo = Nothing

@@ -405,7 +405,7 @@ Implements IDisposable
             End If
         End With
 
-        Dim mypackage As New DataSet("D")
+        Dim Ds As New DataSet("D")
         Dim conn As SqlConnection = Nothing
         If IsNothing(DBTrans) Then
             conn = New SqlConnection(ConStr)
@@ -430,11 +430,11 @@ Implements IDisposable
 
             Using oAdapter As New SqlDataAdapter(cmd)
                 Try
-                    oAdapter.Fill(mypackage)
-                    For i As Int32 = 0 To mypackage.Tables.Count - 1
+                    oAdapter.Fill(Ds)
+                    For i As Int32 = 0 To Ds.Tables.Count - 1
                         ' Tables are renamed d0, d1 and so on in result order, and callers index
                         ' them by that order.
-                        mypackage.Tables(i).TableName = "d" & i
+                        Ds.Tables(i).TableName = "d" & i
                     Next
                 Catch ex As Exception
                     ' Outside a transaction the error is only logged, and the DataSet comes back
@@ -446,7 +446,7 @@ Implements IDisposable
                 End Try
             End Using
         End Using
-        Return mypackage
+        Return Ds
     End Function
 
 #Region "Update Data Table"

@@ -568,9 +568,9 @@ Public Class ViewResKitchenDisplayUnitMoves
     ''' </summary>
     Public Function StripNoiseWords(ByVal s As String) As String
         Dim sPattern As String = "\s?\b(?:about|1|after|2|all|also|3|an|4|and|5|another|6|any|7|are|8|as|9|at|0|be|$|because|been|before|being|between|both|but|by|came|can|come|could|did|do|does|each|else|for|from|get|got|has|had|he|have|her|here|him|himself|his|how|if|in|into|is|it|its|just|like|make|many|me|might|more|most|much|must|my|never|no|now|of|on|only|or|other|our|out|over|re|said|same|see|should|since|so|some|still|such|take|than|that|the|their|them|then|there|these|they|this|those|through|to|too|under|up|use|very|want|was|way|we|well|were|what|when|where|which|while|who|will|with|would|you|your|a|b|c|d|e|f|g|h|i|j|k|l|m|n|o|p|q|r|s|t|u|v|w|x|y|z)\b\s?"
-        Dim XX As String = Regex.Replace(s, sPattern, " ", RegexOptions.IgnoreCase)
-        XX = Regex.Replace(XX, "\s+", " ")
-        Return XX.Trim
+        Dim Result As String = Regex.Replace(s, sPattern, " ", RegexOptions.IgnoreCase)
+        Result = Regex.Replace(Result, "\s+", " ")
+        Return Result.Trim
     End Function
     ''' <summary>
     ''' Only the cached DataObj is released. A second call does nothing more.
