@@ -416,11 +416,11 @@ Public Class Banks_DAO
             ' in paged mode when SortColumns has entries, because it reaches the numbering only
             ' through GetSortQuery.
             If Not OrderByAdded Then
-                Dim collections As String() = [Enum].GetNames(GetType(EnumColumns))
+                Dim ColNames As String() = [Enum].GetNames(GetType(EnumColumns))
                 ' EnumColumns has a Serial member, so this search succeeds unless a group by leaves
                 ' serial out; only then is the Cols(0) line below reached.
-                For i As Integer = 0 To collections.Length - 1
-                    If collections(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
+                For i As Integer = 0 To ColNames.Length - 1
+                    If ColNames(i).ToLower = "serial" AndAlso (IsNothing(GroupBy) OrElse GroupBy.Count = 0 OrElse GroupBy.Contains(EnumColumns.Serial)) Then
                         StrBuider.Append("serial")
                         OrderByAdded = True
                         Exit For
@@ -1400,9 +1400,9 @@ Public Class Banks_DAO
                                 Dim PName As String = "@" & GetColumnName(Criterion.ColName) & PList.Count
                                 Select Case Criterion.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(CStr(Criterion.KeyValue.ToString), Criterion.ContainsType)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(Criterion.KeyValue.ToString, Criterion.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter(PName, CStr(Criterion.KeyValue.ToString)))
+                                        PList.Add(New SqlClient.SqlParameter(PName, Criterion.KeyValue.ToString))
                                 End Select
                                 .Append(PName)
                             Case EnumDataType.ListOfInteger
