@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' The five jobs of FrmMain (issue 4), each from the program's start, on records put into the
+''' The five jobs of FrmMain, each from the program's start, on records put into the
 ''' stand-in's attendance database.
 ''' </summary>
 <Collection("AttendanceDb")>

@@ -1,6 +1,6 @@
 Imports Xunit
 
-''' <summary>The program's start (issue 2): with its argument the window opens, without it ends.</summary>
+''' <summary>The program's start: with its argument the window opens, without it ends.</summary>
 Public Class StartTests
 
     <Fact>
