@@ -4,7 +4,7 @@ Imports Telerik.WinControls.UI
 Imports Xunit
 
 ''' <summary>
-''' Jobs 3 to 5: browsing the log in FrmSecurityLogs, opening the details and raw-data viewers from
+''' Browsing the log in FrmSecurityLogs, opening the details and raw-data viewers from
 ''' it, and exporting it to Excel. The windows open under Xvfb.
 ''' </summary>
 <Collection("Lang")>

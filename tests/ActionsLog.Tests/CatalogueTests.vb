@@ -1,7 +1,7 @@
 Imports SoftexEngine
 Imports Xunit
 
-''' <summary>Job 2: the action-type catalogues and the host's registration.</summary>
+''' <summary>The action-type catalogues and the host's registration.</summary>
 <Collection("Lang")>
 Public Class CatalogueTests
 

@@ -1,7 +1,7 @@
 Imports SoftexEngine
 Imports Xunit
 
-''' <summary>Job 7: the connection string on the web (on the desktop it is the registered database, which every event test writes to).</summary>
+''' <summary>The connection string on the web (on the desktop it is the registered database, which every event test writes to).</summary>
 <Collection("Lang")>
 Public Class ConnectionTests
 

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports SoftexEngine
 Imports Xunit
 
-''' <summary>Job 1: recording events (GlobalFunctions.AddNewEvent / MoveEvent through BusinessLogic).</summary>
+''' <summary>Recording events (GlobalFunctions.AddNewEvent / MoveEvent through BusinessLogic).</summary>
 <Collection("Lang")>
 Public Class EventsTests
 

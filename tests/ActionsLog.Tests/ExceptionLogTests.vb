@@ -2,7 +2,7 @@ Imports SoftexEngine
 Imports Xunit
 Imports C = ActionsLog.ExceptionLogs_DAO
 
-''' <summary>Job 6: the exception log (ExceptionLogs_DAO and ExceptionLogs.ThrowException).</summary>
+''' <summary>The exception log (ExceptionLogs_DAO and ExceptionLogs.ThrowException).</summary>
 <Collection("Lang")>
 Public Class ExceptionLogTests
 

@@ -2,7 +2,7 @@ Imports SoftexEngine
 Imports Telerik.WinControls.UI
 Imports Xunit
 
-''' <summary>Job 4: the raw-data viewer on a recorded master/detail (DataSet) snapshot.</summary>
+''' <summary>The raw-data viewer on a recorded master/detail (DataSet) snapshot.</summary>
 <Collection("Lang")>
 Public Class ViewerTests
 
