@@ -49,7 +49,7 @@ Public Class FrmSecurityLogs
     ''' Switches the search panel between a 25-pixel header strip and the height recorded in Load.
     ''' The arrow image shows which way the next click will go.
     ''' </summary>
-    Private Sub RadButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblFilter.Click
+    Private Sub lblFilter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblFilter.Click
         If IsFilterExpand = True Then
             Me.lblFilter.Image = My.Resources.down3
             PanelSearch.Height = 25
@@ -390,8 +390,8 @@ Public Class FrmSecurityLogs
 
         Dim thisrow As GridViewRowInfo = GRD.CurrentRow
         If Not IsDBNull(thisrow.Cells("Details").Value) Then
-            Using privillegeEntryForm As New FrmSecurityDetails(thisrow.Cells("Details").Value)
-                privillegeEntryForm.ShowDialog()
+            Using DetailsForm As New FrmSecurityDetails(thisrow.Cells("Details").Value)
+                DetailsForm.ShowDialog()
             End Using
         Else
             Call SoftexLangEngine.GlobalFunctions.ShowTextMsg(re.GetText(CInt(Msg.DetailsError), SoftexLangEngine.ResourcesEngine.TextType.Field), False, False, Nothing)
@@ -403,8 +403,8 @@ Public Class FrmSecurityLogs
         Dim thisrow As GridViewRowInfo = GRD.CurrentRow
         If Not IsDBNull(thisrow.Cells("RawData").Value) Then
             ' The raw data viewer receives the type as an Integer along with the bytes.
-            Using privillegeEntryForm As New FrmSecurityRawData(thisrow.Cells("RawData").Value, CInt(thisrow.Cells("RawDataType").Value))
-                privillegeEntryForm.ShowDialog()
+            Using RawDataForm As New FrmSecurityRawData(thisrow.Cells("RawData").Value, CInt(thisrow.Cells("RawDataType").Value))
+                RawDataForm.ShowDialog()
             End Using
         Else
             Call SoftexLangEngine.GlobalFunctions.ShowTextMsg(re.GetText(CInt(Msg.RawDataError), SoftexLangEngine.ResourcesEngine.TextType.Field), False, False, Nothing)
@@ -412,7 +412,7 @@ Public Class FrmSecurityLogs
     End Sub
 
 
-    Private Sub Data1_CellClick(ByVal sender As Object, ByVal e As Telerik.WinControls.UI.GridViewCellEventArgs) Handles GRD.CellClick
+    Private Sub GRD_CellClick(ByVal sender As Object, ByVal e As Telerik.WinControls.UI.GridViewCellEventArgs) Handles GRD.CellClick
         ' Header and row-header cells report index -1, and they are excluded so that only data
         ' cells in Clip open the menu.
         If e.RowIndex > -1 And e.ColumnIndex > -1 Then
@@ -555,12 +555,12 @@ Public Class FrmSecurityLogs
     End Sub
 
 
-    Private Sub btnhelp_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.MouseEnter
+    Private Sub btnSave_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.MouseEnter
         btnSave.Image = My.Resources.save_over
     End Sub
 
 
-    Private Sub btnhelp_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.MouseLeave
+    Private Sub btnSave_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.MouseLeave
         btnSave.Image = My.Resources.save
     End Sub
 
