@@ -46,7 +46,7 @@ Public Class FrmSecurityDetails
             ' opens.
             Try
                 Using ss As New SoftexEngine.Softex_Library_Variables_and_Routines.SerializeClass
-                    Using mystream As New System.IO.MemoryStream(CType(details, Byte()))
+                    Using mystream As New System.IO.MemoryStream(details)
                         tmpDetails = CType(ss.deserializeFunction(mystream), Softex_Library_Variables_and_Routines.PairsList)
                         mystream.Close()
                     End Using
