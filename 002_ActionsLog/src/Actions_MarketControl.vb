@@ -70,7 +70,7 @@ Public Class Actions_MarketControl : Inherits MainClass
     Public Function GetDefText(ByVal A As EnumActions) As String
 
         Select Case Lang
-            Case Is = 1 'English
+            Case Is = Languages.English
                 Select Case A
                     Case Is = EnumActions.OrgChart_All
                         Return "All Organization Chart Actions"
@@ -95,7 +95,7 @@ Public Class Actions_MarketControl : Inherits MainClass
                     Case Is = EnumActions.OrgChart_MoveLevelEmp
                         Return "Move Employee From Level To Another"
                 End Select
-            Case Is = 0 'Arabic
+            Case Is = Languages.Arabic
                 Select Case A
                     Case Is = EnumActions.OrgChart_All
                         Return "جميع حركات الهيكل الوظيفى"

@@ -107,10 +107,10 @@ Public Class FrmSecurityDetails
             ' Lang 1 is English and 0 is Arabic. Only the Arabic case replaces the designer's
             ' title text.
             Select Case Lang
-                Case 1
+                Case Languages.English
                     re.BuildText("KeyName", 0, "Field Name", "")
                     re.BuildText("KeyValue", 0, "Field Value", "")
-                Case 0
+                Case Languages.Arabic
                     re.BuildText(Me.lbltitle.Name, 1, "مشاهدة بيانات منسقه", "")
                     re.BuildText("KeyName", 0, "الإسم", "")
                     re.BuildText("KeyValue", 0, "القيمة", "")
