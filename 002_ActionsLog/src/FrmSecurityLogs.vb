@@ -664,7 +664,7 @@ Public Class FrmSecurityLogs
                             ' only the DataRow and DataTable members of EnumRawDataType and yields
                             ' an empty string for anything else.
                             Select Case CInt(row.Cells("RawDataType").Value)
-                                Case 0, 1
+                                Case GlobalFunctions.EnumRawDataType.DataRow, GlobalFunctions.EnumRawDataType.DataTable
                                 Case Else
                                     Continue For
                             End Select
