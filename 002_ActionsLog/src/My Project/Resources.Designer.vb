@@ -1,5 +1,5 @@
 '------------------------------------------------------------------------------
-' The images of ActionsLog (My.Resources). The first commit has none of their art, so each one is
+' The images of ActionsLog (My.Resources). Their art is missing, so each one is
 ' a blank placeholder: a plain grey box of the size the forms lay the image out at.
 '------------------------------------------------------------------------------
 
