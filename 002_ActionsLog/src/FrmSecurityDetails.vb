@@ -46,7 +46,7 @@ Public Class FrmSecurityDetails
             ' opens.
             Try
                 Using ss As New SoftexEngine.Softex_Library_Variables_and_Routines.SerializeClass
-                    Using mystream As New System.IO.MemoryStream(CType(details, Byte()))
+                    Using mystream As New System.IO.MemoryStream(details)
                         tmpDetails = CType(ss.deserializeFunction(mystream), Softex_Library_Variables_and_Routines.PairsList)
                         mystream.Close()
                     End Using
@@ -107,10 +107,10 @@ Public Class FrmSecurityDetails
             ' Lang 1 is English and 0 is Arabic. Only the Arabic case replaces the designer's
             ' title text.
             Select Case Lang
-                Case 1
+                Case Languages.English
                     re.BuildText("KeyName", 0, "Field Name", "")
                     re.BuildText("KeyValue", 0, "Field Value", "")
-                Case 0
+                Case Languages.Arabic
                     re.BuildText(Me.lbltitle.Name, 1, "مشاهدة بيانات منسقه", "")
                     re.BuildText("KeyName", 0, "الإسم", "")
                     re.BuildText("KeyValue", 0, "القيمة", "")
