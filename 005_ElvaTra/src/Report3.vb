@@ -201,10 +201,10 @@ Partial Friend Class Report3
     ''' set in InitializeComponent.
     ''' </summary>
     Private Sub setPaperKind()
-        If PaperWidth = 1530 Then
+        If PaperWidth = A3Width Then
             Me.PageSettings.PaperKind = System.Drawing.Printing.PaperKind.A3
-            Me.Width = New Telerik.Reporting.Drawing.Unit(1530)
-        ElseIf PaperWidth = 1066 Then
+            Me.Width = New Telerik.Reporting.Drawing.Unit(A3Width)
+        ElseIf PaperWidth = A4Width Then
             Me.PageSettings.PaperKind = System.Drawing.Printing.PaperKind.A4
         End If
     End Sub
