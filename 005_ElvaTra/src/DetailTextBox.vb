@@ -21,7 +21,7 @@ Friend Class DetailTextBox
         End If
 
         ' Group-by rows are 1 cm tall, others 0.7 cm like the header.
-        Me.Size = New Telerik.Reporting.Drawing.SizeU(New Telerik.Reporting.Drawing.Unit(ColWidth), New Telerik.Reporting.Drawing.Unit(CDbl(IIf(IsGroupBy, 1, 0.7F)), Telerik.Reporting.Drawing.UnitType.Cm))
+        Me.Size = New Telerik.Reporting.Drawing.SizeU(New Telerik.Reporting.Drawing.Unit(ColWidth), New Telerik.Reporting.Drawing.Unit(CDbl(IIf(IsGroupBy, ColGPHeight, ColHeight)), Telerik.Reporting.Drawing.UnitType.Cm))
 
         If detailFormat <> "" Then
             ' A bare format like N2 becomes {0:N2}; text starting with {0 is kept. Nothing or

@@ -8,7 +8,7 @@ Friend Class HeaderTextBox
                                             , ByVal lg As SoftexEngine.Languages, Optional ByVal FontSize As Integer = 0)
 
         ' Fixed 0.7 cm height matches spacer and non-grouped detail cells so the row lines up.
-        Me.Size = New Telerik.Reporting.Drawing.SizeU(New Telerik.Reporting.Drawing.Unit(ColWidth), New Telerik.Reporting.Drawing.Unit(0.7F, Telerik.Reporting.Drawing.UnitType.Cm))
+        Me.Size = New Telerik.Reporting.Drawing.SizeU(New Telerik.Reporting.Drawing.Unit(ColWidth), New Telerik.Reporting.Drawing.Unit(ColHeight, Telerik.Reporting.Drawing.UnitType.Cm))
         Me.Value = HeaderText
 
         With Me.Style

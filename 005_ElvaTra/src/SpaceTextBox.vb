@@ -1,7 +1,7 @@
 Friend Class SpaceTextBox
     Inherits Telerik.Reporting.TextBox
     Public Sub New(ByVal SpaceWidth As Double, ByVal lg As SoftexEngine.Languages, ByVal LeftToRight As Boolean)
-        Me.Size = New Telerik.Reporting.Drawing.SizeU(New Telerik.Reporting.Drawing.Unit(SpaceWidth), New Telerik.Reporting.Drawing.Unit(0.7F, Telerik.Reporting.Drawing.UnitType.Cm))
+        Me.Size = New Telerik.Reporting.Drawing.SizeU(New Telerik.Reporting.Drawing.Unit(SpaceWidth), New Telerik.Reporting.Drawing.Unit(ColHeight, Telerik.Reporting.Drawing.UnitType.Cm))
         ' Docks to the side where reading starts: left for left-to-right layouts, right otherwise.
         If LeftToRight Then
             Me.Dock = System.Windows.Forms.DockStyle.Left
