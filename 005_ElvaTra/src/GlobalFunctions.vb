@@ -228,7 +228,6 @@ Public Module GlobalFunctions
                                Optional ByVal FontSize As Integer = 0)
 
         Dim GridCol As GridViewDataColumn
-        Dim MyRep As Telerik.Reporting.Report = Nothing
 
         Dim Col_List As New List(Of RepColumns)
         Dim IsGroup As Boolean
