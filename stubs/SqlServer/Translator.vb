@@ -392,7 +392,7 @@ Public Class Translator
         Dim sb As New StringBuilder(WithSql(st.WithCtesAndXmlNamespaces))
         If d.FromClause IsNot Nothing Then
             Dim real = FindTable(d.FromClause.TableReferences, target)
-            Dim tAlias = If(real Is Nothing, target, target)
+            Dim tAlias = target
             If real IsNot Nothing Then target = real
             PushScope(d.FromClause)
             Try
