@@ -128,7 +128,7 @@ Namespace Telerik.Reporting.Drawing
 
 #Region "Style"
     ''' <summary>The font of a style. Size is a measure (points).</summary>
-    Partial Public Class StyleFont
+    Partial Public Class Font
         Public Name As String = "Arial"
         Public Size As New Unit(10, UnitType.Point)
         Public Bold As Boolean
@@ -196,7 +196,7 @@ Namespace Telerik.Reporting.Drawing
 
     ''' <summary>How an item looks: font, alignment, colours, borders, padding, visibility.</summary>
     Partial Public Class Style
-        Public ReadOnly Font As New StyleFont
+        Public ReadOnly Font As New Font
         Public TextAlign As HorizontalAlign = HorizontalAlign.Left
         Public VerticalAlign As VerticalAlign = VerticalAlign.Top
         Public Color As Color = Color.Black
