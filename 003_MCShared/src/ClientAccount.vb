@@ -231,7 +231,7 @@ Public Class ClientAccount
                     ' The discount is stored in local currency as Amount * CoinRate. For example,
                     ' 50 at rate 3.75 is stored as 187.5. Coin and CoinRate are kept so the coin
                     ' value can be recovered.
-                    AddCMoveInTrans(Me.Serial, MoveDate, Document, Nothing, MoveText, Nothing, Nothing, Nothing, Amount * CoinRate, Nothing, Nothing, Nothing, Nothing, Nothing, DiscountType, coin, CoinRate, CN, DBTrans, CC, Activity, 0)
+                    AddCMoveInTrans(Me.Serial, MoveDate, Document, Nothing, MoveText, Nothing, Nothing, Nothing, Amount * CoinRate, DiscountType, Nothing, Nothing, Nothing, Nothing, Nothing, coin, CoinRate, CN, DBTrans, CC, Activity, 0)
                     DBTrans.Commit()
                     CN.Close()
                     Return True
@@ -851,9 +851,9 @@ Public Class ClientAccount
     Public Shared Function GetPOSQuickInfo(Client As Integer) As POSInfo
         Dim X As New POSInfo
         ' Only inner-sales documents of this client with a nonzero pos are counted. First and last
-        ' dates follow document serial order, not movedate. Each amount is net: amount + additions
+        ' dates, and the last amount, follow document serial order, not movedate. Each amount is net: amount + additions
         ' + salestaxes - discount.
-        Using cn As New SqlConnection(StartupRoutines.DB.ExposeDbCnString(1234)), CM As New SqlCommand("select (select top 1 movedate from Documents where doctype=@doctype and sidecode=@sidecode and pos<>0 order by serial)as FirstMoveDate , (select top 1 movedate from documents where sidecode=@sidecode and doctype=@doctype and pos<>0 order by serial desc) as LastMoveDate, (select SUM (amount + additions + salestaxes - discount) from documents where sidecode=@sidecode and doctype=@doctype and pos<>0) as TotalAmount,(select top 1 (amount + additions + salestaxes - discount) from documents where sidecode=@sidecode and doctype=@doctype and pos<>0)as LastAmount", cn)
+        Using cn As New SqlConnection(StartupRoutines.DB.ExposeDbCnString(1234)), CM As New SqlCommand("select (select top 1 movedate from Documents where doctype=@doctype and sidecode=@sidecode and pos<>0 order by serial)as FirstMoveDate , (select top 1 movedate from documents where sidecode=@sidecode and doctype=@doctype and pos<>0 order by serial desc) as LastMoveDate, (select SUM (amount + additions + salestaxes - discount) from documents where sidecode=@sidecode and doctype=@doctype and pos<>0) as TotalAmount,(select top 1 (amount + additions + salestaxes - discount) from documents where sidecode=@sidecode and doctype=@doctype and pos<>0 order by serial desc)as LastAmount", cn)
             With CM.Parameters
                 .AddWithValue("@sidecode", Client)
                 .AddWithValue("@doctype", SystemEnums.EnumDocTypes.Inner_Sales)
