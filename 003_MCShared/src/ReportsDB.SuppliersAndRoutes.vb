@@ -203,6 +203,7 @@ Partial Public Class ReportsDB
                     .Append(" movedate between ").Append(_FromDate).Append(" and ").Append(_ToDate)
                     If _Route <> Nothing Then .Append(" and [route]=").Append(_Route)
                     If _SalesMan <> Nothing Then .Append(" and salesman=").Append(_SalesMan)
+                    If _SuperVisor <> Nothing Then .Append(" and supervisor=@supervisor")
 
                     If _Driver <> Nothing Then .Append(" and driver=").Append(_Driver)
 
@@ -214,6 +215,7 @@ Partial Public Class ReportsDB
                     .Append(" group by route")
                 End With
                 Using da As New SqlClient.SqlDataAdapter(sb.ToString, cn)
+                    da.SelectCommand.Parameters.AddWithValue("@supervisor", _SuperVisor)
                     da.Fill(DT)
                 End Using
 
