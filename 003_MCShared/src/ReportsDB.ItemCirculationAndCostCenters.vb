@@ -299,8 +299,8 @@ Partial Public Class ReportsDB
                             .AddWithValue("@ondate", OnDate_)
                         End With
                         ' ExecuteScalar gives Nothing when no row matches, and that converts to 0.
-                        ' A database null fails the conversion and lands in the Catch, which also
-                        ' returns 0.
+                        ' A database null fails the conversion and lands in the Catch, which logs
+                        ' it and rethrows, as it does any database error.
                         GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling = cmd.ExecuteScalar
                     End Using
                 Else
@@ -319,7 +319,7 @@ Partial Public Class ReportsDB
                 con.Close()
             Catch ex As Exception
                 LogError(ex.ToString & " :: @ReportsDB.GetSpecificItemAvgBPriceOnDate_WithoutExceptionHandling")
-                Return 0
+                Throw
             End Try
         End Using
 
