@@ -28,7 +28,9 @@ Public Class AccountLedgerTests
         Using Acc As New ClientAccount(Client)
             Assert.True(Acc.AddKillDebtRecord(130, 50D, 0, "dead debt", 0, 0, 0, 1D))
             ' A discount in a coin is kept in local money: 10 at rate 1.5 is 15.
-            Assert.True(Acc.AddDiscountRecord(131, 10D, 0, "discount", 0, 0, 0, 2, 1.5D))
+            Assert.True(Acc.AddDiscountRecord(131, 10D, 0, "discount", SystemEnums.EnumCmovesCodes.TaxesDiscount, 0, 0, 2, 1.5D))
+            ' The discount type is the move's code.
+            Assert.Equal(8D, Amount("select movecode from cmoves where client=@c and movedate=131", P("@c", Client)))
             Dim St As DataTable = Acc.GetAccountStatmentReport(105, 200)
             ' The four moves in the period, then the opening balance (500) as the last row.
             Assert.Equal(5, St.Rows.Count)

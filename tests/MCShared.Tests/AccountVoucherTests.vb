@@ -115,6 +115,8 @@ Public Class AccountVoucherTests
         Posted(Function(Cn, Tr) DocumentAccount_Base.AddEditDocumentinTrans(0, 12, DocumentAccount_Base.GetNextCode(SystemEnums.EnumDocTypes.Inner_Sales, Store, Tr), SystemEnums.EnumDocTypes.Inner_Sales, Store, Client, 40D, 0D, 0D, 0D, "", User, "", 0, 0,
                                                                           True, Till, 0, 0D, 0D, 0D, 0, 0, 0, 0, 0, 1D, Cn, Tr, 0, 1, "4111", "card holder", 0D, 0, 40D, 0D))
         Assert.Equal(40D, CDec(POS_Account.GetPOSVisaBalancesDataTable(SystemEnums.EnumStatus.Active, Till, 12).Select("serial=" & Till)(0)("balance")))
+        ' The client's last POS sale is the last voucher.
+        Assert.Equal(40D, ClientAccount.GetPOSQuickInfo(Client).LastAmount)
         ' Across shifts, the cash already taken to a safe is out of the till.
         Posted(Function(Cn, Tr) SafeAccount.AddSafeMoveInTrans(0, NewKey(), 11, 100D, 0D, User, "till cash", 1, 0, 0, 1, 0, 0, "", Till, 0, 0, 1D, Cn, Tr, 0, 0, 0, "", ""))
         Start("K" & CInt(SoftexSetupKeys.EnumSoftexKeyValue.Enable_PosMachine_Continous_Cross_Shifts_Balances), "1")

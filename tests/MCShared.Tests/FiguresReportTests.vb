@@ -57,7 +57,7 @@ Public Class FiguresReportTests
         Dim Buyer As Integer = FigMaster("clients"), Other As Integer = FigMaster("clients")
         Dim Sold As Integer = FigItem(), Unsold As Integer = FigItem()
         FigPut("routemoves", "route", Route, "client", Buyer, "movedate", D, "salesman", 0, "driver", 0, "vehicle", 0, "supervisor", 0)
-        FigPut("routemoves", "route", Route, "client", Other, "movedate", D, "salesman", 0, "driver", 0, "vehicle", 0, "supervisor", 0)
+        FigPut("routemoves", "route", Route, "client", Other, "movedate", D, "salesman", 0, "driver", 0, "vehicle", 0, "supervisor", 7)
         FigMove(FigDoc(EnumDocTypes.Sales_Invoice, D, Buyer, 0, 500D), D, 0, Sold, -2D, 250D)
 
         Dim Row As DataRow = FigRow(ReportsDB.GetRoutesVisitsPerformanceStats_DataTable(D, D, Route, 0, 0, 0, 0, 0), "route", Route)
@@ -67,6 +67,8 @@ Public Class FiguresReportTests
         Assert.Equal(500D, CDec(Row("itemsvalue")))
         Assert.Equal(500D, CDec(Row("netdocvalue")))
         Assert.Equal(1, CInt(Row("itemscount")))
+        ' One supervisor's visits only.
+        Assert.Equal(1, CInt(FigRow(ReportsDB.GetRoutesVisitsPerformanceStats_DataTable(D, D, Route, 0, 0, 7, 0, 0), "route", Route)("visits")))
         ' The salesman's sales per client; no document type named means every type.
         Assert.Equal(500D, CDec(FigRow(ReportsDB.GetSalesMan_TotalsSalesReport_PerClients(D, D, New List(Of Integer), 0, False), "sidecode", Buyer)("total")))
 
