@@ -317,9 +317,8 @@ Public Class ExceptionLogs_DAO
     ''' <summary>
     ''' Each criterion writes, in order: connector, optional open bracket, column, operator, value
     ''' and optional close bracket. A RangeValues criterion whose range is not enabled is skipped
-    ''' entirely. Txt values become parameters named "@" plus the column name, so each column can
-    ''' appear in at most one text filter per query. Int, list and range values are written into the
-    ''' text itself.
+    ''' entirely. Txt, range and other values become parameters named "@" plus the column name and
+    ''' PList.Count. Int and list values are written into the text itself.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
         Dim filterStr As New StringBuilder
@@ -378,13 +377,17 @@ Public Class ExceptionLogs_DAO
                             Case EnumDataType.RangeValues
                                 If Add Then
                                     With DirectCast(F.KeyValue, RangeInfo)
-                                        filterStr.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        filterStr.Append("@" & GetColumnName(F.ColName) & PList.Count).Append(" And @").Append(GetColumnName(F.ColName) & (PList.Count + 1))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(F.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(F.ColName) & PList.Count, .ToValue))
                                     End With
                                 End If
 
                             Case EnumDataType.No_DATA
 
-                            Case Else : .Append(F.KeyValue)
+                            Case Else
+                                .Append("@" & GetColumnName(F.ColName) & PList.Count)
+                                PList.Add(New SqlParameter("@" & GetColumnName(F.ColName) & PList.Count, F.KeyValue))
                         End Select
 
                         Select Case F.Operation

@@ -611,8 +611,8 @@ Public Class Bankmoves_DAO
     End Function
     ''' <summary>
     ''' Builds one SELECT over bankmoves. Without paging it returns a single table, d0. With
-    ''' RowNumber enabled it returns d0 holding the page and d1 holding the total row count. Text
-    ''' filters become parameters; other filter values are written into the SQL text.
+    ''' RowNumber enabled it returns d0 holding the page and d1 holding the total row count. Text,
+    ''' range and other filters become parameters; Int and list values are written into the SQL text.
     ''' </summary>
     Public Function GetDataTable(ByVal Cols As List(Of EnumColumns), ByVal Filters As List(Of Criteria), Optional ByVal RowNumber As RangeInfo = Nothing _
                     , Optional ByVal ResultsCount As Integer = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing _
@@ -1168,16 +1168,17 @@ Public Class Bankmoves_DAO
                             Case EnumDataType.RangeValues
                                 If AddThisFilter Then
                                     With CType(Filter.KeyValue, RangeInfo)
-                                        ' A range is written as "From And To", with both values
-                                        ' taken as they are.
-                                        sb_where.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' A range is written as "From And To", each bound a parameter.
+                                        sb_where.Append("@" & GetColumnName(Filter.ColName) & PList.Count).Append(" And @").Append(GetColumnName(Filter.ColName) & (PList.Count + 1))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, .ToValue))
                                     End With
                                 End If
                             Case SoftexDAO.EnumDataType.No_DATA
                             Case Else
-                                ' Values of any other data type are written using their default
-                                ' text conversion.
-                                .Append(Filter.KeyValue)
+                                ' Values of any other data type go in as a parameter.
+                                .Append("@" & GetColumnName(Filter.ColName) & PList.Count)
+                                PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue))
                         End Select
 
 

@@ -1334,8 +1334,8 @@ Public Class Banks_DAO
 #Region "Filters"
     ''' <summary>
     ''' Builds the text appended after "where Serial&lt;&gt;0". Each criterion adds its And/Or, an
-    ''' optional "(", the column, the operation, the value and an optional ")". Txt values are added
-    ''' to PList as parameters, while Int, range and other values are written into the text.
+    ''' optional "(", the column, the operation, the value and an optional ")". Txt, range and other
+    ''' values are added to PList as parameters, while Int and list values are written into the text.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
         Dim RetObj As New StringBuilder
@@ -1414,17 +1414,19 @@ Public Class Banks_DAO
                             Case EnumDataType.RangeValues
                                 If AddLine Then
                                     With DirectCast(Criterion.KeyValue, RangeInfo)
-                                        ' Range bounds are written as plain text. FromValue 5 and
-                                        ' ToValue 9 give "5 And 9" after the column and operation.
-                                        RetObj.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' Each range bound is a parameter numbered by PList.Count, for
+                                        ' example "@Status0 And @Status1" after the column and operation.
+                                        RetObj.Append("@" & GetColumnName(Criterion.ColName) & PList.Count).Append(" And @").Append(GetColumnName(Criterion.ColName) & (PList.Count + 1))
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Criterion.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Criterion.ColName) & PList.Count, .ToValue))
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
 
                             Case Else
-                                ' Any other data type writes KeyValue's text directly into the
-                                ' query.
-                                .Append(Criterion.KeyValue)
+                                ' Any other data type passes KeyValue as a parameter.
+                                .Append("@" & GetColumnName(Criterion.ColName) & PList.Count)
+                                PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Criterion.ColName) & PList.Count, Criterion.KeyValue))
                         End Select
 
                         Select Case Criterion.Operation

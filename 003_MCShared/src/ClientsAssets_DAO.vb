@@ -1659,10 +1659,10 @@ Public Class ClientsAssets_DAO
     End Function
 
     ''' <summary>
-    ''' Builds the filter text that follows the base where clause and adds parameters for text
-    ''' criteria to PList. Nothing gives an empty string. Each criterion is written in order:
-    ''' connector, optional opening bracket, optional Contains prefix, column, operation, value,
-    ''' then the closing parts.
+    ''' Builds the filter text that follows the base where clause and adds parameters for text,
+    ''' range and other criteria to PList. Nothing gives an empty string. Each criterion is
+    ''' written in order: connector, optional opening bracket, optional Contains prefix, column,
+    ''' operation, value, then the closing parts.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
         Dim Str As New StringBuilder
@@ -1737,15 +1737,18 @@ Public Class ClientsAssets_DAO
                         Case EnumDataType.RangeValues
                             If ConditionExist Then
                                 With CType(C.KeyValue, RangeInfo)
-                                    ' Range bounds are written as From And To, for example 5 And
-                                    ' 10.
-                                    Str.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                    ' Range bounds are written as From And To parameters, for
+                                    ' example @Status0 And @Status1.
+                                    Str.Append("@" & GetColumnName(C.ColName) & PList.Count).Append(" And @").Append(GetColumnName(C.ColName) & (PList.Count + 1))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, .FromValue))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, .ToValue))
                                 End With
                             End If
                         Case EnumDataType.No_DATA
 
                         Case Else
-                            .Append(C.KeyValue)
+                            .Append("@" & GetColumnName(C.ColName) & PList.Count)
+                            PList.Add(New SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, C.KeyValue))
                     End Select
 
                     Select Case C.Operation

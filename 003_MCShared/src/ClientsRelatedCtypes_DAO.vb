@@ -809,20 +809,23 @@ Public Class ClientsRelatedCtypes_DAO
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(q.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
-                                ' Integer and range values are written into the SQL text rather
-                                ' than passed as parameters.
+                                ' Integer values are written into the SQL text rather than
+                                ' passed as parameters.
                                 .Append(CType(q.KeyValue, Integer))
                             Case EnumDataType.RangeValues
                                 If MustWrite Then
                                     With CType(q.KeyValue, RangeInfo)
                                         ' Writes "From And To"; the column and operator come from
                                         ' the parts written above.
-                                        strSQL.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        strSQL.Append("@" & GetColumnName(q.ColName) & PList.Count).Append(" And @").Append(GetColumnName(q.ColName) & (PList.Count + 1))
+                                        PList.Add(New sqlclient.sqlparameter("@" & GetColumnName(q.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New sqlclient.sqlparameter("@" & GetColumnName(q.ColName) & PList.Count, .ToValue))
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                .Append(CType(q.KeyValue, Object))
+                                .Append("@" & GetColumnName(q.ColName) & PList.Count)
+                                PList.Add(New sqlclient.sqlparameter("@" & GetColumnName(q.ColName) & PList.Count, q.KeyValue))
                         End Select
                         Select Case q.Operation
                             Case EnumOperation.Contains

@@ -55,7 +55,7 @@ Public Class ClientsSubscriptions_DAO
         ''' <summary>
         ''' How KeyValue is read depends on DataType: Txt becomes a parameter, ListOfInteger goes
         ''' through GetSerialsStrFromList, Int is written as an integer literal, RangeValues must be
-        ''' a RangeInfo, and other types are written as text.
+        ''' a RangeInfo, and other types become a parameter.
         ''' </summary>
         Public KeyValue = New [Object] ' Value
         Public Operation As EnumOperation = Nothing  '  Type of Operation (=, >, <, ..etc)
@@ -1518,17 +1518,19 @@ Public Class ClientsSubscriptions_DAO
                             Case EnumDataType.RangeValues
                                 If _ShowCriteria Then
                                     With CType(Filter.KeyValue, RangeInfo)
-                                        ' The two bounds are written as "From And To". For
-                                        ' example, 10 and 20 give "10 And 20".
-                                        SqlQuery.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' The two bounds are written as "From And To" parameters.
+                                        ' For example, 10 and 20 give "@Price0 And @Price1".
+                                        SqlQuery.Append("@" & GetColumnName(Filter.ColName) & PList.Count).Append(" And @").Append(GetColumnName(Filter.ColName) & (PList.Count + 1))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, .ToValue))
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                                 'do nothing
                             Case Else
-                                ' Values of other data types are written into the SQL as their
-                                ' text form, unquoted.
-                                .Append((Filter.KeyValue))
+                                ' Values of other data types go into the SQL as a parameter.
+                                .Append("@" & GetColumnName(Filter.ColName) & PList.Count)
+                                PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue))
                         End Select
                         Select Case Filter.Operation
                             Case EnumOperation.Contains

@@ -2721,8 +2721,8 @@ Public Class Clients_DAO
         ''' <summary>
         ''' Builds the text that follows "where Serial&lt;&gt;0". Each Criteria writes, in this
         ''' order: its and/or connector, an optional "(", the column and operation, the value, and
-        ''' an optional ")". Text values go into PList as parameters. Integers, ranges and other
-        ''' values are written into the SQL as literals. Nothing Filters gives an empty string.
+        ''' an optional ")". Text, range and other values go into PList as parameters. Integers and
+        ''' lists are written into the SQL as literals. Nothing Filters gives an empty string.
         ''' </summary>
         Private Function Getfilters(ByVal Filters As List(Of Criteria), _
                                     ByRef PList As List(Of SqlParameter)) As String
@@ -2807,18 +2807,24 @@ Public Class Clients_DAO
                                 Case EnumDataType.RangeValues
                                     If Continue_Flag Then
                                         With CType(Filter.KeyValue, RangeInfo)
-                                            ' Range bounds are written as literals joined by " And
-                                            ' ". FromValue 5 and ToValue 9 give "5 And 9", so the
+                                            ' Range bounds are parameters joined by " And ". A
+                                            ' Climit range gives "@Climit And @Climit1", so the
                                             ' operation written before them has to accept that
                                             ' form.
-                                            sb.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                            KeyValueTmp = GetSqlParameterName(ParametersNames, GetColumnName(Filter.ColName))
+                                            PList.Add(New SqlClient.SqlParameter("@" & KeyValueTmp, .FromValue))
+                                            sb.Append("@").Append(KeyValueTmp).Append(" And @")
+                                            KeyValueTmp = GetSqlParameterName(ParametersNames, GetColumnName(Filter.ColName))
+                                            PList.Add(New SqlClient.SqlParameter("@" & KeyValueTmp, .ToValue))
+                                            sb.Append(KeyValueTmp)
                                         End With
                                     End If
                                 Case EnumDataType.No_DATA
                                 Case Else
-                                    ' Any other data type is concatenated into the SQL as the
-                                    ' string form of its value.
-                                    .Append(Filter.KeyValue)
+                                    ' Any other data type goes into PList as a parameter.
+                                    KeyValueTmp = GetSqlParameterName(ParametersNames, GetColumnName(Filter.ColName))
+                                    PList.Add(New SqlClient.SqlParameter("@" & KeyValueTmp, Filter.KeyValue))
+                                    .Append("@").Append(KeyValueTmp)
                             End Select
                             Select Case Filter.Operation
                                 Case EnumOperation.Contains
