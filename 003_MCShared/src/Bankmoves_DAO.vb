@@ -1270,7 +1270,8 @@ Public Class Bankmoves_DAO
     ''' <summary>
     ''' Every column property follows this pattern. The getter returns the cached record when it
     ''' holds Serial; otherwise it loads Serial and caches it. The setter writes one column by
-    ''' serial when UpdateDB is True, and updates the cache when UpdateInternalObj is True.
+    ''' serial when UpdateDB is True, and updates the cache, if it holds Serial, when
+    ''' UpdateInternalObj is True.
     ''' </summary>
     Public Property Movedate(ByVal Serial As Integer, _
                         Optional ByVal UpdateDB As Boolean = True, _
@@ -1324,12 +1325,11 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                ' With no cached record for this Serial, a new empty one is created. Later getters
-                ' then return defaults for the other fields instead of loading from the database.
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                ' The cache takes the value only if it holds this Serial; otherwise it is left
+                ' alone and the next getter loads the row from the database.
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movedate = value
                 End If
-                DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -1380,10 +1380,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movetext = value
                 End If
-                DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -1434,10 +1433,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Bank = value
                 End If
-                DataObj.Bank = value
             End If
         End Set
     End Property
@@ -1491,10 +1489,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Qtyin = value
                 End If
-                DataObj.Qtyin = value
             End If
         End Set
     End Property
@@ -1545,10 +1542,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Qtyout = value
                 End If
-                DataObj.Qtyout = value
             End If
         End Set
     End Property
@@ -1599,10 +1595,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Safemove = value
                 End If
-                DataObj.Safemove = value
             End If
         End Set
     End Property
@@ -1653,10 +1648,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Guard = value
                 End If
-                DataObj.Guard = value
             End If
         End Set
     End Property
@@ -1707,10 +1701,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Scode = value
                 End If
-                DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1764,10 +1757,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movecode = value
                 End If
-                DataObj.Movecode = value
             End If
         End Set
     End Property
@@ -1822,10 +1814,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Check = value
                 End If
-                DataObj.Check = value
             End If
         End Set
     End Property
@@ -1876,10 +1867,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Sidecode = value
                 End If
-                DataObj.Sidecode = value
             End If
         End Set
     End Property
@@ -1930,10 +1920,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Sidename = value
                 End If
-                DataObj.Sidename = value
             End If
         End Set
     End Property
@@ -1984,10 +1973,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movename = value
                 End If
-                DataObj.Movename = value
             End If
         End Set
     End Property
@@ -2038,10 +2026,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Adjustment = value
                 End If
-                DataObj.Adjustment = value
             End If
         End Set
     End Property
@@ -2095,10 +2082,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Servernow = value
                 End If
-                DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -2149,10 +2135,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Cc = value
                 End If
-                DataObj.Cc = value
             End If
         End Set
     End Property
@@ -2206,10 +2191,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Coin = value
                 End If
-                DataObj.Coin = value
             End If
         End Set
     End Property
@@ -2260,10 +2244,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Coinrate = value
                 End If
-                DataObj.Coinrate = value
             End If
         End Set
     End Property
@@ -2318,10 +2301,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Groupkey = value
                 End If
-                DataObj.Groupkey = value
             End If
         End Set
     End Property

@@ -10,8 +10,8 @@ Public Class Banks_DAO
         Success
     End Enum
     ''' <summary>
-    ''' Cache for the column property getters and setters. LoadItem and the setters fill it and
-    ''' Dispose clears it. The getters use it only for the Serial it holds.
+    ''' Cache for the column property getters and setters. LoadItem fills it, the setters update it
+    ''' for the Serial it holds, and Dispose clears it. The getters use it only for that Serial.
     ''' </summary>
     Private DataObj As bankInfo = Nothing
 
@@ -751,7 +751,8 @@ Public Class Banks_DAO
     ''' This is the default member, so dao(serial) reads Name. All column properties share one
     ''' pattern. The getter returns the cached object's field when the cached object holds the
     ''' Serial passed, and otherwise loads Serial into the cache. The setter writes the
-    ''' single column when UpdateDB is True and updates the cache when UpdateInternalObj is True.
+    ''' single column when UpdateDB is True and updates the cache, if it holds Serial, when
+    ''' UpdateInternalObj is True.
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
@@ -801,10 +802,9 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                ' A cache object created here has only this field and Serial set. Its other fields
-                ' keep their defaults.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
-                DataObj.Name = value
+                ' Only a cache that already holds Serial takes the value; otherwise the next
+                ' getter loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
             End If
         End Set
     End Property
@@ -853,8 +853,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -903,8 +902,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
-                DataObj.Accno = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Accno = value
             End If
         End Set
     End Property
@@ -953,8 +951,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
-                DataObj.Phone = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Phone = value
             End If
         End Set
     End Property
@@ -1003,8 +1000,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
-                DataObj.Fax = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Fax = value
             End If
         End Set
     End Property
@@ -1053,8 +1049,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
-                DataObj.Swiftdata = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Swiftdata = value
             End If
         End Set
     End Property
@@ -1103,8 +1098,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
-                DataObj.Person = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Person = value
             End If
         End Set
     End Property
@@ -1153,8 +1147,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
-                DataObj.Status = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = value
             End If
         End Set
     End Property
@@ -1203,8 +1196,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
-                DataObj.Branch = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Branch = value
             End If
         End Set
     End Property
@@ -1253,8 +1245,7 @@ Public Class Banks_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New bankInfo With {.Serial = Serial}
-                DataObj.Code = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Code = value
             End If
         End Set
     End Property

@@ -92,7 +92,7 @@ Public Class Checks_DAO
         End Sub
     End Class
     ''' <summary>
-    ''' This is a cache of the last loaded or edited row. Every property getter returns from it
+    ''' This is a cache of the last loaded row. Every property getter returns from it
     ''' when it holds the Serial passed, and loads that Serial otherwise.
     ''' </summary>
     Private DataObj As checkInfo = Nothing
@@ -750,7 +750,7 @@ Public Class Checks_DAO
     ''' This is the default property, so an indexer call on the DAO with a serial reads or writes
     ''' Paydate. All the column properties follow the same pattern. Get reads the cache, or calls
     ''' LoadItem, which also fills the cache. Set writes one column when UpdateDB is true and writes
-    ''' the cache when UpdateInternalObj is true.
+    ''' the cache, if it holds Serial, when UpdateInternalObj is true.
     ''' </summary>
     Default Public Property Paydate( _
         ByVal Serial As Integer, _
@@ -805,10 +805,9 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A blank cache for this Serial is created when none exists. After this, getters
-                ' for the other fields return 0 or "" instead of loading the row from the database.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Paydate = Value
+                ' Only a cache that already holds this Serial takes the value. Otherwise the cache
+                ' is left alone, and the next getter loads the row from the database.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Paydate = Value
             End If
         End Set
     End Property
@@ -860,8 +859,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Amount = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Amount = Value
             End If
         End Set
     End Property
@@ -913,8 +911,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Person = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Person = Value
             End If
         End Set
     End Property
@@ -966,8 +963,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Bankname = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Bankname = Value
             End If
         End Set
     End Property
@@ -1019,8 +1015,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Status = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = Value
             End If
         End Set
     End Property
@@ -1072,8 +1067,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Rejected = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Rejected = Value
             End If
         End Set
     End Property
@@ -1125,8 +1119,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Checktype = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Checktype = Value
             End If
         End Set
     End Property
@@ -1178,8 +1171,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Remarks = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = Value
             End If
         End Set
     End Property
@@ -1231,8 +1223,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Manualno = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Manualno = Value
             End If
         End Set
     End Property
@@ -1284,8 +1275,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Safe = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Safe = Value
             End If
         End Set
     End Property
@@ -1337,8 +1327,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Bank = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Bank = Value
             End If
         End Set
     End Property
@@ -1390,8 +1379,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Closetext = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Closetext = Value
             End If
         End Set
     End Property
@@ -1443,8 +1431,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Closedate = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Closedate = Value
             End If
         End Set
     End Property
@@ -1496,8 +1483,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Coin = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coin = Value
             End If
         End Set
     End Property
@@ -1549,8 +1535,7 @@ Public Class Checks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New checkInfo With {.Serial = Serial}
-                DataObj.Coinrate = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coinrate = Value
             End If
         End Set
     End Property

@@ -833,9 +833,8 @@ Public Class ClientsAssets_DAO
 #Region " Status Info "
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes Status. With UpdateDB, the column is
-    ''' written for that Serial. With UpdateInternalObj, the cache is updated too, and an empty
-    ''' cache object is created if none exists for Serial. From then on, getters for the other fields return
-    ''' defaults instead of loading the row.
+    ''' written for that Serial. With UpdateInternalObj, the cache is updated too if it holds
+    ''' Serial; otherwise it is left alone and the next getter loads the row.
     ''' </summary>
     Default Property [Status](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
@@ -895,12 +894,11 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A newly created cache object has only this field and Serial set; the other
-                ' fields keep their defaults.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                ' Only a cache that already holds this Serial takes the value; otherwise the next
+                ' getter loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Status = Value
                 End If
-                DataObj.Status = Value
             End If
         End Set
     End Property
@@ -960,10 +958,9 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Name = Value
                 End If
-                DataObj.Name = Value
             End If
         End Set
     End Property
@@ -1022,10 +1019,9 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Client = Value
                 End If
-                DataObj.Client = Value
             End If
         End Set
     End Property
@@ -1084,10 +1080,9 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.AssetType = Value
                 End If
-                DataObj.AssetType = Value
             End If
         End Set
     End Property
@@ -1146,10 +1141,9 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Remarks = Value
                 End If
-                DataObj.Remarks = Value
             End If
         End Set
     End Property
@@ -1208,10 +1202,9 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Description = Value
                 End If
-                DataObj.Description = Value
             End If
         End Set
     End Property
@@ -1270,10 +1263,9 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Scode = Value
                 End If
-                DataObj.Scode = Value
             End If
         End Set
     End Property
@@ -1332,10 +1324,9 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Owner = Value
                 End If
-                DataObj.Owner = Value
             End If
         End Set
     End Property
@@ -1394,10 +1385,9 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Emailconnector = Value
                 End If
-                DataObj.Emailconnector = Value
             End If
         End Set
     End Property
@@ -1456,10 +1446,9 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Createdon = Value
                 End If
-                DataObj.Createdon = Value
             End If
         End Set
     End Property
@@ -1519,10 +1508,9 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Servernow = Value
                 End If
-                DataObj.Servernow = Value
             End If
         End Set
     End Property
@@ -1581,10 +1569,9 @@ Public Class ClientsAssets_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsAssetInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Notifylist = Value
                 End If
-                DataObj.Notifylist = Value
             End If
         End Set
     End Property

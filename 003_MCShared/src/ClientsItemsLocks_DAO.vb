@@ -11,7 +11,7 @@ Public Class ClientsItemsLocks_DAO
 
 #Region "             --- Properties ---"
     ''' <summary>
-    ''' Cache of the last record loaded or set. Every per-column property getter returns its field
+    ''' Cache of the last record loaded. Every per-column property getter returns its field
     ''' when it holds the Serial passed, and loads that Serial otherwise. This lasts until LoadItem
     ''' with UpdateInternalObj replaces it or Dispose clears it.
     ''' </summary>
@@ -778,7 +778,8 @@ Public Class ClientsItemsLocks_DAO
     ''' that load fails, LoadItem returns Nothing and the getter throws an exception naming it. Set
     ''' with UpdateDB updates only this column for Serial. Inside a caller's transaction a failure
     ''' throws a new Exception that carries it; otherwise it is logged and then thrown the same
-    ''' way. With UpdateInternalObj the cache takes the value once the database write succeeded.
+    ''' way. With UpdateInternalObj the cache, if it holds Serial, takes the value once the database
+    ''' write succeeded.
     ''' </summary>
     Public Property ClientID(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
@@ -821,8 +822,7 @@ Public Class ClientsItemsLocks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
-                DataObj.ClientID = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.ClientID = value
             End If
         End Set
     End Property
@@ -872,8 +872,7 @@ Public Class ClientsItemsLocks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
-                DataObj.ItemCode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.ItemCode = value
             End If
         End Set
     End Property
@@ -923,8 +922,7 @@ Public Class ClientsItemsLocks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
-                DataObj.Store = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Store = value
             End If
         End Set
     End Property
@@ -974,8 +972,7 @@ Public Class ClientsItemsLocks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
-                DataObj.QTY = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.QTY = value
             End If
         End Set
     End Property
@@ -1025,8 +1022,7 @@ Public Class ClientsItemsLocks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
-                DataObj.PackSize = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.PackSize = value
             End If
         End Set
     End Property
@@ -1076,8 +1072,7 @@ Public Class ClientsItemsLocks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
-                DataObj.PackCode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.PackCode = value
             End If
         End Set
     End Property
@@ -1127,8 +1122,7 @@ Public Class ClientsItemsLocks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1178,8 +1172,7 @@ Public Class ClientsItemsLocks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
-                DataObj.ServerNow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.ServerNow = value
             End If
         End Set
     End Property
@@ -1233,8 +1226,7 @@ Public Class ClientsItemsLocks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
-                DataObj.LockStatus = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.LockStatus = value
             End If
         End Set
     End Property
@@ -1284,8 +1276,7 @@ Public Class ClientsItemsLocks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -1339,8 +1330,7 @@ Public Class ClientsItemsLocks_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsItemsLockinfo With {.Serial = Serial}
-                DataObj.LockValidTill = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.LockValidTill = value
             End If
         End Set
     End Property

@@ -703,9 +703,8 @@ Public Class ClientsProjects_DAO
          End If
          If UpdateInternalObj Then
             ' UpdateDB False with UpdateInternalObj True changes only the cached copy. The cache
-            ' is created empty for this Serial if nothing was loaded before or it holds another Serial.
-            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
-            DataObj.Name = Value
+            ' takes the value only if it holds this Serial; otherwise it is left as it is.
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = Value
          End If
       End Set
    End Property
@@ -738,8 +737,7 @@ Public Class ClientsProjects_DAO
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
-            DataObj.Scode = Value
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = Value
          End If
       End Set
    End Property
@@ -772,8 +770,7 @@ Public Class ClientsProjects_DAO
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
-            DataObj.Clientasset = Value
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Clientasset = Value
          End If
       End Set
    End Property
@@ -806,8 +803,7 @@ Public Class ClientsProjects_DAO
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
-            DataObj.Status = Value
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = Value
          End If
       End Set
    End Property
@@ -840,8 +836,7 @@ Public Class ClientsProjects_DAO
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
-            DataObj.Emailconnector = Value
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Emailconnector = Value
          End If
       End Set
    End Property
@@ -874,8 +869,7 @@ Public Class ClientsProjects_DAO
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
-            DataObj.Worker = Value
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Worker = Value
          End If
       End Set
    End Property
@@ -908,8 +902,7 @@ Public Class ClientsProjects_DAO
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
-            DataObj.Plannedstart = Value
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Plannedstart = Value
          End If
       End Set
    End Property
@@ -942,8 +935,7 @@ Public Class ClientsProjects_DAO
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
-            DataObj.Plannedend = Value
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Plannedend = Value
          End If
       End Set
    End Property
@@ -976,8 +968,7 @@ Public Class ClientsProjects_DAO
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
-            DataObj.Remarks = Value
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = Value
          End If
       End Set
    End Property
@@ -1010,8 +1001,7 @@ Public Class ClientsProjects_DAO
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
-            DataObj.Notifylist = Value
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Notifylist = Value
          End If
       End Set
    End Property
@@ -1044,8 +1034,7 @@ Public Class ClientsProjects_DAO
             End Using
          End If
          If UpdateInternalObj Then
-            If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsProjectInfo : DataObj.Serial = Serial
-            DataObj.Servernow = Value
+            If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = Value
          End If
       End Set
    End Property

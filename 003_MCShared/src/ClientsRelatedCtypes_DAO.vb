@@ -603,11 +603,10 @@ Public Class ClientsRelatedCtypes_DAO
                     End Try
                 End Using
             End If
-            ' This only overwrites the one field. A DataObj created here for Serial has zeros in
-            ' every other field, and later getters return those zeros for that Serial.
+            ' This only overwrites the one field, and only when DataObj already holds Serial.
+            ' Otherwise DataObj is left alone and the next getter reads the database.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
-                DataObj.Scode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = Value
             End If
         End Set
     End Property
@@ -653,8 +652,7 @@ Public Class ClientsRelatedCtypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
-                DataObj.Client = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Client = Value
             End If
         End Set
     End Property
@@ -700,8 +698,7 @@ Public Class ClientsRelatedCtypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
-                DataObj.Ctype_ = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Ctype_ = Value
             End If
         End Set
     End Property

@@ -705,9 +705,8 @@ Public Class ClientsSubscriptions_DAO
     ''' <summary>
     ''' This is the default property, so dao(serial) = value sets Fromdate. The getter uses the
     ''' cached record when it holds Serial and otherwise loads and caches the record for Serial.
-    ''' UpdateDB writes this single column. UpdateInternalObj updates the cache, creating a blank
-    ''' record for Serial when none exists, so the other getters then return 0 or "" until
-    ''' LoadItem runs.
+    ''' UpdateDB writes this single column. UpdateInternalObj updates the cache only when it holds
+    ''' Serial; otherwise the cache is left alone and the next getter loads the row.
     ''' </summary>
     Default Public Property Fromdate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
@@ -756,10 +755,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Fromdate = value
                 End If
-                DataObj.Fromdate = value
             End If
         End Set
     End Property
@@ -812,10 +810,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Todate = value
                 End If
-                DataObj.Todate = value
             End If
         End Set
     End Property
@@ -868,10 +865,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Itemcode = value
                 End If
-                DataObj.Itemcode = value
             End If
         End Set
     End Property
@@ -924,10 +920,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movetext = value
                 End If
-                DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -980,10 +975,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Price = value
                 End If
-                DataObj.Price = value
             End If
         End Set
     End Property
@@ -1036,10 +1030,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Coin = value
                 End If
-                DataObj.Coin = value
             End If
         End Set
     End Property
@@ -1092,10 +1085,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Coinrate = value
                 End If
-                DataObj.Coinrate = value
             End If
         End Set
     End Property
@@ -1148,10 +1140,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Client = value
                 End If
-                DataObj.Client = value
             End If
         End Set
     End Property
@@ -1204,10 +1195,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Remarks = value
                 End If
-                DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -1261,10 +1251,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Servernow = value
                 End If
-                DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1317,10 +1306,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Scode = value
                 End If
-                DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1373,10 +1361,9 @@ Public Class ClientsSubscriptions_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ClientsSubscriptionInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Status = value
                 End If
-                DataObj.Status = value
             End If
         End Set
     End Property

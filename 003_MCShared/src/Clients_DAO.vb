@@ -1007,12 +1007,10 @@ Public Class Clients_DAO
                         End Try
                     End Using
                 End If
-                ' The cache is updated only after the write succeeded or was skipped. If no cache
-                ' exists for Serial, a blank clientinfo is created. Later getters then return its
-                ' defaults for every other column instead of loading from the database.
+                ' The cache is updated only after the write succeeded or was skipped, and only if it
+                ' holds Serial. Otherwise it is left alone and the next getter loads the client.
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Name = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
                 End If
             End Set
         End Property
@@ -1073,8 +1071,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Phone = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Phone = value
                 End If
             End Set
         End Property
@@ -1135,8 +1132,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Fax = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Fax = value
                 End If
             End Set
         End Property
@@ -1197,8 +1193,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Mobile = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Mobile = value
                 End If
             End Set
         End Property
@@ -1259,8 +1254,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Address = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Address = value
                 End If
             End Set
         End Property
@@ -1321,8 +1315,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Person = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Person = value
                 End If
             End Set
         End Property
@@ -1383,8 +1376,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Climit = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Climit = value
                 End If
             End Set
         End Property
@@ -1445,8 +1437,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Status = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = value
                 End If
             End Set
         End Property
@@ -1507,8 +1498,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.City = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.City = value
                 End If
             End Set
         End Property
@@ -1569,8 +1559,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Area = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Area = value
                 End If
             End Set
         End Property
@@ -1632,8 +1621,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Ctype_ = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Ctype_ = value
                 End If
             End Set
         End Property
@@ -1694,8 +1682,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Branch = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Branch = value
                 End If
             End Set
         End Property
@@ -1756,8 +1743,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Taxesno = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Taxesno = value
                 End If
             End Set
         End Property
@@ -1818,8 +1804,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Commercialno = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Commercialno = value
                 End If
             End Set
         End Property
@@ -1880,8 +1865,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Email = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Email = value
                 End If
             End Set
         End Property
@@ -1942,8 +1926,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Freedays = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Freedays = value
                 End If
             End Set
         End Property
@@ -2004,8 +1987,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Code = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Code = value
                 End If
             End Set
         End Property
@@ -2066,8 +2048,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Paymenttype = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Paymenttype = value
                 End If
             End Set
         End Property
@@ -2128,8 +2109,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Salesman = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Salesman = value
                 End If
             End Set
         End Property
@@ -2191,8 +2171,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Allowcoin = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Allowcoin = value
                 End If
             End Set
         End Property
@@ -2254,8 +2233,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Servernow = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
                 End If
             End Set
         End Property
@@ -2316,8 +2294,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.Scode = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
                 End If
             End Set
         End Property
@@ -2379,8 +2356,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.DiffCacheTime = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.DiffCacheTime = value
                 End If
             End Set
         End Property
@@ -2442,8 +2418,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.ManualCode = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.ManualCode = value
                 End If
             End Set
         End Property
@@ -2505,8 +2480,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.MaxAllowedUnpaidChecks = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.MaxAllowedUnpaidChecks = value
                 End If
             End Set
         End Property
@@ -2568,8 +2542,7 @@ Public Class Clients_DAO
                     End Using
                 End If
                 If UpdateInternalObj Then
-                    If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New clientinfo() With {.Serial = Serial}
-                    DataObj.MaxAllowedChecksCreditDays = value
+                    If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.MaxAllowedChecksCreditDays = value
                 End If
             End Set
         End Property
