@@ -82,6 +82,8 @@ Public Class DaoRuleTests
             Assert.Equal("acc1,acc3", Accnos(D, K, New B.Criteria(B.EnumColumns.Accno, SoftexDAO.EnumDataType.Txt, "acc1", SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.And_, SoftexDAO.EnumConditionPosition.OpenBracket),
                                             New B.Criteria(B.EnumColumns.Accno, SoftexDAO.EnumDataType.Txt, "acc3", SoftexDAO.EnumOperation.Equal, SoftexDAO.EnumCondition_And_Or.OR_, SoftexDAO.EnumConditionPosition.CloseBracket)))
             Assert.Equal("acc1,acc2", Accnos(D, K, New B.Criteria(B.EnumColumns.Status, SoftexDAO.EnumDataType.Int, 3, SoftexDAO.EnumOperation.LessThan)))
+            ' A Boolean value is bound as a parameter: Status = True finds status 1.
+            Assert.Equal("acc1", Accnos(D, K, New B.Criteria(B.EnumColumns.Status, SoftexDAO.EnumDataType.Boolean_, True, SoftexDAO.EnumOperation.Equal)))
         End Using
     End Sub
 
@@ -231,6 +233,8 @@ Public Class DaoRuleTests
                 Assert.Equal("acc2", Fresh.LoadItem(S).Accno)
                 Assert.Equal("bank " & K, Fresh.LoadItem(S).Name)
             End Using
+            ' A set on an instance with nothing loaded caches nothing, so Name still reads the stored row.
+            Using Unloaded As New B(ConStr, DBName) : Unloaded.Accno(S) = "acc3" : Assert.Equal("bank " & K, Unloaded.Name(S)) : End Using
         End Using
     End Sub
 
