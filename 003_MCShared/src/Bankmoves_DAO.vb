@@ -611,8 +611,8 @@ Public Class Bankmoves_DAO
     End Function
     ''' <summary>
     ''' Builds one SELECT over bankmoves. Without paging it returns a single table, d0. With
-    ''' RowNumber enabled it returns d0 holding the page and d1 holding the total row count. Text
-    ''' filters become parameters; other filter values are written into the SQL text.
+    ''' RowNumber enabled it returns d0 holding the page and d1 holding the total row count. Text,
+    ''' range and other filters become parameters; Int and list values are written into the SQL text.
     ''' </summary>
     Public Function GetDataTable(ByVal Cols As List(Of EnumColumns), ByVal Filters As List(Of Criteria), Optional ByVal RowNumber As RangeInfo = Nothing _
                     , Optional ByVal ResultsCount As Integer = 0, Optional ByVal SortColumns As List(Of SortColumn) = Nothing _
@@ -1168,16 +1168,17 @@ Public Class Bankmoves_DAO
                             Case EnumDataType.RangeValues
                                 If AddThisFilter Then
                                     With CType(Filter.KeyValue, RangeInfo)
-                                        ' A range is written as "From And To", with both values
-                                        ' taken as they are.
-                                        sb_where.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' A range is written as "From And To", each bound a parameter.
+                                        sb_where.Append("@" & GetColumnName(Filter.ColName) & PList.Count).Append(" And @").Append(GetColumnName(Filter.ColName) & (PList.Count + 1))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, .ToValue))
                                     End With
                                 End If
                             Case SoftexDAO.EnumDataType.No_DATA
                             Case Else
-                                ' Values of any other data type are written using their default
-                                ' text conversion.
-                                .Append(Filter.KeyValue)
+                                ' Values of any other data type go in as a parameter.
+                                .Append("@" & GetColumnName(Filter.ColName) & PList.Count)
+                                PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue))
                         End Select
 
 
@@ -1269,7 +1270,8 @@ Public Class Bankmoves_DAO
     ''' <summary>
     ''' Every column property follows this pattern. The getter returns the cached record when it
     ''' holds Serial; otherwise it loads Serial and caches it. The setter writes one column by
-    ''' serial when UpdateDB is True, and updates the cache when UpdateInternalObj is True.
+    ''' serial when UpdateDB is True, and updates the cache, if it holds Serial, when
+    ''' UpdateInternalObj is True.
     ''' </summary>
     Public Property Movedate(ByVal Serial As Integer, _
                         Optional ByVal UpdateDB As Boolean = True, _
@@ -1323,12 +1325,11 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                ' With no cached record for this Serial, a new empty one is created. Later getters
-                ' then return defaults for the other fields instead of loading from the database.
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                ' The cache takes the value only if it holds this Serial; otherwise it is left
+                ' alone and the next getter loads the row from the database.
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movedate = value
                 End If
-                DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -1379,10 +1380,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movetext = value
                 End If
-                DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -1433,10 +1433,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Bank = value
                 End If
-                DataObj.Bank = value
             End If
         End Set
     End Property
@@ -1490,10 +1489,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Qtyin = value
                 End If
-                DataObj.Qtyin = value
             End If
         End Set
     End Property
@@ -1544,10 +1542,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Qtyout = value
                 End If
-                DataObj.Qtyout = value
             End If
         End Set
     End Property
@@ -1598,10 +1595,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Safemove = value
                 End If
-                DataObj.Safemove = value
             End If
         End Set
     End Property
@@ -1652,10 +1648,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Guard = value
                 End If
-                DataObj.Guard = value
             End If
         End Set
     End Property
@@ -1706,10 +1701,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Scode = value
                 End If
-                DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1763,10 +1757,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movecode = value
                 End If
-                DataObj.Movecode = value
             End If
         End Set
     End Property
@@ -1821,10 +1814,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Check = value
                 End If
-                DataObj.Check = value
             End If
         End Set
     End Property
@@ -1875,10 +1867,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Sidecode = value
                 End If
-                DataObj.Sidecode = value
             End If
         End Set
     End Property
@@ -1929,10 +1920,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Sidename = value
                 End If
-                DataObj.Sidename = value
             End If
         End Set
     End Property
@@ -1983,10 +1973,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movename = value
                 End If
-                DataObj.Movename = value
             End If
         End Set
     End Property
@@ -2037,10 +2026,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Adjustment = value
                 End If
-                DataObj.Adjustment = value
             End If
         End Set
     End Property
@@ -2094,10 +2082,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Servernow = value
                 End If
-                DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -2148,10 +2135,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Cc = value
                 End If
-                DataObj.Cc = value
             End If
         End Set
     End Property
@@ -2205,10 +2191,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Coin = value
                 End If
-                DataObj.Coin = value
             End If
         End Set
     End Property
@@ -2259,10 +2244,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Coinrate = value
                 End If
-                DataObj.Coinrate = value
             End If
         End Set
     End Property
@@ -2317,10 +2301,9 @@ Public Class Bankmoves_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) = True OrElse DataObj.Serial <> Serial Then
-                    DataObj = New bankmoveInfo With {.Serial = Serial}
+                If IsNothing(DataObj) = False AndAlso DataObj.Serial = Serial Then
+                    DataObj.Groupkey = value
                 End If
-                DataObj.Groupkey = value
             End If
         End Set
     End Property
