@@ -1002,15 +1002,20 @@ Public Class Ctypes_DAO
 
                             Case EnumDataType.Int
 
-                                ' Int and RangeValues values are written into the SQL text as
-                                ' numbers rather than passed as parameters. A range is written as
-                                ' "From And To", for example "5 And 9".
+                                ' Int values are written into the SQL text as numbers rather than
+                                ' passed as parameters. A range's bounds go as two parameters,
+                                ' "From And To", for example "@Serial0 And @Serial1".
                                 .Append(CType(Crit.KeyValue, Integer))
 
                             Case EnumDataType.RangeValues
                                 If Add Then
                                     With DirectCast(Crit.KeyValue, RangeInfo)
-                                        filtersstr.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        Dim PName As String = "@" & GetColumnName(Crit.ColName) & PList.Count
+                                        PList.Add(New SqlClient.SqlParameter(PName, .FromValue))
+                                        filtersstr.Append(PName).Append(" And ")
+                                        PName = "@" & GetColumnName(Crit.ColName) & PList.Count
+                                        PList.Add(New SqlClient.SqlParameter(PName, .ToValue))
+                                        filtersstr.Append(PName)
                                     End With
                                 End If
 

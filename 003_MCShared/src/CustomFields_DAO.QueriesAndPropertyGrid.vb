@@ -750,9 +750,9 @@ Partial Public Class CustomFields_DAO
 
     ''' <summary>
     ''' Each active filter appends, in order, its joiner, an optional "(", the column, the operator,
-    ''' the value and an optional ")". Only Txt values become parameters, each named after its
-    ''' column, so use at most one Txt filter per column. Every other data type is written into the
-    ''' SQL as literal text.
+    ''' the value and an optional ")". Int and ListOfInteger values are written into the SQL as
+    ''' literal text; every other value becomes a parameter named after its column and numbered by
+    ''' PList.Count.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlClient.SqlParameter)) As String
         Dim tmp As New Text.StringBuilder
@@ -835,12 +835,19 @@ Partial Public Class CustomFields_DAO
                             Case EnumDataType.RangeValues
                                 If valid Then
                                     With CType(fil.KeyValue, RangeInfo)
-                                        tmp.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        Dim PName As String = "@" & GetColumnName(fil.ColName) & PList.Count
+                                        PList.Add(New SqlClient.SqlParameter(PName, .FromValue))
+                                        tmp.Append(PName).Append(" And ")
+                                        PName = "@" & GetColumnName(fil.ColName) & PList.Count
+                                        PList.Add(New SqlClient.SqlParameter(PName, .ToValue))
+                                        tmp.Append(PName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                .Append(fil.KeyValue)
+                                Dim PName As String = "@" & GetColumnName(fil.ColName) & PList.Count
+                                PList.Add(New SqlClient.SqlParameter(PName, fil.KeyValue))
+                                .Append(PName)
                         End Select
 
                         Select Case fil.Operation

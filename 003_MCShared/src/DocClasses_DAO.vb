@@ -607,12 +607,20 @@ Public Class DocClasses_DAO
                             Case EnumDataType.RangeValues
                                 If IsOk Then
                                     With DirectCast(f.KeyValue, RangeInfo)
-                                        ' The range is written as two literals joined by And.
-                                        str.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' The range is written as two parameters joined by And.
+                                        Dim PName As String = "@" & GetColumnName(f.ColName) & PList.Count
+                                        PList.Add(New SqlParameter(PName, .FromValue))
+                                        str.Append(PName).Append(" And ")
+                                        PName = "@" & GetColumnName(f.ColName) & PList.Count
+                                        PList.Add(New SqlParameter(PName, .ToValue))
+                                        str.Append(PName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA 'No Data Needed
-                            Case Else : .Append(f.KeyValue)
+                            Case Else
+                                Dim PName As String = "@" & GetColumnName(f.ColName) & PList.Count
+                                PList.Add(New SqlParameter(PName, f.KeyValue))
+                                .Append(PName)
                         End Select
                         Select Case f.Operation
                             Case EnumOperation.Contains : .Append(")")

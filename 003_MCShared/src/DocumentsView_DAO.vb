@@ -92,8 +92,8 @@ Public Class DocumentsView_DAO
 
 	''' <summary>
 	''' KeyValue's type must match DataType: String-convertible for Txt, List(Of Integer) for
-	''' ListOfInteger, RangeInfo for RangeValues. Any other DataType is appended to the SQL as
-	''' the value's own text.
+	''' ListOfInteger, RangeInfo for RangeValues. Any other DataType is sent as a parameter
+	''' holding the value.
 	''' </summary>
 	Public Class Criteria
 		Public ColName As EnumColumns
@@ -566,8 +566,8 @@ Public Class DocumentsView_DAO
 	End Function
 
 	''' <summary>
-	''' Builds the where-clause tail and adds one SqlParameter per Txt criterion to PList. Other
-	''' data types are written into the SQL text as literals. Brackets come only from each
+	''' Builds the where-clause tail. Int and ListOfInteger values are written into the SQL text as
+	''' literals; any other value goes to PList as a SqlParameter, a range as two. Brackets come only from each
 	''' criterion's Position, so callers must pair OpenBracket with CloseBracket themselves.
 	''' </summary>
 	Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
@@ -603,8 +603,8 @@ Public Class DocumentsView_DAO
 						End Select
 
 						Select Case c.ColName
-							' NoColumnName writes no column, so the criterion can supply raw
-							' SQL through the value alone.
+							' NoColumnName writes no column, so the criterion supplies only its
+							' operator and value.
 							Case EnumColumns.NoColumnName
 							Case Else
 								.Append(GetColumnName(c.ColName))
@@ -638,12 +638,19 @@ Public Class DocumentsView_DAO
 							Case EnumDataType.RangeValues
 								If IsAppend Then
 									Dim R As RangeInfo = CType(c.KeyValue, RangeInfo)
-									sb.Append(R.FromValue).Append(" And ").Append(R.ToValue)
+									Dim ParamName As String = "@" & GetColumnName(c.ColName) & PList.Count
+									PList.Add(New SqlParameter(ParamName, R.FromValue))
+									sb.Append(ParamName).Append(" And ")
+									ParamName = "@" & GetColumnName(c.ColName) & PList.Count
+									PList.Add(New SqlParameter(ParamName, R.ToValue))
+									sb.Append(ParamName)
 									R = Nothing
 								End If
 							Case EnumDataType.No_DATA
 							Case Else
-								.Append(c.KeyValue)
+								Dim ParamName As String = "@" & GetColumnName(c.ColName) & PList.Count
+								PList.Add(New SqlParameter(ParamName, c.KeyValue))
+								.Append(ParamName)
 						End Select
 
 						Select Case c.Operation

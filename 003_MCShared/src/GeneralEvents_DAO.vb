@@ -1404,14 +1404,21 @@ Public Class GeneralEvents_DAO
                             Case EnumDataType.RangeValues
                                 If exist Then
                                     With DirectCast(Fil.KeyValue, RangeInfo)
-                                        ' Writes the range as "From And To", for example "5
-                                        ' And 10".
-                                        Str.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' Writes the range as two parameters, "From And To", for
+                                        ' example "@EventDate0 And @EventDate1".
+                                        Dim PName As String = "@" & GetColumnName(Fil.ColName) & PList.Count
+                                        PList.Add(New SqlParameter(PName, .FromValue))
+                                        Str.Append(PName).Append(" And ")
+                                        PName = "@" & GetColumnName(Fil.ColName) & PList.Count
+                                        PList.Add(New SqlParameter(PName, .ToValue))
+                                        Str.Append(PName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                .Append(Fil.KeyValue)
+                                Dim PName As String = "@" & GetColumnName(Fil.ColName) & PList.Count
+                                PList.Add(New SqlParameter(PName, Fil.KeyValue))
+                                .Append(PName)
                         End Select
 
                         Select Case Fil.Operation

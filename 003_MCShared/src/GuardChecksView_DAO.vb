@@ -319,15 +319,22 @@ Public Class GuardChecksView_DAO
                             Case EnumDataType.RangeValues
                                 If _pass = True Then
                                     Dim R As RangeInfo = CType(C.KeyValue, RangeInfo)
-                                    ' Writes "from And to", so the operation before it must take
-                                    ' two bounds.
-                                    strCmd.Append(R.FromValue).Append(" And ").Append(R.ToValue)
+                                    ' Writes two parameters, "from And to", so the operation before
+                                    ' it must take two bounds.
+                                    Dim PName As String = "@" & GetColumnName(C.ColName) & PList.Count
+                                    PList.Add(New SqlParameter(PName, R.FromValue))
+                                    strCmd.Append(PName).Append(" And ")
+                                    PName = "@" & GetColumnName(C.ColName) & PList.Count
+                                    PList.Add(New SqlParameter(PName, R.ToValue))
+                                    strCmd.Append(PName)
                                     R = Nothing
                                 End If
                             Case EnumDataType.No_DATA
-                            ' Other data types are written into the SQL as their text form,
-                            ' without a parameter.
-                            Case Else : .Append(C.KeyValue)
+                            ' Other data types are sent as a parameter holding the value.
+                            Case Else
+                                Dim PName As String = "@" & GetColumnName(C.ColName) & PList.Count
+                                PList.Add(New SqlParameter(PName, C.KeyValue))
+                                .Append(PName)
                         End Select
                         Select Case C.Operation
                             Case EnumOperation.Contains : .Append(")")
