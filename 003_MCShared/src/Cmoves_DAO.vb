@@ -713,10 +713,9 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
             ' The cache is updated even when UpdateDB is False, but not after a failed write.
             ' UpdateDB False therefore changes only the cached value.
             If UpdateInternalObj Then
-                ' A newly created cache object holds Serial and defaults in every other field, and
-                ' getters then return those defaults instead of loading the row.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Movedate = value
+                ' Only a cache that already holds Serial is updated; otherwise the next read loads
+                ' the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -753,8 +752,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Client = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Client = value
             End If
         End Set
     End Property
@@ -791,8 +789,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Document = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Document = value
             End If
         End Set
     End Property
@@ -829,8 +826,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Safemove = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Safemove = value
             End If
         End Set
     End Property
@@ -868,8 +864,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Movetext = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -906,8 +901,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Invoices = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Invoices = value
             End If
         End Set
     End Property
@@ -944,8 +938,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Payments = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Payments = value
             End If
         End Set
     End Property
@@ -982,8 +975,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Discount = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Discount = value
             End If
         End Set
     End Property
@@ -1020,8 +1012,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Returned = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Returned = value
             End If
         End Set
     End Property
@@ -1058,8 +1049,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Movecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movecode = value
             End If
         End Set
     End Property
@@ -1096,8 +1086,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Guard = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Guard = value
             End If
         End Set
     End Property
@@ -1134,8 +1123,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Bankmove = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Bankmove = value
             End If
         End Set
     End Property
@@ -1172,8 +1160,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.SourceDoc = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.SourceDoc = value
             End If
         End Set
     End Property
@@ -1210,8 +1197,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Recno = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Recno = value
             End If
         End Set
     End Property
@@ -1248,8 +1234,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Adjustment = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Adjustment = value
             End If
         End Set
     End Property
@@ -1287,8 +1272,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1325,8 +1309,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Groupkey = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Groupkey = value
             End If
         End Set
     End Property
@@ -1363,8 +1346,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Coin = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coin = value
             End If
         End Set
     End Property
@@ -1401,8 +1383,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Coinrate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coinrate = value
             End If
         End Set
     End Property
@@ -1439,8 +1420,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Cc = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Cc = value
             End If
         End Set
     End Property
@@ -1477,8 +1457,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Activity = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Activity = value
             End If
         End Set
     End Property
@@ -1515,8 +1494,7 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New cmoveInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property

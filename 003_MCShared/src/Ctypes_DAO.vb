@@ -660,8 +660,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
-                DataObj.Name = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
             End If
 
         End Set
@@ -714,8 +713,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
-                DataObj.Treecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Treecode = value
             End If
 
         End Set
@@ -768,8 +766,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
 
         End Set
@@ -822,8 +819,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
 
         End Set
@@ -876,8 +872,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
-                DataObj.Parent = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Parent = value
             End If
 
         End Set

@@ -13,8 +13,8 @@ Public Class CustomFieldsTemplates_DAO
 #Region " Member Variables "
 
     ''' <summary>
-    ''' Single cached record. LoadItem and the property setters fill it, and the property getters
-    ''' read it before going to the database.
+    ''' Single cached record. LoadItem fills it, the property setters update it when it holds their
+    ''' Serial, and the property getters read it before going to the database.
     ''' </summary>
     Dim DataObj As CustomFieldsTemplateInfo = Nothing
 
@@ -705,11 +705,9 @@ Public Class CustomFieldsTemplates_DAO
             End If
             ' The cache is updated only when the database update above succeeded or was skipped.
             If UpdateInternalObj Then
-                ' If nothing was cached for Serial, a blank object is created that holds only this
-                ' field. Later getters then return its defaults for the other fields instead of
-                ' loading the record.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
-                DataObj.Entitytype = Value
+                ' Only a cache that already holds Serial is updated; otherwise the next read loads
+                ' the record.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Entitytype = Value
             End If
         End Set
     End Property
@@ -761,8 +759,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
-                DataObj.Description = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Description = Value
             End If
         End Set
     End Property
@@ -814,8 +811,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
-                DataObj.Scode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = Value
             End If
         End Set
     End Property
@@ -867,8 +863,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
-                DataObj.Servernow = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = Value
             End If
         End Set
     End Property
@@ -920,8 +915,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
-                DataObj.Name = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = Value
             End If
         End Set
     End Property
@@ -973,8 +967,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
-                DataObj.Datatype = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Datatype = Value
             End If
         End Set
     End Property
@@ -1026,8 +1019,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
-                DataObj.Status = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = Value
             End If
         End Set
     End Property
@@ -1079,8 +1071,7 @@ Public Class CustomFieldsTemplates_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldsTemplateInfo With {.Serial = Serial}
-                DataObj.Category = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Category = Value
             End If
         End Set
     End Property

@@ -167,11 +167,9 @@ Partial Public Class CustomFields_DAO
             End If
 
             ' The cache is updated even when UpdateDB is False, so the cache can differ from the
-            ' stored row. A cache that does not hold Serial is first loaded with that row.
+            ' stored row. A cache that does not hold Serial is left as it is.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
-                DataObj.Entitytype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Entitytype = value
             End If
 
         End Set
@@ -238,9 +236,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
-                DataObj.Sidecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidecode = value
             End If
 
         End Set
@@ -307,9 +303,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
-                DataObj.Fieldname = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Fieldname = value
             End If
 
         End Set
@@ -377,9 +371,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
-                DataObj.Fieldvalue = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Fieldvalue = value
             End If
 
         End Set
@@ -446,9 +438,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
-                DataObj.Datatype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Datatype = value
             End If
 
         End Set
@@ -515,9 +505,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
 
         End Set
@@ -585,9 +573,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
 
         End Set
@@ -655,9 +641,7 @@ Partial Public Class CustomFields_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then LoadItem(Serial)
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New CustomFieldInfo With {.Serial = Serial}
-                DataObj.Customfield = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Customfield = value
             End If
 
         End Set

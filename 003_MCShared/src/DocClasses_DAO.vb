@@ -420,8 +420,7 @@ Public Class DocClasses_DAO
 
     Default Public Property [Name](ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As System.Data.SqlClient.SqlTransaction = Nothing) As String
         Get
-            ' Once DataObj is set for this Serial, by LoadItem or a setter, the cached value is
-            ' returned.
+            ' Once LoadItem has set DataObj for this Serial, the cached value is returned.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
             Return CheckLoaded(LoadItem(Serial), Serial).Name
         End Get
@@ -458,9 +457,8 @@ Public Class DocClasses_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A cache object created here has this Serial and default values in its other fields.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New DocClasseInfo With {.Serial = Serial}
-                DataObj.Name = value
+                ' Only a cache that already holds this Serial is updated.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
             End If
         End Set
     End Property
@@ -499,8 +497,7 @@ Public Class DocClasses_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New DocClasseInfo With {.Serial = Serial}
-                DataObj.Doctype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Doctype = value
             End If
         End Set
     End Property

@@ -17,8 +17,7 @@ Public Class Documents_DAO
     ''' <summary>
     ''' The one cached document behind every indexed property, filled by LoadItem. A getter
     ''' returns this object's field only for the Serial it holds, and loads any other Serial. The
-    ''' cache lasts until LoadItem, a setter with UpdateInternalObj or Dispose replaces or clears
-    ''' it.
+    ''' cache lasts until LoadItem or Dispose replaces or clears it.
     ''' </summary>
     Dim DataObj As documentInfo = Nothing
 
@@ -987,7 +986,7 @@ Public Class Documents_DAO
     ''' <summary>
     ''' Default property: on an instance, dao(serial) reads or writes Movedate. Every indexed
     ''' property takes the same arguments. UpdateDB issues a one-column UPDATE for that Serial,
-    ''' and UpdateInternalObj mirrors the value into the cache. DBTrans runs the update on the
+    ''' and UpdateInternalObj mirrors the value into the cache if it holds that Serial. DBTrans runs the update on the
     ''' transaction's connection, which is then neither opened, closed nor disposed here.
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
@@ -1050,12 +1049,9 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' With no cache for Serial a setter creates a blank documentInfo that holds
-                ' only Serial and this field. From then on the getters for all other fields of
-                ' that Serial return that blank object's defaults (0, "" or the default Date)
-                ' and never read the row.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Movedate = value
+                ' The value is mirrored only into a cache that already holds Serial; otherwise
+                ' the cache is left as it is and the next read loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -1112,8 +1108,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Code = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Code = value
             End If
         End Set
     End Property
@@ -1170,8 +1165,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Doctype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Doctype = value
             End If
         End Set
     End Property
@@ -1228,8 +1222,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Store = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Store = value
             End If
         End Set
     End Property
@@ -1286,8 +1279,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Sidecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidecode = value
             End If
         End Set
     End Property
@@ -1345,8 +1337,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Amount = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Amount = value
             End If
         End Set
     End Property
@@ -1403,8 +1394,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Salestaxes = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Salestaxes = value
             End If
         End Set
     End Property
@@ -1461,8 +1451,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Discount = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Discount = value
             End If
         End Set
     End Property
@@ -1519,8 +1508,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Additions = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Additions = value
             End If
         End Set
     End Property
@@ -1578,8 +1566,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -1636,8 +1623,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1695,8 +1681,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Movetext = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -1753,8 +1738,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Basedocument = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Basedocument = value
             End If
         End Set
     End Property
@@ -1811,8 +1795,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Salesman = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Salesman = value
             End If
         End Set
     End Property
@@ -1869,8 +1852,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Hasmovement = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Hasmovement = value
             End If
         End Set
     End Property
@@ -1927,8 +1909,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Pos = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Pos = value
             End If
         End Set
     End Property
@@ -1986,8 +1967,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -2044,8 +2024,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Safemove = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Safemove = value
             End If
         End Set
     End Property
@@ -2102,8 +2081,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Discount1 = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Discount1 = value
             End If
         End Set
     End Property
@@ -2160,8 +2138,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Discount2 = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Discount2 = value
             End If
         End Set
     End Property
@@ -2218,8 +2195,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Duedate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Duedate = value
             End If
         End Set
     End Property
@@ -2276,8 +2252,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Docclass = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Docclass = value
             End If
         End Set
     End Property
@@ -2334,8 +2309,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Discount3 = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Discount3 = value
             End If
         End Set
     End Property
@@ -2392,8 +2366,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Shift = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Shift = value
             End If
         End Set
     End Property
@@ -2450,8 +2423,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Cc = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Cc = value
             End If
         End Set
     End Property
@@ -2508,8 +2480,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Coin = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coin = value
             End If
         End Set
     End Property
@@ -2566,8 +2537,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Coinrate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coinrate = value
             End If
         End Set
     End Property
@@ -2624,8 +2594,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Activity = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Activity = value
             End If
         End Set
     End Property
@@ -2682,8 +2651,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Visatype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Visatype = value
             End If
         End Set
     End Property
@@ -2741,8 +2709,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Visano = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Visano = value
             End If
         End Set
     End Property
@@ -2800,8 +2767,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Visacustomername = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Visacustomername = value
             End If
         End Set
     End Property
@@ -2858,8 +2824,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Visacommission = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Visacommission = value
             End If
         End Set
     End Property
@@ -2916,8 +2881,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.InventorySideCode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.InventorySideCode = value
             End If
         End Set
     End Property
@@ -2974,8 +2938,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.Vehicle = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Vehicle = value
             End If
         End Set
     End Property
@@ -3032,8 +2995,7 @@ Public Class Documents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New documentInfo With {.Serial = Serial}
-                DataObj.VisaPayment = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.VisaPayment = value
             End If
         End Set
     End Property

@@ -12,8 +12,8 @@ Public Class GeneralEvents_DAO
 
 #Region "Operations on one Item - Based on Primary key [Serial]"
     ''' <summary>
-    ''' The item last loaded by LoadItem or set through a property setter. The property getters
-    ''' read their values from it.
+    ''' The item last loaded by LoadItem; a property setter updates it only when it holds that
+    ''' Serial. The property getters read their values from it.
     ''' </summary>
     Private DataObj As GeneralEventInfo = Nothing
 
@@ -705,7 +705,7 @@ Public Class GeneralEvents_DAO
     ''' Default property, so dao(serial) reads or writes EntityType. The getter returns the
     ''' cached item's value when it holds Serial and loads the row otherwise. The
     ''' setter writes one column with a parameterized UPDATE keyed by Serial, then copies the
-    ''' value into the cached item. UpdateDB False changes only the cache; UpdateInternalObj
+    ''' value into the cached item if it holds Serial. UpdateDB False changes only the cache; UpdateInternalObj
     ''' False changes only the database.
     ''' </summary>
     Default Public Property EntityType(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, _
@@ -763,10 +763,9 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New GeneralEventInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.EntityType = value
                 End If
-                DataObj.EntityType = value
             End If
         End Set
     End Property
@@ -825,10 +824,9 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New GeneralEventInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.EntityCode = value
                 End If
-                DataObj.EntityCode = value
             End If
         End Set
     End Property
@@ -886,10 +884,9 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New GeneralEventInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Scode = value
                 End If
-                DataObj.Scode = value
             End If
         End Set
     End Property
@@ -948,10 +945,9 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New GeneralEventInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Name = value
                 End If
-                DataObj.Name = value
             End If
         End Set
     End Property
@@ -1009,10 +1005,9 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New GeneralEventInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Remarks = value
                 End If
-                DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -1070,10 +1065,9 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New GeneralEventInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Isactive = value
                 End If
-                DataObj.Isactive = value
             End If
         End Set
     End Property
@@ -1132,10 +1126,9 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New GeneralEventInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Servernow = value
                 End If
-                DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1193,10 +1186,9 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New GeneralEventInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.EventDate = value
                 End If
-                DataObj.EventDate = value
             End If
         End Set
     End Property
@@ -1254,10 +1246,9 @@ Public Class GeneralEvents_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New GeneralEventInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Remindtype = value
                 End If
-                DataObj.Remindtype = value
             End If
         End Set
     End Property

@@ -7,8 +7,8 @@ Public Class Guards_DAO
     End Sub
 
     ''' <summary>
-    ''' One cached record shared by every property getter and setter. LoadItem and the setters fill
-    ''' it, and the getters use it only for the serial it holds.
+    ''' One cached record shared by every property getter and setter. LoadItem fills it, and the
+    ''' setters and getters use it only for the serial it holds.
     ''' </summary>
     Private DataObj As guardInfo = Nothing
 
@@ -758,7 +758,7 @@ Public Class Guards_DAO
     ''' <summary>
     ''' Default property, so dao(serial) reads or writes Movedate. All the column properties follow
     ''' the same pattern. Get returns the cached record if it holds this serial and otherwise loads
-    ''' by serial. Set writes one column for that serial, then updates the cache.
+    ''' by serial. Set writes one column for that serial, then updates the cache if it holds that serial.
     ''' </summary>
     Default Public Property Movedate(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Int32
         Get
@@ -814,11 +814,9 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' If nothing or another serial was cached, the new record holds only this serial
-                ' and field. Later getters return defaults for the other fields instead of loading
-                ' from the database.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Movedate = value
+                ' If nothing or another serial was cached, the cache is left as it is, and the next
+                ' read loads from the database.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -872,8 +870,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Gtype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Gtype = value
             End If
         End Set
     End Property
@@ -927,8 +924,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Code = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Code = value
             End If
         End Set
     End Property
@@ -981,8 +977,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -1035,8 +1030,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1090,8 +1084,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Movecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movecode = value
             End If
         End Set
     End Property
@@ -1145,8 +1138,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Sidecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidecode = value
             End If
         End Set
     End Property
@@ -1200,8 +1192,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Sidename = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidename = value
             End If
         End Set
     End Property
@@ -1255,8 +1246,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Movename = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movename = value
             End If
         End Set
     End Property
@@ -1310,8 +1300,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Movetext = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -1364,8 +1353,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Safe = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Safe = value
             End If
         End Set
     End Property
@@ -1418,8 +1406,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Cc = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Cc = value
             End If
         End Set
     End Property
@@ -1473,8 +1460,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Activity = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Activity = value
             End If
         End Set
     End Property
@@ -1530,8 +1516,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1584,8 +1569,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Coin = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coin = value
             End If
         End Set
     End Property
@@ -1639,8 +1623,7 @@ Public Class Guards_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New guardInfo With {.Serial = Serial}
-                DataObj.Coinrate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coinrate = value
             End If
         End Set
     End Property
