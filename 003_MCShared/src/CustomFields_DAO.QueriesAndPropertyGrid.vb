@@ -1130,8 +1130,9 @@ Partial Public Class CustomFields_DAO
 
                             End Select
                             ' Serial 0 always inserts. The grid label is stored as Fieldname.
-                            ' SaveData reports failures in its result instead of throwing.
-                            CustomFields_DAO_Obj.SaveData(0, EntityType_, SideCode_, tmpRadProp.Label, tmpRadPropValue, GetCustomFieldTemplate_BySerial(_CustomFieldID, CustomFieldsTemplatesCache_).Datatype, Scode_, _CustomFieldID, DBTrans_)
+                            ' SaveData reports failures in its result instead of throwing, so a
+                            ' failed insert is thrown here and logged and rethrown by the Catch.
+                            If CustomFields_DAO_Obj.SaveData(0, EntityType_, SideCode_, tmpRadProp.Label, tmpRadPropValue, GetCustomFieldTemplate_BySerial(_CustomFieldID, CustomFieldsTemplatesCache_).Datatype, Scode_, _CustomFieldID, DBTrans_).Result_ <> Result.Success Then Throw New Exception("Internal Dao Error at CustomFields_DAO.SaveData, custom field " & _CustomFieldID & " was not saved")
 
                         End With
 
