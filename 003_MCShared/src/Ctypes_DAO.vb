@@ -660,8 +660,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
-                DataObj.Name = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
             End If
 
         End Set
@@ -714,8 +713,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
-                DataObj.Treecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Treecode = value
             End If
 
         End Set
@@ -768,8 +766,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
 
         End Set
@@ -822,8 +819,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
 
         End Set
@@ -876,8 +872,7 @@ Public Class Ctypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ctypeInfo With {.Serial = Serial}
-                DataObj.Parent = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Parent = value
             End If
 
         End Set
@@ -1002,15 +997,20 @@ Public Class Ctypes_DAO
 
                             Case EnumDataType.Int
 
-                                ' Int and RangeValues values are written into the SQL text as
-                                ' numbers rather than passed as parameters. A range is written as
-                                ' "From And To", for example "5 And 9".
+                                ' Int values are written into the SQL text as numbers rather than
+                                ' passed as parameters. A range's bounds go as two parameters,
+                                ' "From And To", for example "@Serial0 And @Serial1".
                                 .Append(CType(Crit.KeyValue, Integer))
 
                             Case EnumDataType.RangeValues
                                 If Add Then
                                     With DirectCast(Crit.KeyValue, RangeInfo)
-                                        filtersstr.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        Dim PName As String = "@" & GetColumnName(Crit.ColName) & PList.Count
+                                        PList.Add(New SqlClient.SqlParameter(PName, .FromValue))
+                                        filtersstr.Append(PName).Append(" And ")
+                                        PName = "@" & GetColumnName(Crit.ColName) & PList.Count
+                                        PList.Add(New SqlClient.SqlParameter(PName, .ToValue))
+                                        filtersstr.Append(PName)
                                     End With
                                 End If
 
