@@ -455,7 +455,7 @@ Public Class IMExpMoves_DAO
         End If
         Using Cmd As New SqlCommand(SQLStr.ToString, Con)
             SQLStr = Nothing
-            ' Parameters that Getfilters created for text filters are moved onto this command.
+            ' Parameters that Getfilters created for filter values are moved onto this command.
             If PList.Count > 0 Then
                 For Each Param As SqlParameter In PList
                     Cmd.Parameters.Add(Param)
@@ -1664,7 +1664,7 @@ Public Class IMExpMoves_DAO
     End Function
 
     ''' <summary>
-    ''' Turns Filters into SQL text that follows "where Serial&lt;&gt;0 " and collects text
+    ''' Turns Filters into SQL text that follows "where Serial&lt;&gt;0 " and collects value
     ''' parameters in PList. Each criterion writes, in order: its and/or, an optional "(", the
     ''' column, the operation, the value and an optional ")". A Nothing list gives an empty string.
     ''' </summary>
@@ -1734,8 +1734,8 @@ Public Class IMExpMoves_DAO
 
                         Select Case _col.DataType
                             Case EnumDataType.Txt
-                                ' Only text values go through SQL parameters. The other data types
-                                ' are written into the statement as text.
+                                ' Text, range and other values go through SQL parameters. Int and
+                                ' list values are written into the statement as text.
                                 ParamName = GetSqlParameterName(ParamsNames, GetColumnName(_col.ColName))
 
                                 If _col.Operation = EnumOperation.Contains Then ' This is a full text search case.
@@ -1763,17 +1763,24 @@ Public Class IMExpMoves_DAO
                             Case EnumDataType.RangeValues
                                 If MyBool Then
                                     With CType(_col.KeyValue, RangeInfo)
-                                        ' The pair is written as "From And To", the shape a
+                                        ' The pair is written as "@From And @To", the shape a
                                         ' between operation needs.
-                                        SQLStr.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ParamName = GetSqlParameterName(ParamsNames, GetColumnName(_col.ColName))
+                                        PList.Add(New SqlParameter("@" & ParamName, .FromValue))
+                                        SQLStr.Append("@").Append(ParamName).Append(" And ")
+                                        ParamName = GetSqlParameterName(ParamsNames, GetColumnName(_col.ColName))
+                                        PList.Add(New SqlParameter("@" & ParamName, .ToValue))
+                                        SQLStr.Append("@").Append(ParamName)
                                     End With
                                 End If
 
                             Case EnumDataType.No_DATA
 
                             Case Else
-                                ' Any other data type appends the text of KeyValue as it is.
-                                .Append(_col.KeyValue)
+                                ' Any other data type binds KeyValue as one more parameter.
+                                ParamName = GetSqlParameterName(ParamsNames, GetColumnName(_col.ColName))
+                                PList.Add(New SqlParameter("@" & ParamName, _col.KeyValue))
+                                .Append("@").Append(ParamName)
 
                         End Select
                         '--> Begin Contains Function

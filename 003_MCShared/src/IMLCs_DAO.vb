@@ -471,9 +471,9 @@ Public Class IMLCs_DAO
 #End Region
 #Region "2- Get Datatable Function"
     ''' <summary>
-    ''' Builds one SELECT from the columns, filters, grouping, sorting and paging options. Text
-    ''' filter values go in as parameters, while Int, list and range values are written into the
-    ''' text. The result tables are renamed d0, d1 and so on.
+    ''' Builds one SELECT from the columns, filters, grouping, sorting and paging options. Text,
+    ''' range and other filter values go in as parameters, while Int and list values are written
+    ''' into the text. The result tables are renamed d0, d1 and so on.
     ''' </summary>
     Public Function GetDataTable(ByVal Cols As List(Of EnumColumns),
                                  ByVal Filters As List(Of Criteria),
@@ -2141,7 +2141,7 @@ Public Class IMLCs_DAO
         Return Str.ToString
     End Function
     ''' <summary>
-    ''' Turns the criteria into text that follows Serial&lt;&gt;0 and adds the text-value parameters
+    ''' Turns the criteria into text that follows Serial&lt;&gt;0 and adds the value parameters
     ''' to PList. A Filters value of Nothing returns an empty string.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
@@ -2215,16 +2215,19 @@ Public Class IMLCs_DAO
                             Case EnumDataType.RangeValues
                                 If ShouldApply Then
                                     Dim t As RangeInfo = Crt.KeyValue
-                                    ' Range bounds are written into the text as "From And To", so
-                                    ' the criterion's operation must be one that reads correctly
+                                    ' Each bound gets its own parameter, written as "@From And @To",
+                                    ' so the criterion's operation must be one that reads correctly
                                     ' with that form.
-                                    str.Append(t.FromValue).Append(" And ").Append(t.ToValue)
+                                    PList.Add(New SqlParameter("@" & GetColumnName(Crt.ColName) & PList.Count, t.FromValue))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(Crt.ColName) & PList.Count, t.ToValue))
+                                    str.Append("@").Append(GetColumnName(Crt.ColName)).Append(PList.Count - 2).Append(" And @").Append(GetColumnName(Crt.ColName)).Append(PList.Count - 1)
                                     t = Nothing
                                 End If
                             Case EnumDataType.No_DATA
 
                             Case Else
-                                .Append(Crt.KeyValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(Crt.ColName) & PList.Count, Crt.KeyValue))
+                                .Append("@").Append(GetColumnName(Crt.ColName)).Append(PList.Count - 1)
 
                         End Select
                         Select Case Crt.Operation

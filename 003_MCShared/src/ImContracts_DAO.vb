@@ -1387,8 +1387,8 @@ Public Class ImContracts_DAO
 
 	''' <summary>
 	''' Builds the WHERE tail appended after Serial&lt;&gt;0. Each enabled filter emits its
-	''' connector, optional opening bracket, column, operation and value, then closing brackets. Txt
-	''' values go into PList as parameters, and other kinds are written into the SQL text.
+	''' connector, optional opening bracket, column, operation and value, then closing brackets. Int
+	''' and list values are written into the SQL text, and other kinds go into PList as parameters.
 	''' </summary>
 	Private Function Getfilters(Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
 		Dim FilterQuery As New StringBuilder
@@ -1450,14 +1450,17 @@ Public Class ImContracts_DAO
 							Case EnumDataType.RangeValues
 								If IsEnabled Then
 									Dim Range As RangeInfo = CType(Filter.KeyValue, RangeInfo)
-									' Example: FromValue 10 and ToValue 20 append "10 And 20"
-									' after the operation text.
-									.Append(Range.FromValue).Append(" And ").Append(Range.ToValue)
+									' Each bound gets its own parameter, named as the Txt ones are, so
+									' the text reads like "@Movedate0 And @Movedate1".
+									PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Range.FromValue))
+									PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Range.ToValue))
+									.Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 2).Append(" And @").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
 									Range = Nothing
 								End If
 							Case EnumDataType.No_DATA
 							Case Else
-								.Append(Filter.KeyValue)
+								PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue))
+								.Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
 						End Select
 
 						If Filter.Operation = EnumOperation.Contains Then .Append(")")

@@ -1243,8 +1243,8 @@ Public Class ImRequiredDocs_DAO
     ''' <summary>
     ''' Builds the tail of the where clause from Filters, in list order. For each criteria it writes
     ''' its connector, an optional opening bracket, the Contains operation and bracket when used,
-    ''' the column, the operator, the value, and any closing brackets. Txt values go in as
-    ''' parameters added to PList; all other types are written into the SQL text. Nothing or an
+    ''' the column, the operator, the value, and any closing brackets. Int and list values are
+    ''' written into the SQL text; all other types go in as parameters added to PList. Nothing or an
     ''' empty list returns an empty string.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
@@ -1314,14 +1314,17 @@ Public Class ImRequiredDocs_DAO
                             Case EnumDataType.RangeValues
                                 If ShowCondition Then 'Append only if not Auto Value []
                                     With DirectCast(c.KeyValue, RangeInfo)
-                                        ' Writes "From And To", so the criteria's operation must
-                                        ' fit a value in that form.
-                                        SqlFilters.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' Writes "@From And @To", one parameter per bound, so the
+                                        ' criteria's operation must fit a value in that form.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(c.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(c.ColName) & PList.Count, .ToValue))
+                                        SqlFilters.Append("@").Append(GetColumnName(c.ColName)).Append(PList.Count - 2).Append(" And @").Append(GetColumnName(c.ColName)).Append(PList.Count - 1)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                .Append(c.KeyValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(c.ColName) & PList.Count, c.KeyValue))
+                                .Append("@").Append(GetColumnName(c.ColName)).Append(PList.Count - 1)
                         End Select
 
                         Select Case c.Operation

@@ -1646,8 +1646,8 @@ Public Class ItemPrices_DAO
     End Function
     ''' <summary>
     ''' Turns Filters into a condition string that follows "Serial&lt;&gt;0" and adds a SqlParameter
-    ''' to PList for each text value. Filters Nothing gives an empty string. Only Txt values are
-    ''' sent as parameters; Int, list, range and other values are written into the SQL text.
+    ''' to PList for each value that is not Int or a list. Filters Nothing gives an empty string.
+    ''' Int and list values are written into the SQL text.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
         Dim Str As New StringBuilder
@@ -1715,16 +1715,24 @@ Public Class ItemPrices_DAO
                                     .Append(CInt(Contraint.KeyValue))
                                 End If
                             Case EnumDataType.RangeValues
-                                ' Writes "From And To" after the operation text; FromValue 5 and
-                                ' ToValue 10 give "5 And 10".
+                                ' Writes "From And To" after the operation text, one parameter per
+                                ' bound, named as the Txt ones are: "@Price And @Price1".
                                 If DrawCriteria = True Then 'Draw criteria if only it is enabled (have a value giving from the user)
                                     With CType(Contraint.KeyValue, RangeInfo)
-                                        Str.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        PName = GetSqlParameterName(ParamsNames, GetColumnName(Contraint.ColName))
+                                        PList.Add(New SqlClient.SqlParameter("@" & PName, .FromValue))
+                                        Str.Append("@").Append(PName).Append(" And ")
+                                        PName = GetSqlParameterName(ParamsNames, GetColumnName(Contraint.ColName))
+                                        PList.Add(New SqlClient.SqlParameter("@" & PName, .ToValue))
+                                        Str.Append("@").Append(PName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                                 ' NO DATA CRITERIA
-                            Case Else : .Append(Contraint.KeyValue)
+                            Case Else
+                                PName = GetSqlParameterName(ParamsNames, GetColumnName(Contraint.ColName))
+                                PList.Add(New SqlClient.SqlParameter("@" & PName, Contraint.KeyValue))
+                                .Append("@").Append(PName)
                         End Select
                         Select Case Contraint.Operation
                             Case EnumOperation.Contains

@@ -679,13 +679,17 @@ Public Class ItemsAddOns_DAO
                             Case EnumDataType.RangeValues
                                 If pass Then
                                     With CType(C.KeyValue, RangeInfo)
-                                        ' The range bounds are appended as text with " And "
+                                        ' Each range bound gets its own parameter, with " And "
                                         ' between them.
-                                        SqlStr.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        PList.Add(New SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, .ToValue))
+                                        SqlStr.Append("@").Append(GetColumnName(C.ColName)).Append(PList.Count - 2).Append(" And @").Append(GetColumnName(C.ColName)).Append(PList.Count - 1)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
-                            Case Else : .Append(C.KeyValue)
+                            Case Else
+                                PList.Add(New SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, C.KeyValue))
+                                .Append("@").Append(GetColumnName(C.ColName)).Append(PList.Count - 1)
                         End Select
 
                         Select Case C.Operation

@@ -1244,7 +1244,7 @@ Private Function GetSortQuery(ByVal SortCols As List(Of SortColumn), Optional By
 	Return Sbuild.ToString
 End Function
 ''' <summary>
-''' Turns Filters into SQL appended after the WHERE clause, adding text parameters to PList. Each
+''' Turns Filters into SQL appended after the WHERE clause, adding value parameters to PList. Each
 ''' condition writes its And/Or first, then an opening bracket, the column, the operator and the
 ''' value, then a closing bracket. Empty_ writes no joiner. A RangeValues filter whose range is
 ''' disabled is skipped whole, joiner and brackets included, so a bracket must not sit on a filter
@@ -1297,9 +1297,9 @@ Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As L
 									PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, FItm.KeyValue.ToString))
 							End Select
 							.Append("@").Append(GetColumnName(FItm.ColName)).Append(PList.Count - 1)
-						' List, Int, range and other values go into the SQL text as written, not
-						' as parameters. For a range, FromValue 5 and ToValue 9 give "5 And 9"
-						' after the operator.
+						' List and Int values go into the SQL text as written, not as parameters.
+						' Range bounds and other values get parameters named as the Txt ones, so a
+						' range gives "@Itemcode0 And @Itemcode1" after the operator.
 						Case SoftexDAO.EnumDataType.ListOfInteger
 							.Append(GetSerialsStrFromList(CType(FItm.KeyValue, List(Of Integer))))
 						Case SoftexDAO.EnumDataType.Int
@@ -1307,12 +1307,15 @@ Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As L
 						Case SoftexDAO.EnumDataType.RangeValues
                             If ApplyFilter Then
                                 Dim RInfo As RangeInfo = CType(FItm.KeyValue, RangeInfo)
-                                Sbuild.Append(RInfo.FromValue).Append(" And ").Append(RInfo.ToValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, RInfo.FromValue))
+                                PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, RInfo.ToValue))
+                                Sbuild.Append("@").Append(GetColumnName(FItm.ColName)).Append(PList.Count - 2).Append(" And @").Append(GetColumnName(FItm.ColName)).Append(PList.Count - 1)
                                 RInfo = Nothing
                             End If
 						Case SoftexDAO.EnumDataType.No_DATA
 						Case Else
-							.Append(FItm.KeyValue)
+							PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, FItm.KeyValue))
+							.Append("@").Append(GetColumnName(FItm.ColName)).Append(PList.Count - 1)
 					End Select
 					Select Case FItm.Operation
 						Case EnumOperation.Contains

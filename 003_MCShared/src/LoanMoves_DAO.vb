@@ -1130,21 +1130,24 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                                 .Append(GetSerialsStrFromList(CType(Cr.KeyValue, List(Of Integer))))
 
                             Case EnumDataType.Int
-                                ' Int, list and all other non-Txt values are written into the SQL
-                                ' text itself, not passed as parameters.
+                                ' Int and list values are written into the SQL text itself, not
+                                ' passed as parameters.
                                 .Append(CType(Cr.KeyValue, Integer))
                             Case EnumDataType.RangeValues
                                 If IncludeItem Then
                                     Dim Rang As RangeInfo = CType(Cr.KeyValue, RangeInfo)
-                                    ' Range values follow the operation text as "From And To". For
-                                    ' example, 10 and 20 become "10 And 20".
-                                    Str.Append(Rang.FromValue).Append(" And ").Append(Rang.ToValue)
+                                    ' Range values follow the operation text as "From And To", one
+                                    ' parameter each, for example "@Movedate0 And @Movedate1".
+                                    PList.Add(New SqlClient.SqlParameter("@" & Me.GetColumnName(Cr.ColName) & PList.Count, Rang.FromValue))
+                                    PList.Add(New SqlClient.SqlParameter("@" & Me.GetColumnName(Cr.ColName) & PList.Count, Rang.ToValue))
+                                    Str.Append("@").Append(Me.GetColumnName(Cr.ColName)).Append(PList.Count - 2).Append(" And @").Append(Me.GetColumnName(Cr.ColName)).Append(PList.Count - 1)
                                     Rang = Nothing
                                 End If
                             Case EnumDataType.No_DATA
                                 'Do Nothing
                             Case Else
-                                .Append(Cr.KeyValue)
+                                PList.Add(New SqlClient.SqlParameter("@" & Me.GetColumnName(Cr.ColName) & PList.Count, Cr.KeyValue))
+                                .Append("@").Append(Me.GetColumnName(Cr.ColName)).Append(PList.Count - 1)
                         End Select
 
                         Select Case Cr.Operation

@@ -1056,14 +1056,17 @@ Implements IDisposable
                             Case EnumDataType.RangeValues
                                 If Blnapply Then
                                     With CType(Filter.KeyValue, RangeInfo)
-                                        ' Emits "from And to", for example "100 And 500", directly
-                                        ' after the operator text written above.
-                                        Res.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' Emits two parameters, for example "@Code0 And @Code1",
+                                        ' directly after the operator text written above.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, .ToValue))
+                                        Res.Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 2).Append(" And @").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                .Append(Filter.KeyValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue))
+                                .Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                         End Select
                         Select Case Filter.Operation
                             Case EnumOperation.Contains : .Append(")")
