@@ -840,10 +840,9 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' With no cached record, a blank one is created holding only this field. Later
-                ' gets of other fields then return defaults instead of loading.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Movedate = value
+                ' Only a cached record with this Serial is changed. Otherwise the cache is
+                ' left as it is, and the next get loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -892,8 +891,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Lc = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Lc = value
             End If
         End Set
     End Property
@@ -942,8 +940,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Movetext = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -992,8 +989,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Amount = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Amount = value
             End If
         End Set
     End Property
@@ -1042,8 +1038,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Coin = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coin = value
             End If
         End Set
     End Property
@@ -1092,8 +1087,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Coinrate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coinrate = value
             End If
         End Set
     End Property
@@ -1142,8 +1136,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1192,8 +1185,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1242,8 +1234,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Imetype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Imetype = value
             End If
         End Set
     End Property
@@ -1292,8 +1283,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Safemove = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Safemove = value
             End If
         End Set
     End Property
@@ -1342,8 +1332,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Bankmove = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Bankmove = value
             End If
         End Set
     End Property
@@ -1392,8 +1381,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Guard = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Guard = value
             End If
         End Set
     End Property
@@ -1442,8 +1430,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Adjustment = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Adjustment = value
             End If
         End Set
     End Property
@@ -1492,8 +1479,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.IMExpClassType = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.IMExpClassType = value
             End If
         End Set
     End Property
@@ -1542,8 +1528,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.AdjMoveID = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.AdjMoveID = value
             End If
         End Set
     End Property
@@ -1592,8 +1577,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Document = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Document = value
             End If
         End Set
     End Property

@@ -870,8 +870,8 @@ Public Class IMLCs_DAO
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            ' The cache holds a single record. When DataObj holds this Serial, set by LoadItem or by
-            ' any setter, the cached value is returned.
+            ' The cache holds a single record. When DataObj holds this Serial, set by LoadItem, the
+            ' cached value is returned.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             Else
@@ -923,10 +923,9 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' When nothing is cached yet, the setter creates a blank record. Later getters
-                ' then return defaults for every other field instead of loading the row.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Name = value
+                ' Only a cached record with this Serial is changed. Otherwise the cache is
+                ' left as it is, and the next get loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
             End If
         End Set
     End Property
@@ -981,8 +980,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Supplierinvoiceno = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Supplierinvoiceno = value
             End If
         End Set
     End Property
@@ -1037,8 +1035,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Supplierproformano = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Supplierproformano = value
             End If
         End Set
     End Property
@@ -1093,8 +1090,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -1149,8 +1145,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Bank = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Bank = value
             End If
         End Set
     End Property
@@ -1205,8 +1200,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Estfreightdate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Estfreightdate = value
             End If
         End Set
     End Property
@@ -1261,8 +1255,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Actualfreightdate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Actualfreightdate = value
             End If
         End Set
     End Property
@@ -1317,8 +1310,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Blno = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Blno = value
             End If
         End Set
     End Property
@@ -1373,8 +1365,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Ffname = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Ffname = value
             End If
         End Set
     End Property
@@ -1429,8 +1420,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Sealinename = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sealinename = value
             End If
         End Set
     End Property
@@ -1485,8 +1475,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Loadingport = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Loadingport = value
             End If
         End Set
     End Property
@@ -1541,8 +1530,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Arrivalport = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Arrivalport = value
             End If
         End Set
     End Property
@@ -1597,8 +1585,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Coinrate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coinrate = value
             End If
         End Set
     End Property
@@ -1653,8 +1640,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Customsbroker = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Customsbroker = value
             End If
         End Set
     End Property
@@ -1709,8 +1695,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Country = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Country = value
             End If
         End Set
     End Property
@@ -1765,8 +1750,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Customsdocno = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Customsdocno = value
             End If
         End Set
     End Property
@@ -1821,8 +1805,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Estdeliverydate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Estdeliverydate = value
             End If
         End Set
     End Property
@@ -1877,8 +1860,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Actualdeliverydate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Actualdeliverydate = value
             End If
         End Set
     End Property
@@ -1933,8 +1915,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Imcontract = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Imcontract = value
             End If
         End Set
     End Property
@@ -1989,8 +1970,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
@@ -2046,8 +2026,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -2102,8 +2081,7 @@ Public Class IMLCs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMLCInfo With {.Serial = Serial}
-                DataObj.Status = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = value
             End If
         End Set
     End Property

@@ -823,12 +823,11 @@ Public Class ImConItems_DAO
             ' A failed update throws above, so this runs only after a successful update or when
             ' UpdateDB is False.
             If UpdateInternalObj Then
-                ' A new object gets only this field. Later getters return it with default values
-                ' for the other fields and no longer load the row.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImConItemInfo() With {.Serial = Serial}
+                ' Only a cached object with this Serial is changed. Otherwise the cache is
+                ' left as it is, and the next get loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Itemcode = value
                 End If
-                DataObj.Itemcode = value
             End If
         End Set
     End Property
@@ -886,10 +885,9 @@ Public Class ImConItems_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImConItemInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Qty = value
                 End If
-                DataObj.Qty = value
             End If
         End Set
     End Property
@@ -944,10 +942,9 @@ Public Class ImConItems_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImConItemInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Packsize = value
                 End If
-                DataObj.Packsize = value
             End If
         End Set
     End Property
@@ -1002,10 +999,9 @@ Public Class ImConItems_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImConItemInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Packcode = value
                 End If
-                DataObj.Packcode = value
             End If
         End Set
     End Property
@@ -1060,10 +1056,9 @@ Public Class ImConItems_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImConItemInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Weight = value
                 End If
-                DataObj.Weight = value
             End If
         End Set
     End Property
@@ -1118,10 +1113,9 @@ Public Class ImConItems_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImConItemInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Volume = value
                 End If
-                DataObj.Volume = value
             End If
         End Set
     End Property
@@ -1176,10 +1170,9 @@ Public Class ImConItems_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImConItemInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Remarks = value
                 End If
-                DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -1236,10 +1229,9 @@ Public Class ImConItems_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImConItemInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Servernow = value
                 End If
-                DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1294,10 +1286,9 @@ Public Class ImConItems_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImConItemInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Scode = value
                 End If
-                DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1352,10 +1343,9 @@ Public Class ImConItems_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImConItemInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Lc = value
                 End If
-                DataObj.Lc = value
             End If
         End Set
     End Property
@@ -1410,10 +1400,9 @@ Public Class ImConItems_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImConItemInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Container = value
                 End If
-                DataObj.Container = value
             End If
         End Set
     End Property

@@ -809,12 +809,11 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' If nothing was cached, a new object is made with only this field set. The other
-                ' getters then return defaults instead of loading the row.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImContainerInfo() With {.Serial = Serial}
+                ' Only a cached object with this Serial is changed. Otherwise the cache is
+                ' left as it is, and the next get loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Containerno = Value
                 End If
-                DataObj.Containerno = Value
             End If
         End Set
     End Property
@@ -875,10 +874,9 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImContainerInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Lc = Value
                 End If
-                DataObj.Lc = Value
             End If
         End Set
     End Property
@@ -939,10 +937,9 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImContainerInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Scode = Value
                 End If
-                DataObj.Scode = Value
             End If
         End Set
     End Property
@@ -1003,10 +1000,9 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImContainerInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Servernow = Value
                 End If
-                DataObj.Servernow = Value
             End If
         End Set
     End Property
@@ -1067,10 +1063,9 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImContainerInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Packinglistno = Value
                 End If
-                DataObj.Packinglistno = Value
             End If
         End Set
     End Property
@@ -1131,10 +1126,9 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImContainerInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Markings = Value
                 End If
-                DataObj.Markings = Value
             End If
         End Set
     End Property
@@ -1195,10 +1189,9 @@ Public Class ImContainers_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ImContainerInfo() With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Remarks = Value
                 End If
-                DataObj.Remarks = Value
             End If
         End Set
     End Property

@@ -4,7 +4,7 @@ Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' Each call opens and disposes its own connection unless given a transaction. The instance keeps
-''' one cached ImContractInfo, DataObj, which LoadItem and the field property setters replace or
+''' one cached ImContractInfo, DataObj, which LoadItem replaces and the field property setters
 ''' change.
 ''' </summary>
 Public Class ImContracts_DAO
@@ -715,12 +715,11 @@ Public Class ImContracts_DAO
                 End Using
             End If
 
-            ' The cache is updated only after a successful write or when UpdateDB is False. If
-            ' nothing was cached for this Serial, a new object holds only this field and Serial,
-            ' with defaults elsewhere.
+            ' The cache is updated only after a successful write or when UpdateDB is False, and
+            ' only when it holds this Serial. Otherwise it is left as it is, and the next get
+            ' loads the row.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
-                DataObj.Scode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = Value
             End If
 
         End Set
@@ -788,8 +787,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
-                DataObj.Movedate = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movedate = Value
             End If
 
         End Set
@@ -853,8 +851,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
-                DataObj.Coin = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coin = Value
             End If
 
         End Set
@@ -918,8 +915,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
-                DataObj.Coinrate = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coinrate = Value
             End If
 
         End Set
@@ -983,8 +979,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
-                DataObj.Remarks = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = Value
             End If
 
         End Set
@@ -1048,8 +1043,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
-                DataObj.Name = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = Value
             End If
 
         End Set
@@ -1113,8 +1107,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
-                DataObj.Code = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Code = Value
             End If
 
         End Set
@@ -1178,8 +1171,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
-                DataObj.Status = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = Value
             End If
 
         End Set
@@ -1243,8 +1235,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
-                DataObj.Servernow = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = Value
             End If
 
         End Set
@@ -1308,8 +1299,7 @@ Public Class ImContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImContractInfo With {.Serial = Serial}
-                DataObj.Supplier = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Supplier = Value
             End If
 
         End Set

@@ -768,10 +768,9 @@ Partial Public Class ImItems_DAO
 
             ' The cache is updated after a successful write, and also when UpdateDB is False.
             If UpdateInternalObj Then
-                ' A new cache object carries only this field and Serial. Its other fields stay at
-                ' their defaults, and later getters return those defaults.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Itemcode = Value
+                ' Only a cache that holds this Serial is changed. Otherwise it is left as it is, and
+                ' the next get loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemcode = Value
             End If
         End Set
     End Property
@@ -828,8 +827,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Price = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Price = Value
             End If
         End Set
     End Property
@@ -886,8 +884,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Qty = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Qty = Value
             End If
         End Set
     End Property
@@ -944,8 +941,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Qty2 = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Qty2 = Value
             End If
         End Set
     End Property
@@ -1002,8 +998,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Remarks = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = Value
             End If
         End Set
     End Property
@@ -1060,8 +1055,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Sidetype = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidetype = Value
             End If
         End Set
     End Property
@@ -1118,8 +1112,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Sidecode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidecode = Value
             End If
         End Set
     End Property
@@ -1176,8 +1169,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Packsize = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Packsize = Value
             End If
         End Set
     End Property
@@ -1234,8 +1226,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Packcode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Packcode = Value
             End If
         End Set
     End Property

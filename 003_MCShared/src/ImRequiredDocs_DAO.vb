@@ -5,8 +5,8 @@ Public Class ImRequiredDocs_DAO
     Inherits SoftexDAO
     Implements IDisposable
     ''' <summary>
-    ''' Cached copy of the last row loaded or written through the column properties. All those
-    ''' properties share it, and use it only for its own Serial.
+    ''' Cached copy of the last row loaded, changed by writes through the column properties.
+    ''' All those properties share it, and use it only for its own Serial.
     ''' </summary>
     Private DataObj As ImRequiredDocInfo = Nothing
 #Region "Constructor"
@@ -699,10 +699,9 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             ' A failed database write throws above, so the cache is not updated then. A cache
-            ' created here has every other field at its default.
+            ' that holds another Serial, or none, is left as it is.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
-                DataObj.Contract = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Contract = value
             End If
         End Set
     End Property
@@ -752,8 +751,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -803,8 +801,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
@@ -855,8 +852,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -906,8 +902,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
-                DataObj.LC = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.LC = value
             End If
         End Set
     End Property
@@ -957,8 +952,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
-                DataObj.Duedate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Duedate = value
             End If
         End Set
     End Property
@@ -1008,8 +1002,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
-                DataObj.Movedate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -1059,8 +1052,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
-                DataObj.Status = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = value
             End If
         End Set
     End Property
@@ -1110,8 +1102,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
-                DataObj.Opremarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Opremarks = value
             End If
         End Set
     End Property
@@ -1161,8 +1152,7 @@ Public Class ImRequiredDocs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImRequiredDocInfo With {.Serial = Serial}
-                DataObj.DocName = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.DocName = value
             End If
         End Set
     End Property

@@ -15,8 +15,8 @@ Public Class Income_DAO
 
     End Sub
     ''' <summary>
-    ''' One cached record for the whole instance, not one per serial. LoadItem and the property
-    ''' setters replace or change it; Dispose clears it.
+    ''' One cached record for the whole instance, not one per serial. LoadItem replaces it, the
+    ''' property setters change it, and Dispose clears it.
     ''' </summary>
     Private DataObj As IncomeInfo = Nothing
     ''' <summary>
@@ -738,13 +738,6 @@ Public Class Income_DAO
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Movedate = Value
-                Else
-
-                    ' A cache created here holds only this field and Serial. Later getters for this
-                    ' Serial return its defaults for every other field instead of loading from the
-                    ' database.
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
-                    Me.DataObj.Movedate = Value
                 End If
             End If
         End Set
@@ -803,10 +796,6 @@ Public Class Income_DAO
             End If
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
-                    Me.DataObj.Itype = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Itype = Value
                 End If
             End If
@@ -871,10 +860,6 @@ Public Class Income_DAO
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Movetext = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
-                    Me.DataObj.Movetext = Value
                 End If
             End If
         End Set
@@ -933,10 +918,6 @@ Public Class Income_DAO
             End If
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
-                    Me.DataObj.Safemove = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Safemove = Value
                 End If
             End If
@@ -997,10 +978,6 @@ Public Class Income_DAO
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Guard = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
-                    Me.DataObj.Guard = Value
                 End If
             End If
         End Set
@@ -1059,10 +1036,6 @@ Public Class Income_DAO
             End If
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
-                    Me.DataObj.Bankmove = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Bankmove = Value
                 End If
             End If
@@ -1123,10 +1096,6 @@ Public Class Income_DAO
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Amount = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
-                    Me.DataObj.Amount = Value
                 End If
             End If
         End Set
@@ -1185,10 +1154,6 @@ Public Class Income_DAO
             End If
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
-                    Me.DataObj.Coin = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Coin = Value
                 End If
             End If
@@ -1249,10 +1214,6 @@ Public Class Income_DAO
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Coinrate = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
-                    Me.DataObj.Coinrate = Value
                 End If
             End If
         End Set
@@ -1312,10 +1273,6 @@ Public Class Income_DAO
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Cc = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
-                    Me.DataObj.Cc = Value
                 End If
             End If
         End Set
@@ -1374,10 +1331,6 @@ Public Class Income_DAO
             End If
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
-                    Me.DataObj.Activity = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Activity = Value
                 End If
             End If
@@ -1443,10 +1396,6 @@ Public Class Income_DAO
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
                     Me.DataObj.Servernow = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
-                    Me.DataObj.Servernow = Value
                 End If
             End If
         End Set
@@ -1500,10 +1449,6 @@ Public Class Income_DAO
             End If
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
-                    Me.DataObj.Adjustment = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Adjustment = Value
                 End If
             End If
@@ -1563,10 +1508,6 @@ Public Class Income_DAO
             End If
             If UpdateInternalObj Then
                 If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
-                    Me.DataObj.Document = Value
-                Else
-
-                    Me.DataObj = New IncomeInfo() With {.Serial = Serial}
                     Me.DataObj.Document = Value
                 End If
             End If

@@ -10,8 +10,8 @@ Public Class ItemMoves_DAO
     Implements IDisposable
 
     ''' <summary>
-    ''' The single cached row behind every column property: the row LoadItem last stored, or the
-    ''' fields a setter last wrote. A getter returns from it only for its own Serial.
+    ''' The single cached row behind every column property: the row LoadItem last stored, with the
+    ''' fields setters wrote to it since. A getter returns from it only for its own Serial.
     ''' </summary>
     Private DataObj As itemmoveInfo = Nothing
 
@@ -979,12 +979,9 @@ Public Class ItemMoves_DAO
             ' The cache is updated only after a successful write, or when UpdateDB is False; a
             ' failed write throws above.
             If UpdateInternalObj Then
-                ' With an empty cache, a setter creates a blank object that holds only this one
-                ' field. After that, getters for the other columns return the defaults (0, "" or
-                ' the default Date) rather than loading the row, because the cache is no longer
-                ' empty.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Movedate = value
+                ' Only a cache that holds this Serial is changed. Otherwise it is left as it is, and
+                ' the next get loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -1041,8 +1038,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Store = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Store = value
             End If
         End Set
     End Property
@@ -1099,8 +1095,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Itemcode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemcode = value
             End If
         End Set
     End Property
@@ -1157,8 +1152,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Qtyin = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Qtyin = value
             End If
         End Set
     End Property
@@ -1215,8 +1209,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Qtyout = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Qtyout = value
             End If
         End Set
     End Property
@@ -1273,8 +1266,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Price = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Price = value
             End If
         End Set
     End Property
@@ -1331,8 +1323,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Document = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Document = value
             End If
         End Set
     End Property
@@ -1389,8 +1380,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Posdoc = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Posdoc = value
             End If
         End Set
     End Property
@@ -1447,8 +1437,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Movecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movecode = value
             End If
         End Set
     End Property
@@ -1505,8 +1494,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Salestaxes = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Salestaxes = value
             End If
         End Set
     End Property
@@ -1564,8 +1552,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Movetext = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -1622,8 +1609,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Addvalue = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Addvalue = value
             End If
         End Set
     End Property
@@ -1681,8 +1667,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Batchno = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Batchno = value
             End If
         End Set
     End Property
@@ -1739,8 +1724,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Discount = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Discount = value
             End If
         End Set
     End Property
@@ -1798,8 +1782,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Discountprecentage = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Discountprecentage = value
             End If
         End Set
     End Property
@@ -1857,8 +1840,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -1915,8 +1897,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Qty2in = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Qty2in = value
             End If
         End Set
     End Property
@@ -1973,8 +1954,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Qty2out = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Qty2out = value
             End If
         End Set
     End Property
@@ -2031,8 +2011,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Relateditem = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Relateditem = value
             End If
         End Set
     End Property
@@ -2089,8 +2068,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Packsize = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Packsize = value
             End If
         End Set
     End Property
@@ -2147,8 +2125,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Packcode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Packcode = value
             End If
         End Set
     End Property
@@ -2205,8 +2182,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Worker = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Worker = value
             End If
         End Set
     End Property
@@ -2263,8 +2239,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Avgbprice = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Avgbprice = value
             End If
         End Set
     End Property
@@ -2322,8 +2297,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -2380,8 +2354,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.Rentalcontract = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Rentalcontract = value
             End If
         End Set
     End Property
@@ -2438,8 +2411,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.LinkedTransType = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.LinkedTransType = value
             End If
         End Set
     End Property
@@ -2496,8 +2468,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.LinkedTransID = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.LinkedTransID = value
             End If
         End Set
     End Property
@@ -2554,8 +2525,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.C1 = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.C1 = value
             End If
         End Set
     End Property
@@ -2612,8 +2582,7 @@ Public Class ItemMoves_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemmoveInfo() With {.Serial = Serial}
-                DataObj.C2 = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.C2 = value
             End If
         End Set
     End Property

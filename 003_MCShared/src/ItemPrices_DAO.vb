@@ -849,15 +849,13 @@ Public Class ItemPrices_DAO
                 End Using
 
             End If
-            ' The cache is updated only after a successful write or when UpdateDB is False. When
-            ' there was no cache for this Serial, a new ItemPriceInfo is created with only this
-            ' field set. Later gets of the other fields then return their defaults instead of
-            ' loading the row.
+            ' The cache is updated only after a successful write or when UpdateDB is False, and
+            ' only when it holds this Serial. Otherwise it is left as it is, and the next get
+            ' loads the row.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Startdatetime = value
                 End If
-                DataObj.Startdatetime = value
             End If
         End Set
     End Property
@@ -916,10 +914,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Enddatetime = value
                 End If
-                DataObj.Enddatetime = value
             End If
         End Set
     End Property
@@ -978,10 +975,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Itemcode = value
                 End If
-                DataObj.Itemcode = value
             End If
         End Set
     End Property
@@ -1040,10 +1036,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Status = value
                 End If
-                DataObj.Status = value
             End If
         End Set
     End Property
@@ -1102,10 +1097,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Price = value
                 End If
-                DataObj.Price = value
             End If
         End Set
     End Property
@@ -1164,10 +1158,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Fromqty = value
                 End If
-                DataObj.Fromqty = value
             End If
         End Set
     End Property
@@ -1226,10 +1219,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Toqty = value
                 End If
-                DataObj.Toqty = value
             End If
         End Set
     End Property
@@ -1288,10 +1280,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Packname = value
                 End If
-                DataObj.Packname = value
             End If
         End Set
     End Property
@@ -1350,10 +1341,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Discount = value
                 End If
-                DataObj.Discount = value
             End If
         End Set
     End Property
@@ -1412,10 +1402,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Offertype = value
                 End If
-                DataObj.Offertype = value
             End If
         End Set
     End Property
@@ -1473,10 +1462,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.C1 = value
                 End If
-                DataObj.C1 = value
             End If
         End Set
     End Property
@@ -1534,10 +1522,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.C2 = value
                 End If
-                DataObj.C2 = value
             End If
         End Set
     End Property

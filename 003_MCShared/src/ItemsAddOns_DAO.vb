@@ -2,7 +2,7 @@ Imports System.Text
 Imports System.Data.SqlClient
 
 ''' <summary>
-''' Data access for the ItemsAddOns table. The last record loaded or set is cached in DataObj, and
+''' Data access for the ItemsAddOns table. The last record loaded is cached in DataObj, and
 ''' the indexed properties read that cache.
 ''' </summary>
 Public Class ItemsAddOns_DAO
@@ -503,8 +503,7 @@ Public Class ItemsAddOns_DAO
             ' The cache is updated after a successful database write, and also when UpdateDB is
             ' False, so then it can differ from the stored row.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ItemsAddOnInfo With {.Serial = Serial}
-                DataObj.Itemcode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemcode = value
             End If
         End Set
     End Property
@@ -539,8 +538,7 @@ Public Class ItemsAddOns_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ItemsAddOnInfo With {.Serial = Serial}
-                DataObj.Status = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = value
             End If
         End Set
     End Property
@@ -575,8 +573,7 @@ Public Class ItemsAddOns_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ItemsAddOnInfo With {.Serial = Serial}
-                DataObj.Name = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
             End If
         End Set
     End Property

@@ -14,8 +14,8 @@ Public Class Items_PriceChangesLog_DAO
 
 #Region "Internal OBJ"
     ''' <summary>
-    ''' Cache read by the field properties. LoadItem and the property setters set it, and Dispose
-    ''' clears it.
+    ''' Cache read by the field properties. LoadItem sets it, the property setters change it, and
+    ''' Dispose clears it.
     ''' </summary>
     Private DataObj As Items_PriceChangesLogInfo = Nothing
 #End Region
@@ -709,12 +709,11 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' With no cached object a new one is created holding only this field. Later reads
-                ' of the other fields then return its zero defaults instead of loading the row.
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
-                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
+                ' Only a cached object with this Serial is changed. Otherwise the cache is
+                ' left as it is, and the next read loads the row.
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
+                    Me.DataObj.Itemcode = value
                 End If
-                Me.DataObj.Itemcode = value
             End If
         End Set
     End Property
@@ -764,10 +763,9 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
-                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
+                    Me.DataObj.FieldType = value
                 End If
-                Me.DataObj.FieldType = value
             End If
         End Set
     End Property
@@ -814,10 +812,9 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
-                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
+                    Me.DataObj.Servernowx = value
                 End If
-                Me.DataObj.Servernowx = value
             End If
         End Set
     End Property
@@ -864,10 +861,9 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
-                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
+                    Me.DataObj.Originalfieldvalue = value
                 End If
-                Me.DataObj.Originalfieldvalue = value
             End If
         End Set
     End Property
@@ -914,10 +910,9 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
-                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
+                    Me.DataObj.Newfieldvalue = value
                 End If
-                Me.DataObj.Newfieldvalue = value
             End If
         End Set
     End Property
@@ -964,10 +959,9 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
-                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
+                    Me.DataObj.Scode = value
                 End If
-                Me.DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1014,10 +1008,9 @@ Public Class Items_PriceChangesLog_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
-                    Me.DataObj = New Items_PriceChangesLogInfo With {.Serial = Serial}
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
+                    Me.DataObj.Servernow = value
                 End If
-                Me.DataObj.Servernow = value
             End If
         End Set
     End Property

@@ -11,7 +11,7 @@ Imports System.Text.RegularExpressions
 ''' </summary>
 Public Class Items_c1c2_Setup_DAO : Inherits SoftexDAO  : Implements IDisposable
 ''' <summary>
-''' Cache of the last record loaded through LoadItem or written through a property setter. The
+''' Cache of the last record loaded through LoadItem, changed by the property setters. The
 ''' property getters return from it only when it holds the Serial they are given.
 ''' </summary>
 Private DataObj As Items_c1c2_SetupInfo = Nothing
@@ -709,8 +709,7 @@ Default Public Property [Itemcode] (ByVal Serial As Integer, Optional ByVal Upda
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Itemcode = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemcode = Value
 		End If
 	End Set
 End Property
@@ -761,8 +760,7 @@ Public Property [SideType] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.SideType = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.SideType = Value
 		End If
 	End Set
 End Property
@@ -813,8 +811,7 @@ Public Property [Sidecode] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Sidecode = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidecode = Value
 		End If
 	End Set
 End Property
@@ -865,8 +862,7 @@ Public Property [BuyPriceModifier] (ByVal Serial As Integer, Optional ByVal Upda
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.BuyPriceModifier = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.BuyPriceModifier = Value
 		End If
 	End Set
 End Property
@@ -917,8 +913,7 @@ Public Property [SellPrice1Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.SellPrice1Modifier = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.SellPrice1Modifier = Value
 		End If
 	End Set
 End Property
@@ -969,8 +964,7 @@ Public Property [SellPrice2Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.SellPrice2Modifier = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.SellPrice2Modifier = Value
 		End If
 	End Set
 End Property
@@ -1021,8 +1015,7 @@ Public Property [Sellprice3Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Sellprice3Modifier = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice3Modifier = Value
 		End If
 	End Set
 End Property
@@ -1073,8 +1066,7 @@ Public Property [Sellprice4modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Sellprice4modifier = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice4modifier = Value
 		End If
 	End Set
 End Property
@@ -1125,8 +1117,7 @@ Public Property [Scode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boo
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Scode = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = Value
 		End If
 	End Set
 End Property
@@ -1177,8 +1168,7 @@ Public Property [Displayorder] (ByVal Serial As Integer, Optional ByVal UpdateDB
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Displayorder = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Displayorder = Value
 		End If
 	End Set
 End Property

@@ -753,8 +753,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Lc = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Lc = value
             End If
 
 
@@ -818,8 +817,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Imetype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Imetype = value
             End If
 
 
@@ -883,8 +881,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Imexpcategory = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Imexpcategory = value
             End If
 
 
@@ -948,8 +945,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Amount = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Amount = value
             End If
 
 
@@ -1013,8 +1009,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Estamount = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Estamount = value
             End If
 
 
@@ -1078,8 +1073,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
 
 
@@ -1143,8 +1137,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
 
 
@@ -1208,8 +1201,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Precentage = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Precentage = value
             End If
 
 
@@ -1273,8 +1265,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Qty = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Qty = value
             End If
 
 
@@ -1338,8 +1329,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Itemcode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemcode = value
             End If
 
 
@@ -1403,8 +1393,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Packsize = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Packsize = value
             End If
 
 
@@ -1468,8 +1457,7 @@ Packcode As Int32) As LCExpDetailInfo
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LCExpDetailInfo With {.Serial = Serial}
-                DataObj.Packcode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Packcode = value
             End If
 
 

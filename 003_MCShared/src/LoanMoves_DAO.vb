@@ -6,8 +6,8 @@ Public Class LoanMoves_DAO
     Implements IDisposable
 
     ''' <summary>
-    ''' Cached row read by the column property getters. LoadItem and the property setters fill it,
-    ''' and Dispose clears it.
+    ''' Cached row read by the column property getters. LoadItem fills it, the property setters
+    ''' change it, and Dispose clears it.
     ''' </summary>
     Private DataObj As LoanMoveInfo = Nothing
     Private disposedValue As Boolean = False
@@ -671,10 +671,9 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                 End Using
             End If
             If UpdateInternalObj Then
-                ' With nothing cached, a blank row is created. Later getters for other columns
-                ' then return defaults, not database values, until LoadItem runs again.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
-                DataObj.Movedate = value
+                ' Only a cached row with this Serial is changed. Otherwise the cache is
+                ' left as it is, and the next get loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -716,8 +715,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
-                DataObj.Movetext = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -755,8 +753,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
-                DataObj.Safemove = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Safemove = value
             End If
         End Set
     End Property
@@ -794,8 +791,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
-                DataObj.Loan = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Loan = value
             End If
         End Set
     End Property
@@ -833,8 +829,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
-                DataObj.Payment = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Payment = value
             End If
         End Set
     End Property
@@ -872,8 +867,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
-                DataObj.Loancode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Loancode = value
             End If
         End Set
     End Property
@@ -911,8 +905,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
-                DataObj.Movecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movecode = value
             End If
         End Set
     End Property
@@ -950,8 +943,7 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanMoveInfo With {.Serial = Serial}
-                DataObj.Adjustment = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Adjustment = value
             End If
         End Set
     End Property

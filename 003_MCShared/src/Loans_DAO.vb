@@ -648,11 +648,10 @@ Implements IDisposable
                 End Using
             End If
             ' Runs only when the write above succeeded or UpdateDB is False. On an empty cache, or
-            ' one holding another Serial, it creates a blank LoanInfo holding only this field, so
-            ' later getters return defaults for the other fields instead of loading the row.
+            ' one holding another Serial, it leaves the cache as it is, so the next get loads the
+            ' row.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Name = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
             End If
         End Set
     End Property
@@ -700,8 +699,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Status = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = value
             End If
         End Set
     End Property
@@ -745,8 +743,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -790,8 +787,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Code = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Code = value
             End If
         End Set
     End Property
@@ -835,8 +831,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Branch = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Branch = value
             End If
         End Set
     End Property
@@ -880,8 +875,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
@@ -925,8 +919,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property

@@ -5,8 +5,8 @@ Partial Public Class items_DAO
     Implements IDisposable
 
     ''' <summary>
-    ''' The single cached item. LoadItem and every property setter may replace or change it, and the
-    ''' getters read it before going to the database.
+    ''' The single cached item. LoadItem may replace it, every property setter may change it,
+    ''' and the getters read it before going to the database.
     ''' </summary>
     Private DataObj As itemInfo = Nothing
     Public Sub New(ByVal _ConStr As String, ByVal _DBName As String)
@@ -789,10 +789,9 @@ Partial Public Class items_DAO
                 End Using
             End If
             ' This runs after a database step that worked or was skipped. With no cached item, or one
-            ' of another serial, a blank itemInfo is created that holds only this field and Serial.
+            ' of another serial, the cache is left as it is and the next get loads the row.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Name = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = Value
             End If
         End Set
     End Property
@@ -855,10 +854,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one is made that holds only the code.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Code = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Code = Value
             End If
         End Set
     End Property
@@ -919,10 +917,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only the supplier.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Supplier = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Supplier = Value
             End If
         End Set
     End Property
@@ -985,8 +982,7 @@ Partial Public Class items_DAO
             End If
             ' The cached value is set after a database step that worked or was skipped.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Maingroup = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Maingroup = Value
             End If
         End Set
     End Property
@@ -1046,10 +1042,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only the subgroup.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Subgroup = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Subgroup = Value
             End If
         End Set
     End Property
@@ -1110,10 +1105,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only the remarks.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Remarks = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = Value
             End If
         End Set
     End Property
@@ -1176,8 +1170,7 @@ Partial Public Class items_DAO
             End If
             ' The cached value is set even when UpdateDB is False.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Buyprice = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Buyprice = Value
             End If
         End Set
     End Property
@@ -1237,10 +1230,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this price.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Sellprice = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice = Value
             End If
         End Set
     End Property
@@ -1300,10 +1292,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Minstock = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Minstock = Value
             End If
         End Set
     End Property
@@ -1363,10 +1354,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Maxstock = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Maxstock = Value
             End If
         End Set
     End Property
@@ -1427,10 +1417,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only the status.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Status = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = Value
             End If
         End Set
     End Property
@@ -1491,10 +1480,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Salestaxes = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Salestaxes = Value
             End If
         End Set
     End Property
@@ -1554,10 +1542,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only the pack size.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Packsize = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Packsize = Value
             End If
         End Set
     End Property
@@ -1617,10 +1604,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Orderqty = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Orderqty = Value
             End If
         End Set
     End Property
@@ -1682,10 +1668,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this time.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Lastupdate = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Lastupdate = Value
             End If
         End Set
     End Property
@@ -1747,10 +1732,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only the part number.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Partno = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Partno = Value
             End If
         End Set
     End Property
@@ -1810,10 +1794,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only the weight.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Weight = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Weight = Value
             End If
         End Set
     End Property
@@ -1873,10 +1856,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only the volume.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Volume = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Volume = Value
             End If
         End Set
     End Property
@@ -1936,10 +1918,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Branch = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Branch = Value
             End If
         End Set
     End Property
@@ -1999,10 +1980,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Treegroup = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Treegroup = Value
             End If
         End Set
     End Property
@@ -2062,10 +2042,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Group3 = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Group3 = Value
             End If
         End Set
     End Property
@@ -2125,10 +2104,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Isproduct = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Isproduct = Value
             End If
         End Set
     End Property
@@ -2188,10 +2166,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Israw = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Israw = Value
             End If
         End Set
     End Property
@@ -2251,10 +2228,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Showonline = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Showonline = Value
             End If
         End Set
     End Property
@@ -2315,10 +2291,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this price.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Sellprice2 = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice2 = Value
             End If
         End Set
     End Property
@@ -2378,10 +2353,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this price.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Sellprice3 = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice3 = Value
             End If
         End Set
     End Property
@@ -2441,10 +2415,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this price.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Sellprice4 = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice4 = Value
             End If
         End Set
     End Property
@@ -2505,10 +2478,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this price.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Minsellprice = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Minsellprice = Value
             End If
         End Set
     End Property
@@ -2568,10 +2540,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this price.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Internetprice = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Internetprice = Value
             End If
         End Set
     End Property
@@ -2631,10 +2602,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Group4 = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Group4 = Value
             End If
         End Set
     End Property
@@ -2697,10 +2667,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Hasbatchno = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Hasbatchno = Value
             End If
         End Set
     End Property
@@ -2761,10 +2730,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Ename = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Ename = Value
             End If
         End Set
     End Property
@@ -2824,10 +2792,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Itemtype = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemtype = Value
             End If
         End Set
     End Property
@@ -2887,10 +2854,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Costcoin = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Costcoin = Value
             End If
         End Set
     End Property
@@ -2950,10 +2916,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Exwork = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Exwork = Value
             End If
         End Set
     End Property
@@ -3013,10 +2978,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only this value.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.DiffCacheTime = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.DiffCacheTime = Value
             End If
         End Set
     End Property
@@ -3077,10 +3041,9 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Without a cached item, a blank one holds only the unit.
+            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New itemInfo With {.Serial = Serial}
-                DataObj.Unit = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Unit = Value
             End If
         End Set
     End Property
