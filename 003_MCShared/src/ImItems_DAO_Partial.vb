@@ -303,6 +303,7 @@ Partial Public Class ImItems_DAO
 
             'Execute :'   select ColNames, . .  ColNames    FROM [ImItems]
             'Cols Are Names Of Columns U need to Be Returned. In Case U Dont send any Col Names ... the loop will Not be executed
+            If Cols.Count = 0 Then .Append("*,") ' An empty Cols selects all columns; its comma is treated as a column's.
             For Each tCol As EnumColumns In Cols
                 ' Every column is followed by a comma. Under paging the comma separates the last
                 ' column from Row_number; otherwise it is removed just below.
