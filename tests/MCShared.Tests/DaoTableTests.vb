@@ -297,6 +297,10 @@ Public Class DaoTableTests
             ListsAndPages(D, S)
             Saved(D.SaveData(S, K, 2.5D, 2.5D, 2.5D, "Remarks2" & T, K, K, 2.5D, K))
             Assert.Equal("Remarks2" & T, D.LoadItem(S).Remarks)
+            ' An empty column list selects all columns, in the plain and in the paged form.
+            Dim F As List(Of ImItems_DAO.Criteria) = CType(Equal(GetType(ImItems_DAO), "Serial", S), List(Of ImItems_DAO.Criteria))
+            Assert.Equal("Remarks2" & T, D.GetDataTable(New List(Of ImItems_DAO.EnumColumns), F).Tables("d0").Rows(0)("Remarks"))
+            Assert.Equal("Remarks2" & T, D.GetDataTable(New List(Of ImItems_DAO.EnumColumns), F, New SoftexDAO.RangeInfo(True, 1, 1)).Tables("d0").Rows(0)("Remarks"))
             Deletes(D, S)
         End Using
     End Sub
