@@ -455,7 +455,7 @@ Public Class IMExpMoves_DAO
         End If
         Using Cmd As New SqlCommand(SQLStr.ToString, Con)
             SQLStr = Nothing
-            ' Parameters that Getfilters created for text filters are moved onto this command.
+            ' Parameters that Getfilters created for filter values are moved onto this command.
             If PList.Count > 0 Then
                 For Each Param As SqlParameter In PList
                     Cmd.Parameters.Add(Param)
@@ -840,10 +840,9 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' With no cached record, a blank one is created holding only this field. Later
-                ' gets of other fields then return defaults instead of loading.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Movedate = value
+                ' Only a cached record with this Serial is changed. Otherwise the cache is
+                ' left as it is, and the next get loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -892,8 +891,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Lc = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Lc = value
             End If
         End Set
     End Property
@@ -942,8 +940,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Movetext = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -992,8 +989,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Amount = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Amount = value
             End If
         End Set
     End Property
@@ -1042,8 +1038,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Coin = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coin = value
             End If
         End Set
     End Property
@@ -1092,8 +1087,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Coinrate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coinrate = value
             End If
         End Set
     End Property
@@ -1142,8 +1136,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1192,8 +1185,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1242,8 +1234,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Imetype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Imetype = value
             End If
         End Set
     End Property
@@ -1292,8 +1283,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Safemove = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Safemove = value
             End If
         End Set
     End Property
@@ -1342,8 +1332,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Bankmove = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Bankmove = value
             End If
         End Set
     End Property
@@ -1392,8 +1381,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Guard = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Guard = value
             End If
         End Set
     End Property
@@ -1442,8 +1430,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Adjustment = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Adjustment = value
             End If
         End Set
     End Property
@@ -1492,8 +1479,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.IMExpClassType = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.IMExpClassType = value
             End If
         End Set
     End Property
@@ -1542,8 +1528,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.AdjMoveID = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.AdjMoveID = value
             End If
         End Set
     End Property
@@ -1592,8 +1577,7 @@ Public Class IMExpMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New IMExpMoveInfo With {.Serial = Serial}
-                DataObj.Document = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Document = value
             End If
         End Set
     End Property
@@ -1664,7 +1648,7 @@ Public Class IMExpMoves_DAO
     End Function
 
     ''' <summary>
-    ''' Turns Filters into SQL text that follows "where Serial&lt;&gt;0 " and collects text
+    ''' Turns Filters into SQL text that follows "where Serial&lt;&gt;0 " and collects value
     ''' parameters in PList. Each criterion writes, in order: its and/or, an optional "(", the
     ''' column, the operation, the value and an optional ")". A Nothing list gives an empty string.
     ''' </summary>
@@ -1734,8 +1718,8 @@ Public Class IMExpMoves_DAO
 
                         Select Case _col.DataType
                             Case EnumDataType.Txt
-                                ' Only text values go through SQL parameters. The other data types
-                                ' are written into the statement as text.
+                                ' Text, range and other values go through SQL parameters. Int and
+                                ' list values are written into the statement as text.
                                 ParamName = GetSqlParameterName(ParamsNames, GetColumnName(_col.ColName))
 
                                 If _col.Operation = EnumOperation.Contains Then ' This is a full text search case.
@@ -1763,17 +1747,24 @@ Public Class IMExpMoves_DAO
                             Case EnumDataType.RangeValues
                                 If MyBool Then
                                     With CType(_col.KeyValue, RangeInfo)
-                                        ' The pair is written as "From And To", the shape a
+                                        ' The pair is written as "@From And @To", the shape a
                                         ' between operation needs.
-                                        SQLStr.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ParamName = GetSqlParameterName(ParamsNames, GetColumnName(_col.ColName))
+                                        PList.Add(New SqlParameter("@" & ParamName, .FromValue))
+                                        SQLStr.Append("@").Append(ParamName).Append(" And ")
+                                        ParamName = GetSqlParameterName(ParamsNames, GetColumnName(_col.ColName))
+                                        PList.Add(New SqlParameter("@" & ParamName, .ToValue))
+                                        SQLStr.Append("@").Append(ParamName)
                                     End With
                                 End If
 
                             Case EnumDataType.No_DATA
 
                             Case Else
-                                ' Any other data type appends the text of KeyValue as it is.
-                                .Append(_col.KeyValue)
+                                ' Any other data type binds KeyValue as one more parameter.
+                                ParamName = GetSqlParameterName(ParamsNames, GetColumnName(_col.ColName))
+                                PList.Add(New SqlParameter("@" & ParamName, _col.KeyValue))
+                                .Append("@").Append(ParamName)
 
                         End Select
                         '--> Begin Contains Function
