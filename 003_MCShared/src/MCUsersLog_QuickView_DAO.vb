@@ -490,22 +490,24 @@ Public Class MCUsersLog_QuickView_DAO
                             .Append(GetSerialsStrFromList(ct.KeyValue))
 
                         Case EnumDataType.Int
-                            ' Int values are written into the SQL text; only Txt values go through
-                            ' parameters.
+                            ' Int values are written into the SQL text as numbers.
                             .Append(CInt(ct.KeyValue))
                         Case EnumDataType.RangeValues
                             If RangeisEnabled Then
                                 Dim rng As RangeInfo = DirectCast(ct.KeyValue, RangeInfo)
-                                ' Writes "From And To" after the operation text; the value is a
-                                ' RangeInfo.
-                                str.Append(rng.FromValue).Append(" And ").Append(rng.ToValue)
+                                ' Writes two parameters, "@From And @To", after the operation
+                                ' text; the value is a RangeInfo.
+                                PList.Add(New SqlParameter("@" & GetColumnName(ct.ColName) & PList.Count, rng.FromValue))
+                                PList.Add(New SqlParameter("@" & GetColumnName(ct.ColName) & PList.Count, rng.ToValue))
+                                str.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                 rng = Nothing
                             End If
                         Case EnumDataType.No_DATA
 
                         Case Else
-                            ' Any other data type writes KeyValue as text directly into the query.
-                            .Append(ct.KeyValue)
+                            ' Any other data type sends KeyValue as a parameter.
+                            PList.Add(New SqlParameter("@" & GetColumnName(ct.ColName) & PList.Count, ct.KeyValue))
+                            .Append(PList(PList.Count - 1).ParameterName)
                     End Select
 
                     'append closed bracket after all condtiions (no column name is needed). (ex:((col1=1 and col2=5) or (col7=''asd''))

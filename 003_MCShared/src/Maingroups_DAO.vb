@@ -1273,13 +1273,17 @@ Public Class Maingroups_DAO
                             Case EnumDataType.RangeValues
                                 If DoThis = True Then
                                     With CType(fltr.KeyValue, RangeInfo)
-                                        ' A range writes its two bounds as "From And To".
-                                        sqlFilters.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' A range writes its two bounds as parameters, e.g. "@Name And @Name1".
+                                        PList.Add(New SqlClient.SqlParameter("@" & Me.GetSqlParameterName(ParamsNames, Me.GetColumnName(fltr.ColName)), .FromValue))
+                                        PList.Add(New SqlClient.SqlParameter("@" & Me.GetSqlParameterName(ParamsNames, Me.GetColumnName(fltr.ColName)), .ToValue))
+                                        sqlFilters.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                .Append(fltr.KeyValue)
+                                ParamName = Me.GetSqlParameterName(ParamsNames, Me.GetColumnName(fltr.ColName))
+                                PList.Add(New SqlClient.SqlParameter("@" & ParamName, fltr.KeyValue))
+                                .Append("@").Append(ParamName)
                         End Select
 
                         Select Case fltr.Operation

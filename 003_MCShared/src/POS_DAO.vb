@@ -1615,8 +1615,8 @@ Partial Public Class POS_DAO
     ''' in order: its And/Or connector (none for Empty_), "(" for OpenBracket, the column, the
     ''' operation, the value, and ")" for CloseBracket. Text values become parameters named after
     ''' their column and numbered by their place in PList, so a column can carry several Txt
-    ''' criteria per query. Int, range and list
-    ''' values are written straight into the text.
+    ''' criteria per query. Int and list values are written straight into the text; range and
+    ''' other values become parameters too.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
         Dim FilterStr As New StringBuilder
@@ -1687,13 +1687,16 @@ Partial Public Class POS_DAO
                             Case EnumDataType.RangeValues
                                 If IsEnabled Then
                                     With CType(Crit.KeyValue, RangeInfo)
-                                        FilterStr.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Crit.ColName) & PList.Count, CObj(.FromValue)))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Crit.ColName) & PList.Count, CObj(.ToValue)))
+                                        FilterStr.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                ' Any other data type appends the text form of KeyValue directly.
-                                .Append(Crit.KeyValue)
+                                ' Any other data type sends KeyValue as a parameter.
+                                PList.Add(New SqlParameter("@" & GetColumnName(Crit.ColName) & PList.Count, CObj(Crit.KeyValue)))
+                                .Append("@").Append(GetColumnName(Crit.ColName)).Append(PList.Count - 1)
                         End Select
                         Select Case Crit.Operation
                             Case EnumOperation.Contains

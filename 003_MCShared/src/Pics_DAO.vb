@@ -942,12 +942,15 @@ Public Class Pics_DAO
                             Case EnumDataType.RangeValues
                                 If RemoveCondition Then
                                     Dim Obj As RangeInfo = Filter.KeyValue
-                                    sQuery.Append(Obj.FromValue).Append(" And ").Append(Obj.ToValue)
+                                    PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Obj.FromValue))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Obj.ToValue))
+                                    sQuery.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     Obj = Nothing
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                .Append(Filter.KeyValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue))
+                                .Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                         End Select
                         Select Case Filter.Operation
                             Case EnumOperation.Contains

@@ -1350,23 +1350,26 @@ Public Class ResKitchenDisplayUnits_DAO
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
-                                ' Int values and the default branch go into the SQL text itself.
-                                ' Only Txt values become parameters, each named "@" plus the
-                                ' column name and the count of parameters before it.
+                                ' Int values go into the SQL text itself. Txt, range and other
+                                ' values become parameters, each named "@" plus the column name
+                                ' and the count of parameters before it.
                                 .Append(CType(Filter.KeyValue, Integer))
                             Case EnumDataType.RangeValues
                                 If ToBeContinued Then
                                     Dim tmpVar As RangeInfo = DirectCast(Filter.KeyValue, RangeInfo)
                                     ' The range gets no keyword of its own and is written after
-                                    ' whatever GetOperation returned. A range of 5 to 9 writes "5
-                                    ' And 9".
-                                    Qry.Append(tmpVar.FromValue).Append(" And ").Append(tmpVar.ToValue)
+                                    ' whatever GetOperation returned. A range of 5 to 9 on Serial,
+                                    ' with no parameters before it, writes "@Serial0 And @Serial1".
+                                    PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, tmpVar.FromValue))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, tmpVar.ToValue))
+                                    Qry.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     tmpVar = Nothing
                                 End If
                             Case EnumDataType.No_DATA
 
                             Case Else
-                                .Append(Filter.KeyValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue))
+                                .Append(PList(PList.Count - 1).ParameterName)
                         End Select
 
                         Select Case Filter.Operation

@@ -1443,7 +1443,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                         End Select
                         Select Case Filter.ColName
                             ' NoColumnName writes no column, so a filter can carry only a bracket
-                            ' or a raw value.
+                            ' or a value.
                             Case EnumColumns.NoColumnName
                             Case Else
                                 .Append(GetColumnName(Filter.ColName))
@@ -1477,16 +1477,19 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                             Case EnumDataType.RangeValues
                                 If FiltersAreValid Then
                                     Dim RawValue As RangeInfo = CType(Filter.KeyValue, RangeInfo)
-                                    ' This writes "From And To", e.g. "1 And 5". The operator text
+                                    ' This writes two parameters, "@From And @To". The operator text
                                     ' before it comes from GetOperation.
-                                    Str.Append(RawValue.FromValue).Append(" And ").Append(RawValue.ToValue)
+                                    PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, RawValue.FromValue))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, RawValue.ToValue))
+                                    Str.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     RawValue = Nothing
                                 End If
 
                             Case EnumDataType.No_DATA
 
                             Case Else
-                                .Append(Filter.KeyValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue))
+                                .Append(PList(PList.Count - 1).ParameterName)
                         End Select
                         Select Case Filter.Operation
                             Case EnumOperation.Contains

@@ -1073,19 +1073,22 @@ Partial Public Class Res_Tables_DAO
                                     Case Else : PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, fil.KeyValue.ToString))
                                 End Select
                                 .Append("@").Append(GetColumnName(fil.ColName)).Append(PList.Count - 1)
-                            ' List, integer and range values are written into the SQL text rather
-                            ' than passed as parameters. For example, a range of 5 to 10 emits "5
-                            ' And 10" after the operation.
+                            ' List and integer values are written into the SQL text rather than
+                            ' passed as parameters. A range becomes two parameters joined by " And ".
                             Case EnumDataType.ListOfInteger : .Append(GetSerialsStrFromList(CType(fil.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int : .Append(CType(fil.KeyValue, Integer))
                             Case EnumDataType.RangeValues
                                 If IsValidItem = True Then
                                     With CType(fil.KeyValue, RangeInfo)
-                                        sb.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, .ToValue))
+                                        sb.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
-                            Case Else : .Append(fil.KeyValue)
+                            Case Else
+                                PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, fil.KeyValue))
+                                .Append("@").Append(GetColumnName(fil.ColName)).Append(PList.Count - 1)
                         End Select
                         Select Case fil.Operation
                             Case EnumOperation.Contains : .Append(")")

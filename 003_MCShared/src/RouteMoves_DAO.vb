@@ -471,7 +471,7 @@ Public Class RouteMoves_DAO
             .Append(" From [RouteMoves] where ").Append(GetColumnName(EnumColumns.Serial)).Append("<>0 ")
 
 
-            ' Text values become parameters added to PList. Integers, ranges and other values are
+            ' Text, range and other values become parameters added to PList. Integers are
             ' written into the SQL text.
             .Append(Getfilters(Filters, PList))
 
@@ -683,17 +683,19 @@ Public Class RouteMoves_DAO
                             Case SoftexDAO.EnumDataType.RangeValues
                                 If PassConditionValidationToIncludeThisRow Then
                                     Dim tmpInfo As SoftexDAO.RangeInfo = CType(item.KeyValue, SoftexDAO.RangeInfo)
-                                    ' Example: FromValue 5 and ToValue 9 append "5 And 9", to
+                                    ' The bounds go in as two parameters, "@From And @To", to
                                     ' follow the range operation's text.
-                                    sb.Append(tmpInfo.FromValue).Append(" And ").Append(tmpInfo.ToValue)
+                                    PList.Add(New SqlParameter("@" & GetColumnName(item.ColName) & PList.Count, tmpInfo.FromValue))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(item.ColName) & PList.Count, tmpInfo.ToValue))
+                                    sb.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     tmpInfo = Nothing
                                 End If
                             Case SoftexDAO.EnumDataType.No_DATA
 
                             Case Else
-                                ' Any other data type writes KeyValue's string form into the SQL
-                                ' as it is.
-                                .Append(item.KeyValue)
+                                ' Any other data type sends KeyValue as a parameter.
+                                PList.Add(New SqlParameter("@" & GetColumnName(item.ColName) & PList.Count, item.KeyValue))
+                                .Append(PList(PList.Count - 1).ParameterName)
                         End Select
 
 

@@ -1337,17 +1337,19 @@ Public Class Safes_DAO
                             Case EnumDataType.RangeValues
                                 If AppendCond Then
                                     With DirectCast(Co.KeyValue, RangeInfo)
-                                        ' Range bounds are inserted as their text form. Together
-                                        ' with the Between operation this gives, for example,
-                                        ' "Status between 1 And 3".
-                                        Sb.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' Range bounds go in as two parameters. Together with the
+                                        ' Between operation this gives, for example, "Status
+                                        ' between @Status0 And @Status1".
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Co.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Co.ColName) & PList.Count, .ToValue))
+                                        Sb.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                ' Dec, Date_ and Boolean_ values are written into the SQL as the
-                                ' text of KeyValue, with no parameter.
-                                .Append(Co.KeyValue)
+                                ' Dec, Date_ and Boolean_ values are sent as a parameter.
+                                PList.Add(New SqlParameter("@" & GetColumnName(Co.ColName) & PList.Count, Co.KeyValue))
+                                .Append(PList(PList.Count - 1).ParameterName)
                         End Select
                         Select Case Co.Operation
                             Case EnumOperation.Contains

@@ -224,8 +224,8 @@ Public Class SalesInvoicesTotalView_DAO
 
     ''' <summary>
     ''' KeyValue must match DataType: a RangeInfo for RangeValues, a List(Of Integer) for
-    ''' ListOfInteger, and an Integer or DBNull for Int. Only Txt values travel as SQL parameters;
-    ''' all other types are written into the SQL text.
+    ''' ListOfInteger, and an Integer or DBNull for Int. Int and ListOfInteger values are written
+    ''' into the SQL text; all other types travel as SQL parameters.
     ''' </summary>
     Public Class Criteria
         Public ColName As EnumColumns = Nothing
@@ -535,12 +535,16 @@ Public Class SalesInvoicesTotalView_DAO
                             Case EnumDataType.RangeValues
                                 If IsEnabled Then
                                     With CType(Filter.KeyValue, RangeInfo)
-                                        SB.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        PList.Add(New SqlParameter("@" & GetSqlParameterName(ParamsNames, GetColumnName(Filter.ColName)), .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetSqlParameterName(ParamsNames, GetColumnName(Filter.ColName)), .ToValue))
+                                        SB.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                .Append(Filter.KeyValue)
+                                ParamName = GetSqlParameterName(ParamsNames, GetColumnName(Filter.ColName))
+                                PList.Add(New SqlParameter("@" & ParamName, Filter.KeyValue))
+                                .Append("@").Append(ParamName)
                         End Select
 
                         Select Case Filter.Operation

@@ -902,8 +902,8 @@ Public Class SoftUsersAddOns_DAO
 
     ''' <summary>
     ''' Turns Filters into the text that follows "where Serial&lt;&gt;0". Each criterion gives its
-    ''' connector, an optional "(", the column, the operator, the value and an optional ")". Txt
-    ''' values become parameters added to PList; Int, range and other values are written straight
+    ''' connector, an optional "(", the column, the operator, the value and an optional ")". Txt,
+    ''' range and other values become parameters added to PList; Int values are written straight
     ''' into the text. For example, Criteria(Scode, Int, 5, Equal) yields " and Scode", then Equal's
     ''' operator text, then "5".
     ''' </summary>
@@ -975,13 +975,16 @@ Public Class SoftUsersAddOns_DAO
                             Case EnumDataType.RangeValues
                                 If BoolValid Then
                                     Dim Temprng As RangeInfo = ItemFilter.KeyValue
-                                    Ret.Append(Temprng.FromValue).Append(" And ").Append(Temprng.ToValue)
+                                    PList.Add(New SqlParameter("@" & GetColumnName(ItemFilter.ColName) & PList.Count, Temprng.FromValue))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(ItemFilter.ColName) & PList.Count, Temprng.ToValue))
+                                    Ret.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     Temprng = Nothing
                                 End If
                             Case EnumDataType.No_DATA
                                 ' nothing to do
                             Case Else
-                                .Append(ItemFilter.KeyValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(ItemFilter.ColName) & PList.Count, ItemFilter.KeyValue))
+                                .Append("@").Append(GetColumnName(ItemFilter.ColName)).Append(PList.Count - 1)
                         End Select
                         If ItemFilter.Operation = EnumOperation.Contains Then .Append(")")
                         Select Case ItemFilter.Position

@@ -1225,13 +1225,16 @@ Public Class StoresCustomItemLimits_DAO
                             Case EnumDataType.RangeValues
                                 If IncludeCondition Then 'because range must be mentioned in the where condition
                                     With CType(Fl.KeyValue, RangeInfo)
-                                        sb.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Fl.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Fl.ColName) & PList.Count, .ToValue))
+                                        sb.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     End With
                                 End If
 
                             Case EnumDataType.No_DATA
                             Case Else
-                                .Append(Fl.KeyValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(Fl.ColName) & PList.Count, Fl.KeyValue))
+                                .Append(PList(PList.Count - 1).ParameterName)
                         End Select
 
                         Select Case Fl.Operation

@@ -2141,8 +2141,8 @@ Public Class Suppmoves_DAO
 
     ''' <summary>
     ''' Turns each Criteria into SQL text in this order: connector, open bracket, column, operation,
-    ''' value, close bracket. Txt values go into PList as parameters, while Int, range and list
-    ''' values are written into the text.
+    ''' value, close bracket. Txt, range and other values go into PList as parameters, while Int
+    ''' and list values are written into the text.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
         Dim sqltxt As New Text.StringBuilder
@@ -2224,17 +2224,19 @@ Public Class Suppmoves_DAO
                             Case EnumDataType.RangeValues
                                 If fg Then
                                     Dim ri As RangeInfo = CType(dt.KeyValue, RangeInfo)
-                                    ' The range is written as "From And To", ready to follow an
-                                    ' operation such as between. For example, From 100 and To 200
-                                    ' become "100 And 200".
-                                    sqltxt.Append(ri.FromValue).Append(" And ").Append(ri.ToValue)
+                                    ' The range is written as two parameters, "@From And @To",
+                                    ' ready to follow an operation such as between.
+                                    PList.Add(New SqlParameter("@" & GetColumnName(dt.ColName) & PList.Count, ri.FromValue))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(dt.ColName) & PList.Count, ri.ToValue))
+                                    sqltxt.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     ri = Nothing
                                 End If
                             Case EnumDataType.No_DATA
 
                             Case Else
-                                ' Any other data type is appended as the text form of KeyValue.
-                                .Append(dt.KeyValue)
+                                ' Any other data type is sent as a parameter.
+                                PList.Add(New SqlParameter("@" & GetColumnName(dt.ColName) & PList.Count, dt.KeyValue))
+                                .Append("@").Append(GetColumnName(dt.ColName)).Append(PList.Count - 1)
 
                         End Select
 

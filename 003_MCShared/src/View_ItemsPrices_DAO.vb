@@ -553,13 +553,18 @@ Public Class View_ItemsPrices_DAO
                             Case EnumDataType.RangeValues
                                 If IsValid Then
                                     With CType(Filter.KeyValue, RangeInfo)
-                                        ' A range writes both bounds joined by And; FromValue 5
-                                        ' and ToValue 10 give "5 And 10".
-                                        sb.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' A range writes both bounds as parameters joined by And;
+                                        ' on Price they give "@Price And @Price1".
+                                        PList.Add(New SqlParameter("@" & GetSqlParameterName(ParamsNames, GetColumnName(Filter.ColName)), .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetSqlParameterName(ParamsNames, GetColumnName(Filter.ColName)), .ToValue))
+                                        sb.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
-                            Case Else : .Append(Filter.KeyValue)
+                            Case Else
+                                strFilter = GetSqlParameterName(ParamsNames, GetColumnName(Filter.ColName))
+                                PList.Add(New SqlParameter("@" & strFilter, Filter.KeyValue))
+                                .Append("@").Append(strFilter)
                         End Select
                         Select Case Filter.Operation
                             Case EnumOperation.Contains : .Append(")")
