@@ -13,8 +13,8 @@ Public Class MCUsersLogs_DAO
 #Region "Members"
 
     ''' <summary>
-    ''' This caches one row per instance. LoadItem and the property setters fill it, and Dispose
-    ''' clears it.
+    ''' This caches one row per instance. LoadItem fills it, the property setters update it when it
+    ''' holds their Serial, and Dispose clears it.
     ''' </summary>
     Private DataObj As MCUsersLogInfo = Nothing
 
@@ -883,10 +883,9 @@ Public Class MCUsersLogs_DAO
             ' A failed database update above throws, so the cached value is updated only after a
             ' successful one or when UpdateDB is False.
             If UpdateInternalObj Then
-                ' If the cache is empty, a blank object is created and only this field is set.
-                ' Later getters for other fields then return 0 or "" instead of loading the row.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                ' The cache takes the value only when it holds this Serial; otherwise it is left
+                ' as it is and the next getter loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
@@ -938,8 +937,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -990,8 +988,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
-                DataObj.Entitytype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Entitytype = value
             End If
         End Set
     End Property
@@ -1042,8 +1039,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
-                DataObj.Sidecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidecode = value
             End If
         End Set
     End Property
@@ -1094,8 +1090,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
-                DataObj.Details = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Details = value
             End If
         End Set
     End Property
@@ -1146,8 +1141,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
-                DataObj.Actioncategory = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Actioncategory = value
             End If
         End Set
     End Property
@@ -1198,8 +1192,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
-                DataObj.Actiontype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Actiontype = value
             End If
         End Set
     End Property
@@ -1250,8 +1243,7 @@ Public Class MCUsersLogs_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New MCUsersLogInfo With {.Serial = Serial}
-                DataObj.Userremarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Userremarks = value
             End If
         End Set
     End Property

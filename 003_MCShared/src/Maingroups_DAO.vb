@@ -38,8 +38,8 @@ Public Class Maingroups_DAO
     End Enum
 
     ''' <summary>
-    ''' Cache behind the property getters. LoadItem and the property setters fill it, and Dispose
-    ''' clears it.
+    ''' Cache behind the property getters. LoadItem fills it, the property setters update it when it
+    ''' holds their Serial, and Dispose clears it.
     ''' </summary>
     Private DataObj As maingroupinfo = Nothing
 
@@ -851,8 +851,8 @@ Public Class Maingroups_DAO
 
     Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
-            ' When DataObj holds the Serial passed in, set by LoadItem or by any setter, every
-            ' getter returns the cached value. Otherwise the row of that Serial is loaded.
+            ' When DataObj holds the Serial passed in, set by LoadItem, every getter returns
+            ' the cached value. Otherwise the row of that Serial is loaded.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then Return DataObj.Name
             Return CheckLoaded(LoadItem(Serial), Serial).Name
         End Get
@@ -906,10 +906,9 @@ Public Class Maingroups_DAO
             ' A failed database write above throws, so the cached value changes only after a
             ' successful one or when UpdateDB is False.
             If UpdateInternalObj Then
-                ' A new cache object starts with Name "" and zero codes. After one property is set
-                ' this way, the other getters return those defaults instead of loading the row.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
-                DataObj.Name = value
+                ' The cache takes the value only when it holds this Serial; otherwise it is left
+                ' as it is and the next getter loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
             End If
         End Set
     End Property
@@ -963,8 +962,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
-                DataObj.SalesAccountingCode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.SalesAccountingCode = value
             End If
         End Set
     End Property
@@ -1018,8 +1016,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
-                DataObj.PurchasesAccountingCode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.PurchasesAccountingCode = value
             End If
         End Set
     End Property
@@ -1073,8 +1070,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
-                DataObj.SalesReturnsAccountingCode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.SalesReturnsAccountingCode = value
             End If
         End Set
     End Property
@@ -1128,8 +1124,7 @@ Public Class Maingroups_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New maingroupinfo With {.Serial = Serial}
-                DataObj.PurchaseReturnsAccountingCode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.PurchaseReturnsAccountingCode = value
             End If
         End Set
     End Property

@@ -808,8 +808,7 @@ Partial Public Class POS_DAO
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get
-            ' The cache is used only when it holds this Serial. That includes a blank object a
-            ' setter created for this Serial.
+            ' The cache is used only when it holds this Serial.
             If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
                 Return DataObj.Name
             End If
@@ -864,13 +863,12 @@ Partial Public Class POS_DAO
                     End Try
                 End Using
             End If
-            ' This runs only after a successful write or when UpdateDB is False. An empty cache, or
-            ' one holding another Serial, gets a new posInfo with only this field and Serial set.
+            ' This runs only after a successful write or when UpdateDB is False. The cache takes
+            ' the value only when it holds this Serial; otherwise it is left as it is.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Name = value
                 End If
-                DataObj.Name = value
             End If
         End Set
     End Property
@@ -928,10 +926,9 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Status = value
                 End If
-                DataObj.Status = value
             End If
         End Set
     End Property
@@ -988,10 +985,9 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Store = value
                 End If
-                DataObj.Store = value
             End If
         End Set
     End Property
@@ -1048,10 +1044,9 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Passx = value
                 End If
-                DataObj.Passx = value
             End If
         End Set
     End Property
@@ -1109,17 +1104,15 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Allowdelete = value
                 End If
-                DataObj.Allowdelete = value
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Client follows the Name pattern; an empty cache gets a blank posInfo holding only this
-    ''' field.
+    ''' Client follows the Name pattern; a cache holding another Serial is left as it is.
     ''' </summary>
     Public Property Client(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As Integer
         Get
@@ -1170,10 +1163,9 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Client = value
                 End If
-                DataObj.Client = value
             End If
         End Set
     End Property
@@ -1230,10 +1222,9 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Maingroup = value
                 End If
-                DataObj.Maingroup = value
             End If
         End Set
     End Property
@@ -1291,10 +1282,9 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Pricepolicy = value
                 End If
-                DataObj.Pricepolicy = value
             End If
         End Set
     End Property
@@ -1351,10 +1341,9 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Branch = value
                 End If
-                DataObj.Branch = value
             End If
         End Set
     End Property
@@ -1412,10 +1401,9 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Setupfields = value
                 End If
-                DataObj.Setupfields = value
             End If
         End Set
     End Property
@@ -1473,10 +1461,9 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Servernow = value
                 End If
-                DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1533,10 +1520,9 @@ Partial Public Class POS_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New posInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Scode = value
                 End If
-                DataObj.Scode = value
             End If
         End Set
     End Property

@@ -12,8 +12,8 @@ Public Class POS_Outlets_DAO
     Implements IDisposable
 
     ''' <summary>
-    ''' Last row loaded or set through LoadItem and the column properties. Their getters return it
-    ''' instead of reading the database.
+    ''' Last row loaded through LoadItem; the column setters update it when it holds their Serial.
+    ''' Their getters return it instead of reading the database.
     ''' </summary>
     Dim DataObj As POS_OutletInfo = Nothing ' the object related to each dao file cantains all cols in the table as variables
 
@@ -681,13 +681,12 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                 End Using
             End If
 
-            ' With UpdateDB False only the cached object changes. An empty cache gets a new object
-            ' whose other fields are defaults.
+            ' With UpdateDB False only the cached object changes. The cache takes the value only
+            ' when it holds this Serial; otherwise it is left as it is.
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
-                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
+                    Me.DataObj.Pos = value
                 End If
-                Me.DataObj.Pos = value
             End If
         End Set
     End Property
@@ -754,10 +753,9 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             End If
 
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
-                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
+                    Me.DataObj.Outlet = value
                 End If
-                Me.DataObj.Outlet = value
             End If
         End Set
     End Property
@@ -824,10 +822,9 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             End If
 
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
-                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
+                    Me.DataObj.Scode = value
                 End If
-                Me.DataObj.Scode = value
             End If
         End Set
     End Property
@@ -894,10 +891,9 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
             End If
 
             If UpdateInternalObj = True Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then
-                    Me.DataObj = New POS_OutletInfo With {.Serial = Serial}
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then
+                    Me.DataObj.Servernow = value
                 End If
-                Me.DataObj.Servernow = value
             End If
         End Set
     End Property

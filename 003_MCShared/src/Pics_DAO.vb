@@ -610,10 +610,9 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A setter that creates the cache fills only its own field, so later getters
-                ' return defaults for the other fields.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
-                DataObj.Picx = Value
+                ' The cache takes the value only when it holds this Serial; otherwise the next
+                ' getter loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Picx = Value
             End If
         End Set
     End Property
@@ -664,8 +663,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
-                DataObj.Category = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Category = Value
             End If
         End Set
     End Property
@@ -716,8 +714,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
-                DataObj.Keycode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Keycode = Value
             End If
         End Set
     End Property
@@ -768,8 +765,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
-                DataObj.Status = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = Value
             End If
         End Set
     End Property
@@ -820,8 +816,7 @@ Public Class Pics_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New PicInfo With {.Serial = Serial}
-                DataObj.Smallpic = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Smallpic = Value
             End If
         End Set
     End Property

@@ -7,7 +7,7 @@ Partial Public Class RentalContracts_DAO
     ''' <summary>
     ''' Cache shared by all per-field properties. While it holds the Serial a property getter is
     ''' given, the getter returns its field from here, so one instance caches one contract at a
-    ''' time. LoadItem and the property setters replace or fill it.
+    ''' time. LoadItem replaces it, and the property setters update it when it holds their Serial.
     ''' </summary>
     Private DataObj As RentalContractInfo = Nothing
 
@@ -859,8 +859,8 @@ Partial Public Class RentalContracts_DAO
     ''' Per-field access; every property below follows this pattern and differs only in column and
     ''' type. Get returns the cached field when the cache holds this Serial; otherwise it loads
     ''' Serial and caches the whole record. Set with UpdateDB writes this one column for Serial.
-    ''' With UpdateInternalObj it stores the value in the cache, creating a blank object for
-    ''' Serial first if needed. The cache is not updated when the write failed: without
+    ''' With UpdateInternalObj it stores the value in the cache when the cache holds Serial, and
+    ''' otherwise leaves the cache as it is. The cache is not updated when the write failed: without
     ''' DBTrans a failed write is logged and rethrown; with DBTrans it is rethrown in a new
     ''' Exception that carries it.
     ''' </summary>
@@ -907,10 +907,9 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                ' A blank object made here then answers every other getter with defaults, since
-                ' the getters only check whether the cache exists.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Code = value
+                ' A cache holding another Serial, or none, is left as it is; the next getter
+                ' loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Code = value
             End If
         End Set
     End Property
@@ -952,8 +951,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Fromdate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Fromdate = value
             End If
         End Set
     End Property
@@ -995,8 +993,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Fromtime = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Fromtime = value
             End If
         End Set
     End Property
@@ -1038,8 +1035,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Todate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Todate = value
             End If
         End Set
     End Property
@@ -1081,8 +1077,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Totime = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Totime = value
             End If
         End Set
     End Property
@@ -1124,8 +1119,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Client = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Client = value
             End If
         End Set
     End Property
@@ -1167,8 +1161,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Maxhours = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Maxhours = value
             End If
         End Set
     End Property
@@ -1210,8 +1203,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Maxkm = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Maxkm = value
             End If
         End Set
     End Property
@@ -1253,8 +1245,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Sidetype = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidetype = value
             End If
         End Set
     End Property
@@ -1296,8 +1287,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Sidecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidecode = value
             End If
         End Set
     End Property
@@ -1339,8 +1329,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1386,8 +1375,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1433,8 +1421,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -1476,8 +1463,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Startlocation = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Startlocation = value
             End If
         End Set
     End Property
@@ -1519,8 +1505,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Endlocation = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Endlocation = value
             End If
         End Set
     End Property
@@ -1562,8 +1547,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Fromworker = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Fromworker = value
             End If
         End Set
     End Property
@@ -1605,8 +1589,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Toworker = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Toworker = value
             End If
         End Set
     End Property
@@ -1648,8 +1631,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Startkm = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Startkm = value
             End If
         End Set
     End Property
@@ -1691,8 +1673,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Endkm = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Endkm = value
             End If
         End Set
     End Property
@@ -1734,8 +1715,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.ContractStatus = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.ContractStatus = value
             End If
         End Set
     End Property
@@ -1781,8 +1761,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Document = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Document = value
             End If
         End Set
     End Property
@@ -1824,8 +1803,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Itemcode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemcode = value
             End If
         End Set
     End Property
@@ -1870,8 +1848,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Amount = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Amount = value
             End If
         End Set
     End Property
@@ -1913,8 +1890,7 @@ Partial Public Class RentalContracts_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RentalContractInfo() With {.Serial = Serial}
-                DataObj.Coin = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coin = value
             End If
         End Set
     End Property

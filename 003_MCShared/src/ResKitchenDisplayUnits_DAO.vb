@@ -14,7 +14,8 @@ Public Class ResKitchenDisplayUnits_DAO
     End Sub
 
     ''' <summary>
-    ''' This is one cached record per DAO instance, filled by LoadItem and by the property setters.
+    ''' This is one cached record per DAO instance, filled by LoadItem and updated by the property
+    ''' setters when it holds their Serial.
     ''' A property getter returns it only when it holds the Serial asked for.
     ''' </summary>
     Dim DataObj As ResKitchenDisplayUnitInfo = Nothing
@@ -791,12 +792,11 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                ' With no cached record for this Serial, a new one is made holding only this field.
-                ' From then on, getters for the other fields return their defaults for this Serial.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
+                ' With no cached record for this Serial, the cache is left as it is and the next
+                ' getter loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Name = value
                 End If
-                DataObj.Name = value
             End If
         End Set
     End Property
@@ -848,10 +848,9 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Status = value
                 End If
-                DataObj.Status = value
             End If
         End Set
     End Property
@@ -903,10 +902,9 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Branch = value
                 End If
-                DataObj.Branch = value
             End If
         End Set
     End Property
@@ -958,10 +956,9 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Pincode = value
                 End If
-                DataObj.Pincode = value
             End If
         End Set
     End Property
@@ -1013,10 +1010,9 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Servernow = value
                 End If
-                DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1068,10 +1064,9 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Scode = value
                 End If
-                DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1123,10 +1118,9 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.DisplayType = value
                 End If
-                DataObj.DisplayType = value
             End If
         End Set
     End Property
@@ -1178,10 +1172,9 @@ Public Class ResKitchenDisplayUnits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ResKitchenDisplayUnitInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.StartTimex = value
                 End If
-                DataObj.StartTimex = value
             End If
         End Set
     End Property

@@ -10,7 +10,8 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
     Implements IDisposable
 
     ''' <summary>
-    ''' Single-row cache read by the field property getters and filled by LoadItem and the setters.
+    ''' Single-row cache read by the field property getters, filled by LoadItem and updated by the
+    ''' setters when it holds their Serial.
     ''' The getters use it only when its Serial matches the one asked for.
     ''' </summary>
     Private DataObj As Res_TableMoveInfo = Nothing
@@ -720,11 +721,9 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
             ' The cache is updated after the Try, so a failed database write, which throws, never
             ' reaches it.
             If UpdateInternalObj Then
-                ' A setter on an empty cache, or one holding another Serial, creates a blank object
-                ' holding only this Serial and field. Later getters for that Serial then return
-                ' defaults for the other fields instead of loading the row.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Restable = value
+                ' A setter on an empty cache, or one holding another Serial, leaves the cache as
+                ' it is; the next getter for that Serial loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Restable = value
             End If
         End Set
     End Property
@@ -733,8 +732,8 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
 #Region ""
 
     ''' <summary>
-    ''' Same read and write rules as Restable: a cached object is used only for its own Serial, and
-    ''' a blank cache is created on set.
+    ''' Same read and write rules as Restable: a cached object is used and updated only for its own
+    ''' Serial.
     ''' </summary>
     Public Property Status(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As Integer
         Get
@@ -781,8 +780,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Status = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = value
             End If
         End Set
     End Property
@@ -838,8 +836,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Itemcode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemcode = value
             End If
         End Set
     End Property
@@ -895,8 +892,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Qty = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Qty = value
             End If
         End Set
     End Property
@@ -952,8 +948,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Price = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Price = value
             End If
         End Set
     End Property
@@ -1009,8 +1004,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Document = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Document = value
             End If
         End Set
     End Property
@@ -1066,8 +1060,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Ordertime = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Ordertime = value
             End If
         End Set
     End Property
@@ -1123,8 +1116,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Closetime = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Closetime = value
             End If
         End Set
     End Property
@@ -1180,8 +1172,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Salesman = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Salesman = value
             End If
         End Set
     End Property
@@ -1190,7 +1181,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
 #Region ""
 
     ''' <summary>
-    ''' Same read and write rules as Restable. The blank cache starts with Remarks "".
+    ''' Same read and write rules as Restable. A blank object starts with Remarks "".
     ''' </summary>
     Public Property Remarks(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
@@ -1237,8 +1228,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -1294,8 +1284,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Pos = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Pos = value
             End If
         End Set
     End Property
@@ -1304,7 +1293,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
 #Region ""
 
     ''' <summary>
-    ''' Same read and write rules as Restable. The blank cache starts with Groupkey "".
+    ''' Same read and write rules as Restable. A blank object starts with Groupkey "".
     ''' </summary>
     Public Property Groupkey(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get
@@ -1351,8 +1340,7 @@ Public Class Res_TableMoves_DAO : Inherits SoftexDAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableMoveInfo() With {.Serial = Serial}
-                DataObj.Groupkey = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Groupkey = value
             End If
         End Set
     End Property

@@ -559,12 +559,10 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             ' A failed database write throws above, so the cache is updated only after a successful
-            ' one or when UpdateDB is False. If no object was cached for this Serial, a new one is
-            ' created holding only this field, and the getters then return defaults for every
-            ' other field.
+            ' one or when UpdateDB is False. If no object was cached for this Serial, the cache is
+            ' left as it is and the next getter loads the row.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Name = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
             End If
 
         End Set
@@ -612,8 +610,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
 
         End Set
@@ -661,8 +658,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Status = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = value
             End If
 
         End Set
@@ -710,8 +706,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Outlet = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Outlet = value
             End If
 
         End Set
@@ -759,8 +754,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Section = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Section = value
             End If
 
         End Set
@@ -808,8 +802,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Pax = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Pax = value
             End If
 
         End Set
@@ -857,8 +850,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
 
         End Set
@@ -906,8 +898,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Mincharge = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Mincharge = value
             End If
 
         End Set
@@ -955,8 +946,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
 
         End Set

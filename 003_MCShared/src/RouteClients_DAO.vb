@@ -562,10 +562,9 @@ Public Class RouteClients_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                ' A cache created here holds only this field and Serial, so the getters return
-                ' defaults for all the others.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
-                DataObj.Client = Value
+                ' Only a cache holding this Serial takes the value; otherwise the next getter
+                ' loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Client = Value
             End If
         End Set
     End Property
@@ -615,8 +614,7 @@ Public Class RouteClients_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
-                DataObj.Scode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = Value
             End If
         End Set
     End Property
@@ -666,8 +664,7 @@ Public Class RouteClients_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
-                DataObj.Remarks = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = Value
             End If
         End Set
     End Property
@@ -717,8 +714,7 @@ Public Class RouteClients_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
-                DataObj.Route = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Route = Value
             End If
         End Set
     End Property
@@ -768,8 +764,7 @@ Public Class RouteClients_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New RouteClientInfo With {.Serial = Serial}
-                DataObj.Servernow = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = Value
             End If
         End Set
     End Property

@@ -37,8 +37,8 @@ Public Class RouteMoves_DAO
     End Enum
 
     ''' <summary>
-    ''' Cached record. It is set by LoadItem and by the property setters, and read by the property
-    ''' getters. It is cleared only by Dispose.
+    ''' Cached record. It is set by LoadItem, updated by the property setters when it holds their
+    ''' Serial, and read by the property getters. It is cleared only by Dispose.
     ''' </summary>
     Private DataObj As RouteMoveInfo = Nothing
     Private disposedValue As Boolean = False
@@ -1013,14 +1013,12 @@ Public Class RouteMoves_DAO
                     End Try
                 End Using
             End If
-            ' The cache is updated only after a database write that worked or was skipped. A cache created here holds
-            ' only this one field and Serial, and the others stay at their defaults, which later getters
-            ' return without reloading.
+            ' The cache is updated only after a database write that worked or was skipped, and only
+            ' when it holds this Serial; otherwise the next getter loads the row.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movedate = value
                 End If
-                DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -1076,10 +1074,9 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Client = value
                 End If
-                DataObj.Client = value
             End If
         End Set
     End Property
@@ -1135,10 +1132,9 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Route = value
                 End If
-                DataObj.Route = value
             End If
         End Set
     End Property
@@ -1194,10 +1190,9 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Supervisor = value
                 End If
-                DataObj.Supervisor = value
             End If
         End Set
     End Property
@@ -1253,10 +1248,9 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Salesman = value
                 End If
-                DataObj.Salesman = value
             End If
         End Set
     End Property
@@ -1312,10 +1306,9 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Vehicle = value
                 End If
-                DataObj.Vehicle = value
             End If
         End Set
     End Property
@@ -1371,10 +1364,9 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Driver = value
                 End If
-                DataObj.Driver = value
             End If
         End Set
     End Property
@@ -1430,10 +1422,9 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Scode = value
                 End If
-                DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1489,10 +1480,9 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Servernow = value
                 End If
-                DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1548,10 +1538,9 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Routeremarks = value
                 End If
-                DataObj.Routeremarks = value
             End If
         End Set
     End Property
@@ -1607,10 +1596,9 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Opremarks = value
                 End If
-                DataObj.Opremarks = value
             End If
         End Set
     End Property
@@ -1666,10 +1654,9 @@ Public Class RouteMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New RouteMoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Status = value
                 End If
-                DataObj.Status = value
             End If
         End Set
     End Property

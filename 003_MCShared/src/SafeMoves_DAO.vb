@@ -801,14 +801,12 @@ Public Class SafeMoves_DAO
                     End Try
                 End Using
             End If
-            ' This step runs only after a write that worked or was skipped. A cache created here, or
-            ' in place of one holding another Serial, starts out empty but for Serial. From then on the getters return its defaults for every other field and no
-            ' longer load the record.
+            ' This step runs only after a write that worked or was skipped, and changes the cache
+            ' only when it holds this Serial; otherwise the next getter loads the record.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movedate = value
                 End If
-                DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -863,10 +861,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Safe = value
                 End If
-                DataObj.Safe = value
             End If
         End Set
     End Property
@@ -923,10 +920,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Qtyin = value
                 End If
-                DataObj.Qtyin = value
             End If
         End Set
     End Property
@@ -981,10 +977,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Qtyout = value
                 End If
-                DataObj.Qtyout = value
             End If
         End Set
     End Property
@@ -1039,10 +1034,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Scode = value
                 End If
-                DataObj.Scode = value
             End If
         End Set
     End Property
@@ -1100,10 +1094,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movetext = value
                 End If
-                DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -1158,10 +1151,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Flag = value
                 End If
-                DataObj.Flag = value
             End If
         End Set
     End Property
@@ -1216,10 +1208,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Movecode = value
                 End If
-                DataObj.Movecode = value
             End If
         End Set
     End Property
@@ -1274,10 +1265,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Sidecode = value
                 End If
-                DataObj.Sidecode = value
             End If
         End Set
     End Property
@@ -1332,10 +1322,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Code = value
                 End If
-                DataObj.Code = value
             End If
         End Set
     End Property
@@ -1390,10 +1379,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Check = value
                 End If
-                DataObj.Check = value
             End If
         End Set
     End Property
@@ -1448,10 +1436,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Bankmove = value
                 End If
-                DataObj.Bankmove = value
             End If
         End Set
     End Property
@@ -1506,10 +1493,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Sidename = value
                 End If
-                DataObj.Sidename = value
             End If
         End Set
     End Property
@@ -1564,10 +1550,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Pos = value
                 End If
-                DataObj.Pos = value
             End If
         End Set
     End Property
@@ -1622,10 +1607,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Adjustment = value
                 End If
-                DataObj.Adjustment = value
             End If
         End Set
     End Property
@@ -1682,10 +1666,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Servernow = value
                 End If
-                DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1740,10 +1723,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Cc = value
                 End If
-                DataObj.Cc = value
             End If
         End Set
     End Property
@@ -1800,10 +1782,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Coin = value
                 End If
-                DataObj.Coin = value
             End If
         End Set
     End Property
@@ -1858,10 +1839,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Groupkey = value
                 End If
-                DataObj.Groupkey = value
             End If
         End Set
     End Property
@@ -1916,10 +1896,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Coinrate = value
                 End If
-                DataObj.Coinrate = value
             End If
         End Set
     End Property
@@ -1974,10 +1953,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Collector = value
                 End If
-                DataObj.Collector = value
             End If
         End Set
     End Property
@@ -2032,10 +2010,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.PaidToPersonName = value
                 End If
-                DataObj.PaidToPersonName = value
             End If
         End Set
     End Property
@@ -2090,10 +2067,9 @@ Public Class SafeMoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New safemoveInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.PaidToIDNo = value
                 End If
-                DataObj.PaidToIDNo = value
             End If
         End Set
     End Property

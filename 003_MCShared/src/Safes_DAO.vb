@@ -776,14 +776,12 @@ Public Class Safes_DAO
 
                 End Using
             End If
-            ' The cache is updated only when the database write worked or was skipped. If no object was
-            ' cached before, the new SafeInfo holds only this field. The other getters then return
-            ' that object's defaults instead of reading the database.
+            ' The cache is updated only when the database write worked or was skipped, and only when
+            ' it holds this Serial; otherwise the next getter reads the database.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New SafeInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Name = value
                 End If
-                DataObj.Name = value
             End If
 
         End Set
@@ -834,10 +832,9 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New SafeInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Remarks = value
                 End If
-                DataObj.Remarks = value
             End If
 
         End Set
@@ -888,10 +885,9 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New SafeInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Status = value
                 End If
-                DataObj.Status = value
             End If
 
         End Set
@@ -942,10 +938,9 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New SafeInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Branch = value
                 End If
-                DataObj.Branch = value
             End If
 
         End Set
@@ -996,10 +991,9 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New SafeInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Code = value
                 End If
-                DataObj.Code = value
             End If
 
         End Set
@@ -1050,10 +1044,9 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New SafeInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Allowcoin = value
                 End If
-                DataObj.Allowcoin = value
             End If
 
         End Set
@@ -1104,10 +1097,9 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New SafeInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Startcode = value
                 End If
-                DataObj.Startcode = value
             End If
 
         End Set
@@ -1158,10 +1150,9 @@ Public Class Safes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New SafeInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Endcode = value
                 End If
-                DataObj.Endcode = value
             End If
 
         End Set

@@ -954,12 +954,10 @@ Public Class Schedules_DAO
                 End Using
 
             End If
-            ' The cache is updated only when the database write worked or was skipped. A cache
-            ' created here holds this Serial and defaults in every other field, and later getters
-            ' return those defaults instead of loading the row.
+            ' The cache is updated only when the database write worked or was skipped, and only
+            ' when it holds this Serial; otherwise the next getter loads the row.
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Worker = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Worker = Value
             End If
         End Set
     End Property
@@ -1013,8 +1011,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Fromtime = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Fromtime = Value
             End If
         End Set
     End Property
@@ -1068,8 +1065,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Totime = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Totime = Value
             End If
         End Set
     End Property
@@ -1124,8 +1120,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Movedate = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Movedate = Value
             End If
         End Set
     End Property
@@ -1176,8 +1171,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Itemcode = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Itemcode = Value
             End If
         End Set
     End Property
@@ -1228,8 +1222,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Movetext = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Movetext = Value
             End If
         End Set
     End Property
@@ -1280,8 +1273,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Scode = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Scode = Value
             End If
         End Set
     End Property
@@ -1336,8 +1328,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Servernow = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Servernow = Value
             End If
         End Set
     End Property
@@ -1388,8 +1379,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Client = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Client = Value
             End If
         End Set
     End Property
@@ -1440,8 +1430,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.ScheduleType = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.ScheduleType = Value
             End If
         End Set
     End Property
@@ -1492,8 +1481,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.SalesMan = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.SalesMan = Value
             End If
         End Set
     End Property
@@ -1544,8 +1532,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Branch = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Branch = Value
             End If
         End Set
     End Property
@@ -1596,8 +1583,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Resource = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Resource = Value
             End If
         End Set
     End Property
@@ -1648,8 +1634,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.Status = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.Status = Value
             End If
         End Set
     End Property
@@ -1700,8 +1685,7 @@ Public Class Schedules_DAO
 
             End If
             If UpdateInternalObj Then
-                If IsNothing(Me.DataObj) OrElse Me.DataObj.Serial <> Serial Then Me.DataObj = New Scheduleinfo With {.Serial = Serial}
-                Me.DataObj.OperationRemarks = Value
+                If Not IsNothing(Me.DataObj) AndAlso Me.DataObj.Serial = Serial Then Me.DataObj.OperationRemarks = Value
             End If
         End Set
     End Property

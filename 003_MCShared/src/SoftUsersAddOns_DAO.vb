@@ -95,8 +95,8 @@ Public Class SoftUsersAddOns_DAO
     End Class
 
     ''' <summary>
-    ''' Holds the last row loaded by LoadItem or written through the Scode, Keyname and Keyvalue
-    ''' properties; their getters read it.
+    ''' Holds the last row loaded by LoadItem; the Scode, Keyname and Keyvalue setters update it when
+    ''' it holds their Serial, and their getters read it.
     ''' </summary>
     Private DataObj As SoftUsersAddOnInfo = Nothing
 
@@ -729,8 +729,7 @@ Public Class SoftUsersAddOns_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New SoftUsersAddOnInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
 
@@ -786,8 +785,7 @@ Public Class SoftUsersAddOns_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New SoftUsersAddOnInfo With {.Serial = Serial}
-                DataObj.Keyname = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Keyname = value
             End If
         End Set
 
@@ -843,8 +841,7 @@ Public Class SoftUsersAddOns_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New SoftUsersAddOnInfo With {.Serial = Serial}
-                DataObj.Keyvalue = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Keyvalue = value
             End If
         End Set
 

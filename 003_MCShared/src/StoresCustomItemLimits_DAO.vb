@@ -655,8 +655,8 @@ Public Class StoresCustomItemLimits_DAO
     ''' <summary>
     ''' While DataObj holds the object of this Serial, the getter answers from it; otherwise Serial
     ''' is loaded. The setter writes the column of the given Serial unless UpdateDB is False, then
-    ''' updates the cache unless UpdateInternalObj is False. A cache created by a setter has only
-    ''' this field and Serial set and the others at 0. Inside a caller's transaction a failed write is thrown
+    ''' updates the cache unless UpdateInternalObj is False, and only when the cache holds this
+    ''' Serial. Inside a caller's transaction a failed write is thrown
     ''' on as a new Exception before logging; without one it is logged and then thrown, and the
     ''' cache is left as it was.
     ''' </summary>
@@ -708,8 +708,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
-                DataObj.Itemcode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemcode = Value
             End If
 
         End Set
@@ -766,8 +765,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
-                DataObj.Store = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Store = Value
             End If
 
         End Set
@@ -825,8 +823,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
-                DataObj.Minqty = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Minqty = Value
             End If
 
         End Set
@@ -884,8 +881,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
-                DataObj.Maxqty = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Maxqty = Value
             End If
 
         End Set
@@ -943,8 +939,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
-                DataObj.Reorderlimit = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Reorderlimit = Value
             End If
 
         End Set
@@ -1002,8 +997,7 @@ Public Class StoresCustomItemLimits_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New StoresCustomItemLimitInfo With {.Serial = Serial}
-                DataObj.Scode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = Value
             End If
 
         End Set

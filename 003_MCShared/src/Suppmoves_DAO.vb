@@ -17,7 +17,7 @@ Public Class Suppmoves_DAO
 
 	''' <summary>
 	''' This is a single cached row shared by all the column properties. Their getters read it
-	''' only for the Serial it holds, and their setters update it.
+	''' only for the Serial it holds, and their setters update it only for that Serial.
 	''' </summary>
 	Private DataObj As suppmoveInfo = Nothing
 	Private disposedValue As Boolean = False
@@ -786,10 +786,9 @@ Public Class Suppmoves_DAO
             ' This runs only when the database step worked or was skipped, so the cache never
             ' takes a value that the write failed to store.
             If UpdateInternalObj Then
-                ' A new cache object holds this Serial and keeps defaults for every other field. A
-                ' later getter then returns those defaults, not the database values.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Movedate = value
+                ' Only a cache holding this Serial takes the value; otherwise the next getter
+                ' loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movedate = value
             End If
         End Set
     End Property
@@ -847,8 +846,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Supplier = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Supplier = value
             End If
         End Set
     End Property
@@ -905,8 +903,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Document = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Document = value
             End If
         End Set
     End Property
@@ -963,8 +960,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Safemove = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Safemove = value
             End If
         End Set
     End Property
@@ -1021,8 +1017,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Movetext = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movetext = value
             End If
         End Set
     End Property
@@ -1079,8 +1074,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Invoices = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Invoices = value
             End If
         End Set
     End Property
@@ -1137,8 +1131,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Payments = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Payments = value
             End If
         End Set
     End Property
@@ -1195,8 +1188,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Returned = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Returned = value
             End If
         End Set
     End Property
@@ -1253,8 +1245,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Discount = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Discount = value
             End If
         End Set
     End Property
@@ -1311,8 +1302,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Movecode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Movecode = value
             End If
         End Set
     End Property
@@ -1369,8 +1359,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Guard = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Guard = value
             End If
         End Set
     End Property
@@ -1427,8 +1416,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Bankmove = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Bankmove = value
             End If
         End Set
     End Property
@@ -1485,8 +1473,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Sourcedoc = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sourcedoc = value
             End If
         End Set
     End Property
@@ -1543,8 +1530,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Recno = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Recno = value
             End If
         End Set
     End Property
@@ -1601,8 +1587,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Adjustment = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Adjustment = value
             End If
         End Set
     End Property
@@ -1660,8 +1645,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1718,8 +1702,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Groupkey = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Groupkey = value
             End If
         End Set
     End Property
@@ -1776,8 +1759,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Coin = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coin = value
             End If
         End Set
     End Property
@@ -1834,8 +1816,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Coinrate = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Coinrate = value
             End If
         End Set
     End Property
@@ -1892,8 +1873,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Cc = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Cc = value
             End If
         End Set
     End Property
@@ -1950,8 +1930,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Activity = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Activity = value
             End If
         End Set
     End Property
@@ -2008,8 +1987,7 @@ Public Class Suppmoves_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New suppmoveInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
