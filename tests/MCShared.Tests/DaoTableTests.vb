@@ -521,8 +521,9 @@ Public Class DaoTableTests
             Dim S As Integer = Added(D.SaveData(0, "Code" & T, K, K, K, K, K, K, K, K, K, K, "Remarks" & T, "Startlocation" & T, "Endlocation" & T, K, K, K, K, K, K, K, 2.5D, K))
             Assert.Equal("Code" & T, D.LoadItem(S).Code)
             ListsAndPages(D, S)
-            Saved(D.SaveData(S, "Code2" & T, K, K, K, K, K, K, K, K, K, K, "Remarks" & T, "Startlocation" & T, "Endlocation" & T, K, K, K, K, K, K, K, 2.5D, K))
+            Saved(D.SaveData(S, "Code2" & T, K, K, K, K, K, K, K, K, K + 1, K, "Remarks" & T, "Startlocation" & T, "Endlocation" & T, K, K, K, K, K, K, K, 2.5D, K))
             Assert.Equal("Code2" & T, D.LoadItem(S).Code)
+            Assert.Equal(K + 1, D.LoadItem(S).Sidecode)
             Deletes(D, S)
         End Using
     End Sub
