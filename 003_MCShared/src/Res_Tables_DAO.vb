@@ -559,12 +559,10 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             ' A failed database write throws above, so the cache is updated only after a successful
-            ' one or when UpdateDB is False. If no object was cached for this Serial, a new one is
-            ' created holding only this field, and the getters then return defaults for every
-            ' other field.
+            ' one or when UpdateDB is False. If no object was cached for this Serial, the cache is
+            ' left as it is and the next getter loads the row.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Name = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
             End If
 
         End Set
@@ -612,8 +610,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
 
         End Set
@@ -661,8 +658,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Status = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = value
             End If
 
         End Set
@@ -710,8 +706,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Outlet = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Outlet = value
             End If
 
         End Set
@@ -759,8 +754,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Section = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Section = value
             End If
 
         End Set
@@ -808,8 +802,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Pax = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Pax = value
             End If
 
         End Set
@@ -857,8 +850,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
 
         End Set
@@ -906,8 +898,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Mincharge = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Mincharge = value
             End If
 
         End Set
@@ -955,8 +946,7 @@ Partial Public Class Res_Tables_DAO
                 End Using
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Res_TableInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
 
         End Set
@@ -1073,19 +1063,22 @@ Partial Public Class Res_Tables_DAO
                                     Case Else : PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, fil.KeyValue.ToString))
                                 End Select
                                 .Append("@").Append(GetColumnName(fil.ColName)).Append(PList.Count - 1)
-                            ' List, integer and range values are written into the SQL text rather
-                            ' than passed as parameters. For example, a range of 5 to 10 emits "5
-                            ' And 10" after the operation.
+                            ' List and integer values are written into the SQL text rather than
+                            ' passed as parameters. A range becomes two parameters joined by " And ".
                             Case EnumDataType.ListOfInteger : .Append(GetSerialsStrFromList(CType(fil.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int : .Append(CType(fil.KeyValue, Integer))
                             Case EnumDataType.RangeValues
                                 If IsValidItem = True Then
                                     With CType(fil.KeyValue, RangeInfo)
-                                        sb.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, .ToValue))
+                                        sb.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
-                            Case Else : .Append(fil.KeyValue)
+                            Case Else
+                                PList.Add(New SqlParameter("@" & GetColumnName(fil.ColName) & PList.Count, fil.KeyValue))
+                                .Append("@").Append(GetColumnName(fil.ColName)).Append(PList.Count - 1)
                         End Select
                         Select Case fil.Operation
                             Case EnumOperation.Contains : .Append(")")

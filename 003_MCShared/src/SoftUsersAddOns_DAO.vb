@@ -95,8 +95,8 @@ Public Class SoftUsersAddOns_DAO
     End Class
 
     ''' <summary>
-    ''' Holds the last row loaded by LoadItem or written through the Scode, Keyname and Keyvalue
-    ''' properties; their getters read it.
+    ''' Holds the last row loaded by LoadItem; the Scode, Keyname and Keyvalue setters update it when
+    ''' it holds their Serial, and their getters read it.
     ''' </summary>
     Private DataObj As SoftUsersAddOnInfo = Nothing
 
@@ -729,8 +729,7 @@ Public Class SoftUsersAddOns_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New SoftUsersAddOnInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
 
@@ -786,8 +785,7 @@ Public Class SoftUsersAddOns_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New SoftUsersAddOnInfo With {.Serial = Serial}
-                DataObj.Keyname = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Keyname = value
             End If
         End Set
 
@@ -843,8 +841,7 @@ Public Class SoftUsersAddOns_DAO
             End If
 
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New SoftUsersAddOnInfo With {.Serial = Serial}
-                DataObj.Keyvalue = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Keyvalue = value
             End If
         End Set
 
@@ -902,8 +899,8 @@ Public Class SoftUsersAddOns_DAO
 
     ''' <summary>
     ''' Turns Filters into the text that follows "where Serial&lt;&gt;0". Each criterion gives its
-    ''' connector, an optional "(", the column, the operator, the value and an optional ")". Txt
-    ''' values become parameters added to PList; Int, range and other values are written straight
+    ''' connector, an optional "(", the column, the operator, the value and an optional ")". Txt,
+    ''' range and other values become parameters added to PList; Int values are written straight
     ''' into the text. For example, Criteria(Scode, Int, 5, Equal) yields " and Scode", then Equal's
     ''' operator text, then "5".
     ''' </summary>
@@ -975,13 +972,16 @@ Public Class SoftUsersAddOns_DAO
                             Case EnumDataType.RangeValues
                                 If BoolValid Then
                                     Dim Temprng As RangeInfo = ItemFilter.KeyValue
-                                    Ret.Append(Temprng.FromValue).Append(" And ").Append(Temprng.ToValue)
+                                    PList.Add(New SqlParameter("@" & GetColumnName(ItemFilter.ColName) & PList.Count, Temprng.FromValue))
+                                    PList.Add(New SqlParameter("@" & GetColumnName(ItemFilter.ColName) & PList.Count, Temprng.ToValue))
+                                    Ret.Append(PList(PList.Count - 2).ParameterName).Append(" And ").Append(PList(PList.Count - 1).ParameterName)
                                     Temprng = Nothing
                                 End If
                             Case EnumDataType.No_DATA
                                 ' nothing to do
                             Case Else
-                                .Append(ItemFilter.KeyValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(ItemFilter.ColName) & PList.Count, ItemFilter.KeyValue))
+                                .Append("@").Append(GetColumnName(ItemFilter.ColName)).Append(PList.Count - 1)
                         End Select
                         If ItemFilter.Operation = EnumOperation.Contains Then .Append(")")
                         Select Case ItemFilter.Position
