@@ -803,8 +803,8 @@ Partial Public Class POS_DAO
 
 #Region " Properties "
     ''' <summary>
-    ''' Default property, so dao(serial) reads or writes Name. Only an empty cache makes the getter
-    ''' load the record, and the loaded record then becomes the cache.
+    ''' Default property, so dao(serial) reads or writes Name. A cache that does not hold Serial makes
+    ''' the getter load the record, and the loaded record then becomes the cache.
     ''' </summary>
     Default Public Property Name(ByVal Serial As Integer, Optional ByVal UpdateDB As Boolean = True, Optional ByVal UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlTransaction = Nothing) As String
         Get

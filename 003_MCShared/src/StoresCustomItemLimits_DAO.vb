@@ -1141,9 +1141,9 @@ Public Class StoresCustomItemLimits_DAO
 
     ''' <summary>
     ''' Builds the WHERE tail. Each written filter becomes [and|or] [(] [Contains operator(] column
-    ''' operator value [)] [)], in list order, and only the caller keeps the brackets balanced. Text
-    ''' values go through a parameter named after the column, so a column can carry only one text
-    ''' filter per query. Int values are written as literals after CInt.
+    ''' operator value [)] [)], in list order, and only the caller keeps the brackets balanced. Other
+    ''' values go through parameters named after the column and numbered by the list, so a column can
+    ''' carry several filters. Int values and integer lists are written as literals.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
         Dim sb As New StringBuilder()
