@@ -603,11 +603,10 @@ Public Class ClientsRelatedCtypes_DAO
                     End Try
                 End Using
             End If
-            ' This only overwrites the one field. A DataObj created here for Serial has zeros in
-            ' every other field, and later getters return those zeros for that Serial.
+            ' This only overwrites the one field, and only when DataObj already holds Serial.
+            ' Otherwise DataObj is left alone and the next getter reads the database.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
-                DataObj.Scode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = Value
             End If
         End Set
     End Property
@@ -653,8 +652,7 @@ Public Class ClientsRelatedCtypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
-                DataObj.Client = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Client = Value
             End If
         End Set
     End Property
@@ -700,8 +698,7 @@ Public Class ClientsRelatedCtypes_DAO
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ClientsRelatedCtypeInfo With {.Serial = Serial}
-                DataObj.Ctype_ = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Ctype_ = Value
             End If
         End Set
     End Property
@@ -809,20 +806,23 @@ Public Class ClientsRelatedCtypes_DAO
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(q.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int
-                                ' Integer and range values are written into the SQL text rather
-                                ' than passed as parameters.
+                                ' Integer values are written into the SQL text rather than
+                                ' passed as parameters.
                                 .Append(CType(q.KeyValue, Integer))
                             Case EnumDataType.RangeValues
                                 If MustWrite Then
                                     With CType(q.KeyValue, RangeInfo)
                                         ' Writes "From And To"; the column and operator come from
                                         ' the parts written above.
-                                        strSQL.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        strSQL.Append("@" & GetColumnName(q.ColName) & PList.Count).Append(" And @").Append(GetColumnName(q.ColName) & (PList.Count + 1))
+                                        PList.Add(New sqlclient.sqlparameter("@" & GetColumnName(q.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New sqlclient.sqlparameter("@" & GetColumnName(q.ColName) & PList.Count, .ToValue))
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                .Append(CType(q.KeyValue, Object))
+                                .Append("@" & GetColumnName(q.ColName) & PList.Count)
+                                PList.Add(New sqlclient.sqlparameter("@" & GetColumnName(q.ColName) & PList.Count, q.KeyValue))
                         End Select
                         Select Case q.Operation
                             Case EnumOperation.Contains

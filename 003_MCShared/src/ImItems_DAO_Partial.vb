@@ -303,6 +303,7 @@ Partial Public Class ImItems_DAO
 
             'Execute :'   select ColNames, . .  ColNames    FROM [ImItems]
             'Cols Are Names Of Columns U need to Be Returned. In Case U Dont send any Col Names ... the loop will Not be executed
+            If Cols.Count = 0 Then .Append("*,") ' An empty Cols selects all columns; its comma is treated as a column's.
             For Each tCol As EnumColumns In Cols
                 ' Every column is followed by a comma. Under paging the comma separates the last
                 ' column from Row_number; otherwise it is removed just below.
@@ -768,10 +769,9 @@ Partial Public Class ImItems_DAO
 
             ' The cache is updated after a successful write, and also when UpdateDB is False.
             If UpdateInternalObj Then
-                ' A new cache object carries only this field and Serial. Its other fields stay at
-                ' their defaults, and later getters return those defaults.
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Itemcode = Value
+                ' Only a cache that holds this Serial is changed. Otherwise it is left as it is, and
+                ' the next get loads the row.
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemcode = Value
             End If
         End Set
     End Property
@@ -828,8 +828,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Price = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Price = Value
             End If
         End Set
     End Property
@@ -886,8 +885,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Qty = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Qty = Value
             End If
         End Set
     End Property
@@ -944,8 +942,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Qty2 = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Qty2 = Value
             End If
         End Set
     End Property
@@ -1002,8 +999,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Remarks = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = Value
             End If
         End Set
     End Property
@@ -1060,8 +1056,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Sidetype = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidetype = Value
             End If
         End Set
     End Property
@@ -1118,8 +1113,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Sidecode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidecode = Value
             End If
         End Set
     End Property
@@ -1176,8 +1170,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Packsize = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Packsize = Value
             End If
         End Set
     End Property
@@ -1234,8 +1227,7 @@ Partial Public Class ImItems_DAO
 
             ' Not reached when the write failed.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New ImItemInfo With {.Serial = Serial}
-                DataObj.Packcode = Value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Packcode = Value
             End If
         End Set
     End Property

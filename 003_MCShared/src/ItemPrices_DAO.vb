@@ -849,15 +849,13 @@ Public Class ItemPrices_DAO
                 End Using
 
             End If
-            ' The cache is updated only after a successful write or when UpdateDB is False. When
-            ' there was no cache for this Serial, a new ItemPriceInfo is created with only this
-            ' field set. Later gets of the other fields then return their defaults instead of
-            ' loading the row.
+            ' The cache is updated only after a successful write or when UpdateDB is False, and
+            ' only when it holds this Serial. Otherwise it is left as it is, and the next get
+            ' loads the row.
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Startdatetime = value
                 End If
-                DataObj.Startdatetime = value
             End If
         End Set
     End Property
@@ -916,10 +914,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Enddatetime = value
                 End If
-                DataObj.Enddatetime = value
             End If
         End Set
     End Property
@@ -978,10 +975,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Itemcode = value
                 End If
-                DataObj.Itemcode = value
             End If
         End Set
     End Property
@@ -1040,10 +1036,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Status = value
                 End If
-                DataObj.Status = value
             End If
         End Set
     End Property
@@ -1102,10 +1097,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Price = value
                 End If
-                DataObj.Price = value
             End If
         End Set
     End Property
@@ -1164,10 +1158,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Fromqty = value
                 End If
-                DataObj.Fromqty = value
             End If
         End Set
     End Property
@@ -1226,10 +1219,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Toqty = value
                 End If
-                DataObj.Toqty = value
             End If
         End Set
     End Property
@@ -1288,10 +1280,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Packname = value
                 End If
-                DataObj.Packname = value
             End If
         End Set
     End Property
@@ -1350,10 +1341,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Discount = value
                 End If
-                DataObj.Discount = value
             End If
         End Set
     End Property
@@ -1412,10 +1402,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.Offertype = value
                 End If
-                DataObj.Offertype = value
             End If
         End Set
     End Property
@@ -1473,10 +1462,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.C1 = value
                 End If
-                DataObj.C1 = value
             End If
         End Set
     End Property
@@ -1534,10 +1522,9 @@ Public Class ItemPrices_DAO
 
             End If
             If UpdateInternalObj = True Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then
-                    DataObj = New ItemPriceInfo With {.Serial = Serial}
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then
+                    DataObj.C2 = value
                 End If
-                DataObj.C2 = value
             End If
         End Set
     End Property
@@ -1646,8 +1633,8 @@ Public Class ItemPrices_DAO
     End Function
     ''' <summary>
     ''' Turns Filters into a condition string that follows "Serial&lt;&gt;0" and adds a SqlParameter
-    ''' to PList for each text value. Filters Nothing gives an empty string. Only Txt values are
-    ''' sent as parameters; Int, list, range and other values are written into the SQL text.
+    ''' to PList for each value that is not Int or a list. Filters Nothing gives an empty string.
+    ''' Int and list values are written into the SQL text.
     ''' </summary>
     Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As List(Of SqlParameter)) As String
         Dim Str As New StringBuilder
@@ -1715,16 +1702,24 @@ Public Class ItemPrices_DAO
                                     .Append(CInt(Contraint.KeyValue))
                                 End If
                             Case EnumDataType.RangeValues
-                                ' Writes "From And To" after the operation text; FromValue 5 and
-                                ' ToValue 10 give "5 And 10".
+                                ' Writes "From And To" after the operation text, one parameter per
+                                ' bound, named as the Txt ones are: "@Price And @Price1".
                                 If DrawCriteria = True Then 'Draw criteria if only it is enabled (have a value giving from the user)
                                     With CType(Contraint.KeyValue, RangeInfo)
-                                        Str.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        PName = GetSqlParameterName(ParamsNames, GetColumnName(Contraint.ColName))
+                                        PList.Add(New SqlClient.SqlParameter("@" & PName, .FromValue))
+                                        Str.Append("@").Append(PName).Append(" And ")
+                                        PName = GetSqlParameterName(ParamsNames, GetColumnName(Contraint.ColName))
+                                        PList.Add(New SqlClient.SqlParameter("@" & PName, .ToValue))
+                                        Str.Append("@").Append(PName)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                                 ' NO DATA CRITERIA
-                            Case Else : .Append(Contraint.KeyValue)
+                            Case Else
+                                PName = GetSqlParameterName(ParamsNames, GetColumnName(Contraint.ColName))
+                                PList.Add(New SqlClient.SqlParameter("@" & PName, Contraint.KeyValue))
+                                .Append("@").Append(PName)
                         End Select
                         Select Case Contraint.Operation
                             Case EnumOperation.Contains

@@ -11,7 +11,7 @@ Imports System.Text.RegularExpressions
 ''' </summary>
 Public Class Items_c1c2_Setup_DAO : Inherits SoftexDAO  : Implements IDisposable
 ''' <summary>
-''' Cache of the last record loaded through LoadItem or written through a property setter. The
+''' Cache of the last record loaded through LoadItem, changed by the property setters. The
 ''' property getters return from it only when it holds the Serial they are given.
 ''' </summary>
 Private DataObj As Items_c1c2_SetupInfo = Nothing
@@ -709,8 +709,7 @@ Default Public Property [Itemcode] (ByVal Serial As Integer, Optional ByVal Upda
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Itemcode = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemcode = Value
 		End If
 	End Set
 End Property
@@ -761,8 +760,7 @@ Public Property [SideType] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.SideType = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.SideType = Value
 		End If
 	End Set
 End Property
@@ -813,8 +811,7 @@ Public Property [Sidecode] (ByVal Serial As Integer, Optional ByVal UpdateDB As 
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Sidecode = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sidecode = Value
 		End If
 	End Set
 End Property
@@ -865,8 +862,7 @@ Public Property [BuyPriceModifier] (ByVal Serial As Integer, Optional ByVal Upda
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.BuyPriceModifier = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.BuyPriceModifier = Value
 		End If
 	End Set
 End Property
@@ -917,8 +913,7 @@ Public Property [SellPrice1Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.SellPrice1Modifier = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.SellPrice1Modifier = Value
 		End If
 	End Set
 End Property
@@ -969,8 +964,7 @@ Public Property [SellPrice2Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.SellPrice2Modifier = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.SellPrice2Modifier = Value
 		End If
 	End Set
 End Property
@@ -1021,8 +1015,7 @@ Public Property [Sellprice3Modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Sellprice3Modifier = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice3Modifier = Value
 		End If
 	End Set
 End Property
@@ -1073,8 +1066,7 @@ Public Property [Sellprice4modifier] (ByVal Serial As Integer, Optional ByVal Up
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Sellprice4modifier = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice4modifier = Value
 		End If
 	End Set
 End Property
@@ -1125,8 +1117,7 @@ Public Property [Scode] (ByVal Serial As Integer, Optional ByVal UpdateDB As Boo
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Scode = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = Value
 		End If
 	End Set
 End Property
@@ -1177,8 +1168,7 @@ Public Property [Displayorder] (ByVal Serial As Integer, Optional ByVal UpdateDB
 			End Using
 		End If
 		If UpdateInternalObj Then
-			If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New Items_c1c2_SetupInfo With {.Serial = Serial}
-			DataObj.Displayorder = Value
+			If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Displayorder = Value
 		End If
 	End Set
 End Property
@@ -1244,7 +1234,7 @@ Private Function GetSortQuery(ByVal SortCols As List(Of SortColumn), Optional By
 	Return Sbuild.ToString
 End Function
 ''' <summary>
-''' Turns Filters into SQL appended after the WHERE clause, adding text parameters to PList. Each
+''' Turns Filters into SQL appended after the WHERE clause, adding value parameters to PList. Each
 ''' condition writes its And/Or first, then an opening bracket, the column, the operator and the
 ''' value, then a closing bracket. Empty_ writes no joiner. A RangeValues filter whose range is
 ''' disabled is skipped whole, joiner and brackets included, so a bracket must not sit on a filter
@@ -1297,9 +1287,9 @@ Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As L
 									PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, FItm.KeyValue.ToString))
 							End Select
 							.Append("@").Append(GetColumnName(FItm.ColName)).Append(PList.Count - 1)
-						' List, Int, range and other values go into the SQL text as written, not
-						' as parameters. For a range, FromValue 5 and ToValue 9 give "5 And 9"
-						' after the operator.
+						' List and Int values go into the SQL text as written, not as parameters.
+						' Range bounds and other values get parameters named as the Txt ones, so a
+						' range gives "@Itemcode0 And @Itemcode1" after the operator.
 						Case SoftexDAO.EnumDataType.ListOfInteger
 							.Append(GetSerialsStrFromList(CType(FItm.KeyValue, List(Of Integer))))
 						Case SoftexDAO.EnumDataType.Int
@@ -1307,12 +1297,15 @@ Private Function Getfilters(ByVal Filters As List(Of Criteria), ByRef PList As L
 						Case SoftexDAO.EnumDataType.RangeValues
                             If ApplyFilter Then
                                 Dim RInfo As RangeInfo = CType(FItm.KeyValue, RangeInfo)
-                                Sbuild.Append(RInfo.FromValue).Append(" And ").Append(RInfo.ToValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, RInfo.FromValue))
+                                PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, RInfo.ToValue))
+                                Sbuild.Append("@").Append(GetColumnName(FItm.ColName)).Append(PList.Count - 2).Append(" And @").Append(GetColumnName(FItm.ColName)).Append(PList.Count - 1)
                                 RInfo = Nothing
                             End If
 						Case SoftexDAO.EnumDataType.No_DATA
 						Case Else
-							.Append(FItm.KeyValue)
+							PList.Add(New SqlParameter("@" & GetColumnName(FItm.ColName) & PList.Count, FItm.KeyValue))
+							.Append("@").Append(GetColumnName(FItm.ColName)).Append(PList.Count - 1)
 					End Select
 					Select Case FItm.Operation
 						Case EnumOperation.Contains

@@ -648,11 +648,10 @@ Implements IDisposable
                 End Using
             End If
             ' Runs only when the write above succeeded or UpdateDB is False. On an empty cache, or
-            ' one holding another Serial, it creates a blank LoanInfo holding only this field, so
-            ' later getters return defaults for the other fields instead of loading the row.
+            ' one holding another Serial, it leaves the cache as it is, so the next get loads the
+            ' row.
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Name = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Name = value
             End If
         End Set
     End Property
@@ -700,8 +699,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Status = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = value
             End If
         End Set
     End Property
@@ -745,8 +743,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Remarks = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = value
             End If
         End Set
     End Property
@@ -790,8 +787,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Code = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Code = value
             End If
         End Set
     End Property
@@ -835,8 +831,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Branch = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Branch = value
             End If
         End Set
     End Property
@@ -880,8 +875,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Scode = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Scode = value
             End If
         End Set
     End Property
@@ -925,8 +919,7 @@ Implements IDisposable
                 End Using
             End If
             If UpdateInternalObj Then
-                If IsNothing(DataObj) OrElse DataObj.Serial <> Serial Then DataObj = New LoanInfo With {.Serial = Serial}
-                DataObj.Servernow = value
+                If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Servernow = value
             End If
         End Set
     End Property
@@ -1056,14 +1049,17 @@ Implements IDisposable
                             Case EnumDataType.RangeValues
                                 If Blnapply Then
                                     With CType(Filter.KeyValue, RangeInfo)
-                                        ' Emits "from And to", for example "100 And 500", directly
-                                        ' after the operator text written above.
-                                        Res.Append(.FromValue).Append(" And ").Append(.ToValue)
+                                        ' Emits two parameters, for example "@Code0 And @Code1",
+                                        ' directly after the operator text written above.
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, .FromValue))
+                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, .ToValue))
+                                        Res.Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 2).Append(" And @").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                                     End With
                                 End If
                             Case EnumDataType.No_DATA
                             Case Else
-                                .Append(Filter.KeyValue)
+                                PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue))
+                                .Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                         End Select
                         Select Case Filter.Operation
                             Case EnumOperation.Contains : .Append(")")
