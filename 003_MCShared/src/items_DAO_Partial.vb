@@ -5,8 +5,8 @@ Partial Public Class items_DAO
     Implements IDisposable
 
     ''' <summary>
-    ''' The single cached item. LoadItem may replace it, every property setter may change it,
-    ''' and the getters read it before going to the database.
+    ''' The single cached item. LoadItem may replace it, a property setter changes it only when it
+    ''' holds the setter's serial, and the getters read it before going to the database.
     ''' </summary>
     Private DataObj As itemInfo = Nothing
     Public Sub New(ByVal _ConStr As String, ByVal _DBName As String)
@@ -854,7 +854,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Code = Value
             End If
@@ -917,7 +916,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Supplier = Value
             End If
@@ -1042,7 +1040,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Subgroup = Value
             End If
@@ -1105,7 +1102,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Remarks = Value
             End If
@@ -1230,7 +1226,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice = Value
             End If
@@ -1292,7 +1287,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Minstock = Value
             End If
@@ -1354,7 +1348,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Maxstock = Value
             End If
@@ -1417,7 +1410,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Status = Value
             End If
@@ -1480,7 +1472,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Salestaxes = Value
             End If
@@ -1542,7 +1533,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Packsize = Value
             End If
@@ -1604,7 +1594,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Orderqty = Value
             End If
@@ -1668,7 +1657,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Lastupdate = Value
             End If
@@ -1732,7 +1720,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Partno = Value
             End If
@@ -1794,7 +1781,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Weight = Value
             End If
@@ -1856,7 +1842,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Volume = Value
             End If
@@ -1918,7 +1903,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Branch = Value
             End If
@@ -1980,7 +1964,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Treegroup = Value
             End If
@@ -2042,7 +2025,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Group3 = Value
             End If
@@ -2104,7 +2086,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Isproduct = Value
             End If
@@ -2166,7 +2147,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Israw = Value
             End If
@@ -2228,7 +2208,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Showonline = Value
             End If
@@ -2291,7 +2270,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice2 = Value
             End If
@@ -2353,7 +2331,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice3 = Value
             End If
@@ -2415,7 +2392,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Sellprice4 = Value
             End If
@@ -2478,7 +2454,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Minsellprice = Value
             End If
@@ -2540,7 +2515,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Internetprice = Value
             End If
@@ -2602,7 +2576,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Group4 = Value
             End If
@@ -2667,7 +2640,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Hasbatchno = Value
             End If
@@ -2730,7 +2702,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Ename = Value
             End If
@@ -2792,7 +2763,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Itemtype = Value
             End If
@@ -2854,7 +2824,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Costcoin = Value
             End If
@@ -2916,7 +2885,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Exwork = Value
             End If
@@ -2978,7 +2946,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.DiffCacheTime = Value
             End If
@@ -3041,7 +3008,6 @@ Partial Public Class items_DAO
                     End Try
                 End Using
             End If
-            ' Only a cached item with this serial is changed.
             If UpdateInternalObj = True Then
                 If Not IsNothing(DataObj) AndAlso DataObj.Serial = Serial Then DataObj.Unit = Value
             End If
