@@ -1,3 +1,6 @@
+' The tests run one at a time, so the test host starts one program process at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Runs RealandZD2F20's own start (through RealandZD2F20.TestDriver, in a process of its own under
 ''' this display) with an argument and a script of what a person does in the window, and gives
