@@ -1663,16 +1663,14 @@ Public Class Checks_DAO
                         End Select
                         Select Case Filter.DataType
                             Case EnumDataType.Txt
-                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' Each text value gets its own parameter from AddFilterParameter, numbered by
                                 ' PList.Count, so two text criteria on one column can stand in one query.
-                                Dim PName As String = "@" & GetColumnName(Filter.ColName) & PList.Count
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        .Append(AddFilterParameter(GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType), PList))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter(PName, Filter.KeyValue.ToString))
+                                        .Append(AddFilterParameter(Filter.KeyValue.ToString, PList))
                                 End Select
-                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int

@@ -1149,16 +1149,14 @@ Public Class ClientsProjects_DAO
                   End Select
                   Select Case cr.DataType
                      Case EnumDataType.Txt
-                        ' Each text value gets its own parameter, named after the column and numbered by
+                        ' Each text value gets its own parameter from AddFilterParameter, numbered by
                         ' PList.Count, so two text criteria on one column can stand in one query.
-                        Dim PName As String = "@" & GetColumnName(cr.ColName) & PList.Count
                         Select Case cr.Operation
                            Case EnumOperation.Contains
-                              PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
+                              .Append(AddFilterParameter(PList, GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
                            Case Else
-                              PList.Add(New SqlClient.SqlParameter(PName, cr.KeyValue.ToString))
+                              .Append(AddFilterParameter(PList, cr.KeyValue.ToString))
                         End Select
-                        .Append(PName)
                      Case EnumDataType.ListOfInteger
                         ' The integer list is written into the SQL text rather than passed as a
                         ' parameter.

@@ -1598,14 +1598,12 @@ Public Class Cmoves_DAO : Inherits SoftexDAO : Implements IDisposable
                         End Select
                         Select Case Cr.DataType
                             Case EnumDataType.Txt
-                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' Each text value gets its own parameter from AddFilterParameter, numbered by
                                 ' PList.Count, so two text criteria on one column can stand in one query.
-                                Dim PName As String = "@" & GetColumnName(Cr.ColName) & PList.Count
                                 Select Case Cr.Operation
-                                    Case EnumOperation.Contains : PList.Add(New SqlParameter(PName, GetSearchQuery(Cr.KeyValue.ToString, Cr.ContainsType)))
-                                    Case Else : PList.Add(New SqlParameter(PName, Cr.KeyValue.ToString))
+                                    Case EnumOperation.Contains : .Append(AddFilterParameter(PList, GetSearchQuery(Cr.KeyValue.ToString, Cr.ContainsType)))
+                                    Case Else : .Append(AddFilterParameter(PList, Cr.KeyValue.ToString))
                                 End Select
-                                .Append(PName)
                             Case EnumDataType.ListOfInteger : .Append(GetSerialsStrFromList(Cr.KeyValue))
                             ' Int values are written into the query as literals after conversion,
                             ' so KeyValue must convert to Integer or the conversion throws here.

@@ -875,16 +875,14 @@ Public Class Docs_View_DAO
 
                         Select Case c.DataType
                             Case EnumDataType.Txt
-                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' Each text value gets its own parameter from AddFilterParameter, numbered by
                                 ' PList.Count, so two text criteria on one column can stand in one query.
-                                Dim PName As String = "@" & GetColumnName(c.ColName) & PList.Count
                                 Select Case c.Operation
                                     Case EnumOperation.Contains
                                         ' KeyValue must not be Nothing here. Contains text is first rewritten by GetSearchQuery.
-                                        PList.Add(New SqlParameter(PName, GetSearchQuery(c.KeyValue.ToString(), c.ContainsType)))
-                                    Case Else : PList.Add(New SqlParameter(PName, c.KeyValue.ToString()))
+                                        .Append(AddFilterParameter(GetSearchQuery(c.KeyValue.ToString(), c.ContainsType), PList))
+                                    Case Else : .Append(AddFilterParameter(c.KeyValue.ToString(), PList))
                                 End Select
-                                .Append(PName)
                             ' Integer and integer-list values are written into the SQL text, not
                             ' passed as parameters.
                             Case EnumDataType.ListOfInteger : .Append(GetSerialsStrFromList(c.KeyValue))

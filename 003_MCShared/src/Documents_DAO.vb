@@ -3187,15 +3187,13 @@ Public Class Documents_DAO
                         'Value
                         Select Case Crit.DataType
                             Case EnumDataType.Txt
-                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' Each text value gets its own parameter from AddFilterParameter, numbered by
                                 ' PList.Count, so two text criteria on one column can stand in one query.
-                                Dim PName As String = "@" & GetColumnName(Crit.ColName) & PList.Count
                                 If Crit.Operation = EnumOperation.Contains Then
                                     ' Contains text is first rewritten by GetSearchQuery.
-                                    PList.Add(New SqlParameter(PName, GetSearchQuery(Crit.KeyValue.ToString(), Crit.ContainsType)))
-                                Else : PList.Add(New SqlParameter(PName, Crit.KeyValue.ToString()))
+                                    .Append(AddFilterParameter(GetSearchQuery(Crit.KeyValue.ToString(), Crit.ContainsType), PList))
+                                Else : .Append(AddFilterParameter(Crit.KeyValue.ToString(), PList))
                                 End If
-                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 ' The list is written into the SQL text by
                                 ' GetSerialsStrFromList, not sent as a parameter.

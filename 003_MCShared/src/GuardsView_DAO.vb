@@ -457,16 +457,14 @@ Partial Public Class GuardsView_DAO
                         End Select
                         Select Case CR.DataType
                             Case EnumDataType.Txt
-                                ' Each text value gets its own parameter, named after the column and numbered by
+                                ' Each text value gets its own parameter from AddFilterParameter, numbered by
                                 ' PList.Count, so two text criteria on one column can stand in one query.
-                                Dim PName As String = "@" & GetColumnName(CR.ColName) & PList.Count
                                 Select Case CR.Operation
                                     Case EnumOperation.Contains
-                                        PList.Add(New SqlClient.SqlParameter(PName, GetSearchQuery(CR.KeyValue.ToString, CR.ContainsType)))
+                                        .Append(AddFilterParameter(PList, GetSearchQuery(CR.KeyValue.ToString, CR.ContainsType)))
                                     Case Else
-                                        PList.Add((New SqlClient.SqlParameter(PName, CR.KeyValue.ToString)))
+                                        .Append(AddFilterParameter(PList, CR.KeyValue.ToString))
                                 End Select
-                                .Append(PName)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CR.KeyValue))
                             Case EnumDataType.Int

@@ -1314,14 +1314,13 @@ Public Class ImContainers_DAO
                             Case EnumDataType.Txt
                                 Select Case Col.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after the column and numbered
-                                        ' by their place in PList, such as @Containerno0, so two
+                                        ' Txt parameters come from AddFilterParameter, numbered by
+                                        ' their place in PList, such as @FilterValue0, so two
                                         ' Txt criteria on the same column get distinct names.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName) & PList.Count, GetSearchQuery(Col.KeyValue.ToString, Col.ContainsType))) ' Contains condition
+                                        .Append(AddFilterParameter(GetSearchQuery(Col.KeyValue.ToString, Col.ContainsType), PList)) ' Contains condition
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Col.ColName) & PList.Count, Col.KeyValue.ToString))
+                                        .Append(AddFilterParameter(Col.KeyValue.ToString, PList))
                                 End Select
-                                .Append("@").Append(GetColumnName(Col.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Col.KeyValue))
                             Case EnumDataType.Int

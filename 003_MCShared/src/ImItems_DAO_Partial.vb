@@ -1348,15 +1348,14 @@ Partial Public Class ImItems_DAO
                                 'at slastttt any interger field within the datbase that will be search with txt
                                 Select Case tCR.Operation 'in case of (contains) use different seach operation
                                     Case EnumOperation.Contains 'special characters are avoided
-                                        ' Txt parameters are named after the column and numbered
-                                        ' by their place in PList, for example "@Remarks0", so two
+                                        ' Txt parameters come from AddFilterParameter, numbered
+                                        ' by their place in PList, for example "@f0", so two
                                         ' Txt criteria on the same column get distinct names.
                                         ' Contains values pass through GetSearchQuery first.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(tCR.ColName) & PList.Count, GetSearchQuery(tCR.KeyValue.ToString, tCR.ContainsType)))
+                                        .Append(AddFilterParameter(PList, GetSearchQuery(tCR.KeyValue.ToString, tCR.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(tCR.ColName) & PList.Count, tCR.KeyValue.ToString))
+                                        .Append(AddFilterParameter(PList, tCR.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(tCR.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 ' The text returned by GetSerialsStrFromList goes into the SQL as
                                 ' is.

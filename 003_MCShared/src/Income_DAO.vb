@@ -1645,14 +1645,13 @@ Public Class Income_DAO
                             Case EnumDataType.Txt
                                 Select Case Item.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt values are named after their column and numbered by
+                                        ' Txt values are named by AddFilterParameter and numbered by
                                         ' their place in PList, so several Txt criteria per column
                                         ' fit into one query. A Nothing KeyValue raises here.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Item.ColName) & PList.Count, GetSearchQuery(Item.KeyValue.ToString, Item.ContainsType)))
+                                        .Append(AddFilterParameter(GetSearchQuery(Item.KeyValue.ToString, Item.ContainsType), PList))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Item.ColName) & PList.Count, Item.KeyValue.ToString))
+                                        .Append(AddFilterParameter(Item.KeyValue.ToString, PList))
                                 End Select
-                                .Append("@").Append(GetColumnName(Item.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Item.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int

@@ -2836,15 +2836,14 @@ Public Class ItemMoves_DAO
                             Case EnumDataType.Txt
                                 Select Case Fillter.Operation
                                     Case EnumOperation.Contains
-                                        ' A Txt parameter is named after its column and numbered
+                                        ' A Txt parameter is named by AddFilterParameter and numbered
                                         ' by its place in PList, so several Txt criteria per column
                                         ' can appear in a query. Contains values are first rebuilt
                                         ' by GetSearchQuery.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fillter.ColName) & PList.Count, GetSearchQuery(Fillter.KeyValue.ToString, Fillter.ContainsType)))
+                                        .Append(AddFilterParameter(GetSearchQuery(Fillter.KeyValue.ToString, Fillter.ContainsType), PList))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Fillter.ColName) & PList.Count, Fillter.KeyValue.ToString))
+                                        .Append(AddFilterParameter(Fillter.KeyValue.ToString, PList))
                                 End Select
-                                .Append("@").Append(GetColumnName(Fillter.ColName)).Append(PList.Count - 1)
                                 Exit Select
                             Case EnumDataType.ListOfInteger
                                 ' The list text returned here is put straight into the SQL without

@@ -1186,15 +1186,14 @@ Public Class Items_PriceChangesLog_DAO
                             Case EnumDataType.Txt
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after their column and numbered
-                                        ' by their place in PList, for example @Itemcode0, and
+                                        ' Txt parameters are named by AddFilterParameter and numbered
+                                        ' by their place in PList, for example @f0, and
                                         ' KeyValue must not be Nothing here since
                                         ' ToString is called on it.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        .Append(AddFilterParameter(PList, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue.ToString))
+                                        .Append(AddFilterParameter(PList, Filter.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Filter.KeyValue, List(Of Int32))))
                             Case EnumDataType.Int

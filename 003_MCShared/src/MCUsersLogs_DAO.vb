@@ -1375,14 +1375,13 @@ Public Class MCUsersLogs_DAO
                             Case EnumDataType.Txt
                                 Select Case Filter.Operation
                                     Case EnumOperation.Contains 'Free Text Search
-                                        ' Txt parameters are named after the column and numbered
+                                        ' Txt parameters are named by AddFilterParameter and numbered
                                         ' by their place in PList, so two Txt filters on the same
                                         ' column get distinct names.
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName) & PList.Count, GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType)))
+                                        .Append(AddFilterParameter(GetSearchQuery(Filter.KeyValue.ToString, Filter.ContainsType), PList))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Filter.ColName) & PList.Count, Filter.KeyValue.ToString))
+                                        .Append(AddFilterParameter(Filter.KeyValue.ToString, PList))
                                 End Select
-                                .Append("@").Append(GetColumnName(Filter.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Filter.KeyValue))
                             Case EnumDataType.Int
@@ -1425,9 +1424,8 @@ Public Class MCUsersLogs_DAO
     ''' Adds A Filter Value As A Query Parameter And Returns Its Name
     ''' </summary>
     Private Function AddFilterParameter(ByVal Value As Object, ByRef PList As List(Of SqlParameter)) As String
-        ' The name comes from the current list size, so it stays unique even though column-named
-        ' Txt parameters share the list. For example, if PList already holds "@Details", the next
-        ' name is "@FilterValue1".
+        ' The name comes from the current list size, so it stays unique within one query. For
+        ' example, if PList already holds "@FilterValue0", the next name is "@FilterValue1".
         Dim PName As String = "@FilterValue" & PList.Count
         ' A Nothing value is sent as DBNull.
         PList.Add(New SqlParameter(PName, If(Value, DBNull.Value)))

@@ -1064,16 +1064,14 @@ ByVal Pos As Integer, ByVal Outlet As Integer, ByVal Scode As Integer, ByVal Ser
                             Case EnumDataType.Txt
                                 Select Case Criteria.Operation
                                     Case EnumOperation.Contains
-                                        ' Txt parameters are named after their column and numbered
-                                        ' by their place in PList, so one filter list can hold
-                                        ' several Txt criteria per column. Other values use the
-                                        ' numbered @FilterValue names.
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Criteria.ColName) & PList.Count, GetSearchQuery(Criteria.KeyValue.ToString, Criteria.ContainsType)))
+                                        ' Txt parameters, like other values, take the numbered
+                                        ' @FilterValue names, so one filter list can hold
+                                        ' several Txt criteria per column.
+                                        .Append(AddFilterParameter(PList, GetSearchQuery(Criteria.KeyValue.ToString, Criteria.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" + GetColumnName(Criteria.ColName) & PList.Count, Criteria.KeyValue.ToString))
+                                        .Append(AddFilterParameter(PList, Criteria.KeyValue.ToString))
                                 End Select
 
-                                .Append("@").Append(GetColumnName(Criteria.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Criteria.KeyValue, List(Of Integer))))
                             Case EnumDataType.Int

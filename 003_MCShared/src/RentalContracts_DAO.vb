@@ -2079,15 +2079,14 @@ Partial Public Class RentalContracts_DAO
                                     Case EnumOperation.Contains
                                         ' Contains text is first reshaped by GetSearchQuery into
                                         ' words joined by ContainsType.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Condition.ColName) & PList.Count, GetSearchQuery(Condition.KeyValue.ToString, Condition.ContainsType)))
+                                        .Append(AddFilterParameter(GetSearchQuery(Condition.KeyValue.ToString, Condition.ContainsType), PList))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(Condition.ColName) & PList.Count, Condition.KeyValue.ToString))
+                                        .Append(AddFilterParameter(Condition.KeyValue.ToString, PList))
                                 End Select
 
-                                ' The parameter name is "@" plus the column name plus its place
-                                ' in PList, so a second Txt condition on the same column gets its
+                                ' AddFilterParameter numbers the parameter name by its place in
+                                ' PList, so a second Txt condition on the same column gets its
                                 ' own name.
-                                .Append("@").Append(GetColumnName(Condition.ColName)).Append(PList.Count - 1)
 
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(Condition.KeyValue))

@@ -1883,14 +1883,13 @@ Public Class Schedules_DAO
                         Select Case cr.DataType
                             Case EnumDataType.Txt
                                 If cr.Operation = EnumOperation.Contains Then
-                                    ' The parameter is named "@" plus the column name and its
-                                    ' place in PList, so several Txt criteria on one column each
+                                    ' AddFilterParameter numbers the parameter by its place in
+                                    ' PList, so several Txt criteria on one column each
                                     ' get their own name.
-                                    PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName) & PList.Count, GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
+                                    .Append(AddFilterParameter(GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType), PList))
                                 Else
-                                    PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName) & PList.Count, cr.KeyValue.ToString))
+                                    .Append(AddFilterParameter(cr.KeyValue.ToString, PList))
                                 End If
-                                .Append("@").Append(GetColumnName(cr.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 ' KeyValue must be a List(Of Integer). Its values are written into
                                 ' the SQL as an IN list, e.g. [3, 7] gives "(-1, 3, 7)".

@@ -561,14 +561,13 @@ Public Class View_IMLCsBasicData_DAO
                             Case SoftexDAO.EnumDataType.Txt
                                 Select Case C.Operation
                                     Case SoftexDAO.EnumOperation.Contains
-                                        ' Txt parameters are named after the column and numbered
+                                        ' Txt parameters are named by AddFilterParameter and numbered
                                         ' by their place in PList, so a query may carry several
                                         ' Txt criteria on one column.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, GetSearchQuery(C.KeyValue.ToString, C.ContainsType)))
+                                        .Append(AddFilterParameter(GetSearchQuery(C.KeyValue.ToString, C.ContainsType), PList))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(C.ColName) & PList.Count, C.KeyValue.ToString))
+                                        .Append(AddFilterParameter(C.KeyValue.ToString, PList))
                                 End Select
-                                .Append("@").Append(GetColumnName(C.ColName)).Append(PList.Count - 1)
                             Case SoftexDAO.EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(C.KeyValue))
                             Case SoftexDAO.EnumDataType.Int
@@ -607,8 +606,7 @@ Public Class View_IMLCsBasicData_DAO
     Private Function AddFilterParameter(ByVal Value As Object,
                                         ByRef PList As List(Of SqlClient.SqlParameter)) As String
         ' Names run @f0, @f1 and so on from the list size, so each call yields a new name as long
-        ' as parameters are only appended. They cannot match a Txt name, which starts with a
-        ' column name.
+        ' as parameters are only appended.
         Dim Name As String = "@f" & PList.Count
         Dim P As New SqlClient.SqlParameter(Name, SqlDbType.Variant)
         P.Value = If(Value, DBNull.Value)

@@ -398,14 +398,13 @@ Public Class View_LCs_DetailedStatments_DAO
                             Case EnumDataType.Txt
                                 Select Case cr.Operation
                                     Case EnumOperation.Contains
-                                        ' The parameter is named after the column and numbered by
+                                        ' The parameter is named by AddFilterParameter and numbered by
                                         ' its place in PList, so a query can hold several Txt
                                         ' criteria on one column.
-                                        PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName) & PList.Count, GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
+                                        .Append(AddFilterParameter(PList, GetSearchQuery(cr.KeyValue.ToString, cr.ContainsType)))
                                     Case Else
-                                        PList.Add(New SqlParameter("@" & GetColumnName(cr.ColName) & PList.Count, cr.KeyValue.ToString))
+                                        .Append(AddFilterParameter(PList, cr.KeyValue.ToString))
                                 End Select
-                                .Append("@").Append(GetColumnName(cr.ColName)).Append(PList.Count - 1)
                             Case EnumDataType.ListOfInteger
                                 ' List and integer values are written into the SQL text, not
                                 ' passed as parameters. CInt limits the Int case to a number.

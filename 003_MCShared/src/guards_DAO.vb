@@ -1789,14 +1789,13 @@ Public Class Guards_DAO
                             Case EnumDataType.Txt
                                 Select Case Crit.Operation
                                     Case EnumOperation.Contains
-                                        ' Text parameters are named after their column and numbered
+                                        ' Text parameters are named by AddFilterParameter and numbered
                                         ' by their place in PList, so two Txt criteria on the same
                                         ' column get two names.
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Crit.ColName) & PList.Count, GetSearchQuery(Crit.KeyValue.ToString, Crit.ContainsType)))
+                                        .Append(AddFilterParameter(GetSearchQuery(Crit.KeyValue.ToString, Crit.ContainsType), PList))
                                     Case Else
-                                        PList.Add(New SqlClient.SqlParameter("@" & GetColumnName(Crit.ColName) & PList.Count, Crit.KeyValue.ToString))
+                                        .Append(AddFilterParameter(Crit.KeyValue.ToString, PList))
                                 End Select
-                                .Append("@").Append(GetColumnName(Crit.ColName)).Append(PList.Count - 1)
 
                             Case EnumDataType.ListOfInteger
                                 .Append(GetSerialsStrFromList(CType(Crit.KeyValue, List(Of Integer))))
