@@ -3103,15 +3103,14 @@ Public Class Clients_DAO
 
 #Region "   Different Items Count Sold   "
         ''' <summary>
-        ''' Counts itemmoves rows that belong to the client's sales documents dated from _FromDate
-        ''' to _ToDate inclusive. COUNT(*) counts every matching row: itemcode is only the alias of
-        ''' that count, and DISTINCT applies to the single result row. Errors are logged and give 0.
+        ''' Counts the distinct item codes in the itemmoves rows of the client's sales documents dated
+        ''' from _FromDate to _ToDate inclusive. Errors are logged and give 0.
         ''' </summary>
         Public Function GetDifferentItemsCountSold_NoExceptionHandling(ByVal _ClientCode As Integer, ByVal _FromDate As Integer, ByVal _ToDate As Integer) As Integer
             Using Cnn As New SqlConnection(ConStr)
                 Try
                     Dim ItemsCount As Integer = 0
-                    Using Command As New SqlCommand("select distinct COUNT(*) itemcode from itemmoves where document in (select document from cmoves where movecode=@movecode and client=@client and movedate between @startx and @endx)", Cnn)
+                    Using Command As New SqlCommand("select COUNT(distinct itemcode) from itemmoves where document in (select document from cmoves where movecode=@movecode and client=@client and movedate between @startx and @endx)", Cnn)
                         With Command.Parameters
                             .AddWithValue("@client", _ClientCode)
                             .AddWithValue("@startx", _FromDate)

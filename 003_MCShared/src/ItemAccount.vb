@@ -159,11 +159,9 @@ Public Class ItemAccount : Implements IDisposable
                         Dim UpdateCacheStatusAfterAdd As Boolean = True
                         Dim _GetInventoryOnlyFutureMoves As Boolean = False
                         Dim _Breakdown_DoNot_Aggregate_Branches_ As Boolean = False
-                        ' Only a batch number whose Val is above zero filters the report. A batch
-                        ' that Val reads as 0, for example one starting with a letter, leaves the
-                        ' report unfiltered by batch on this path. The direct query below filters
-                        ' by any non-blank batch.
-                        Dim filterbybatchno As Integer = IIf((BatchNo.Trim.Length > 0 AndAlso Val(BatchNo) > 0), 1, 0)
+                        ' Any non-blank batch number filters the report, as in the direct query
+                        ' below, including one starting with a letter.
+                        Dim filterbybatchno As Integer = IIf(BatchNo.Trim.Length > 0, 1, 0)
                         Dim InventoryDetailsDataTable As DataTable = ReportsDB.GetInventoryReport( _
                         _MoveDate_UpperBound, _Store, _ItemsIDs, _CategoriesIDs, _StoresLst, _MainGroupsLst, _SubGroupsLst, _minQty, _
                         _maxQty, _CostCoin, _ShowAllColumns, Lst_showzerositems, _GetRelatedItemsCodesLst, UpdateCacheStatusAfterAdd, _

@@ -679,8 +679,8 @@ Optional ByVal SortColumns As List(Of SortColumn) = Nothing, Optional ByVal Rand
     End Property
 
     ''' <summary>
-    ''' Same rules as Movedate: the getter prefers the cached row over Serial, and a failed database
-    ''' write without a transaction still updates the cache.
+    ''' Same rules as Movedate: the getter uses the cached row only when it holds Serial, and a failed
+    ''' database write throws, so the cache keeps its old value.
     ''' </summary>
     Public Property Movetext(ByVal Serial As Integer, Optional UpdateDB As Boolean = True, Optional UpdateInternalObj As Boolean = True, Optional ByVal DBTrans As SqlClient.SqlTransaction = Nothing) As String
         Get

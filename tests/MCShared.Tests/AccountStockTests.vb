@@ -111,9 +111,12 @@ Public Class AccountStockTests
         Assert.True(ItemsRelationsAccount.AddNew(Pack, Part, 4D).Success)
         ' 3 packs of 4 and 2 parts: 14 parts.
         Move(Pack, 10, Store, 3D, 0D, 8D, NewDocument(SystemEnums.EnumDocTypes.Purchase_Invoice, 10, Store, 1, 24D))
-        Move(Part, 10, Store, 2D, 0D, 2D, NewDocument(SystemEnums.EnumDocTypes.Purchase_Invoice, 10, Store, 1, 4D))
+        Dim PartMove As Integer = Move(Part, 10, Store, 2D, 0D, 2D, NewDocument(SystemEnums.EnumDocTypes.Purchase_Invoice, 10, Store, 1, 4D))
         Using Acc As New ItemAccount(Part)
             Assert.Equal(14D, Acc.GetBalanceInStockOnDate(New SoftexEngine.OptionalParameters.OptionalInteger(True, 10), Store, False).Qty)
+            ' A batch number that starts with a letter filters too: only the 2 parts of batch L7.
+            Scalar("update itemmoves set batchno='L7' where serial=@serial", P("@serial", PartMove))
+            Assert.Equal(2D, Acc.GetBalanceInStockOnDate(New SoftexEngine.OptionalParameters.OptionalInteger(True, 10), Store, False, "L7").Qty)
         End Using
     End Sub
 

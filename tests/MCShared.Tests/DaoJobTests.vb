@@ -82,7 +82,7 @@ Public Class DaoJobTests
         Dim K As Integer = NewKey()
         Dim Client As Integer = InsertRow("Clients", "Name", "client " & K, "Status", 1)
         ' Two sales invoices: 100 on day 45010, paid 60 in cash (45020) and 40 by cheques (45030);
-        ' 50 on day 45015, unpaid. Three item lines.
+        ' 50 on day 45015, unpaid. Three item lines of two items.
         Dim Doc1, Doc2 As Integer
         Using D As New Documents_DAO(ConStr, DBName)
             Doc1 = Added(D.SaveData(0, 45010, K, SystemEnums.EnumDocTypes.Sales_Invoice, 0, Client, 100D, 0D, 0D, 0D, "", 1, "", 0, 0, 1, 0, Now, 0, 0D, 0D, 45010, 0, 0D, 0, 0, 0, 1D, 0, 0, "", "", 0D, 0, 0, 0D))
@@ -98,7 +98,7 @@ Public Class DaoJobTests
             Added(M.SaveData(0, 45030, Client, Doc1, 0, "", 0D, 40D, 0D, 0D, SystemEnums.EnumCmovesCodes.ChecksPayments, 0, 0, 0, 0, 0, Now, 0, 0, 1D, 0, 0, 1))
         End Using
         Using D As New Clients_DAO(ConStr, DBName)
-            Assert.Equal(3, D.GetDifferentItemsCountSold_NoExceptionHandling(Client, 45000, 45100))
+            Assert.Equal(2, D.GetDifferentItemsCountSold_NoExceptionHandling(Client, 45000, 45100))
             Dim Stats As Clients_DAO.AccountStatsDates_DataObj = D.GetAccountStats_DatesSummary_WithExceptionHandling(New DataStructures.ObjRangeFilter(False, 0, 0), Client)
             Assert.Equal({45010, 45015, 2, 45020, 45030, 2}, {Stats.FirstSaleDate, Stats.LastSaleDate, Stats.SalesDocCount, Stats.FirstPaymentDate, Stats.LastPaymentDate, Stats.PaymentsCount})
             Assert.Equal(75D, Stats.SalesDocAverage)
